@@ -1,0 +1,55 @@
+Partial Class MDINeutrino
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuTool_Settings As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSettings As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMessages_Confirmations As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFile_Exit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFile_ChangePassword As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFile_LogOut As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFile As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFile_Lock As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFile_Sep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFile_SaveWS As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFile_LoadWS As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFile_Sep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnsNeutrino As System.Windows.Forms.MenuStrip
+    Friend WithEvents mnuMarket As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMarket_MarketWatch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMarket_MktActRep As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMarket_Sep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuMarket_MarketAlerts As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMarket_Indices As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuOE_Buy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMarket_Sep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuOE_Sell As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReports As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReports_OrderBook As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReports_TradeBook As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMessages As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFile_Login As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuOE_StopLossBuy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuOE_StopLossSell As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuOE_Sep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuMarket_Group As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMarket_Ticker As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMarket_HistoricalChart As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReports_NetPosition As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReports_Margin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReports_Holdings As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReports_Exercise As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMessages_ExchMessages As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMessages_MarketNews As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMessages_EquityCalls As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelp_TTHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelp_AboutUs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NewWindowToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CascadeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TileVerticalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TileHorizontalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CloseAllToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ArrangeIconsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViews As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWindows_Cascade As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,55 @@
+Partial Class MDINeutrino
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuWindows_TileVertical As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWindows_TileHorizontal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWindows_CloseAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFile_ReloadMasters As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFile_Sep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tstPkts As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents mnuMessages_mnuFoCall As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMarket_OptionCalculator As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMarket_SnapQuote As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSnapQuoteEquity As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSnapQuoteDeriv As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTool_AddNewScrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTool_RightBroadcast As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTool_TM As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTool_Bind As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTool_ClientMapView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTool_UploadOrder As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWebLinks As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWeb_NSE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+    Friend WithEvents lblLoginMessages As System.Windows.Forms.Label
+    Friend WithEvents pnlMsgBox As System.Windows.Forms.Panel
+    Friend WithEvents tsbExit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbSep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbMarketWatch As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbMktActRep As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbSnapQuote As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbMktAlerts As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbBuy As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbSell As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbSep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbOrderBook As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbTradeBook As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbNetPosition As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbMargin As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbSep3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbConfMsgs As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbExchMsgs As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbSep4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbHelp As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tlsNeutrino As System.Windows.Forms.ToolStrip
+    Friend WithEvents mnuWeb_BSE As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tabMessages As System.Windows.Forms.TabControl
+    Friend WithEvents tabConfMsgs As System.Windows.Forms.TabPage
+    Friend WithEvents tabExchMsgs As System.Windows.Forms.TabPage
+    Friend WithEvents rtbNSEMsgs As System.Windows.Forms.RichTextBox
+    Friend WithEvents mnuRCStatus As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tabSysMsgs As System.Windows.Forms.TabPage
+    Friend WithEvents rtbSysMsgs As System.Windows.Forms.RichTextBox
+    Friend WithEvents mnuMessages_HOMessages As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMessages_SysMessages As System.Windows.Forms.ToolStripMenuItem
+End Class

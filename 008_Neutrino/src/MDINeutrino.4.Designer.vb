@@ -1,0 +1,54 @@
+Partial Class MDINeutrino
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuWeb_SEBI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWeb_Sep1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuWeb_Broker As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWeb_BrokerBkOff As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMarket_Breadth As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsbLogin As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbLogout As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuFile_ChangeTransPwd As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBCStatus As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents pnlToolTip As System.Windows.Forms.Panel
+    Friend WithEvents lblToolTip As System.Windows.Forms.Label
+    Friend WithEvents mnuReport_AtAGlance As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAdmin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAdminScripLevel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAdminClientLevel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAdminLogs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuAdminBrokerLevel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAlgo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRunAlgo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewAlgos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAlgo_Defn As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsToolStrip As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cmnuIndices As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMarket_MktDepth As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMarket_Chart As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cfgConfMsgs As C1.Win.C1FlexGrid.C1FlexGrid
+    Friend WithEvents pnlProgBar As System.Windows.Forms.Panel
+    Friend WithEvents pgb As System.Windows.Forms.ProgressBar
+    Friend WithEvents tstMgnMtr As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents tabDisclaimer As System.Windows.Forms.TabPage
+    Friend WithEvents txtDisclaimer As System.Windows.Forms.TextBox
+    Friend WithEvents mnuDummy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHelp_Keys As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lblNeutrino As System.Windows.Forms.Label
+    Friend WithEvents cmnuIndicesSettings As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWeb_Sep2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuWeb_PayOnline As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMarket_ArbWatch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuWeb_ICEX As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tpgTabExchMsgs As System.Windows.Forms.TabControl
+    Friend WithEvents tpgNSEMsgs As System.Windows.Forms.TabPage
+    Friend WithEvents tpgBSEMsgs As System.Windows.Forms.TabPage
+    Friend WithEvents tpgOthExchMsgs As System.Windows.Forms.TabPage
+    Friend WithEvents rtbBSEMsgs As System.Windows.Forms.RichTextBox
+    Friend WithEvents rtbOthExchMsgs As System.Windows.Forms.RichTextBox
+    Friend WithEvents tabResearch As System.Windows.Forms.TabControl
+    Friend WithEvents tpgResearch As System.Windows.Forms.TabPage
+    Friend WithEvents tpgNews As System.Windows.Forms.TabPage
+    Friend WithEvents wbPgResearch As System.Windows.Forms.WebBrowser
+End Class

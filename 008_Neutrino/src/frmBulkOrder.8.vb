@@ -1,0 +1,378 @@
+Option Strict Off
+Option Explicit On
+Imports System.Windows.Forms
+Imports C1.Win.C1FlexGrid
+Imports ClassLibrary.ScripMaster
+Imports ClassLibrary
+Imports C1.C1Excel
+Imports CollectionMgmt
+Partial Public Class frmBulkOrder
+    Inherits System.Windows.Forms.Form
+
+    ' *** Orders Neat :: Delivery - Open and Delivery - Cover Uncover *** '
+    Private Const cCLIENTCODE_OND As Integer = 21
+    Private Const cCOL_OND As Integer = 24
+    Private Const cPRODTYPE_OND As Integer = 25
+
+    ''' <summary>
+    ''' Checks every row and appends one message per invalid field, numbered from 1 by line, so the
+    ''' whole sheet is reported at once. An exception is logged and skips the final Valid
+    ''' assignment.
+    ''' </summary>
+    Private Function Valid_OND(ByVal dt As DataTable) As RetMsg
+
+        Dim Msg As New RetMsg
+
+        Try
+            Dim sOrdType, sInstName, sSymbol, sExpiry, sContractTag, sOpt, sActionType, sInstruction, sGTD As String
+            Dim nRow As Integer
+            Dim bErr As Boolean
+            Dim Price As Single
+            Dim lToken As UInt32
+            Dim sBookType, sPriceType, sBuySell, sQty, sDisclosedQty, sPrice1, sTriggerPrice As String, nExpiry As Date
+            Dim sProducttype As String
+
+            ' An empty table adds no messages, so it is reported as valid.
+            For nRow = 0 To dt.Rows.Count - 1
+
+                Dim dr As DataRow = dt.Rows(nRow)
+
+                sBookType = Conv2Str(dr(1))
+                sPriceType = Conv2Str(dr(2))
+                sActionType = Conv2Str(dr(3))
+                sContractTag = Conv2Str(dr(4))
+                sBuySell = Conv2Str(dr(5))
+
+                If sBookType = "O" Then
+                Else
+                    Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". OpenClose should always be 'O'" & vbCrLf
+                End If
+
+                If sPriceType = "U" Then
+                Else
+                    Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". CoverUncover should always be 'U'" & vbCrLf
+                End If
+
+                Select Case sActionType
+                    Case "1", "3"
+                    Case Else
+                        Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". BookType contains invalid data of " & sActionType & " which is not recognized" & vbCrLf
+                End Select
+
+
+                If sContractTag = "0" Then
+                Else
+                    Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". MIT Type should always be '0'" & vbCrLf
+                End If
+
+
+                Select Case sBuySell
+                    Case "1", "2"
+                    Case Else
+                        Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". BuySell contains invalid data of " & sBuySell & " which is not recognized" & vbCrLf
+                End Select
+
+                ' bErr is reset for each row and only tracks the fields that make up the contract
+                ' key, so the scrip master is looked up only when that key is complete.
+                bErr = False
+
+                sInstName = Conv2Str(dr(6)).ToUpper
+
+                Select Case sInstName
+                    Case "FUTSTK", "FUTIDX", "OPTSTK", "OPTIDX"
+                    Case Else
+                        Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Instrument Name contains invalid data"
+                        bErr = True
+                End Select
+
+                sSymbol = Conv2Str(dr(7))
+
+                If sSymbol = String.Empty Then
+                    Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Symbol cannot be blank" & vbCrLf
+                    bErr = True
+                End If
+
+                sExpiry = Conv2Str(dr(8))
+
+                ' A conversion failure is recorded as an invalid date instead of ending the check
+                ' of the remaining rows.
+                Try
+                    nExpiry = Conv2Date(sExpiry)
+                Catch ex As Exception
+                    Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Expiry Date contains invalid date" & vbCrLf
+                    bErr = True
+                End Try
+
+                sOpt = Conv2Str(dr(9))
+
+                ' A strike price is required only for options; futures rows may leave it blank.
+                If (sInstName = "OPTSTK" OrElse sInstName = "OPTIDX") AndAlso Conv2Sng(sOpt) <= 0 Then
+                    Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Strike Price should be greater than 0 in case of Options" & vbCrLf
+                    bErr = True
+                End If
+
+                sOrdType = Conv2Str(dr(10))
+
+                ' Non-option rows pass whatever the option type holds; options must say CE or PE.
+                If (sInstName <> "OPTSTK" AndAlso sInstName <> "OPTIDX") OrElse (sOrdType = "CE" Or sOrdType = "PE") Then
+                Else
+                    Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Option Type should be 'CE' or 'PE' in case of Options" & vbCrLf
+                    bErr = True
+                End If
+
+                If bErr = False Then
+
+                    ' Futures rows with no option type are looked up with "XX" in that position.
+                    ' DT2OrdReq_OND makes the same substitution.
+                    If sInstName.StartsWith("FUT") AndAlso sOrdType = String.Empty Then
+                        sOrdType = "XX"
+                    End If
+
+                    lToken = g_objScripMaster.GetToken(sSymbol, sOrdType, sExpiry, sOpt)
+
+                    ' A token of 0 means no contract matched the combination.
+                    If lToken = 0 Then
+                        Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Incorrect Symbol, Instrument, Expiry, StrikePrice and OptionType combination" & vbCrLf
+                    End If
+
+                End If
+
+                sInstruction = Conv2Str(dr(11))
+
+                Select Case sInstruction
+                    Case "1", "3", "4", "5"
+                    Case Else
+                        Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Instruction Code contains invalid data of " & sInstruction & " which is not recognized" & vbCrLf
+                End Select
+
+                sGTD = Conv2Str(dr(12))
+
+                ' Instruction 3 needs a non-zero day count and instruction 4 needs a readable
+                ' date. The parsed date is discarded because only the parse matters.
+                If sInstruction = "3" AndAlso Conv2Int(sGTD) = 0 Then
+                    Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". GTD should be numeric if Instruction Code is 3-GoodTillDays" & vbCrLf
+                ElseIf sInstruction = "4" Then
+                    Try
+                        Dim dGT As Date = Conv2Date(sGTD)
+                    Catch ex As Exception
+                        Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". GT Date contains invalid date" & vbCrLf
+                    End Try
+                End If
+
+                '$$$$$$$$$$$$ Start: Price $$$$$$$$$$$$$$$$$$$$$
+                sPrice1 = Conv2Str(dr(15)).Trim
+
+                ' A blank price is accepted here; only text that is present and not numeric is
+                ' rejected.
+                If sPrice1 = String.Empty OrElse IsNumeric(sPrice1) Then
+                Else
+                    Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Price contains a non-numeric value" & vbCrLf
+                End If
+
+                Price = Conv2Sng(sPrice1)
+
+                sTriggerPrice = Conv2Str(dr(16)).Trim
+
+                If sTriggerPrice = String.Empty OrElse IsNumeric(sTriggerPrice) Then
+                    Dim sPrice2 As Single = Conv2Sng(sTriggerPrice)
+                    Dim sAction As String
+
+                    sAction = Conv2Str(dr(5))
+
+                    ' A buy ("1") needs a price at or above the trigger and a sell ("2") needs one
+                    ' at or below it. For example, a buy at 100 with a trigger of 105 is rejected.
+                    If (sAction = "1" AndAlso Price < sPrice2) OrElse (sAction = "2" AndAlso Price > sPrice2) Then
+                        Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Invalid Trigger Price" & vbCrLf
+                    End If
+                Else
+                    Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Trigger Price contains a non-numeric value" & vbCrLf
+                End If
+
+                '$$$$$$$$$$$$ Start :End $$$$$$$$$$$$$$$$$$$$$
+
+                '$$$$$$$$$$$$ Start :Qty $$$$$$$$$$$$$$$$$$$$$
+                sQty = Conv2Str(dr(11)).Trim
+
+                If sQty = String.Empty OrElse IsNumeric(sQty) Then
+                    ' Blank and zero quantities are both rejected.
+                    If sQty = String.Empty OrElse Conv2Int(sQty) = 0 Then
+                        Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Quantity should be greater than ZERO" & vbCrLf
+                    End If
+                Else
+                    Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Quantity contains a non-numeric value" & vbCrLf
+                End If
+
+                '$$$$$$$$$$$$ Start :End $$$$$$$$$$$$$$$$$$$$$
+
+                '$$$$$$$$$$$$ Start : DisclosedQty $$$$$$$$$$$$$$$$$$$$$
+                sDisclosedQty = Conv2Str(dr(12)).Trim
+
+                ' A blank or zero disclosed quantity passes; any other value is an error.
+                If sDisclosedQty <> String.Empty AndAlso Conv2Sng(sDisclosedQty) <> 0 Then
+                    Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Disclosed Quantity should be blank" & vbCrLf
+                End If
+                '$$$$$$$$$$$$ Start : End $$$$$$$$$$$
+
+                sProducttype = Conv2Str(dr(14))
+
+                Select Case sProducttype
+                    ' A blank Pro/Client value is accepted.
+                    Case "", "1", "2"
+                    Case Else
+                        Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Pro/Client contains invalid data of " & sProducttype & " which is not recognized" & vbCrLf
+                End Select
+
+                If sProducttype = "2" AndAlso Conv2Str(dr(15)) = String.Empty Then
+                    Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Account No (ClientCode) cannot be blank" & vbCrLf
+                End If
+
+                Dim sTemp As String = Conv2Str(dr(cCOL_OND))
+
+                ' COL may only be blank or "0".
+                If sTemp = String.Empty OrElse sTemp = "0" Then
+                Else
+                    Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". COL contains invalid data of " & sTemp & " which is not recognized" & vbCrLf
+                End If
+
+                sTemp = Conv2Str(dr(cPRODTYPE_OND))
+                Select Case sTemp
+                    Case "1", "2"
+                    Case Else
+                        Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". ProductType contains invalid data of " & sTemp & " which is not recognized" & vbCrLf
+                End Select
+
+            Next
+
+            ' The sheet is valid only when no row added a message.
+            Msg.Valid = (Msg.Msg = String.Empty)
+
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+
+        Return Msg
+
+    End Function
+
+    ''' <summary>
+    ''' Builds one order request per row, in row order. If a row throws, the exception is logged and
+    ''' the array is still returned, with later entries left unfilled.
+    ''' </summary>
+    Private Function DT2OrdReq_OND(ByVal dt As DataTable) As GalneVex.Custom.OrderRequest()
+
+
+        Dim objOrdReq(dt.Rows.Count - 1) As GalneVex.Custom.OrderRequest
+
+        Try
+
+            For nRow As Integer = 0 To dt.Rows.Count - 1
+
+                Dim dr As DataRow = dt.Rows(nRow)
+
+                Dim sInstName As String = Conv2Str(dr(7))
+
+                Dim sSymbol As String = Conv2Str(dr(8))
+                Dim nExpiry As String = Conv2Str(dr(9))
+                Dim sOpt As String = Conv2Str(dr(10))
+                Dim sOrdType As String = Conv2Str(dr(6)).ToUpper
+
+                If sOrdType.StartsWith("FUT") AndAlso sOpt = String.Empty Then sOpt = "XX"
+
+                Dim lToken As UInt32 = g_objScripMaster.GetToken(sInstName, sOpt, sSymbol, nExpiry)
+                Dim sActionType As String = Conv2Str(dr(5))
+                Dim nExchSegment As Integer
+
+                ' FO
+                objOrdReq(nRow).Segment = GalneVex.Custom.ExchSegment.NSEFO
+
+                nExchSegment = Conv2Int(dr(3))
+
+                ' StopLoss is set only when that column holds 3.
+                objOrdReq(nRow).StopLoss = (nExchSegment = 3)
+
+
+                If sActionType = "1" Then objOrdReq(nRow).OrderType = GalneVex.Custom.eOrderType.Regular
+                If sActionType = "2" Then objOrdReq(nRow).OrderType = GalneVex.Custom.eOrderType.Cover
+
+                objOrdReq(nRow).Symbol = g_objScripMaster.GetName(lToken)
+                objOrdReq(nRow).ScripName = sInstName
+                objOrdReq(nRow).Token = lToken
+                objOrdReq(nRow).ExpiryDate = CDate(sSymbol)
+
+                ' Future is the default. A CE or PE option type overrides it with a call or a put.
+                objOrdReq(nRow).InstType = GalneVex.Custom.eInstType.Future
+
+                If sOpt = "CE" Then objOrdReq(nRow).InstType = GalneVex.Custom.eInstType.AmericanCall
+                If sOpt = "PE" Then objOrdReq(nRow).InstType = GalneVex.Custom.eInstType.AmericanPut
+
+                Dim sInstType As String = Conv2Str(dr(6)).ToUpper
+
+                If sInstType.EndsWith("IDX") Then objOrdReq(nRow).UnderlyingType = GalneVex.Custom.eUnderlyingType.SecurityIDX
+                If sInstType.EndsWith("STK") Then objOrdReq(nRow).UnderlyingType = GalneVex.Custom.eUnderlyingType.SecuritySTK
+
+                ' Instructions map as follows: 1 is Immediate, 3 and 4 are GoodTillDate, and 5 is
+                ' GoodTillCancelled. Any other value leaves the default. Only 4 carries an
+                ' explicit validity date.
+                Dim sInstruction As String = Conv2Int(dr(11))
+
+                If sInstruction = "1" Then objOrdReq(nRow).TimeInForce = GalneVex.Custom.eTimeInForce.Immediate
+                Select Case sInstruction
+                    Case "3", "4" : objOrdReq(nRow).TimeInForce = GalneVex.Custom.eTimeInForce.GoodTillDate
+                End Select
+
+                If sInstruction = "5" Then objOrdReq(nRow).TimeInForce = GalneVex.Custom.eTimeInForce.GoodTillCancelled
+
+
+                If sInstruction = "4" Then objOrdReq(nRow).ValidityDate = CDate(dr.Item(12))
+
+                objOrdReq(nRow).LimitPrice = Conv2Sng(dr(15))
+                objOrdReq(nRow).TriggerPrice = Conv2Sng(dr(16))
+                objOrdReq(nRow).MarketLot = g_objScripMaster.GetMarketLot(lToken)
+
+                ' Converts pieces into lots: 150 pieces with a market lot of 50 gives 3. CInt
+                ' rounds a non-whole result to the nearest even number on halves, so 125 / 50 =
+                ' 2.5 gives 2.
+                objOrdReq(nRow).Qty = CInt(Conv2Int(dr(17)) / objOrdReq(nRow).MarketLot)
+                objOrdReq(nRow).QtyType = GalneVex.Custom.eQtyType.Piece
+
+                ' QtyType becomes Lot only when the NSEFO preference is set.
+                If gblPref.QtyType(GalneVex.Custom.ExchSegment.NSEFO) Then objOrdReq(nRow).QtyType = GalneVex.Custom.eQtyType.Lot
+
+                ' The pending quantity starts equal to the full quantity because nothing has been
+                ' filled yet.
+                objOrdReq(nRow).PendQty = objOrdReq(nRow).Qty
+
+                Dim nProCli As Integer = Conv2Int(dr(20))
+
+                If nProCli = 1 Then objOrdReq(nRow).ProCli = GalneVex.Custom.eProCli.Pro
+                If nProCli = 2 Then objOrdReq(nRow).ProCli = GalneVex.Custom.eProCli.Client
+
+                ' A client code is carried only for client orders. Pro and any other value send an
+                ' empty code.
+                If nProCli = 2 Then
+                    objOrdReq(nRow).ClientCode = Conv2Str(dr(cCLIENTCODE_OND))
+                Else
+                    objOrdReq(nRow).ClientCode = String.Empty
+                End If
+
+                objOrdReq(nRow).OrderRequesterCode = gblVar.UserID
+
+                Dim sProdType As String = Conv2Str(dr(cPRODTYPE_OND)).ToUpper
+
+                ' Values other than 1 or 2 leave ProdType at its default.
+                If sProdType = "1" Then objOrdReq(nRow).ProdType = GalneVex.Custom.eProdType.Normal
+                If sProdType = "2" Then objOrdReq(nRow).ProdType = GalneVex.Custom.eProdType.Cover
+
+                objOrdReq(nRow).NNFField = GetNNFField(GalneVex.Custom.ExchSegment.NSEFO)
+
+            Next
+
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+
+        Return objOrdReq
+
+    End Function
+
+End Class

@@ -1,0 +1,52 @@
+Partial Class frmPreferences
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents chkRjctdByRMS As System.Windows.Forms.CheckBox
+    Friend WithEvents chkPassedByRMS As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSent2Broker As System.Windows.Forms.CheckBox
+    Friend WithEvents lblShow As System.Windows.Forms.Label
+    Friend WithEvents chkOrdErr As System.Windows.Forms.CheckBox
+    Friend WithEvents chkStopLoss As System.Windows.Forms.CheckBox
+    Friend WithEvents chkTrdConf As System.Windows.Forms.CheckBox
+    Friend WithEvents chkConfByExch As System.Windows.Forms.CheckBox
+    Friend WithEvents chkRecdByBroker As System.Windows.Forms.CheckBox
+    Friend WithEvents tpgIndices As System.Windows.Forms.TabPage
+    Friend WithEvents btnIndicesFont As System.Windows.Forms.Button
+    Friend WithEvents lblIndicesFont As System.Windows.Forms.Label
+    Friend WithEvents lblIndicesUpColor As System.Windows.Forms.Label
+    Friend WithEvents lblIndicesDnColor As System.Windows.Forms.Label
+    Friend WithEvents txtIndicesUpColor As System.Windows.Forms.TextBox
+    Friend WithEvents txtIndicesDnColor As System.Windows.Forms.TextBox
+    Friend WithEvents btnIndicesDnColor As System.Windows.Forms.Button
+    Friend WithEvents btnIndicesUpColor As System.Windows.Forms.Button
+    Friend WithEvents txtIndicesFont As System.Windows.Forms.TextBox
+    Friend WithEvents lblIndicesColor As System.Windows.Forms.Label
+    Friend WithEvents txtIndicesColor As System.Windows.Forms.TextBox
+    Friend WithEvents btnIndicesColor As System.Windows.Forms.Button
+    Friend WithEvents btnApply As System.Windows.Forms.Button
+    Friend WithEvents chkAutoReconnectBC As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAutoReconnectRC As System.Windows.Forms.CheckBox
+    Friend WithEvents lblIndicesBkClr As System.Windows.Forms.Label
+    Friend WithEvents txtIndicesBkClr As System.Windows.Forms.TextBox
+    Friend WithEvents btnIndicesBkClr As System.Windows.Forms.Button
+    Friend WithEvents chkSymbolStyle As System.Windows.Forms.CheckBox
+    Friend WithEvents chkBeep As System.Windows.Forms.CheckBox
+    Friend WithEvents chkinclStrikeinTurnOver As System.Windows.Forms.CheckBox
+    Friend WithEvents tpgAdmin As System.Windows.Forms.TabPage
+    Friend WithEvents optPwdSendSMSEMAIL As System.Windows.Forms.RadioButton
+    Friend WithEvents optPwdSendManual As System.Windows.Forms.RadioButton
+    Friend WithEvents optPwdSendSMS As System.Windows.Forms.RadioButton
+    Friend WithEvents optPwdSendEmail As System.Windows.Forms.RadioButton
+    Friend WithEvents lblPwdSendOption As System.Windows.Forms.Label
+    Friend WithEvents xtbClCdPrefix As xtb.xtb
+    Friend WithEvents lblClCdPrefix As System.Windows.Forms.Label
+    Friend WithEvents chkRemClCd As System.Windows.Forms.CheckBox
+    Friend WithEvents grpAutoReconnect As System.Windows.Forms.GroupBox
+    Friend WithEvents chkAutoReconnectCS As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSupressConfMsgs As System.Windows.Forms.CheckBox
+    Friend WithEvents chkShowAlertonTrdConf As System.Windows.Forms.CheckBox
+    Friend WithEvents grpMktDepth As System.Windows.Forms.GroupBox
+    Friend WithEvents chkInclPosn As System.Windows.Forms.CheckBox
+    Friend WithEvents chkInclBkdPL As System.Windows.Forms.CheckBox
+    Friend WithEvents chkPopHOMsgs As System.Windows.Forms.CheckBox
+End Class

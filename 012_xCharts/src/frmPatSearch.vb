@@ -1,0 +1,6 @@
+''' <summary>
+''' Every control and its layout is created in InitializeComponent.
+''' </summary>
+Public Class frmPatSearch
+
+End Class
