@@ -59,7 +59,7 @@ Partial Public Module mdlBusLogic
                     aRes(i) = ((nVol - Ticks(i).Vol) * aRes(i - 1) + Ticks(i).Vol * Ticks(i).Close) / nVol
                 Next
             Else
-                Dim aSMA() As Single = CalcSMA(Ticks, nVolPer, eHLC.Vol)
+                Dim aSMA() As Single = CalcSMA(Ticks, nVolPer, eHLC.Volume)
                 ' The first loop pass reads aRes(nVolPer - 2), so that entry is seeded with its
                 ' bar's close. An nVolPer below 2 throws and returns zeros.
                 aRes(nVolPer - 2) = Ticks(nVolPer - 2).Close

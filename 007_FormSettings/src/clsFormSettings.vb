@@ -1,0 +1,140 @@
+Option Explicit On
+Option Strict On
+Option Infer Off
+
+Imports System.IO
+Imports System.Runtime.Serialization.Formatters.Binary
+Imports ClassLibrary.mdlCommon
+
+''' <summary>
+''' Saves a form's location and client size under FormName in the user's settings file (an
+''' ArrayList holding one Hashtable of FormName to Rectangle) and restores them on the next Load.
+''' Location and ClientSize set before Load are the values used when nothing is saved yet.
+''' </summary>
+Public Class clsFormSettings
+    Inherits clsSettings
+
+    Private m_sFormName As String = ""
+    Private m_Location As Point
+    Private m_ClientSize As Size
+
+    Public Property FormName() As String
+        Get
+            Return m_sFormName
+        End Get
+        Set(ByVal value As String)
+            m_sFormName = value
+        End Set
+    End Property
+
+    Public Property Location() As Point
+        Get
+            Return m_Location
+        End Get
+        Set(ByVal value As Point)
+            m_Location = value
+        End Set
+    End Property
+
+    Public Property ClientSize() As Size
+        Get
+            Return m_ClientSize
+        End Get
+        Set(ByVal value As Size)
+            m_ClientSize = value
+        End Set
+    End Property
+
+    Private Function GetFile(ByVal sSettingsFileName As String) As String
+        If sSettingsFileName = String.Empty Then Return GetSettingsFileName()
+        Return sSettingsFileName
+    End Function
+
+    ''' <summary>
+    ''' The table of all forms in the file, or an empty one when there is no file. A missing file
+    ''' is tested first, because ReadBinaryFile waits 10 seconds for one.
+    ''' </summary>
+    Private Function ReadTable(ByVal sFile As String) As Hashtable
+        If File.Exists(sFile) Then
+            Dim al As ArrayList = ReadBinaryFile(sFile)
+            If al IsNot Nothing AndAlso al.Count > 0 AndAlso TypeOf al(0) Is Hashtable Then
+                Return CType(al(0), Hashtable)
+            End If
+        End If
+        Return New Hashtable
+    End Function
+
+    Public Overrides Function ReadSettings(Optional ByVal sSettingsFileName As String = "") As Boolean
+        Try
+            Dim ht As Hashtable = ReadTable(GetFile(sSettingsFileName))
+            If ht.ContainsKey(m_sFormName) AndAlso TypeOf ht(m_sFormName) Is Rectangle Then
+                Dim rect As Rectangle = CType(ht(m_sFormName), Rectangle)
+                m_Location = rect.Location
+                m_ClientSize = rect.Size
+                HasData = True
+            End If
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+        Return HasData
+    End Function
+
+    Public Overrides Function WriteSettings(Optional ByVal sSettingsFileName As String = "") As Boolean
+        Try
+            TakeFromForm(True)
+
+            Dim sFile As String = GetFile(sSettingsFileName)
+            Dim ht As Hashtable = ReadTable(sFile)
+            ht(m_sFormName) = New Rectangle(m_Location, m_ClientSize)
+
+            Dim nPos As Integer = Math.Max(sFile.LastIndexOf("\"c), sFile.LastIndexOf("/"c))
+            If nPos > 0 Then Directory.CreateDirectory(sFile.Substring(0, nPos))
+
+            Dim al As New ArrayList
+            al.Add(ht)
+            Using fs As New FileStream(sFile, FileMode.Create, FileAccess.Write, FileShare.None)
+                Dim formater As New BinaryFormatter
+                formater.Serialize(fs, al)
+            End Using
+            Return True
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' With nothing saved, the form's own location and client size fill what the caller left unset.
+    ''' </summary>
+    Public Overrides Sub GetSettingsFromUI()
+        TakeFromForm(False)
+    End Sub
+
+    ''' <summary>
+    ''' Takes the form's location and client size (all, or only the unset ones), in the Normal
+    ''' window state only, so a minimized or maximized form keeps its last normal bounds.
+    ''' </summary>
+    Private Sub TakeFromForm(ByVal bAll As Boolean)
+        Try
+            Dim frm As Form = ParentForm
+            If frm Is Nothing OrElse frm.IsDisposed OrElse frm.WindowState <> FormWindowState.Normal Then Exit Sub
+            If bAll OrElse m_Location.IsEmpty Then m_Location = frm.Location
+            If bAll OrElse m_ClientSize.IsEmpty Then m_ClientSize = frm.ClientSize
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+    End Sub
+
+    Public Overrides Sub ApplySettings()
+        Try
+            Dim frm As Form = ParentForm
+            If frm Is Nothing OrElse frm.IsDisposed Then Exit Sub
+            frm.StartPosition = FormStartPosition.Manual
+            frm.Location = m_Location
+            If Not m_ClientSize.IsEmpty Then frm.ClientSize = m_ClientSize
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,26 @@
+''' <summary>A value with the text shown for it in lists and combo boxes.</summary>
+Public Class clsValDescPair
+    Private m_objValue As Object
+    Private m_sDescription As String
+
+    Public Sub New(ByVal value As Object, ByVal desc As String)
+        m_objValue = value
+        m_sDescription = desc
+    End Sub
+
+    Public ReadOnly Property Value() As Object
+        Get
+            Return m_objValue
+        End Get
+    End Property
+
+    Public ReadOnly Property Description() As String
+        Get
+            Return m_sDescription
+        End Get
+    End Property
+
+    Public Overrides Function ToString() As String
+        Return m_sDescription
+    End Function
+End Class
