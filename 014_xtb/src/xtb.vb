@@ -571,6 +571,11 @@ Public Class xtb
         End If
     End Sub
 
+    Protected Overrides Sub OnLeave(ByVal e As EventArgs)
+        MyBase.OnLeave(e)
+        If m_bValidData Then SetColors()
+    End Sub
+
     Protected Overrides Sub OnValidating(ByVal e As CancelEventArgs)
         CheckData()
         MyBase.OnValidating(e)

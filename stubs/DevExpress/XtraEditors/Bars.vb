@@ -415,7 +415,7 @@ Namespace DevExpress.XtraBars
             End Get
             Set(ByVal value As Boolean)
                 m_bVisible = value
-                If m_tsi IsNot Nothing Then m_tsi.Available = value
+                ShowAvailable()
             End Set
         End Property
 
@@ -424,9 +424,16 @@ Namespace DevExpress.XtraBars
 
         Friend Function CreateToolStripItem() As ToolStripItem
             m_tsi = NewToolStripItem()
-            m_tsi.Available = m_bVisible
+            ShowAvailable()
             Return m_tsi
         End Function
+
+        Private Sub ShowAvailable()
+            If m_tsi Is Nothing Then Return
+            m_tsi.Available = m_bVisible
+            ' Mono leaves the hosted control on screen when its item is hidden.
+            If TypeOf m_tsi Is ToolStripControlHost Then DirectCast(m_tsi, ToolStripControlHost).Control.Visible = m_bVisible
+        End Sub
 
         Protected MustOverride Function NewToolStripItem() As ToolStripItem
     End Class
@@ -527,11 +534,9 @@ Namespace DevExpress.XtraBars.ViewInfo
 
     ''' <summary>Which bar editor is being edited, and what posting, closing or hiding it does.</summary>
     Public Class BarSelectionInfo
-        Private ReadOnly m_oManager As BarManager
         Private m_lnkEditing As BarEditItemLink
 
         Public Sub New(ByVal manager As BarManager)
-            m_oManager = manager
         End Sub
 
         Public Property EditingLink() As BarEditItemLink
