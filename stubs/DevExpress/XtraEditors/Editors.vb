@@ -81,7 +81,7 @@ Namespace DevExpress.XtraEditors
                 Return m_oEditValue
             End Get
             Set(ByVal value As Object)
-                If ValuesEqual(m_oEditValue, value) AndAlso (m_oEditValue Is Nothing) = (value Is Nothing) Then Return
+                If ValuesEqual(m_oEditValue, value) Then Return
                 m_oEditValue = value
                 m_bShowing = True
                 Try
