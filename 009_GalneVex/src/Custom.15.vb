@@ -8,15 +8,6 @@ Partial Public Module Custom
 
 #Region " Constants "
     Partial Public Structure ScripwiseNetPosn_Data
-        ''' <summary>
-        ''' Each byte array must hold exactly its SizeConst elements when the structure is
-        ''' marshalled, because the marshaller rejects an embedded array of any other length. Only
-        ''' the padded setters below keep that rule, so assign text through the properties, never
-        ''' through the arrays directly.
-        ''' </summary>
-        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=30)> Private _ScripName() As Byte
-        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=2)> Private _Segment() As Byte
-        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=1)> Private _Category() As Byte
 
 #Region "Properties"
         Public Property ScripName() As String

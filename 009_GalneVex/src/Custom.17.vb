@@ -126,24 +126,6 @@ Partial Public Module Custom
     End Structure
 
     Partial Public Structure CallReport
-        Public _ExpiryDate As Integer
-        Public _CallInsertRate As Integer
-        Public _CallInsertDate As Integer
-        Private _SentImmid As Byte
-        Private _isCallOpen As Byte
-        Private _isExpiried As Byte
-        Public _CallCloseRate As Integer
-        Public _CallCloseDate As Integer
-        ''' <summary>
-        ''' Text fields are fixed byte buffers, so the marshalled size stays the same whatever the
-        ''' string length.
-        ''' </summary>
-        <MarshalAsAttribute(UnmanagedType.ByValArray, SizeConst:=500)> _
-        Private _CloseReason() As Byte
-        Public _PartProfRate As Integer
-        Public _PartProfDate As Integer
-        <MarshalAsAttribute(UnmanagedType.ByValArray, SizeConst:=500)> _
-        Private _Msg() As Byte
 
         ''' <summary>
         ''' Dates here are Integer day counts from dt2days; reading them with secs2dt would misread
@@ -668,9 +650,9 @@ Public Structure MasterDownloadResponseSize
     End Enum
 
     ''' <summary>
-    ''' The values 0 to 17 are the real segments and Segments equals their count, 18. None and the
+    ''' The values 0 to 21 are the real segments and Segments equals their count, 22. None and the
     ''' negative values are selectors, not segments. A new segment must take the next value and
-    ''' Segments must move up with it.
+    ''' Segments and Last must move up with it. The names after Last are other names of segments.
     ''' </summary>
     Public Enum ExchSegment
         None = -1
@@ -692,7 +674,13 @@ Public Structure MasterDownloadResponseSize
         MCXSXFNO = 15
         BSECurr = 16
         IPSTA = 17
-        Segments = 18
+        NSESLB = 18
+        BSESLB = 19
+        NSEMF = 20
+        BSEMF = 21
+        Segments = 22
+        Last = BSEMF
+        MCXFO = MCXComm : NCDEXFO = NCDEXComm : MCXSX = MCXSXCASH : NMCE = NCME : ICEX = ICEXComm
         ''' <summary>
         ''' These group values sit below None so they never collide with a segment index.
         ''' </summary>

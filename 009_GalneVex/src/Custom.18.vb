@@ -869,7 +869,7 @@ Partial Public Module Custom
     ''' <summary>
     ''' LAN, Internet and VSAT take 1, 2 and 3 implicitly, so their order fixes their values.
     ''' </summary>
-    Public Enum eConnType As Short
+    Public Enum eConnType As Byte
         None = 0
         LAN
         Internet
@@ -948,10 +948,11 @@ Partial Public Module Custom
     End Structure
 
     ''' <summary>
-    ''' Members without an explicit value count on from the previous one. eAppID runs 0 to 4; in
+    ''' Members without an explicit value count on from the previous one. eAppID runs 0 to 6, and
+    ''' Neutrino, CosmosGUI and Terminal name this desktop terminal (Desktop); in
     ''' eETS, TP, SL and Close are 2, 3 and 4, while All is fixed at 10.
     ''' </summary>
-    Public Enum eAppID As Byte : Unknown : Desktop : Mobile : Browser : ThirdParty : End Enum
+    Public Enum eAppID As Byte : Unknown : Desktop : Mobile : Browser : ThirdParty : PeakZN : EMSTrader : Neutrino = Desktop : CosmosGUI = Desktop : Terminal = Desktop : End Enum
     Public Enum eETS As Byte : Entry = 1 : TP : SL : Close : All = 10 : End Enum
 
     <StructLayout(LayoutKind.Sequential, Pack:=1)> Public Structure Week52_Bcast

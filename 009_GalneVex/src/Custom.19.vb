@@ -278,6 +278,7 @@ Partial Public Module Custom
     Support1 = 5
     Support2 = 6
     Support3 = 7
+    R3 = Resist3 : R2 = Resist2 : R1 = Resist1 : PP = PivotPt : S1 = Support1 : S2 = Support2 : S3 = Support3
   End Enum
 
   Public Enum eProCli As Short

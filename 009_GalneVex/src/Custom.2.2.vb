@@ -11,46 +11,6 @@ Partial Public Module Custom
     <StructLayout(LayoutKind.Sequential, Pack:=1, CharSet:=CharSet.Ansi)> _
     Partial Public Structure SpdOrderConf
 
-        ''' <summary>
-        ''' Each text field is marshalled as exactly SizeConst bytes. The setters pad one character
-        ''' past that width and then cut at it, for example PadRight(11).Remove(10) gives 10
-        ''' characters, so short input never makes Remove throw.
-        ''' </summary>
-        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=10)> Private _ClientCode() As Byte
-        '10 bytes
-        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=10)> Private _OrderRequesterCode() As Byte
-        '10 bytes
-        '2 bytes
-        '8 bytes
-        Private _BrokerOrderTime As Integer
-        '4 bytes
-        '2 bytes
-        '2 bytes
-        '2 bytes
-        Private _QtyType As eQtyType
-        Private _Qty As Integer
-        '4 bytes
-        '4 bytes 
-        Public _Price As Integer
-        '4
-        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=100)> Private _Msg() As Byte
-        '100 bytes
-        Private _ExPL As Byte
-        '1 byte
-        Private _ExerciseOrd As Byte
-        '1 byte
-        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=20)> Private _SecID() As Byte
-        '20 bytes
-        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=10)> Private _TerminalID() As Byte
-        '10 bytes
-        Private _Retry As Byte
-        '1 byte
-        '8 bytes 
-        Public _ECIP As UInt32
-        '4 bytes
-        Public ClientType As Int16
-        '2 bytes
-
 
         Public Property ClientCode() As String
             Get

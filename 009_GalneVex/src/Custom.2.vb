@@ -13,21 +13,6 @@ Partial Public Module Custom
 
 #Region "Pivot Points"
 
-    ''' <summary>
-    ''' One bit per level so several levels can be combined in one value, e.g. Resist1 Or PivotPt =
-    ''' 12.
-    ''' </summary>
-    <Flags()> _
-        Enum ePivotPoint
-        Resist3 = 1
-        Resist2 = 2
-        Resist1 = 4
-        PivotPt = 8
-        Support1 = &H10
-        Support2 = &H20
-        Support3 = &H40
-    End Enum
-
     Public Function GetPP() As clsValDescPair()
         Return New clsValDescPair() _
           {New clsValDescPair(ePivotPoint.Resist3, "3rd Resistance Level"), _
@@ -43,8 +28,7 @@ Partial Public Module Custom
         Try
             Dim Vals As clsValDescPair() = GetPP()
             For Each Val As clsValDescPair In Vals
-                ' Only a single defined level matches; a combined value such as Resist1 Or PivotPt
-                ' (12) finds nothing, and an empty string is returned.
+                ' Only a defined level matches; None finds nothing, and an empty string is returned.
                 If PP = CInt(Val.Value) Then Return Val.Description
             Next
         Catch ex As Exception
@@ -267,24 +251,6 @@ Partial Public Module Custom
 #End Region 'Client Account Status
 
 #Region "Connection Request"
-
-#Region "Enumerations"
-
-    Enum eConnType As Byte
-        cConType_Other = 0
-        cConType_Server = 1
-        cConType_Client = 2
-        cConType_BCAST = 3
-    End Enum
-
-    Enum eAppID As Byte
-        eDesktop_IB = 0
-        eWebAdmin = 2
-        eTablet = 3
-        eMobile_IB = 4
-    End Enum
-
-#End Region 'Enumerations
 
     ''' <summary>
     ''' Pack:=1 with this field order is the wire layout:

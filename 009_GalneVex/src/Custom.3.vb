@@ -4,7 +4,6 @@ Partial Public Module Custom
 
     Partial Structure ClientLoginResponse
 
-        <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValArray, SizeConst:=12)> Private _ClientCode() As Byte
         Public ReadOnly Property AdvCharting() As Boolean
             Get
                 Return (Rights And 1) <> 0

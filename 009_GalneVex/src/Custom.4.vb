@@ -6,21 +6,6 @@ Partial Public Module Custom
 #Region "RealTime Quote"
     Partial Public Structure FundTrnsfrReq
 
-        <MarshalAsAttribute(UnmanagedType.ByValArray, SizeConst:=10)> Private _ClientCode As Byte()
-
-        <MarshalAsAttribute(UnmanagedType.ByValArray, SizeConst:=30)> Private _BankTrxID As Byte()
-
-        <MarshalAsAttribute(UnmanagedType.ByValArray, SizeConst:=30)> Private _MMPTrxID As Byte()
-
-        <MarshalAsAttribute(UnmanagedType.ByValArray, SizeConst:=50)> Private _fCode As Byte()
-
-        <MarshalAsAttribute(UnmanagedType.ByValArray, SizeConst:=50)> Private _MerchantID As Byte()
-
-        <MarshalAsAttribute(UnmanagedType.ByValArray, SizeConst:=30)> Private _MerTrxID As Byte()
-
-        <MarshalAsAttribute(UnmanagedType.ByValArray, SizeConst:=7)> Private _ProdID As Byte()
-        <MarshalAsAttribute(UnmanagedType.ByValArray, SizeConst:=20)> Private _AccNo As Byte()
-        <MarshalAsAttribute(UnmanagedType.ByValArray, SizeConst:=50)> Private _TrxStatus As Byte()
 
         Public Property ClientCode() As String
             Get

@@ -2,6 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports ClassLibrary.mdlCommon
+Imports System.Runtime.InteropServices
 Partial Public Module Custom
 
     Partial Public Structure SpdOrderConf
@@ -14,13 +15,32 @@ Partial Public Module Custom
         Public Leg2OrderType As eOrderType
         Public Leg1Token As UInteger
         Public Leg2Token As UInteger
+        ''' <summary>
+        ''' Each text field is marshalled as exactly SizeConst bytes. The setters pad one character
+        ''' past that width and then cut at it, for example PadRight(11).Remove(10) gives 10
+        ''' characters, so short input never makes Remove throw.
+        ''' </summary>
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=10)> Private _ClientCode() As Byte
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=10)> Private _OrderRequesterCode() As Byte
         Public LocalOrderID As UShort
         Public BrokerOrderID As ULong
+        Private _BrokerOrderTime As Integer
         Public LocalStratID As UShort
         Public StratID As UShort
         Public Status As Short
+        Private _QtyType As eQtyType
+        Private _Qty As Integer
         Public MarketLot As Integer
+        Public _Price As Integer
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=100)> Private _Msg() As Byte
+        Private _ExPL As Byte
+        Private _ExerciseOrd As Byte
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=20)> Private _SecID() As Byte
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=10)> Private _TerminalID() As Byte
+        Private _Retry As Byte
         Public NNFField As Long
+        Public _ECIP As UInt32
+        Public ClientType As Int16
 
         ''' <summary>
         ''' Writes one log line per call. It starts with a timestamp from Now at the moment of

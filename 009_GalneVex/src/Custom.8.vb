@@ -4,8 +4,6 @@ Partial Public Module Custom
 #Region " Common Order Related Structure "
 
     Partial Public Structure ChgProdType
-        <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.ByValArray, SizeConst:=10)> _
-        Public ExchTrdIDs() As Integer
 
         Public Overrides Function ToString() As String
             Dim s As New System.Text.StringBuilder

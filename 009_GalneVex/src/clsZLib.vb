@@ -30,22 +30,24 @@ Public Class clsZLib
     End Structure
     ''' <summary>
     ''' destLen is in/out: on entry the capacity of dest, on return the number of bytes zlib wrote.
+    ''' The lengths are zlib's uLong, 8 bytes on 64-bit Linux and 4 on Windows: IntPtr passes them
+    ''' right on both (Windows reads the low half). Under Mono GalneVex.dll.config maps zlib.dll to libz.
     ''' </summary>
     <DllImport("zlib.dll")> _
 Public Shared Function compress( _
     ByVal dest As Byte(), _
-    ByRef destLen As Integer, _
+    ByRef destLen As IntPtr, _
     ByVal src As Byte(), _
-    ByVal srcLen As Integer _
+    ByVal srcLen As IntPtr _
 ) As Integer
 
     End Function
     <DllImport("zlib.dll")> _
 Public Shared Function uncompress( _
     ByVal dest As Byte(), _
-    ByRef destLen As Integer, _
+    ByRef destLen As IntPtr, _
     ByVal src As Byte(), _
-    ByVal srcLen As Integer _
+    ByVal srcLen As IntPtr _
 ) As Integer
 
     End Function
@@ -64,7 +66,7 @@ Public Shared Function uncompress( _
                 RetVal.byteResult, _
                 iOrigSize, _
                 SourceBytes, _
-                SourceBytes.Length * 2 _
+                SourceBytes.Length _
             )
             Return RetVal
         Catch exp As Exception
@@ -101,7 +103,7 @@ Public Shared Function uncompress( _
                 SourceBytes.Length _
             )
             'Clean up our byte array resize it the the count of the bytes compressed
-            ReDim Preserve RetVal.byteResult(iResultLen)
+            ReDim Preserve RetVal.byteResult(iResultLen - 1)
             Return RetVal
         Catch exp As Exception
             'Raised in the

@@ -326,7 +326,7 @@ Partial Public Module mdlBCStructures
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=12)> Private _ClientID As Byte()    '12 bytes
         Public Property ClientID As String
             Get
-                Return mdlCommon.Byte2String(_ClientID)
+                Return ClassLibrary.mdlCommon.Byte2String(_ClientID)
             End Get
             Set(value As String)
                 ' Order_Request text setters pad with NULs, so unused bytes go out as zero.
@@ -336,7 +336,7 @@ Partial Public Module mdlBCStructures
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=13)> Private _Reserved4 As Byte()    '13 bytes
         Public Property Reserved4 As String
             Get
-                Return mdlCommon.Byte2String(_Reserved4)
+                Return ClassLibrary.mdlCommon.Byte2String(_Reserved4)
             End Get
             Set(value As String)
                 _Reserved4 = ASCIIEncoding.ASCII.GetBytes(value.PadRight(14, Chr(0)).Remove(13))
@@ -357,7 +357,7 @@ Partial Public Module mdlBCStructures
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=4)> Private _Filler6 As Byte()    '4 bytes
         Public Property Filler6 As String
             Get
-                Return mdlCommon.Byte2String(_Filler6)
+                Return ClassLibrary.mdlCommon.Byte2String(_Filler6)
             End Get
             Set(value As String)
                 _Filler6 = ASCIIEncoding.ASCII.GetBytes(value.PadRight(5, Chr(0)).Remove(4))
@@ -424,7 +424,7 @@ Partial Public Module mdlBCStructures
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=4)> Private _MilliSec As Byte()    '4 bytes
         Public Property MilliSec As String
             Get
-                Return mdlCommon.Byte2String(_MilliSec)
+                Return ClassLibrary.mdlCommon.Byte2String(_MilliSec)
             End Get
             Set(value As String)
                 ' Space-padded to exactly 4 bytes; longer input is cut.
@@ -466,7 +466,7 @@ Partial Public Module mdlBCStructures
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=3)> Private _Filler1 As Byte()    '3 bytes
         Public Property Filler1 As String
             Get
-                Return mdlCommon.Byte2String(_Filler1)
+                Return ClassLibrary.mdlCommon.Byte2String(_Filler1)
             End Get
             Set(value As String)
                 _Filler1 = ASCIIEncoding.ASCII.GetBytes(value.PadRight(4).Remove(3))
@@ -476,7 +476,7 @@ Partial Public Module mdlBCStructures
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=50)> Private _ReplyTxt As Byte()    '50bytes
         Public Property ReplyTxt As String
             Get
-                Return mdlCommon.Byte2String(_ReplyTxt)
+                Return ClassLibrary.mdlCommon.Byte2String(_ReplyTxt)
             End Get
             Set(value As String)
                 _ReplyTxt = ASCIIEncoding.ASCII.GetBytes(value.PadRight(51).Remove(50))
@@ -485,7 +485,7 @@ Partial Public Module mdlBCStructures
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=2)> Private _Filler5 As Byte()    '2bytes
         Public Property Filler5 As String
             Get
-                Return mdlCommon.Byte2String(_Filler5)
+                Return ClassLibrary.mdlCommon.Byte2String(_Filler5)
             End Get
             Set(value As String)
                 _Filler5 = ASCIIEncoding.ASCII.GetBytes(value.PadRight(3).Remove(2))
@@ -494,7 +494,7 @@ Partial Public Module mdlBCStructures
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=13)> Private _Reserved1 As Byte()    '13 bytes
         Public Property Reserverd1 As String
             Get
-                Return mdlCommon.Byte2String(_Reserved1)
+                Return ClassLibrary.mdlCommon.Byte2String(_Reserved1)
             End Get
             Set(value As String)
                 _Reserved1 = ASCIIEncoding.ASCII.GetBytes(value.PadRight(14).Remove(13))
@@ -507,7 +507,7 @@ Partial Public Module mdlBCStructures
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=15)> Private _MsgTag3 As Byte()    '15 bytes
         Public Property MsgTag3 As String
             Get
-                Return mdlCommon.Byte2String(_MsgTag3)
+                Return ClassLibrary.mdlCommon.Byte2String(_MsgTag3)
             End Get
             Set(value As String)
                 _MsgTag3 = System.Text.ASCIIEncoding.ASCII.GetBytes(value.PadRight(16).Remove(15))
@@ -567,7 +567,7 @@ Partial Public Module mdlBCStructures
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=3)> Private _MilliSecond As Byte()
         Public Property MilliSecond As String
             Get
-                Return mdlCommon.Byte2String(_MilliSecond)
+                Return ClassLibrary.mdlCommon.Byte2String(_MilliSecond)
             End Get
             Set(value As String)
                 _MilliSecond = System.Text.ASCIIEncoding.ASCII.GetBytes(value.PadRight(4).Remove(3))
@@ -576,7 +576,7 @@ Partial Public Module mdlBCStructures
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=3)> Private _OrderAction As Byte()
         Public Property OrderAction As String
             Get
-                Return mdlCommon.Byte2String(_OrderAction)
+                Return ClassLibrary.mdlCommon.Byte2String(_OrderAction)
             End Get
             Set(value As String)
                 _OrderAction = System.Text.ASCIIEncoding.ASCII.GetBytes(value.PadRight(4).Remove(3))
@@ -585,7 +585,7 @@ Partial Public Module mdlBCStructures
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=50)> Private _ReplyTxt As Byte()
         Public Property ReplyTxt As String
             Get
-                Return mdlCommon.Byte2String(_ReplyTxt)
+                Return ClassLibrary.mdlCommon.Byte2String(_ReplyTxt)
             End Get
             Set(value As String)
                 _ReplyTxt = ASCIIEncoding.ASCII.GetBytes(value.PadRight(51).Remove(50))
@@ -603,7 +603,7 @@ Partial Public Module mdlBCStructures
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=12)> Private _ClientID As Byte() '12 bytes
         Public Property ClientID As String
             Get
-                Return mdlCommon.Byte2String(_ClientID)
+                Return ClassLibrary.mdlCommon.Byte2String(_ClientID)
             End Get
             Set(value As String)
                 _ClientID = ASCIIEncoding.ASCII.GetBytes(value.PadRight(13).Remove(12))
@@ -626,7 +626,7 @@ Partial Public Module mdlBCStructures
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=40)> Private _ReplyTxt As Byte() '40 bytes
         Public Property ReplyTxt As String
             Get
-                Return mdlCommon.Byte2String(_ReplyTxt)
+                Return ClassLibrary.mdlCommon.Byte2String(_ReplyTxt)
             End Get
             Set(value As String)
                 _ReplyTxt = System.Text.ASCIIEncoding.ASCII.GetBytes(value.PadRight(41).Remove(40))

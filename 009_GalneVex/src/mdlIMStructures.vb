@@ -19,7 +19,7 @@ Public Module mdlIMStructures
     Private m_sSendingTime As String = MsgTag.SendingTime & "=" & "<time>" & SOH
     Private m_sCheckSum As String = MsgTag.CheckSum & "=" & "<chksum>" & SOH
 
-    Private m_sNoEncryption As String = MsgTag.Encryption & "=0" & SOH
+    Private m_sNoEncryption As String = MsgTag.EncryptMethod & "=0" & SOH
     Private m_sHeartBtInt As String = MsgTag.HeartBtInt & "=1" & SOH
 
     'let rest be <tagid>=<value><soh>, this include seq no and message length
@@ -67,7 +67,7 @@ Public Module mdlIMStructures
     Public Function IMLogonRequest(ByVal sPwd As String, ByVal iHeartBtInt As Integer) As String
         Try
             Dim sLogon As String
-            sLogon = m_sNoEncryption & CStr(MsgTag.HeartBtInt) & "=" & CStr(iHeartBtInt) & SOH & CStr(MsgTag.RawDataLen) & "=" & CStr(sPwd.Length) & SOH & CStr(MsgTag.RawData) & "=" & sPwd & SOH
+            sLogon = m_sNoEncryption & CStr(MsgTag.HeartBtInt) & "=" & CStr(iHeartBtInt) & SOH & CStr(MsgTag.RawDataLength) & "=" & CStr(sPwd.Length) & SOH & CStr(MsgTag.RawData) & "=" & sPwd & SOH
             Return sLogon
         Catch ex As Exception
             Call ErrorLog(ex)

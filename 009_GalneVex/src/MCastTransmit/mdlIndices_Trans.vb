@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Namespace MCastTransmit
-Module mdlIndices_Trans
+Public Module mdlIndices_Trans
 #Region " Indices Structures fixed "
     Public Structure NSEIndices
         Public IndexID As IndicesNameEnum

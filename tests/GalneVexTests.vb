@@ -1,0 +1,86 @@
+Imports System.Runtime.InteropServices
+Imports GalneVex
+Imports GalneVex.Custom
+Imports Xunit
+
+Public Class GalneVexTests
+
+    Private Shared Function ToBytes(ByVal o As Object) As Byte()
+        Dim b(Marshal.SizeOf(o) - 1) As Byte
+        Dim p As IntPtr = Marshal.AllocHGlobal(b.Length)
+        Try
+            Marshal.StructureToPtr(o, p, False)
+            Marshal.Copy(p, b, 0, b.Length)
+        Finally
+            Marshal.FreeHGlobal(p)
+        End Try
+        Return b
+    End Function
+
+    Private Shared Function FromBytes(Of T)(ByVal b() As Byte) As T
+        Dim h As GCHandle = GCHandle.Alloc(b, GCHandleType.Pinned)
+        Try
+            Return CType(Marshal.PtrToStructure(h.AddrOfPinnedObject(), GetType(T)), T)
+        Finally
+            h.Free()
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub OrderRequest_MarshalsToWireLayoutAndBack()
+        Dim o As New OrderRequest
+        o.ReqType = eRequestType.Place
+        o.Segment = ExchSegment.NSEFO
+        o.Token = 35001UI
+        o.Symbol = "NIFTY" : o.ScripName = "NIFTY 26DEC" : o.Series = "XX"
+        o.Qty = 75 : o.DiscQty = 0
+        o.LimitPrice = 24510.5F : o.TriggerPrice = 0 : o.StrikePrice = 0
+        o.ClientCode = "CL0001" : o.OrderRequesterCode = "DLR01"
+        o.LocalOrderID = 17US : o.BrokerOrderID = 900000000123UL
+        o.Status = "Pending" : o.Msg = "ok" : o.SecID = "" : o.IMOrderID = "" : o.TerminalID = "T1" : o.Owner = "CL0001"
+        o.AppID = eAppID.Neutrino
+        o.ExchOrderID = 1100000000000042UL
+        o.StopLoss = True
+
+        Dim b() As Byte = ToBytes(o)
+        Assert.Equal(415, b.Length)
+        ' Offsets the order server reads.
+        Assert.Equal(CUInt(35001), BitConverter.ToUInt32(b, 8))
+        Assert.Equal(75, BitConverter.ToInt32(b, 90))
+        Assert.Equal(2451050, BitConverter.ToInt32(b, 98))
+        Assert.Equal("CL0001", System.Text.Encoding.ASCII.GetString(b, 112, 6))
+        Assert.Equal(17US, BitConverter.ToUInt16(b, 134))
+        Assert.Equal(900000000123UL, BitConverter.ToUInt64(b, 140))
+        Assert.Equal(1100000000000042UL, BitConverter.ToUInt64(b, 277))
+
+        Dim r As OrderRequest = FromBytes(Of OrderRequest)(b)
+        Assert.Equal(ExchSegment.NSEFO, r.Segment)
+        Assert.Equal("NIFTY", r.Symbol.Trim())
+        Assert.Equal("CL0001", r.ClientCode.Trim())
+        Assert.Equal("DLR01", r.OrderRequesterCode.Trim())
+        Assert.Equal("Pending", r.Status.Trim())
+        Assert.Equal(75, r.Qty)
+        Assert.Equal(24510.5F, r.LimitPrice)
+        Assert.True(r.StopLoss)
+        Assert.False(r.IOC)
+        Assert.Equal(eAppID.Desktop, r.AppID)
+    End Sub
+
+    <Fact>
+    Public Sub ZLib_CompressesAndDecompresses()
+        Dim src(4095) As Byte
+        For i As Integer = 0 To src.Length - 1
+            src(i) = CByte((i \ 64) Mod 7 + 65)
+        Next
+        Dim z As New clsZLib
+        Dim c As clsZLib.zLibResult = z.CompByteArray(src)
+        Assert.Equal(clsZLib.enumzLibResult.Z_OK, c.iResult)
+        Assert.True(c.byteResult.Length < src.Length \ 4)
+        Assert.Equal(&H78, CInt(c.byteResult(0)))
+
+        Dim d As clsZLib.zLibResult = z.DecompByteArray(c.byteResult, src.Length)
+        Assert.Equal(clsZLib.enumzLibResult.Z_OK, d.iResult)
+        Assert.Equal(src, d.byteResult)
+    End Sub
+
+End Class
