@@ -525,6 +525,12 @@ Partial Public Module mdlBusLogic
         MACD = 303
         MACDh = 304
         OBV = 305
+        On_Balance_Volume = OBV
+
+        ' Studies that xCharts' forms test for but no picker offers and nothing calculates.
+        VAM = 401
+        PriceAndVolume = 402
+        Volume_By_Price = 403
     End Enum
 
 End Module

@@ -7,12 +7,34 @@ Public Module mdlStruct
         SellSL = 4
         BuyBP = 5
         SellBP = 6
+        ' Names used by xCharts' strategy (clsStrat).
+        SGNL_BUY = Buy
+        SGNL_SELL = Sell
+        SGNL_STOP_LOSS_BUY = BuySL
+        SGNL_STOP_LOSS_SELL = SellSL
+        SGNL_SQOFF_BUY = BuyBP
+        SGNL_SQOFF_SELL = SellBP
     End Enum
     Public Enum eChartType As Short
         Line = 0
         Bar = 1
         CandleStick = 2
         JapCndl = 3
+        ' Names used by xCharts' chart window.
+        ctLine = Line
+        LineChart = Line
+        chartLine = Line
+        ctBar = Bar
+        eCTBar = Bar
+        BarChart = Bar
+        chartBar = Bar
+        ctCandle = CandleStick
+        CandleSticks = CandleStick
+        CandleStickChart = CandleStick
+        chartCandleStick = CandleStick
+        ctJapaneseCandle = JapCndl
+        JapCandleSticks = JapCndl
+        chartAreaChart = JapCndl
     End Enum
     ''' <summary>
     ''' Both is 3, the same value as EoD Or IntraDay.
@@ -21,6 +43,15 @@ Public Module mdlStruct
         EoD = 1
         IntraDay = 2
         Both = 3
+        ' Names used by xCharts' chart window. Live ticks update 1-second and 1-minute charts,
+        ' which are intraday ones. RealTime charts (never grouped by interval) are set by no caller.
+        PERIOD_DAILY = EoD
+        PERIOD_INTRADAY = IntraDay
+        periodIntraDay = IntraDay
+        periodMultiDayIntraDay = Both
+        Pd1Minute = IntraDay
+        Pd1Second = IntraDay
+        RealTime = 4
     End Enum
     Public Structure ChartTypeInfo
         Dim ChartType As eChartType

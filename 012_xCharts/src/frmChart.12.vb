@@ -384,10 +384,6 @@ Partial Public Class frmChart
         End Try
     End Function
 
-    Private Delegate Sub dgSetupCanvas()
-    Private Delegate Sub dgDispMsg(ByVal iDataPktsLeft As Integer)
-    Private Delegate Sub dgProcessBidOffer(ByVal stMD As MktDepth)
-    Private Delegate Sub dgUpdateBest5(ByVal aBidOff(,) As Single)
 
     Public Sub DispMsg(ByVal iDataPktsLeft As Integer)
         ' Invoke runs this on the UI thread and blocks the calling thread until the title is

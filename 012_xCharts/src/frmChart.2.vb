@@ -413,7 +413,7 @@ Partial Public Class frmChart
         End Try
     End Sub
 
-    Private Sub frmChart_ClientSizeChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub frmChart_ClientSizeChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.ClientSizeChanged
         Try
             ' Redraws only when maximized and ticks exist. An empty tick array skips the draw.
             If Me.WindowState = FormWindowState.Maximized AndAlso Me.m_Ticks.Length > 0 Then
@@ -424,7 +424,7 @@ Partial Public Class frmChart
         End Try
     End Sub
 
-    Private Sub frmChart_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmChart_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
             ' When settings are not being saved, an empty list is passed.
             Dim sc As New ArrayList

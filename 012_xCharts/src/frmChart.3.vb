@@ -23,7 +23,7 @@ Partial Public Class frmChart
 
 
 #Region "Handle Key"
-    Private Sub frmChart_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmChart_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
             If e.KeyCode = Keys.Escape Then
                 Me.Close()
@@ -198,7 +198,7 @@ Partial Public Class frmChart
         End Try
     End Sub
 
-    Private Sub frmChart_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmChart_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         Try
             ' A flag is cleared only by releasing the same modifier key.
             If m_bCtrlPressed And e.KeyCode = Keys.ControlKey Then
@@ -215,7 +215,7 @@ Partial Public Class frmChart
     End Sub
 #End Region
 
-    Private Sub frmChart_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmChart_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             btnMin = New clsMinButton(Me, 2)
             m_SelToolBtn = tsbPointer
@@ -287,7 +287,7 @@ Partial Public Class frmChart
         End Try
     End Sub
 
-    Private Sub frmChart_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub frmChart_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
         Try
             ' A delta of zero counts as a zoom in.
             If e.Delta >= 0 Then
@@ -301,7 +301,7 @@ Partial Public Class frmChart
         End Try
     End Sub
 
-    Private Sub frmChart_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub frmChart_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Try
             'Paint a border around the chart
             Dim gr As Graphics = e.Graphics
@@ -319,7 +319,7 @@ Partial Public Class frmChart
         End Try
     End Sub
 
-    Private Sub frmChart_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmChart_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         'Draw the chart - reset the pointers, make 
         'sure that the chart objects are recreated and 
         'the screen's repainted.
@@ -329,7 +329,7 @@ Partial Public Class frmChart
         End If
     End Sub
 
-    Private Sub frmChart_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmChart_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
         Dim iHt As Integer
         Try
             iHt = picChart.DisplayRectangle.Height + picVol.DisplayRectangle.Height

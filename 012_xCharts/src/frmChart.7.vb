@@ -134,8 +134,8 @@ Partial Public Class frmChart
                 m_grChart.DrawLine(pn, PP.X, PP.maxY, PP.X, PP.minY)
                 ' The open tick goes left and the close tick right, each 0.45 of a gap long, so
                 ' neighbouring bars never touch.
-                m_grChart.DrawLine(pn, PP.X, sngY1, PP.X - (m_Data2Plot.XAxisGap * 0.45), sngY1)
-                m_grChart.DrawLine(pn, PP.X, sngY3, PP.X + (m_Data2Plot.XAxisGap * 0.45), sngY3)
+                m_grChart.DrawLine(pn, PP.X, sngY1, PP.X - (m_Data2Plot.XAxisGap * 0.45F), sngY1)
+                m_grChart.DrawLine(pn, PP.X, sngY3, PP.X + (m_Data2Plot.XAxisGap * 0.45F), sngY3)
                 sngPrevY = m_Ticks2Plot(i).Close
 
                 ' Volume needs the previous tick, so index 0 gets no in-price volume bar.
@@ -266,7 +266,7 @@ Partial Public Class frmChart
             ' top padding) up by lVol * PropVol. Example: height 200, top padding 10 and a scaled
             ' volume of 50 draw from y = 160 to y = 210.
             sngY1 = CSng(lVol * m_Data2Plot.PropVol) - m_Padding.Top
-            pn = New Pen(IIf(lVol > lPrevVol, m_ChartColor.VolUp, m_ChartColor.VolDn))
+            pn = New Pen(CType(IIf(lVol > lPrevVol, m_ChartColor.VolUp, m_ChartColor.VolDn), Color))
             m_grChart.DrawLine(pn, xPos, m_ChArea.Height - sngY1, xPos, sngY2)
         Catch ex
             ErrorLog(ex)

@@ -5,9 +5,7 @@ Imports ClassLibrary.mdlCommon
 Partial Public Class frmChart
     Inherits System.Windows.Forms.Form
 
-    Private m_grChart As Graphics, m_grVol As Graphics, m_grTime As Graphics, _
-        m_grStat As Graphics, m_grStudies As Graphics, m_bmpTime As Bitmap, _
-        m_bmpStat As Bitmap
+    Private m_grChart As Graphics
 
     ' ID Data Point (Marking when which specific Date occured in Tick Array)
 

@@ -127,8 +127,7 @@ Partial Public Class frmChart
         Try
             DispMABollDet() 'Refresh Info
 
-            If iStudy = eStudy.eBollinger Then
-            ElseIf iStudy = eStudy.eStudZigZag Then
+            If iStudy = eStudy.eStudZigZag Then
                 PlotZigZag(stDrawInds)
             Else
                 lProp = stDrawInds.LineProp

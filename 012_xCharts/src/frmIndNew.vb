@@ -23,7 +23,7 @@ Partial Public Class frmIndNew
     ''' <summary>
     ''' Key is the study, and value is the definition string parsed by GetOptions.
     ''' </summary>
-    Private m_htDefn As Hashtable                                           ' Heading defn for all inds
+    Private m_htDefn As New Hashtable                                       ' Heading defn for all inds
 
     ' Events
     Public Event DrawInd()                                                 ' Event called when close
@@ -141,6 +141,7 @@ Partial Public Class frmIndNew
             If lstPopInd.Items.Count = 0 Then lstPopInd.Items.AddRange(GetCommonInds)
 
             SetControls()
+            AfterFormLoad()
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -178,19 +179,19 @@ Partial Public Class frmIndNew
                 ' MA and MstrMA keep only the Mov Avgs tab, and Band keeps only Bands. Both
                 ' removes those two tabs and keeps the rest.
                 Select Case m_IndChkType
-                    Case eIndChkType.MA, eIndChkType.MstrMA
+                    Case eIndChkType.MovingAverageCrossover, eIndChkType.PriceCrossover
                         For Each tpCurr In tabInd.TabPages
                             If Not tpCurr.Equals(tpgMAs) Then
                                 tabInd.TabPages.Remove(tpCurr)
                             End If
                         Next
-                    Case eIndChkType.Band
+                    Case eIndChkType.BandsSingal
                         For Each tpCurr In tabInd.TabPages
                             If Not tpCurr.Equals(tpgBands) Then
                                 tabInd.TabPages.Remove(tpCurr)
                             End If
                         Next
-                    Case eIndChkType.Both
+                    Case eIndChkType.OtherIndSignal
                         tabInd.TabPages.Remove(tpgMAs)
                         tabInd.TabPages.Remove(tpgBands)
                 End Select
@@ -315,85 +316,85 @@ Partial Public Class frmIndNew
             ' parses it. Example: "T,2,F,1|Period,6,0,0,21|Smooth Fac,5,0,0,.5" gives Price True,
             ' 2 boxes, MovAvg False, OutLines 1 and defaults 21 and 0.5. Hashtable.Add throws on a
             ' key already present, so a second call logs the error and leaves the table as it was.
-            m_htDefn.Add(eStudies.AccumDist, "T,1,F,1|Period,6,0,0,21")
-            m_htDefn.Add(eStudies.AvgPrice, "T,1,F,1|Period,6,0,0,21")
-            m_htDefn.Add(eStudies.BalOfPower, "T,2,F,1|Period,6,0,0,21|Smooth Fac,5,0,0,0")
+            m_htDefn.Add(eStudies.SMA, "T,1,F,1|Period,6,0,0,21")
+            m_htDefn.Add(eStudies.WMA, "T,1,F,1|Period,6,0,0,21")
+            m_htDefn.Add(eStudies.EMA, "T,2,F,1|Period,6,0,0,21|Smooth Fac,5,0,0,0")
             ' Where the third field is T, one extra section (E or S) follows the Boxes count. Here
             ' 3 plus E gives four sections.
-            m_htDefn.Add(eStudies.BollingerBands, "T,3,T,3|Short Period,6,0,0,6|Medium Period,6,0,0,12|Long Period,6,0,0,24|E,6,0,0,10")
-            m_htDefn.Add(eStudies.WeightedClose, "T,1,F,1|Period,6,0,0,21")
-            m_htDefn.Add(eStudies.MedPrice, "T,1,F,1|Period,6,0,0,21")
-            m_htDefn.Add(eStudies.ChaikinMF, "T,2,F,1|Period,6,0,0,5|Volume Fac,5,0,0,.7")
-            m_htDefn.Add(eStudies.ChandeMO, "T,2,F,1|Period,6,0,0,21|CMO Bars,6,0,0,5")
-            m_htDefn.Add(eStudies.ClientOsc, "T,3,F,1|Period,6,0,0,21|Fast SC Per,6,0,0,2|Slow SC Per,6,0,0,31")
-            m_htDefn.Add(eStudies.TypPrice, "T,1,F,1|Period,6,0,0,21")
-            m_htDefn.Add(eStudies.EnvelopeMA, "T,2,F,2|Fast Limit,5,0,0,.5|Slow Limit,5,0,0,.05")
-            m_htDefn.Add(eStudies.MAX, "T,1,F,1|Period,6,0,0,21")
-            m_htDefn.Add(eStudies.MovingStdDev, "T,1,F,1|Period,6,0,0,21")
-            m_htDefn.Add(eStudies.MoneyFlow, "T,1,F,1|Period,6,0,0,21")
-            m_htDefn.Add(eStudies.MACDHist, "T,3,F,1|Period,6,0,0,21|Fast EMA,6,0,0,1|Slow EMA,6,0,0,200")
-            m_htDefn.Add(eStudies.MIN, "T,1,F,1|Period,6,0,0,21")
-            m_htDefn.Add(eStudies.OnBalanceVolume, "T,1,F,1|Period,6,0,0,21")
-            m_htDefn.Add(eStudies.Performance, "T,1,F,1|Period,6,0,0,21")
-            m_htDefn.Add(eStudies.ROC, "T,1,F,1|Period,6,0,0,21")
-            m_htDefn.Add(eStudies.Reflex, "T,2,F,1|Period,6,0,0,21|Regulrstn Fac,5,0,0,.5")
-            m_htDefn.Add(eStudies.ROCR, "T,1,F,1|Period,6,0,0,21")
-            m_htDefn.Add(eStudies.RSX, "T,1,F,1|Gamma,5,-.05,1.05,.85")
-            m_htDefn.Add(eStudies.Stochastics, "T,2,F,1|Period,6,0,0,21|Smooth Fac,5,0,0,.5")
-            m_htDefn.Add(eStudies.BollingerBands_Upper, "T,2,F,3|Period,6,0,0,21|Std Dev,6,0,0,2")
-            m_htDefn.Add(eStudies.ParaSAR, "F,2,F,1|Accel Fac,5,0,0,.02|Max Accel Fac,5,0,0,.2")
-            m_htDefn.Add(eStudies.ZigZag, "F,1,F,3|Period,6,0,0,10")
-            m_htDefn.Add(eStudies.TrendBand, "T,3,F,3|Period,6,0,0,20|ATR Bars,6,0,0,10|Mult,5,0,0,2.5")
-            m_htDefn.Add(eStudies.Error_Bands, "T,3,F,3|EMA Period,6,0,0,21|LReg Period,6,0,0,10|Std Err,5,0,0,1.75")
-            m_htDefn.Add(eStudies.BollingerBands_Middle, "T,4,F,3|MA Period,6,0,0,21|Std Dev Per,6,0,0,9|#SD Upper,6,0,0,2|#SD Lower,6,0,0,2")
+            m_htDefn.Add(eStudies.MultMA, "T,3,T,3|Short Period,6,0,0,6|Medium Period,6,0,0,12|Long Period,6,0,0,24|E,6,0,0,10")
+            m_htDefn.Add(eStudies.DEMA, "T,1,F,1|Period,6,0,0,21")
+            m_htDefn.Add(eStudies.TEMA, "T,1,F,1|Period,6,0,0,21")
+            m_htDefn.Add(eStudies.T3, "T,2,F,1|Period,6,0,0,5|Volume Fac,5,0,0,.7")
+            m_htDefn.Add(eStudies.VIDYA, "T,2,F,1|Period,6,0,0,21|CMO Bars,6,0,0,5")
+            m_htDefn.Add(eStudies.AMA, "T,3,F,1|Period,6,0,0,21|Fast SC Per,6,0,0,2|Slow SC Per,6,0,0,31")
+            m_htDefn.Add(eStudies.FRAMA, "T,1,F,1|Period,6,0,0,21")
+            m_htDefn.Add(eStudies.MAMA, "T,2,F,2|Fast Limit,5,0,0,.5|Slow Limit,5,0,0,.05")
+            m_htDefn.Add(eStudies.HMA, "T,1,F,1|Period,6,0,0,21")
+            m_htDefn.Add(eStudies.WWMA, "T,1,F,1|Period,6,0,0,21")
+            m_htDefn.Add(eStudies.EPMA, "T,1,F,1|Period,6,0,0,21")
+            m_htDefn.Add(eStudies.ModfFRAMA, "T,3,F,1|Period,6,0,0,21|Fast EMA,6,0,0,1|Slow EMA,6,0,0,200")
+            m_htDefn.Add(eStudies.TRIMA, "T,1,F,1|Period,6,0,0,21")
+            m_htDefn.Add(eStudies.SWMA, "T,1,F,1|Period,6,0,0,21")
+            m_htDefn.Add(eStudies.SMMA, "T,1,F,1|Period,6,0,0,21")
+            m_htDefn.Add(eStudies.MMA, "T,1,F,1|Period,6,0,0,21")
+            m_htDefn.Add(eStudies.REMA, "T,2,F,1|Period,6,0,0,21|Regulrstn Fac,5,0,0,.5")
+            m_htDefn.Add(eStudies.VWMA, "T,1,F,1|Period,6,0,0,21")
+            m_htDefn.Add(eStudies.LAGUERRE, "T,1,F,1|Gamma,5,-.05,1.05,.85")
+            m_htDefn.Add(eStudies.ZeroLag, "T,2,F,1|Period,6,0,0,21|Smooth Fac,5,0,0,.5")
+            m_htDefn.Add(eStudies.BollBand, "T,2,F,3|Period,6,0,0,21|Std Dev,6,0,0,2")
+            m_htDefn.Add(eStudies.PSAR, "F,2,F,1|Accel Fac,5,0,0,.02|Max Accel Fac,5,0,0,.2")
+            m_htDefn.Add(eStudies.KeltnerOrg, "F,1,F,3|Period,6,0,0,10")
+            m_htDefn.Add(eStudies.KeltnerPop, "T,3,F,3|Period,6,0,0,20|ATR Bars,6,0,0,10|Mult,5,0,0,2.5")
+            m_htDefn.Add(eStudies.KirshBand, "T,3,F,3|EMA Period,6,0,0,21|LReg Period,6,0,0,10|Std Err,5,0,0,1.75")
+            m_htDefn.Add(eStudies.MovAvgEnv, "T,4,F,3|MA Period,6,0,0,21|Std Dev Per,6,0,0,9|#SD Upper,6,0,0,2|#SD Lower,6,0,0,2")
             ' No input boxes, so GetOptions returns an empty xtbProps array.
-            m_htDefn.Add(eStudies.TR, "F,0,F,2")
-            m_htDefn.Add(eStudies.ATR, "T,1,F,3|Period,6,0,0,21")
-            m_htDefn.Add(eStudies.SuperTrend, "T,3,F,2|Period,6,0,0,21|ATR Bars,6,0,0,10|ATR factor,5,0,0,2")
-            m_htDefn.Add(eStudies.PriceChan, "T,4,F,3|Period,6,0,0,21|ATR Period,6,0,0,9|Factor,6,0,0,2|Offset,6,0,0,10")
-            m_htDefn.Add(eStudies.BollingerBands_Lower, "T,2,F,3|Period,6,0,0,21|Offset,6,0,0,10")
-            m_htDefn.Add(eStudies.AccumSwingIndex, "F,1,F,2|Period,6,0,0,14")
-            m_htDefn.Add(eStudies.SwingIndex, "T,2,F,3|MA Period,6,0,0,21|Factor,6,0,0,2")
-            m_htDefn.Add(eStudies.WildersSmoothing, "F,0,F,2")
-            m_htDefn.Add(eStudies.HiLowIndex, "F,0,F,4")
-            m_htDefn.Add(eStudies.VHF, "T,1,F,2|Reversal Pt %,5,0,0,.02")
-            m_htDefn.Add(eStudies.WC, "F,0,F,1")
-            m_htDefn.Add(eStudies.BuySellVolume, "F,0,F,1")
-            m_htDefn.Add(eStudies.Series, "F,0,F,1")
+            m_htDefn.Add(eStudies.Darvas, "F,0,F,2")
+            m_htDefn.Add(eStudies.Donchian, "T,1,F,3|Period,6,0,0,21")
+            m_htDefn.Add(eStudies.ATRChannel, "T,3,F,2|Period,6,0,0,21|ATR Bars,6,0,0,10|ATR factor,5,0,0,2")
+            m_htDefn.Add(eStudies.Stroller, "T,4,F,3|Period,6,0,0,21|ATR Period,6,0,0,9|Factor,6,0,0,2|Offset,6,0,0,10")
+            m_htDefn.Add(eStudies.AccBands, "T,2,F,3|Period,6,0,0,21|Offset,6,0,0,10")
+            m_htDefn.Add(eStudies.ProjBands, "F,1,F,2|Period,6,0,0,14")
+            m_htDefn.Add(eStudies.StdErrBands, "T,2,F,3|MA Period,6,0,0,21|Factor,6,0,0,2")
+            m_htDefn.Add(eStudies.TD_RP, "F,0,F,2")
+            m_htDefn.Add(eStudies.PvPt, "F,0,F,4")
+            m_htDefn.Add(eStudies.ZigZag, "T,1,F,2|Reversal Pt %,5,0,0,.02")
+            m_htDefn.Add(eStudies.MedPr, "F,0,F,1")
+            m_htDefn.Add(eStudies.TypPr, "F,0,F,1")
+            m_htDefn.Add(eStudies.WCl, "F,0,F,1")
 
             m_htDefn.Add(eStudies.CCI, "F,1,F,1|Period,6,0,0,10")
-            m_htDefn.Add(eStudies.COPPOCK, "T,2,T,1|ROC Period1,6,0,0,14|ROC Period2,6,0,0,11|E,6,0,0,10")
-            m_htDefn.Add(eStudies.MOMENTUM, "F,1,F,1|Period,6,0,0,10")
-            m_htDefn.Add(eStudies.MassIndex, "T,4,T,2|KST Period1,6,0,0,6|KST Period22,6,0,0,12|KST Period3,6,0,0,18|KST Period4,6,0,0,24|E,6,0,0,9")
-            m_htDefn.Add(eStudies.RateofChange, "T,1,T,2|ROC Period,6,0,0,12|E,6,0,0,9")
+            m_htDefn.Add(eStudies.CopInd, "T,2,T,1|ROC Period1,6,0,0,14|ROC Period2,6,0,0,11|E,6,0,0,10")
+            m_htDefn.Add(eStudies.DeMarkInd, "F,1,F,1|Period,6,0,0,10")
+            m_htDefn.Add(eStudies.KST, "T,4,T,2|KST Period1,6,0,0,6|KST Period22,6,0,0,12|KST Period3,6,0,0,18|KST Period4,6,0,0,24|E,6,0,0,9")
+            m_htDefn.Add(eStudies.ROC, "T,1,T,2|ROC Period,6,0,0,12|E,6,0,0,9")
             m_htDefn.Add(eStudies.TRIX, "T,1,T,2|TRIX Period,6,0,0,12|S,6,0,0,9")
 
 
-            m_htDefn.Add(eStudies.RSI, "T,1,F,1|RSI Bars,6,0,0,14")
-            m_htDefn.Add(eStudies.RSIMOM, "T,2,T,1|Period,6,0,0,14|Momntm Per,6,0,0,7|E,6,0,0,9")
-            m_htDefn.Add(eStudies.SMI, "T,1,T,2|RSI Bars,6,0,0,14|E,6,0,0,9")
-            m_htDefn.Add(eStudies.DoubleSmoothedRSI, "T,2,T,2|RSI Bars,6,0,0,14|Smooth Bars,6,0,0,5|S,6,0,0,9")
+            m_htDefn.Add(eStudies.RSICutler, "T,1,F,1|RSI Bars,6,0,0,14")
+            m_htDefn.Add(eStudies.RMI, "T,2,T,1|Period,6,0,0,14|Momntm Per,6,0,0,7|E,6,0,0,9")
+            m_htDefn.Add(eStudies.RSI, "T,1,T,2|RSI Bars,6,0,0,14|E,6,0,0,9")
+            m_htDefn.Add(eStudies.RSISmooth, "T,2,T,2|RSI Bars,6,0,0,14|Smooth Bars,6,0,0,5|S,6,0,0,9")
 
-            m_htDefn.Add(eStudies.StochasticsFast, "F,1,T,2|%k Bars,6,0,0,5|S,6,0,0,3")
-            m_htDefn.Add(eStudies.StochasticsSlow, "F,2,T,2|%k Bars,6,0,0,5|%k Slow Bars,6,0,0,5|S,6,0,0,3")
-            m_htDefn.Add(eStudies.WilliamsR, "F,1,F,1|Bars,6,0,0,12")
+            m_htDefn.Add(eStudies.StocF, "F,1,T,2|%k Bars,6,0,0,5|S,6,0,0,3")
+            m_htDefn.Add(eStudies.StocS, "F,2,T,2|%k Bars,6,0,0,5|%k Slow Bars,6,0,0,5|S,6,0,0,3")
+            m_htDefn.Add(eStudies.WillR, "F,1,F,1|Bars,6,0,0,12")
 
-            m_htDefn.Add(eStudies.DMI_DX, "F,1,F,1|Bars,6,0,0,14")
-            m_htDefn.Add(eStudies.CHOP, "F,1,F,1|Bars,6,0,0,5")
-            m_htDefn.Add(eStudies.GOPPOCK, "T,1,T,2|Period,6,0,0,13|S,6,0,0,10")
-            m_htDefn.Add(eStudies.MomOsc, "F,1,F,1|Bars,6,0,0,10")
+            m_htDefn.Add(eStudies.Aroon, "F,1,F,1|Bars,6,0,0,14")
+            m_htDefn.Add(eStudies.CMF, "F,1,F,1|Bars,6,0,0,5")
+            m_htDefn.Add(eStudies.CMO, "T,1,T,2|Period,6,0,0,13|S,6,0,0,10")
+            m_htDefn.Add(eStudies.MFI, "F,1,F,1|Bars,6,0,0,10")
 
-            m_htDefn.Add(eStudies.RelativeVol, "F,1,F,1|Period,6,0,0,14")
-            m_htDefn.Add(eStudies.DoubleSmVolatility, "F,2,F,1|EMA Period,6,0,0,10|ROC Period,6,0,0,10")
-            m_htDefn.Add(eStudies.VR, "F,0,F,2")
-            m_htDefn.Add(eStudies.ChaikinVol, "F,1,F,1|Avg Period,6,0,0,5")
+            m_htDefn.Add(eStudies.ATR, "F,1,F,1|Period,6,0,0,14")
+            m_htDefn.Add(eStudies.CVI, "F,2,F,1|EMA Period,6,0,0,10|ROC Period,6,0,0,10")
+            m_htDefn.Add(eStudies.NVol, "F,0,F,2")
+            m_htDefn.Add(eStudies.WildVol, "F,1,F,1|Avg Period,6,0,0,5")
 
             m_htDefn.Add(eStudies.ADX, "F,1,F,3|ADX Period,6,0,0,14")
-            m_htDefn.Add(eStudies.AroonOsc, "F,1,F,1|Period,6,0,0,14")
-            m_htDefn.Add(eStudies.DMI, "T,2,T,2|Fast Bars,6,0,0,9|Slow Bars,6,0,0,24|S,6,0,0,9")
+            m_htDefn.Add(eStudies.ADXR, "F,1,F,1|Period,6,0,0,14")
+            m_htDefn.Add(eStudies.MACDh, "T,2,T,2|Fast Bars,6,0,0,9|Slow Bars,6,0,0,24|S,6,0,0,9")
             m_htDefn.Add(eStudies.MACD, "T,2,T,1|Fast Bars,6,0,0,9|Slow Bars,6,0,0,24|S,6,0,0,9")
 
-            m_htDefn.Add(eStudies.StdErr, "T,0,F,1") ' Std Error in subchart
+            m_htDefn.Add(eStudies.OBV, "T,0,F,1") ' Std Error in subchart
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -611,11 +612,11 @@ Partial Public Class frmIndNew
         End Try
     End Sub
 
-    Public Property Ticks2Plot() As mdlStruct.TickData()
+    Public Property Ticks2Plot() As TickData()
         Get
             Return m_Ticks2Plot
         End Get
-        Set(Value As mdlStruct.TickData())
+        Set(Value As TickData())
             m_Ticks2Plot = Value
         End Set
     End Property

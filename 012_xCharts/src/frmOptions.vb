@@ -31,7 +31,7 @@ Public Class frmOptions
     Private m_bBackTest As Boolean
     Private m_SubCharts() As String
     Private m_Params As Params
-    Private m_aLP() As LineProp
+    Private m_aLP() As LineProp = {}
     Private m_dlgRes As DialogResult
     Private m_IndID As Integer
     Private m_key As Integer
@@ -305,7 +305,7 @@ Public Class frmOptions
 
 #Region " Form Overrides "
 
-    Private Sub frmOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         Try
             Dim hlcs() As clsValDescPair = {New clsValDescPair(eHLC.Close, "Close"), _
@@ -313,7 +313,7 @@ Public Class frmOptions
             New clsValDescPair(eHLC.Low, "Low"), _
             New clsValDescPair(eHLC.Median, "Median"), _
             New clsValDescPair(eHLC.Typical, "Typical"), _
-            New clsValDescPair(eHLC.WeightedClose, "Weighted"), _
+            New clsValDescPair(eHLC.Weighted, "Weighted"), _
             New clsValDescPair(eHLC.OPEN, "Open"), _
             New clsValDescPair(eHLC.Volume, "Volume")}
 
@@ -342,6 +342,7 @@ Public Class frmOptions
             If cmbStyle2.Items.Count > 0 Then
                 cmbStyle2.SelectedIndex = 0
             End If
+            AfterFormLoad()
 
         Catch ex As Exception
             ErrorLog(ex)
@@ -368,7 +369,7 @@ Public Class frmOptions
                 lblHLC.Top = m_iCtlStartAt + m_iCtlGap * m_iCtls
                 cmbHLC.Top = lblHLC.Top - 3
                 m_iCtls += 1
-                If m_Params.HLC <> eHLC.HLC_NONE Then
+                If m_Params.HLC <> eHLC.None Then
                     cmbHLC.Text = m_Params.HLC.ToString
                 End If
             End If
@@ -387,6 +388,7 @@ Public Class frmOptions
                 xtbPer.RangeMax = m_xtbProps(c).MaxRange
                 xtbPer.RangeMin = m_xtbProps(c).MinRange
                 xtbPer.DefaultText = m_xtbProps(c).DefValue.ToString
+                If xtbPer.Text = "" Then xtbPer.Text = xtbPer.DefaultText
                 If xtbPer.DataType = xtb.xtb.eDataType.FloatType Then
                     xtbPer.DecimalPlaces = 2
                 End If
@@ -415,6 +417,7 @@ Public Class frmOptions
                     xtbMAPer.RangeMax = m_xtbProps(c).MaxRange
                     xtbMAPer.RangeMin = m_xtbProps(c).MinRange
                     xtbMAPer.DefaultText = m_xtbProps(c).DefValue.ToString
+                    If xtbMAPer.Text = "" Then xtbMAPer.Text = xtbMAPer.DefaultText
                 End If
                 If cmbMA.Items.Count = 0 Then
                     cmbMA.Items.AddRange(GetMAs())
@@ -487,7 +490,7 @@ Public Class frmOptions
 
     End Sub
 
-    Private Sub frmOptions_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmOptions_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Try
             'Ensure form does not open below the SubChart
             Dim iHt As Integer = Screen.PrimaryScreen.Bounds.Height

@@ -19,6 +19,7 @@ Public NotInheritable Class frmSplash
             With g_oFrmChart
                 .ChartPeriod = emChart
                 .ChartType = emChartType
+                .AdvCharts = True
 
                 If emChart = eChartPeriod.PERIOD_INTRADAY Then
                     .Ticks = ReadIntraDayFromFile(sDataFile)

@@ -265,11 +265,11 @@ Public Module mdlCommon
                         Return High
                     Case eHLC.Low
                         Return Low
-                    Case eHLC.HL2
+                    Case eHLC.Median
                         Return (High + Low) / 2.0F
-                    Case eHLC.HLC3
+                    Case eHLC.Typical
                         Return (High + Low + Close) / 3.0F
-                    Case eHLC.HLCC4
+                    Case eHLC.Weighted
                         ' Close is counted twice. For H = 110, L = 100 and C = 106, this gives
                         ' (110 + 100 + 212) / 4 = 105.5, while HLC3 gives 105.33.
                         Return (High + Low + 2 * Close) / 4.0F
@@ -1639,6 +1639,16 @@ Public Module mdlCommon
         BandsSingal
         OtherIndSignal
         BreakOut
+    End Enum
+
+    ''' <summary>
+    ''' Study codes (TechStudies eStudies values) that the chart window and tick listing draw or
+    ''' show in their own way.
+    ''' </summary>
+    Public Enum eStudy As Int32
+        eStudParbolicSAR = 52
+        eStudZigZag = 67
+        AccumDistrn = 305
     End Enum
 
 #End Region

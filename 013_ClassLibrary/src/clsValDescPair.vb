@@ -14,10 +14,13 @@ Public Class clsValDescPair
         End Get
     End Property
 
-    Public ReadOnly Property Description() As String
+    Public Property Description() As String
         Get
             Return m_sDescription
         End Get
+        Set(ByVal Value As String)
+            m_sDescription = Value
+        End Set
     End Property
 
     Public Overrides Function ToString() As String
