@@ -329,7 +329,10 @@ Public Class clsGridSettings
             If Not m_bShowTotals OrElse m_Grid Is Nothing Then Exit Sub
             With m_Grid
                 .Redraw = False
-                If m_rowTotals IsNot Nothing AndAlso m_rowTotals.Index >= 0 Then .Rows.Remove(m_rowTotals.Index)
+                ' The old totals row goes, unless the form has since taken it over as a data row.
+                If m_rowTotals IsNot Nothing AndAlso m_rowTotals.Index >= 0 Then
+                    If m_rowTotals.Index = .Rows.Count - 1 Then .Rows.Remove(m_rowTotals.Index) Else m_rowTotals.Style = Nothing
+                End If
                 Dim adSum(.Cols.Count - 1) As Double
                 Dim abHasNum(.Cols.Count - 1) As Boolean
                 For r As Integer = .Rows.Fixed To .Rows.Count - 1

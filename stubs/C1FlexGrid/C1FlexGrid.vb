@@ -36,21 +36,12 @@ Namespace C1.Win.C1FlexGrid
         Private m_bRedraw As Boolean = True
         Private m_bInInit As Boolean
 
-        Private m_bAllowEditing As Boolean = True
-        Private m_bAllowAddNew As Boolean
-        Private m_bAllowDelete As Boolean
-        Private m_eAllowSorting As AllowSortingEnum = AllowSortingEnum.SingleColumn
-        Private m_eAllowResizing As AllowResizingEnum = AllowResizingEnum.Columns
-        Private m_eAllowDragging As AllowDraggingEnum = AllowDraggingEnum.Columns
         Private m_eAllowMerging As AllowMergingEnum = AllowMergingEnum.None
         Private m_eFocusRect As FocusRectEnum = FocusRectEnum.Light
         Private m_eHighLight As HighLightEnum = HighLightEnum.Always
         Private m_eSelectionMode As SelectionModeEnum = SelectionModeEnum.Default
-        Private m_eAutoSearch As AutoSearchEnum = AutoSearchEnum.None
         Private m_eDrawMode As DrawModeEnum = DrawModeEnum.Normal
-        Private m_eEditOptions As EditFlags
         Private m_eBorderStyle As Util.BaseControls.BorderStyleEnum = Util.BaseControls.BorderStyleEnum.FixedSingle
-        Private m_bAutoResize As Boolean
         Private m_bExtendLastCol As Boolean
         Private m_bShowCellLabels As Boolean
         Private m_bShowCursor As Boolean
@@ -218,18 +209,9 @@ Namespace C1.Win.C1FlexGrid
 
         ''' <summary>
         ''' Sets the column count, fixed columns and widths from text of the form
-        ''' "count,fixed,0,min,max,defaultWidth,Columns:0{Width:20;Name:"x";}" + Tab + "1{...}".
+        ''' "count,fixed,0,min,max,defaultWidth,Columns:0{Width:20;}" + Tab + "1{DataType:System.Boolean;}".
         ''' </summary>
-        Public Property ColumnInfo() As String
-            Get
-                Dim sb As New System.Text.StringBuilder
-                sb.AppendFormat("{0},{1},0,0,0,{2},Columns:", m_Cols.Count, m_Cols.Fixed, m_Cols.DefaultSize)
-                For i As Integer = 0 To m_Cols.Count - 1
-                    If i > 0 Then sb.Append(ChrW(9))
-                    sb.AppendFormat("{0}{{Width:{1};Name:""{2}"";}}", i, m_Cols(i).Width, m_Cols(i).Name)
-                Next
-                Return sb.ToString
-            End Get
+        Public WriteOnly Property ColumnInfo() As String
             Set(ByVal value As String)
                 If String.IsNullOrEmpty(value) Then Exit Property
                 Dim iPos As Integer = value.IndexOf("Columns:")
@@ -249,9 +231,6 @@ Namespace C1.Win.C1FlexGrid
                         Dim sVal As String = sItem.Substring(iColon + 1).Trim(""""c)
                         Select Case sItem.Substring(0, iColon).Trim
                             Case "Width" : m_Cols(iCol).Width = CInt(Val(sVal))
-                            Case "Name" : m_Cols(iCol).Name = sVal
-                            Case "Caption" : m_Cols(iCol).Caption = sVal
-                            Case "Visible" : m_Cols(iCol).Visible = CBool(sVal)
                             Case "DataType" : m_Cols(iCol).DataType = Type.GetType(sVal)
                         End Select
                     Next
@@ -261,60 +240,18 @@ Namespace C1.Win.C1FlexGrid
 #End Region
 
 #Region " Options "
-        Public Property AllowEditing() As Boolean
-            Get
-                Return m_bAllowEditing
-            End Get
-            Set(ByVal value As Boolean)
-                m_bAllowEditing = value
-            End Set
-        End Property
+        Public Property AllowEditing As Boolean = True
 
-        Public Property AllowAddNew() As Boolean
-            Get
-                Return m_bAllowAddNew
-            End Get
-            Set(ByVal value As Boolean)
-                m_bAllowAddNew = value
-            End Set
-        End Property
+        Public Property AllowAddNew As Boolean
 
         ''' <summary>When set, the Delete key removes the cursor row.</summary>
-        Public Property AllowDelete() As Boolean
-            Get
-                Return m_bAllowDelete
-            End Get
-            Set(ByVal value As Boolean)
-                m_bAllowDelete = value
-            End Set
-        End Property
+        Public Property AllowDelete As Boolean
 
-        Public Property AllowSorting() As AllowSortingEnum
-            Get
-                Return m_eAllowSorting
-            End Get
-            Set(ByVal value As AllowSortingEnum)
-                m_eAllowSorting = value
-            End Set
-        End Property
+        Public Property AllowSorting As AllowSortingEnum = AllowSortingEnum.SingleColumn
 
-        Public Property AllowResizing() As AllowResizingEnum
-            Get
-                Return m_eAllowResizing
-            End Get
-            Set(ByVal value As AllowResizingEnum)
-                m_eAllowResizing = value
-            End Set
-        End Property
+        Public Property AllowResizing As AllowResizingEnum = AllowResizingEnum.Columns
 
-        Public Property AllowDragging() As AllowDraggingEnum
-            Get
-                Return m_eAllowDragging
-            End Get
-            Set(ByVal value As AllowDraggingEnum)
-                m_eAllowDragging = value
-            End Set
-        End Property
+        Public Property AllowDragging As AllowDraggingEnum = AllowDraggingEnum.Columns
 
         ''' <summary>Spill lets text run on over empty cells to its right.</summary>
         Public Property AllowMerging() As AllowMergingEnum
@@ -358,14 +295,7 @@ Namespace C1.Win.C1FlexGrid
         End Property
 
         ''' <summary>FromCursor: typed letters move the cursor to the next row whose text starts with them.</summary>
-        Public Property AutoSearch() As AutoSearchEnum
-            Get
-                Return m_eAutoSearch
-            End Get
-            Set(ByVal value As AutoSearchEnum)
-                m_eAutoSearch = value
-            End Set
-        End Property
+        Public Property AutoSearch As AutoSearchEnum = AutoSearchEnum.None
 
         ''' <summary>OwnerDraw raises OwnerDrawCell for every cell painted.</summary>
         Public Property DrawMode() As DrawModeEnum
@@ -378,14 +308,7 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        Public Property EditOptions() As EditFlags
-            Get
-                Return m_eEditOptions
-            End Get
-            Set(ByVal value As EditFlags)
-                m_eEditOptions = value
-            End Set
-        End Property
+        Public Property EditOptions As EditFlags
 
         Public Shadows Property BorderStyle() As Util.BaseControls.BorderStyleEnum
             Get
@@ -397,14 +320,7 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        Public Property AutoResize() As Boolean
-            Get
-                Return m_bAutoResize
-            End Get
-            Set(ByVal value As Boolean)
-                m_bAutoResize = value
-            End Set
-        End Property
+        Public Property AutoResize As Boolean
 
         ''' <summary>The last column is widened to the right edge of the control.</summary>
         Public Property ExtendLastCol() As Boolean
@@ -462,9 +378,10 @@ Namespace C1.Win.C1FlexGrid
 #End Region
 
 #Region " Cursor and selection "
+        ''' <summary>The cursor row; -1 when there is none.</summary>
         Public Property Row() As Integer
             Get
-                If m_iRow >= m_Rows.Count Then Return m_Rows.Count - 1
+                If m_iRow >= m_Rows.Count Then Return If(m_Rows.Count > m_Rows.Fixed, m_Rows.Count - 1, -1)
                 Return m_iRow
             End Get
             Set(ByVal value As Integer)
@@ -998,12 +915,12 @@ Namespace C1.Win.C1FlexGrid
         Private Function EdgeAt(ByVal pt As Point, ByVal bColumn As Boolean) As Integer
             EnsureLayout()
             If bColumn Then
-                If pt.Y >= FixedHeight OrElse (m_eAllowResizing And AllowResizingEnum.Columns) = 0 Then Return -1
+                If pt.Y >= FixedHeight OrElse (AllowResizing And AllowResizingEnum.Columns) = 0 Then Return -1
                 For c As Integer = 0 To m_Cols.Count - 1
                     If m_Cols(c).Visible AndAlso Math.Abs(GetCellRect(0, c).Right - pt.X) <= 3 Then Return c
                 Next
             Else
-                If pt.X >= FixedWidth OrElse (m_eAllowResizing And AllowResizingEnum.Rows) = 0 Then Return -1
+                If pt.X >= FixedWidth OrElse (AllowResizing And AllowResizingEnum.Rows) = 0 Then Return -1
                 For r As Integer = 0 To m_Rows.Count - 1
                     If m_Rows(r).Visible AndAlso Math.Abs(GetCellRect(r, 0).Bottom - pt.Y) <= 3 Then Return r
                 Next
@@ -1070,7 +987,7 @@ Namespace C1.Win.C1FlexGrid
                 Dim iH As Integer = Math.Max(Math.Max(1, m_Rows.MinSize), m_iResizeOrig + e.Y - m_iResizeStart)
                 If m_Rows.MaxSize > 0 Then iH = Math.Min(iH, m_Rows.MaxSize)
                 m_Rows(m_iResizeRow).Height = iH
-            ElseIf m_iHeaderCol >= 0 AndAlso Not m_bDragging AndAlso m_eAllowDragging <> AllowDraggingEnum.None _
+            ElseIf m_iHeaderCol >= 0 AndAlso Not m_bDragging AndAlso AllowDragging <> AllowDraggingEnum.None _
                    AndAlso Math.Abs(e.X - m_ptDown.X) > 4 Then
                 Dim eDrag As New DragRowColEventArgs(m_iHeaderCol, m_iHeaderCol)
                 RaiseEvent BeforeDragColumn(Me, eDrag)
@@ -1123,7 +1040,7 @@ Namespace C1.Win.C1FlexGrid
                         m_Cols(iFrom).Move(ht.Column)
                         RaiseEvent AfterDragColumn(Me, New DragRowColEventArgs(iFrom, ht.Column))
                     End If
-                ElseIf ht.Column = iFrom AndAlso m_eAllowSorting <> AllowSortingEnum.None Then
+                ElseIf ht.Column = iFrom AndAlso AllowSorting <> AllowSortingEnum.None Then
                     SortByHeader(iFrom)
                 End If
             End If
@@ -1184,7 +1101,7 @@ Namespace C1.Win.C1FlexGrid
                     StartEdit(Row, Col)
                     Exit Sub
                 Case Keys.Delete
-                    If m_bAllowDelete AndAlso Row >= m_Rows.Fixed Then m_Rows.Remove(Row)
+                    If AllowDelete AndAlso Row >= m_Rows.Fixed Then m_Rows.Remove(Row)
                     Exit Sub
                 Case Else
                     Exit Sub
@@ -1196,7 +1113,7 @@ Namespace C1.Win.C1FlexGrid
 
         Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
             MyBase.OnKeyPress(e)
-            If e.Handled OrElse m_eAutoSearch = AutoSearchEnum.None OrElse Char.IsControl(e.KeyChar) Then Exit Sub
+            If e.Handled OrElse AutoSearch = AutoSearchEnum.None OrElse Char.IsControl(e.KeyChar) Then Exit Sub
             If Now.Subtract(m_dtmSearch).TotalSeconds > 1 Then m_sSearch = ""
             m_dtmSearch = Now
             m_sSearch &= e.KeyChar
@@ -1208,7 +1125,7 @@ Namespace C1.Win.C1FlexGrid
         End Sub
 
         Private Function CanEdit(ByVal iRow As Integer, ByVal iCol As Integer) As Boolean
-            Return m_bAllowEditing AndAlso iRow >= m_Rows.Fixed AndAlso iRow < m_Rows.Count AndAlso iCol >= m_Cols.Fixed _
+            Return AllowEditing AndAlso iRow >= m_Rows.Fixed AndAlso iRow < m_Rows.Count AndAlso iCol >= m_Cols.Fixed _
                 AndAlso iCol < m_Cols.Count AndAlso m_Cols(iCol).AllowEditing
         End Function
 

@@ -2,46 +2,10 @@
 Namespace C1.Win.C1FlexGrid
 
     Public Class CellBorder
-        Private m_eDirection As BorderDirEnum = BorderDirEnum.Both
-        Private m_Color As Color = SystemColors.ControlDark
-        Private m_iWidth As Integer = 1
-        Private m_eStyle As BorderStyleEnum = BorderStyleEnum.Flat
-
-        Public Property Direction() As BorderDirEnum
-            Get
-                Return m_eDirection
-            End Get
-            Set(ByVal value As BorderDirEnum)
-                m_eDirection = value
-            End Set
-        End Property
-
-        Public Property Color() As Color
-            Get
-                Return m_Color
-            End Get
-            Set(ByVal value As Color)
-                m_Color = value
-            End Set
-        End Property
-
-        Public Property Width() As Integer
-            Get
-                Return m_iWidth
-            End Get
-            Set(ByVal value As Integer)
-                m_iWidth = value
-            End Set
-        End Property
-
-        Public Property Style() As BorderStyleEnum
-            Get
-                Return m_eStyle
-            End Get
-            Set(ByVal value As BorderStyleEnum)
-                m_eStyle = value
-            End Set
-        End Property
+        Public Property Direction As BorderDirEnum = BorderDirEnum.Both
+        Public Property Color As Color = SystemColors.ControlDark
+        Public Property Width As Integer = 1
+        Public Property Style As BorderStyleEnum = BorderStyleEnum.Flat
     End Class
 
     ''' <summary>

@@ -3,7 +3,6 @@ Namespace C1.Win.C1FlexGrid
 
     Public MustInherit Class RowCol
         Friend m_Grid As C1FlexGrid
-        Private m_objUserData As Object
         Private m_bVisible As Boolean = True
         Private m_bSelected As Boolean
         Private m_Style As CellStyle
@@ -12,14 +11,7 @@ Namespace C1.Win.C1FlexGrid
         Public MustOverride ReadOnly Property Index() As Integer
         Public MustOverride Sub Move(ByVal iIndex As Integer)
 
-        Public Property UserData() As Object
-            Get
-                Return m_objUserData
-            End Get
-            Set(ByVal value As Object)
-                m_objUserData = value
-            End Set
-        End Property
+        Public Property UserData As Object
 
         Public Property Visible() As Boolean
             Get
@@ -180,9 +172,6 @@ Namespace C1.Win.C1FlexGrid
         Private m_sName As String = ""
         Private m_iWidth As Integer = -1
         Private m_eTextAlignFixed As Nullable(Of TextAlignEnum)
-        Private m_sComboList As String
-        Private m_eSort As SortFlags
-        Private m_bAllowEditing As Boolean = True
         Private m_DataType As Type
 
         Public Overrides ReadOnly Property Index() As Integer
@@ -276,33 +265,12 @@ Namespace C1.Win.C1FlexGrid
         End Property
 
         ''' <summary>"..." shows an ellipsis button in the cells while they are edited.</summary>
-        Public Property ComboList() As String
-            Get
-                Return m_sComboList
-            End Get
-            Set(ByVal value As String)
-                m_sComboList = value
-            End Set
-        End Property
+        Public Property ComboList As String
 
         ''' <summary>The direction the column was last sorted in.</summary>
-        Public Property Sort() As SortFlags
-            Get
-                Return m_eSort
-            End Get
-            Set(ByVal value As SortFlags)
-                m_eSort = value
-            End Set
-        End Property
+        Public Property Sort As SortFlags
 
-        Public Property AllowEditing() As Boolean
-            Get
-                Return m_bAllowEditing
-            End Get
-            Set(ByVal value As Boolean)
-                m_bAllowEditing = value
-            End Set
-        End Property
+        Public Property AllowEditing As Boolean = True
 
         Public Property DataType() As Type
             Get
@@ -322,8 +290,6 @@ Namespace C1.Win.C1FlexGrid
         Friend m_alRows As New ArrayList
         Private m_iFixed As Integer = 1
         Private m_iDefaultSize As Integer = 17
-        Private m_iMinSize As Integer
-        Private m_iMaxSize As Integer
 
         Friend Sub New(ByVal grid As C1FlexGrid)
             m_Grid = grid
@@ -374,23 +340,9 @@ Namespace C1.Win.C1FlexGrid
             End Set
         End Property
 
-        Public Property MinSize() As Integer
-            Get
-                Return m_iMinSize
-            End Get
-            Set(ByVal value As Integer)
-                m_iMinSize = value
-            End Set
-        End Property
+        Public Property MinSize As Integer
 
-        Public Property MaxSize() As Integer
-            Get
-                Return m_iMaxSize
-            End Get
-            Set(ByVal value As Integer)
-                m_iMaxSize = value
-            End Set
-        End Property
+        Public Property MaxSize As Integer
 
         Private Function NewRow() As Row
             Dim r As New Row
