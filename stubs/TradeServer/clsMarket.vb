@@ -1,0 +1,247 @@
+' Stand-in for the exchange feed behind the broker's broadcast server: the scrips of scrips.csv,
+' each quoted by a random walk that starts from its previous close (a fixed seed repeats it).
+Imports System.IO
+Imports ClassLibrary.mdlCommon
+Imports GalneVex.Custom
+
+Public Class clsMarket
+    Public Class clsScrip
+        Public Segment As ExchSegment
+        Public Token As UInteger
+        Public Symbol, Series, CPType, ISIN, Name, UnderlyingType As String
+        Public Expiry As Date
+        Public Strike, TickSize, PrevClose As Single
+        Public MktLot As Integer
+        ' The quote: last trade, best bid and offer, day's range and volume.
+        Public Last, Bid, Ask, Open, High, Low As Single
+        Public LastQty, TotalQty, BidQty, AskQty As UInteger
+        Public TickNo As Integer
+        Public Updated As Date
+
+        Public Function RoundToTick(ByVal sngPrice As Single) As Single
+            Return CSng(Math.Round(Math.Round(sngPrice / TickSize) * TickSize, 2))
+        End Function
+    End Class
+
+    Private m_htScrips As New Hashtable
+    Private m_oRnd As Random
+    Private m_oLock As New Object
+    Public ReadOnly FileDate As Date
+
+    Public Sub New(ByVal sFile As String, ByVal iSeed As Integer)
+        m_oRnd = If(iSeed >= 0, New Random(iSeed), New Random)
+        FileDate = File.GetLastWriteTime(sFile)
+        Dim aCols() As String = Nothing
+        For Each sLine As String In File.ReadAllLines(sFile)
+            If sLine.Trim = "" OrElse sLine.TrimStart.StartsWith("#") Then Continue For
+            Dim s() As String = sLine.Split(","c)
+            If aCols Is Nothing Then
+                aCols = s
+                Continue For
+            End If
+            Dim f As Func(Of String, String) = Function(sCol) s(Array.IndexOf(aCols, sCol)).Trim
+            Dim o As New clsScrip
+            o.Segment = CType([Enum].Parse(GetType(ExchSegment), f("Segment")), ExchSegment)
+            o.Token = CUInt(f("Token"))
+            o.Symbol = f("Symbol")
+            o.Series = f("Series")
+            o.Expiry = GetExpiry(f("Expiry"))
+            o.CPType = f("CPType")
+            o.Strike = CSng(Val(f("Strike")))
+            o.MktLot = CInt(f("Lot"))
+            o.TickSize = CSng(Val(f("Tick")))
+            o.PrevClose = CSng(Val(f("PrevClose")))
+            o.ISIN = f("ISIN")
+            o.Name = f("Name")
+            o.UnderlyingType = f("UnderlyingType")
+            o.Last = o.PrevClose
+            o.Open = o.PrevClose
+            o.High = o.PrevClose
+            o.Low = o.PrevClose
+            SetTouchline(o)
+            m_htScrips(o.Token) = o
+        Next
+    End Sub
+
+    ''' <summary>A date, or M1/M2/M3: the last Thursday of this month and the next two, counted from
+    ''' the first month whose expiry has not passed.</summary>
+    Private Function GetExpiry(ByVal sExpiry As String) As Date
+        If sExpiry = "" Then Return Nothing
+        If Not sExpiry.ToUpper.StartsWith("M") Then Return Date.Parse(sExpiry)
+        Dim dtMonth As New Date(Today.Year, Today.Month, 1)
+        If LastThursday(dtMonth) < Today Then dtMonth = dtMonth.AddMonths(1)
+        Return LastThursday(dtMonth.AddMonths(CInt(sExpiry.Substring(1)) - 1))
+    End Function
+
+    Private Function LastThursday(ByVal dtMonth As Date) As Date
+        Dim dt As Date = dtMonth.AddMonths(1).AddDays(-1)
+        While dt.DayOfWeek <> DayOfWeek.Thursday
+            dt = dt.AddDays(-1)
+        End While
+        Return dt
+    End Function
+
+    Public ReadOnly Property Count As Integer
+        Get
+            Return m_htScrips.Count
+        End Get
+    End Property
+
+    Public Function GetScrip(ByVal uToken As UInteger) As clsScrip
+        Return CType(m_htScrips(uToken), clsScrip)
+    End Function
+
+    Public Function GetScrips(ByVal Seg As ExchSegment) As List(Of clsScrip)
+        Dim l As New List(Of clsScrip)
+        For Each o As clsScrip In m_htScrips.Values
+            If o.Segment = Seg Then l.Add(o)
+        Next
+        l.Sort(Function(a, b) a.Token.CompareTo(b.Token))
+        Return l
+    End Function
+
+    Public Function Segments() As List(Of ExchSegment)
+        Dim l As New List(Of ExchSegment)
+        For Each o As clsScrip In m_htScrips.Values
+            If Not l.Contains(o.Segment) Then l.Add(o.Segment)
+        Next
+        Return l
+    End Function
+
+    ''' <summary>Moves every scrip one step: at most 0.2% of the price either way, a trade of a few
+    ''' lots at the new price, and a spread of one to three ticks around it.</summary>
+    Public Sub Tick()
+        SyncLock m_oLock
+            For Each o As clsScrip In m_htScrips.Values
+                Dim sngStep As Single = CSng((m_oRnd.NextDouble * 2 - 1) * 0.002 * o.Last)
+                o.Last = Math.Max(o.TickSize, o.RoundToTick(o.Last + sngStep))
+                o.High = Math.Max(o.High, o.Last)
+                o.Low = Math.Min(o.Low, o.Last)
+                o.LastQty = CUInt(o.MktLot * m_oRnd.Next(1, 10))
+                o.TotalQty += o.LastQty
+                SetTouchline(o)
+            Next
+        End SyncLock
+    End Sub
+
+    Private Sub SetTouchline(ByVal o As clsScrip)
+        o.Bid = Math.Max(o.TickSize, o.Last - o.TickSize * m_oRnd.Next(1, 4))
+        o.Ask = o.Last + o.TickSize * m_oRnd.Next(1, 4)
+        o.BidQty = CUInt(o.MktLot * m_oRnd.Next(1, 50))
+        o.AskQty = CUInt(o.MktLot * m_oRnd.Next(1, 50))
+        o.TickNo += 1
+        o.Updated = Now
+    End Sub
+
+    Public Function GetMktWatch(ByVal o As clsScrip) As MktWatch
+        Dim st As New MktWatch
+        SyncLock m_oLock
+            st.Token = o.Token
+            st.Segment = o.Segment
+            st.LastRate = o.Last
+            st.LastQty = o.LastQty
+            st.LTQ = o.LastQty
+            st.TotalQty = o.TotalQty
+            st.High = o.High
+            st.Low = o.Low
+            st.OpenRate = o.Open
+            st.PClose = o.PrevClose
+            st.AvgRate = o.RoundToTick((o.High + o.Low + o.Last) / 3)
+            st.BidQty = o.BidQty
+            st.BidRate = o.Bid
+            st.OffQty = o.AskQty
+            st.OffRate = o.Ask
+            st.TBidQ = o.BidQty * 5UI
+            st.TOffQ = o.AskQty * 5UI
+            st.Time = o.Updated
+            st.UpperCircuit = o.RoundToTick(o.PrevClose * 1.2F)
+            st.LowerCircuit = o.RoundToTick(o.PrevClose * 0.8F)
+            st.TickNo = o.TickNo
+        End SyncLock
+        Return st
+    End Function
+
+    ''' <summary>Five bids (Data 0-4, best first) and five offers (Data 5-9), a tick apart.</summary>
+    Public Function GetMktDepth(ByVal o As clsScrip) As MktDepth
+        Dim st As New MktDepth
+        ReDim st.Data(9)
+        SyncLock m_oLock
+            st.Token = o.Token
+            st.Time = o.Updated
+            For i As Integer = 0 To 4
+                st.Data(i) = DepthRow(o, o.Bid - i * o.TickSize, CInt(o.BidQty) + i * o.MktLot * 3, eOrderType.Buy)
+                st.Data(i + 5) = DepthRow(o, o.Ask + i * o.TickSize, CInt(o.AskQty) + i * o.MktLot * 2, eOrderType.Sell)
+                st.TBidQ += CUInt(st.Data(i).Qty)
+                st.TOffQ += CUInt(st.Data(i + 5).Qty)
+            Next
+        End SyncLock
+        Return st
+    End Function
+
+    Private Function DepthRow(ByVal o As clsScrip, ByVal sngPrice As Single, ByVal iQty As Integer, ByVal OrdType As eOrderType) As MDDetails
+        Dim st As New MDDetails
+        st.Segment = o.Segment
+        st.Price = o.RoundToTick(sngPrice)
+        st.Qty = iQty
+        st.NoOfOrders = CShort(1 + iQty \ (o.MktLot * 10))
+        st.OrdType = OrdType
+        Return st
+    End Function
+
+    ''' <summary>The spread of a near and a far month: far minus near. Buying the spread buys the far
+    ''' leg at its offer and sells the near leg at its bid.</summary>
+    Public Function GetSpdMW(ByVal oNear As clsScrip, ByVal oFar As clsScrip) As SpdMW
+        Dim st As New SpdMW
+        SyncLock m_oLock
+            st.Segment = oNear.Segment
+            st.Token1 = oNear.Token
+            st.Token2 = oFar.Token
+            st.LastRate = oFar.Last - oNear.Last
+            st.BidRate = oFar.Bid - oNear.Ask
+            st.OffRate = oFar.Ask - oNear.Bid
+            st.BidQty = Math.Min(oFar.BidQty, oNear.AskQty)
+            st.OffQty = Math.Min(oFar.AskQty, oNear.BidQty)
+            st.TBidQ = st.BidQty
+            st.TOffQ = st.OffQty
+            st.PClose = oFar.PrevClose - oNear.PrevClose
+            st.OpenRate = st.PClose
+            st.High = Math.Max(oFar.High - oNear.Low, st.LastRate)
+            st.Low = Math.Min(oFar.Low - oNear.High, st.LastRate)
+            st.LastQty = CInt(Math.Min(oFar.LastQty, oNear.LastQty))
+            st.TotalQty = CInt(Math.Min(oFar.TotalQty, oNear.TotalQty))
+            st.Time = Now
+            st.LastActiveTime = Now
+        End SyncLock
+        Return st
+    End Function
+
+    Public Function GetSpdMD(ByVal oNear As clsScrip, ByVal oFar As clsScrip) As SpdMD
+        Dim stNear As MktDepth = GetMktDepth(oNear), stFar As MktDepth = GetMktDepth(oFar)
+        Dim st As New SpdMD
+        ReDim st.Data(9)
+        st.Segment = oNear.Segment
+        st.Token1 = oNear.Token
+        st.Token2 = oFar.Token
+        st.Time = Now
+        For i As Integer = 0 To 4
+            st.Data(i) = DepthRow(oFar, stFar.Data(i).Price - stNear.Data(i + 5).Price, Math.Min(stFar.Data(i).Qty, stNear.Data(i + 5).Qty), eOrderType.Buy)
+            st.Data(i + 5) = DepthRow(oFar, stFar.Data(i + 5).Price - stNear.Data(i).Price, Math.Min(stFar.Data(i + 5).Qty, stNear.Data(i).Qty), eOrderType.Sell)
+            st.TBidQ += CUInt(st.Data(i).Qty)
+            st.TOffQ += CUInt(st.Data(i + 5).Qty)
+        Next
+        Return st
+    End Function
+
+    ''' <summary>The price a market order, or a limit order that crosses, trades at now; 0 when a
+    ''' limit order does not cross.</summary>
+    Public Function GetFillPrice(ByVal o As clsScrip, ByVal bBuy As Boolean, ByVal bAtMarket As Boolean, ByVal sngLimit As Single) As Single
+        SyncLock m_oLock
+            If bBuy Then
+                If bAtMarket OrElse sngLimit >= o.Ask Then Return o.Ask
+            Else
+                If bAtMarket OrElse sngLimit <= o.Bid Then Return o.Bid
+            End If
+        End SyncLock
+        Return 0
+    End Function
+End Class

@@ -1,0 +1,160 @@
+' Stand-in for the broker's interactive server: scrip masters, the day's books, mapped clients,
+' logout, and the order requests that clsOrders carries through broker, RMS and exchange.
+Imports ClassLibrary
+Imports ClassLibrary.mdlCommon
+Imports ClientServer.mdlCommon
+Imports GalneVex.Custom
+
+Public Module mdlRC
+    Public Sub OnMessage(ByVal oConn As clsConn, ByVal MsgCd As MessageCodes, ByVal byBody() As Byte)
+        Log(oConn.Name & " <- " & MsgCd.ToString & " (" & byBody.Length & " bytes)")
+        If MsgCd = MessageCodes.RCCONN Then
+            Dim sUserID As String = CType(Bytes2Struct(byBody, GetType(ClientCode)), ClientCode).ClientCode
+            If Not IsLoggedIn(sUserID) Then
+                SendError(oConn, sUserID, "User not logged in")
+                oConn.Close()
+            Else
+                oConn.UserID = sUserID
+            End If
+            Return
+        End If
+        If oConn.UserID = "" Then Return
+        Select Case MsgCd
+            Case MessageCodes.REQ_INCREMENTAL_MASTER
+                SendMasters(oConn, CType(Bytes2Struct(byBody, GetType(IncrMasterDownloadRequest)), IncrMasterDownloadRequest))
+            Case MessageCodes.REQ_DELIVERY_POSITION
+                ' No positions are carried from earlier days.
+                Dim stBoD As New TradesReportRes
+                stBoD.DownloadComplete = True
+                oConn.Send(MessageCodes.CFDPosnReport, stBoD)
+            Case MessageCodes.REQ_ORDERBOOK
+                g_objOrders.SendOrderBook(oConn, ReportClient(oConn, byBody))
+            Case MessageCodes.REQ_TRADEBOOK
+                g_objOrders.SendTradeBook(oConn, ReportClient(oConn, byBody))
+            Case MessageCodes.REQ_SPREADORDERBOOK
+                g_objOrders.SendSpdOrderBook(oConn, ReportClient(oConn, byBody))
+            Case MessageCodes.MAPPEDCLIENTS
+                SendMappedClients(oConn)
+            Case MessageCodes.REQ_PLCRD_ORDER, MessageCodes.REQ_MODRD_ORDER, MessageCodes.REQ_CNCLRD_ORDER
+                g_objOrders.OnOrderRequest(oConn, CType(Bytes2Struct(byBody, GetType(OrderRequest)), OrderRequest))
+            Case MessageCodes.REQ_PLCSPD_ORDER, MessageCodes.REQ_MODSPD_ORDER, MessageCodes.REQ_CNCLSPD_ORDER
+                g_objOrders.OnSpdOrderRequest(oConn, CType(Bytes2Struct(byBody, GetType(SPDOrderRequest)), SPDOrderRequest))
+            Case MessageCodes.REQ_LOGOUT
+                Dim stResp As New ClientLogOffResponse
+                stResp.ClientCode = oConn.UserID
+                stResp.Msg = "Logged off"
+                oConn.Send(MessageCodes.Logoff, stResp)
+                EndSession(oConn.UserID)
+        End Select
+    End Sub
+
+    ''' <summary>The client a book request asks for: only the user's own.</summary>
+    Private Function ReportClient(ByVal oConn As clsConn, ByVal byBody() As Byte) As String
+        Dim stReq As OrdersTradesReportRequest = CType(Bytes2Struct(byBody, GetType(OrdersTradesReportRequest)), OrdersTradesReportRequest)
+        If stReq.ClientCode.Trim <> "" AndAlso Not SameClient(stReq.ClientCode, oConn.UserID) Then Return ""
+        Return oConn.UserID
+    End Function
+
+    ''' <summary>Cash scrips go as MasterDownloadResponse packets of 150, the last one marked
+    ''' complete; derivatives as summaries (one per symbol and expiry), details and a completion.
+    ''' Nothing newer than the client's date leaves only the completion messages. The client
+    ''' handles master packets on the thread pool, so the derivatives' three steps are spaced.</summary>
+    Private Sub SendMasters(ByVal oConn As clsConn, ByVal stReq As IncrMasterDownloadRequest)
+        Dim bFull As Boolean = stReq._FromDate <= 0
+        Dim bNew As Boolean = bFull OrElse SecondsFrom1980(g_objMarket.FileDate) > stReq._FromDate
+        Dim iUpdated As UInteger = CUInt(SecondsFrom1980(g_objMarket.FileDate))
+        For Each Seg As ExchSegment In g_objMarket.Segments
+            If Not stReq.SegPermitted(Seg) Then Continue For
+            Dim lScrips As List(Of clsMarket.clsScrip) = If(bNew, g_objMarket.GetScrips(Seg), New List(Of clsMarket.clsScrip))
+            If Seg = ExchSegment.NSEFO Then
+                SendFNOMaster(oConn, Seg, lScrips, bFull, iUpdated)
+                Continue For
+            End If
+            Dim iSent As Integer = 0
+            Do
+                Dim stResp As New MasterDownloadResponse
+                stResp.Segment = Seg
+                ReDim stResp.scripDetails(MasterDownloadResponse.cNOOFRECS - 1)
+                For i As Integer = 0 To stResp.scripDetails.Length - 1
+                    If iSent >= lScrips.Count Then Exit For
+                    Dim o As clsMarket.clsScrip = lScrips(iSent)
+                    Dim st As New MasterDnldScripDetails
+                    st.ScripCode = o.Token
+                    st.MktLot = CUInt(o.MktLot)
+                    st.PreviousClose = o.PrevClose
+                    st.TickSize = o.TickSize
+                    st.Series = o.Series
+                    st.Symbol = o.Symbol
+                    st.ISIN = o.ISIN
+                    st.CoName = o.Name
+                    st.FaceValue = 1
+                    st.Group = "A"
+                    st.RecordUpdatedOn = iUpdated
+                    stResp.scripDetails(i) = st
+                    iSent += 1
+                Next
+                stResp.Full = bFull
+                stResp.DownloadComplete = iSent >= lScrips.Count
+                oConn.Send(MessageCodes.CASHmasterDwnldResp, stResp)
+                If stResp.DownloadComplete Then Exit Do
+            Loop
+        Next
+    End Sub
+
+    Private Sub SendFNOMaster(ByVal oConn As clsConn, ByVal Seg As ExchSegment, ByVal lScrips As List(Of clsMarket.clsScrip), ByVal bFull As Boolean, ByVal iUpdated As UInteger)
+        Dim lContracts As New List(Of String)
+        Dim stSumm As New FNOMasterSumm
+        stSumm.Segment = Seg
+        ReDim stSumm.Details(499)
+        Dim stDet As New FNOMasterDet
+        ReDim stDet.Details(499)
+        For i As Integer = 0 To Math.Min(lScrips.Count, 500) - 1
+            Dim o As clsMarket.clsScrip = lScrips(i)
+            Dim sContract As String = o.Symbol & "|" & o.Expiry.ToString("yyyyMMdd")
+            If Not lContracts.Contains(sContract) Then
+                lContracts.Add(sContract)
+                Dim stS As New FNOMasterSummArray
+                stS.ContractID = CUShort(lContracts.Count)
+                stS.Symbol = o.Symbol
+                stS.MktLot = CUInt(o.MktLot)
+                ' Expiries are stored as seconds from 1980 at 14:30 of the expiry day.
+                stS.Expiry = CUInt(SecondsFrom1980(o.Expiry) + 52200)
+                stSumm.Details(lContracts.Count - 1) = stS
+            End If
+            Dim stD As New FNOMasterDetArray
+            stD.ContractID = CUShort(lContracts.IndexOf(sContract) + 1)
+            stD.ScripCode = o.Token
+            stD.StrikeRate = o.Strike
+            stD.PreviousClose = o.PrevClose
+            stD.TickSize(Seg) = o.TickSize
+            stD.CPType = o.CPType
+            stD.UnderlyingType = If(o.UnderlyingType = "", "S", o.UnderlyingType)
+            stD.RecordUpdatedOn = iUpdated
+            stD.Multiplier = 1
+            stD.PriceMultiplier = 1
+            stDet.Details(i) = stD
+        Next
+        If lScrips.Count > 0 Then
+            oConn.Send(MessageCodes.FNOmasterdwnldrespsumm, stSumm)
+            Threading.Thread.Sleep(300)
+            oConn.Send(MessageCodes.FNOmasterdwnldrespDET, stDet)
+            Threading.Thread.Sleep(300)
+        End If
+        Dim stComp As New FNOMasterComplete
+        stComp.Segment = Seg
+        stComp.Full = bFull
+        oConn.Send(MessageCodes.FNOMasterDwnldComplete, stComp)
+    End Sub
+
+    ''' <summary>A client sees only itself as its mapped client.</summary>
+    Private Sub SendMappedClients(ByVal oConn As clsConn)
+        Dim dt As New DataTable("Clients")
+        dt.Columns.Add("ClientCode", GetType(String))
+        dt.Columns.Add("ClientName", GetType(String))
+        dt.Columns.Add("Status", GetType(String))
+        dt.Rows.Add(oConn.UserID, GetUser(oConn.UserID).Name, "Active")
+        For Each stChunk As ByteData In New clsSendRecvDT().dt2byteData(dt, True)
+            oConn.Send(MessageCodes.UserGroupsResponse, stChunk)
+        Next
+    End Sub
+End Module
