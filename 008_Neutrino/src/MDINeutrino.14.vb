@@ -27,9 +27,7 @@ Partial Public Class MDINeutrino
     Inherits System.Windows.Forms.Form
 
     Private Delegate Sub dgOpenPwdChgForm(ByVal sMsg As String)
-    Private Delegate Sub dgShowConfMsg(ByVal sMsg As String, ByVal MsgTyp As eConfMsgType, ByVal iExchDtTm As Integer, ByVal bSelTab As Boolean)
 
-    Private Delegate Sub dgCloseFormsOnLogOff()
     Private Delegate Sub dgAssignMenuPermissions()
 
     Private Delegate Sub dgCloseAlllinks()
@@ -44,13 +42,8 @@ Partial Public Class MDINeutrino
 
     Private Delegate Sub dgChangeExchStatus(stStatus As MarketStatusResponse)
 
-    Private Delegate Sub dgShowMsg(sMsg As String, MsgType As eMsgType, bSelTab As Boolean, ShowMsgbox As Boolean, ExchDtTm As Int32, Seg As ExchSegment)
 
-    Private Delegate Sub dgChangeMDIMenuStatus(bStatus As Boolean, bVisible As Boolean)
 
-    Private Delegate Sub dgProcessIndex(ByVal stResp As Index)
-    Private Delegate Sub dgProcessIndices(stResp As Indices)
-    Private Delegate Sub dgProcessIndices1(iIdxID As Int16)
 
     Private Delegate Sub dgOpenSpdMW(rect As Rectangle, aTokens() As String, sStockListName As String, bWasDirty As Boolean, sDDEFileName As String, iID As Integer, bRestoreTokens As Boolean, bRestoreLastMW As Boolean)
     Private Delegate Sub dgOpenMarketWatch(rect As Rectangle, aTokens() As UInt32, sStockListName As String, bWasDirty As Boolean, sDDEFileName As String, iID As Integer, bRestoreTokens As Boolean, bRestoreLastMW As Boolean)
@@ -60,7 +53,6 @@ Partial Public Class MDINeutrino
     Private Delegate Sub dgUpdTime(ByVal Sender As Object, ByVal e As System.Timers.ElapsedEventArgs)
     Private Delegate Sub dgchkLockPC(ByVal Sender As Object, ByVal e As System.Timers.ElapsedEventArgs)
 
-    Private Delegate Sub dgOnLogout()
 
     Private Delegate Sub dgOnTimerElapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs)
 
@@ -68,7 +60,6 @@ Partial Public Class MDINeutrino
 
     Private Delegate Sub dgCreateMDIForm()
 
-    Private Delegate Sub dgShowPnlMsgBox(ByVal bShow As Boolean)
 
     Private Delegate Sub dgRestartChkLockPC()
 
@@ -76,7 +67,6 @@ Partial Public Class MDINeutrino
 
     Private Delegate Sub dgUpdateMgnMeter(ByVal sngPerc As Single)
 
-    Private Delegate Sub dgWriteSysMsg(ByVal sData As String, ByVal bSelectTab As Boolean, ByVal bShowPopup As Boolean)
 
     Private Delegate Sub dgCloseRepDnldProg()
     Private Delegate Sub dgShowRepDnldProg(ByVal RepType As eRepType, ByVal iCurr As Integer, ByVal iMax As Integer)
@@ -94,7 +84,6 @@ Partial Public Class MDINeutrino
     Private Delegate Sub dgOpenNotifForm()
     Private Delegate Sub dgNewNotif(stCall As MktCall)
 
-    Private Delegate Sub dlgShowPrg()
 
     Private Delegate Sub dgOpenMarginStat(ByVal sClCd As String)
 
@@ -104,9 +93,7 @@ Partial Public Class MDINeutrino
 
     Private Delegate Sub dgLoadMDWnds()
     Private Delegate Sub dgModifyClient(ByVal sClientCode As String)
-    Private Delegate Sub dgModifyMargin(ByVal sClientCode As String, ByVal ClType As mdlAdmin.eClientType)
-    Private Delegate Sub dgOnConnect(ByVal Server As eServer, ByVal bConnected As Boolean)
-    Private Delegate Sub dgProcessADS(ByVal stADS As ADST)
+    Private Delegate Sub dgModifyMargin(ByVal sClientCode As String, ByVal ClType As eClientType)
     Private Delegate Sub dgProcessHoldings(ByVal aHldgData() As HoldingData, ByVal sClCd As String)
     Private Delegate Sub dgReOpenRepWnd(ByVal RepType As eRepType)
     Private Delegate Sub dgRestoreWorkSpace()
@@ -115,10 +102,7 @@ Partial Public Class MDINeutrino
     Private Delegate Sub dgShowIndexOnToolBar(ByVal stIdx As stMDIIndex)
     Private Delegate Sub dgShowMktAlertMsg(ByVal State As Object)
     Private Delegate Sub dgUpdActTime()
-    Private Delegate Sub dgUpdateChartMktDepthHotKeys()
     Private Delegate Sub dgUpdateIndicesFontColor()
-    Private Delegate Sub dgUpdateWebLinksMenu()
-    Private Delegate Sub dgonLoginDone()
 
     Private Sub mnuMst_AllClients_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMst_AllClients.Click
         Try
@@ -189,7 +173,7 @@ Partial Public Class MDINeutrino
     ''' Called from the menu with no arguments, so the margin window opens with an empty ClientCode
     ''' and the Client type.
     ''' </summary>
-    Public Sub ModifyMargin(Optional ByVal sClientCode As String = "", Optional ByVal ClType As mdlAdmin.eClientType = mdlAdmin.eClientType.Client)
+    Public Sub ModifyMargin(Optional ByVal sClientCode As String = "", Optional ByVal ClType As eClientType = eClientType.Client)
         Try
             If Me.InvokeRequired = True Then
                 ' The delegate's signature must match this method's parameters, or Invoke fails at

@@ -67,7 +67,7 @@ Public Class clsExerciseBook : Inherits clsReports
 
         Catch ex As Exception
             m_bInProcess = False
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
     End Sub
 
@@ -122,7 +122,7 @@ Public Class clsExerciseBook : Inherits clsReports
 
         Catch ex As Exception
             m_bInProcess = False
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
         m_bInProcess = False
         Return String.Empty
@@ -182,7 +182,7 @@ Public Class clsExerciseBook : Inherits clsReports
 
         Catch ex As Exception
             m_bInProcess = False
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
         Return String.Empty
     End Function
@@ -263,7 +263,7 @@ Public Class clsExerciseBook : Inherits clsReports
 
         Catch ex As Exception
             m_bInProcess = False
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
         Return String.Empty
     End Function
@@ -310,7 +310,7 @@ Public Class clsExerciseBook : Inherits clsReports
 
         Catch ex As Exception
             m_bInProcess = False
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
         m_bInProcess = False
         Return String.Empty
@@ -383,7 +383,7 @@ Public Class clsExerciseBook : Inherits clsReports
             End If
         Catch ex As Exception
             m_bInProcess = False
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
         m_bInProcess = False
         Return String.Empty
@@ -396,7 +396,7 @@ Public Class clsExerciseBook : Inherits clsReports
         Try
             Return dt.Select()
         Catch ex As Exception
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
             Return New DataRow() {}
         End Try
 
@@ -476,12 +476,12 @@ Public Class clsExerciseBook : Inherits clsReports
                 ' have no effect. A ClientCode longer than 10 characters is refused when it is
                 ' assigned.
                 If dcTemp.DataType Is GetType(String) Then
-                    dcTemp.MaxLength = mdlCommon.Conv2Int(arrCols(intCntr, 2))
+                    dcTemp.MaxLength = ClassLibrary.mdlCommon.Conv2Int(arrCols(intCntr, 2))
                 End If
                 dt.Columns.Add(dcTemp)
             Next
         Catch ex As Exception
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
     End Sub
 
@@ -489,7 +489,7 @@ Public Class clsExerciseBook : Inherits clsReports
         Try
             dt.Clear()
         Catch ex As Exception
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
     End Sub
 
@@ -523,7 +523,7 @@ Public Class clsExerciseBook : Inherits clsReports
                 OrdReq.BrokerOrderID = .Item("BrokerOrderID")
             End With
         Catch ex As Exception
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
     End Sub
 

@@ -50,7 +50,7 @@ Public Class clsMDWnds
         Try
             Return m_htTokens.Contains(iToken)
         Catch ex As Exception
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
     End Function
 
@@ -60,7 +60,7 @@ Public Class clsMDWnds
                 Return CType(m_htTokens.Item(iToken), ArrayList)
             End If
         Catch ex As Exception
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
         Return New ArrayList
     End Function
@@ -72,7 +72,7 @@ Public Class clsMDWnds
         Try
             Return (m_MDWndColl.Count < 5)
         Catch ex As Exception
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
     End Function
 
@@ -169,7 +169,7 @@ Public Class clsMDWnds
                 frmMD.Show()
             End If
         Catch ex As Exception
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
     End Sub
 

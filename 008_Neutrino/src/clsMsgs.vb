@@ -92,16 +92,16 @@ Public Class clsMsgs
             sTemp = sTemp.Replace("<<BS>>", stOER.OrderType.ToString.ToUpper)
             Dim sQuoteUnit, sPrice_Quotation As String
             Dim sInstName, sCmdtyGrp As String
-            sQuoteUnit = Conv2Str(mdlCommon.g_objScripMaster.GetValue(stOER.Token, "Quotation_Unit"))
-            sPrice_Quotation = Conv2Str(mdlCommon.g_objScripMaster.GetValue(stOER.Token, "Price_Quotation"))
-            sInstName = Conv2Str(mdlCommon.g_objScripMaster.GetValue(stOER.Token, "inst_name"))
+            sQuoteUnit = Conv2Str(mdlCommon1.g_objScripMaster.GetValue(stOER.Token, "Quotation_Unit"))
+            sPrice_Quotation = Conv2Str(mdlCommon1.g_objScripMaster.GetValue(stOER.Token, "Price_Quotation"))
+            sInstName = Conv2Str(mdlCommon1.g_objScripMaster.GetValue(stOER.Token, "inst_name"))
 
             sTemp = sTemp.Replace("<<Qty>>", GetQty(stOER.Qty, stOER.Segment, stOER.MarketLot))
             sTemp = sTemp.Replace("<<Rate>>", GetRate(IIf(stOER.AtMarket, "Y", "N").ToString, stOER.LimitPrice, stOER.Segment))
             ' The key includes its trailing space because GetSL supplies its own spaces on both
             ' sides. With no stop loss the space goes too, and "is" follows the price directly.
             sTemp = sTemp.Replace("<<SL>> ", GetSL(IIf(stOER.StopLoss, "Y", "N").ToString, stOER.TriggerPrice, stOER.Segment))
-            sCmdtyGrp = Conv2Str(mdlCommon.g_objScripMaster.GetValue(stOER.Token, "CmdtyGrp"))
+            sCmdtyGrp = Conv2Str(mdlCommon1.g_objScripMaster.GetValue(stOER.Token, "CmdtyGrp"))
             sTemp = sTemp.Replace("<<MktTyp>>", sCmdtyGrp)
 
             sTemp = sTemp.Replace("<<Scrip>>", stOER.Symbol)
@@ -137,7 +137,7 @@ Public Class clsMsgs
                 sTemp = sTemp.Replace("<<BS>>", GetBuySell(dr("BS").ToString))
                 ' A lot of 0 means the request carried none. The lot is taken from the scrip
                 ' master so GetQty can scale the quantity.
-                If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon.g_objScripMaster.GetMarketLot(Conv2UInt(dr("scripcode")))
+                If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon1.g_objScripMaster.GetMarketLot(Conv2UInt(dr("scripcode")))
                 ' The quantity shown is what is still open, order minus traded, taken from the row
                 ' rather than from the request.
                 sTemp = sTemp.Replace("<<Qty>>", GetQty(Conv2Int(dr("OrderQty")) - Conv2Int(dr("TradedQty")), stRecd.Segment, stRecd.MarketLot))
@@ -190,7 +190,7 @@ Public Class clsMsgs
                     sTemp = sTemp.Replace("<<SL>> ", "")
                 Else
                     sTemp = sTemp.Replace("<<BS>>", GetBuySell(dr("BS").ToString))
-                    If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon.g_objScripMaster.GetMarketLot(Conv2UInt(dr("scripcode")))
+                    If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon1.g_objScripMaster.GetMarketLot(Conv2UInt(dr("scripcode")))
                     sTemp = sTemp.Replace("<<Qty>>", GetQty(stRecd.Qty - stRecd.TrdQty, stRecd.Segment, stRecd.MarketLot))
                     Dim sngRate As Single
                     sngRate = Conv2Sng(dr("Rate"))
@@ -272,7 +272,7 @@ Public Class clsMsgs
                     sTemp = sTemp.Replace("<<SL>> ", "")
                 Else
                     sTemp = sTemp.Replace("<<BS>>", GetBuySell(dr("BS").ToString))
-                    If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon.g_objScripMaster.GetMarketLot(stRecd.Token)
+                    If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon1.g_objScripMaster.GetMarketLot(stRecd.Token)
                     iQty = Conv2Int(dr("OrderQty")) - Conv2Int(dr("TradedQty"))
                     oWriteLog = g_oTest
                     ' Logs the raw quantities behind the open-quantity figure.
@@ -298,8 +298,8 @@ Public Class clsMsgs
                     sTemp = sTemp.Replace("<<SL>> ", GetSL(dr("withSL").ToString, stRecd.TriggerPrice, stRecd.Segment))
                 End If
 
-                sTemp = sTemp.Replace("<<MktTyp>>", Conv2Str(mdlCommon.g_objScripMaster.GetValue(stRecd.Token, "CmdtyGrp")))
-                sTemp = sTemp.Replace("<<Scrip>>", mdlCommon.g_objScripMaster.GetSymbol(stRecd.Token, "L"))
+                sTemp = sTemp.Replace("<<MktTyp>>", Conv2Str(mdlCommon1.g_objScripMaster.GetValue(stRecd.Token, "CmdtyGrp")))
+                sTemp = sTemp.Replace("<<Scrip>>", mdlCommon1.g_objScripMaster.GetSymbol(stRecd.Token, "L"))
 
                 sTemp = sTemp.Replace("<<Seg>>", stRecd.Segment.ToString)
                 If stRecd.Segment = ExchSegment.NCDEX OrElse stRecd.Segment = ExchSegment.MCX OrElse stRecd.Segment = ExchSegment.NMCE Then
@@ -369,7 +369,7 @@ Public Class clsMsgs
                 sBS = stRecd.OrderType.ToString.Substring(0, 1)
                 sTemp = sTemp.Replace("<<BS>>", GetBuySell(sBS))
 
-                iMktLot = mdlCommon.g_objScripMaster.GetMarketLot(stRecd.Token)
+                iMktLot = mdlCommon1.g_objScripMaster.GetMarketLot(stRecd.Token)
 
                 ' Pending plus this fill is the open quantity before the fill, so a 40 fill with
                 ' 60 left reads "40 ... of 100 ...". For a stop-loss trigger the fill is 0, so
@@ -512,13 +512,13 @@ Public Class clsMsgs
             sTemp = sTemp.Replace("<<Leg2BS>>", stOER.Leg2Inst.OrderType.ToString.ToUpper)
             Dim sQuoteUnit, sPrice_Quotation As String
             Dim sInstName, sCmdtyGrp As String
-            sQuoteUnit = Conv2Str(mdlCommon.g_objScripMaster.GetValue(stOER.Leg1Inst.Token, "Quotation_Unit"))
-            sPrice_Quotation = Conv2Str(mdlCommon.g_objScripMaster.GetValue(stOER.Leg1Inst.Token, "Price_Quotation"))
-            sInstName = Conv2Str(mdlCommon.g_objScripMaster.GetValue(stOER.Leg1Inst.Token, "inst_name"))
+            sQuoteUnit = Conv2Str(mdlCommon1.g_objScripMaster.GetValue(stOER.Leg1Inst.Token, "Quotation_Unit"))
+            sPrice_Quotation = Conv2Str(mdlCommon1.g_objScripMaster.GetValue(stOER.Leg1Inst.Token, "Price_Quotation"))
+            sInstName = Conv2Str(mdlCommon1.g_objScripMaster.GetValue(stOER.Leg1Inst.Token, "inst_name"))
             sTemp = sTemp.Replace("<<Qty>>", GetQty(stOER.Qty, stOER.Segment, stOER.MarketLot))
             sTemp = sTemp.Replace("<<Rate>>", GetRate(IIf(stOER.AtMarket, "Y", "N").ToString, stOER.LimitPrice, stOER.Segment))
             sTemp = sTemp.Replace("<<SL>> ", GetSL(IIf(stOER.StopLoss, "Y", "N").ToString, stOER.TriggerPrice, stOER.Segment))
-            sCmdtyGrp = Conv2Str(mdlCommon.g_objScripMaster.GetValue(stOER.Leg1Inst.Token, "CmdtyGrp"))
+            sCmdtyGrp = Conv2Str(mdlCommon1.g_objScripMaster.GetValue(stOER.Leg1Inst.Token, "CmdtyGrp"))
             sTemp = sTemp.Replace("<<MktTyp>>", sCmdtyGrp)
 
             sTemp = sTemp.Replace("<<Leg1Scrip>>", g_objScripMaster.GetSymbol(stOER.Leg1Inst.Token, "L"))
@@ -551,7 +551,7 @@ Public Class clsMsgs
             If dr.Length = 1 Then
                 sTemp = sTemp.Replace("<<Leg1BS>>", GetBuySell(dr(0)("Leg1BS").ToString))
                 sTemp = sTemp.Replace("<<Leg2BS>>", GetBuySell(dr(0)("Leg2BS").ToString))
-                If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon.g_objScripMaster.GetMarketLot(Conv2UInt(dr(0)("Leg1ScripCode")))
+                If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon1.g_objScripMaster.GetMarketLot(Conv2UInt(dr(0)("Leg1ScripCode")))
                 sTemp = sTemp.Replace("<<Qty>>", GetQty(Conv2Int(dr(0)("OrderQty")) - Conv2Int(dr(0)("TradedQty")), stRecd.Segment, stRecd.MarketLot))
                 sTemp = sTemp.Replace("<<Rate>>", GetRate(dr(0)("AtMkt").ToString, Conv2Sng(dr(0)("Rate")), stRecd.Segment))
                 sTemp = sTemp.Replace("<<SL>> ", GetSL(dr(0)("WithSL").ToString, Conv2Sng(dr(0)("TriggerRate")), stRecd.Segment))
@@ -602,7 +602,7 @@ Public Class clsMsgs
                 Else
                     sTemp = sTemp.Replace("<<Leg1BS>>", GetBuySell(dr(0)("Leg1BS").ToString))
                     sTemp = sTemp.Replace("<<Leg2BS>>", GetBuySell(dr(0)("Leg2BS").ToString))
-                    If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon.g_objScripMaster.GetMarketLot(Conv2UInt(dr(0)("Leg1ScripCode")))
+                    If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon1.g_objScripMaster.GetMarketLot(Conv2UInt(dr(0)("Leg1ScripCode")))
                     iQty = 0
                     ' A cancel shows the whole order quantity. Otherwise the open quantity is
                     ' shown, or the message's quantity when nothing is open.
@@ -616,9 +616,9 @@ Public Class clsMsgs
                     sTemp = sTemp.Replace("<<Rate>>", GetRate(dr(0)("AtMkt").ToString, Conv2Sng(dr(0)("Rate")), stRecd.Segment))
                     sTemp = sTemp.Replace("<<SL>> ", GetSL(dr(0)("WithSL").ToString, Conv2Sng(dr(0)("TriggerRate")), stRecd.Segment))
                 End If
-                sTemp = sTemp.Replace("<<MktTyp>>", Conv2Str(mdlCommon.g_objScripMaster.GetValue(Conv2UInt(dr(0)("Leg1ScripCode")), "CmdtyGrp")))
-                sTemp = sTemp.Replace("<<Leg1Scrip>>", mdlCommon.g_objScripMaster.GetSymbol(Conv2UInt(dr(0)("Leg1ScripCode")), "L"))
-                sTemp = sTemp.Replace("<<Leg2Scrip>>", mdlCommon.g_objScripMaster.GetSymbol(Conv2UInt(dr(0)("Leg2ScripCode")), "L"))
+                sTemp = sTemp.Replace("<<MktTyp>>", Conv2Str(mdlCommon1.g_objScripMaster.GetValue(Conv2UInt(dr(0)("Leg1ScripCode")), "CmdtyGrp")))
+                sTemp = sTemp.Replace("<<Leg1Scrip>>", mdlCommon1.g_objScripMaster.GetSymbol(Conv2UInt(dr(0)("Leg1ScripCode")), "L"))
+                sTemp = sTemp.Replace("<<Leg2Scrip>>", mdlCommon1.g_objScripMaster.GetSymbol(Conv2UInt(dr(0)("Leg2ScripCode")), "L"))
                 sTemp = sTemp.Replace("<<Seg>>", GetSegment(dr(0)("Exch").ToString, dr(0)("ExchType").ToString).ToString)
                 ' The ID shown comes from the row, even for commodity segments looked up by
                 ' IMOrderID.
@@ -675,7 +675,7 @@ Public Class clsMsgs
             sTemp = getOrdReqCode(sTemp, stRecd.OrderRequesterCode, stRecd.ClientCode)
             sTemp = sTemp.Replace("<<PMC>>", GetReqType(stRecd.ReqType))
             sTemp = sTemp.Replace("<<BS>>", GetBuySell(stRecd.OrderType))
-            If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon.g_objScripMaster.GetMarketLot(stRecd.Token)
+            If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon1.g_objScripMaster.GetMarketLot(stRecd.Token)
             sTemp = sTemp.Replace("<<Qty>>", GetQty(stRecd.Qty, stRecd.Segment, stRecd.MarketLot))
             sTemp = sTemp.Replace("<<Rate>>", GetRate(stRecd.Price, stRecd.Segment))
             sTemp = sTemp.Replace("<<SL>> ", String.Empty)
@@ -712,7 +712,7 @@ Public Class clsMsgs
             sTemp = getOrdReqCode(sTemp, stRecd.OrderRequesterCode, stRecd.ClientCode)
             sTemp = sTemp.Replace("<<PMC>>", GetReqType(stRecd.ReqType, stRecd.TimeInForce))
             sTemp = sTemp.Replace("<<BS>>", GetBuySell(stRecd.OrderType))
-            If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon.g_objScripMaster.GetMarketLot(stRecd.Token)
+            If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon1.g_objScripMaster.GetMarketLot(stRecd.Token)
             ' The open quantity comes from the message: total minus traded.
             iQty = Conv2Int(stRecd.Qty - stRecd.TrdQty)
             If stRecd.ReqType <> eRequestType.eCancel Then
@@ -726,9 +726,9 @@ Public Class clsMsgs
             ' Stop loss is inferred from a nonzero trigger price.
             If stRecd.TriggerPrice = 0 Then sWithSL = "N"
             sTemp = sTemp.Replace("<<SL>> ", GetSL(sWithSL, stRecd.TriggerPrice, stRecd.Segment))
-            sTemp = sTemp.Replace("<<MktTyp>>", Conv2Str(mdlCommon.g_objScripMaster.GetValue(stRecd.Token, "CmdtyGrp")))
+            sTemp = sTemp.Replace("<<MktTyp>>", Conv2Str(mdlCommon1.g_objScripMaster.GetValue(stRecd.Token, "CmdtyGrp")))
 
-            sTemp = sTemp.Replace("<<Scrip>>", mdlCommon.g_objScripMaster.GetSymbol(stRecd.Token, "L"))
+            sTemp = sTemp.Replace("<<Scrip>>", mdlCommon1.g_objScripMaster.GetSymbol(stRecd.Token, "L"))
 
             sTemp = sTemp.Replace("<<Seg>>", stRecd.Segment.ToString)
 
@@ -792,7 +792,7 @@ Public Class clsMsgs
             sBSVal = stRecd.OrderType.ToString.Substring(0, 1)
             sTemp = sTemp.Replace("<<BS>>", GetBuySell(sBSVal))
 
-            iMktLot = mdlCommon.g_objScripMaster.GetMarketLot(stRecd.Token)
+            iMktLot = mdlCommon1.g_objScripMaster.GetMarketLot(stRecd.Token)
 
             sPendQty = GetQty(stRecd.PendQty + stRecd.TrdQty, stRecd.Segment, iMktLot)
             If MsgCd = MessageCodes.eTrdConf Then
@@ -876,7 +876,7 @@ Public Class clsMsgs
             sTemp = sTemp.Replace("<<NewProdTyp>>", st.ProdType.ToString)
             sTemp = sTemp.Replace("<<BS>>", GetBuySell(dr("BS").ToString))
             sTemp = sTemp.Replace("<<Qty>>", dr("OrderQty").ToString)
-            sTemp = sTemp.Replace("<<MktTyp>>", Conv2Str(mdlCommon.g_objScripMaster.GetValue(Conv2UInt(dr("scripcode")), "CmdtyGrp")))
+            sTemp = sTemp.Replace("<<MktTyp>>", Conv2Str(mdlCommon1.g_objScripMaster.GetValue(Conv2UInt(dr("scripcode")), "CmdtyGrp")))
             sTemp = sTemp.Replace("<<Scrip>>", dr("name").ToString)
 
             sTemp = sTemp.Replace("<<Seg>>", Seg.ToString)
@@ -1263,14 +1263,14 @@ Public Class clsMsgs
             sTemp = sTemp.Replace("<<BS>>", stTER.TrdReqType.ToString.ToUpper)
             Dim sQuoteUnit, sPrice_Quotation As String
             Dim sInstName, sCmdtyGrp As String
-            sQuoteUnit = Conv2Str(mdlCommon.g_objScripMaster.GetValue(stTER.Token, "Quotation_Unit"))
-            sPrice_Quotation = Conv2Str(mdlCommon.g_objScripMaster.GetValue(stTER.Token, "Price_Quotation"))
-            sInstName = Conv2Str(mdlCommon.g_objScripMaster.GetValue(stTER.Token, "inst_name"))
+            sQuoteUnit = Conv2Str(mdlCommon1.g_objScripMaster.GetValue(stTER.Token, "Quotation_Unit"))
+            sPrice_Quotation = Conv2Str(mdlCommon1.g_objScripMaster.GetValue(stTER.Token, "Price_Quotation"))
+            sInstName = Conv2Str(mdlCommon1.g_objScripMaster.GetValue(stTER.Token, "inst_name"))
 
             sTemp = sTemp.Replace("<<Qty>>", GetQty(stTER.Qty, stTER.Segment, stTER.MarketLot))
 
             ' GetValue may give Nothing, so ToString is called only on a value.
-            Dim obj As Object = mdlCommon.g_objScripMaster.GetValue(stTER.Token, "CmdtyGrp")
+            Dim obj As Object = mdlCommon1.g_objScripMaster.GetValue(stTER.Token, "CmdtyGrp")
             If obj Is Nothing Then
                 sCmdtyGrp = ""
             Else
@@ -1311,7 +1311,7 @@ Public Class clsMsgs
             drTrades = GetTradeData(stRecd.LocalTradeID, stRecd.BrokerTradeID, "0", stRecd.Status)
             If drTrades.Length > 0 Then
                 sTemp = sTemp.Replace("<<BS>>", GetBuySell(drTrades(0)("BS").ToString))
-                If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon.g_objScripMaster.GetMarketLot(Conv2UInt(drTrades(0)("ScripCode")))
+                If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon1.g_objScripMaster.GetMarketLot(Conv2UInt(drTrades(0)("ScripCode")))
                 sTemp = sTemp.Replace("<<Qty>>", GetQty(Conv2Int(drTrades(0)("TradedQty")), stRecd.Segment, stRecd.MarketLot))
                 sTemp = sTemp.Replace("<<Rate>>", GetRate(Conv2Sng(drTrades(0)("Rate")), stRecd.Segment))
                 sTemp = sTemp.Replace("<<MktTyp>>", g_objScripMaster.GetValue(Conv2UInt(drTrades(0)("ScripCode")), "CmdtyGrp").ToString)
@@ -1356,7 +1356,7 @@ Public Class clsMsgs
 
             If dr.Length > 0 Then
                 sTemp = sTemp.Replace("<<BS>>", GetBuySell(dr(0)("BS").ToString))
-                If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon.g_objScripMaster.GetMarketLot(Conv2UInt(dr(0)("ScripCode")))
+                If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon1.g_objScripMaster.GetMarketLot(Conv2UInt(dr(0)("ScripCode")))
                 sTemp = sTemp.Replace("<<Qty>>", GetQty(Conv2Int(dr(0)("TradedQty")), stRecd.Segment, stRecd.MarketLot))
                 sTemp = sTemp.Replace("<<Rate>>", GetRate(Conv2Sng(dr(0)("Rate")), stRecd.Segment))
                 sTemp = sTemp.Replace("<<MktTyp>>", g_objScripMaster.GetValue(Conv2UInt(dr(0)("ScripCode")), "CmdtyGrp").ToString)

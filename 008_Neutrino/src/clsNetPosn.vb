@@ -10,11 +10,11 @@ Public Class clsNetPosn : Inherits clsReports
     ''' Raised from ProcessQueue on a thread-pool thread, once per dequeued price. Form handlers
     ''' must marshal to the UI thread themselves.
     ''' </summary>
-    Public Event LastRateUpdated(ByVal aNPs() As mdlCommon.NetPosn)
+    Public Event LastRateUpdated(ByVal aNPs() As mdlCommon1.NetPosn)
 #End Region
 
 #Region "Private Variables"
-    Private m_QMW As Queue(Of mdlCommon.LastRate)
+    Private m_QMW As Queue(Of mdlCommon1.LastRate)
     Private m_bQInProc As Boolean
     Private m_LastUpdatedRow As DataRow
     ''' <summary>
@@ -74,7 +74,7 @@ Public Class clsNetPosn : Inherits clsReports
         m_htPosn = New Hashtable
         m_htFIFOStack = New Hashtable
         CreateDt()
-        m_QMW = New Queue(Of mdlCommon.LastRate)
+        m_QMW = New Queue(Of mdlCommon1.LastRate)
     End Sub
 #End Region
 
@@ -119,10 +119,10 @@ Public Class clsNetPosn : Inherits clsReports
             ' A zero multiplier would divide every rate by zero, so 1 is used instead.
             If sngMult = 0 Then sngMult = 1
 
-            Dim np As New mdlCommon.NetPosn
+            Dim np As New mdlCommon1.NetPosn
             SyncLock m_htPosn
                 If m_htPosn.Contains(sKey) Then
-                    np = CType(m_htPosn(sKey), mdlCommon.NetPosn)
+                    np = CType(m_htPosn(sKey), mdlCommon1.NetPosn)
                 End If
             End SyncLock
 
@@ -288,7 +288,7 @@ Public Class clsNetPosn : Inherits clsReports
         Dim sFilter As String
         Dim drs() As DataRow
         Dim dBKIDNMTM() As Double
-        Dim NP As New mdlCommon.NetPosn
+        Dim NP As New mdlCommon1.NetPosn
         Try
 
             While m_bInProcess
@@ -481,11 +481,11 @@ Public Class clsNetPosn : Inherits clsReports
             If m_htPosn.Count > 0 Then
                 Dim de As IDictionaryEnumerator = m_htPosn.GetEnumerator
                 Dim deEntry As DictionaryEntry
-                Dim NP As New mdlCommon.NetPosn
+                Dim NP As New mdlCommon1.NetPosn
 
                 While de.MoveNext()
                     deEntry = CType(de.Current, DictionaryEntry)
-                    NP = CType(deEntry.Value, mdlCommon.NetPosn)
+                    NP = CType(deEntry.Value, mdlCommon1.NetPosn)
 
                     With dt.Rows.Add
                         .Item("scripcode") = NP.Token
@@ -539,7 +539,7 @@ Public Class clsNetPosn : Inherits clsReports
             End SyncLock
             If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                 Dim sKey As String
-                Dim np As mdlCommon.NetPosn
+                Dim np As mdlCommon1.NetPosn
                 Dim ndr As DataRow
                 Dim drTrd As DataRow
                 Dim stTrdConf As GalneVex.Custom.TradeConf
@@ -654,12 +654,12 @@ Public Class clsNetPosn : Inherits clsReports
     ''' Returns the stored posn for the key, or a new one, with its token, client, segment and
     ''' product type refreshed from the trade.
     ''' </summary>
-    Private Function GetNetPosnFromHT(ByVal sKey As String, ByVal stTrdConf As GalneVex.Custom.TradeConf) As mdlCommon.NetPosn
-        Dim np As New mdlCommon.NetPosn
+    Private Function GetNetPosnFromHT(ByVal sKey As String, ByVal stTrdConf As GalneVex.Custom.TradeConf) As mdlCommon1.NetPosn
+        Dim np As New mdlCommon1.NetPosn
         Try
             SyncLock m_htPosn
                 If m_htPosn.Contains(sKey) Then
-                    np = CType(m_htPosn(sKey), mdlCommon.NetPosn)
+                    np = CType(m_htPosn(sKey), mdlCommon1.NetPosn)
                 End If
             End SyncLock
 
@@ -731,7 +731,7 @@ Public Class clsNetPosn : Inherits clsReports
     Public Function UpdateCurrRate(ByVal stMW As GalneVex.Custom.MktWatch) As Boolean
         Try
             If Me.Populating = False Then
-                Dim stLR As New mdlCommon.LastRate
+                Dim stLR As New mdlCommon1.LastRate
                 stLR.Token = stMW.Token
                 stLR.LastRate = stMW.LastRate
                 Return EnqueueLastRate(stLR)
@@ -744,7 +744,7 @@ Public Class clsNetPosn : Inherits clsReports
     Public Function UpdateCurrRate(ByVal stTL As GalneVex.CashNSE_Trans.BSETouchline) As Boolean
         Try
             If Me.Populating = False Then
-                Dim stLR As New mdlCommon.LastRate
+                Dim stLR As New mdlCommon1.LastRate
                 stLR.Token = CUInt(stTL.Token)
                 stLR.LastRate = stTL.LastRate
                 Return EnqueueLastRate(stLR)
@@ -754,7 +754,7 @@ Public Class clsNetPosn : Inherits clsReports
         End Try
     End Function
 
-    Private Function EnqueueLastRate(ByVal stLR As mdlCommon.LastRate) As Boolean
+    Private Function EnqueueLastRate(ByVal stLR As mdlCommon1.LastRate) As Boolean
         Try
             SyncLock m_QMW
                 m_QMW.Enqueue(stLR)
@@ -789,11 +789,11 @@ Public Class clsNetPosn : Inherits clsReports
 
     Private Sub ProcessQueue(ByVal state As Object)
         Dim iQCount As Integer
-        Dim aNP() As mdlCommon.NetPosn
+        Dim aNP() As mdlCommon1.NetPosn
         Try
             iQCount = m_QMW.Count
             While iQCount > 0
-                Dim stLR As mdlCommon.LastRate
+                Dim stLR As mdlCommon1.LastRate
                 SyncLock m_QMW
                     stLR = m_QMW.Dequeue
                 End SyncLock
@@ -823,11 +823,11 @@ Public Class clsNetPosn : Inherits clsReports
                         End Select
 
                         'Get NP from HT
-                        Dim np As New mdlCommon.NetPosn
+                        Dim np As New mdlCommon1.NetPosn
 
                         SyncLock m_htPosn
                             If m_htPosn.Contains(sKey) Then
-                                np = CType(m_htPosn(sKey), mdlCommon.NetPosn)
+                                np = CType(m_htPosn(sKey), mdlCommon1.NetPosn)
                             End If
                         End SyncLock
 
@@ -1081,8 +1081,8 @@ Public Class clsNetPosn : Inherits clsReports
     ''' for every client and product type of the token are summed. Quantity is multiplied by the lot
     ''' so it is shown in units.
     ''' </summary>
-    Public Function GetPosnAndPL(ByVal iToken As UInteger) As mdlCommon.MWToolTip
-        Dim MWTT As New mdlCommon.MWToolTip
+    Public Function GetPosnAndPL(ByVal iToken As UInteger) As mdlCommon1.MWToolTip
+        Dim MWTT As New mdlCommon1.MWToolTip
         Dim iLNNo As Integer = 0
         iLNNo += 1
         Try

@@ -4,9 +4,9 @@ Imports GalneVex.Custom
 Imports GalneVex.Constants
 
 Partial Public Class clsScripMaster
-    Public Event ReqMasterFullDwnld(ByVal Segment As ExchSegment)
-    Public Event ReadMasterDone(ByVal Segment As ExchSegment, ByVal bMasterAvl As Boolean)
-    Public Event DownloadCompleted()
+    Public Event ReqMasterFullDwnld As ReqMasterFullDwnldEventHandler
+    Public Event ReadMasterDone As ReadMasterDoneEventHandler
+    Public Event DownloadCompleted As DownloadCompletedEventHandler
 
     Private oSQLiteDB As clsSQLiteDB
     Private m_bSQLite As Boolean

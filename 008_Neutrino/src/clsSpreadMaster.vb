@@ -184,11 +184,11 @@ Public Class clsSpreadMaster
                     .FrMonToken = FrMonToken
                     .Segment = GetSegment(foundRows(0)("Exch").ToString(), foundRows(0)("ExchType").ToString())
                     .Symbol = foundRows(0)("name").ToString.Trim
-                    ._NrMonExpiry = mdlCommon.Conv2Int(foundRows(0)("nrmonexpiry"))
-                    ._FrMonExpiry = mdlCommon.Conv2Int(foundRows(0)("frmonexpiry"))
+                    ._NrMonExpiry = ClassLibrary.mdlCommon.Conv2Int(foundRows(0)("nrmonexpiry"))
+                    ._FrMonExpiry = ClassLibrary.mdlCommon.Conv2Int(foundRows(0)("frmonexpiry"))
                     .CPType = foundRows(0)("cptype").ToString
-                    .StrikePrice = mdlCommon.Conv2Sng(foundRows(0)("strikerate"))
-                    .MktLot = mdlCommon.Conv2Int(foundRows(0)("MktLot"))
+                    .StrikePrice = ClassLibrary.mdlCommon.Conv2Sng(foundRows(0)("strikerate"))
+                    .MktLot = ClassLibrary.mdlCommon.Conv2Int(foundRows(0)("MktLot"))
                 End With
             End If
         Catch ex As Exception
@@ -431,7 +431,7 @@ Public Class clsSpreadMaster
             ' expiry is returned. The result is 0 when nothing matches or on error.
             foundRows = m_dt(Seg).Select(sRowFilter, "NrMonExpiry")
             If Not foundRows Is Nothing AndAlso foundRows.Length > 0 Then
-                Return mdlCommon.Conv2UInt(foundRows(0)("NrMonToken"))
+                Return ClassLibrary.mdlCommon.Conv2UInt(foundRows(0)("NrMonToken"))
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -446,7 +446,7 @@ Public Class clsSpreadMaster
             ' matches or on error.
             foundRows = m_dt(Seg).Select(sRowFilter, "FrMonExpiry")
             If Not foundRows Is Nothing AndAlso foundRows.Length > 0 Then
-                Return mdlCommon.Conv2UInt(foundRows(0)("FrMonToken"))
+                Return ClassLibrary.mdlCommon.Conv2UInt(foundRows(0)("FrMonToken"))
             End If
         Catch ex As Exception
             ErrorLog(ex)

@@ -34,10 +34,6 @@ Partial Public Class frmBulkOrder
     End Sub
     Private m_objFS As New FormSettings.clsFormSettings
 
-    Private Structure RetMsg
-        Dim vMsg As String
-        Dim vDBMsg As String
-    End Structure
 
     Private m_bDiscQtyChgdByUser As Boolean = False  'to capture whether the disclosed quantity is changed by the user or changed pragmatically
     ''' <summary>

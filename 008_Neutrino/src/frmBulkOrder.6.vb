@@ -6,10 +6,6 @@ Imports CurrencyMW.BL_Code
 Partial Public Class frmBulkOrder
     Inherits Form
 
-    ''' <summary>
-    ''' DT2OrdReq compares this with the column count to select the ONC layout of 21 columns.
-    ''' </summary>
-    Private Const cCLIENTCODE_OND As Integer = 21
 
 
 #Region "File to DataTable -> Validate -> DataTable to Order Requests"

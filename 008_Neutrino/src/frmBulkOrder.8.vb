@@ -10,9 +10,6 @@ Partial Public Class frmBulkOrder
     Inherits System.Windows.Forms.Form
 
     ' *** Orders Neat :: Delivery - Open and Delivery - Cover Uncover *** '
-    Private Const cCLIENTCODE_OND As Integer = 21
-    Private Const cCOL_OND As Integer = 24
-    Private Const cPRODTYPE_OND As Integer = 25
 
     ''' <summary>
     ''' Checks every row and appends one message per invalid field, numbered from 1 by line, so the

@@ -449,28 +449,28 @@ Public Class frmCSW
         End Try
     End Sub
 
-    Private Sub PlaceBuyOrd(ByVal OrdPkt As mdlCommon.TinyOrdPkt)
+    Private Sub PlaceBuyOrd(ByVal OrdPkt As xCharts.mdlCommon.TinyOrdPkt)
         Try
             If OrdPkt.OrdQty <> 0 Then PlaceOrder(OrdPkt)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
-    Private Sub PlaceSellOrd(ByVal OrdPkt As mdlCommon.TinyOrdPkt)
+    Private Sub PlaceSellOrd(ByVal OrdPkt As xCharts.mdlCommon.TinyOrdPkt)
         Try
             If OrdPkt.OrdQty <> 0 Then PlaceOrder(OrdPkt)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
-    Private Sub ModifyOrder(ByVal OrdPkt As mdlCommon.TinyOrdPkt)
+    Private Sub ModifyOrder(ByVal OrdPkt As xCharts.mdlCommon.TinyOrdPkt)
         Try
             If OrdPkt.OrdQty <> 0 Then PlaceOrder(OrdPkt, eRequestType.ModifyOrder)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
-    Private Sub CancelOrder(ByVal OrdPkt As mdlCommon.TinyOrdPkt)
+    Private Sub CancelOrder(ByVal OrdPkt As xCharts.mdlCommon.TinyOrdPkt)
         Try
             PlaceOrder(OrdPkt, eRequestType.CancelOrder)
         Catch ex As Exception
@@ -482,8 +482,8 @@ Public Class frmCSW
     ''' Builds one exchange request from a strategy packet. The segment decides which scrip fields
     ''' are filled, and a segment not listed gets only the common fields.
     ''' </summary>
-    Private Sub PlaceOrder(ByVal OrdPkt As mdlCommon.TinyOrdPkt, _
-                           Optional ByVal ReqTyp As eRequestType = eRequestType.PlaceOrder)
+    Private Sub PlaceOrder(ByVal OrdPkt As xCharts.mdlCommon.TinyOrdPkt, _
+                           Optional ByVal ReqTyp As eRequestType = eRequestType.Place)
         Try
             ' Zero-quantity packets are never sent. This covers cancels too, since CancelOrder
             ' does not check the quantity itself.

@@ -165,7 +165,7 @@ Public Class frmChoiceMM
         End Try
     End Sub
 
-    Private Overloads Sub PlaceOrder(ByVal OrdPkt As xCM.TinyOrdPkt, Optional ByVal ReqTyp As NSFx.eRequestType = NSFx.eRequestType.eReqOrdNew)
+    Private Overloads Sub PlaceOrder(ByVal OrdPkt As xCM.TinyOrdPkt, Optional ByVal ReqTyp As NSFx.eRequestType = NSFx.eRequestType.Place)
         Try
             ' A zero quantity sends nothing for every request type, so callers that pass a
             ' zero-quantity packet get no request and no local order ID.

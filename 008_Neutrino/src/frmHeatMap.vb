@@ -511,7 +511,7 @@ Public Class frmHeatMap
     End Sub
 
     Private Sub OpenChart(ByVal iToken As UInteger, _
-               Optional ByVal ChartPeriod As TechStudies.mdlStruct.eChartPeriod = TechStudies.mdlStruct.eChartPeriod.eCHART_INTRADAY)
+               Optional ByVal ChartPeriod As TechStudies.mdlStruct.eChartPeriod = TechStudies.mdlStruct.eChartPeriod.IntraDay)
         Try
             ' The chart is seeded with the open, high, low, average and previous close from the
             ' tile's last quote.
@@ -802,7 +802,7 @@ Public Class frmHeatMap
             ErrorLog(ex)
         End Try
     End Sub
-    Public Sub OpenChartWnd(Optional ByVal ChartPeriod As TechStudies.mdlStruct.eChartPeriod = TechStudies.mdlStruct.eChartPeriod.eCHART_INTRADAY)
+    Public Sub OpenChartWnd(Optional ByVal ChartPeriod As TechStudies.mdlStruct.eChartPeriod = TechStudies.mdlStruct.eChartPeriod.IntraDay)
         Try
             If Me.InvokeRequired Then
                 Me.Invoke(New dgOpenChartWnd(AddressOf OpenChartWnd), {ChartPeriod})

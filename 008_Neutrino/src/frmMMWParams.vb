@@ -42,18 +42,18 @@ Public Class frmMMWParams
             '********************************************************
             ' GET THE MKT LOT & TICK SIZE
             '********************************************************
-            m_MktLot = mdlCommon.g_objScripMaster.GetMarketLot(m_iNMToken)
+            m_MktLot = mdlCommon1.g_objScripMaster.GetMarketLot(m_iNMToken)
             ' A lot of zero becomes 1 so the Mod check on quantities never divides by zero; with a
             ' lot of 1 any whole quantity passes.
             If m_MktLot = 0 Then m_MktLot = 1
             ' Lot and tick both come from m_iNMToken, not m_iMMToken, so both validations follow
             ' that contract.
-            m_TickSize = mdlCommon.g_objScripMaster.GetTickSize(m_iNMToken)
+            m_TickSize = mdlCommon1.g_objScripMaster.GetTickSize(m_iNMToken)
             '********************************************************
             ' FILL THE CONTRACTS
             '********************************************************
-            lblMMCont.Text = mdlCommon.g_objScripMaster.GetSymbol(m_iMMToken, "L")
-            lblNMCont.Text = mdlCommon.g_objScripMaster.GetSymbol(m_iNMToken, "L")
+            lblMMCont.Text = mdlCommon1.g_objScripMaster.GetSymbol(m_iMMToken, "L")
+            lblNMCont.Text = mdlCommon1.g_objScripMaster.GetSymbol(m_iNMToken, "L")
             '********************************************************
             ' FILL VALUES WHICH CAN BE CHANGED
             '********************************************************

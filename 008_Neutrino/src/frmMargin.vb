@@ -230,7 +230,7 @@ Public Class frmMargin
                     gblVar.ClientCode = sClientCode.ToUpper
                 End If
                 Dim sRequestCode As String = gblVar.ClientCode
-                If gblVar.ClientType = Custom.ClientTypes.Client Or gblVar.ClientType = Custom.ClientTypes.Branch Or gblVar.ClientType = Custom.ClientTypes.Sub_Broker Then sRequestCode = gblVar.ClCdForOrder
+                If gblVar.ClientType = ClientTypes.Client Or gblVar.ClientType = ClientTypes.Branch Or gblVar.ClientType = ClientTypes.Sub_Broker Then sRequestCode = gblVar.ClCdForOrder
                 RequestMargin(sRequestCode, Custom.ExchSegment.All_Pref, False)
             End If
         Catch ex As Exception
@@ -274,7 +274,7 @@ Public Class frmMargin
             If Not IsNothing(cmbClientCode.SelectedItem) Then strClCd = DirectCast(cmbClientCode.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString
             ' Focus stays in the combo until the entry is a known client code, OWN or --ALL--.
             ' Client logins are never held. Typed text is checked when nothing is selected.
-            e.Cancel = Not (g_acsAllClientCodes.IndexOf(strClCd) <> -1 OrElse strClCd = "OWN" OrElse strClCd = "--ALL--") AndAlso Not gblVar.ClientType = Custom.ClientTypes.Client
+            e.Cancel = Not (g_acsAllClientCodes.IndexOf(strClCd) <> -1 OrElse strClCd = "OWN" OrElse strClCd = "--ALL--") AndAlso Not gblVar.ClientType = ClientTypes.Client
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -317,7 +317,7 @@ Public Class frmMargin
             Dim strClientCode As String = gblVar.ClientCode
             ' Client, Branch and Sub_Broker logins request margin under ClCdForOrder rather than
             ' the selected code. The same substitution is made in btnRefresh_Click.
-            If gblVar.ClientType = Custom.ClientTypes.Client Or gblVar.ClientType = Custom.ClientTypes.Branch Or gblVar.ClientType = Custom.ClientTypes.Sub_Broker Then strClientCode = gblVar.ClCdForOrder
+            If gblVar.ClientType = ClientTypes.Client Or gblVar.ClientType = ClientTypes.Branch Or gblVar.ClientType = ClientTypes.Sub_Broker Then strClientCode = gblVar.ClCdForOrder
             ' The initial request is sent only when a remembered code exists, or when there is no
             ' visible picker and the form was not opened from the summary. Otherwise the user must
             ' pick a client and refresh.
@@ -543,7 +543,7 @@ Public Class frmMargin
                     Me.Text = "Margin Statement for " & gblVar.ClientCode
                     With cfgMarginComm
                         ' Row 5 is the exposure multiple row, hidden for Client logins.
-                        .Rows(5).Visible = gblVar.ClientType <> Custom.ClientTypes.Client
+                        .Rows(5).Visible = gblVar.ClientType <> ClientTypes.Client
                         .Rows(cILEDBALComm).Item(cAMT1) = stMgn.LedBal
                         .Rows(cIRECPAYComm).Item(cAMT1) = stMgn.RecPay
                         .Rows(cIADHOCComm).Item(cAMT1) = stMgn.Adhoc
@@ -581,7 +581,7 @@ Public Class frmMargin
                     .Items.Clear()
                     If acsClCds.Length > 0 Then
                         ' Proprietary logins get an OWN entry ahead of the client list.
-                        If gblVar.ClientType = Custom.ClientTypes.Proprietary Then .Items.Add(New ClassLibrary.clsValDescPair("OWN", "OWN|Proprietary"))
+                        If gblVar.ClientType = ClientTypes.Proprietary Then .Items.Add(New ClassLibrary.clsValDescPair("OWN", "OWN|Proprietary"))
                         .Items.AddRange(acsClCds)
                         ' With no current code the first item is selected, which also fills
                         ' lblClient.
@@ -641,7 +641,7 @@ Public Class frmMargin
             Dim iPos As Integer = cmbClientCode.FindString(gblVar.ClientCode.Trim, 0)
             ' Dealer logins close this form when the new global code is not in their list. Other
             ' logins only follow codes that are present.
-            If gblVar.ClientType = Custom.ClientTypes.Dealer Or gblVar.ClientType = Custom.ClientTypes.Branch_Dealer Then
+            If gblVar.ClientType = ClientTypes.Dealer Or gblVar.ClientType = ClientTypes.Branch_Dealer Then
                 If iPos = -1 Then Me.Close()
             Else
                 If iPos <> -1 Then

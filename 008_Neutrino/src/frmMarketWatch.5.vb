@@ -39,6 +39,7 @@ Partial Public Class frmMarketWatch
                     ' The parentheses pass AllTokens by value, so SaveList cannot replace it
                     ' through a ByRef parameter.
                     g_objSL.SaveList((AllTokens), m_sStockListName, True)
+                    g_objSL.Save2File()
                 End If
             End If
         Catch ex As Exception

@@ -19,7 +19,7 @@ Public Class frmPivotWatch
     ''' <summary>
     ''' Lets the single-row overload of DispData re-enter itself on the UI thread.
     ''' </summary>
-    Private Delegate Sub dgDispData1(ByVal Data As PivotWatchDet, Optional ByVal iRow As Integer = -1)
+    Private Delegate Sub dgDispData1(ByVal Data As PivotWatchDet, ByVal iRow As Integer)
 #End Region
 
 #Region "Constant Declarations"

@@ -71,9 +71,9 @@ Public Class frmQryBooks
         Try
             With cmbBooks.Items
                 .AddRange(New clsValDescPair() { _
-                New clsValDescPair(Custom.eRepType.eOrdBook, "Order Book"), _
-                New clsValDescPair(Custom.eRepType.eTradeBook, "Trade Book"), _
-                New clsValDescPair(Custom.eRepType.eNetPos, "Net Position")})
+                New clsValDescPair(eRepType.eOrdBook, "Order Book"), _
+                New clsValDescPair(eRepType.eTradeBook, "Trade Book"), _
+                New clsValDescPair(eRepType.eNetPos, "Net Position")})
             End With
 
             ' Only enum values 0 to 17 are tried, and a segment is listed only when gblVar(0,

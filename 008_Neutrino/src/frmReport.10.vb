@@ -28,12 +28,12 @@ Partial Public Class frmReport
                 ' the call does nothing.
                 If m_RepType = eRepType.GrossExp OrElse m_RepType = eRepType.NETExp Then
                     Dim cfg As C1FlexGrid = cfgOrders
-                    Dim iRow As Integer = cfg.FindRow(mdlCommon.Conv2Int64(dr(cBrokerOrderID)), cfg.Rows.Fixed, cfg.Cols(cBrokerOrderID).Index, True)
+                    Dim iRow As Integer = cfg.FindRow(ClassLibrary.mdlCommon.Conv2Int64(dr(cBrokerOrderID)), cfg.Rows.Fixed, cfg.Cols(cBrokerOrderID).Index, True)
                     ' An order that is not in the grid is ignored. No row is added for it.
                     If iRow <> -1 Then
                         Dim rw As Row = cfg.Rows(iRow)
                         ' The numeric product type is stored by its eProdType name.
-                        rw.Item(cProdType) = CType(mdlCommon.Conv2Int16(dr("ProdType")), eProdType).ToString
+                        rw.Item(cProdType) = CType(ClassLibrary.mdlCommon.Conv2Int16(dr("ProdType")), eProdType).ToString
                         rw.UserData = dr("UserData")
                     End If
                     cfg = Nothing
@@ -49,37 +49,37 @@ Partial Public Class frmReport
             If m_RepType = eRepType.MDSWise Then
                 Dim cfg As C1FlexGrid = cfgSpdOrders
                 Dim iRow As Integer = -1
-                Dim lOrdNo As Long = mdlCommon.Conv2Lng(mdlCommon.Conv2Str(dr("ExchOrderID")))
-                Dim sExchID As String = mdlCommon.Conv2Str(dr("ExchOrderID"))
+                Dim lOrdNo As Long = ClassLibrary.mdlCommon.Conv2Lng(ClassLibrary.mdlCommon.Conv2Str(dr("ExchOrderID")))
+                Dim sExchID As String = ClassLibrary.mdlCommon.Conv2Str(dr("ExchOrderID"))
                 ' A zero exchange order ID is skipped as a key. The search then falls back to the
                 ' broker order ID and, if that is non-zero, to the local order ID.
-                If mdlCommon.Conv2Lng(dr("ExchOrderID")) <> 0 Then
+                If ClassLibrary.mdlCommon.Conv2Lng(dr("ExchOrderID")) <> 0 Then
                     iRow = cfg.FindRow(dr("ExchOrderID").ToString, cfg.Rows.Fixed, cfg.Cols(cExchangeOrderID).Index, True)
                 End If
                 If iRow = -1 Then
-                    iRow = cfg.FindRow(mdlCommon.Conv2Lng(dr(cBrokerOrderID)), cfg.Rows.Fixed, cfg.Cols(cBrokerOrderID).Index, True)
+                    iRow = cfg.FindRow(ClassLibrary.mdlCommon.Conv2Lng(dr(cBrokerOrderID)), cfg.Rows.Fixed, cfg.Cols(cBrokerOrderID).Index, True)
                 End If
-                If iRow = -1 AndAlso mdlCommon.Conv2Int(dr(cLocalOrderID)) <> 0 Then
-                    iRow = cfg.FindRow(mdlCommon.Conv2Int(dr(cLocalOrderID)), cfg.Rows.Fixed, cfg.Cols(cLocalOrderID).Index, True)
+                If iRow = -1 AndAlso ClassLibrary.mdlCommon.Conv2Int(dr(cLocalOrderID)) <> 0 Then
+                    iRow = cfg.FindRow(ClassLibrary.mdlCommon.Conv2Int(dr(cLocalOrderID)), cfg.Rows.Fixed, cfg.Cols(cLocalOrderID).Index, True)
                 End If
                 If iRow <> -1 Then
                     Dim rw As Row = cfg.Rows(iRow)
                     Dim ExchSegment As ExchSegment = GetSegment(dr("Exch").ToString, dr("ExchType").ToString)
-                    Dim iQty As Integer = g_objScripMaster.GetMarketLot(mdlCommon.Conv2UInt(dr("leg1ScripCode")))
+                    Dim iQty As Integer = g_objScripMaster.GetMarketLot(ClassLibrary.mdlCommon.Conv2UInt(dr("leg1ScripCode")))
                     ' Quantities are converted with the leg-1 market lot and the segment's
                     ' quantity type preference, so they display in the same unit as the rest of
                     ' the grid.
-                    rw.Item(cQty) = GetQty(mdlCommon.Conv2Int(dr("OrderQty")), gblPref.QtyType(ExchSegment), iQty)
-                    rw.Item(cPendingQty) = GetQty(mdlCommon.Conv2Int(dr("PendQty")), gblPref.QtyType(ExchSegment), iQty)
-                    rw.Item(cDisclosedQty) = GetQty(mdlCommon.Conv2Int(dr(cDisclosedQty)), gblPref.QtyType(ExchSegment), iQty)
-                    Display(cfgSpdOrders, iRow, cfgSpdOrders.Cols.IndexOf(cRate), mdlCommon.Conv2Dbl(dr(cRate)), ExchSegment, False)
+                    rw.Item(cQty) = GetQty(ClassLibrary.mdlCommon.Conv2Int(dr("OrderQty")), gblPref.QtyType(ExchSegment), iQty)
+                    rw.Item(cPendingQty) = GetQty(ClassLibrary.mdlCommon.Conv2Int(dr("PendQty")), gblPref.QtyType(ExchSegment), iQty)
+                    rw.Item(cDisclosedQty) = GetQty(ClassLibrary.mdlCommon.Conv2Int(dr(cDisclosedQty)), gblPref.QtyType(ExchSegment), iQty)
+                    Display(cfgSpdOrders, iRow, cfgSpdOrders.Cols.IndexOf(cRate), ClassLibrary.mdlCommon.Conv2Dbl(dr(cRate)), ExchSegment, False)
                     ' Once the stop loss has triggered, the trigger rate is shown as zero.
                     If dr(cSLTriggered).ToString = "Y" Then
                         Display(cfgSpdOrders, iRow, cfgSpdOrders.Cols.IndexOf(cTriggerRate), 0, ExchSegment, False)
                     Else
-                        Display(cfgSpdOrders, iRow, cfgSpdOrders.Cols.IndexOf(cTriggerRate), mdlCommon.Conv2Sng(dr("TriggerRate")), ExchSegment, False)
+                        Display(cfgSpdOrders, iRow, cfgSpdOrders.Cols.IndexOf(cTriggerRate), ClassLibrary.mdlCommon.Conv2Sng(dr("TriggerRate")), ExchSegment, False)
                     End If
-                    Dim ord_status As String = mdlCommon.Conv2Str(dr(cStatus))
+                    Dim ord_status As String = ClassLibrary.mdlCommon.Conv2Str(dr(cStatus))
                     ' With the StatusAsPend preference on, every still-working status is shown as
                     ' Pending. Terminal statuses are shown as they are.
                     If gblPref.StatusAsPend = True AndAlso (ord_status = "Placed" OrElse ord_status = "Modified" OrElse ord_status = "Partly Executed" OrElse ord_status = "Placed" OrElse ord_status = "StopLoss Triggered") Then
@@ -88,7 +88,7 @@ Partial Public Class frmReport
                         rw.Item(cStatus) = ord_status
                     End If
                     rw.Item(cREASON) = dr("Reason").ToString
-                    rw.Item(cBrokerOrderID) = mdlCommon.Conv2ULng(dr(cBrokerOrderID))
+                    rw.Item(cBrokerOrderID) = ClassLibrary.mdlCommon.Conv2ULng(dr(cBrokerOrderID))
                     rw.Item(cExchangeOrderID) = dr("ExchOrderID").ToString
                     If IsDBNull(dr("LastExchTime")) = False Then rw.Item(cExchTime) = Conv2Date(dr("LastExchTime"))
                     rw.Item(cTerminalid) = dr("TerminalID")
@@ -96,7 +96,7 @@ Partial Public Class frmReport
                     rw.Item(cOrdReqCode) = dr("OrderReqCode")
                     rw.Item(cSLTriggered) = dr(cSLTriggered)
                     rw.Item(cAtMarket) = dr("ATMkt").ToString
-                    Dim timeinforce As eTimeInForce = CType(mdlCommon.Conv2Int16(dr("TimeInForce")), eTimeInForce)
+                    Dim timeinforce As eTimeInForce = CType(ClassLibrary.mdlCommon.Conv2Int16(dr("TimeInForce")), eTimeInForce)
                     rw.Item(cTimeinForce) = timeinforce.ToString
                     ' A validity date is kept only for Day orders. For any other time in force the
                     ' cell is cleared, so a stale date from an earlier state is not left behind.
@@ -178,11 +178,11 @@ Partial Public Class frmReport
                             ' Only trades on the leg-1 token change the quantities. Trades on
                             ' other legs still update status and time, but they are not added to
                             ' the traded total.
-                            If TrdPkt.Token = mdlCommon.Conv2UInt(rw.Item(cLeg1Token)) Then
+                            If TrdPkt.Token = ClassLibrary.mdlCommon.Conv2UInt(rw.Item(cLeg1Token)) Then
                                 ' Traded quantity is accumulated here, one trade at a time. The
                                 ' plain order path instead overwrites it with the order request's
                                 ' running total.
-                                rw.Item(cTradedQty) = mdlCommon.Conv2Int(rw.Item(cTradedQty)) + GetQty(TrdPkt.TrdQty, gblPref.QtyType(TrdPkt.Segment), iQty)
+                                rw.Item(cTradedQty) = ClassLibrary.mdlCommon.Conv2Int(rw.Item(cTradedQty)) + GetQty(TrdPkt.TrdQty, gblPref.QtyType(TrdPkt.Segment), iQty)
                                 rw.Item(cPendingQty) = GetQty(TrdPkt.PendQty, gblPref.QtyType(TrdPkt.Segment), iQty)
                             End If
                             ' A Cancelled or Killed by Exchange status from the spread order book
@@ -192,7 +192,7 @@ Partial Public Class frmReport
                                 ' grid traded total at least equal to the grid order quantity.
                                 ' Both grid values are in the same display units, so they compare
                                 ' directly.
-                                If TrdPkt.PendQty <= 0 AndAlso mdlCommon.Conv2Int(rw.Item(cQty)) <= mdlCommon.Conv2Int(rw.Item(cTradedQty)) Then
+                                If TrdPkt.PendQty <= 0 AndAlso ClassLibrary.mdlCommon.Conv2Int(rw.Item(cQty)) <= ClassLibrary.mdlCommon.Conv2Int(rw.Item(cTradedQty)) Then
                                     rw.Item(cStatus) = "Fully Executed"
                                 Else
                                     If gblPref.StatusAsPend Then
@@ -260,7 +260,7 @@ Partial Public Class frmReport
                             rw.Item(cTradedQty) = iTrdQty
                             rw.Item(cPendingQty) = iPendQty
                             If strStatus <> "Cancelled" AndAlso strStatus <> "Killed by Exchange" Then
-                                If TrdPkt.PendQty <= 0 AndAlso mdlCommon.Conv2Int(rw.Item(cQty)) <= mdlCommon.Conv2Int(rw.Item(cTradedQty)) Then
+                                If TrdPkt.PendQty <= 0 AndAlso ClassLibrary.mdlCommon.Conv2Int(rw.Item(cQty)) <= ClassLibrary.mdlCommon.Conv2Int(rw.Item(cTradedQty)) Then
                                     rw.Item(cStatus) = "Fully Executed"
                                 Else
                                     If gblPref.StatusAsPend Then

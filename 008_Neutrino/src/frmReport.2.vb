@@ -163,11 +163,11 @@ Partial Public Class frmReport
     ''' </summary>
     Public ReadOnly Property HotToken() As UInt32
         Get
-            If m_RepType = Custom.eRepType.NetPosition Then
+            If m_RepType = eRepType.NetPosition Then
                 ' Every Hot property reads the grid's current row, so a row must be selected in
                 ' the grid for the active report type.
                 Return ClassLibrary.mdlCommon.Conv2UInt(cfgNetPosn.Rows(cfgNetPosn.Row).Item(cToken))
-            ElseIf m_RepType = Custom.eRepType.Orders Then
+            ElseIf m_RepType = eRepType.Orders Then
                 Return ClassLibrary.mdlCommon.Conv2UInt(cfgOrders.Rows(cfgOrders.Row).Item(cToken))
             Else
 
@@ -180,11 +180,11 @@ Partial Public Class frmReport
     ''' </summary>
     Public ReadOnly Property HotSegment() As GalneVex.Custom.ExchSegment
         Get
-            If m_RepType = Custom.eRepType.NetPosition Then
+            If m_RepType = eRepType.NetPosition Then
                 Dim objTrdRow As C1.Win.C1FlexGrid.Row = cfgNetPosn.Rows(cfgNetPosn.Row)
                 Dim objTrdConf As Custom.TradeConf = CType(objTrdRow.UserData, Custom.TradeConf)
                 Return objTrdConf.Segment
-            ElseIf m_RepType = Custom.eRepType.Orders Then
+            ElseIf m_RepType = eRepType.Orders Then
                 Dim objOrd As Custom.OrderRequest = CType(cfgOrders.Rows(cfgOrders.Row).UserData, Custom.OrderRequest)
                 Return objOrd.Segment
             Else
@@ -198,7 +198,7 @@ Partial Public Class frmReport
     ''' </summary>
     Public ReadOnly Property HotNetQty() As Int32
         Get
-            If m_RepType = Custom.eRepType.NetPosition Then
+            If m_RepType = eRepType.NetPosition Then
                 Dim cfgNetPosnRow As C1.Win.C1FlexGrid.Row = cfgNetPosn.Rows(cfgNetPosn.Row)
                 Dim objTrdConf As Custom.TradeConf = IIf(cfgNetPosnRow.UserData Is Nothing, Nothing, CType(cfgNetPosnRow.UserData, Custom.TradeConf))
                 Dim iQty As Int32
@@ -228,9 +228,9 @@ Partial Public Class frmReport
     ''' </summary>
     Public ReadOnly Property HotClCd() As String
         Get
-            If m_RepType = Custom.eRepType.NetPosition Then
+            If m_RepType = eRepType.NetPosition Then
                 Return ClassLibrary.mdlCommon.Conv2Str(cfgNetPosn.Rows(cfgNetPosn.Row).Item(cClientCode))
-            ElseIf m_RepType = Custom.eRepType.Orders Then
+            ElseIf m_RepType = eRepType.Orders Then
                 Return ClassLibrary.mdlCommon.Conv2Str(cfgOrders.Rows(cfgOrders.Row).Item(cClientCode))
             Else
                 Return String.Empty
@@ -243,7 +243,7 @@ Partial Public Class frmReport
     ''' </summary>
     Public ReadOnly Property HotLastRate() As Single
         Get
-            If m_RepType = Custom.eRepType.NetPosition Then
+            If m_RepType = eRepType.NetPosition Then
                 Return ClassLibrary.mdlCommon.Conv2Sng(cfgNetPosn.Rows(cfgNetPosn.Row).Item(cCurrRate))
             Else
 

@@ -96,7 +96,7 @@ Partial Public Class frmReport
     Private Sub btnModify_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnModify.Click
 
         Try
-            If m_RepType = Custom.eRepType.OrdQuery OrElse m_RepType = Custom.eRepType.None Then
+            If m_RepType = eRepType.OrdQuery OrElse m_RepType = eRepType.None Then
                 Dim rowMW As C1.Win.C1FlexGrid.Row
                 Dim bAtMkt As Boolean
                 Dim sExchOrdID, sStatus As String
@@ -166,7 +166,7 @@ Partial Public Class frmReport
                     .Focus()
                 End With
 
-            ElseIf m_RepType = Custom.eRepType.SpdOrderBook OrElse m_RepType = Custom.eRepType.None Then
+            ElseIf m_RepType = Custom.eRepType.SpdOrderBook OrElse m_RepType = eRepType.None Then
                 Dim rowMW As C1.Win.C1FlexGrid.Row
                 Dim bAtMkt As Boolean
                 Dim sExchOrdID, sStatus As String
@@ -278,9 +278,9 @@ Partial Public Class frmReport
         Try
             ' The order book changes an order's product type, and the trade book changes the
             ' product type of the selected trades.
-            If m_RepType = Custom.eRepType.None OrElse m_RepType = Custom.eRepType.OrdQuery Then
+            If m_RepType = eRepType.None OrElse m_RepType = eRepType.OrdQuery Then
                 ChgProdOrdBk()
-            ElseIf m_RepType = Custom.eRepType.None OrElse m_RepType = Custom.eRepType.TrdQuery Then
+            ElseIf m_RepType = eRepType.None OrElse m_RepType = eRepType.TrdQuery Then
                 ChgProdTrdBk()
             End If
         Catch ex As Exception

@@ -15,7 +15,6 @@ Partial Public Class frmReport
 
 #Region " Public Properties "
 
-    Public Property Token() As UInteger
 #End Region
 
 #Region " Cancel Order "
@@ -33,7 +32,7 @@ Partial Public Class frmReport
             End If
 
         Catch ex As Exception
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
     End Function
 
@@ -70,7 +69,7 @@ Partial Public Class frmReport
             End If
 
         Catch ex As Exception
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
 
     End Function
@@ -163,7 +162,7 @@ Partial Public Class frmReport
             End If
 
         Catch ex As Exception
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
     End Sub
 
@@ -214,7 +213,7 @@ Partial Public Class frmReport
                 End If
             End If
         Catch ex As Exception
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
 
     End Sub
@@ -240,7 +239,7 @@ Partial Public Class frmReport
                 Next
             End If
         Catch ex As Exception
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
 
     End Sub
@@ -271,7 +270,7 @@ Partial Public Class frmReport
                 Next
             End If
         Catch ex As Exception
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
 
     End Sub
@@ -287,7 +286,7 @@ Partial Public Class frmReport
             cr.UserData = cr.Data
             Display(cfgNetPosn, iRow, cfgNetPosn.Cols.IndexOf(sCol), 0, Seg, False)
         Catch ex As Exception
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
     End Sub
 
@@ -297,7 +296,7 @@ Partial Public Class frmReport
             ' A cell that was never stashed keeps whatever it currently shows.
             If cr.UserData IsNot Nothing Then Display(cfgNetPosn, iRow, cfgNetPosn.Cols.IndexOf(sCol), Conv2Dbl(cr.UserData), Seg, False)
         Catch ex As Exception
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
     End Sub
 #End Region
@@ -392,7 +391,7 @@ Partial Public Class frmReport
             ' Redraw is switched off inside the loop, so it must be restored on failure or the
             ' grid stays frozen.
             cfgNetPosn.Redraw = True
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
     End Sub
 
@@ -441,7 +440,7 @@ Partial Public Class frmReport
                 lblCount.Text = TradesCount & " Trades"
                 ShowTurnover()
 
-            ElseIf m_RepType = Custom.eRepType.Trades Then
+            ElseIf m_RepType = eRepType.Trades Then
                 ShowTrades()
                 ShowTurnover()
             End If
@@ -449,7 +448,7 @@ Partial Public Class frmReport
         Catch ex As Exception
             ' Redraw is restored here as well, since the loop switches it off.
             cfgTrades.Redraw = True
-            mdlCommon.ErrorLog(ex)
+            ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
     End Sub
 

@@ -77,7 +77,7 @@ Partial Public Class frmReport
     Private Sub ApplyFilter2SPDOrdersGrid()
         Try
 
-            If m_RepType = GalneVex.Custom.eRepType.SPDORDERS Then
+            If m_RepType = eRepType.SPDORDERS Then
                 If cfgSpdOrders.Rows.Count > cfgSpdOrders.Rows.Fixed Then
 
                     With cfgSpdOrders
@@ -179,7 +179,7 @@ Partial Public Class frmReport
             ' This must follow the Enabled assignment above, because visibility copies it.
             cmbStatus.Visible = cmbStatus.Enabled
             lblStatus.Visible = cmbStatus.Visible
-            txtClientCode.Enabled = (gblVar.ClientType <> GalneVex.Custom.eClientTypes.ESCLuser)
+            txtClientCode.Enabled = (gblVar.ClientType <> eClientTypes.ESCLuser)
             txtClientCode.Visible = cfg.Name <> "cfgNetPosn"
             cmbClientCode.Visible = (cfg.Name = "cfgNetPosn")
         Catch ex As Exception

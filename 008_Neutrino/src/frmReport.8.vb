@@ -356,7 +356,7 @@ Partial Public Class frmReport
 
             ' Client codes are collected only for the ORDERCLIENTS report, and the label shows the
             ' current number of combo items.
-            If m_RepType = Custom.eRepType.ORDERCLIENTS Then
+            If m_RepType = eRepType.ORDERCLIENTS Then
                 sClientCode = Conv2Str(gr(cClientCode))
                 If Not cmbClientCode.Items.Contains(sClientCode) Then cmbClientCode.Items.Add(sClientCode)
                 lblClientCode1.Text = "ClientCode [" & cmbClientCode.Items.Count & "]"

@@ -6,11 +6,10 @@ Imports GalneVex
 Partial Public Class frmReport
     Inherits DevExpress.XtraEditors.XtraForm
 
-    Public Property Token As UInteger
 
     Private Function SelectClient() As Integer
         Try
-            If gblPref.DispBooks = mdlCommon.eDefDispBooks.One Then
+            If gblPref.DispBooks = mdlCommon1.eDefDispBooks.One Then
                 If m_RepType = clsRepType.SquareOff OrElse CInt(m_RepType) = -1 Then
                     m_bFromCode = True
                     Dim ClientCode As Integer = -1
@@ -22,7 +21,7 @@ Partial Public Class frmReport
                     m_bFromCode = False
                 End If
                 txtClientCode.Text = gblVar.ClientCode.Trim
-            ElseIf gblPref.DispBooks = mdlCommon.eDefDispBooks.All Then
+            ElseIf gblPref.DispBooks = mdlCommon1.eDefDispBooks.All Then
                 If m_RepType = clsRepType.SquareOff OrElse CInt(m_RepType) = -1 Then
                     m_bFromCode = True
                     cmbClientCode.SelectedIndex = cmbClientCode.FindString(cALLOPT, 0)
@@ -53,7 +52,7 @@ Partial Public Class frmReport
             Token = iToken
             MW = New Custom.MktWatch
             Loc = New Rectangle(0, 0, 0, 0)
-            mdlCommon.OpenMarketDepth(Token, MW, Loc)
+            mdlCommon1.OpenMarketDepth(Token, MW, Loc)
         Catch Excp As Exception
             ErrorLog(Excp)
         End Try
@@ -82,7 +81,7 @@ Partial Public Class frmReport
         End Try
     End Function
 
-    Public Function ProcessLR(ByVal aNPs() As mdlCommon.NetPosn) As Boolean
+    Public Function ProcessLR(ByVal aNPs() As mdlCommon1.NetPosn) As Boolean
         Dim StpNo As Integer = 0, StpNo1 As Integer = 0, i As Integer, j As Integer, r As C1.Win.C1FlexGrid.Row, iFndRow As Integer
         Dim objSegment As Custom.ExchSegment
         Try

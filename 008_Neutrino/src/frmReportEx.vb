@@ -44,10 +44,10 @@ Partial Public Class frmReport
                 Dim acsAllClientCodes(m_acsClientCodes.Count - 1) As String
                 m_acsClientCodes.CopyTo(acsAllClientCodes, 0)
                 m_tvwAllClients = New TreeView
-                m_tvwAllClients.Nodes.AddRange(Array.ConvertAll(Of String, TreeNode)(acsAllClientCodes, AddressOf mdlCommon.Array2Node))
+                m_tvwAllClients.Nodes.AddRange(Array.ConvertAll(Of String, TreeNode)(acsAllClientCodes, AddressOf mdlCommon1.Array2Node))
 
                 m_tvwActvClients = New TreeView
-                m_tvwActvClients.Nodes.AddRange(Array.ConvertAll(Of String, TreeNode)(g_aActvClients, AddressOf mdlCommon.Array2Node))
+                m_tvwActvClients.Nodes.AddRange(Array.ConvertAll(Of String, TreeNode)(g_aActvClients, AddressOf mdlCommon1.Array2Node))
 
                 ' The active-client list is shown first, so its menu entry is disabled and the
                 ' all-clients entry is the one offered.
@@ -597,7 +597,7 @@ Partial Public Class frmReport
         Dim strClCd As String
         Try
 
-            strClCd = mdlCommon.Conv2Str(gblVar.ClientCode).Trim
+            strClCd = ClassLibrary.mdlCommon.Conv2Str(gblVar.ClientCode).Trim
             If strClCd = String.Empty AndAlso gblPref.FetchBooks = eFetchBooks.All Then
                 strClCd = cALLCLIENTS
             End If

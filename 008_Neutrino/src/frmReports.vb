@@ -25,7 +25,7 @@ Partial Public Class frmReport
                 Dim d As New dgAddSpdOrder(AddressOf AddSpdOrder)
                 Me.Invoke(d, New Object() {OrdPkt})
             Else
-                If m_RepType = GalneVex.Custom.eRepType.SpdOrder Then
+                If m_RepType = eRepType.SpdOrder Then
                     ' Keeps the previously selected row index so it can be reselected when the new
                     ' row is filtered out.
                     Dim i As Integer = cfgSpdOrders.Row
@@ -139,7 +139,7 @@ Partial Public Class frmReport
                     Else
                         cfgSpdOrders.Row = i
                     End If
-                ElseIf m_RepType = GalneVex.Custom.eRepType.ExerciseBook Then
+                ElseIf m_RepType = eRepType.ExerciseBook Then
                     With cfgExerBook
                         Dim r As Row
                         If OrdPkt.ReqType = GalneVex.Custom.eRequestType.NewOrder Then
@@ -192,8 +192,8 @@ Partial Public Class frmReport
                 ' The UI-thread call's result is passed back to the caller on the other thread.
                 Return Me.Invoke(d, New Object() {dr})
             Else
-                If m_RepType <> GalneVex.Custom.eRepType.ExerciseBook Then
-                    If m_RepType = GalneVex.Custom.eRepType.PreOpen OrElse m_RepType = GalneVex.Custom.eRepType.Order Then
+                If m_RepType <> eRepType.ExerciseBook Then
+                    If m_RepType = eRepType.PreOpen OrElse m_RepType = eRepType.Order Then
                         With cfgOrders
                             ' Lookup order is exchange order ID, then broker order ID, then local
                             ' order ID. Each later key is tried only when the earlier one found
@@ -268,7 +268,7 @@ Partial Public Class frmReport
                             End If
                         End With
                     End If
-                ElseIf m_RepType = GalneVex.Custom.eRepType.ExerciseBook Then
+                ElseIf m_RepType = eRepType.ExerciseBook Then
                     With cfgExerBook
                         Dim Row As Row
                         ' Exercise-book confirmations are matched by local order ID alone, since
@@ -301,7 +301,7 @@ Partial Public Class frmReport
                     End With
                 End If
                 ' Spread confirmations are handled separately from the order and exercise grids.
-                If m_RepType = GalneVex.Custom.eRepType.SpdOrder Then
+                If m_RepType = eRepType.SpdOrder Then
                     UpdConfSpd(dr)
                 End If
             End If

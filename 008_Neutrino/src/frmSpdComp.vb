@@ -317,7 +317,7 @@ Public Class frmSpdComp : Inherits Form
         End Try
     End Sub
 
-    Private Sub OpenChart(ByVal iRow As Integer, ByVal iCol As Integer, Optional ByVal ChartPeriod As eChartPeriod = eChartPeriod.TF_Daily5Min)
+    Private Sub OpenChart(ByVal iRow As Integer, ByVal iCol As Integer, Optional ByVal ChartPeriod As eChartPeriod = eChartPeriod.IntraDay)
 
         Try
             Dim Token As UInteger = Conv2UInt(cfgSpdComp(iRow, iCol))
@@ -465,7 +465,7 @@ Public Class frmSpdComp : Inherits Form
         End Try
     End Sub
 
-    Public Sub OpenChartWnd(Optional ByVal ChartPeriod As eChartPeriod = eChartPeriod.TF_Daily5Min)
+    Public Sub OpenChartWnd(Optional ByVal ChartPeriod As eChartPeriod = eChartPeriod.IntraDay)
         Try
             If Me.InvokeRequired Then Me.Invoke(New dgOpenChartWnd(AddressOf OpenChartWnd), New Object() {ChartPeriod}) : Exit Sub
 

@@ -227,6 +227,7 @@ Partial Public Class frmSpreadMW
 
                     ' Request Subject for Data
                     mdlRequests.RequestSpdBCast(sTok)
+                    RequestLegsBCast(New String() {sTok})
 
                     ' Dirty the flag...
                     m_bDirty = True
@@ -375,6 +376,7 @@ Partial Public Class frmSpreadMW
 
                     ' All entries are requested in one call, separators included.
                     mdlRequests.RequestSpdBCast(s)
+                    RequestLegsBCast(s)
 
                     m_bDirty = bDirty
 
@@ -402,6 +404,7 @@ Partial Public Class frmSpreadMW
                 Dim d As New dgProcessMW_F(AddressOf ProcessMW_F)
                 Return CBool(Invoke(d, New Object() {stMW}))
             Else
+                ProcessMW_F = UpdLegRates(stMW)
                 ' Check for the same in Near Month Token...
                 iRow = RowPosnInMW4NrMonToken(stMW.Token)
                 If iRow <> -1 Then

@@ -178,7 +178,7 @@ Module mdlChart
     ''' </summary>
     Public Sub OpenChart(ByVal bCtrlPressed As Boolean, ByVal iTokenNo As UInteger, _
                             ByVal sScripName As String, ByVal stChtInfo As ChartInfo, _
-                            ByVal rect As Rectangle, Optional ByVal ChartPeriod As eChartPeriod = eChartPeriod.TICK, _
+                            ByVal rect As Rectangle, Optional ByVal ChartPeriod As eChartPeriod = eChartPeriod.IntraDay, _
                             Optional ByVal bIndexChart As Boolean = False)
         Try
             If gblVar.bUseCyberCharts Then

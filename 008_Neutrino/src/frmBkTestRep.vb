@@ -1,0 +1,118 @@
+Imports ClassLibrary
+Imports GalneVex.Custom
+
+''' <summary>
+''' Back-test report of one scrip: the download progress while the ticks arrive, then the ticks
+''' rolled up into bars of the requested interval (BkTestDet in g_htBkTestIDs) with the studies
+''' the test was asked for.
+''' </summary>
+Public Class frmBkTestRep
+
+    Private m_sSymbol As String = String.Empty
+    Private m_iTotDataPkts As Integer
+    Private m_iDataPktRecd As Integer
+
+    Private Delegate Sub dgPopData(ByVal alTicks As ArrayList, ByVal iBkTestID As Integer)
+    Private Delegate Sub dgShowProgress()
+
+    Public Sub New(ByVal rect As Rectangle)
+        InitializeComponent()
+        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
+        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+    End Sub
+
+    Public Property Symbol() As String
+        Get
+            Return m_sSymbol
+        End Get
+        Set(ByVal value As String)
+            m_sSymbol = value & ""
+            Me.Text = "Back Test - " & m_sSymbol
+        End Set
+    End Property
+
+    Public WriteOnly Property TotDataPkts() As Integer
+        Set(ByVal value As Integer)
+            m_iTotDataPkts = value
+            ShowProgress()
+        End Set
+    End Property
+
+    Public WriteOnly Property DataPktRecd() As Integer
+        Set(ByVal value As Integer)
+            m_iDataPktRecd = value
+            ShowProgress()
+        End Set
+    End Property
+
+    Private Sub ShowProgress()
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New dgShowProgress(AddressOf ShowProgress))
+            Exit Sub
+        End If
+        prgDownload.Maximum = Math.Max(m_iTotDataPkts, 1)
+        prgDownload.Value = Math.Min(m_iDataPktRecd, prgDownload.Maximum)
+        lblStatus.Text = "Downloading ticks: " & m_iDataPktRecd & " of " & m_iTotDataPkts & " packets"
+    End Sub
+
+    ''' <summary>
+    ''' alTicks holds Tick_Data in time order. An interval of 0 lists each record as it came.
+    ''' </summary>
+    Public Sub PopData(ByVal alTicks As ArrayList, ByVal iBkTestID As Integer)
+        Try
+            If Me.InvokeRequired Then
+                Me.Invoke(New dgPopData(AddressOf PopData), alTicks, iBkTestID)
+                Exit Sub
+            End If
+            Dim iInterval As Integer = 0
+            lstStudies.Items.Clear()
+            If g_htBkTestIDs IsNot Nothing AndAlso g_htBkTestIDs.Contains(iBkTestID) Then
+                Dim stDet As BkTestDet = CType(g_htBkTestIDs(iBkTestID), BkTestDet)
+                iInterval = stDet.Interval
+                If stDet.IndDet IsNot Nothing Then
+                    For Each stInd As xCharts.mdlCommon.Indicator In stDet.IndDet
+                        lstStudies.Items.Add(If(String.IsNullOrEmpty(stInd.ParamDefn), stInd.Study.ToString, stInd.ParamDefn))
+                    Next
+                End If
+            End If
+            lvwBars.BeginUpdate()
+            lvwBars.Items.Clear()
+            Dim dtSlot As Date = Date.MinValue
+            Dim sngO, sngH, sngL, sngC As Single, lVol As Long
+            For Each o As Object In alTicks
+                If Not TypeOf o Is Tick_Data Then Continue For
+                Dim stT As Tick_Data = CType(o, Tick_Data)
+                Dim dtThis As Date = stT.LastTime
+                If iInterval > 0 Then dtThis = dtThis.Date.AddMinutes(Math.Floor(dtThis.TimeOfDay.TotalMinutes / iInterval) * iInterval)
+                If iInterval <= 0 OrElse dtThis <> dtSlot Then
+                    If dtSlot <> Date.MinValue Then AddBar(dtSlot, sngO, sngH, sngL, sngC, lVol)
+                    dtSlot = dtThis
+                    sngO = If(stT.Open > 0, stT.Open, stT.Close) : sngH = Math.Max(stT.High, stT.Close) : sngL = If(stT.Low > 0, Math.Min(stT.Low, stT.Close), stT.Close) : lVol = 0
+                End If
+                sngH = Math.Max(sngH, stT.Close)
+                sngL = Math.Min(sngL, stT.Close)
+                sngC = stT.Close
+                lVol += stT.LastQty
+            Next
+            If dtSlot <> Date.MinValue Then AddBar(dtSlot, sngO, sngH, sngL, sngC, lVol)
+            lvwBars.EndUpdate()
+            prgDownload.Value = prgDownload.Maximum
+            lblStatus.Text = alTicks.Count & " ticks, " & lvwBars.Items.Count & " bars" & If(iInterval > 0, " of " & iInterval & " min", "")
+        Catch ex As Exception
+            lvwBars.EndUpdate()
+            ErrorLog(ex)
+        End Try
+    End Sub
+
+    Private Sub AddBar(ByVal dt As Date, ByVal sngO As Single, ByVal sngH As Single, ByVal sngL As Single, ByVal sngC As Single, ByVal lVol As Long)
+        Dim sngChg As Single = 0
+        If lvwBars.Items.Count > 0 Then sngChg = sngC - Conv2Sng(lvwBars.Items(lvwBars.Items.Count - 1).SubItems(4).Text)
+        lvwBars.Items.Add(New ListViewItem(New String() {dt.ToString("dd-MMM-yy HH:mm"), sngO.ToString("0.00"), sngH.ToString("0.00"), _
+            sngL.ToString("0.00"), sngC.ToString("0.00"), lVol.ToString, sngChg.ToString("0.00")}))
+    End Sub
+
+    Private Sub frmBkTestRep_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.Escape Then Me.Close()
+    End Sub
+
+End Class

@@ -1,0 +1,148 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmCashLookup
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.cmbSegment = New System.Windows.Forms.ComboBox
+        Me.txtFind = New System.Windows.Forms.TextBox
+        Me.btnFind = New System.Windows.Forms.Button
+        Me.lvwScrips = New System.Windows.Forms.ListView
+        Me.colSymbol = New System.Windows.Forms.ColumnHeader
+        Me.colSeries = New System.Windows.Forms.ColumnHeader
+        Me.colCoName = New System.Windows.Forms.ColumnHeader
+        Me.lblCount = New System.Windows.Forms.Label
+        Me.btnAdd = New System.Windows.Forms.Button
+        Me.btnClose = New System.Windows.Forms.Button
+        Me.SuspendLayout()
+        '
+        'cmbSegment
+        '
+        Me.cmbSegment.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbSegment.Location = New System.Drawing.Point(8, 8)
+        Me.cmbSegment.Name = "cmbSegment"
+        Me.cmbSegment.Size = New System.Drawing.Size(90, 21)
+        Me.cmbSegment.TabIndex = 0
+        '
+        'txtFind
+        '
+        Me.txtFind.CharacterCasing = System.Windows.Forms.CharacterCasing.Upper
+        Me.txtFind.Location = New System.Drawing.Point(104, 8)
+        Me.txtFind.Name = "txtFind"
+        Me.txtFind.Size = New System.Drawing.Size(220, 20)
+        Me.txtFind.TabIndex = 1
+        '
+        'btnFind
+        '
+        Me.btnFind.Location = New System.Drawing.Point(330, 7)
+        Me.btnFind.Name = "btnFind"
+        Me.btnFind.Size = New System.Drawing.Size(82, 23)
+        Me.btnFind.TabIndex = 2
+        Me.btnFind.Text = "&Find"
+        Me.btnFind.UseVisualStyleBackColor = True
+        '
+        'lvwScrips
+        '
+        Me.lvwScrips.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colSymbol, Me.colSeries, Me.colCoName})
+        Me.lvwScrips.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lvwScrips.FullRowSelect = True
+        Me.lvwScrips.HideSelection = False
+        Me.lvwScrips.Location = New System.Drawing.Point(8, 36)
+        Me.lvwScrips.Name = "lvwScrips"
+        Me.lvwScrips.Size = New System.Drawing.Size(404, 288)
+        Me.lvwScrips.TabIndex = 3
+        Me.lvwScrips.View = System.Windows.Forms.View.Details
+        '
+        'colSymbol
+        '
+        Me.colSymbol.Name = "colSymbol"
+        Me.colSymbol.Text = "Symbol"
+        Me.colSymbol.Width = 90
+        '
+        'colSeries
+        '
+        Me.colSeries.Name = "colSeries"
+        Me.colSeries.Text = "Series"
+        Me.colSeries.Width = 50
+        '
+        'colCoName
+        '
+        Me.colCoName.Name = "colCoName"
+        Me.colCoName.Text = "Company"
+        Me.colCoName.Width = 240
+        '
+        'lblCount
+        '
+        Me.lblCount.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.lblCount.Location = New System.Drawing.Point(8, 334)
+        Me.lblCount.Name = "lblCount"
+        Me.lblCount.Size = New System.Drawing.Size(200, 13)
+        Me.lblCount.TabIndex = 4
+        '
+        'btnAdd
+        '
+        Me.btnAdd.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnAdd.Location = New System.Drawing.Point(254, 330)
+        Me.btnAdd.Name = "btnAdd"
+        Me.btnAdd.Size = New System.Drawing.Size(76, 23)
+        Me.btnAdd.TabIndex = 5
+        Me.btnAdd.Text = "&Add"
+        Me.btnAdd.UseVisualStyleBackColor = True
+        '
+        'btnClose
+        '
+        Me.btnClose.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnClose.Location = New System.Drawing.Point(336, 330)
+        Me.btnClose.Name = "btnClose"
+        Me.btnClose.Size = New System.Drawing.Size(76, 23)
+        Me.btnClose.TabIndex = 6
+        Me.btnClose.Text = "&Close"
+        Me.btnClose.UseVisualStyleBackColor = True
+        '
+        'frmCashLookup
+        '
+        Me.AcceptButton = Me.btnFind
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(420, 360)
+        Me.Controls.Add(Me.btnClose)
+        Me.Controls.Add(Me.btnAdd)
+        Me.Controls.Add(Me.lblCount)
+        Me.Controls.Add(Me.lvwScrips)
+        Me.Controls.Add(Me.btnFind)
+        Me.Controls.Add(Me.txtFind)
+        Me.Controls.Add(Me.cmbSegment)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.SizableToolWindow
+        Me.KeyPreview = True
+        Me.Name = "frmCashLookup"
+        Me.Text = "Lookup Cash Scrip"
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents cmbSegment As System.Windows.Forms.ComboBox
+    Friend WithEvents txtFind As System.Windows.Forms.TextBox
+    Friend WithEvents btnFind As System.Windows.Forms.Button
+    Friend WithEvents lvwScrips As System.Windows.Forms.ListView
+    Friend WithEvents colSymbol As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colSeries As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colCoName As System.Windows.Forms.ColumnHeader
+    Friend WithEvents lblCount As System.Windows.Forms.Label
+    Friend WithEvents btnAdd As System.Windows.Forms.Button
+    Friend WithEvents btnClose As System.Windows.Forms.Button
+End Class

@@ -1,0 +1,166 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmSW2
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.pnlTop = New System.Windows.Forms.Panel
+        Me.btnAdd = New System.Windows.Forms.Button
+        Me.btnParams = New System.Windows.Forms.Button
+        Me.btnPause = New System.Windows.Forms.Button
+        Me.btnStop = New System.Windows.Forms.Button
+        Me.btnDelete = New System.Windows.Forms.Button
+        Me.lvwStrat = New System.Windows.Forms.ListView
+        Me.colSymbol = New System.Windows.Forms.ColumnHeader
+        Me.colLTP = New System.Windows.Forms.ColumnHeader
+        Me.colPosn = New System.Windows.Forms.ColumnHeader
+        Me.colPL = New System.Windows.Forms.ColumnHeader
+        Me.colState = New System.Windows.Forms.ColumnHeader
+        Me.colParams = New System.Windows.Forms.ColumnHeader
+        Me.SuspendLayout()
+        '
+        'pnlTop
+        '
+        Me.pnlTop.Dock = System.Windows.Forms.DockStyle.Top
+        Me.pnlTop.Size = New System.Drawing.Size(600, 30)
+        Me.pnlTop.Location = New System.Drawing.Point(0, 0)
+        Me.pnlTop.Name = "pnlTop"
+        Me.pnlTop.TabIndex = 0
+        '
+        'btnAdd
+        '
+        Me.btnAdd.Location = New System.Drawing.Point(4, 3)
+        Me.btnAdd.Size = New System.Drawing.Size(75, 24)
+        Me.btnAdd.Text = "Add Scrip"
+        Me.btnAdd.UseVisualStyleBackColor = True
+        Me.btnAdd.Name = "btnAdd"
+        Me.btnAdd.TabIndex = 1
+        '
+        'btnParams
+        '
+        Me.btnParams.Location = New System.Drawing.Point(83, 3)
+        Me.btnParams.Size = New System.Drawing.Size(75, 24)
+        Me.btnParams.Text = "Parameters"
+        Me.btnParams.UseVisualStyleBackColor = True
+        Me.btnParams.Name = "btnParams"
+        Me.btnParams.TabIndex = 2
+        '
+        'btnPause
+        '
+        Me.btnPause.Location = New System.Drawing.Point(162, 3)
+        Me.btnPause.Size = New System.Drawing.Size(75, 24)
+        Me.btnPause.Text = "Continue"
+        Me.btnPause.UseVisualStyleBackColor = True
+        Me.btnPause.Name = "btnPause"
+        Me.btnPause.TabIndex = 3
+        '
+        'btnStop
+        '
+        Me.btnStop.Location = New System.Drawing.Point(241, 3)
+        Me.btnStop.Size = New System.Drawing.Size(75, 24)
+        Me.btnStop.Text = "Stop Algo"
+        Me.btnStop.UseVisualStyleBackColor = True
+        Me.btnStop.Name = "btnStop"
+        Me.btnStop.TabIndex = 4
+        '
+        'btnDelete
+        '
+        Me.btnDelete.Location = New System.Drawing.Point(320, 3)
+        Me.btnDelete.Size = New System.Drawing.Size(60, 24)
+        Me.btnDelete.Text = "Delete"
+        Me.btnDelete.UseVisualStyleBackColor = True
+        Me.btnDelete.Name = "btnDelete"
+        Me.btnDelete.TabIndex = 5
+        '
+        'lvwStrat
+        '
+        Me.lvwStrat.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colSymbol, Me.colLTP, Me.colPosn, Me.colPL, Me.colState, Me.colParams})
+        Me.lvwStrat.FullRowSelect = True
+        Me.lvwStrat.GridLines = True
+        Me.lvwStrat.HideSelection = False
+        Me.lvwStrat.MultiSelect = False
+        Me.lvwStrat.View = System.Windows.Forms.View.Details
+        Me.lvwStrat.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.lvwStrat.Location = New System.Drawing.Point(0, 30)
+        Me.lvwStrat.Size = New System.Drawing.Size(600, 250)
+        Me.lvwStrat.Name = "lvwStrat"
+        Me.lvwStrat.TabIndex = 6
+        '
+        'colSymbol
+        '
+        Me.colSymbol.Text = "Symbol"
+        Me.colSymbol.Width = 140
+        '
+        'colLTP
+        '
+        Me.colLTP.Text = "LTP"
+        Me.colLTP.Width = 70
+        '
+        'colPosn
+        '
+        Me.colPosn.Text = "Posn"
+        Me.colPosn.Width = 50
+        '
+        'colPL
+        '
+        Me.colPL.Text = "P&L"
+        Me.colPL.Width = 80
+        '
+        'colState
+        '
+        Me.colState.Text = "State"
+        Me.colState.Width = 90
+        '
+        'colParams
+        '
+        Me.colParams.Text = "Parameters"
+        Me.colParams.Width = 400
+        Me.pnlTop.Controls.Add(Me.btnAdd)
+        Me.pnlTop.Controls.Add(Me.btnParams)
+        Me.pnlTop.Controls.Add(Me.btnPause)
+        Me.pnlTop.Controls.Add(Me.btnStop)
+        Me.pnlTop.Controls.Add(Me.btnDelete)
+        '
+        'frmSW2
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(700, 280)
+        Me.Controls.Add(Me.lvwStrat)
+        Me.Controls.Add(Me.pnlTop)
+        Me.KeyPreview = True
+        Me.Name = "frmSW2"
+        Me.Text = "Jobbing Strategy Watch"
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents pnlTop As System.Windows.Forms.Panel
+    Friend WithEvents btnAdd As System.Windows.Forms.Button
+    Friend WithEvents btnParams As System.Windows.Forms.Button
+    Friend WithEvents btnPause As System.Windows.Forms.Button
+    Friend WithEvents btnStop As System.Windows.Forms.Button
+    Friend WithEvents btnDelete As System.Windows.Forms.Button
+    Friend WithEvents lvwStrat As System.Windows.Forms.ListView
+    Friend WithEvents colSymbol As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colLTP As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colPosn As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colPL As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colState As System.Windows.Forms.ColumnHeader
+    Friend WithEvents colParams As System.Windows.Forms.ColumnHeader
+End Class

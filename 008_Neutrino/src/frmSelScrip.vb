@@ -1,0 +1,158 @@
+Imports ClassLibrary
+Imports GalneVex.Custom
+
+''' <summary>
+''' Picks one scrip from the permitted segments and raises AddScrip(sender, token, row) with the
+''' row of the calling grid (-1 when there is none); the caller closes the form.
+''' </summary>
+Public Class frmSelScrip
+    Private Const cMAXROWS As Integer = 500
+    Private m_iRowID As Integer
+    Private m_abPermit(17) As Boolean
+    Private m_Segment As ExchSegment = CType(-1, ExchSegment)
+    Private m_hChartWnd As IntPtr
+
+    Public Event AddScrip(ByVal sender As Object, ByVal iToken As UInt32, ByVal iRowID As Integer)
+
+    Public Sub New(ByVal rect As Rectangle, ByVal iRowID As Integer)
+        InitializeComponent()
+        If Not rect.Location.IsEmpty Then
+            Me.StartPosition = FormStartPosition.Manual
+            Me.Location = rect.Location
+        End If
+        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        m_iRowID = iRowID
+        For i As Integer = 0 To m_abPermit.Length - 1
+            m_abPermit(i) = True
+        Next
+    End Sub
+
+    Public Sub SegPermitNone()
+        For i As Integer = 0 To m_abPermit.Length - 1
+            m_abPermit(i) = False
+        Next
+    End Sub
+
+    Public Property SegPermit(ByVal Seg As ExchSegment) As Boolean
+        Get
+            Return CInt(Seg) >= 0 AndAlso CInt(Seg) < m_abPermit.Length AndAlso m_abPermit(CInt(Seg))
+        End Get
+        Set(ByVal value As Boolean)
+            If CInt(Seg) >= 0 AndAlso CInt(Seg) < m_abPermit.Length Then m_abPermit(CInt(Seg)) = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The same as SegPermit.
+    ''' </summary>
+    Public Property Segment(ByVal Seg As ExchSegment) As Boolean
+        Get
+            Return SegPermit(Seg)
+        End Get
+        Set(ByVal value As Boolean)
+            SegPermit(Seg) = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The segment shown first; it is also permitted.
+    ''' </summary>
+    Public Property Segment() As ExchSegment
+        Get
+            Return m_Segment
+        End Get
+        Set(ByVal value As ExchSegment)
+            m_Segment = value
+            SegPermit(value) = True
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Only the MCX segment.
+    ''' </summary>
+    Public Property MCX() As Boolean
+        Get
+            Return SegPermit(CType(4, ExchSegment))
+        End Get
+        Set(ByVal value As Boolean)
+            SegPermit(CType(4, ExchSegment)) = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The chart window the chosen scrip goes to (clsChartForm).
+    ''' </summary>
+    Public Property ChartWndHandle() As IntPtr
+        Get
+            Return m_hChartWnd
+        End Get
+        Set(ByVal value As IntPtr)
+            m_hChartWnd = value
+        End Set
+    End Property
+
+    Private Sub frmSelScrip_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Try
+            cmbSegment.Items.Clear()
+            For i As Integer = 0 To m_abPermit.Length - 1
+                If m_abPermit(i) AndAlso [Enum].IsDefined(GetType(ExchSegment), CType(i, ExchSegment)) Then cmbSegment.Items.Add(CType(i, ExchSegment))
+            Next
+            If cmbSegment.Items.Contains(m_Segment) Then
+                cmbSegment.SelectedItem = m_Segment
+            ElseIf cmbSegment.Items.Count > 0 Then
+                cmbSegment.SelectedIndex = 0
+            End If
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+    End Sub
+
+    Private Sub cmbSegment_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSegment.SelectedIndexChanged
+        m_Segment = CType(cmbSegment.SelectedItem, ExchSegment)
+        If txtFind.Text.Trim.Length > 0 Then FindScrips()
+    End Sub
+
+    Private Sub btnFind_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFind.Click
+        FindScrips()
+    End Sub
+
+    Private Sub FindScrips()
+        Try
+            lvwScrips.BeginUpdate()
+            lvwScrips.Items.Clear()
+            Dim dt As DataTable = g_objScripMaster.GetMasterDT(m_Segment)
+            If Not dt Is Nothing Then
+                Dim sFind As String = txtFind.Text.Trim.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]")
+                Dim drs() As DataRow = dt.Select(If(sFind.Length = 0, "", "Name LIKE '" & sFind & "*'"), "Name, Expiry, StrikePrice")
+                For i As Integer = 0 To Math.Min(drs.Length, cMAXROWS) - 1
+                    Dim iToken As UInt32 = CUInt(Val(drs(i)("ScripCode") & ""))
+                    Dim oItem As New ListViewItem(New String() {g_objScripMaster.GetSymbol(iToken), drs(i)("MktLot") & ""})
+                    oItem.Tag = iToken
+                    lvwScrips.Items.Add(oItem)
+                Next
+            End If
+            lvwScrips.EndUpdate()
+        Catch ex As Exception
+            lvwScrips.EndUpdate()
+            ErrorLog(ex)
+        End Try
+    End Sub
+
+    Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd.Click, lvwScrips.DoubleClick
+        Try
+            If lvwScrips.SelectedItems.Count = 0 Then Exit Sub
+            RaiseEvent AddScrip(Me, CType(lvwScrips.SelectedItems(0).Tag, UInt32), m_iRowID)
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+    End Sub
+
+    Private Sub btnClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClose.Click
+        Me.Close()
+    End Sub
+
+    Private Sub frmSelScrip_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
+        If e.KeyCode = Keys.Escape Then Me.Close()
+    End Sub
+
+End Class

@@ -1,0 +1,41 @@
+Imports ClassLibrary
+
+''' <summary>
+''' Help > Version Details: the program's version and update, the machine details sent at
+''' login and the versions of the loaded libraries.
+''' </summary>
+Public Class frmVerDet
+
+    Public Sub New(ByVal rect As Rectangle)
+        InitializeComponent()
+        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
+        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+    End Sub
+
+    Private Sub frmVerDet_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Try
+            lvwVer.Items.Clear()
+            AddLine("Application", g_sAppName)
+            AddLine("Product version", Application.ProductVersion)
+            AddLine("Version No.", gblVar.VersionNo & "")
+            AddLine("Update No.", gblVar.UpdateNo & "")
+            AddLine("User ID", gblVar.UserID & "")
+            AddLine("Machine ID", gblVar.MachineID & "")
+            AddLine("Local IP", gblVar.LocalIP & "")
+            AddLine("Folder", Application.StartupPath)
+            For Each oAsm As System.Reflection.Assembly In AppDomain.CurrentDomain.GetAssemblies()
+                Dim oName As System.Reflection.AssemblyName = oAsm.GetName()
+                If Not oName.Name.StartsWith("System") AndAlso Not oName.Name.StartsWith("Microsoft") AndAlso oName.Name <> "mscorlib" Then
+                    AddLine(oName.Name, oName.Version.ToString)
+                End If
+            Next
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+    End Sub
+
+    Private Sub AddLine(ByVal sItem As String, ByVal sValue As String)
+        lvwVer.Items.Add(New ListViewItem(New String() {sItem, sValue}))
+    End Sub
+
+End Class
