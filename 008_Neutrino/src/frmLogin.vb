@@ -76,11 +76,6 @@ Public Class frmLogin
                 txtPassword.Focus()
                 Exit Sub
             End If
-            If txtPAN.Text.Trim.Length > 0 AndAlso Not System.Text.RegularExpressions.Regex.IsMatch(txtPAN.Text.Trim, "^[A-Z]{5}[0-9]{4}[A-Z]$") Then
-                lblStatus.Text = "PAN No. must be 5 letters, 4 digits and a letter"
-                txtPAN.Focus()
-                Exit Sub
-            End If
 
             gblVar.UserID = txtUserID.Text.Trim
             gblVar.Password = txtPassword.Text
