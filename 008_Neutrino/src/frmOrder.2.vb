@@ -24,7 +24,7 @@ Partial Public Class frmOrder
     ''' <summary>
     ''' When Abs is selected, Ticks TextBox is hidden, and Abs TextBox is visible.
     ''' </summary>
-    Private Sub optSLAbs_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub optSLAbs_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optSLAbs.CheckedChanged
         Try
             xtbSLPrAbs.Visible = True
             xtbSLPrTicks.Visible = False
@@ -36,7 +36,7 @@ Partial Public Class frmOrder
     ''' <summary>
     ''' When Ticks is selected, Abs TextBox is hidden, and Ticks TextBox is visible.
     ''' </summary>
-    Private Sub optSLTicks_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub optSLTicks_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optSLTicks.CheckedChanged
         Try
             xtbSLPrAbs.Visible = False
             xtbSLPrTicks.Visible = True
@@ -96,7 +96,7 @@ Partial Public Class frmOrder
     ''' Responsible for toggling the attention on Place Button.
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub tmr_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tmr_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_tmr.Tick
         Try
             If m_tmr.Interval = 200 Then
                 ' The current colours are saved before the ochre is applied, so the other branch
@@ -298,7 +298,7 @@ Partial Public Class frmOrder
     ''' Increases and Decreases TakeProfit & StopLoss AbsPrice by incrementing/decrementing one tick size at a time.
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub xtbTPSL_PrAbs_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles xtbTPPrAbs.KeyDown
+    Private Sub xtbTPSL_PrAbs_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles xtbTPPrAbs.KeyDown, xtbSLPrAbs.KeyDown
         Try
             Dim xtb As xtb.xtb = CType(sender, xtb.xtb)
             If sender.Equals(xtbTPPrAbs) AndAlso Not xtbTPPrAbs.ReadOnly OrElse sender.Equals(xtbSLPrAbs) AndAlso Not xtbSLPrAbs.ReadOnly Then
@@ -319,7 +319,7 @@ Partial Public Class frmOrder
     ''' Increases and Decreases TakeProfit & StopLoss TicksPrice by incrementing/decrementing 1 at a time.
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub xtbTPSL_PrTicks_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub xtbTPSL_PrTicks_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles xtbTPPrTicks.KeyDown, xtbSLPrTicks.KeyDown
         Try
             Dim xtb As xtb.xtb = CType(sender, xtb.xtb)
             If sender.Equals(xtbTPPrTicks) AndAlso Not xtbTPPrTicks.ReadOnly OrElse sender.Equals(xtbSLPrTicks) AndAlso Not xtbSLPrTicks.ReadOnly Then
@@ -371,7 +371,7 @@ Partial Public Class frmOrder
     ''' Validate that StopLoss AbsPrice is in Multiple of tick size.
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub xtbSLPr_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub xtbSLPr_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles xtbSLPrAbs.Validating
         Try
             If Me.Equals(g_objMDINeutrino.ActiveMdiChild) Then
                 If optSLAbs.Checked Then

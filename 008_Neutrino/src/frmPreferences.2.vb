@@ -115,7 +115,7 @@ Partial Public Class frmPreferences
 
     End Sub
 
-    Private Sub cfgQtyPref_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub cfgQtyPref_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cfgQtyPref.KeyDown
 
         Try
 
@@ -202,7 +202,7 @@ Partial Public Class frmPreferences
 
     End Sub
 
-    Private Sub ProfClr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ProfClr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPClr.Click, lblPClr.DoubleClick, txtPClr.DoubleClick
 
         Try
 
@@ -216,7 +216,7 @@ Partial Public Class frmPreferences
 
     End Sub
 
-    Private Sub LossClr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub LossClr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLClr.Click, lblLClr.DoubleClick, txtLClr.DoubleClick
 
         Try
 
@@ -230,7 +230,7 @@ Partial Public Class frmPreferences
 
     End Sub
 
-    Private Sub chkSent2Broker_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSent2Exch.CheckedChanged, chkPassedByRMS.CheckedChanged, chkSent2Broker.CheckedChanged, chkRecdByBroker.CheckedChanged, chkBeep.CheckedChanged, chkinclStrikeinTurnOver.CheckedChanged, chkRemClCd.CheckedChanged, chkSupressConfMsgs.CheckedChanged, chkShowAlertonTrdConf.CheckedChanged, chkInclPosn.CheckedChanged, chkInclBkdPL.CheckedChanged, chkPopHOMsgs.CheckedChanged
+    Private Sub chkSent2Broker_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkSent2Exch.CheckedChanged, chkPassedByRMS.CheckedChanged, chkSent2Broker.CheckedChanged, chkRecdByBroker.CheckedChanged, chkBeep.CheckedChanged, chkinclStrikeinTurnOver.CheckedChanged, chkRemClCd.CheckedChanged, chkSupressConfMsgs.CheckedChanged, chkShowAlertonTrdConf.CheckedChanged, chkInclPosn.CheckedChanged, chkInclBkdPL.CheckedChanged, chkPopHOMsgs.CheckedChanged, chkNPShowWithBOD.CheckedChanged, chkPLColor.CheckedChanged, chkPlaceLimit.CheckedChanged, chkPlaceMkt.CheckedChanged, chkModify.CheckedChanged, chkCancel.CheckedChanged, chkStatusAsPend.CheckedChanged, chkMyOrdersOnly.CheckedChanged, chkAddOptOnCtlEnt.CheckedChanged
 
         Try
 
@@ -344,7 +344,7 @@ Partial Public Class frmPreferences
     ''' Close. The order (font, colour, back colour, up colour, down colour) must match the indexes
     ''' 0 to 4 read in IndicesPrefRelated.
     ''' </summary>
-    Private Sub frmPreferences_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmPreferences_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         Try
 
@@ -382,7 +382,7 @@ Partial Public Class frmPreferences
 
     End Sub
 
-    Private Sub frmPreferences_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmPreferences_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         Try
 

@@ -1,0 +1,84 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports ClassLibrary.mdlCommon
+Imports GalneVex.Custom
+Imports Neutrino
+Imports Xunit
+
+Public Class OrderPrefTests
+
+    ' The form's Friend controls, read by reflection from this other assembly.
+    Private Shared Function Ctl(Of T)(ByVal frm As Form, ByVal sName As String) As T
+        Return CType(frm.GetType().GetProperty(sName, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(frm, Nothing), T)
+    End Function
+
+    ' Lets the queued work and the Invokes back onto this thread run until bDone says so.
+    Private Shared Sub PumpUntil(ByVal bDone As Func(Of Boolean))
+        Dim dtEnd As DateTime = Now.AddSeconds(10)
+        While Not bDone() AndAlso Now < dtEnd
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+    End Sub
+
+    <Fact>
+    Public Sub Preferences_IdleTimeSavedWithOK_IsReadBackIntoGblPrefOnTheNextLoad()
+        gblVar = New GlobalVars
+        gblVar.UserID = "PREFTEST"
+        gblPref = GlobalPrefs.GetDefault()
+        Dim sPrefFile As String = Application.StartupPath & "\" & gblVar.UserID & "\Pref.dat"
+        If IO.File.Exists(sPrefFile) Then IO.File.Delete(sPrefFile)
+
+        Dim iIdle As Integer = gblPref.IdleTime + 7
+        Using frm As New frmPreferences()
+            frm.Show()
+            Ctl(Of xtb.xtb)(frm, "xtbIdleTime").Text = iIdle.ToString
+            Ctl(Of Button)(frm, "btnOK").PerformClick()
+        End Using
+
+        ' A new session starts on the defaults; opening the window reads the saved file.
+        gblPref = GlobalPrefs.GetDefault()
+        Assert.NotEqual(iIdle, gblPref.IdleTime)
+        Using frm As New frmPreferences()
+            frm.Show()
+            frm.Close()
+        End Using
+
+        Assert.Equal(iIdle, gblPref.IdleTime)
+    End Sub
+
+    <Fact>
+    Public Sub NetPosn_LastRateUpdatedWithANewRate_ChangesTheMTMInTheNetPositionWindow()
+        If g_objScripMaster Is Nothing Then g_objScripMaster = New clsScripMaster
+        If gblVar Is Nothing Then gblVar = New GlobalVars
+        g_objNetPosn = New clsNetPosn("NPTEST")
+
+        ' A buy of 10 at 100.
+        Dim stTC As New TradeConf
+        stTC.Token = 101UI : stTC.ClientCode = "C1" : stTC.Segment = ExchSegment.NSECM
+        stTC.OrderType = eOrderType.Buy : stTC.ProdType = eProdType.IntraDay
+        stTC.TrdQty = 10 : stTC.TrdPrice = 100
+        g_objNetPosn.AddUpdate(stTC)
+
+        g_objFrmNetPosn = New frmReport(New Drawing.Rectangle, "g_objFrmNetPosn")
+        Try
+            g_objFrmNetPosn.Name = "g_objFrmNetPosn"
+            g_objFrmNetPosn.Show()
+            g_objFrmNetPosn.ShowNetPosn()
+            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(g_objFrmNetPosn, "cfgNetPosn")
+            Dim iRow As Integer = grid.FindRow("101", grid.Rows.Fixed, grid.Cols("Token").Index, False)
+            Assert.True(iRow >= grid.Rows.Fixed)
+
+            ' The quote moves to 110: the book reprices on its worker and raises LastRateUpdated.
+            Dim stMW As New MktWatch
+            stMW.Segment = ExchSegment.NSECM : stMW.Token = 101UI : stMW.LastRate = 110
+            g_objNetPosn.UpdateCurrRate(stMW)
+            PumpUntil(Function() Conv2Dbl(grid(iRow, "MTMPL")) <> 0)
+
+            Assert.Equal(100.0, Conv2Dbl(grid(iRow, "MTMPL")), 2)
+        Finally
+            g_objFrmNetPosn.Close()
+        End Try
+    End Sub
+
+End Class
