@@ -111,9 +111,9 @@ Partial Public Class MDINeutrino
                 ' Both the main-keyboard and numpad plus/minus keys open orders. The keys are
                 ' ignored while frmSpdOrd is active.
                 If (e.KeyCode = Keys.Oemplus OrElse e.KeyCode = Keys.Add) AndAlso Not TypeOf Me.ActiveMdiChild Is frmSpdOrd Then
-                    OpenOrderForm(Me.ActiveMdiChild, GalneVex.Custom.eOrderType.eBuy, New Rectangle(0, 0, 0, 0), False)
+                    OpenOrderForm(Me.ActiveMdiChild, GalneVex.Custom.eOrderType.Buy, New Rectangle(0, 0, 0, 0), False)
                 ElseIf (e.KeyCode = Keys.OemMinus OrElse e.KeyCode = Keys.Subtract) AndAlso Not TypeOf Me.ActiveMdiChild Is frmSpdOrd Then
-                    OpenOrderForm(Me.ActiveMdiChild, GalneVex.Custom.eOrderType.eSell, New Rectangle(0, 0, 0, 0), False)
+                    OpenOrderForm(Me.ActiveMdiChild, GalneVex.Custom.eOrderType.Sell, New Rectangle(0, 0, 0, 0), False)
                 ElseIf e.Control AndAlso (e.KeyCode = Keys.Right OrElse e.KeyCode = Keys.Left) Then
                     ' Ctrl+Left/Right expects the active child to be a frmTabsMW.
                     frmParent = CType(Me.ActiveMdiChild, frmTabsMW)

@@ -344,7 +344,7 @@ Partial Public Class MDINeutrino
 
                     OpenOrderForm(ActiveMdiChild, eOrderType.SELL, New Rectangle(), False)
                 ElseIf sender.Equals(mnuOE_DelvryEntry) Then
-                    OpenOrderForm(ActiveMdiChild, eOrderType.DELIVERY_ENTRY, New Rectangle(), False)
+                    OpenOrderForm(ActiveMdiChild, eOrderType.Delivery, New Rectangle(), False)
                 End If
             End If
         Catch ex As Exception
@@ -427,9 +427,9 @@ ByVal e As System.EventArgs) Handles mnuBulkOrder.Click
             ' nothing opens.
             If Not ActiveMdiChild Is Nothing Then
                 If sender.Equals(mnuOE_SPDBuy) Then
-                    OpenSPDOrderForm(ActiveMdiChild, eSpdOrdType.Buy, New Rectangle())
+                    OpenSPDOrderForm(ActiveMdiChild, eSpdOrdType.BSP, New Rectangle())
                 ElseIf sender.Equals(mnuOE_SPDSell) Then
-                    OpenSPDOrderForm(ActiveMdiChild, eSpdOrdType.Sell, New Rectangle())
+                    OpenSPDOrderForm(ActiveMdiChild, eSpdOrdType.SSP, New Rectangle())
                 End If
             End If
 

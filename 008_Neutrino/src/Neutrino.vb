@@ -211,7 +211,7 @@ Public Class clsPopTrdBook
                     ' with "" or "0".
                     IMOrdID = TradeResp.Data(j).IMOrderID.Replace(Chr(0), "")
                     ' In BoD packets the first empty slot ends the packet.
-                    If TradeResp.Data(j).ExchOrderID = CDec(0) AndAlso TradeResp.Data(j).OrderType <> eOrderType.Market AndAlso (IMOrdID = "" OrElse IMOrdID = "0") Then Exit For
+                    If TradeResp.Data(j).ExchOrderID = CDec(0) AndAlso TradeResp.Data(j).OrderType <> eOrderType.X AndAlso (IMOrdID = "" OrElse IMOrdID = "0") Then Exit For
                     ' Under SQLite only the trade book is filled per record. Net position is built
                     ' from it once all packets are in.
                     If gblVar.SQLite Then
@@ -243,7 +243,7 @@ Public Class clsPopTrdBook
                 ' and progress still advances for them.
                 For j As Integer = 0 To 19
                     IMOrdID = TradeRes.Data(j).IMOrderID.Replace(Chr(0), "")
-                    If Not (TradeRes.Data(j).ExchOrderID = CDec(0) AndAlso TradeRes.Data(j).OrderType <> eOrderType.Market AndAlso (IMOrdID = "" OrElse IMOrdID = "0")) Then
+                    If Not (TradeRes.Data(j).ExchOrderID = CDec(0) AndAlso TradeRes.Data(j).OrderType <> eOrderType.X AndAlso (IMOrdID = "" OrElse IMOrdID = "0")) Then
                         If gblVar.SQLite Then
                             g_objTradeBook.BulkAdd(TradeRes.Data(j))
                         Else

@@ -200,7 +200,7 @@ Public Class clsChartForm
             Dim bDataNeeded As Boolean = False
             Dim structTickData() As mdlStruct.TickData = {}
 
-            If objChart.ChartPeriod <> mdlStruct.eChartPeriod.tick AndAlso objChart.ChartPeriod <> mdlStruct.eChartPeriod.LShift Then
+            If objChart.ChartPeriod <> mdlStruct.eChartPeriod.tick AndAlso objChart.ChartPeriod <> mdlStruct.eChartPeriod.BTICK Then
                 If g_htEoDData.Contains(iToken) Then
                     structTickData = EoDData2ChartData(g_htEoDData(iToken))
                 Else

@@ -100,9 +100,9 @@ Public Class clsChoiceMM
             ' than "Y" means client.
             Dim bIsProCli As Boolean = oPersistVal.ReadValue("MktMkgPro") = "Y"
             If bIsProCli Then
-                m_ProCli = eProCli.eProCli_Pro
+                m_ProCli = eProCli.Pro
             Else
-                m_ProCli = eProCli.eProCli_Cli
+                m_ProCli = eProCli.Client
             End If
 
             InitateLogFile()
@@ -171,7 +171,7 @@ Public Class clsChoiceMM
                     ' *0.05 = 98.05. Round with no mode rounds exact halves to even.
                     m_Bids(i).CurrPrice = Round(Round(stMD.Data(i).Price / (m_CMMToRun.BRRules(i)) / m_TickSize, 0) * m_TickSize, 2)
                     m_Bids(i).LimitPrice = m_Bids(i).CurrPrice
-                    m_Bids(i).OrdTyp = eOrderType.eOrdType_Buy
+                    m_Bids(i).OrdTyp = eOrderType.Buy
                     ' Bid legs are numbered from 1 and ask legs from 51. UpdLocalOrdID and CancOrd
                     ' rely on this mapping.
                     m_Bids(i).Leg = i + 1
@@ -200,7 +200,7 @@ Public Class clsChoiceMM
                     m_Asks(i).PendQty = m_Asks(i).OrdQty
                     m_Asks(i).CurrPrice = Round(Round(stMD.Data(i + 5).Price / (m_CMMToRun.ARRules(i)) / m_TickSize, 0) * m_TickSize, 2)
                     m_Asks(i).LimitPrice = m_Asks(i).CurrPrice
-                    m_Asks(i).OrdTyp = eOrderType.eOrdType_Sell
+                    m_Asks(i).OrdTyp = eOrderType.Sell
                     m_Asks(i).Leg = i + 51
                     m_Asks(i).ProCli = m_ProCli
                     If Not m_bStopStrat Then
@@ -678,7 +678,7 @@ Public Class clsChoiceMM
             If m_bStopStrat Then Exit Sub
             Ord.Status = eOrdState.eOrd_PlacePend
             Ord.TrdQty = 0
-            If Ord.OrdTyp = eOrderType.eOrdType_Buy Then
+            If Ord.OrdTyp = eOrderType.Buy Then
                 Ord.OrdQty = stMD.Data(iDepth).Qty * m_CMMToRun.BQRules(iDepth)
                 m_Bids(iDepth) = Ord
                 RaiseEvent PlaceBuyOrd(Ord)
@@ -696,7 +696,7 @@ Public Class clsChoiceMM
         Try
             Dim sLeg As String = "Bid" & leg.Leg
             ' Minus binds tighter than &, so ask leg 53 is logged as Ask3.
-            If leg.OrdTyp = eOrderType.eOrdType_Sell Then sLeg = "Ask" & leg.Leg - 50
+            If leg.OrdTyp = eOrderType.Sell Then sLeg = "Ask" & leg.Leg - 50
 
             If leg.Status = eOrdState.eOrd_Confirmed Then
                 leg.Status = eOrdState.eOrd_PlacePend

@@ -103,7 +103,7 @@ Public Class clsExerciseBook : Inherits clsReports
                 drows(0).BeginEdit()
                 ' For open-order requests the earlier values are restored instead of marking the
                 ' row rejected.
-                If stRecd.ReqType() = eRequestType.OpenOrder Or stRecd.ReqType() = eRequestType.OpenAON Then
+                If stRecd.ReqType() = eRequestType.Place Or stRecd.ReqType() = eRequestType.OpenAON Then
                     GetBackEarlierOrderValues(drows(0), stOrdReq)
                 Else
                     drows(0)("Status") = "Rejected by Broker"
@@ -233,7 +233,7 @@ Public Class clsExerciseBook : Inherits clsReports
 
                     ' A new order has no earlier values to restore, so only the rejection is
                     ' recorded.
-                    If stRecd.ReqType <> eRequestType.NewOrder Then
+                    If stRecd.ReqType <> eRequestType.Place Then
                         GetBackEarlierOrderValues(drows(0), stOrdReq)
                     End If
                 End If

@@ -234,8 +234,8 @@ Public Class clsJobStrat
                     m_Leg2.OrdQty = m_JSToRun.OrdQty
                     m_Leg1.CurrPrice = Tick.Close
                     m_Leg2.CurrPrice = Tick.Close
-                    m_Leg1.OrdTyp = eOrderType.otBuy
-                    m_Leg2.OrdTyp = eOrderType.otSell
+                    m_Leg1.OrdTyp = eOrderType.Buy
+                    m_Leg2.OrdTyp = eOrderType.Sell
 
                     ' Both branches send the same pair: a buy triggered above and a sell triggered
                     ' below the current price. With Close 100, InitMove 1 and tick 0.05, the limit
@@ -422,7 +422,7 @@ Public Class clsJobStrat
                     m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg3 BrokerOrdID updated to " & BrokerOrdID)
                 End If
             Else 'Exchange confirmation has came
-                If OrdTyp = eOrderType.otBuy AndAlso m_Leg1.BrokerOrdID = BrokerOrdID Then
+                If OrdTyp = eOrderType.Buy AndAlso m_Leg1.BrokerOrdID = BrokerOrdID Then
                     m_Leg1.Status = eOrdState.osConfirmed
                     m_Leg1.ExchOrdID = sExchOrdID
                     m_Leg1.ExchTime = ExchTime
@@ -440,7 +440,7 @@ Public Class clsJobStrat
                             m_iPhase = 2
                         End If
                     End If
-                ElseIf OrdTyp = eOrderType.otSell AndAlso m_Leg2.BrokerOrdID = BrokerOrdID Then
+                ElseIf OrdTyp = eOrderType.Sell AndAlso m_Leg2.BrokerOrdID = BrokerOrdID Then
                     m_Leg2.Status = eOrdState.osConfirmed
                     m_Leg2.ExchOrdID = sExchOrdID
                     m_Leg2.ExchTime = ExchTime
@@ -491,7 +491,7 @@ Public Class clsJobStrat
 
     Public Sub OnCancelSuccess(ByVal OrdTyp As eOrderType, ByVal BrokerOrdID As ULong, ByVal sExchOrdID As String, ByVal ExchTime As Int32)
         Try
-            If OrdTyp = eOrderType.otBuy AndAlso m_Leg1.ExchOrdID = sExchOrdID Then
+            If OrdTyp = eOrderType.Buy AndAlso m_Leg1.ExchOrdID = sExchOrdID Then
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg1 Cancel Order Success. BOI is " & m_Leg1.BrokerOrdID & ", EOI is " & m_Leg1.ExchOrdID)
                 ' When neither other leg has anything outstanding, this cancel ends the round, so
                 ' the start button is re-enabled and state is reset. Otherwise an untraded leg
@@ -505,9 +505,9 @@ Public Class clsJobStrat
                 If m_Leg1.TrdQty = 0 Then
                     m_Leg1.Status = eOrdState.osNew : m_Leg1.CancelOnConf = False
                 Else 'The order is cancelled partially. Now place leg3; Earlier when order is placed with qty & on confirmation is traded, Leg3 was getting placed. But now further down the line, its placed after cancellation.
-                    ChknPlaceLeg3Ord(eLeg.Leg1, m_Leg1.TrdQty, m_Leg1.ATP)
+                    ChknPlaceLeg3Ord(eLeg.First, m_Leg1.TrdQty, m_Leg1.ATP)
                 End If
-            ElseIf OrdTyp = eOrderType.otSell AndAlso m_Leg2.ExchOrdID = sExchOrdID Then
+            ElseIf OrdTyp = eOrderType.Sell AndAlso m_Leg2.ExchOrdID = sExchOrdID Then
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg2 Cancel Order Success. BOI is " & m_Leg2.BrokerOrdID & ", EOI is " & m_Leg2.ExchOrdID)
                 If m_Leg1.Status = eOrdState.osNew AndAlso m_Leg3.Status = eOrdState.osNew Then
                     RaiseEvent EnableStopStartBtn(m_iToken)
@@ -517,7 +517,7 @@ Public Class clsJobStrat
                 If m_Leg2.TrdQty = 0 Then
                     m_Leg2.Status = eOrdState.osNew : m_Leg2.CancelOnConf = False
                 Else 'The order is cancelled partially. Now place leg3
-                    ChknPlaceLeg3Ord(eLeg.Leg2, m_Leg2.TrdQty, m_Leg2.ATP)
+                    ChknPlaceLeg3Ord(eLeg.Second, m_Leg2.TrdQty, m_Leg2.ATP)
                 End If
             ElseIf m_Leg3.ExchOrdID = sExchOrdID Then
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg3 Cancel Order Success. BOI is " & m_Leg3.BrokerOrdID & ", EOI is " & m_Leg3.ExchOrdID)
@@ -540,7 +540,7 @@ Public Class clsJobStrat
     Public Sub OnModifyReject(ByVal OrdTyp As eOrderType)
         Try
             'Make the price as it was. To have the orders in confirmed state itself, have a variable to track the latest price.
-            If OrdTyp = eOrderType.otBuy Then
+            If OrdTyp = eOrderType.Buy Then
                 ' Restores the snapshot saved in m_OldLeg1 just before the modify was raised, so
                 ' the leg goes back to the prices the exchange still holds. Any code that raises
                 ' ModifyOrder for Leg1 or Leg2 must save m_OldLegN first, or a reject restores
@@ -549,7 +549,7 @@ Public Class clsJobStrat
                 m_OldLeg1 = Nothing
                 m_Leg1.Status = eOrdState.osConfirmed
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg1 Modify Order Rejected. BOI is " & m_Leg1.BrokerOrdID & ", EOI is " & m_Leg1.ExchOrdID)
-            ElseIf OrdTyp = eOrderType.otSell Then
+            ElseIf OrdTyp = eOrderType.Sell Then
                 m_Leg2 = m_OldLeg2 'recover the cloned object. Don't change the prices of the parent object at the first place
                 m_OldLeg2 = Nothing
                 m_Leg2.Status = eOrdState.osConfirmed
@@ -576,12 +576,12 @@ Public Class clsJobStrat
             Else 'Exchange confirmation has came
                 ' Exchange modify confirmations are matched by broker or exchange ID, because a
                 ' modify can bring a new BrokerOrdID, which is stored here.
-                If OrdTyp = eOrderType.otBuy AndAlso (m_Leg1.BrokerOrdID = BrokerOrdID OrElse m_Leg1.ExchOrdID = sExchOrdID) Then
+                If OrdTyp = eOrderType.Buy AndAlso (m_Leg1.BrokerOrdID = BrokerOrdID OrElse m_Leg1.ExchOrdID = sExchOrdID) Then
                     m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg1 Modify Success. BOI is " & m_Leg1.BrokerOrdID & ", EOI is " & m_Leg1.ExchOrdID)
                     m_Leg1.BrokerOrdID = BrokerOrdID
                     m_Leg1.ExchTime = ExchTime
                     m_Leg1.Status = eOrdState.osConfirmed
-                ElseIf OrdTyp = eOrderType.otSell AndAlso (m_Leg2.BrokerOrdID = BrokerOrdID OrElse m_Leg2.ExchOrdID = sExchOrdID) Then
+                ElseIf OrdTyp = eOrderType.Sell AndAlso (m_Leg2.BrokerOrdID = BrokerOrdID OrElse m_Leg2.ExchOrdID = sExchOrdID) Then
                     m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg2 Modify Success. BOI is " & m_Leg2.BrokerOrdID & ", EOI is " & m_Leg2.ExchOrdID)
                     m_Leg2.BrokerOrdID = BrokerOrdID
                     m_Leg2.ExchTime = ExchTime
@@ -617,12 +617,12 @@ Public Class clsJobStrat
 
     Public Sub OnSLTrigger(ByVal OrdTyp As eOrderType, ByVal BrokerOrdID As UInt64, ByVal sExchOrdID As String)
         Try
-            If (OrdTyp = eOrderType.otBuy) AndAlso (m_Leg1.BrokerOrdID = BrokerOrdID OrElse m_Leg1.ExchOrdID = sExchOrdID) Then
+            If (OrdTyp = eOrderType.Buy) AndAlso (m_Leg1.BrokerOrdID = BrokerOrdID OrElse m_Leg1.ExchOrdID = sExchOrdID) Then
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg1 Stoploss Triggered. BOI is " & m_Leg1.BrokerOrdID & ", EOI is " & m_Leg1.ExchOrdID)
                 ' A zero TrigPrice records that the stop has fired and the order now works without
                 ' a trigger.
                 m_Leg1.TrigPrice = 0
-            ElseIf (OrdTyp = eOrderType.otSell) AndAlso (m_Leg2.BrokerOrdID = BrokerOrdID OrElse m_Leg2.ExchOrdID = sExchOrdID) Then
+            ElseIf (OrdTyp = eOrderType.Sell) AndAlso (m_Leg2.BrokerOrdID = BrokerOrdID OrElse m_Leg2.ExchOrdID = sExchOrdID) Then
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg2 Stoploss Triggered. BOI is " & m_Leg2.BrokerOrdID & ", EOI is " & m_Leg2.ExchOrdID)
                 m_Leg2.TrigPrice = 0
             ElseIf m_Leg3.BrokerOrdID = BrokerOrdID Then
@@ -637,7 +637,7 @@ Public Class clsJobStrat
     Public Sub OnTrade(ByVal OrdTyp As eOrderType, ByVal sExchOrdID As String, ByVal iTrdQty As Int32, ByVal sngTrdPrice As Single)
         Try
             Dim sngCurrPL As Single
-            If (m_iPhase = 2 OrElse m_iPhase = 1) AndAlso OrdTyp = eOrderType.otBuy Then 'For trend based orders on trade
+            If (m_iPhase = 2 OrElse m_iPhase = 1) AndAlso OrdTyp = eOrderType.Buy Then 'For trend based orders on trade
                 If iTrdQty > 0 Then
                     ' Running average fill price weighted by quantity. For example, 10 at 100 then
                     ' 5 at 103 gives (1000 + 515) / 15 = 101. The iTrdQty > 0 guard avoids
@@ -653,13 +653,13 @@ Public Class clsJobStrat
                 ' m_CancelLeg serve both legs, so a partial fill on the other leg redirects it.
                 If m_Leg1.TrdQty >= m_Leg1.OrdQty Then
                     m_CancelTimer.Change(-1, -1) 'stop the timer
-                    ChknPlaceLeg3Ord(eLeg.Leg1, m_Leg1.TrdQty, sngTrdPrice)
+                    ChknPlaceLeg3Ord(eLeg.First, m_Leg1.TrdQty, sngTrdPrice)
                 Else
-                    m_CancelLeg = eLeg.Leg1
+                    m_CancelLeg = eLeg.First
                     m_CancelTimer.Change(15000, -1)
                 End If
 
-            ElseIf (m_iPhase = 2 OrElse m_iPhase = 1) AndAlso OrdTyp = eOrderType.otSell Then 'For trend based orders on trade
+            ElseIf (m_iPhase = 2 OrElse m_iPhase = 1) AndAlso OrdTyp = eOrderType.Sell Then 'For trend based orders on trade
                 If iTrdQty > 0 Then
                     m_Leg2.ATP = (m_Leg2.ATP * m_Leg2.TrdQty + (iTrdQty * sngTrdPrice)) / (m_Leg2.TrdQty + iTrdQty)
                 End If
@@ -667,9 +667,9 @@ Public Class clsJobStrat
 
                 If m_Leg2.TrdQty >= m_Leg2.OrdQty Then
                     m_CancelTimer.Change(-1, -1) 'stop the timer
-                    ChknPlaceLeg3Ord(eLeg.Leg2, m_Leg2.TrdQty, sngTrdPrice)
+                    ChknPlaceLeg3Ord(eLeg.Second, m_Leg2.TrdQty, sngTrdPrice)
                 Else
-                    m_CancelLeg = eLeg.Leg2
+                    m_CancelLeg = eLeg.Second
                     m_CancelTimer.Change(15000, -1)
                 End If
             ElseIf m_iPhase = 3 Then 'Meaning its leg3 trading
@@ -707,10 +707,10 @@ Public Class clsJobStrat
                         ' When a stop was requested, the opposite leg is left to
                         ' CancelOrdersInPhase3 and only the button is re-enabled.
                         If Not m_bStopStrat Then
-                            If m_Leg3.OrdTyp = eOrderType.otBuy Then 'Means leg1 was selling
+                            If m_Leg3.OrdTyp = eOrderType.Buy Then 'Means leg1 was selling
                                 sngCurrPL = m_Leg2.TrdQty * (m_Leg2.ATP - m_Leg3.ATP)
                                 CancOrd(m_Leg1, " on Leg3 being fully traded")
-                            ElseIf m_Leg3.OrdTyp = eOrderType.otSell Then 'Means leg1 was buying
+                            ElseIf m_Leg3.OrdTyp = eOrderType.Sell Then 'Means leg1 was buying
                                 sngCurrPL = m_Leg1.TrdQty * (m_Leg3.ATP - m_Leg1.ATP)
                                 CancOrd(m_Leg2, " on Leg3 being fully traded")
                             End If
@@ -735,7 +735,7 @@ Public Class clsJobStrat
     ''' </summary>
     Private Sub ChknPlaceLeg3Ord(ByVal leg As eLeg, ByVal iTrdQty As Int32, ByVal sngPrice As Single)
         Try
-            If leg = eLeg.Leg1 Then
+            If leg = eLeg.First Then
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg1 Order Fully Traded. Qty is " & m_Leg1.TrdQty & ", ATP is " & m_Leg1.ATP)
                 m_Leg1.Status = eOrdState.osNew
 
@@ -778,7 +778,7 @@ Public Class clsJobStrat
                 m_Leg3.TrigPrice = 0
                 RaiseEvent PlaceSellOrd(m_Leg3)
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg3 Order Placed at " & m_Leg3.LimitPrice)
-            ElseIf leg = eLeg.Leg2 Then
+            ElseIf leg = eLeg.Second Then
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg2 Order Fully Traded. Qty is " & m_Leg2.TrdQty & ", ATP is " & m_Leg2.ATP)
                 m_Leg2.Status = eOrdState.osNew
 
@@ -989,9 +989,9 @@ Public Class clsJobStrat
     ''' </summary>
     Private Sub CancelPendQty(ByVal state As Object)
         Try
-            If m_CancelLeg = eLeg.Leg1 Then
+            If m_CancelLeg = eLeg.First Then
                 CancOrd(m_Leg1)
-            ElseIf m_CancelLeg = eLeg.Leg2 Then
+            ElseIf m_CancelLeg = eLeg.Second Then
                 CancOrd(m_Leg2)
             End If
         Catch ex As Exception

@@ -187,7 +187,7 @@ Public Class clsMktMkg
       ReDim m_OldAsks(0 To stMMToRun.NoOfAsks - 1)
       Dim objReadINI As New clsPersistValues(Application.StartupPath & "\config.cfg")
       ' Any value other than exactly "Y" selects CLI orders.
-      If objReadINI.ReadValue("MktMkgPro") = "Y" Then m_ProCli = eProCli.PRO Else m_ProCli = eProCli.CLI
+      If objReadINI.ReadValue("MktMkgPro") = "Y" Then m_ProCli = eProCli.PRO Else m_ProCli = eProCli.Client
       InitateLogFile()
       InitStratVars()
     Catch ex As Exception

@@ -196,7 +196,7 @@ Public Class clsMsgs
                     sngRate = Conv2Sng(dr("Rate"))
                     ' On a modify or cancel with a negative status, the price carried by the
                     ' confirmation is shown instead of the rate stored in the row.
-                    If ((stRecd.ReqType = eRequestType.eModify OrElse stRecd.ReqType = eRequestType.eCancel) AndAlso stRecd.Status < 0) Then
+                    If ((stRecd.ReqType = eRequestType.Modify OrElse stRecd.ReqType = eRequestType.Cancel) AndAlso stRecd.Status < 0) Then
                         sngRate = stRecd.Price
                     End If
                     sTemp = sTemp.Replace("<<Rate>>", GetRate(dr("atMkt").ToString, sngRate, stRecd.Segment))
@@ -285,7 +285,7 @@ Public Class clsMsgs
                         i = iQty - Conv2Int(dr("PendQty"))
                         sQty = GetQty(i, stRecd.Segment, stRecd.MarketLot)
                         sTemp = sTemp.Replace("<<Qty>>", sQty & " of " & GetQty(Conv2Int(dr("OrderQty")), stRecd.Segment, stRecd.MarketLot)) 'always show tot Ordqty
-                    ElseIf stRecd.ReqType <> eRequestType.eCancel Then
+                    ElseIf stRecd.ReqType <> eRequestType.Cancel Then
                         If iQty = 0 Then iQty = stRecd.Qty
                         sTemp = sTemp.Replace("<<Qty>>", GetQty(iQty, stRecd.Segment, stRecd.MarketLot))
                     Else 'Cancelled
@@ -606,7 +606,7 @@ Public Class clsMsgs
                     iQty = 0
                     ' A cancel shows the whole order quantity. Otherwise the open quantity is
                     ' shown, or the message's quantity when nothing is open.
-                    If stRecd.ReqType <> eRequestType.eCancel Then
+                    If stRecd.ReqType <> eRequestType.Cancel Then
                         iQty = Conv2Int(dr(0)("OrderQty")) - Conv2Int(dr(0)("TradedQty"))
                         If iQty = 0 Then iQty = stRecd.Qty
                         sTemp = sTemp.Replace("<<Qty>>", GetQty(iQty, stRecd.Segment, stRecd.MarketLot))
@@ -706,7 +706,7 @@ Public Class clsMsgs
             If stRecd.ExPL Then Return sMsgStr
             ' The cancel confirmation of an IOC order is worded "cancelled by Exchange" instead of
             ' "confirmed by Exchange".
-            If stRecd.TimeInForce = eTimeInForce.eIOC AndAlso stRecd.ReqType = eRequestType.eCancel Then bIOC = True
+            If stRecd.TimeInForce = eTimeInForce.IOC AndAlso stRecd.ReqType = eRequestType.Cancel Then bIOC = True
 
             sTemp = cEXCHCONF
             sTemp = getOrdReqCode(sTemp, stRecd.OrderRequesterCode, stRecd.ClientCode)
@@ -715,7 +715,7 @@ Public Class clsMsgs
             If stRecd.MarketLot = 0 Then stRecd.MarketLot = mdlCommon1.g_objScripMaster.GetMarketLot(stRecd.Token)
             ' The open quantity comes from the message: total minus traded.
             iQty = Conv2Int(stRecd.Qty - stRecd.TrdQty)
-            If stRecd.ReqType <> eRequestType.eCancel Then
+            If stRecd.ReqType <> eRequestType.Cancel Then
                 If iQty = 0 Then iQty = stRecd.Qty
                 sTemp = sTemp.Replace("<<Qty>>", GetQty(iQty, stRecd.Segment, stRecd.MarketLot))
             Else
@@ -915,23 +915,23 @@ Public Class clsMsgs
     ''' <summary>
     ''' Unknown request types give no word. A time-in-force other than eNone appends its enum name.
     ''' </summary>
-    Private Function GetReqType(ByVal ReqType As eRequestType, Optional ByVal TIF As eTimeInForce = eTimeInForce.eNone, _
+    Private Function GetReqType(ByVal ReqType As eRequestType, Optional ByVal TIF As eTimeInForce = eTimeInForce.None, _
                                 Optional ByVal ValidityDate As Date = Nothing) As String
         Dim sReqType As String = String.Empty
         Try
             Select Case CType(ReqType, Int16)
-                Case eRequestType.ePlace
+                Case eRequestType.Place
                     sReqType = "Place"
-                Case eRequestType.eModify
+                Case eRequestType.Modify
                     sReqType = "Modify"
-                Case eRequestType.eCancel
+                Case eRequestType.Cancel
                     sReqType = "Cancel"
             End Select
-            If TIF <> eTimeInForce.eNone Then
+            If TIF <> eTimeInForce.None Then
                 sReqType &= " " & TIF.ToString
                 ' A Date is a value type, so IsNothing is never true here. A GTD request therefore
                 ' always gets a date, and the default Date when none is passed.
-                If TIF = eTimeInForce.eGTD AndAlso Not IsNothing(ValidityDate) Then
+                If TIF = eTimeInForce.GTD AndAlso Not IsNothing(ValidityDate) Then
                     sReqType &= " till date " & ValidityDate.ToString("dd-MMM-yy")
                 End If
             End If
@@ -1074,9 +1074,9 @@ Public Class clsMsgs
     Private Function GetBuySell(ByVal eBS As eOrderType) As String
         Dim sBuySell As String = String.Empty
         Try
-            If eBS = eOrderType.eBuy Then
+            If eBS = eOrderType.Buy Then
                 sBuySell = "BUY"
-            ElseIf eBS = eOrderType.eSell Then
+            ElseIf eBS = eOrderType.Sell Then
                 sBuySell = "SELL"
             Else
                 sBuySell = "HOLDING"

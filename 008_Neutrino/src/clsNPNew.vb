@@ -142,7 +142,7 @@ Public Class clsNPNew
                 cp.Net.Rate = Divide(cp.Net.Value, (cp.Net.Qty * mlot)) / fMultFact
                 cp.IDNet.Rate = Divide(cp.IDNet.Value, (cp.IDNet.Qty * mlot)) / fMultFact
 
-            ElseIf stTrdConf.OrderType = eOrderType.BSEBONUS Then
+            ElseIf stTrdConf.OrderType = eOrderType.X Then
                 cp.BoD.Qty += stTrdConf.TrdQty
                 cp.BoD.Value += stTrdConf.TrdQty * mlot * stTrdConf.TrdPrice * fMultFact
                 cp.BoD.Rate = Divide(cp.BoD.Value, (cp.BoD.Qty * mlot)) / fMultFact
@@ -282,7 +282,7 @@ Public Class clsNPNew
                 dr.Item("NetAvgRate") = Divide(Conv2Dbl(dr.Item("Netvalue")), (Conv2Int(dr.Item("NetQty")) * mlot)) / fMultFact
                 dr.Item("IDNetAvgRate") = Divide(Conv2Dbl(dr.Item("IDNetvalue")), (Conv2Int(dr.Item("IDNetQty")) * mlot)) / fMultFact
 
-            ElseIf stTrdConf.OrderType = eOrderType.BSEBONUS Then
+            ElseIf stTrdConf.OrderType = eOrderType.X Then
                 dr.Item("BODQty") = Conv2Int(dr.Item("BODQty")) + stTrdConf.TrdQty
                 dr.Item("PurchValue") = Conv2Dbl(dr.Item("PurchValue")) + stTrdConf.TrdQty * mlot * stTrdConf.TrdPrice * fMultFact
                 dr.Item("PurchPrice") = Divide(Conv2Dbl(dr.Item("PurchValue")), (Conv2Int(dr.Item("BODQty")) * mlot)) / fMultFact

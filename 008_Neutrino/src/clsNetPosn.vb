@@ -200,7 +200,7 @@ Public Class clsNetPosn : Inherits clsReports
 
                 np.Net.Rate = Divide(np.Net.Value, (np.Net.Qty * iMarketLot)) / sngMult
                 np.IDNet.Rate = Divide(np.IDNet.Value, (np.IDNet.Qty * iMarketLot)) / sngMult
-            ElseIf stTrdConf.OrderType = GalneVex.Custom.eOrderType.BF_On_Top_Of_OverNight_Posn Then
+            ElseIf stTrdConf.OrderType = GalneVex.Custom.eOrderType.X Then
                 ' Carried-forward holdings affect only the overall net. IDNet holds the intraday
                 ' position alone.
                 np.BoD.Qty += stTrdConf.TrdQty
@@ -376,7 +376,7 @@ Public Class clsNetPosn : Inherits clsReports
                 dr("NetAvgRate") = Divide(ClassLibrary.mdlCommon.Conv2Dbl(dr("Netvalue")), (ClassLibrary.mdlCommon.Conv2Int(dr("NetQty")) * iMarketLot)) / sngMult
                 dr("IDNetAvgRate") = Divide(ClassLibrary.mdlCommon.Conv2Dbl(dr("IDNetvalue")), (ClassLibrary.mdlCommon.Conv2Int(dr("IDNetQty")) * iMarketLot)) / sngMult
 
-            ElseIf stTrdConf.OrderType = GalneVex.Custom.eOrderType.BF_On_Top_Of_OverNight_Posn Then
+            ElseIf stTrdConf.OrderType = GalneVex.Custom.eOrderType.X Then
                 dr("BODQty") = ClassLibrary.mdlCommon.Conv2Int(dr("BODQty")) + stTrdConf.TrdQty
                 dr("PurchValue") = ClassLibrary.mdlCommon.Conv2Dbl(dr("PurchValue")) + (stTrdConf.TrdQty * iMarketLot) * stTrdConf.TrdPrice * sngMult
                 dr("PurchPrice") = Divide(ClassLibrary.mdlCommon.Conv2Dbl(dr("PurchValue")), (ClassLibrary.mdlCommon.Conv2Int(dr("BODQty")) * iMarketLot)) / sngMult

@@ -35,7 +35,7 @@ Public Class clsOrdBkNew
 
             dtNow = GetDate()
 
-            If OrdReq.ReqType = GalneVex.Custom.eRequestType.NewOrder Then
+            If OrdReq.ReqType = GalneVex.Custom.eRequestType.Place Then
                 ' This is a new order!
                 Dim data As Dictionary(Of String, Object) = OnPlace(stOrderPacket, OrdReq)
                 SQLite.Insert("Orders", data)
@@ -332,7 +332,7 @@ Public Class clsOrdBkNew
             End If
             data.Add("TerminalID", OrdReq.TerminalID)
             data.Add("TimeInForce", OrdReq.TimeInForce)
-            If OrdReq._ValidityDate <> 0 AndAlso OrdReq.TimeInForce = GalneVex.Custom.eTimeInForce.GoodTillDate Then
+            If OrdReq._ValidityDate <> 0 AndAlso OrdReq.TimeInForce = GalneVex.Custom.eTimeInForce.GTD Then
                 data.Add("ValidityDate", OrdReq._ValidityDate)
             End If
             data.Add("NNFField", OrdReq.NNFField)
@@ -441,7 +441,7 @@ Public Class clsOrdBkNew
                 msg = String.Empty
                 TIF = Conv2Int(dr("TimeInForce"))
 
-                If stRecd.ReqType = GalneVex.Custom.eRequestType.Cancellation OrElse stRecd.ReqType = GalneVex.Custom.eRequestType.Modification Then
+                If stRecd.ReqType = GalneVex.Custom.eRequestType.Cancel OrElse stRecd.ReqType = GalneVex.Custom.eRequestType.Modify Then
 
                     msg = CreateMsgStr(stRecd, MsgCd, TIF, dr)
 
@@ -581,7 +581,7 @@ Public Class clsOrdBkNew
                 If stRecd.Status = 0 Then
 
                     If stRecd.PreMarket = True Then
-                        If stRecd.ReqType = GalneVex.Custom.eRequestType.Cancellation Then
+                        If stRecd.ReqType = GalneVex.Custom.eRequestType.Cancel Then
                             sNewSts = "Cancelled"
                         Else
                             sNewSts = "Unconfirmed"
@@ -599,7 +599,7 @@ Public Class clsOrdBkNew
                     oldOrdReq.Status = "Rejected by Broker"
                     oldOrdReq.Msg = stRecd.Msg
 
-                    If stRecd.ReqType <> GalneVex.Custom.eRequestType.NewOrder Then
+                    If stRecd.ReqType <> GalneVex.Custom.eRequestType.Place Then
                         GetBackEarlierOrderValues(data, dr, oldOrdReq)
                     End If
 
@@ -758,7 +758,7 @@ Public Class clsOrdBkNew
 
             If stRecd.BrokerOrderID <> 0 Then strBOI = String.Format("BrokerOrderID='{0}' AND ", stRecd.BrokerOrderID.ToString)
 
-            If stRecd.ReqType = GalneVex.Custom.eRequestType.Cancellation OrElse stRecd.ReqType = GalneVex.Custom.eRequestType.Modification Then
+            If stRecd.ReqType = GalneVex.Custom.eRequestType.Cancel OrElse stRecd.ReqType = GalneVex.Custom.eRequestType.Modify Then
                 ' since js,pend not resp by exchange, added sent to exchange .
                 ' since cancelled resp by broker
                 strPCdn = "{0}ClientCode='{1}' AND Status IN ('{2}','{3}','{4}','{5}','{6}','{7}','{8}','{9}','{10}'," & _
@@ -781,7 +781,7 @@ Public Class clsOrdBkNew
                     strPCdn = String.Format("ExchOrderID='{0}'", Replace(stRecd.IMOrderID, "'", "''"))
                 ElseIf stRecd.Segment = GalneVex.Custom.ExchSegment.NSECM OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.BSECM Then
                     strPCdn = String.Format("BrokerOrderID='{0}' AND ClientCode='{1}'", stRecd.BrokerOrderID, Replace(stRecd.ClientCode, "'", "''"))
-                ElseIf stRecd.ReqType = GalneVex.Custom.eRequestType.Cancellation Then
+                ElseIf stRecd.ReqType = GalneVex.Custom.eRequestType.Cancel Then
                     strPCdn = String.Format("ClientCode='{0}' AND ExchOrderId ='{1}'", Replace(stRecd.ClientCode, "'", "''"), stRecd.ExchOrderID)
                 Else
                     Return CreateMsgStr(stRecd, MsgCd)
@@ -800,7 +800,7 @@ Public Class clsOrdBkNew
 
                 Dim data As New Dictionary(Of String, Object)
                 Dim NewTIF As GalneVex.Custom.eTimeInForce = stRecd.TimeInForce
-                If bIOC Then NewTIF = GalneVex.Custom.eTimeInForce.InsExecuteOrCancel
+                If bIOC Then NewTIF = GalneVex.Custom.eTimeInForce.IOC
                 dr("TimeInForce") = NewTIF
                 oldOrdReq.TimeInForce = NewTIF
                 Dim OldOrderQty As Integer = Conv2Int(dr("OrderQty"))
@@ -825,11 +825,11 @@ Public Class clsOrdBkNew
 
                 Select Case MsgCd
                     Case GalneVex.Custom.MessageCodes.OrderPlaced
-                        If stRecd.ReqType = GalneVex.Custom.eRequestType.NewOrder Then
+                        If stRecd.ReqType = GalneVex.Custom.eRequestType.Place Then
                             dr("Status") = "Placed"
-                        ElseIf stRecd.ReqType = GalneVex.Custom.eRequestType.Modification Then
+                        ElseIf stRecd.ReqType = GalneVex.Custom.eRequestType.Modify Then
                             dr("Status") = "Modified"
-                        ElseIf stRecd.ReqType = GalneVex.Custom.eRequestType.Cancellation Then
+                        ElseIf stRecd.ReqType = GalneVex.Custom.eRequestType.Cancel Then
                             dr("Status") = "Cancelled"
                             dr("PendQty") = 0
                             oldOrdReq.PendQty = 0
@@ -839,7 +839,7 @@ Public Class clsOrdBkNew
                         dr("PendQty") = 0
                         oldOrdReq.PendQty = 0
 
-                        If stRecd.ReqType = GalneVex.Custom.eRequestType.Modification OrElse (stRecd.ReqType = GalneVex.Custom.eRequestType.Cancellation AndAlso stRecd.ErrCode <> 17070 AndAlso stRecd.ErrCode <> 17071 AndAlso stRecd.ErrCode <> 17080) Then
+                        If stRecd.ReqType = GalneVex.Custom.eRequestType.Modify OrElse (stRecd.ReqType = GalneVex.Custom.eRequestType.Cancel AndAlso stRecd.ErrCode <> 17070 AndAlso stRecd.ErrCode <> 17071 AndAlso stRecd.ErrCode <> 17080) Then
                             GetBackEarlierOrderValues(data, dr, oldOrdReq)
                         End If
 
@@ -850,7 +850,7 @@ Public Class clsOrdBkNew
                         dr("Status") = "Killed by Exchange"
                 End Select
                 oldOrdReq.Status = Conv2Str(dr("Status"))
-                If MsgCd = 1106 AndAlso (stRecd.ReqType = GalneVex.Custom.eRequestType.Modification OrElse stRecd.ReqType = GalneVex.Custom.eRequestType.Cancellation) Then
+                If MsgCd = 1106 AndAlso (stRecd.ReqType = GalneVex.Custom.eRequestType.Modify OrElse stRecd.ReqType = GalneVex.Custom.eRequestType.Cancel) Then
                     'To check in case of deferred request to revert back the status
 
                     If stRecd.ErrCode <> 17070 AndAlso stRecd.ErrCode <> 17071 AndAlso stRecd.ErrCode <> 17080 Then
@@ -929,7 +929,7 @@ Public Class clsOrdBkNew
                 'AS pendqty is alrdy 0 exchconf will denote it as cancelled thn
                 'incase of modification of iocqty the msgcode should have been 
                 'as partially filled cause ioc catered to partially traded qty.
-                If bIOC AndAlso stRecd.ReqType = GalneVex.Custom.eRequestType.Cancellation Then
+                If bIOC AndAlso stRecd.ReqType = GalneVex.Custom.eRequestType.Cancel Then
                     MsgCd = GalneVex.Custom.MessageCodes.OrderCancelled
                 End If
                 Return CreateMsgStr(stRecd, MsgCd, stRecd.TimeInForce, dr, bIOC)

@@ -75,7 +75,7 @@ Public Class clsOrderBook : Inherits clsReports
             End While
             m_bInProcess = True
             Dim Date1Secs As Date = GetDate()
-            If OrdReq.ReqType = eRequestType.RT_Add Then
+            If OrdReq.ReqType = eRequestType.Place Then
                 Dim dr As DataRow = dt.Rows.Add
                 m_LastUpdatedRow = dr
                 dr.Item("ClientCode") = OrdReq.ClientCode
@@ -532,7 +532,7 @@ Public Class clsOrderBook : Inherits clsReports
                 Dim sMsgStr As String = String.Empty
                 ' For a modify or cancel, the message is built before the rollback, so it
                 ' describes the rejected request. The row then returns to its earlier values.
-                If stRecd.ReqType = eRequestType.RT_Mod OrElse stRecd.ReqType = eRequestType.RT_Can Then
+                If stRecd.ReqType = eRequestType.Modify OrElse stRecd.ReqType = eRequestType.Cancel Then
                     sMsgStr = CreateMsgStr(stRecd, MsgCd, stECReq.TimeInForce, dr(0))
                     GetBackEarlierOrderValues(dr(0), stECReq)
                 Else
@@ -631,7 +631,7 @@ Public Class clsOrderBook : Inherits clsReports
                 'NEUT-2118
                 If stRecd.Status = 0 Then
                     If stECReq.PreMarket Then
-                        If stECReq.ReqType = eRequestType.RT_Can Then
+                        If stECReq.ReqType = eRequestType.Cancel Then
                             If CDec(stECReq.ExchOrderID) = 0 AndAlso stECReq.IMOrderID = "" Then
                                 dr(0).Item("Status") = "Cancelled"
                                 stECReq.Status = "Cancelled"
@@ -661,7 +661,7 @@ Public Class clsOrderBook : Inherits clsReports
                         stECReq.Msg = stRecd.Msg
                         ' A rejected modify or cancel rolls back to the snapshot. A rejected new
                         ' order keeps its values.
-                        If stRecd.ReqType <> eRequestType.RT_Add Then GetBackEarlierOrderValues(dr(0), stECReq)
+                        If stRecd.ReqType <> eRequestType.Place Then GetBackEarlierOrderValues(dr(0), stECReq)
                     End If
                 End If
 
@@ -794,9 +794,9 @@ Edn:
             sFilter = sFilter & " ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Exchange' OR Status='Frozen' OR Status='Sent to Broker' OR Status='Placed' OR Status='Modified' OR Status='StopLoss Triggered' OR Status='Unconfirmed' OR Status='Xmitted'"  ''NEUT-2014
 
             'NEUT-1503
-            If stRecd.ReqType = eRequestType.RT_Mod Then
+            If stRecd.ReqType = eRequestType.Modify Then
                 sFilter = sFilter & " OR Status='Fully Executed' OR Status='Partly Executed'"
-            ElseIf stRecd.ReqType = eRequestType.RT_Can Then
+            ElseIf stRecd.ReqType = eRequestType.Cancel Then
                 sFilter = sFilter & " OR Status='Fully Executed' OR Status='Partly Executed'"
             End If
             sFilter = sFilter & ")"  ''NEUT-2014
@@ -815,13 +815,13 @@ Edn:
                     dr = dt.Select(sFilter)
                 Else
                     'NEUT-1503
-                    If stRecd.ReqType = eRequestType.RT_Can Then 'NEUT-1503 here exchOrderid was CType(stRecd.IMOrderID... corrected 20Sep2012
+                    If stRecd.ReqType = eRequestType.Cancel Then 'NEUT-1503 here exchOrderid was CType(stRecd.IMOrderID... corrected 20Sep2012
                         'NEUT-1503
                         sFilter = "ClientCode='" & stRecd.ClientCode & "' AND ExchOrderId ='" & stRecd.ExchOrderID & "'"
                         ' Sorted by BrokerOrderid descending, so dr(0) is the row with the highest
                         ' broker id for this exchange order.
                         dr = dt.Select(sFilter, "BrokerOrderid desc")
-                    ElseIf stRecd.ReqType = eRequestType.RT_Mod Then 'NEUT-1125 here exchOrderid was CType(stRecd.IMOrderID... corrected 20Sep2012
+                    ElseIf stRecd.ReqType = eRequestType.Modify Then 'NEUT-1125 here exchOrderid was CType(stRecd.IMOrderID... corrected 20Sep2012
                         ''--NEUT-1526
                         sFilter = "ClientCode='" & stRecd.ClientCode & "' AND ExchOrderId ='" & stRecd.ExchOrderID & "'"
                         dr = dt.Select(sFilter)
@@ -895,11 +895,11 @@ Edn:
                 dr(0).Item("Rate") = stRecd.Price
                 Select Case MsgCd
                     Case MessageCodes.RMSRCON_ORDER_PLACED
-                        If stRecd.ReqType = eRequestType.RT_Add Then
+                        If stRecd.ReqType = eRequestType.Place Then
                             dr(0).Item("Status") = "Placed"
-                        ElseIf stRecd.ReqType = eRequestType.RT_Mod Then
+                        ElseIf stRecd.ReqType = eRequestType.Modify Then
                             dr(0).Item("Status") = "Modified"
-                        ElseIf stRecd.ReqType = eRequestType.RT_Can Then
+                        ElseIf stRecd.ReqType = eRequestType.Cancel Then
                             ''--NEUT-1526
                             dr(0).Item("Status") = "Cancelled"
                             dr(0).Item("PendQty") = 0
@@ -913,7 +913,7 @@ Edn:
                             ' A rejected modify always rolls back to the snapshot. A rejected
                             ' cancel rolls back unless its error code is 17070, 17071 or 17080.
                             ' BrokerOrderId is restored only for NCDEX, MCX and MCXSX.
-                            If stRecd.ReqType = eRequestType.RT_Mod OrElse (stRecd.ReqType = eRequestType.RT_Can AndAlso ((stRecd.ErrCode <> 17070) AndAlso (stRecd.ErrCode <> 17071) AndAlso (stRecd.ErrCode <> 17080))) Then
+                            If stRecd.ReqType = eRequestType.Modify OrElse (stRecd.ReqType = eRequestType.Cancel AndAlso ((stRecd.ErrCode <> 17070) AndAlso (stRecd.ErrCode <> 17071) AndAlso (stRecd.ErrCode <> 17080))) Then
                                 GetBackEarlierOrderValues(dr(0), stECReq, stECReq.Segment = ExchSegment.NCDEX OrElse stECReq.Segment = ExchSegment.MCX OrElse stECReq.Segment = ExchSegment.MCXSX)
                             End If
                         End If
@@ -926,7 +926,7 @@ Edn:
                 ' A rejected modify or cancel (apart from those three codes) reports the order
                 ' under its earlier BrokerOrderID. The exchange ids, reply code and reason are not
                 ' copied from that reply.
-                If MsgCd = MessageCodes.RMSRCON_ORDER_REJECT AndAlso (stRecd.ReqType = eRequestType.RT_Mod OrElse stRecd.ReqType = eRequestType.RT_Can) Then
+                If MsgCd = MessageCodes.RMSRCON_ORDER_REJECT AndAlso (stRecd.ReqType = eRequestType.Modify OrElse stRecd.ReqType = eRequestType.Cancel) Then
                     If stRecd.ErrCode <> 17070 AndAlso stRecd.ErrCode <> 17071 AndAlso stRecd.ErrCode <> 17080 Then
                         stRecd.BrokerOrderID = stECReq.OldBrokerOrderID
                     End If
@@ -976,7 +976,7 @@ Edn:
 
 
                 ' The IOC flag is passed only for a cancel of an IOC order.
-                Return CreateMsgStr(stRecd, MsgCd, stECReq.TimeInForce, dr(0), bIOC AndAlso stRecd.ReqType = eRequestType.RT_Can)
+                Return CreateMsgStr(stRecd, MsgCd, stECReq.TimeInForce, dr(0), bIOC AndAlso stRecd.ReqType = eRequestType.Cancel)
 
             End If
         Catch ex As Exception

@@ -28,10 +28,10 @@ Public Class clsPopSPDOrdBook
                     Dim xx As Integer = y * 15 + i
 
                     If Not g_objFrmReport Is Nothing AndAlso Not g_objFrmReport.IsDisposed Then
-                        g_objFrmReport.UpdProgress(custom.eRepType.RepType_SPDOrdBook, xx)
+                        g_objFrmReport.UpdProgress(custom.eRepType.SPDOrderBook, xx)
                     End If
                     If Not g_objFrmSPDOrdBook Is Nothing AndAlso Not g_objFrmSPDOrdBook.IsDisposed Then
-                        g_objFrmSPDOrdBook.UpdProgress(custom.eRepType.RepType_SPDOrdBook, xx)
+                        g_objFrmSPDOrdBook.UpdProgress(custom.eRepType.SPDOrderBook, xx)
                     End If
                 Next
             Next

@@ -280,7 +280,7 @@ Imports PKInfrastructure
 
             objReq.Segment = g_objScripMaster.GetSegment(OrdPkt.Token)
             objReq.OrderType = OrdPkt.OrdTyp
-            objReq.ProdType = eProdType.CarryForward
+            objReq.ProdType = eProdType.Delivery
             objReq.Token = OrdPkt.Token
             If objReq.Segment = ExchSegment.BSE OrElse objReq.Segment = ExchSegment.NSE Then
                 objReq.Symbol = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
@@ -314,7 +314,7 @@ Imports PKInfrastructure
             ' Any positive trigger price marks the order as stop-loss.
             objReq.StopLoss = OrdPkt.TrigPrice > 0.0F
             objReq.IOC = OrdPkt.IOC
-            objReq.ProdType = eProdType.CarryForward
+            objReq.ProdType = eProdType.Delivery
             objReq.AfterHours = False
             objReq.ClientCode = gblVar.ClientCode
             objReq.OrderRequesterCode = gblVar.UserID

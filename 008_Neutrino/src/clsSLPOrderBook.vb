@@ -49,7 +49,7 @@ Public Class clsSLPOrderBook
             m_bInProcess = True
 
             Dim dtm As DateTime = GetDate()
-            If stOrderPacket.ReqType = GalneVex.Custom.eRequestType.NewOrder Then
+            If stOrderPacket.ReqType = GalneVex.Custom.eRequestType.Place Then
 
                 Dim row As DataRow
                 ' Rows.Add with no values appends a row whose columns are all DBNull until
@@ -377,7 +377,7 @@ ByRef dr1 As DataRow) As String
                         rowSearches(0).Item("Reason") = stRecd.Msg
                         ordreq.Status = "Rejected by Broker"
                         ordreq.Msg = stRecd.Msg
-                        If stRecd.ReqType <> GalneVex.Custom.eRequestType.NewOrder Then
+                        If stRecd.ReqType <> GalneVex.Custom.eRequestType.Place Then
                             ' The restore copies OldOrderStatus over the "Rejected by Broker"
                             ' status set above, and it also restores BrokerOrderId over the
                             ' value written at the top. Reason keeps the rejection message.
@@ -491,7 +491,7 @@ ByRef dr1 As DataRow) As String
                 ' and price below are still updated.
                 Select Case MsgCd
                     Case GalneVex.Custom.MessageCodes.OrderConf
-                        If stRecd.ReqType = GalneVex.Custom.eRequestType.NewOrder Then
+                        If stRecd.ReqType = GalneVex.Custom.eRequestType.Place Then
                             rowSearches(0).Item("Status") = "Placed"
                         Else
                             If stRecd.ReqType = GalneVex.Custom.eRequestType.Modify Then

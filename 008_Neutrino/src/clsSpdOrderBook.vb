@@ -204,7 +204,7 @@ Public Class clsSpdOrderBook
             End While
             m_bInProcess = True
             Dim dtTemp As Date = GetDate()
-            If stOrderPacket.ReqType = GalneVex.Custom.eRequestType.Add Then
+            If stOrderPacket.ReqType = GalneVex.Custom.eRequestType.Place Then
                 Dim dr As DataRow
                 dr = dt.Rows.Add()
                 m_LastUpdatedRow = dr
@@ -437,7 +437,7 @@ Public Class clsSpdOrderBook
             dr.Item("TimeInForce") = stOrdPktDet.TimeInForce
             ' ValidityDate is written only for Good Till Date orders with a nonzero raw date.
             ' Otherwise the row keeps its previous value.
-            If stOrdPktDet._ValidityDate <> 0 AndAlso stOrdPktDet.TimeInForce = GalneVex.Custom.eTimeInForce.GoodTillDate Then
+            If stOrdPktDet._ValidityDate <> 0 AndAlso stOrdPktDet.TimeInForce = GalneVex.Custom.eTimeInForce.GTD Then
                 dr.Item("ValidityDate") = stOrdPktDet.ValidityDate
             End If
             dr.Item("NNFField") = stOrdPktDet.NNFField
@@ -641,7 +641,7 @@ Public Class clsSpdOrderBook
                     OrdReq.Status = "Rejected by Broker"
                     OrdReq.Msg = stRecd.Msg
                     'Revert back to earlier values for modify and cancel rejected orders
-                    If stRecd.ReqType <> GalneVex.Custom.eRequestType.Add Then GetBackEarlierOrderValues(drows(0), OrdReq)
+                    If stRecd.ReqType <> GalneVex.Custom.eRequestType.Place Then GetBackEarlierOrderValues(drows(0), OrdReq)
                 End If
                 drows(0).Item("userdata") = OrdReq
                 drows(0).EndEdit()
@@ -799,7 +799,7 @@ Public Class clsSpdOrderBook
                         'New Request Accepted
                         'The two conditions are not shared by Add and Confirmation
                         'But conf will never say cancel add if add was rejected on request so do not need to modify the values for values
-                        If stRecd.ReqType = GalneVex.Custom.eRequestType.Add Then
+                        If stRecd.ReqType = GalneVex.Custom.eRequestType.Place Then
                             drows(0).Item("Status") = "Placed"
                         ElseIf stRecd.ReqType = GalneVex.Custom.eRequestType.Modify Then
                             drows(0).Item("Status") = "Modified"

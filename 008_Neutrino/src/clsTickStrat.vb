@@ -249,7 +249,7 @@ Public Class clsTickStrat
                 OrdPkt.OrdQty = m_TSToRun.Qty
                 ' Cover is used as the buy-first entry type and SellFirst as the short entry.
                 ' SqOffPosn relies on this pairing to pick the closing side.
-                OrdPkt.OrdTyp = GalneVex.Custom.eOrderType.Cover
+                OrdPkt.OrdTyp = GalneVex.Custom.eOrderType.Buy
                 OrdPkt.Leg = 1
                 If m_Leg1.OrdQty = 0 Then
                     m_Leg1 = OrdPkt
@@ -273,7 +273,7 @@ Public Class clsTickStrat
                 OrdPkt.StratID = g_iStratID
                 OrdPkt.Token = m_iToken2Apply
                 OrdPkt.OrdQty = m_TSToRun.Qty
-                OrdPkt.OrdTyp = GalneVex.Custom.eOrderType.SellFirst
+                OrdPkt.OrdTyp = GalneVex.Custom.eOrderType.Sell
                 OrdPkt.Leg = 1
                 If m_Leg1.OrdQty = 0 Then
                     m_Leg1 = OrdPkt
@@ -299,11 +299,11 @@ Public Class clsTickStrat
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|SqOff fired, but order not placed as OrdQty in both Leg1 & Leg2 is 0")
                 Return True
             End If
-            If Dir2Take = eDirection.Long AndAlso m_Leg1.OrdTyp = eOrderType.SellFirst Then
+            If Dir2Take = eDirection.Long AndAlso m_Leg1.OrdTyp = eOrderType.Sell Then
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|SqOff fired, but order not placed as Leg1 is short and ticks recd are down")
                 Return True
             End If
-            If Dir2Take = eDirection.Short AndAlso m_Leg1.OrdTyp = eOrderType.Cover Then
+            If Dir2Take = eDirection.Short AndAlso m_Leg1.OrdTyp = eOrderType.Buy Then
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|SqOff fired, but order not placed as Leg1 is long and ticks recd are up")
                 Return True
             End If
@@ -321,7 +321,7 @@ Public Class clsTickStrat
             OrdPkt.StratID = m_Leg1.StratID
             OrdPkt.Token = m_iToken2Apply
             OrdPkt.Leg = 2
-            If m_Leg1.OrdTyp = eOrderType.Cover Then OrdPkt.OrdTyp = eOrderType.SellFirst Else OrdPkt.OrdTyp = eOrderType.Cover
+            If m_Leg1.OrdTyp = eOrderType.Buy Then OrdPkt.OrdTyp = eOrderType.Sell Else OrdPkt.OrdTyp = eOrderType.Buy
             If bPartial Then
                 ' Partial square-off takes half the open quantity (Leg1 traded minus Leg2 traded),
                 ' rounded down to whole lots. With 300 open and a lot of 50 it orders 150; with 75
@@ -338,7 +338,7 @@ Public Class clsTickStrat
                 Else
                     m_Leg2.OrdQty += OrdPkt.OrdQty
                 End If
-                If OrdPkt.OrdTyp = eOrderType.Cover Then
+                If OrdPkt.OrdTyp = eOrderType.Buy Then
                     RaiseEvent PlaceBuyOrd(OrdPkt)
                 Else
                     RaiseEvent PlaceSellOrd(OrdPkt)
@@ -491,7 +491,7 @@ Public Class clsTickStrat
                 m_iPhase = eTickStratPhase.NewOrdTraded
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg1 Order Fully Traded. Qty is " & m_Leg1.TrdQty & ", ATP is " & m_Leg1.ATP)
                 If m_Leg1.SqOffOnTrd = True Then
-                    If m_Leg1.OrdTyp = eOrderType.Cover Then
+                    If m_Leg1.OrdTyp = eOrderType.Buy Then
                         SqOffPosn(False, eDirection.Long)
                     Else
                         SqOffPosn(False, eDirection.Short)
@@ -526,7 +526,7 @@ Public Class clsTickStrat
                         InitiateShort()
                     ElseIf m_Leg2.SqOffOnTrd Then
                         Dim bSqOffPosnSuccess As Boolean
-                        If m_Leg2.OrdTyp = eOrderType.Cover Then
+                        If m_Leg2.OrdTyp = eOrderType.Buy Then
                             bSqOffPosnSuccess = SqOffPosn(False, eDirection.Long)
                         Else
                             bSqOffPosnSuccess = SqOffPosn(False, eDirection.Short)
@@ -588,7 +588,7 @@ Public Class clsTickStrat
                 m_Leg1.SqOffOnTrd = True
             ElseIf m_iPhase = eTickStratPhase.NewOrdTraded Then
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|StopStrat called. Leg1 order is Traded. Posn is being sqd off")
-                If m_Leg1.OrdTyp = eOrderType.Cover Then
+                If m_Leg1.OrdTyp = eOrderType.Buy Then
                     SqOffPosn(False, eDirection.Long)
                 Else
                     SqOffPosn(False, eDirection.Short)

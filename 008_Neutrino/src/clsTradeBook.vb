@@ -63,7 +63,7 @@ Public Class clsTradeBook : Inherits clsReports
             Dim strFilter As String = ""
             ' A trade with a defined order type is identified by its exchange order and trade IDs.
             ' Without one it is a brought-forward row (BS='X'), identified by scrip and client.
-            If stTrdConf.OrderType <> eOrderType.NOTDEFINED Then
+            If stTrdConf.OrderType <> eOrderType.X Then
                 ' On these three segments the exchange IDs are the IM strings. Every other segment
                 ' uses the numeric IDs as text.
                 If stTrdConf.Segment = ExchSegment.MCXSX_FO OrElse stTrdConf.Segment = ExchSegment.MCXSX_COM OrElse stTrdConf.Segment = ExchSegment.NCDEX_COM Then
@@ -154,7 +154,7 @@ Public Class clsTradeBook : Inherits clsReports
             Dim strExchOrdID As String = ""
             Dim strExchTrdID As String = ""
             Dim strFilter As String = ""
-            If stTrdConf.OrderType <> eOrderType.NOTDEFINED Then
+            If stTrdConf.OrderType <> eOrderType.X Then
 
                 If stTrdConf.Segment = ExchSegment.MCXSX_FO OrElse stTrdConf.Segment = ExchSegment.MCXSX_COM OrElse stTrdConf.Segment = ExchSegment.NCDEX_COM Then
                     strExchOrdID = stTrdConf.IMOrderID

@@ -140,7 +140,7 @@ Public Class clsTradeHistoryBook
             m_bInProcess = True
             dtTime = GetDate()
 
-            If stOrderPacket.ReqType = eRequestType.PlaceOrder Then
+            If stOrderPacket.ReqType = eRequestType.Place Then
                 NewOrd = dt.Rows.Add()
                 m_LastUpdatedRow = NewOrd
                 NewOrd("ClientCode") = stOrderPacket.TradePlacedFor
@@ -538,7 +538,7 @@ Public Class clsTradeHistoryBook
                 drCurOrder(0).BeginEdit()
                 ' A rejected modify or cancel restores the earlier values; only a rejected new
                 ' order is marked "Rejected by Broker".
-                If stRecd.ReqType = eRequestType.ModifyOrder OrElse stRecd.ReqType = eRequestType.CancelOrder Then
+                If stRecd.ReqType = eRequestType.Modify OrElse stRecd.ReqType = eRequestType.Cancel Then
                     GetBackEarlierTradeValues(drCurOrder(0), stOrdReq)
                 Else
                     drCurOrder(0)("Status") = "Rejected by Broker"
@@ -638,7 +638,7 @@ Public Class clsTradeHistoryBook
                     ' For a modify or cancel, the restore runs after "Rejected by Broker" is
                     ' written and puts the old status back. Reason and the request's Msg keep the
                     ' rejection text.
-                    If stRecd.ReqType <> eRequestType.PlaceOrder Then
+                    If stRecd.ReqType <> eRequestType.Place Then
                         GetBackEarlierTradeValues(drCurOrder(0), stOrdReq)
                     End If
                 End If
@@ -678,7 +678,7 @@ Public Class clsTradeHistoryBook
 
             ' A cancel also matches rows already fully or partly executed. The filter's
             ' parenthesis is closed after this block, so new statuses go before it.
-            If stRecd.ReqType = eRequestType.CancelOrder Then
+            If stRecd.ReqType = eRequestType.Cancel Then
                 sFilter &= " OR Status='Fully Executed' OR Status='Partly Executed'"
             End If
             sFilter &= ")"
@@ -733,7 +733,7 @@ Public Class clsTradeHistoryBook
 
             ' Executed rows are matched only for a cancel. The opening parenthesis is closed on
             ' the next statement, so any added status must come before it.
-            If stRecd.ReqType = eRequestType.CancelOrder Then
+            If stRecd.ReqType = eRequestType.Cancel Then
                 sFilter = sFilter & " OR Status='Fully Executed' OR Status='Partly Executed'"
             End If
             sFilter &= ")"
@@ -758,11 +758,11 @@ Public Class clsTradeHistoryBook
 
                 Select Case MsgCd
                     Case MessageCodes.MsgMsgReplyConf
-                        If stRecd.ReqType = eRequestType.PlaceOrder Then
+                        If stRecd.ReqType = eRequestType.Place Then
                             drCurOrder(0)("Status") = "Placed"
-                        ElseIf stRecd.ReqType = eRequestType.ModifyOrder Then
+                        ElseIf stRecd.ReqType = eRequestType.Modify Then
                             drCurOrder(0)("Status") = "Modified"
-                        ElseIf stRecd.ReqType = eRequestType.CancelOrder Then
+                        ElseIf stRecd.ReqType = eRequestType.Cancel Then
                             drCurOrder(0)("Status") = "Cancelled"
                             drCurOrder(0)("PendQty") = 0
                             stOrdReq.PendQty = 0
@@ -770,7 +770,7 @@ Public Class clsTradeHistoryBook
                     Case MessageCodes.MsgMsgReplyFailure
                         drCurOrder(0)("Status") = "Rejected By Exchange"
                         stOrdReq.PendQty = 0
-                        If stRecd.ReqType = eRequestType.ModifyOrder OrElse stRecd.ReqType = eRequestType.CancelOrder Then
+                        If stRecd.ReqType = eRequestType.Modify OrElse stRecd.ReqType = eRequestType.Cancel Then
                             ' The third argument restores BrokerTradeId only for NSECM, BSECM and
                             ' MCXSXCM; other segments keep the current ID.
                             GetBackEarlierTradeValues(drCurOrder(0), stOrdReq, (stOrdReq.Segment = NSECM OrElse stOrdReq.Segment = BSECM OrElse stOrdReq.Segment = MCXSXCM))
@@ -784,7 +784,7 @@ Public Class clsTradeHistoryBook
                 stOrdReq.Status = drCurOrder(0)("Status").ToString
 
                 If MsgCd = MessageCodes.MsgMsgReplyFailure AndAlso _
-                    (stRecd.ReqType = eRequestType.ModifyOrder OrElse stRecd.ReqType = eRequestType.CancelOrder) Then
+                    (stRecd.ReqType = eRequestType.Modify OrElse stRecd.ReqType = eRequestType.Cancel) Then
                     'modification/cancellation rejected in NSECM therefore give back same in pkt.
                     stRecd.BrokerTradeID = stOrdReq.OldBrokerTradeID
                 Else

@@ -50,7 +50,7 @@ Public Class clsTrdBkNew
 
             ' Cancellation rows (BS='X') carry no exchange IDs, so they are matched on scrip
             ' and client only.
-            If stTrdConf.OrderType = eOrderType.Cancellation Then
+            If stTrdConf.OrderType = eOrderType.X Then
                 sWhere = String.Format("ScripCode={0} and ClientCode='{1}' and BS='X'", stTrdConf.Token, SqlEsc(stTrdConf.ClientCode))
             Else
 
@@ -209,7 +209,7 @@ Public Class clsTrdBkNew
             Dim sWhere As String = String.Empty
 
             ' A cancellation matches rows filed under either the old or the new client code.
-            If stTrdConf.OrderType = eOrderType.Cancellation Then
+            If stTrdConf.OrderType = eOrderType.X Then
                 sWhere = String.Format("{0}={1} and ({2}='{3}' or {2}='{4}') and {5}='X'", _
                 "ScripCode", stTrdConf.Token, _
                 "ClientCode", SqlEsc(stTrdConf.ClientCode), SqlEsc(stTrdConf.OldClientCode), _

@@ -42,13 +42,13 @@ Partial Public Class frmBulkOrder
                     ordReq.ExpiryDate = secs2dt(Conv2Int(ops(0)("Expiry")))
                     Dim strCPType As String = Conv2Str(ops(0)("CPType"))
                     ' Any other CPType value leaves InstType at its default.
-                    If strCPType = "XX" Then ordReq.InstType = GalneVex.Custom.eInstType.XX
-                    If strCPType = "CE" Then ordReq.InstType = GalneVex.Custom.eInstType.CE
-                    If strCPType = "PE" Then ordReq.InstType = GalneVex.Custom.eInstType.PE
+                    If strCPType = "XX" Then ordReq.InstType = GalneVex.Custom.eInstType.Futures
+                    If strCPType = "CE" Then ordReq.InstType = GalneVex.Custom.eInstType.Calls
+                    If strCPType = "PE" Then ordReq.InstType = GalneVex.Custom.eInstType.Puts
                     Dim sUnderlying As String = Conv2Str(ops(0)("UnderlyingType"))
                     ' The underlying defaults to I; only "S" maps to S.
-                    ordReq.UnderlyingType = GalneVex.Custom.eUnderlyingType.I
-                    If sUnderlying = "S" Then ordReq.UnderlyingType = GalneVex.Custom.eUnderlyingType.S
+                    ordReq.UnderlyingType = GalneVex.Custom.eUnderlyingType.Index
+                    If sUnderlying = "S" Then ordReq.UnderlyingType = GalneVex.Custom.eUnderlyingType.Stock
                     ordReq.StrikePrice = Conv2Sng(ops(0)("StrikePrice"))
                     If optBuy.Checked Then ordReq.OrderType = GalneVex.Custom.eOrderType.Buy
                     If optSell.Checked Then ordReq.OrderType = GalneVex.Custom.eOrderType.Sell
@@ -58,11 +58,11 @@ Partial Public Class frmBulkOrder
                         ' Currency quantity is typed in units and stored as lots, e.g. 3000 with a
                         ' market lot of 1000 gives 3.
                         ordReq.Qty = Conv2Int(xtbQty.Text) / ordReq.MarketLot
-                        ordReq.QtyType = GalneVex.Custom.eQtyType.Contracts
+                        ordReq.QtyType = GalneVex.Custom.eQtyType.MktLot
                         ' This preference changes only the QtyType flag; Qty above is still the
                         ' lot count.
                         If gblPref.QtyType(GalneVex.Custom.ExchSegment.eCurrency) Then
-                            ordReq.QtyType = GalneVex.Custom.eQtyType.CurrencyQty
+                            ordReq.QtyType = GalneVex.Custom.eQtyType.Qty
                         End If
                     Else
                         ordReq.Qty = Conv2Int(xtbQty.Text)
@@ -97,9 +97,9 @@ Partial Public Class frmBulkOrder
                     ' The validity date is set only for GTD orders.
                     If (ordReq.TimeInForce = GalneVex.Custom.eTimeInForce.GTD) Then ordReq.ValidityDate = dtpGTD.Value
                     If optDelivery.Checked Then
-                        ordReq.ProdType = GalneVex.Custom.eProdType.CNC
+                        ordReq.ProdType = GalneVex.Custom.eProdType.Delivery
                     Else
-                        ordReq.ProdType = GalneVex.Custom.eProdType.MIS
+                        ordReq.ProdType = GalneVex.Custom.eProdType.IntraDay
                     End If
 
                     PopDB(ordReq)

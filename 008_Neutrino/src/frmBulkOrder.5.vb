@@ -324,7 +324,7 @@ Partial Public Class frmBulkOrder
             If cmbTIF.SelectedItem IsNot Nothing Then
                 eTIF = CType(CType(cmbTIF.SelectedItem, clsValDescPair).Value, eTimeInForce)
             End If
-            If eTIF = eTimeInForce.GoodTillDate Then
+            If eTIF = eTimeInForce.GTD Then
                 ' A market GTD order in nseFO is rejected before any date check runs.
                 If Conv2Sng(xtbLimitPrice.Text) = 0 AndAlso eSegment = ExchSegment.nseFO Then
                     xtbLimitPrice.ShowError("GTD orders cannot be placed at Market")

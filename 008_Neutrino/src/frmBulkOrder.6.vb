@@ -286,7 +286,7 @@ Partial Public Class frmBulkOrder
                 If sProCli = "CLIENT" Then
                     OrdReq(iCount).ProCli = eProCli.Client
                 ElseIf sProCli = "OWN" Then
-                    OrdReq(iCount).ProCli = eProCli.Own
+                    OrdReq(iCount).ProCli = eProCli.Pro
                 End If
 
                 sAtMarket = Conv2Str(dr(8)).ToUpper

@@ -150,8 +150,8 @@ Partial Public Class frmBulkOrder
                 ' Book type 3 marks the order as stop-loss, and book type 1 leaves it as a regular
                 ' order.
                 DT2OrdReq_ONC(i).StopLoss = iBS = 3
-                If sOrdType = "1" Then DT2OrdReq_ONC(i).OrderType = eOrderType.Limit
-                If sOrdType = "2" Then DT2OrdReq_ONC(i).OrderType = eOrderType.Mkt
+                If sOrdType = "1" Then DT2OrdReq_ONC(i).OrderType = eOrderType.Buy
+                If sOrdType = "2" Then DT2OrdReq_ONC(i).OrderType = eOrderType.Sell
                 DT2OrdReq_ONC(i).Symbol = g_objScripMaster.GetName(symTok)
                 DT2OrdReq_ONC(i).ScripName = sTemp
                 DT2OrdReq_ONC(i).Series = Conv2Str(drNew.Item(4))
@@ -161,8 +161,8 @@ Partial Public Class frmBulkOrder
                 If iTemp = 1 Then DT2OrdReq_ONC(i).TimeInForce = eTimeInForce.Day
                 ' Codes 3 and 4 both map to GoodTillDay, but only code 4 also carries a validity
                 ' date.
-                If iTemp = 3 OrElse iTemp = 4 Then DT2OrdReq_ONC(i).TimeInForce = eTimeInForce.GoodTillDay
-                If iTemp = 5 Then DT2OrdReq_ONC(i).TimeInForce = eTimeInForce.ImmediateOrCancel
+                If iTemp = 3 OrElse iTemp = 4 Then DT2OrdReq_ONC(i).TimeInForce = eTimeInForce.GTD
+                If iTemp = 5 Then DT2OrdReq_ONC(i).TimeInForce = eTimeInForce.IOC
                 If iTemp = 4 Then DT2OrdReq_ONC(i).ValidityDate = CDate(drNew.Item(6))
                 DT2OrdReq_ONC(i).LimitPrice = Conv2Sng(drNew.Item(9))
                 DT2OrdReq_ONC(i).TriggerPrice = Conv2Sng(drNew.Item(10))
@@ -181,8 +181,8 @@ Partial Public Class frmBulkOrder
                 End If
                 DT2OrdReq_ONC(i).OrderRequesterCode = gblVar.UserID
                 sTemp = Conv2Str(drNew.Item(18)).ToUpper()
-                If sTemp = "1" Then DT2OrdReq_ONC(i).ProdType = eProdType.Regular
-                If sTemp = "2" Then DT2OrdReq_ONC(i).ProdType = eProdType.Carryforward
+                If sTemp = "1" Then DT2OrdReq_ONC(i).ProdType = eProdType.IntraDay
+                If sTemp = "2" Then DT2OrdReq_ONC(i).ProdType = eProdType.Delivery
                 DT2OrdReq_ONC(i).NNFField = GetNNFField(ExchSegment.LC)
                 DT2OrdReq_ONC(i).MarketLot = g_objScripMaster.GetMarketLot(symTok)
             Next i

@@ -288,8 +288,8 @@ Partial Public Class frmBulkOrder
                 objOrdReq(nRow).StopLoss = (nExchSegment = 3)
 
 
-                If sActionType = "1" Then objOrdReq(nRow).OrderType = GalneVex.Custom.eOrderType.Regular
-                If sActionType = "2" Then objOrdReq(nRow).OrderType = GalneVex.Custom.eOrderType.Cover
+                If sActionType = "1" Then objOrdReq(nRow).OrderType = GalneVex.Custom.eOrderType.Buy
+                If sActionType = "2" Then objOrdReq(nRow).OrderType = GalneVex.Custom.eOrderType.Sell
 
                 objOrdReq(nRow).Symbol = g_objScripMaster.GetName(lToken)
                 objOrdReq(nRow).ScripName = sInstName
@@ -297,27 +297,27 @@ Partial Public Class frmBulkOrder
                 objOrdReq(nRow).ExpiryDate = CDate(sSymbol)
 
                 ' Future is the default. A CE or PE option type overrides it with a call or a put.
-                objOrdReq(nRow).InstType = GalneVex.Custom.eInstType.Future
+                objOrdReq(nRow).InstType = GalneVex.Custom.eInstType.Futures
 
-                If sOpt = "CE" Then objOrdReq(nRow).InstType = GalneVex.Custom.eInstType.AmericanCall
-                If sOpt = "PE" Then objOrdReq(nRow).InstType = GalneVex.Custom.eInstType.AmericanPut
+                If sOpt = "CE" Then objOrdReq(nRow).InstType = GalneVex.Custom.eInstType.Calls
+                If sOpt = "PE" Then objOrdReq(nRow).InstType = GalneVex.Custom.eInstType.Puts
 
                 Dim sInstType As String = Conv2Str(dr(6)).ToUpper
 
-                If sInstType.EndsWith("IDX") Then objOrdReq(nRow).UnderlyingType = GalneVex.Custom.eUnderlyingType.SecurityIDX
-                If sInstType.EndsWith("STK") Then objOrdReq(nRow).UnderlyingType = GalneVex.Custom.eUnderlyingType.SecuritySTK
+                If sInstType.EndsWith("IDX") Then objOrdReq(nRow).UnderlyingType = GalneVex.Custom.eUnderlyingType.Index
+                If sInstType.EndsWith("STK") Then objOrdReq(nRow).UnderlyingType = GalneVex.Custom.eUnderlyingType.Stock
 
                 ' Instructions map as follows: 1 is Immediate, 3 and 4 are GoodTillDate, and 5 is
                 ' GoodTillCancelled. Any other value leaves the default. Only 4 carries an
                 ' explicit validity date.
                 Dim sInstruction As String = Conv2Int(dr(11))
 
-                If sInstruction = "1" Then objOrdReq(nRow).TimeInForce = GalneVex.Custom.eTimeInForce.Immediate
+                If sInstruction = "1" Then objOrdReq(nRow).TimeInForce = GalneVex.Custom.eTimeInForce.IOC
                 Select Case sInstruction
-                    Case "3", "4" : objOrdReq(nRow).TimeInForce = GalneVex.Custom.eTimeInForce.GoodTillDate
+                    Case "3", "4" : objOrdReq(nRow).TimeInForce = GalneVex.Custom.eTimeInForce.GTD
                 End Select
 
-                If sInstruction = "5" Then objOrdReq(nRow).TimeInForce = GalneVex.Custom.eTimeInForce.GoodTillCancelled
+                If sInstruction = "5" Then objOrdReq(nRow).TimeInForce = GalneVex.Custom.eTimeInForce.GTC
 
 
                 If sInstruction = "4" Then objOrdReq(nRow).ValidityDate = CDate(dr.Item(12))
@@ -330,10 +330,10 @@ Partial Public Class frmBulkOrder
                 ' rounds a non-whole result to the nearest even number on halves, so 125 / 50 =
                 ' 2.5 gives 2.
                 objOrdReq(nRow).Qty = CInt(Conv2Int(dr(17)) / objOrdReq(nRow).MarketLot)
-                objOrdReq(nRow).QtyType = GalneVex.Custom.eQtyType.Piece
+                objOrdReq(nRow).QtyType = GalneVex.Custom.eQtyType.Qty
 
                 ' QtyType becomes Lot only when the NSEFO preference is set.
-                If gblPref.QtyType(GalneVex.Custom.ExchSegment.NSEFO) Then objOrdReq(nRow).QtyType = GalneVex.Custom.eQtyType.Lot
+                If gblPref.QtyType(GalneVex.Custom.ExchSegment.NSEFO) Then objOrdReq(nRow).QtyType = GalneVex.Custom.eQtyType.MktLot
 
                 ' The pending quantity starts equal to the full quantity because nothing has been
                 ' filled yet.
@@ -357,7 +357,7 @@ Partial Public Class frmBulkOrder
                 Dim sProdType As String = Conv2Str(dr(cPRODTYPE_OND)).ToUpper
 
                 ' Values other than 1 or 2 leave ProdType at its default.
-                If sProdType = "1" Then objOrdReq(nRow).ProdType = GalneVex.Custom.eProdType.Normal
+                If sProdType = "1" Then objOrdReq(nRow).ProdType = GalneVex.Custom.eProdType.Delivery
                 If sProdType = "2" Then objOrdReq(nRow).ProdType = GalneVex.Custom.eProdType.Cover
 
                 objOrdReq(nRow).NNFField = GetNNFField(GalneVex.Custom.ExchSegment.NSEFO)

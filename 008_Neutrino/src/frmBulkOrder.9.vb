@@ -196,7 +196,7 @@ Partial Public Class frmBulkOrder
                 End If
 
                 ' The date is checked only when the validity code parsed to GoodTillDate.
-                If Validity = eTimeInForce.GoodTillDate Then
+                If Validity = eTimeInForce.GTD Then
                     e_Segment = Conv2Str(dr(15))
                     Try
                         Conv2Date(e_Segment)
@@ -263,9 +263,9 @@ Partial Public Class frmBulkOrder
                 tOrdReq(i).Token = Token
                 If tOrdReq(i).Segment = Custom.ExchSegment.NSEFO Then
                     tOrdReq(i).ExpiryDate = Expiry
-                    tOrdReq(i).InstType = eInstType.XX
-                    If OptType = "CE" Then tOrdReq(i).InstType = eInstType.CE
-                    If OptType = "PE" Then tOrdReq(i).InstType = eInstType.PE
+                    tOrdReq(i).InstType = eInstType.Futures
+                    If OptType = "CE" Then tOrdReq(i).InstType = eInstType.Calls
+                    If OptType = "PE" Then tOrdReq(i).InstType = eInstType.Puts
 
                     Dim sType As String = CStr(Conv2Str(dr(6))).ToUpper
                     If sType.EndsWith("IDX") Then tOrdReq(i).UnderlyingType = Custom.eUnderlyingType.Index
@@ -279,8 +279,8 @@ Partial Public Class frmBulkOrder
                     ' For NSE FNO the sheet quantity is in units and is sent in lots, e.g. 150
                     ' with a market lot of 50 gives 3.
                     tOrdReq(i).Qty = Conv2Int(dr(8)) / tOrdReq(i).MarketLot
-                    tOrdReq(i).QtyType = eQtyType.Lots
-                    If gblPref.QtyType(Custom.ExchSegment.NSEFO) Then tOrdReq(i).QtyType = eQtyType.Contracts
+                    tOrdReq(i).QtyType = eQtyType.MktLot
+                    If gblPref.QtyType(Custom.ExchSegment.NSEFO) Then tOrdReq(i).QtyType = eQtyType.MktLot
                 Else : tOrdReq(i).Qty = Conv2Int(dr(8))
                 End If
 
@@ -305,7 +305,7 @@ Partial Public Class frmBulkOrder
                 tOrdReq(i).OrderRequesterCode = gblVar.UserID
                 'Validity
                 tOrdReq(i).TimeInForce = CType(CInt(dr(14)), eTimeInForce)
-                If tOrdReq(i).TimeInForce = eTimeInForce.GoodTillDate Then tOrdReq(i).ValidityDate = dr(15)
+                If tOrdReq(i).TimeInForce = eTimeInForce.GTD Then tOrdReq(i).ValidityDate = dr(15)
                 'Product Type
                 tOrdReq(i).ProdType = CType(Conv2Int(dr(16)), eProdType)
                 tOrdReq(i).NNFField = GetNNFField(tOrdReq(i).Segment)
@@ -371,7 +371,7 @@ Partial Public Class frmBulkOrder
             gblVar.LocalOrderID = IncrLOI()
             OrdReq.LocalOrderID = gblVar.LocalOrderID
             OrdReq.LocalOrderTime = GetDate()
-            OrdReq.ReqType = eRequestType.PlaceOrder
+            OrdReq.ReqType = eRequestType.Place
             OrdReq.AppID = Custom.eAppID.Neutrino
             OrdReq.Status = "Sent to Broker"
             OrdReq.TerminalID = CStr(gblVar.UserInfo(OrdReq.Segment).TerminalID) & ""

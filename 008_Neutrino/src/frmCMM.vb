@@ -521,28 +521,28 @@ Public Class frmCMM
     Private Sub PlaceBuyOrd(ByVal OrdPkt As TinyOrdPkt)
         Try
 
-            If OrdPkt.OrdQty <> 0 Then Call PlaceOrder(OrdPkt, eRequestType.PlaceOrder)
+            If OrdPkt.OrdQty <> 0 Then Call PlaceOrder(OrdPkt, eRequestType.Place)
         Catch ex As Exception
             Call ErrorLog(ex)
         End Try
     End Sub
     Private Sub PlaceSellOrd(ByVal OrdPkt As TinyOrdPkt)
         Try
-            If OrdPkt.OrdQty <> 0 Then Call PlaceOrder(OrdPkt, eRequestType.PlaceOrder)
+            If OrdPkt.OrdQty <> 0 Then Call PlaceOrder(OrdPkt, eRequestType.Place)
         Catch ex As Exception
             Call ErrorLog(ex)
         End Try
     End Sub
     Private Sub ModifyOrder(ByVal OrdPkt As TinyOrdPkt)
         Try
-            If OrdPkt.OrdQty <> 0 Then Call PlaceOrder(OrdPkt, eRequestType.ModifyOrder)
+            If OrdPkt.OrdQty <> 0 Then Call PlaceOrder(OrdPkt, eRequestType.Modify)
         Catch ex As Exception
             Call ErrorLog(ex)
         End Try
     End Sub
     Private Sub CancelOrder(ByVal OrdPkt As TinyOrdPkt)
         Try
-            Call PlaceOrder(OrdPkt, eRequestType.CancelOrder)
+            Call PlaceOrder(OrdPkt, eRequestType.Cancel)
         Catch ex As Exception
             Call ErrorLog(ex)
         End Try
@@ -564,7 +564,7 @@ Public Class frmCMM
             stOrdPkt.ReqType = ReqTyp
 
             Select Case ReqTyp
-                Case eRequestType.CancelOrder, eRequestType.ModifyOrder
+                Case eRequestType.Cancel, eRequestType.Modify
                     stOrdPkt.OldBrokerOrderID = OrdPkt.BrokerOrdID
                     stOrdPkt.ExchOrderID = OrdPkt.ExchOrdID
                     stOrdPkt._ExchOrderTime = OrdPkt.ExchTime
@@ -573,7 +573,7 @@ Public Class frmCMM
 
             stOrdPkt.Segment = g_objScripMaster.GetSegment(OrdPkt.Token)
             stOrdPkt.OrderType = OrdPkt.OrdTyp
-            stOrdPkt.ProdType = eProdType.ptODINIntraday
+            stOrdPkt.ProdType = eProdType.IntraDay
             stOrdPkt.Token = OrdPkt.Token
             ' CM and FO orders carry symbol and series and disclose the full quantity. CD orders
             ' carry contract details from the scrip master and disclose nothing.
@@ -606,7 +606,7 @@ Public Class frmCMM
             stOrdPkt.AtMarket = OrdPkt.LimitPrice <= 0
             stOrdPkt.StopLoss = OrdPkt.TrigPrice > 0
             stOrdPkt.IOC = OrdPkt.IOC
-            stOrdPkt.ProdType = eProdType.ptODINIntraday
+            stOrdPkt.ProdType = eProdType.IntraDay
             stOrdPkt.AfterHours = False
             stOrdPkt.ClientCode = gblVar.ClientCode
             stOrdPkt.OrderRequesterCode = gblVar.UserID
@@ -901,11 +901,11 @@ Public Class frmCMM
                     ' Errors are routed only when the strategy ID matches the row's strategy. An
                     ' error for another strategy on the same token is ignored.
                     If objCMM.StratID = stOrdConf.StratID Then
-                        If stOrdConf.ReqType = eRequestType.PlaceOrder Then
+                        If stOrdConf.ReqType = eRequestType.Place Then
                             objCMM.OnPlaceReject(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID)
-                        ElseIf stOrdConf.ReqType = eRequestType.ModifyOrder Then
+                        ElseIf stOrdConf.ReqType = eRequestType.Modify Then
                             objCMM.OnModifyReject(stOrdConf.BrokerOrderID)
-                        ElseIf stOrdConf.ReqType = eRequestType.CancelOrder Then
+                        ElseIf stOrdConf.ReqType = eRequestType.Cancel Then
                             objCMM.OnCancelReject(stOrdConf.OrderType, "")
                         End If
                     End If
@@ -935,19 +935,19 @@ Public Class frmCMM
                     ' Status 0 means the risk check passed. A cancel that passes is not forwarded;
                     ' only place and modify successes are.
                     If stOrdConf.Status = 0 Then
-                        If stOrdConf.ReqType = eRequestType.PlaceOrder Then
+                        If stOrdConf.ReqType = eRequestType.Place Then
                             objCMM.OnPlaceSuccess(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID, "", 0)
-                        ElseIf stOrdConf.ReqType = eRequestType.ModifyOrder Then
+                        ElseIf stOrdConf.ReqType = eRequestType.Modify Then
                             objCMM.OnModifySuccess(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID, "", 0)
                         End If
                     Else
-                        If stOrdConf.ReqType = eRequestType.PlaceOrder Then
+                        If stOrdConf.ReqType = eRequestType.Place Then
                             ' A place rejected at the risk check is reported with broker order ID
                             ' 0.
                             objCMM.OnPlaceReject(stOrdConf.OrderType, stOrdConf.LocalOrderID, 0)
-                        ElseIf stOrdConf.ReqType = eRequestType.ModifyOrder Then
+                        ElseIf stOrdConf.ReqType = eRequestType.Modify Then
                             objCMM.OnModifyReject(stOrdConf.BrokerOrderID)
-                        ElseIf stOrdConf.ReqType = eRequestType.CancelOrder Then
+                        ElseIf stOrdConf.ReqType = eRequestType.Cancel Then
                             objCMM.OnCancelReject(stOrdConf.OrderType, "")
                         End If
                     End If
@@ -975,13 +975,13 @@ Public Class frmCMM
                     rw = cfgCMM.Rows(idx)
                     objCMM = CType(rw(cPARAMS), clsChoiceMM)
                     iTime = stExchConf._ExchOrderTime
-                    If stExchConf.ReqType = eRequestType.PlaceOrder Then
+                    If stExchConf.ReqType = eRequestType.Place Then
                         If MsgCd = MessageCodes.MsgExchPlaceAck Then
                             objCMM.OnPlaceSuccess(stExchConf.OrderType, -1, stExchConf.BrokerOrderID, stExchConf.ExchOrderID.ToString, iTime)
                         ElseIf MsgCd = MessageCodes.MsgExchPlaceRej Then
                             objCMM.OnPlaceRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, stExchConf.ExchOrderID.ToString, iTime)
                         End If
-                    ElseIf stExchConf.ReqType = eRequestType.ModifyOrder Then
+                    ElseIf stExchConf.ReqType = eRequestType.Modify Then
                         ' Modify acknowledgements and rejections arrive with the same message
                         ' codes as placements. Other codes are ignored.
                         If MsgCd = MessageCodes.MsgExchPlaceAck Then
@@ -989,7 +989,7 @@ Public Class frmCMM
                         ElseIf MsgCd = MessageCodes.MsgExchPlaceRej Then
                             objCMM.OnModifyRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, stExchConf.ExchOrderID.ToString, iTime)
                         End If
-                    ElseIf stExchConf.ReqType = eRequestType.CancelOrder Then
+                    ElseIf stExchConf.ReqType = eRequestType.Cancel Then
                         ' A cancel confirmation is always passed on as a success, whatever MsgCd
                         ' holds.
                         objCMM.OnCancelSuccess(stExchConf.OrderType, stExchConf.BrokerOrderID, stExchConf.ExchOrderID.ToString, iTime)

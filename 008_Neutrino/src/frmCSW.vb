@@ -465,14 +465,14 @@ Public Class frmCSW
     End Sub
     Private Sub ModifyOrder(ByVal OrdPkt As xCharts.mdlCommon.TinyOrdPkt)
         Try
-            If OrdPkt.OrdQty <> 0 Then PlaceOrder(OrdPkt, eRequestType.ModifyOrder)
+            If OrdPkt.OrdQty <> 0 Then PlaceOrder(OrdPkt, eRequestType.Modify)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
     Private Sub CancelOrder(ByVal OrdPkt As xCharts.mdlCommon.TinyOrdPkt)
         Try
-            PlaceOrder(OrdPkt, eRequestType.CancelOrder)
+            PlaceOrder(OrdPkt, eRequestType.Cancel)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -496,7 +496,7 @@ Public Class frmCSW
             Select Case ReqTyp
                 ' Modify and cancel must carry the existing order's broker and exchange IDs, times
                 ' and filled/pending split.
-                Case eRequestType.ModifyOrder, eRequestType.CancelOrder
+                Case eRequestType.Modify, eRequestType.Cancel
                     [or].OldBrokerOrderID = OrdPkt.BrokerOrdID
                     [or].ExchOrderID = CType(OrdPkt.ExchOrdID, ULong)
                     [or]._ExchOrderTime = OrdPkt.ExchTime
@@ -511,7 +511,7 @@ Public Class frmCSW
             'here what if there are lots of tokens!!
             [or].Segment = g_objScripMaster.GetSegment(OrdPkt.Token)
             [or].OrderType = OrdPkt.OrdTyp
-            [or].ProdType = eProdType.CF
+            [or].ProdType = eProdType.Delivery
             [or].Token = OrdPkt.Token
 
             If ([or].Segment = ExchSegment.NSECM OrElse [or].Segment = ExchSegment.NSEFO) Then
@@ -566,11 +566,11 @@ Public Class frmCSW
             [or].StopLoss = OrdPkt.TrigPrice > 0
 
             [or].IOC = OrdPkt.IOC
-            [or].ProdType = eProdType.CF
+            [or].ProdType = eProdType.Delivery
             [or].AfterHours = False
             [or].ClientCode = gblVar.ClientCode
             [or].OrderRequesterCode = gblVar.UserID
-            [or].ProCli = eProCli.Proprietary
+            [or].ProCli = eProCli.Pro
             [or].LocalOrderTime = GetDate()
 
             ' CUShort throws OverflowException for a StratID below 0 or above 65535. The request

@@ -150,7 +150,7 @@ Public Class frmChoiceMM
         Try
             If OrdPkt.OrdQty = 0 Then Exit Sub
 
-            PlaceOrder(OrdPkt, NSFx.eRequestType.eReqOrdMod)
+            PlaceOrder(OrdPkt, NSFx.eRequestType.Modify)
 
         Catch ex As Exception
             ErrorLog(ex)
@@ -159,7 +159,7 @@ Public Class frmChoiceMM
 
     Private Overloads Sub CancelOrder(ByVal OrdPkt As xCM.TinyOrdPkt)
         Try
-            PlaceOrder(OrdPkt, NSFx.eRequestType.eReqOrdCancel)
+            PlaceOrder(OrdPkt, NSFx.eRequestType.Cancel)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -175,7 +175,7 @@ Public Class frmChoiceMM
             objOrdReq.ReqType = ReqTyp
             ' Modify and cancel must refer to the live order, so they carry its broker ID,
             ' exchange ID and exchange time. The same exchange time fills both time fields.
-            If objOrdReq.ReqType = NSFx.eRequestType.eReqOrdMod OrElse objOrdReq.ReqType = NSFx.eRequestType.eReqOrdCancel Then
+            If objOrdReq.ReqType = NSFx.eRequestType.Modify OrElse objOrdReq.ReqType = NSFx.eRequestType.Cancel Then
                 objOrdReq.OldBrokerOrderID = OrdPkt.BrokerOrdID
                 objOrdReq.ExchOrderID = CULng(OrdPkt.ExchOrdID)
                 objOrdReq._ExchOrderTime = OrdPkt.ExchTime
@@ -316,11 +316,11 @@ Public Class frmChoiceMM
                 ' Only rejections carrying this strategy's ID are forwarded. The other
                 ' confirmation handlers do not filter.
                 If m_objCMM.StratID = stOrdConf.StratID Then
-                    If stOrdConf.ReqType = NSFx.eRequestType.eReqOrdNew Then
+                    If stOrdConf.ReqType = NSFx.eRequestType.Place Then
                         m_objCMM.OnPlaceReject(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID)
-                    ElseIf stOrdConf.ReqType = NSFx.eRequestType.eReqOrdMod Then
+                    ElseIf stOrdConf.ReqType = NSFx.eRequestType.Modify Then
                         m_objCMM.OnModifyReject(stOrdConf.BrokerOrderID)
-                    ElseIf stOrdConf.ReqType = NSFx.eRequestType.eReqOrdCancel Then
+                    ElseIf stOrdConf.ReqType = NSFx.eRequestType.Cancel Then
                         m_objCMM.OnCancelReject(stOrdConf.OrderType, "")
                     End If
                 End If
@@ -340,17 +340,17 @@ Public Class frmChoiceMM
                 ' order is reported with broker order ID 0, and a cancel that passes produces no
                 ' call here.
                 If stOrdConf.Status = 0 Then
-                    If stOrdConf.ReqType = NSFx.eRequestType.eReqOrdNew Then
+                    If stOrdConf.ReqType = NSFx.eRequestType.Place Then
                         m_objCMM.OnPlaceSuccess(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID, "", 0)
-                    ElseIf stOrdConf.ReqType = NSFx.eRequestType.eReqOrdMod Then
+                    ElseIf stOrdConf.ReqType = NSFx.eRequestType.Modify Then
                         m_objCMM.OnModifySuccess(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID, "", 0)
                     End If
                 Else
-                    If stOrdConf.ReqType = NSFx.eRequestType.eReqOrdNew Then
+                    If stOrdConf.ReqType = NSFx.eRequestType.Place Then
                         m_objCMM.OnPlaceReject(stOrdConf.OrderType, stOrdConf.LocalOrderID, 0UL)
-                    ElseIf stOrdConf.ReqType = NSFx.eRequestType.eReqOrdMod Then
+                    ElseIf stOrdConf.ReqType = NSFx.eRequestType.Modify Then
                         m_objCMM.OnModifyReject(stOrdConf.BrokerOrderID)
-                    ElseIf stOrdConf.ReqType = NSFx.eRequestType.eReqOrdCancel Then
+                    ElseIf stOrdConf.ReqType = NSFx.eRequestType.Cancel Then
                         m_objCMM.OnCancelReject(stOrdConf.OrderType, "")
                     End If
                 End If
@@ -367,7 +367,7 @@ Public Class frmChoiceMM
                 Me.Invoke(d, New Object() {stExchConf, MsgCd})
             Else
                 Dim iExchOrderTime As Integer = stExchConf._ExchOrderTime
-                If stExchConf.ReqType = NSFx.eRequestType.eReqOrdNew Then
+                If stExchConf.ReqType = NSFx.eRequestType.Place Then
                     If MsgCd = NSFx.MessageCodes.PLACE_SUC Then
                         ' -1 stands in for the local order ID, since exchange confirmations are
                         ' identified by broker and exchange IDs.
@@ -375,13 +375,13 @@ Public Class frmChoiceMM
                     ElseIf MsgCd = NSFx.MessageCodes.PLACE_REJ Then
                         m_objCMM.OnPlaceRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, stExchConf.ExchOrderID.ToString(), iExchOrderTime)
                     End If
-                ElseIf stExchConf.ReqType = NSFx.eRequestType.eReqOrdMod Then
+                ElseIf stExchConf.ReqType = NSFx.eRequestType.Modify Then
                     If MsgCd = NSFx.MessageCodes.PLACE_SUC Then
                         m_objCMM.OnModifySuccess(stExchConf.OrderType, -1, stExchConf.BrokerOrderID, stExchConf.ExchOrderID.ToString(), iExchOrderTime)
                     ElseIf MsgCd = NSFx.MessageCodes.PLACE_REJ Then
                         m_objCMM.OnModifyRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, stExchConf.ExchOrderID.ToString(), iExchOrderTime)
                     End If
-                ElseIf stExchConf.ReqType = NSFx.eRequestType.eReqOrdCancel Then
+                ElseIf stExchConf.ReqType = NSFx.eRequestType.Cancel Then
                     ' Cancel confirmations go to the strategy as success whatever the message code
                     ' is.
                     m_objCMM.OnCancelSuccess(stExchConf.OrderType, stExchConf.BrokerOrderID, stExchConf.ExchOrderID.ToString(), iExchOrderTime)

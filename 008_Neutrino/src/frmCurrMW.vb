@@ -113,7 +113,7 @@ Public Class frmCurrMW
         Try
             ' Recorded before the order form opens, so the Hot properties describe this tile.
             m_ActvCW = CType(sender, CurrencyMW.CurrencyMW)
-            OpenOrderForm(Me, eOrderType.BuyOrder, New Rectangle(0, 0, 0, 0), False)
+            OpenOrderForm(Me, eOrderType.Buy, New Rectangle(0, 0, 0, 0), False)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -123,7 +123,7 @@ Public Class frmCurrMW
     Private Sub CurrencyMW_SellClicked(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             m_ActvCW = CType(sender, CurrencyMW.CurrencyMW)
-            OpenOrderForm(Me, eOrderType.SellOrder, New Rectangle(0, 0, 0, 0), False)
+            OpenOrderForm(Me, eOrderType.Sell, New Rectangle(0, 0, 0, 0), False)
         Catch ex As Exception
             ErrorLog(ex)
         End Try

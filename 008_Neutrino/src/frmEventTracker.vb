@@ -27,34 +27,34 @@ Public Class frmEventTracker
     Private m_bPause As Boolean = False
 
     Private m_htEvent As Hashtable
-    Private m_aEventMsgs(,) As Object = {{eEvents.OPN_GAP_UP, "Opened with a Gap Up of <n>%"}, _
-                                         {eEvents.OPN_GAP_DOWN, "Opened with a Gap Down of <n>%"}, _
-                                         {eEvents.FILLED_GAP_UP, "Filled Gap Up of <n>%"}, _
-                                         {eEvents.FILLED_GAP_DOWN, "Filled Gap Down of <n>%"}, _
-                                         {eEvents.HIT_52_WK_HIGH, "At 52wk High"}, _
-                                         {eEvents.HIT_52_WK_LOW, "At 52wk Low"}, _
-                                         {eEvents.HIT_HIGH_OF_DAY, "At High of Day"}, _
-                                         {eEvents.HIT_LOW_OF_DAY, "At Low of Day"}, _
-                                         {eEvents.BREAK_PREV_DAY_HIGH, "Breaking Prev Day's High of Rs<n>"}, _
-                                         {eEvents.BREAK_PREV_DAY_LOW, "Breaking Prev Day's Low of Rs<n>"}, _
-                                         {eEvents.VOL_CROSS_PREV_DAY_VOL, "Vol Crossing Prev Day's Vol of <n>"}, _
-                                         {eEvents.CROSS_ABOVE_VWAP, "Crossing above VWAP of Rs<n>"}, _
-                                         {eEvents.CROSS_BELOW_VWAP, "Crossing below VWAP of Rs<n>"}, _
-                                         {eEvents.BREAK_RES1, "Breaking 1st Resistance of Rs<n>"}, _
-                                         {eEvents.BREAK_RES2, "Breaking 2nd Resistance of Rs<n>"}, _
-                                         {eEvents.BREAK_RES3, "Breaking 3rd Resistance of Rs<n>"}, _
-                                         {eEvents.BREAK_SUP1, "Breaking 1st Support of Rs<n>"}, _
-                                         {eEvents.BREAK_SUP2, "Breaking 2nd Support of Rs<n>"}, _
-                                         {eEvents.BREAK_SUP3, "Breaking 3rd Support of Rs<n>"}, _
-                                         {eEvents.CROSS_ABOVE_PIVOT, "Crossing above Pivot of Rs<n>"}, _
-                                         {eEvents.CROSS_BELOW_PIVOT, "Crossing below Pivot of Rs<n>"}, _
-                                         {eEvents.INC_OPEN_INT_BY, "Inc in Open Int by <n>%"}, _
-                                         {eEvents.DEC_OPEN_INT_BY, "Dec in Open Int by <n>%"}, _
-                                         {eEvents.NO_BUYERS, "No Buyers Ask <n> @ Rs <n1>"}, _
-                                         {eEvents.NO_SELLERS, "No Sellers Bid <n> @ Rs<n1>"}, _
-                                         {eEvents.MAX_BID_LOT, "Large Bid Qty of <n>"}, _
-                                         {eEvents.MAX_ASK_LOT, "Large Ask Qty of <n>"}, _
-                                         {eEvents.MAX_TRD_LOT, "Large Trade Qty of <n>"}}
+    Private m_aEventMsgs(,) As Object = {{eEvents.GapUp, "Opened with a Gap Up of <n>%"}, _
+                                         {eEvents.GapDown, "Opened with a Gap Down of <n>%"}, _
+                                         {eEvents.FilledGapUp, "Filled Gap Up of <n>%"}, _
+                                         {eEvents.FilledGapDown, "Filled Gap Down of <n>%"}, _
+                                         {eEvents.High52Wk, "At 52wk High"}, _
+                                         {eEvents.Low52Wk, "At 52wk Low"}, _
+                                         {eEvents.DayHigh, "At High of Day"}, _
+                                         {eEvents.DayLow, "At Low of Day"}, _
+                                         {eEvents.BreakPrevDayHigh, "Breaking Prev Day's High of Rs<n>"}, _
+                                         {eEvents.BreakPrevDayLow, "Breaking Prev Day's Low of Rs<n>"}, _
+                                         {eEvents.VolumeBreakOut, "Vol Crossing Prev Day's Vol of <n>"}, _
+                                         {eEvents.CrossAboveVWAP, "Crossing above VWAP of Rs<n>"}, _
+                                         {eEvents.CrossBelowVWAP, "Crossing below VWAP of Rs<n>"}, _
+                                         {eEvents.BreakResist1, "Breaking 1st Resistance of Rs<n>"}, _
+                                         {eEvents.BreakResist2, "Breaking 2nd Resistance of Rs<n>"}, _
+                                         {eEvents.BreakResist3, "Breaking 3rd Resistance of Rs<n>"}, _
+                                         {eEvents.BreakSupp1, "Breaking 1st Support of Rs<n>"}, _
+                                         {eEvents.BreakSupp2, "Breaking 2nd Support of Rs<n>"}, _
+                                         {eEvents.BreakSupp3, "Breaking 3rd Support of Rs<n>"}, _
+                                         {eEvents.CrossAbovePivot, "Crossing above Pivot of Rs<n>"}, _
+                                         {eEvents.CrossBelowPivot, "Crossing below Pivot of Rs<n>"}, _
+                                         {eEvents.OIInc, "Inc in Open Int by <n>%"}, _
+                                         {eEvents.OIDec, "Dec in Open Int by <n>%"}, _
+                                         {eEvents.NoBuyers, "No Buyers Ask <n> @ Rs <n1>"}, _
+                                         {eEvents.NoSellers, "No Sellers Bid <n> @ Rs<n1>"}, _
+                                         {eEvents.LargeBid, "Large Bid Qty of <n>"}, _
+                                         {eEvents.LargeAsk, "Large Ask Qty of <n>"}, _
+                                         {eEvents.LargeTrade, "Large Trade Qty of <n>"}}
 
 
     ''' <summary>

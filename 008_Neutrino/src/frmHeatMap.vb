@@ -320,9 +320,9 @@ Public Class frmHeatMap
                 ' is handed to OpenOrderForm.
                 m_ActiveHtMapData = ud
                 If sender.Equals(mnuBuy) Then
-                    OpenOrderForm(Me, eOrderType.OT_BUY, New Rectangle(0, 0, 0, 0), False)
+                    OpenOrderForm(Me, eOrderType.Buy, New Rectangle(0, 0, 0, 0), False)
                 ElseIf sender.Equals(mnuSell) Then
-                    OpenOrderForm(Me, eOrderType.OT_SELL, New Rectangle(0, 0, 0, 0), False)
+                    OpenOrderForm(Me, eOrderType.Sell, New Rectangle(0, 0, 0, 0), False)
                 End If
             End If
         Catch ex As Exception

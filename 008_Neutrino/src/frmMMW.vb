@@ -566,7 +566,7 @@ Public Class frmMMW
         Try
             ' Zero-quantity place requests are dropped here, and PlaceOrder drops them again.
             If OrdPkt.OrdQty <> 0 Then
-                PlaceOrder(OrdPkt, GalneVex.Custom.eRequestType.OrderPlace)
+                PlaceOrder(OrdPkt, GalneVex.Custom.eRequestType.Place)
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -577,7 +577,7 @@ Public Class frmMMW
     Private Sub PlaceSellOrd(ByVal OrdPkt As xCharts.mdlCommon.TinyOrdPkt)
         Try
             If OrdPkt.OrdQty <> 0 Then
-                PlaceOrder(OrdPkt, GalneVex.Custom.eRequestType.OrderPlace)
+                PlaceOrder(OrdPkt, GalneVex.Custom.eRequestType.Place)
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -587,7 +587,7 @@ Public Class frmMMW
     Private Sub ModifyOrder(ByVal OrdPkt As xCharts.mdlCommon.TinyOrdPkt)
         Try
             If OrdPkt.OrdQty <> 0 Then
-                PlaceOrder(OrdPkt, eRequestType.OrderModify)
+                PlaceOrder(OrdPkt, eRequestType.Modify)
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -598,7 +598,7 @@ Public Class frmMMW
         Try
             ' Cancels go through PlaceOrder, which returns at once when OrdQty is 0, so a cancel
             ' packet must carry a nonzero OrdQty or no request is sent.
-            PlaceOrder(OrdPkt, eRequestType.OrderCancel)
+            PlaceOrder(OrdPkt, eRequestType.Cancel)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -625,7 +625,7 @@ Public Class frmMMW
             Select Case ReqTyp
                 ' Modify and cancel must carry the identity of the existing order taken from its
                 ' earlier confirmation. New orders leave these fields unset.
-                Case eRequestType.OrderCancel, eRequestType.OrderModify
+                Case eRequestType.Cancel, eRequestType.Modify
                     objOrdReq.OldBrokerOrderID = OrdPkt.BrokerOrdID
                     objOrdReq.ExchOrderID = OrdPkt.ExchOrdID
                     objOrdReq._ExchOrderTime = OrdPkt.ExchTime
@@ -639,7 +639,7 @@ Public Class frmMMW
             objOrdReq.Segment = g_objScripMaster.GetSegment(OrdPkt.Token)
             objOrdReq.OrderType = OrdPkt.OrdTyp
             ' Every order from this window is sent with product type M.
-            objOrdReq.ProdType = GalneVex.Custom.eProdType.M
+            objOrdReq.ProdType = GalneVex.Custom.eProdType.IntraDay
 
             objOrdReq.Token = OrdPkt.Token
             'Stck trds shld be executing only for Retmkt
@@ -1064,12 +1064,12 @@ Public Class frmMMW
                     'Please refer to the comments on ErrorConf in xstg file to know why we have used Brokerorderid rather than localOrderid in our case
                     'In xstg ErrorConf the LocalOrderID field is receiving the OrderRequesterCode
                     If objMM.StratID = stOrdConf.StratID Then
-                        If stOrdConf.ReqType = eRequestType.OrderPlace Then
+                        If stOrdConf.ReqType = eRequestType.Place Then
                             objMM.OnPlaceReject(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID) 'negative brokerorderid to alert that the order has not gone thru
-                        ElseIf stOrdConf.ReqType = eRequestType.OrderModify Then
+                        ElseIf stOrdConf.ReqType = eRequestType.Modify Then
                             objMM.OnModifyReject(stOrdConf.BrokerOrderID)
                             'Now what if for some reason this order does not get referenced in all cases we need to handle the CancelConf & PlaceConfirm
-                        ElseIf stOrdConf.ReqType = eRequestType.OrderCancel Then
+                        ElseIf stOrdConf.ReqType = eRequestType.Cancel Then
                             objMM.OnCancelReject(stOrdConf.OrderType, "")
                         End If
                     End If
@@ -1096,19 +1096,19 @@ Public Class frmMMW
                     'Please refer to the comments on ErrorConf in xstg file to know why we have used Brokerorderid rather than localOrderid in our case
                     'In xstg ErrorConf the LocalOrderID field is receiving the OrderRequesterCode
                     If stOrdConf.Status = 0 Then
-                        If stOrdConf.ReqType = eRequestType.OrderPlace Then
+                        If stOrdConf.ReqType = eRequestType.Place Then
                             objMM.OnPlaceSuccess(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID, "", 0)
-                        ElseIf stOrdConf.ReqType = eRequestType.OrderModify Then
+                        ElseIf stOrdConf.ReqType = eRequestType.Modify Then
                             objMM.OnModifySuccess(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID, "", 0)
                             'Now what if for some reason this order does not get referenced in all cases we need to handle the CancelConf & PlaceConfirm
                         End If
                     Else
-                        If stOrdConf.ReqType = eRequestType.OrderPlace Then
+                        If stOrdConf.ReqType = eRequestType.Place Then
                             objMM.OnPlaceReject(stOrdConf.OrderType, stOrdConf.LocalOrderID, 0)
-                        ElseIf stOrdConf.ReqType = eRequestType.OrderModify Then
+                        ElseIf stOrdConf.ReqType = eRequestType.Modify Then
                             objMM.OnModifyReject(stOrdConf.BrokerOrderID)
                             'Now what if for some reason this order does not get referenced in all cases we need to handle the CancelConf & PlaceConfirm
-                        ElseIf stOrdConf.ReqType = eRequestType.OrderCancel Then
+                        ElseIf stOrdConf.ReqType = eRequestType.Cancel Then
                             objMM.OnCancelReject(stOrdConf.OrderType, "")
                         End If
                     End If
@@ -1136,7 +1136,7 @@ Public Class frmMMW
                     'Since Avg Price on TradeConf  on each order gives the Avg Execd Prc for that order but for avg tm we hav to de weigh the aves price
                     'subtract the curr Exec*prc from the avgprce* 
 
-                    If stExchConf.ReqType = eRequestType.OrderPlace Then
+                    If stExchConf.ReqType = eRequestType.Place Then
                         ' MSG_NEWORD_CONF marks success for place, modify and cancel alike;
                         ' ReqType tells them apart. -1 is passed as the local order id because the
                         ' exchange confirmation does not carry one here.
@@ -1145,7 +1145,7 @@ Public Class frmMMW
                         ElseIf MsgCd = MessageCodes.MSG_REJNEWORD_CONF Then
                             objMM.OnPlaceRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, stExchConf.ExchOrderID.ToString, stExchConf._ExchOrderTime)
                         End If
-                    ElseIf stExchConf.ReqType = eRequestType.OrderModify Then
+                    ElseIf stExchConf.ReqType = eRequestType.Modify Then
                         If MsgCd = MessageCodes.MSG_NEWORD_CONF Then
                             objMM.OnModifySuccess(stExchConf.OrderType, -1, stExchConf.BrokerOrderID, stExchConf.ExchOrderID.ToString, stExchConf._ExchOrderTime)
                         ElseIf MsgCd = MessageCodes.MSG_REJNEWORD_CONF Then
@@ -1154,7 +1154,7 @@ Public Class frmMMW
                         End If
 
                         'Now what if for some reason this order does not get referenced in all cases we need to handle the CancelConf & PlaceConfirm
-                    ElseIf stExchConf.ReqType = eRequestType.OrderCancel Then
+                    ElseIf stExchConf.ReqType = eRequestType.Cancel Then
                         If MsgCd = MessageCodes.MSG_NEWORD_CONF Then
                             objMM.OnCancelSuccess(stExchConf.OrderType, stExchConf.BrokerOrderID, stExchConf.ExchOrderID.ToString, stExchConf._ExchOrderTime)
                         End If

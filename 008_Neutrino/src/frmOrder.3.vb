@@ -141,7 +141,7 @@ Partial Public Class frmOrder
         Try
             Dim bPlaceOrder = (m_ReqType = eRequestType.Place)
             Dim bModifyOrder = (m_ReqType = eRequestType.Modify)
-            Dim bConvertOrder = (m_ReqType = eRequestType.Convert)
+            Dim bConvertOrder = (m_ReqType = eRequestType.ChgProdType)
 
             'ClientCode
             txtClientCode.Visible = gblVar.ClientType <> 1 AndAlso gblVar.ClientType <> 4 AndAlso _
@@ -452,13 +452,13 @@ Partial Public Class frmOrder
                     ' Blank or "XX" maps to XX. A value starting with C or P maps to CA or PA, and
                     ' "ST" maps to FU. Any other cptype leaves InstType unchanged.
                     If drScrip(0)("cptype").ToString = "XX" OrElse drScrip(0)("cptype").ToString = "" Then
-                        m_OrderPacket.InstType = eInstType.XX
+                        m_OrderPacket.InstType = eInstType.Futures
                     ElseIf drScrip(0)("cptype").ToString.StartsWith("C") Then
-                        m_OrderPacket.InstType = eInstType.CA
+                        m_OrderPacket.InstType = eInstType.Calls
                     ElseIf drScrip(0)("cptype").ToString.StartsWith("P") Then
-                        m_OrderPacket.InstType = eInstType.PA
+                        m_OrderPacket.InstType = eInstType.Puts
                     ElseIf drScrip(0)("cptype").ToString = "ST" Then
-                        m_OrderPacket.InstType = eInstType.FU
+                        m_OrderPacket.InstType = eInstType.Futures
                     End If
 
                     ' The master stores expiry as seconds counted from 1980.

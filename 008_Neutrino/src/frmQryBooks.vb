@@ -94,8 +94,8 @@ Public Class frmQryBooks
             End With
 
             With cmbProd.Items
-                .AddRange(New clsValDescPair() {New clsValDescPair(Custom.eProdType.eIntraday, "Intraday"), _
-                                     New clsValDescPair(Custom.eProdType.eDelivery, "Delivery")})
+                .AddRange(New clsValDescPair() {New clsValDescPair(Custom.eProdType.IntraDay, "Intraday"), _
+                                     New clsValDescPair(Custom.eProdType.Delivery, "Delivery")})
             End With
 
             'Select Default

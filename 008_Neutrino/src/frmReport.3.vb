@@ -140,7 +140,7 @@ Partial Public Class frmReport
                         If ord.ProCli = Custom.eProCli.Client Then
                             .cmbProCli.Text = "Client"
                         End If
-                        If ord.ProCli = Custom.eProCli.Proprietory Then
+                        If ord.ProCli = Custom.eProCli.Pro Then
                             .cmbProCli.Text = "Prop"
                         End If
                     End With
@@ -198,9 +198,9 @@ Partial Public Class frmReport
                         ' Only leg 1 Buy with leg 2 Sell counts as Bull. Every other combination
                         ' is treated as Bear.
                         If rowMW.Item(cLeg1BuySell).ToString = "B" AndAlso rowMW.Item(cLeg2BuySell).ToString = "S" Then
-                            .OrderType = Custom.eSpdOrdType.Bull
+                            .OrderType = Custom.eSpdOrdType.BSP
                         Else
-                            .OrderType = Custom.eSpdOrdType.Bear
+                            .OrderType = Custom.eSpdOrdType.SSP
                         End If
 
                         .RequestType = Custom.eRequestType.Modify
@@ -214,7 +214,7 @@ Partial Public Class frmReport
                         If ord.ProCli = Custom.eProCli.Client Then
                             .cmbProCli.Text = "Client"
                         End If
-                        If ord.ProCli = Custom.eProCli.Proprietory Then
+                        If ord.ProCli = Custom.eProCli.Pro Then
                             .cmbProCli.Text = "Prop"
                         End If
                     End With
@@ -317,7 +317,7 @@ Partial Public Class frmReport
                     End If
                     .OrderType = objOrd.OrderType
                     .OldProdType = objOrd.ProdType
-                    .RequestType = Custom.eRequestType.Modify_Prod_Change
+                    .RequestType = Custom.eRequestType.ChgProdType
                     .Token = objOrd.Token
                     .MdiParent = g_objMDINeutrino
                     .Name = "g_objFrmOrder"

@@ -120,7 +120,7 @@ Partial Public Class frmReport
                     End If
 
                     .Token = objTrdConf.Token
-                    .RequestType = eRequestType.NEW
+                    .RequestType = eRequestType.Place
 
                     .MdiParent = g_objMDINeutrino
                     .Name = "g_objFrmOrder"
@@ -167,7 +167,7 @@ Partial Public Class frmReport
                         .DelvLoc = g_objScripMaster.GetDelvLoc(uToken)
                         .Token = uToken
                         ' The form is shown only for a nonzero token and a NEW request.
-                        If .Token <> 0 AndAlso .RequestType = eRequestType.NEW Then
+                        If .Token <> 0 AndAlso .RequestType = eRequestType.Place Then
 
                             .MdiParent = g_objMDINeutrino
                             .Name = "g_ofrmDelvInt"
@@ -200,7 +200,7 @@ Partial Public Class frmReport
 
                         .Token = objCurRow(cToken)
 
-                        If .Token <> 0 AndAlso .RequestType = eRequestType.NEW Then
+                        If .Token <> 0 AndAlso .RequestType = eRequestType.Place Then
                             .MdiParent = g_objMDINeutrino
                             .Name = "g_objFrmExerOrd"
                             .Show()
@@ -254,7 +254,7 @@ Partial Public Class frmReport
                     If TradeConf.ClientCode = "OWN" OrElse TradeConf.ClientCode = "*OWN*" Then
                         .OldProCli = eProCli.PRO
                     Else
-                        .OldProCli = eProCli.CLI
+                        .OldProCli = eProCli.Client
                     End If
                     .OldClientCode = TradeConf.ClientCode
                     .LastModfTime = TradeConf._ExchTradeTime

@@ -33,7 +33,7 @@ Partial Public Class frmReport
                     Dim r As Row
 
                     With cfgSpdOrders
-                        If OrdPkt.ReqType = GalneVex.Custom.eRequestType.NewOrder Then
+                        If OrdPkt.ReqType = GalneVex.Custom.eRequestType.Place Then
                             r = .Rows.Add()
                         Else
                             ' The broker ID search is a full-cell match, so "12" cannot match a
@@ -55,7 +55,7 @@ Partial Public Class frmReport
                     ' those that describe the spread as a whole.
                     Dim lMktLot As Integer = g_objScripMaster.GetMarketLot(OrdPkt.Leg1Inst.Token)
                     Dim seg As GalneVex.Custom.ExchSegment = OrdPkt.Segment
-                    If OrdPkt.ReqType = GalneVex.Custom.eRequestType.NewOrder Then
+                    If OrdPkt.ReqType = GalneVex.Custom.eRequestType.Place Then
                         r(cClientCode) = OrdPkt.ClientCode
                         ' The client name is filled only when the client is known and the grid has
                         ' that column.
@@ -120,7 +120,7 @@ Partial Public Class frmReport
                     r(cProdType) = OrdPkt.ProdType.ToString
                     ' Validity applies only to day orders; any other time-in-force clears it so an
                     ' earlier date does not linger after a modification.
-                    If OrdPkt.TimeInForce = eTimeInForce.Day_Order Then
+                    If OrdPkt.TimeInForce = eTimeInForce.Day Then
                         r(cVALIDITY) = OrdPkt.ValidityDate
                     Else
                         r(cVALIDITY) = Nothing
@@ -142,7 +142,7 @@ Partial Public Class frmReport
                 ElseIf m_RepType = eRepType.ExerciseBook Then
                     With cfgExerBook
                         Dim r As Row
-                        If OrdPkt.ReqType = GalneVex.Custom.eRequestType.NewOrder Then
+                        If OrdPkt.ReqType = GalneVex.Custom.eRequestType.Place Then
                             r = .Rows.Add
                         Else
                             Dim RowIndex As Integer = .FindRow(OrdPkt.OldBrokerOrderID.ToString, .Rows.Fixed, .Cols.Item(cBrokerOrderID).Index, False, True, True)
@@ -154,7 +154,7 @@ Partial Public Class frmReport
                             End If
                         End If
 
-                        If OrdPkt.ReqType = GalneVex.Custom.eRequestType.NewOrder Then
+                        If OrdPkt.ReqType = GalneVex.Custom.eRequestType.Place Then
                             r(cSegment) = GalneVex.Custom.GetSegmentName(GalneVex.Custom.GetExch(OrdPkt.Segment), GalneVex.Custom.GetExchType(OrdPkt.Segment), g_sSegmentFormat)
                             r(cToken) = CInt(OrdPkt.Leg1Inst.Token)
                             r(cName) = g_objScripMaster.GetSymbol(OrdPkt.Leg1Inst.Token, "L")
@@ -244,7 +244,7 @@ Partial Public Class frmReport
                                 rw(cAtMarket) = dr("ATMkt").ToString
                                 Dim lgTimeInForce As GalneVex.Custom.eTimeInForce = Conv2Int16(dr("TimeInForce"))
                                 rw(cTimeinForce) = lgTimeInForce.ToString
-                                If lgTimeInForce = eTimeInForce.Day_Order Then
+                                If lgTimeInForce = eTimeInForce.Day Then
                                     rw(cVALIDITY) = dr("ValidityDate")
                                 Else
                                     rw(cVALIDITY) = Nothing

@@ -106,7 +106,7 @@ Public Class frmRunAlgo
 
             'PlaceOrder Basic Input Param ;like Algo freq ,Maxquantity to place flag IOC and ProCli
             If optPro.Checked Then
-                stAlgoRun.ProCli = eProCli.Proprietary
+                stAlgoRun.ProCli = eProCli.Pro
             Else
                 stAlgoRun.ProCli = eProCli.Client
             End If
@@ -352,7 +352,7 @@ Public Class frmRunAlgo
             ' here.
             stOrdReq.Segment = ExchSegment.NetPosition 'Networking Position
             stOrdReq.OrderType = BS
-            stOrdReq.ProdType = eProdType.Odd 'Intraday
+            stOrdReq.ProdType = eProdType.IntraDay 'Intraday
             stOrdReq.Token = iToken
 
             If stOrdReq.Segment = ExchSegment.Cash Then
@@ -423,7 +423,7 @@ Public Class frmRunAlgo
                     xtbInt.Text = (stAlgo.Interval / 60).ToString
                 End If
 
-                optPro.Checked = stAlgo.ProCli = eProCli.Proprietary
+                optPro.Checked = stAlgo.ProCli = eProCli.Pro
                 optClient.Checked = stAlgo.ProCli = eProCli.Client
                 xtbClientCode.Text = stAlgo.ClientCode
 

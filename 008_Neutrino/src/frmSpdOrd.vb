@@ -169,7 +169,7 @@ Public Class frmSpdOrd
             End With
 
             Dim stOER As SPDOrderRequest = OrdPkt2OER(stPkt)
-            If cmbProCli.Text <> "Client" Then stOER.ProCli = eProCli.Proprietory
+            If cmbProCli.Text <> "Client" Then stOER.ProCli = eProCli.Pro
             If RequestPlaceOrder(stOER) Then
                 g_objMDINeutrino.WriteSysMsg("Spread order sent: " & lblLeg1.Text & " / " & lblLeg2.Text & ", " & stPkt.OrderQty & " @ " & If(stPkt.AtMarket, "MKT", stPkt.OrderPrice.ToString("0.00")), False, False)
                 Me.Close()

@@ -558,7 +558,7 @@ Public Class frmTSW
 
         Try
             If OrdPkt.OrdQty = 0 Then Exit Sub
-            PlaceOrder(OrdPkt, GalneVex.Custom.eRequestType._Place)
+            PlaceOrder(OrdPkt, GalneVex.Custom.eRequestType.Place)
 
         Catch ex As Exception
             ErrorLog(ex)
@@ -570,7 +570,7 @@ Public Class frmTSW
 
         Try
             If OrdPkt.OrdQty = 0 Then Exit Sub
-            PlaceOrder(OrdPkt, GalneVex.Custom.eRequestType._Place)
+            PlaceOrder(OrdPkt, GalneVex.Custom.eRequestType.Place)
 
         Catch ex As Exception
             ErrorLog(ex)
@@ -582,7 +582,7 @@ Public Class frmTSW
 
         Try
             If OrdPkt.OrdQty = 0 Then Exit Sub
-            PlaceOrder(OrdPkt, GalneVex.Custom.eRequestType._Modify)
+            PlaceOrder(OrdPkt, GalneVex.Custom.eRequestType.Modify)
 
         Catch ex As Exception
             ErrorLog(ex)
@@ -597,7 +597,7 @@ Public Class frmTSW
     Private Sub CancelOrder(ByVal OrdPkt As xCharts.mdlCommon.TinyOrdPkt)
 
         Try
-            PlaceOrder(OrdPkt, GalneVex.Custom.eRequestType._Cancel)
+            PlaceOrder(OrdPkt, GalneVex.Custom.eRequestType.Cancel)
 
         Catch ex As Exception
             ErrorLog(ex)
@@ -620,7 +620,7 @@ Public Class frmTSW
                 Select Case ReqTyp
                     ' Modify and cancel must name the existing order by its broker ID, exchange ID
                     ' and exchange time.
-                    Case GalneVex.Custom.eRequestType._Modify, GalneVex.Custom.eRequestType._Cancel
+                    Case GalneVex.Custom.eRequestType.Modify, GalneVex.Custom.eRequestType.Cancel
                         .OldBrokerOrderID = OrdPkt.BrokerOrdID
                         .ExchOrderID = CULng(OrdPkt.ExchOrdID)
                         ._ExchOrderTime = OrdPkt.ExchTime
@@ -629,7 +629,7 @@ Public Class frmTSW
 
                 .Segment = g_objScripMaster.GetSegment(OrdPkt.Token)
                 .OrderType = OrdPkt.OrdTyp
-                .ProdType = GalneVex.Custom.eProdType._NRML
+                .ProdType = GalneVex.Custom.eProdType.Delivery
                 .Token = OrdPkt.Token
 
                 ' DiscQty equals the full quantity for NFO and BSE and is 0 for NCE. Other
@@ -665,11 +665,11 @@ Public Class frmTSW
 
                 .IOC = OrdPkt.IOC
 
-                .ProdType = GalneVex.Custom.eProdType._NRML
+                .ProdType = GalneVex.Custom.eProdType.Delivery
                 .AfterHours = False
                 .ClientCode = gblVar.ClientCode
                 .OrderRequesterCode = gblVar.UserID
-                .ProCli = GalneVex.Custom.eProCli._Client
+                .ProCli = GalneVex.Custom.eProCli.Client
                 .LocalOrderTime = GetDate()
                 ' CUShort throws for a StratID above 65535, and the order is then not sent.
                 .StratID = CUShort(OrdPkt.StratID)
@@ -1008,11 +1008,11 @@ Public Class frmTSW
                     Dim objTS As clsTickStrat = DirectCast(row(cPARAMS), clsTickStrat)
 
                     If objTS.StratID = stOrdConf.StratID Then
-                        If stOrdConf.ReqType = GalneVex.Custom.eRequestType._Place Then
+                        If stOrdConf.ReqType = GalneVex.Custom.eRequestType.Place Then
                             objTS.OnPlaceReject(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID)
-                        ElseIf stOrdConf.ReqType = GalneVex.Custom.eRequestType._Modify Then
+                        ElseIf stOrdConf.ReqType = GalneVex.Custom.eRequestType.Modify Then
                             objTS.OnModifyReject(stOrdConf.OrderType)
-                        ElseIf stOrdConf.ReqType = GalneVex.Custom.eRequestType._Cancel Then
+                        ElseIf stOrdConf.ReqType = GalneVex.Custom.eRequestType.Cancel Then
                             ' A cancel rejection is reported with an empty second argument.
                             objTS.OnCancelReject(stOrdConf.OrderType, "")
                         End If
@@ -1040,19 +1040,19 @@ Public Class frmTSW
                     Dim objTS As clsTickStrat = DirectCast(row(cPARAMS), clsTickStrat)
 
                     If stOrdConf.Status = 0 Then
-                        If stOrdConf.ReqType = GalneVex.Custom.eRequestType._Place Then
+                        If stOrdConf.ReqType = GalneVex.Custom.eRequestType.Place Then
                             ' No exchange ID exists at this stage, so "" and time 0 are passed.
                             objTS.OnPlaceSuccess(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID, "", 0)
-                        ElseIf stOrdConf.ReqType = GalneVex.Custom.eRequestType._Modify Then
+                        ElseIf stOrdConf.ReqType = GalneVex.Custom.eRequestType.Modify Then
                             objTS.OnModifySuccess(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID, "", 0)
                         End If
                     Else
-                        If stOrdConf.ReqType = GalneVex.Custom.eRequestType._Place Then
+                        If stOrdConf.ReqType = GalneVex.Custom.eRequestType.Place Then
                             ' A place rejected here has no broker order ID, so 0 is passed.
                             objTS.OnPlaceReject(stOrdConf.OrderType, stOrdConf.LocalOrderID, 0UL)
-                        ElseIf stOrdConf.ReqType = GalneVex.Custom.eRequestType._Modify Then
+                        ElseIf stOrdConf.ReqType = GalneVex.Custom.eRequestType.Modify Then
                             objTS.OnModifyReject(stOrdConf.OrderType)
-                        ElseIf stOrdConf.ReqType = GalneVex.Custom.eRequestType._Cancel Then
+                        ElseIf stOrdConf.ReqType = GalneVex.Custom.eRequestType.Cancel Then
                             objTS.OnCancelReject(stOrdConf.OrderType, "")
                         End If
                     End If
@@ -1076,7 +1076,7 @@ Public Class frmTSW
                     Dim row As C1.Win.C1FlexGrid.Row = cfgTSW.Rows(iRowPosn)
                     Dim objTS As clsTickStrat = DirectCast(row(cPARAMS), clsTickStrat)
                     Dim ltime As Int32 = stExchConf._ExchOrderTime
-                    If stExchConf.ReqType = GalneVex.Custom.eRequestType._Place Then
+                    If stExchConf.ReqType = GalneVex.Custom.eRequestType.Place Then
                         ' For place and modify, MsgCd 1105 goes to the success handler and 1106 to
                         ' the exchange-reject handler. Any other code is ignored.
                         If MsgCd = 1105 Then
@@ -1087,7 +1087,7 @@ Public Class frmTSW
                             objTS.OnPlaceRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, _
                                                 stExchConf.ExchOrderID.ToString, ltime)
                         End If
-                    ElseIf stExchConf.ReqType = GalneVex.Custom.eRequestType._Modify Then
+                    ElseIf stExchConf.ReqType = GalneVex.Custom.eRequestType.Modify Then
                         If MsgCd = 1105 Then
                             objTS.OnModifySuccess(stExchConf.OrderType, -1, stExchConf.BrokerOrderID, _
                                                 stExchConf.ExchOrderID.ToString, ltime)
@@ -1095,7 +1095,7 @@ Public Class frmTSW
                             objTS.OnModifyRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, _
                                                 stExchConf.ExchOrderID.ToString, ltime)
                         End If
-                    ElseIf stExchConf.ReqType = GalneVex.Custom.eRequestType._Cancel Then
+                    ElseIf stExchConf.ReqType = GalneVex.Custom.eRequestType.Cancel Then
                         ' Cancel confirmations are reported as successes whatever MsgCd is.
                         objTS.OnCancelSuccess(stExchConf.OrderType, stExchConf.BrokerOrderID, _
                                                 stExchConf.ExchOrderID.ToString, ltime)

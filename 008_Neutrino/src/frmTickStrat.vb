@@ -187,7 +187,7 @@ Public Class frmTickStrat
 
             ordReq.Segment = g_objScripMaster.GetSegment(OrdPkt.Token)
             ordReq.OrderType = OrdPkt.OrdTyp
-            ordReq.ProdType = GalneVex.Custom.eProdType.Normal
+            ordReq.ProdType = GalneVex.Custom.eProdType.Delivery
             ordReq.Token = OrdPkt.Token
 
             If ordReq.Segment = GalneVex.Custom.ExchSegment.NSE Or ordReq.Segment = GalneVex.Custom.ExchSegment.BSE Then
@@ -224,7 +224,7 @@ Public Class frmTickStrat
             ' Any positive trigger makes this a stop-loss order.
             ordReq.StopLoss = OrdPkt.TrigPrice > 0.0F
             ordReq.IOC = OrdPkt.IOC
-            ordReq.ProdType = GalneVex.Custom.eProdType.Normal
+            ordReq.ProdType = GalneVex.Custom.eProdType.Delivery
             ordReq.AfterHours = False
             ordReq.ClientCode = gblVar.ClientCode
             ordReq.OrderRequesterCode = gblVar.UserID

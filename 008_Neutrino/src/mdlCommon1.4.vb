@@ -123,7 +123,7 @@ Partial Public Module mdlCommon1
             stOrdPkt.SquareOff = False
             g_objFrmOrder.OrderPacket = stOrdPkt
             g_objFrmOrder.Token = iToken
-            g_objFrmOrder.RequestType = eRequestType.NewOrder
+            g_objFrmOrder.RequestType = eRequestType.Place
             g_objFrmOrder.LastRate = .HotLastRate
           End With
 
@@ -141,7 +141,7 @@ Partial Public Module mdlCommon1
             stOrdPkt.OrderPlacedFor = g_objfrmNetPosn.HotClCd
             g_objFrmOrder.OrderPacket = stOrdPkt
             g_objFrmOrder.Token = iToken
-            g_objFrmOrder.RequestType = eRequestType.NewOrder
+            g_objFrmOrder.RequestType = eRequestType.Place
             g_objFrmOrder.LastRate = g_objfrmNetPosn.HotLastRate
           End If
 
@@ -157,7 +157,7 @@ Partial Public Module mdlCommon1
           g_objFrmOrder.OffQty = g_objfrmHoldings.HotQty
           g_objFrmOrder.OffPrice = g_objfrmHoldings.HotLastRate
           g_objFrmOrder.LastRate = g_objfrmHoldings.HotLastRate
-          g_objFrmOrder.RequestType = eRequestType.NewOrder
+          g_objFrmOrder.RequestType = eRequestType.Place
 
         Case "g_ofrmHeatMap".ToUpper
           ofrmHeatMap = DirectCast(ActForm, frmHeatMap)
@@ -225,7 +225,7 @@ Partial Public Module mdlCommon1
       With g_objFrmOrder
         ' The form is shown only with a non-zero token and a new-order request. Branches that set
         ' neither rely on what the form already holds from an earlier call.
-        If .Token <> 0 AndAlso .RequestType = eRequestType.NewOrder Then
+        If .Token <> 0 AndAlso .RequestType = eRequestType.Place Then
           .IsOCOOrder = bOCOOrder
           AddHandler g_objFrmOrder.FormClosed, AddressOf OnOrderFormClosed
           .ReqForm = ActForm
@@ -539,7 +539,7 @@ Partial Public Module mdlCommon1
 
       ' NIFTY is always named by its enum name so the name comparison below can match its stored
       ' entry.
-      If stIdx.IndexCode = eIndices.NIFTY Then stIdx.IndexName = stIdx.IndexCode.ToString
+      If stIdx.IndexCode = eIndices.NIFTY50 Then stIdx.IndexName = stIdx.IndexCode.ToString
 
       stMDIIdx = New stMDIIndex
       iIdxCode = CShort(stIdx.IndexCode)

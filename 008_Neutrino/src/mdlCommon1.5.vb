@@ -314,10 +314,10 @@ Partial Public Module mdlCommon1
             Dim Pkt() As Byte
             Dim FullPkt() As Byte
             Dim OEPkt As New OrderRequest
-            OEPkt.ReqType = eRequestType.RequestNEW
+            OEPkt.ReqType = eRequestType.Place
             OEPkt.Segment = g_objScripMaster.GetSegment(iToken)
             OEPkt.OrderType = OrdTyp
-            OEPkt.ProdType = eProdType.Carryforward
+            OEPkt.ProdType = eProdType.Delivery
             OEPkt.Token = iToken
             OEPkt.Symbol = g_objScripMaster.GetSymbol(iToken, "L")
             ' Instrument type, expiry and strike are filled only for the FX segment.
@@ -336,7 +336,7 @@ Partial Public Module mdlCommon1
             OEPkt.AtMarket = (sngLimitPrice <= 0)
             OEPkt.StopLoss = False
             OEPkt.IOC = (sngLimitPrice >= 0)
-            OEPkt.ProdType = eProdType.Carryforward
+            OEPkt.ProdType = eProdType.Delivery
             OEPkt.AfterHours = False
             OEPkt.ClientCode = gblVar.ClientCode
             OEPkt.OrderRequesterCode = gblVar.UserID

@@ -38,6 +38,8 @@ Partial Public Module mdlCommon1
     none
     [AND]
     [OR]
+    AndOper = [AND]
+    OrOper = [OR]
   End Enum
 
   Enum eLimitMkt As Int16
@@ -397,7 +399,7 @@ Partial Public Module mdlCommon1
         If Segment = ExchSegment.BSECD OrElse _
          Segment = ExchSegment.NSECD OrElse _
          Segment = ExchSegment.MCXCOMM Then
-          Return eQtyType.MktLots
+          Return eQtyType.MktLot
         Else
           Return m_QtyType
         End If
@@ -502,7 +504,7 @@ Partial Public Module mdlCommon1
         If Segment = ExchSegment.BSECD OrElse _
          Segment = ExchSegment.NSECD OrElse _
          Segment = ExchSegment.MCXCOMM Then
-          Return eQtyType.MktLots
+          Return eQtyType.MktLot
         Else
           Return m_QtyType
         End If
@@ -534,9 +536,9 @@ Partial Public Module mdlCommon1
 
     Function strTrdType() As String
       ' Anything other than B or S gives an empty string.
-      If TrdReqType = eOrderType.B Then
+      If TrdReqType = eOrderType.Buy Then
         Return "BUY"
-      ElseIf TrdReqType = eOrderType.S Then
+      ElseIf TrdReqType = eOrderType.Sell Then
         Return "SELL"
       Else
         Return ""

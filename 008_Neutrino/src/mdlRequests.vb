@@ -1200,7 +1200,7 @@ Public Module mdlRequests
             Else
                 stOER.Owner = stOrdPkt.Owner
             End If
-            If stOrdPkt.OrderPlacedFor = "OWN" Then stOER.ProCli = eProCli.Own Else stOER.ProCli = eProCli.Client
+            If stOrdPkt.OrderPlacedFor = "OWN" Then stOER.ProCli = eProCli.Pro Else stOER.ProCli = eProCli.Client
             stOER.LocalOrderID = stOrdPkt.LocalOrderID
             stOER.LocalOrderTime = stOrdPkt.LocalOrderTime
             stOER.BrokerOrderID = 0

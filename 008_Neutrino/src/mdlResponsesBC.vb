@@ -797,7 +797,7 @@ NextMW:
             For Each frm In g_objMDINeutrino.MdiChildren
                 ' Only Nifty updates go to frmTSW. Other index codes on a frmTSW fall through to
                 ' the Name checks below.
-                If TypeOf frm Is frmTSW AndAlso Index.IndexCode = eIndices.NSENifty Then
+                If TypeOf frm Is frmTSW AndAlso Index.IndexCode = eIndices.NIFTY50 Then
                     FI = CType(frm, frmTSW)
                     FI.ProcIdx(Index)
                 ElseIf frm.Name.ToUpper = "g_objFrmIndices".ToUpper Then

@@ -331,7 +331,7 @@ Partial Public Module mdlResponsesRC
             Dim sMsg As String = String.Empty
             ' True for pre-market orders that are not modifications. ShowRMSConfMsg receives it on
             ' both the queued and live paths.
-            Dim bDelConf As Boolean = objOrderConf.PreMarket AndAlso objOrderConf.ReqType <> eRequestType.ModifyOrder
+            Dim bDelConf As Boolean = objOrderConf.PreMarket AndAlso objOrderConf.ReqType <> eRequestType.Modify
             If gblVar.BooksDownloading AndAlso Not bFromQueue Then
                 g_objConfs.Add(BytesRecd, MsgCd)
                 sMsg = g_objOrderBook.CreateMsgStr(objOrderConf, MsgCd)

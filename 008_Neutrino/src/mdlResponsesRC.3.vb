@@ -107,7 +107,7 @@ Partial Public Module mdlResponsesRC
                 LineNo += 1
                 ' Strategy windows get only strategy orders (StratID not 0) and change orders.
                 ' Each window is skipped if closed or disposed.
-                If stRecd.StratID <> 0 OrElse stRecd.ReqType = eRequestType.ChangeOrder Then
+                If stRecd.StratID <> 0 OrElse stRecd.ReqType = eRequestType.Modify Then
                     If Not g_ofrmSW2 Is Nothing AndAlso Not g_ofrmSW2.IsDisposed Then
                         g_ofrmSW2.OnExchConf(stRecd, MsgCd)
                         LineNo += 1
@@ -141,7 +141,7 @@ Partial Public Module mdlResponsesRC
                 Dim lQty As Integer
                 If MsgCd = MessageCodes.ExchConfMod Then
                     lQty = stRecd.Qty
-                    If stRecd.OrderType = eOrderType.ExitLimit Then lQty *= -1
+                    If stRecd.OrderType = eOrderType.Sell Then lQty *= -1
                 End If
                 LineNo += 1
                 If stRecd.ExPL Then

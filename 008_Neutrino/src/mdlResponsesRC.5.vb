@@ -165,8 +165,8 @@ Partial Public Module mdlResponsesRC
             ' any other message code qty stays 0.
             If MsgCd = MessageCodes.OrdReqConfByExch Then
                 qty = RC.Qty
-                If RC.Leg1OrderType = eOrderType.SellOrder Then qty = qty * -1
-                If RC.Leg2OrderType = eOrderType.SellOrder Then qty = qty * -1
+                If RC.Leg1OrderType = eOrderType.Sell Then qty = qty * -1
+                If RC.Leg2OrderType = eOrderType.Sell Then qty = qty * -1
             End If
             Dim r As DataRow = Nothing
             Dim sMsg As String = String.Empty

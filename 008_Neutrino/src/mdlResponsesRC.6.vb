@@ -242,7 +242,7 @@ Partial Public Module mdlResponsesRC
                         ' Fixed-length strings arrive padded with Chr(0), so the padding is
                         ' stripped first. A row with no exchange order ID that is not CFTNP and
                         ' has no IM order ID marks the end of the packet's 20 rows.
-                        If CFDPosnResp.Data(i).ExchOrderID = 0 And CFDPosnResp.Data(i).OrderType <> GalneVex.Custom.eOrderType.CFTNP AndAlso (IMOrderID = "" Or IMOrderID = "0") Then Exit For
+                        If CFDPosnResp.Data(i).ExchOrderID = 0 And CFDPosnResp.Data(i).OrderType <> GalneVex.Custom.eOrderType.X AndAlso (IMOrderID = "" Or IMOrderID = "0") Then Exit For
 
                         If gblVar.SQLite Then
                             'adding to sqlite using transactions and cacheing

@@ -117,7 +117,7 @@ Partial Public Module mdlResponsesRC
                         ' A slot counts as empty only if all three hold: no exchange order ID, a
                         ' non-NORMAL order type, and an IM order ID that is blank or "0" once NUL
                         ' padding is stripped.
-                        If objTrdRes.Data(J).ExchOrderID = 0 AndAlso objTrdRes.Data(J).OrderType <> eOrderType.NORMAL AndAlso _
+                        If objTrdRes.Data(J).ExchOrderID = 0 AndAlso objTrdRes.Data(J).OrderType <> eOrderType.X AndAlso _
                             (strIMOrderID = "" OrElse strIMOrderID = "0") Then Exit For
                         g_QryTrdBk.Add(objTrdRes.Data(J))
                         ' For example, I=2, J=5 gives 2*20+5 = 45.
@@ -156,7 +156,7 @@ Partial Public Module mdlResponsesRC
                         True, False, 0, -2)
                     For J As Integer = 0 To 19
                         Dim strIMOrderID As String = objTrdRes.Data(J).IMOrderID.Replace(Chr(0), "")
-                        If objTrdRes.Data(J).ExchOrderID = 0 AndAlso objTrdRes.Data(J).OrderType <> eOrderType.NORMAL AndAlso _
+                        If objTrdRes.Data(J).ExchOrderID = 0 AndAlso objTrdRes.Data(J).OrderType <> eOrderType.X AndAlso _
                             (strIMOrderID = "" OrElse strIMOrderID = "0") Then Exit For
                         g_QryNetPosn.AddUpdate(objTrdRes.Data(J))
                         lngTradeID = I * 20 + J
@@ -250,7 +250,7 @@ Partial Public Module mdlResponsesRC
                         Dim strMsg As String = g_objOrderBook.CreateMsgStr(objRes.Data(J), MsgCd)
                         ' Cancel requests are shown as Cancelled. Every other request type is
                         ' shown as Pending.
-                        If objRes.Data(J).ReqType = eRequestType.CancelOrder Then
+                        If objRes.Data(J).ReqType = eRequestType.Cancel Then
                             g_objMDINeutrino.ShowConfMsg(strMsg, eConfMsgType.Cancelled, 0, False)
                         Else
                             g_objMDINeutrino.ShowConfMsg(strMsg, eConfMsgType.Pending, 0, False)

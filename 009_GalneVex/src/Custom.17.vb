@@ -339,6 +339,37 @@ Partial Public Module Custom
         Public NoOfdays As Short
     End Structure
 
+    ''' <summary>
+    ''' One chunk of a log file the terminal sends in reply to LogRequest: the file's path relative
+    ''' to the log folder (ASCII, 255 bytes), its size, the chunk's number and length, up to 8000
+    ''' bytes of content, and a flag byte set on the last chunk.
+    ''' </summary>
+    <StructLayout(LayoutKind.Sequential, Pack:=1)> _
+    Public Structure FileData
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=255)> Private _FileName() As Byte
+        Public FileSize As Long
+        Public SeqNo As Integer
+        Public NoOfBytes As Integer
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=8000)> Public FileContent() As Byte
+        Private _DownloadComplete As Byte
+        Public Property FileName() As String
+            Get
+                Return System.Text.Encoding.ASCII.GetString(_FileName).Replace(vbNullChar, "")
+            End Get
+            Set(ByVal Value As String)
+                _FileName = System.Text.Encoding.ASCII.GetBytes(Value.PadRight(256, vbNullChar).Remove(255))
+            End Set
+        End Property
+        Public Property DownloadComplete() As Boolean
+            Get
+                Return _DownloadComplete = CByte(1)
+            End Get
+            Set(ByVal value As Boolean)
+                _DownloadComplete = If(value, CByte(1), CByte(0))
+            End Set
+        End Property
+    End Structure
+
     '    ************** 
     <StructLayout(LayoutKind.Sequential, Pack:=1)> _
     Public Structure MasterDownloadRequest
@@ -640,6 +671,7 @@ Public Structure MasterDownloadResponseSize
         Login = 1
         Database = 2
         InvalidSegment = 3
+        UserAuthenticationFailed = Login
     End Enum
 
     Public Enum DirType
@@ -690,6 +722,44 @@ Public Structure MasterDownloadResponseSize
         AllCashFNO = -5
         AllComm = -6
         AllCurr = -7
+        ''' <summary>
+        ''' Other names of the values above used by the terminal; from 100 on, markets and selectors
+        ''' that this server does not serve, outside 0 to Last so that segment loops skip them.
+        ''' </summary>
+        NSE = NSECash : NSE_Cash = NSECash : NSE_CM = NSECash : NSECM = NSECash : NSECapital = NSECash
+        NSecurities = NSECash : nseEQ = NSECash : eNSE = NSECash : eNSCM = NSECash : CM = NSECash : Cash = NSECash
+        Equity = NSECash : BSE = BSECash : _BSE = BSECash : BSE_Cash = BSECash : BSE_CM = BSECash : BSE_EQ = BSECash
+        BSECM = BSECash : BSECapital = BSECash : BSecurities = BSECash : bseEQ = BSECash : eBSE = BSECash
+        BSESME = 142 : _NFO = NSEFO : NFO = NSEFO : NSE_FO = NSEFO : NSE_FNO = NSEFO : NSE_FAndO = NSEFO
+        NSEFNO = NSEFO : FO = NSEFO : FnO = NSEFO : Fut = NSEFO : NSEFUT = NSEFO : NSEOPT = NSEFO : NFutOpt = NSEFO
+        NFO_Futures = NSEFO : NFO_Options = 143 : NSeqDerivative = NSEFO : DerivativeNSE = NSEFO
+        DerivativeEquity = NSEFO : DERIVATIVE = NSEFO : eNSEFO = NSEFO : DerivativeLong = NSEFO
+        DerivativeEquityLong = NSEFO : IDX = NSEFO : BFO = BSEFO : BSE_FO = BSEFO : BSE_FNO = BSEFO : BSEFNO = BSEFO
+        BFUT = BSEFO : BFutOpt = BSEFO : BSeqDerivative = BSEFO : BQDerivative = BSEFO : BDXFO = BSEFO : BSXFO = BSEFO
+        NSECDS = NSECurr : NSECD = NSECurr : NSE_CD = NSECurr : CD = NSECurr : CDS = NSECurr : Cur = NSECurr
+        NSECUR = NSECurr : NSE_CUR = NSECurr : NSECurrency = NSECurr : NSECURFO = NSECurr : NSECURFUT = NSECurr
+        NSUOPT = NSECurr : CurrencyFO = NSECurr : CurrencyFutures = NSECurr : CurrencyOptions = NSECurr
+        NSeqCurrency = NSECurr : DerivativeCurrency = NSECurr : eCurrency = NSECurr : Currency = NSECurr
+        USDFO = NSECurr : cdsFO = NSECurr : cdsCD = NSECurr : CDS_FX = NSECurr : CDS_FUT = NSECurr : CDS_PUT = NSECurr
+        CDS_CAL = NSECurr : CDS_Futures = NSECurr : CDX_FUT = NSECurr : CDX_OPT = NSECurr : NSECDX = NSECurr
+        NSECX = NSECurr : NCurrFut = NSECurr : IRD = NSECurr : NSE_IRD = NSECurr : FX = NSECurr : FxCM = NSECurr
+        eNSECURD = NSECurr : BSECD = BSECurr : BSE_CD = BSECurr : BCD = BSECurr : BSECDS = BSECurr
+        BSECDS_FUT = BSECurr : BSECDS_PUT = BSECurr : BSECDS_CAL = BSECurr : BSECDX = BSECurr : BSECurrency = BSECurr
+        BSeqCurrency = BSECurr : BSECX = BSECurr : MCX = MCXComm : eMCX = MCXComm : MCX_FO = MCXComm
+        MCX_CM = MCXComm : MCXCOMDTY = MCXComm : MCXCommodity = MCXComm : MCXFUT = MCXComm : MCXOPT = MCXComm
+        MCX_Futures = MCXComm : MCX_Opions = 144 : MFO = MCXComm : MCXIndex = MCXComm : CommodityFuture = MCXComm
+        CommodityOption = MCXComm : Commodity = MCXComm : MCXCurrency = MCXCurr : MCXCDS = MCXCurr : MCD = MCXCurr
+        MCDX = MCXCurr : MCXSXCM = MCXSXCASH : MCXSX_FO = MCXSXFNO : McxSxFO = MCXSXFNO : MCXSX_Futures = MCXSXFNO : MCXSX_COM = MCXSXCASH
+        eMCXSX = MCXSXCASH : NCDEX = NCDEXComm : eNCDEX = NCDEXComm : NCDX = NCDEXComm : NCX = NCDEXComm
+        NCD = NCDEXComm : NCDEX_FO = NCDEXComm : NCOMDEXFO = NCDEXComm : NCDEX_COM = NCDEXComm : NCDEX_CM = NCDEXComm
+        NCDEX_Futures = NCDEXComm : NCDFUT = NCDEXComm : NCDOPT = NCDEXComm : NCFO = NCDEXComm : NDXFO = NCDEXComm
+        ACE = ACEComm : _NCE = NCME : MF = NSEMF : _ALL = All : All_ES = All : All_Pref = All : eNone = None
+        eES_None = None : ADANI = 100 : BCX = 101 : CAP = 102 : CBOT = 103 : CDSL = 104 : CME = 105 : CMFSO2 = 106
+        COMEX = 107 : CurrentPrice = 108 : eCBT = 109 : eCME = 110 : eLIFFC = 111 : eLIFFE = 112 : eNSECOMD = 113
+        eNSEIX = 114 : eNYBT = 115 : ePM = 116 : eSAFEX = 117 : eSGX = 118 : FCX = 119 : ICE = 120 : ISE = 121
+        LC = 122 : MCXSXCUR = 123 : MCXSXCurrency = 124 : NCCD = 125 : NCDExCDS = 126 : NetPosition = 127
+        NMCDS = 128 : NONMAG = 129 : NSEComm = 130 : NSEICEX = 131 : NSX = 132 : NSXFO = 133 : NYMEX = 134
+        NYMEX_D = 135 : NYSEFUT = 136 : OI = 137 : OTCEI = 138 : SPc = 139 : TAD = 140 : TOCOM = 141
     End Enum
 
     ''' <summary>

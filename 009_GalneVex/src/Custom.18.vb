@@ -13,9 +13,9 @@ Partial Public Module Custom
 
     ''' <summary>
     ''' Codes travel as two-byte unsigned values, so a new code must lie between 0 and 65535 (the
-    ''' largest here is 50000). It must also not reuse a number already listed, because a receiver
-    ''' dispatching on the code cannot tell two names with one value apart. Declaration order
-    ''' carries no meaning; only the numbers do.
+    ''' largest here is 50000). A new code must not reuse a number already listed, because a receiver
+    ''' dispatching on the code cannot tell two codes with one value apart; another name for a code
+    ''' points at it (Name = OtherName). Declaration order carries no meaning; only the numbers do.
     ''' </summary>
     Public Enum MessageCodes As UShort
         BrokerPublicKey = 30001
@@ -726,6 +726,118 @@ Partial Public Module Custom
         MktCalls = 767
 
         CombinedRep = 825
+        ''' <summary>
+        ''' Names the terminal uses: most are other names of the codes above; the numbers are codes of
+        ''' their own (exercise rejects 4003/4008/4011, delivery intentions 15xx, ...).
+        ''' </summary>
+        ACTIVITY = ActivityRep : ActivityReport = ActivityRep : ADD_CLIENT = AddClient : ADD_DEALER = AddDealer
+        AdHocLimit = AdhocLimits : ADS_F = ADS : AlertPartExercised = OrderExPlModifyExchConf
+        AuthClientLoginResponse = Login : AuthSessionKeyRequested = HandShake : BC_REQUEST_TICKER = TickerReqResp
+        BCAST_ANALYZER_STARTED = StartAnalyzerBcast : BCAST_ANALYZER_STOPPED = StopAnalyzerBcast
+        BCAST_SECURITY_STATUS = SecMktStatus : BCAST_SPD_COMPLETE = SpdComp : BindID = SetBindingOn : BO_F = BidOffer
+        BO_RT = MktDepth : BrokerRightsinverts = BrokerRights : CancelOrder = OrderCancelRequest
+        CancelOrderConf = OrderCancelRecdByBroker : CFDNewOrderConf = 171 : ChgProdTypeConf = ChangeProdType
+        ClientDisconnectRequest = Disconnect : ClientLogin = LoginDetails : COMBBADORD_REQ = CombinedRep
+        CONT_DESCRIPTN = ContractDesc : CONT_SPECUM_BAND = ContSpecUM : DI_CANCEL = 1525 : DI_CONF = 1505
+        DI_MODF_CANCEL_REJ = 1516 : DI_MODF_CONF = 1515 : DI_PLACE_RESPONSE_MESG = 1504 : DI_REJ = 1506
+        eABError = OrderError : eAxCancel = OrderCancelRecdByBroker : eAxCnlRejected = OrderCancelExchReject
+        eAxeCancelled = OrderCancelRMS : eAxeModified = OrderModifyRMS : eAxeModRejected = 2043
+        eAxeOrderCancelCleared = OCOExitRMS : eAxeOrderCancelled = OCOExitRecdByBroker
+        eAxeOrderReq = OCOPlaceRecdByBroker : eAxeOrderReqCleared = OCOPlaceRMS : eAxeOrderTraded = TradeExchConf
+        eAxePlaced = OrderPlaceRMS : eAxModify = OrderModifyRecdByBroker : eAxOrderIFSent = OCOPlaceSentToExch
+        eAxPartialOrderTraded = TradeRecdByExch : eAxPlace = OrderPlaceRecdByBroker : eCancelled = OrderCancelExchConf
+        eConfirmed = OrderPlaceExchConf : EdittedTradeDetails = TrdModf : eExCancel = OrderCancelSentToExch
+        eExeCancel = OrderExPlCancelRecdByBroker : eExeCancelled = OrderExPlCancelRMS : eExeCancelRejected = 4011
+        eExeConfirmed = OrderExPlPlaceExchConf : eExeCxlConfirmed = OrderExPlCancelExchConf
+        eExeExCancel = OrderExPlCancelSentToExch : eExeExModify = OrderExPlModifySentToExch
+        eExeExPlace = OrderExPlPlaceSentToExch : eExeModifed = OrderExPlModifyExchConf
+        eExeModified = OrderExPlModifyRMS : eExeModify = OrderExPlModifyRecdByBroker : eExeModifyRejected = 4008
+        eExeOrderCancelled = OrderExPlCancelRecdByBroker : eExeOrderExpired = 4014 : eExeOrderRejected = 4003
+        eExeOrderReq = OrderExPlPlaceRecdByBroker : eExeOrderTraded = 4012 : eExePlace = OrderExPlPlaceRecdByBroker
+        eExePlaced = OrderExPlPlaceRMS : eExModify = OrderModifySentToExch : eExPlace = OrderPlaceSentToExch
+        eExRejected = OrderPlaceExchReject : eKillOrderCancelled = KilledByExch : eModError = OCOOrderError
+        eModifed = OrderModifyExchConf : eModRejected = OrderModifyExchReject : eMsgDetailOrd = OrderMsgs
+        EODBackFill = EODResponse : eOrderExpired = 1113 : eOrderKilled = ExchKilled : ePreMrktConf = ExchConf
+        ePrmOrderSent = SentToExch : ePrmRejected = ExchRej : ePrmTriggerd = OrderExchFreeze
+        ePromError = SpdOrderError : eRMSOrdRejected = 1112 : ErrorMessage = OrderError : eSLTriggerd = SLTriggered
+        eSpdCancelled = SPDOrderCancelRecdByExch : eSpdConfirmed = SpdExchConf
+        eSpdModified = SPDOrderModifyRecdByExch : eTrdConf = TradeConf : eTriggerdOrder = ExchFreeze
+        ExchCanConf = ExchConf : ExchConfMod = ExchConf : ExGM_F = ExchGenMsg : FileData = TradeFileDownload
+        FORGOT_PASSWORD = ForgotPwd : ForgotPwdRequest = ForgotPwd : ForgotPwdResponse = ForgotPwd
+        GenericLogin = LoginRequest2 : GET_ADST = ADST : GET_BAD_ORDERS = BadOrders : GetTickData = TickDataResponse
+        GroupDetail = GroupDetailsResponse : GroupMaster = GroupMasterResponse : HOF_RT_Rep = NewHOMsg
+        HOLD_EX_ORDER_MODIFY = OrderExPlModifyRequest : HoldingReport = Holding : HT_BT = HtBt
+        LinksList = BrokerRightslnks : LoginRequest = Login : LogoutResp = RespMsg : MapClientToBranch = MappedClients
+        MapRightsInfo = BrokerRightslnks : MarginReport = MarginInfo : MarketMvmt = MktMvmt
+        MasterDwnldRespSize = MasterDownloadResponseSize : MCXSXMasterDwnldResp = MCXCommMasterDwnldResp
+        MgnDetReport = MgnInfoDet : MKT_CLOSE_STATS = MktCloseStats : MktOrder_coverted_to_LimitOrder = OrdConvMkt2Lmt
+        MODIFY_CLIENT = ModifyClient : MODIFY_DEALER = ModifyDealer : ModifyOrder = OrderModifyRequest
+        ModifyOrderConf = OrderModifyRecdByBroker : ModifyTradeConf = TradeCancelRecdByBroker
+        MSG_NEWORD_CONF = OrderPlaceExchConf : MSG_REJNEWORD_CONF = OrderPlaceExchReject
+        MsgExchPlaceAck = OrderPlaceExchConf : MsgExchPlaceRej = OrderPlaceExchReject : MsgMgnSumm = MgnSumm1
+        MsgMsgReplyConf = 778 : MsgMsgReplyFailure = 779 : MsgMsgReplyNotConf = 780
+        NCDEXMasterDwnldResp = NCDEXCommMasterDwnldResp : NewOrder = OrderPlaceRequest
+        NewOrderConf = OrderPlaceRecdByBroker : NewTradeConf = TradeModifyRecdByBroker : NseMktStatistics = MktCalls
+        OI_F = OI_ScripChangeResponse : OI_RT = OpenInt : ORDER_CANCEL_REQ_REJ = 1526
+        Order_Killed_by_Exchange = ExchKilled : OrderCancel = OrderCancelExchConf
+        OrderCancelled = OrderCancelExchConf : OrderConf = ExchConf : OrderConfAlertExercised = OrderExPlPlaceExchConf
+        OrderFrozen = ExchFreeze : OrderFrozenConf = ExchFreeze : OrderKillConf = ExchKilled
+        OrderModifConf = OrderModifyExchConf : OrderPlaced = ExchConf : OrderRejByExch = ExchRej
+        OrderRejConf = ExchRej : OrderRejected_by_Exchange = ExchRej : OrderRejection = OrderPlaceExchReject
+        OrdPktConf = OrdPkt : OrdReqConfByExch = ExchConf : OrissaMasterDwnldResp = ACEMasterDwnldResp
+        PendOrderLimit = ReqPendOrderLimit : PLACE_REJ = OrderPlaceExchReject : PLACE_SUC = OrderPlaceExchConf
+        PlaceOrderRejected = OrderPlaceExchReject : PlaceOrderSuccess = OrderPlaceExchConf
+        PNRMasterDwnldResp = PMMasterDwnldResp : PreLoginKeyExchange = SessionKey : ProcessComboReport = CombinedRep
+        QRY_BOOKS = QryBooks : RegisterTM = SetTMOn : RemoveBind = SetBindingOff : RemoveTM = SetTMOff
+        REQ_AC_CLIENT_REPO = ActiveClients : REQ_ACTIVATD_REC = ReactivatedLog
+        REQ_ACTIVE_CONTRACTS = FNOActiveOptionScripRequest : REQ_ALL_BRANCHES = AllBranches
+        REQ_ALL_CLIENTS = AllClientCodes : REQ_ALL_CLIENTS_SUMM = AllClientsSumm : REQ_ALL_DEALERS = AllDealerCodes
+        REQ_ALL_SCRIP_DETAILS = ScripDetails : REQ_CHANGE_PW_RECORDS = PwdChgLog
+        REQ_CLIENT_GROUP_BLKING = ClientGrpsBlked : REQ_CLIENT_GROUPS = Clients : REQ_CLIENT_INFO = ClientDetails
+        REQ_CLIENT_MARGIN_DETAILS = MarginDetails : REQ_CLIENT_WISE_EXPOSURE = ClwiseExp
+        REQ_CLNT_MDFCN_REC = ClCrModfLog : REQ_CLWISE_NET_POSN = CSNetPosn : REQ_CNCL_OCO = OCOExitReq
+        REQ_CNCLRD_ORDER = OrderCancelRequest : REQ_CNCLSPD_ORDER = SPDOrderCancelRequest
+        REQ_DEALER_WISE_EXPOSURE = DlrwiseExp : REQ_DEFAULT_GRPS = Groups : REQ_DELIVERY_POSITION = CFDPosnReport
+        REQ_DELV_INTENTION = 1500
+        REQ_DESCRIPTION = SecurityInfo : REQ_EXPL_CNCLRD_ORD = OrderExPlCancelRequest
+        REQ_EXPL_MODRD_ORD = OrderExPlModifyRequest : REQ_EXPL_PLCRD_ORD = OrderExPlPlaceRequest
+        REQ_GROUP_TOKENS = GroupTokenList : REQ_GROUPS = GroupList : REQ_HIST_DATA = EODRequest
+        REQ_HO_MESSAGES = HOMsgReq : REQ_HOLDING = Holding : REQ_INCREMENTAL_MASTER = IncrMastDwnld
+        REQ_INDEX_MSGS = Index : REQ_INDICES = Indices : REQ_INVAL_LOGIN = FailedLoginsLog
+        REQ_LAST_LOGIN = LastLogins : REQ_LCK_UNLCK_REC = LockUnlockLog : REQ_LIMIT_CHNG = LimitChangesLog
+        REQ_LIMITS = ReqLimits : REQ_LOGGED_SESSION = LoginLogoffLog : REQ_LOGOUT = LogOff : REQ_MARGIN = MarginInfo
+        REQ_MARGIN_DETAILS = MgnInfoDet : REQ_MARKET_MOVEMENT = MktMvmt : REQ_MASTER = MasterDownloadRequest
+        REQ_MAX_PEND_LIMIT = ReqPendOrderLimit : REQ_MKT_WATCH_LIST = FullMW : REQ_MOD_OCO = OCOModifyReq
+        REQ_MODIFY_MARGIN = UpdateMargin : REQ_MODIFY_TRADE = TradeModifyRequest
+        REQ_MODRD_ORDER = OrderModifyRequest : REQ_MODSPD_ORDER = SPDOrderModifyRequest
+        REQ_NOREF_CNCL_TRADE = TradeCancelRequest : REQ_NOREF_DEALER_CNCL_TRADE = TradeCancelRequest
+        REQ_OI_AND_BEST_FIVE = AddTokenMD : REQ_ORDER_PACKET = OrdPkt : REQ_ORDERBOOK = OrderReport
+        REQ_ORDERBOOKMSG = OrderMsgs : REQ_OT_EOI = OrdTrdByEOI : REQ_PIVOT_WATCH = PivotWatch
+        REQ_PLACE_OCO = OCOPlaceReq : REQ_PLCRD_ORDER = OrderPlaceRequest : REQ_PLCSPD_ORDER = SPDOrderPlaceRequest
+        REQ_REACTIVATE_CLIENT = ReactivateClient : REQ_REVOKE_SUSPENSION = RevokeSuspension : REQ_SCRIP = AddTokenMW
+        REQ_SCRIP_GROUPS = ScripGrps : REQ_SCRIP_LEVEL_LIMITS = ScripLevelLimit
+        REQ_SCRIP_WISE_NET_POSN = ScripwiseNetPosn : REQ_SCWISE_CL_NET_POSN = SCNetPosn : REQ_SPD_BCAST = SpdMW
+        REQ_SPD_BEST_FIVE = SpdMD : REQ_SPD_TICK = SpdTickRequest : REQ_SPREADORDERBOOK = SpdOrderReport
+        REQ_SUSPEND_CLIENT = SuspendClient : REQ_SUSPND_RVK_REC = SuspendRevokeLog : REQ_TICKDATA = TickDataRequest
+        REQ_TOP_FIVE = TopTradedRequest : REQ_TRADE_FILE = TradeFileBO : REQ_TRADE_PW_RST = TrxPwdChgLog
+        REQ_TRADEBOOK = TradeReport : REQ_TRADEBOOKMSG = TradeMsgs : REQ_UNLOCK_CLIENT = UnlockClient
+        REQ_USER_DETAILS = ClientDet : ReqForBODRepSnpsht = OpenPosn : ReqForOrdBk = OrderReport
+        ReqForTrdBk = TradeReport : ReqLimit = ReqLimits : ReqNOrderEntry = OrdRequest : ReqOrd = OrdRequest
+        RequestBrokerPublicKey = BrokerPublicKey : RESET_BOTH_PASSWORDS = ResetBothPwd : RESET_PASSWORD = ResetPwd
+        RESET_TRX_PASSWORD = ResetTrxPwd : RMSRCON_ORDER_FROZEN = ExchFreeze : RMSRCON_ORDER_KILLED = ExchKilled
+        RMSRCON_ORDER_MKTLMTCONVERSION = OrdConvMkt2Lmt : RMSRCON_ORDER_PLACED = ExchConf
+        RMSRCON_ORDER_REJECT = ExchRej : RMSRCON_TRADE_STOPLOSS_TRIGGERED = SLTriggered
+        SAobjReturnMsg = ReqUpdateLimits : SAOReqmodmrgn = UpdateMargin : ScripMasterUpdated = IncrMastDwnldComplete
+        SendCancelOrder = OrderCancelRMS : SendModifyOrder = OrderModifyRMS : SendNewOrder = OrderPlaceRMS
+        SetBind = SetBindingOn : SETTLEMENT = ExpiryGroup : SetTM = SetTMOn : SLTrigger = SLTriggered
+        SP1106 = SpdExchRej : SP1110 = SLTriggered : SP2105 = SpdExchConf : SP2106 = SpdExchRej
+        SP2107 = SpdExchFreeze : SPAN_EXP_MGN = SPANExpMgn : STOP_OI_AND_BEST_FIVE = RemoveTokenMD
+        STOP_SCRIP = RemoveTokenMW : STOP_SPD_COMPLETE = SpdCompStop : TEST_BACKTESTING = BackTest
+        TLU_RT = BSETouchLine : Trade_Confimation_SL = SLTriggered : TradingHalted = NewHOMsg : TrdConf = TradeConf
+        UPD_CLIENT_GRP_BLKING = UpdClientGrpBlking : UPD_LIMITS = ReqUpdateLimits
+        UPD_PEND_ORD_LIMIT = ReqUpdatePendOrdLimit : UPD_SCRIP_LEVEL_LIMITS = UpdScripLevelLimit
+        UserGroupsResponse = MappedClients : UTMasterDwnldResp = UCXMasterDwnldResp : VMU_F = MW_F : VMU_RT = MktWatch
+        Vol_F = 30 : Vol_RT = 5008 : WATCH_HSLO = WrHsLoc
     End Enum
 
     ''' <summary>
@@ -764,6 +876,15 @@ Partial Public Module Custom
 
     <StructLayout(LayoutKind.Sequential, pack:=1)> Public Structure ScripCode
         Public b As UInteger
+        ''' <summary>The terminal's name for b.</summary>
+        Public Property ScripCode() As UInteger
+            Get
+                Return b
+            End Get
+            Set(ByVal value As UInteger)
+                b = value
+            End Set
+        End Property
     End Structure
 
     <StructLayout(LayoutKind.Sequential, Pack:=1)> Public Structure ScripDetailResponse 'FNO
@@ -869,6 +990,15 @@ Partial Public Module Custom
     ''' <summary>
     ''' LAN, Internet and VSAT take 1, 2 and 3 implicitly, so their order fixes their values.
     ''' </summary>
+    ''' <summary>
+    ''' Codes of the two spread masters the terminal dispatches next to MessageCodes: NM is the F&O
+    ''' one (NSEFOSpreadMaster), ND the currency one, which has no MessageCodes name.
+    ''' </summary>
+    Public Enum eTranCodes As UShort
+        OptionSpreadMasterNM = MessageCodes.NSEFOSpreadMaster
+        OptionSpreadMasterND = 516
+    End Enum
+
     Public Enum eConnType As Byte
         None = 0
         LAN

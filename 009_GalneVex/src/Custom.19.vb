@@ -267,6 +267,26 @@ Partial Public Module Custom
     ''' </summary>
     X = 3
     Delivery
+    ''' <summary>
+    ''' Kinds the terminal tells apart from the sides above: eNA marks a message with no side, then
+    ''' borrow and lend trades, disclosed-quantity confirmations and the two product-change directions.
+    ''' </summary>
+    eNA = -1 : BUY_BORROW = 5 : SELL_LEND = 6 : DisclosedQty = 7 : PROD_CHG_BTS = 8 : PROD_CHG_STB = 9
+  End Enum
+
+  ''' <summary>
+  ''' OrderConf.Status as the broker sets it: 0 the request was accepted and sent to the exchange
+  ''' connection, 1 the order was received and keeps its status; a negative value is a rejection.
+  ''' The terminal reads it under both names.
+  ''' </summary>
+  Public Enum BCastOReqStatus As Short
+    Accepted = 0
+    OrderRecd = 1
+  End Enum
+
+  Public Enum eOrderStatus As Short
+    SentToExchConn = 0
+    Failed = -1
   End Enum
 
   Public Enum ePivotPoint As Integer
@@ -294,6 +314,8 @@ Partial Public Module Custom
     IntraDay = 1
     Delivery
     StopLoss
+    ''' <summary>None is an order with no product chosen yet; the rest are products of their own.</summary>
+    None = 0 : Cover = 4 : Oco = 5 : Limit = 6
   End Enum
 
   Public Enum ePwdType As Short
@@ -334,6 +356,11 @@ Partial Public Module Custom
     Modify
     Cancel 'Can be used to delete entries from the grid / Order Book
     ChgProdType
+    ''' <summary>
+    ''' Requests of their own: a reverse placement, a split, an algo's initial position, an
+    ''' all-or-none open order and the cancellation of a product-type change.
+    ''' </summary>
+    ReversePlace = 4 : Split = 5 : OrdInit = 6 : OpenAON = 7 : eCancelReqChngProdType = 8
   End Enum
 
   Public Enum eSegGroup As Byte
@@ -353,6 +380,7 @@ Partial Public Module Custom
     Manual
     EMailndSMS
     EMailndSMSFull
+    None = Unassigned : SMSEMAIL = EMailndSMS
   End Enum
 
   Public Enum eServer As Short
@@ -363,6 +391,11 @@ Partial Public Module Custom
     RC
     BC
     CS
+    ''' <summary>
+    ''' Other names of the servers above used by the terminal; the trade capture server is a server of its own.
+    ''' </summary>
+    AuthServ = [AS] : IntSvr = RC : IntSrvd = RC : RS_INTRACTV_SERVER = RC : Resource = RC : Tx = RC : CFTServer = RC
+    BrokSvr = BC : BCBrodSrvd = BC : Broadcast = BC : BroadCastServer = BC : RS_BCAST_SERVER = BC : CMTrdCapSrv = 4
   End Enum
 
   Public Enum eSignal As Byte
@@ -401,6 +434,8 @@ Partial Public Module Custom
     IOC = 3
     GTD = 6
     EOD = 25
+    ''' <summary>None is "no validity given"; MF is a validity of its own.</summary>
+    None = -1 : MF = 26
   End Enum
 
   Public Enum eSSEC As Byte
@@ -415,6 +450,8 @@ Partial Public Module Custom
   Public Enum eUnderlyingType As Short
     Index = 0
     Stock = 1
+    ''' <summary>None is an order with no underlying; commodity stocks and custom groups are kinds of their own.</summary>
+    None = -1 : COMSTK = 2 : Customgroup = 3
   End Enum
 
   Public Enum eYESNO As Integer

@@ -512,6 +512,12 @@ Partial Public Module Custom
 
     <StructLayout(LayoutKind.Sequential, Pack:=1)> Public Structure Indices
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=10)> Public a() As Index
+        ''' <summary>The terminal's name for the array a.</summary>
+        Public ReadOnly Property Indices() As Index()
+            Get
+                Return a
+            End Get
+        End Property
 
         Public Overrides Function ToString() As String
             Dim S As New StringBuilder
