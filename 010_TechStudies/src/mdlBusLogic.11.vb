@@ -531,6 +531,7 @@ Partial Public Module mdlBusLogic
         VAM = 401
         PriceAndVolume = 402
         Volume_By_Price = 403
+        Unknown = 0
     End Enum
 
 End Module

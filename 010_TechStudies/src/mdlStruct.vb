@@ -52,6 +52,13 @@ Public Module mdlStruct
         Pd1Minute = IntraDay
         Pd1Second = IntraDay
         RealTime = 4
+        DAILY = EoD
+        dy = EoD
+        EndOfDay = EoD
+        HISTORIC = EoD
+        eCHART_INTRADAY = IntraDay
+        TICK = IntraDay
+        BTICK = IntraDay
     End Enum
     Public Structure ChartTypeInfo
         Dim ChartType As eChartType

@@ -238,7 +238,7 @@ Partial Public Class frmChart
 
     ''' <summary>
     ''' m_iIDDataPt is the first tick whose Interval is "1". m_iTDDataPt is the first index whose
-    ''' date matches the last grouped bar's date.
+    ''' date matches the last tick's date.
     ''' </summary>
     Private Sub ChkIDDataPts()
         Try
@@ -247,7 +247,7 @@ Partial Public Class frmChart
                 If (m_iIDDataPt <= 0) AndAlso (m_Ticks(Indx).Interval = "1") Then
                     m_iIDDataPt = Indx
                 End If
-                If m_Ticks2Plot(Indx).dt.Date = m_Ticks2Plot(m_Ticks2Plot.Length - 1).dt.Date Then
+                If m_Ticks(Indx).dt.Date = m_Ticks(m_Ticks.Length - 1).dt.Date Then
                     m_iTDDataPt = Indx
                     ' Leaving here also stops the search for m_iIDDataPt.
                     Exit For

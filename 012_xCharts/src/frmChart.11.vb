@@ -17,7 +17,7 @@ Partial Public Class frmChart
 
     ''' <summary>
     ''' Groups daily ticks into one bar per week (interval 10080) or per calendar month (any other
-    ''' interval above 1440). Intervals up to 1440 return the first iElem ticks ungrouped. Each
+    ''' interval above 1440). Intervals up to 1440 return ticks 0 to iElem ungrouped. Each
     ''' grouped bar records in StartDataPt and EndDataPt the range of source indices it covers, and
     ''' GetNewDataPt searches that range. aHH and aLL carry each bar's intraday high and low beside
     ''' the close-based High and Low.
@@ -35,12 +35,12 @@ Partial Public Class frmChart
         Try
             Select Case iInterval
                 Case Is <= 1440
-                    ReDim RetTicks(iElem - 1)
+                    ReDim RetTicks(iElem)
 
-                    Array.Copy(Ticks, 0, RetTicks, 0, Math.Min(iElem, Ticks.Length))
+                    Array.Copy(Ticks, 0, RetTicks, 0, Math.Min(iElem + 1, Ticks.Length))
 
-                    ReDim aHH(iElem - 1)
-                    ReDim aLL(iElem - 1)
+                    ReDim aHH(iElem)
+                    ReDim aLL(iElem)
 
                     nRetElem = iElem
 

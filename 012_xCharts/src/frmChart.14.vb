@@ -37,6 +37,8 @@ Partial Public Class frmChart
             Bounds = rect
         End If
 
+        ' The group buttons get their menus in Tag before the saved period checks its item.
+        CreateIcons()
         AfterFormLoad()
     End Sub
 

@@ -247,6 +247,7 @@ Partial Public Class frmChart
             Me.m_bVolInPriceChart = Value
             ' Keeps the context-menu check in step with the stored flag.
             Me.cmsOpt_VolInChart.Checked = Me.m_bVolInPriceChart
+            Me.sptChart.Panel2Collapsed = Me.m_bVolInPriceChart OrElse Not Me.tsbVol.Checked
         End Set
     End Property
 
@@ -380,6 +381,8 @@ Partial Public Class frmChart
             ' expected, receiving 7 shows 3 remaining, and receiving 12 shows 0 and marks the
             ' download complete. If the total is 0, any count counts as complete.
             Me.m_bDataDownloaded = (Me.m_DataPktRecd >= Me.m_TotDataPkts)
+            ' With all data in, find where the intraday ticks and today's ticks start.
+            If Me.m_bDataDownloaded AndAlso Me.m_Ticks.Length > 0 Then ChkIDDataPts()
             DispMsg(Math.Max(Me.m_TotDataPkts - Me.m_DataPktRecd, 0))
         End Set
     End Property

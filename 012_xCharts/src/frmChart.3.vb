@@ -230,7 +230,6 @@ Partial Public Class frmChart
                 End If
             Next
 
-            CreateIcons()
             ReadGuidelines2Memory()
             picVol.Visible = True
         Catch ex As Exception

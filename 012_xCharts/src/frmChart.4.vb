@@ -69,8 +69,8 @@ Partial Public Class frmChart
                     Dim ptDrawingarea As New Point(m_Padding.Top, m_Padding.Left)
                     rct = New Rectangle(ptDrawingarea, GetChartArea())
 
-                    If m_SelToolBtn.Equals(tsbPointer) Then
-                    ElseIf m_SelToolBtn.Equals(tsmTrendLine) Then         'Trendline
+                    ' The pointer falls through to the last branch, which sizes, moves or selects.
+                    If m_SelToolBtn.Equals(tsmTrendLine) Then         'Trendline
                         m_newObject = New clsLine(rct, Color.Red, Color.Red, 1, ptData.X, ptData.Y, ptData.X, ptData.Y)
 
                         m_bDrawing = True

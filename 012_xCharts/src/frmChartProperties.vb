@@ -217,6 +217,8 @@ Public Class frmChartProperties
             cfgColor.Rows.Count = m_iFixed
             ' With 19 labels and one fixed row, this gives 20 rows, and data rows 1 to 19.
             cfgColor.Rows.Count = sArInfo.Length + m_iFixed
+            ' The swatch column is found by this name (the designer gives the grid no column info).
+            cfgColor.Cols(2).Name = "PropColor"
 
             'populate property
             For iRow = m_iFixed To cfgColor.Rows.Count - 1

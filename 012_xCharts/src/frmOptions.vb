@@ -222,9 +222,9 @@ Public Class frmOptions
                         m_Params.SubChart = clstWnd.SelectedIndex
                     End If
                     'Adjust SubChart if Volume Chart Available, since it's not included in C1FlexGrid
-                    If clstWnd.Items(1).ToString = "Volume Chart" Then
-                        ' Items(1) needs at least two sub charts in the list. Example: selected
-                        ' index 3 with the volume chart at index 1 gives SubChart 2.
+                    If clstWnd.Items.Count > 1 AndAlso clstWnd.Items(1).ToString = "Volume Chart" Then
+                        ' Example: selected index 3 with the volume chart at index 1 gives
+                        ' SubChart 2.
                         m_Params.SubChart -= 1
                     End If
                     m_Params.IndScale = (chkIndScale.CheckState = CheckState.Checked)
@@ -369,7 +369,7 @@ Public Class frmOptions
                 lblHLC.Top = m_iCtlStartAt + m_iCtlGap * m_iCtls
                 cmbHLC.Top = lblHLC.Top - 3
                 m_iCtls += 1
-                If m_Params.HLC <> eHLC.None Then
+                If m_Params.HLC > 0 Then
                     cmbHLC.Text = m_Params.HLC.ToString
                 End If
             End If

@@ -198,6 +198,14 @@ Public Module mdlCommon
         operator_not = 7
         value_true = 8
         value_false = 9
+        OpenParen = open_parenthesis
+        eTokOpenBrkt = open_parenthesis
+        CloseParen = close_parenthesis
+        eTokCloseBrkt = close_parenthesis
+        [AND] = operator_and
+        eTokAND = operator_and
+        [OR] = operator_or
+        eTokOR = operator_or
     End Enum
 
     Public Function GetTokenType(ByVal TT As eTokenType) As String
@@ -505,6 +513,37 @@ Public Module mdlCommon
         Success
         Traded
         Cancelled
+        Partial_Trade
+        None = Idle
+        NoOrder = Idle
+        NotPlaced = Idle
+        Unrecognised = Idle
+        osNew = Idle
+        eNew = Idle
+        Placed = InProcess
+        Pending = InProcess
+        PlaceOrderRequested = InProcess
+        osQueued = InProcess
+        eSentForPlacing = InProcess
+        eOrd_PlacePend = InProcess
+        Rejected = Failed
+        PlaceReject = Failed
+        osRejected = Failed
+        eOrd_Rejected = Failed
+        eInvalid = Failed
+        New_Rejected_Or_Sent_To_Exch_Rejected = Failed
+        Confirmed = Success
+        Live = Success
+        osConfirmed = Success
+        eOrd_Confirmed = Success
+        eConf = Success
+        FullyTraded = Traded
+        eFullyTraded = Traded
+        eOrd_FullyFilled = Traded
+        Completed = Traded
+        CancelSuccess = Cancelled
+        eTotCancelled = Cancelled
+        Closed = Cancelled
     End Enum
 
     <Serializable()> _
@@ -1639,6 +1678,14 @@ Public Module mdlCommon
         BandsSingal
         OtherIndSignal
         BreakOut
+        eNone = None
+        ePriceCrossOver = PriceCrossover
+        eMACrossOver = MovingAverageCrossover
+        Bw2Inds = MovingAverageCrossover
+        eBands_Channels_Overlays = BandsSingal
+        eOtherIndicators = OtherIndSignal
+        eBreakOut_PP_Supp_Res = BreakOut
+        BreakoutSupRes = BreakOut
     End Enum
 
     ''' <summary>

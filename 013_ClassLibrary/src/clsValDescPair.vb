@@ -23,6 +23,11 @@ Public Class clsValDescPair
         End Set
     End Property
 
+    ''' <summary>A pair also equals its own value, so a list selects it by value (SelectedItem = value).</summary>
+    Public Overrides Function Equals(ByVal obj As Object) As Boolean
+        Return MyBase.Equals(obj) OrElse Object.Equals(m_objValue, obj)
+    End Function
+
     Public Overrides Function ToString() As String
         Return m_sDescription
     End Function

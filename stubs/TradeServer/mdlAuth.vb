@@ -153,7 +153,7 @@ Public Module mdlAuth
 
     Public Sub SendError(ByVal oConn As clsConn, ByVal sClientCode As String, ByVal sMsg As String)
         Dim stErr As New GeneralError
-        stErr.ErrNo = ErrorCodes.Login
+        stErr.ErrNo = ErrorCodes.UserAuthenticationFailed
         stErr.ClientCode = sClientCode
         stErr.Msg = sMsg
         oConn.Send(MessageCodes.GeneralError, stErr)
