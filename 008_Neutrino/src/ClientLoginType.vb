@@ -66,3 +66,12 @@ Public Enum ClientType As Integer
     Dealer = ClientLoginType.Proprietary
     Broker = ClientLoginType.SuperUser
 End Enum
+
+Public Enum UserType As Integer
+    CLIENT = ClientLoginType.Client
+    DEALER = ClientLoginType.Proprietary
+    DEALER_ADMIN = ClientLoginType.SuperUser
+    BRANCH = ClientLoginType.Branch
+    BRANCH_ADMIN = ClientLoginType.Branch
+    SUB_BROKER = ClientLoginType.SubBroker
+End Enum

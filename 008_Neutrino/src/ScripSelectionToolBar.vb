@@ -284,19 +284,19 @@ Public Class ScripSelectionToolBar
             lSegment = beiSegment.EditValue
 
             'NSE
-            beiNSEScrips.Links(0).Visible = (lSegment = ExchSeg.NSECM)
+            beiNSEScrips.Links(0).Visible = (lSegment = ExchSegment.NSECM)
             'BSE
-            beiBSEScrips.Links(0).Visible = (lSegment = ExchSeg.BSECM)
+            beiBSEScrips.Links(0).Visible = (lSegment = ExchSegment.BSECM)
             'Series
-            beiSeries.Links(0).Visible = (lSegment = ExchSeg.NSECM)
+            beiSeries.Links(0).Visible = (lSegment = ExchSegment.NSECM)
             'NM Inst Type
-            beiNMInstType.Links(0).Visible = (lSegment = ExchSeg.NSEFO OrElse lSegment = ExchSeg.NCDEX OrElse _
-                                              lSegment = ExchSeg.MCX OrElse lSegment = ExchSeg.NMCE)
+            beiNMInstType.Links(0).Visible = (lSegment = ExchSegment.NSEFO OrElse lSegment = ExchSegment.NCDEX OrElse _
+                                              lSegment = ExchSegment.MCX OrElse lSegment = ExchSegment.NMCE)
             'Inst Type
-            beiInstType.Links(0).Visible = (lSegment = ExchSeg.BSEFO)
+            beiInstType.Links(0).Visible = (lSegment = ExchSegment.BSEFO)
 
-            If lSegment = ExchSeg.NSEFO OrElse lSegment = ExchSeg.NCDEX OrElse _
-               lSegment = ExchSeg.MCX OrElse lSegment = ExchSeg.NMCE Then
+            If lSegment = ExchSegment.NSEFO OrElse lSegment = ExchSegment.NCDEX OrElse _
+               lSegment = ExchSegment.MCX OrElse lSegment = ExchSegment.NMCE Then
                 ricmbUnderlying.Items.Clear()
                 ' The bOthers block below clears ricmbUnderlying and refills it again. The list
                 ' left in place comes from GetUnderlyingsDX(lSegment, m_bAddItemAll2Underlying).
@@ -312,10 +312,10 @@ Public Class ScripSelectionToolBar
             End If
 
             'Underlyings
-            beiUnderlying.Links(0).Visible = lSegment <> ExchSeg.NSECM AndAlso lSegment <> ExchSeg.BSECM
+            beiUnderlying.Links(0).Visible = lSegment <> ExchSegment.NSECM AndAlso lSegment <> ExchSegment.BSECM
 
-            bNSECM = (lSegment = ExchSeg.NSECM)
-            bBSECM = (lSegment = ExchSeg.BSECM)
+            bNSECM = (lSegment = ExchSegment.NSECM)
+            bBSECM = (lSegment = ExchSegment.BSECM)
             bOthers = Not (bNSECM Or bBSECM)
 
             If bOthers Then
@@ -329,13 +329,13 @@ Public Class ScripSelectionToolBar
                 If Not m_bFromCode AndAlso ricmbUnderlying.Items.Count > 0 Then
                     beiUnderlying.EditValue = DirectCast(ricmbUnderlying.Items(0), ComboBoxItem).Value
                 End If
-            ElseIf (lSegment = ExchSeg.NSECM) Then
+            ElseIf (lSegment = ExchSegment.NSECM) Then
                 ricmbNSEScrips.Items.Clear()
                 ricmbNSEScrips.Items.AddRange(g_oSMOld.GetNSEScripsDX())
                 If ricmbNSEScrips.Items.Count > 0 Then
                     beiNSEScrips.EditValue = DirectCast(ricmbNSEScrips.Items(0), ComboBoxItem).Value
                 End If
-            ElseIf (lSegment = ExchSeg.BSECM) Then
+            ElseIf (lSegment = ExchSegment.BSECM) Then
                 ricmbBSEScrips.Items.Clear()
                 ricmbBSEScrips.Items.AddRange(g_oSMOld.GetBSEScripsDX())
                 If ricmbBSEScrips.Items.Count > 0 Then
@@ -348,7 +348,7 @@ Public Class ScripSelectionToolBar
 
 
             Select Case lSegment
-                Case ExchSeg.NSEFO, ExchSeg.MCX
+                Case ExchSegment.NSEFO, ExchSegment.MCX
                     sNMInstType = beiNMInstType.EditValue.ToString
                     ' For NSEFO and MCX, expiry is shown only when the NM instrument type is "XX"
                     ' or empty.
@@ -1050,10 +1050,10 @@ Public Class ScripSelectionToolBar
                               ByVal sStrikePr As String) As UInt32
 
         Try
-            If SegSel = ExchSeg.NSECD Then
+            If SegSel = ExchSegment.NSECD Then
                 Return g_objScripMaster.GetToken(SegSel, sUnderlying, _
                                         sExpiry)
-            ElseIf SegSel = ExchSeg.NSEFO Or SegSel = ExchSeg.MCX Then
+            ElseIf SegSel = ExchSegment.NSEFO Or SegSel = ExchSegment.MCX Then
                 Return g_objScripMaster.GetToken(SegSel, sUnderlying, _
                                         sNMInstType, sExpiry, sStrikePr)
             Else
@@ -1142,14 +1142,14 @@ Public Class ScripSelectionToolBar
             End If
 
             sInstType = Conv2Str(beiInstType.EditValue)
-            If lSegment = ExchSeg.NSEFO OrElse lSegment = ExchSeg.NCDEX OrElse _
-               lSegment = ExchSeg.MCX OrElse lSegment = ExchSeg.NMCE Then
+            If lSegment = ExchSegment.NSEFO OrElse lSegment = ExchSegment.NCDEX OrElse _
+               lSegment = ExchSegment.MCX OrElse lSegment = ExchSegment.NMCE Then
                 sInstType = beiNMInstType.EditValue.ToString
             End If
 
             If sInstType = "" AndAlso _
-               (lSegment = ExchSeg.USECD OrElse lSegment = ExchSeg.MCXSX OrElse _
-                lSegment = ExchSeg.BSECD OrElse lSegment = ExchSeg.NSECD) Then
+               (lSegment = ExchSegment.UCE OrElse lSegment = ExchSegment.MCXSX OrElse _
+                lSegment = ExchSegment.BSECD OrElse lSegment = ExchSegment.NSECD) Then
                 ' Currency segments with no instrument type are looked up as "CurrFut".
                 sInstType = "CurrFut"
             End If
@@ -1302,10 +1302,10 @@ Public Class ScripSelectionToolBar
 
         Try
             eSegment = beiSegment.EditValue
-            If eSegment = ExchSeg.NSECD Then
+            If eSegment = ExchSegment.NSECD Then
                 iToken = g_objScripMaster.GetToken(eSegment, sNewUnderlying, _
                                              beiExpiry.EditValue.ToString)
-            ElseIf eSegment = ExchSeg.NSEFO Then
+            ElseIf eSegment = ExchSegment.NSEFO Then
                 sNMInstType = beiNMInstType.EditValue.ToString
 
                 sStrikePr = Conv2Str(beiStrikePrice.EditValue)
@@ -1371,10 +1371,10 @@ Public Class ScripSelectionToolBar
         Try
             eSegment = beiSegment.EditValue
 
-            If eSegment = ExchSeg.NSECD Then
+            If eSegment = ExchSegment.NSECD Then
                 iToken = g_objScripMaster.GetToken(eSegment, beiUnderlying.EditValue.ToString, _
                                                    sNewExpiry)
-            ElseIf eSegment = ExchSeg.NSEFO Then
+            ElseIf eSegment = ExchSegment.NSEFO Then
                 sNMInstType = beiNMInstType.EditValue.ToString
 
                 sStrikePr = Conv2Str(beiStrikePrice.EditValue)
@@ -1412,10 +1412,10 @@ Public Class ScripSelectionToolBar
         Try
             eSegment = beiSegment.EditValue
 
-            If eSegment = ExchSeg.NSECD Then
+            If eSegment = ExchSegment.NSECD Then
                 iToken = g_objScripMaster.GetToken(eSegment, beiUnderlying.EditValue.ToString, _
                                                    beiExpiry.EditValue.ToString)
-            ElseIf eSegment = ExchSeg.NSEFO Then
+            ElseIf eSegment = ExchSegment.NSEFO Then
                 iToken = g_objScripMaster.GetToken(eSegment, beiUnderlying.EditValue.ToString, beiNMInstType.EditValue.ToString, _
                                                    beiExpiry.EditValue.ToString, sNewStrikePr)
             Else
@@ -1581,9 +1581,9 @@ Public Class ScripSelectionToolBar
                 ' prefilled symbol.
                 m_bFromCode = False
 
-                If stSSTBVal.ExchSeg = ExchSeg.BSECM Then
+                If stSSTBVal.ExchSeg = ExchSegment.BSECM Then
                     beiBSEScrips.EditValue = stSSTBVal.Symbol
-                ElseIf stSSTBVal.ExchSeg = ExchSeg.NSECM Then
+                ElseIf stSSTBVal.ExchSeg = ExchSegment.NSECM Then
                     beiNSEScrips.EditValue = stSSTBVal.Symbol
                     beiSeries.EditValue = stSSTBVal.Series
                 Else

@@ -339,7 +339,7 @@ Partial Public Module mdlCommon1
 
   Public Structure LastRate
     Dim Token As UInt32
-    Dim Rate As Single
+    Dim LastRate As Single
   End Structure
 
   Public Structure SPDOrderPacket
@@ -681,7 +681,7 @@ Partial Public Module mdlCommon1
   <Serializable()> _
   Public Structure LOI
     Dim LOIDt As Date
-    Dim b As UInt16
+    Dim LOI As UInt16
   End Structure
 
   Public Structure ContDesc
