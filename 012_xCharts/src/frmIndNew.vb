@@ -54,8 +54,9 @@ Partial Public Class frmIndNew
 
             ' Check each listbox if visible
             For Each lstBox As ListBox In arrLst
-                ' A list whose Visible is False, itself or through a hidden parent, is skipped.
-                If lstBox.Visible Then
+                ' A list whose tab was removed (algo mode) is skipped; lists on tabs not in front
+                ' are searched too.
+                If tabInd.TabPages.Contains(CType(lstBox.Parent, TabPage)) Then
 
                     For i = 0 To lstBox.Items.Count - 1
                         Dim sVal As String = lstBox.Items(i).ToString
