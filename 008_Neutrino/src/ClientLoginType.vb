@@ -75,3 +75,7 @@ Public Enum UserType As Integer
     BRANCH_ADMIN = ClientLoginType.Branch
     SUB_BROKER = ClientLoginType.SubBroker
 End Enum
+
+Public Enum clsClientType As Integer
+    DealersAccount = ClientLoginType.Proprietary
+End Enum

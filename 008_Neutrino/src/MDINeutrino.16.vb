@@ -107,7 +107,7 @@ Partial Public Class MDINeutrino
                 WriteSysMsg("Select a scrip in a market watch to open its chart.", True, False)
                 Exit Sub
             End If
-            OpenChart(iToken, New Rectangle(0, 0, 0, 0))
+            OpenChart(m_bCtrlPressed, iToken, g_objScripMaster.GetSymbol(iToken, "L"), New TechStudies.mdlStruct.ChartInfo, New Rectangle(0, 0, 0, 0), ChartPeriod)
         Catch ex As Exception
             ErrorLog(ex)
         End Try

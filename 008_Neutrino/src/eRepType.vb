@@ -51,6 +51,7 @@ Public Enum eRepType As Integer
     SpdOrdRep = SPDOrderBook
     SprTrdOrd = SPDOrderBook
     eSPD_ORDER_BOOK = SPDOrderBook
+    eRT_SpdOrdrs = SPDOrderBook
 
     ''' <summary>Orders and trades of one client asked for through Query Books.</summary>
     OrdQuery = 6
@@ -63,6 +64,8 @@ Public Enum eRepType As Integer
     GrossExp = 10
     NETExp = 11
     MDSWise = 12
+    ''' <summary>The net position opened to square off one scrip.</summary>
+    SquareOff = 13
 
     All = -1
     Both = All

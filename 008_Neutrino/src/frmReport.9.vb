@@ -10,7 +10,7 @@ Partial Public Class frmReport
     Private Function SelectClient() As Integer
         Try
             If gblPref.DispBooks = mdlCommon1.eDefDispBooks.One Then
-                If m_RepType = clsRepType.SquareOff OrElse CInt(m_RepType) = -1 Then
+                If m_RepType = eRepType.SquareOff OrElse CInt(m_RepType) = -1 Then
                     m_bFromCode = True
                     Dim ClientCode As Integer = -1
                     ' FindString returns -1 when no item matches, and index -1 clears the combo
@@ -22,7 +22,7 @@ Partial Public Class frmReport
                 End If
                 txtClientCode.Text = gblVar.ClientCode.Trim
             ElseIf gblPref.DispBooks = mdlCommon1.eDefDispBooks.All Then
-                If m_RepType = clsRepType.SquareOff OrElse CInt(m_RepType) = -1 Then
+                If m_RepType = eRepType.SquareOff OrElse CInt(m_RepType) = -1 Then
                     m_bFromCode = True
                     cmbClientCode.SelectedIndex = cmbClientCode.FindString(cALLOPT, 0)
                     m_bFromCode = False
@@ -304,7 +304,7 @@ Partial Public Class frmReport
                 lblCount.Text = CStr(iRow) + " Orders"
                 ' When the form was opened for an instrument outside square-off, the instrument
                 ' combo is set to that token. If no item matches, the selection stays as it is.
-                If m_iToken <> 0 And m_RepType <> clsRepType.SquareOff Then
+                If m_iToken <> 0 And m_RepType <> eRepType.SquareOff Then
                     For j = 0 To cmbInstSymbol.Items.Count - 1
                         Token = CType(CType(cmbInstSymbol.Items(j), clsValDescPair).Value, String)
                         If Conv2Dbl(Token) = m_iToken Then
