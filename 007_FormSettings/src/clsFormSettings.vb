@@ -17,6 +17,8 @@ Public Class clsFormSettings
     Private m_sFormName As String = ""
     Private m_Location As Point
     Private m_ClientSize As Size
+    Private m_bLocationIsEmpty As Boolean? = Nothing
+    Private m_bSizeIsEmpty As Boolean? = Nothing
 
     Public Property FormName() As String
         Get
@@ -42,6 +44,32 @@ Public Class clsFormSettings
         End Get
         Set(ByVal value As Size)
             m_ClientSize = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' True: no location was given, so with nothing saved the form keeps its own. Unless set, a
+    ''' Location of (0, 0) counts as not given; set False to place the form at (0, 0).
+    ''' </summary>
+    Public Property LocationIsEmpty() As Boolean
+        Get
+            Return If(m_bLocationIsEmpty.HasValue, m_bLocationIsEmpty.Value, m_Location.IsEmpty)
+        End Get
+        Set(ByVal value As Boolean)
+            m_bLocationIsEmpty = value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' True: no size was given, so with nothing saved the form keeps its own. Unless set, an empty
+    ''' ClientSize counts as not given.
+    ''' </summary>
+    Public Property SizeIsEmpty() As Boolean
+        Get
+            Return If(m_bSizeIsEmpty.HasValue, m_bSizeIsEmpty.Value, m_ClientSize.IsEmpty)
+        End Get
+        Set(ByVal value As Boolean)
+            m_bSizeIsEmpty = value
         End Set
     End Property
 
@@ -118,8 +146,8 @@ Public Class clsFormSettings
         Try
             Dim frm As Form = ParentForm
             If frm Is Nothing OrElse frm.IsDisposed OrElse frm.WindowState <> FormWindowState.Normal Then Exit Sub
-            If bAll OrElse m_Location.IsEmpty Then m_Location = frm.Location
-            If bAll OrElse m_ClientSize.IsEmpty Then m_ClientSize = frm.ClientSize
+            If bAll OrElse LocationIsEmpty Then m_Location = frm.Location
+            If bAll OrElse SizeIsEmpty Then m_ClientSize = frm.ClientSize
         Catch ex As Exception
             ErrorLog(ex)
         End Try

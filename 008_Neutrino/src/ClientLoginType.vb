@@ -79,3 +79,8 @@ End Enum
 Public Enum clsClientType As Integer
     DealersAccount = ClientLoginType.Proprietary
 End Enum
+
+''' <summary>A sub-broker's administrator: sees every confirmation of his sub-broking.</summary>
+Public Enum BrokerTypes As Integer
+    Sub_Broker_Admin = ClientLoginType.SubBroker
+End Enum

@@ -414,7 +414,7 @@ Partial Public Class MDINeutrino
                     aObj(lIndex).Image = CreateCircle(bOpened)
 
                     ' The tooltip is the segment name followed by its status message.
-                    aObj(lIndex).ToolTipText = GetSegment(lIndex) & GetExchStatusMsg(lIndex, stStatus)
+                    aObj(lIndex).ToolTipText = GetSegment(CType(lIndex, ExchSegment)) & GetExchStatusMsg(lIndex, stStatus)
                 Next
             End If
         Catch ex As Exception

@@ -200,10 +200,11 @@ Partial Public Class MDINeutrino
         End Try
     End Sub
 
-    Public Sub OpenIndicesViewWnd(ByVal sender As Object, ByVal rect As Rectangle)
+    Public Sub OpenIndicesViewWnd(ByVal sender As Object, ByVal rect As Rectangle, Optional ByVal aIdxIDs() As Int16 = Nothing)
         Try
             Add2HT("g_oFrmIndView", sender)
             If g_oFrmIndView Is Nothing OrElse g_oFrmIndView.IsDisposed Then g_oFrmIndView = New frmIndView(rect)
+            If aIdxIDs IsNot Nothing Then g_oFrmIndView.IdxIDs = aIdxIDs
             g_oFrmIndView.MdiParent = Me
             g_oFrmIndView.Name = "g_oFrmIndView"
             ShowForm(g_oFrmIndView, False)
@@ -215,6 +216,7 @@ Partial Public Class MDINeutrino
     ''' <summary>Market breadth: the advances, declines and unchanged of the indices window.</summary>
     Public Sub OpenMktBreadthWindow(ByVal sender As Object, ByVal rect As Rectangle)
         OpenIndicesViewWnd(sender, rect)
+        g_objFrmMktBreadth = g_oFrmIndView
     End Sub
 
     ''' <summary>File > Reload Masters: asks the server for the whole scrip master again.</summary>

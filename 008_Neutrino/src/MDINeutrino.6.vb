@@ -32,7 +32,7 @@ Partial Public Class MDINeutrino
 
     Private Sub mnuReports_MgnSumm_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReports_MgnSumm.Click
         Try
-            If (g_objFrmMgnSumm Is Nothing) OrElse g_objFrmMgnSumm.IsDisposed Then g_objFrmMgnSumm = New frmMgnSumm()
+            If (g_objFrmMgnSumm Is Nothing) OrElse g_objFrmMgnSumm.IsDisposed Then g_objFrmMgnSumm = New frmMgnSumm(New Rectangle())
             With g_objFrmMgnSumm
                 .MdiParent = Me
                 .StartPosition = FormStartPosition.Manual
@@ -49,7 +49,7 @@ Partial Public Class MDINeutrino
         Try
             ' This is a separate instance from g_objFrmMgnSumm, so the normal and high-alert
             ' summaries can be open together. HighAlert is set again on every click.
-            If (g_objFrmHAMgnSumm Is Nothing) OrElse g_objFrmHAMgnSumm.IsDisposed Then g_objFrmHAMgnSumm = New frmMgnSumm()
+            If (g_objFrmHAMgnSumm Is Nothing) OrElse g_objFrmHAMgnSumm.IsDisposed Then g_objFrmHAMgnSumm = New frmMgnSumm(New Rectangle())
             With g_objFrmHAMgnSumm
                 .MdiParent = Me
                 .HighAlert = True
@@ -77,7 +77,7 @@ Partial Public Class MDINeutrino
     Private Sub mnuQryBooks_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuQryBooks.Click
         Try
 
-            If (g_ofrmQryBooks Is Nothing) OrElse g_ofrmQryBooks.IsDisposed Then g_ofrmQryBooks = New frmQryBooks
+            If (g_ofrmQryBooks Is Nothing) OrElse g_ofrmQryBooks.IsDisposed Then g_ofrmQryBooks = New frmQryBooks(New Rectangle())
             With g_ofrmQryBooks
                 .MdiParent = Me
                 .StartPosition = FormStartPosition.CenterParent
@@ -93,7 +93,7 @@ Partial Public Class MDINeutrino
 
     Private Sub mnuCombRep_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCombRep.Click
         Try
-            If (g_ofrmCombRep Is Nothing) OrElse g_ofrmCombRep.IsDisposed Then g_ofrmCombRep = New frmCombinedRep
+            If (g_ofrmCombRep Is Nothing) OrElse g_ofrmCombRep.IsDisposed Then g_ofrmCombRep = New frmCombinedRep(New Rectangle())
             With g_ofrmCombRep
                 .MdiParent = Me
                 .StartPosition = FormStartPosition.CenterParent
@@ -283,7 +283,7 @@ Partial Public Class MDINeutrino
 
     Private Sub mnuFundsPayinPayout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFundsPayin.Click, mnuFundsPayout.Click
         Try
-            If g_objfrmFundPayin Is Nothing OrElse g_objfrmFundPayin.IsDisposed Then g_objfrmFundPayin = New frmFundPayin
+            If g_objfrmFundPayin Is Nothing OrElse g_objfrmFundPayin.IsDisposed Then g_objfrmFundPayin = New frmFundPayin(New Rectangle())
             If g_oFrmWebLinks Is Nothing OrElse g_oFrmWebLinks.IsDisposed Then g_oFrmWebLinks = New frmTabsWL
 
             With g_oFrmWebLinks
@@ -369,7 +369,7 @@ Partial Public Class MDINeutrino
     Private Sub mnuBadOrds_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBadOrds.Click
         Try
             Add2HT("g_ofrmBadOrds", sender)
-            If (g_ofrmBadOrds Is Nothing) OrElse g_ofrmBadOrds.IsDisposed Then g_ofrmBadOrds = New frmBadOrders
+            If (g_ofrmBadOrds Is Nothing) OrElse g_ofrmBadOrds.IsDisposed Then g_ofrmBadOrds = New frmBadOrders(New Rectangle())
             With g_ofrmBadOrds
                 .MdiParent = Me
                 .StartPosition = FormStartPosition.Manual

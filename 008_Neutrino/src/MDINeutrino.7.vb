@@ -353,7 +353,7 @@ Partial Public Class MDINeutrino
         End Try
     End Sub
 
-    Private Sub OpenHoldingsWindow(ByVal rect As Rectangle)
+    Private Sub OpenHoldingsWindow(Optional ByVal rect As Rectangle = Nothing)
         Try
 
             If (g_objFrmHoldings Is Nothing) OrElse (g_objFrmHoldings.IsDisposed) Then
@@ -373,7 +373,7 @@ Partial Public Class MDINeutrino
         End Try
     End Sub
 
-    Private Sub ShowWebPage(sLink As String, rect As Rectangle)
+    Private Sub ShowWebPage(sLink As String, Optional rect As Rectangle = Nothing)
         Try
 
             If (g_oFrmWebLinks Is Nothing) OrElse (g_oFrmWebLinks.IsDisposed) Then
@@ -512,7 +512,7 @@ Partial Public Class MDINeutrino
     End Sub
 
 
-    Private Sub OpenMarginRep(sender As Object, rect As Rectangle)
+    Private Sub OpenMarginRep(sender As Object, Optional rect As Rectangle = Nothing)
         Try
 
             If (g_objFrmMargin Is Nothing) OrElse (g_objFrmMargin.IsDisposed) Then

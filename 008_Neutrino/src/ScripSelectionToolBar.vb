@@ -206,7 +206,7 @@ Public Class ScripSelectionToolBar
                 ' beiSegment.EditValue below raises beiSegment_EditValueChanged, which reads
                 ' ricmbNMInstType.Items(0) and beiInstType.EditValue.
                 ricmbNMInstType.Items.Clear()
-                ricmbNMInstType.Items.AddRange(g_objScripMaster.GetNMInstType())
+                ricmbNMInstType.Items.AddRange(Array.ConvertAll(g_objScripMaster.GetNMInstType(), Function(p) New DevExpress.XtraEditors.Controls.ImageComboBoxItem(p.Description, p.Value)))
                 FillInstType(m_bAddItemAll2InstType)
 
                 If _Seg = -1 Then

@@ -103,7 +103,7 @@ Public Class clsExerciseBook : Inherits clsReports
                 drows(0).BeginEdit()
                 ' For open-order requests the earlier values are restored instead of marking the
                 ' row rejected.
-                If stRecd.ReqType() = eRequestType.Place Or stRecd.ReqType() = eRequestType.OpenAON Then
+                If stRecd.ReqType = eRequestType.Place Or stRecd.ReqType = eRequestType.OpenAON Then
                     GetBackEarlierOrderValues(drows(0), stOrdReq)
                 Else
                     drows(0)("Status") = "Rejected by Broker"

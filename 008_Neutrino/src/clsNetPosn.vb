@@ -689,7 +689,7 @@ Public Class clsNetPosn : Inherits clsReports
     Private Sub Add2FIFOStack(ByVal sKey As String, ByVal BuySell As String, _
                               ByVal iQty As Integer, ByVal dVal As Double)
         Try
-            Dim qv As New mdlCommon.QtyValue
+            Dim qv As New mdlCommon1.QtyValue
             qv.Qty = iQty
             qv.Value = dVal
             If m_htFIFOStack.Contains(sKey) Then
@@ -1278,11 +1278,11 @@ Public Class clsNetPosn : Inherits clsReports
     ''' </summary>
     Private Function GetNetVal(ByVal al As ArrayList, ByRef iBalQty As Integer) As Double
         Try
-            Dim qv As New mdlCommon.QtyValue
+            Dim qv As New mdlCommon1.QtyValue
             Dim dVal As Double = 0
 
             For iter As Integer = al.Count - 1 To 0 Step -1
-                qv = CType(al.Item(iter), mdlCommon.QtyValue)
+                qv = CType(al.Item(iter), mdlCommon1.QtyValue)
                 If Math.Abs(qv.Qty) = iBalQty Then
                     iBalQty = 0
                     Return dVal + qv.Value

@@ -134,7 +134,8 @@ Partial Public Class frmBulkOrder
     ''' </summary>
     Private Function DT2OrdReq_ONC(ByVal dt As DataTable) As OrderRequest()
         ' If an exception stops the loop, entries after the failing row are left unfilled.
-        DT2OrdReq_ONC = New OrderRequest(dt.Rows.Count - 1) {}
+        Dim OrdReq(dt.Rows.Count - 1) As OrderRequest
+        DT2OrdReq_ONC = OrdReq
         Try
             For i As Integer = 0 To dt.Rows.Count - 1
                 Dim drNew As DataRow = dt.Rows(i)
@@ -145,46 +146,46 @@ Partial Public Class frmBulkOrder
                 symTok = g_objScripMaster.GetToken("B", sTemp, "")
                 Dim sOrdType As String
                 sOrdType = Conv2Str(drNew.Item(2))
-                DT2OrdReq_ONC(i).Segment = ExchSegment.LC
+                OrdReq(i).Segment = ExchSegment.LC
                 iBS = Conv2Int(drNew.Item(1))
                 ' Book type 3 marks the order as stop-loss, and book type 1 leaves it as a regular
                 ' order.
-                DT2OrdReq_ONC(i).StopLoss = iBS = 3
-                If sOrdType = "1" Then DT2OrdReq_ONC(i).OrderType = eOrderType.Buy
-                If sOrdType = "2" Then DT2OrdReq_ONC(i).OrderType = eOrderType.Sell
-                DT2OrdReq_ONC(i).Symbol = g_objScripMaster.GetName(symTok)
-                DT2OrdReq_ONC(i).ScripName = sTemp
-                DT2OrdReq_ONC(i).Series = Conv2Str(drNew.Item(4))
-                DT2OrdReq_ONC(i).Token = symTok
+                OrdReq(i).StopLoss = iBS = 3
+                If sOrdType = "1" Then OrdReq(i).OrderType = eOrderType.Buy
+                If sOrdType = "2" Then OrdReq(i).OrderType = eOrderType.Sell
+                OrdReq(i).Symbol = g_objScripMaster.GetName(symTok)
+                OrdReq(i).ScripName = sTemp
+                OrdReq(i).Series = Conv2Str(drNew.Item(4))
+                OrdReq(i).Token = symTok
                 Dim iTemp As Integer
                 iTemp = Conv2Int(drNew.Item(5))
-                If iTemp = 1 Then DT2OrdReq_ONC(i).TimeInForce = eTimeInForce.Day
+                If iTemp = 1 Then OrdReq(i).TimeInForce = eTimeInForce.Day
                 ' Codes 3 and 4 both map to GoodTillDay, but only code 4 also carries a validity
                 ' date.
-                If iTemp = 3 OrElse iTemp = 4 Then DT2OrdReq_ONC(i).TimeInForce = eTimeInForce.GTD
-                If iTemp = 5 Then DT2OrdReq_ONC(i).TimeInForce = eTimeInForce.IOC
-                If iTemp = 4 Then DT2OrdReq_ONC(i).ValidityDate = CDate(drNew.Item(6))
-                DT2OrdReq_ONC(i).LimitPrice = Conv2Sng(drNew.Item(9))
-                DT2OrdReq_ONC(i).TriggerPrice = Conv2Sng(drNew.Item(10))
-                DT2OrdReq_ONC(i).Qty = Conv2Int(drNew.Item(11))
+                If iTemp = 3 OrElse iTemp = 4 Then OrdReq(i).TimeInForce = eTimeInForce.GTD
+                If iTemp = 5 Then OrdReq(i).TimeInForce = eTimeInForce.IOC
+                If iTemp = 4 Then OrdReq(i).ValidityDate = CDate(drNew.Item(6))
+                OrdReq(i).LimitPrice = Conv2Sng(drNew.Item(9))
+                OrdReq(i).TriggerPrice = Conv2Sng(drNew.Item(10))
+                OrdReq(i).Qty = Conv2Int(drNew.Item(11))
                 ' Pending quantity starts out equal to the full order quantity.
-                DT2OrdReq_ONC(i).PendQty = DT2OrdReq_ONC(i).Qty
-                DT2OrdReq_ONC(i).DiscQty = Conv2Int(drNew.Item(12))
+                OrdReq(i).PendQty = OrdReq(i).Qty
+                OrdReq(i).DiscQty = Conv2Int(drNew.Item(12))
                 iTemp = Conv2Int(drNew.Item(14))
-                If iTemp = 1 Then DT2OrdReq_ONC(i).ProCli = eProCli.PRO
-                If iTemp = 2 Then DT2OrdReq_ONC(i).ProCli = eProCli.Client
+                If iTemp = 1 Then OrdReq(i).ProCli = eProCli.PRO
+                If iTemp = 2 Then OrdReq(i).ProCli = eProCli.Client
                 If iTemp = 2 Then
-                    DT2OrdReq_ONC(i).ClientCode = Conv2Str(drNew.Item(15))
+                    OrdReq(i).ClientCode = Conv2Str(drNew.Item(15))
                 Else
                     ' Pro orders always carry an empty client code.
-                    DT2OrdReq_ONC(i).ClientCode = String.Empty
+                    OrdReq(i).ClientCode = String.Empty
                 End If
-                DT2OrdReq_ONC(i).OrderRequesterCode = gblVar.UserID
+                OrdReq(i).OrderRequesterCode = gblVar.UserID
                 sTemp = Conv2Str(drNew.Item(18)).ToUpper()
-                If sTemp = "1" Then DT2OrdReq_ONC(i).ProdType = eProdType.IntraDay
-                If sTemp = "2" Then DT2OrdReq_ONC(i).ProdType = eProdType.Delivery
-                DT2OrdReq_ONC(i).NNFField = GetNNFField(ExchSegment.LC)
-                DT2OrdReq_ONC(i).MarketLot = g_objScripMaster.GetMarketLot(symTok)
+                If sTemp = "1" Then OrdReq(i).ProdType = eProdType.IntraDay
+                If sTemp = "2" Then OrdReq(i).ProdType = eProdType.Delivery
+                OrdReq(i).NNFField = GetNNFField(ExchSegment.LC)
+                OrdReq(i).MarketLot = g_objScripMaster.GetMarketLot(symTok)
             Next i
         Catch ex As Exception
             ErrorLog(ex)

@@ -99,6 +99,7 @@ Public Class frmDelvInt
                 .OrderRequesterCode = gblVar.UserID
                 .NNFField = GetNNFField(.Seg)
             End With
+            If g_objDelvInt Is Nothing Then g_objDelvInt = New clsDelvInt(gblVar.UserID)
             g_objDelvInt.Add(stDI)
             If SendMsg2RC(Struct2Bytes(stDI), MessageCodes.REQ_DELV_INTENTION) Then
                 Me.Close()

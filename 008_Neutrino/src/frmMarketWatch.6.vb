@@ -41,7 +41,7 @@ Partial Public Class frmMarketWatch
     ' Raised by the grid settings once the saved column layout is applied (AddHandler in New).
     Private Sub AfterFormLoad()
         Try
-            SetUpMWGrid()
+            SetUpMWGrid() : ApplyAmtFormat()
             SetUpCurrStyles()
             ' A watch that restores its tokens from MWTokens.dat also saves them there on close.
             m_bSaveMWDef = m_bRestoreTokens

@@ -51,7 +51,7 @@ Public Class frmMpdClients
             lvwClients.Items.Clear()
             If Not g_htClients Is Nothing Then
                 Dim aCodes As New List(Of String)
-                For Each de As DictionaryEntry In g_htClients
+                For Each de As KeyValuePair(Of String, String) In g_htClients
                     Dim sCode As String = de.Key.ToString
                     If sFind.Length = 0 OrElse sCode.ToUpper.StartsWith(sFind) OrElse (de.Value & "").ToString.ToUpper.Contains(sFind) Then aCodes.Add(sCode)
                 Next

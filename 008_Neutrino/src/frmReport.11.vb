@@ -291,7 +291,7 @@ Partial Public Class frmReport
     End Sub
 
     ''' <summary>Trades moved to another client: the trade book is shown again.</summary>
-    Public Sub UpdateTrdModf(ByVal drTrades() As DataRow, ByVal sOldClientCode As String)
+    Public Sub UpdateTrdModf(ByVal drTrade As DataRow, ByVal sOldClientCode As String)
         If m_RepType = eRepType.TradeBook OrElse m_RepType = eRepType.All Then ShowTrades()
     End Sub
 

@@ -121,6 +121,7 @@ Public Class frmTickList
             Exit Sub
         End If
         Dim oItem As New ListViewItem(New String() {dtTime.ToString("HH:mm:ss"), sngRate.ToString("0.00##"), iQty.ToString, iTotQty.ToString})
+        ColourTick(oItem, sngRate)
         lvwTicks.Items.Insert(0, oItem)
         If lvwTicks.Items.Count > cMAXROWS Then lvwTicks.Items.RemoveAt(lvwTicks.Items.Count - 1)
         m_iLastTotQty = iTotQty

@@ -2,7 +2,7 @@ Imports ClassLibrary, ClassLibrary.clsFileIO, ClassLibrary.clsPersistValues, Gal
 Imports System.Text, System.Threading, System.Reflection
 Imports System.IO, System.Windows.Forms, System.Drawing
 
-Public Module mdlCommon
+Partial Public Module mdlCommon
     Public Declare Sub Beep Lib "KERNEL32.DLL" (ByVal freq As Integer, ByVal dur As Integer)
     Public Const cNUMFORMAT As String = "#0 ;(#0)"
     Public Const cAMTFORMAT As String = "##,##0.00 ;(##,##0.00)"

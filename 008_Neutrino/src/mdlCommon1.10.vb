@@ -93,7 +93,7 @@ Partial Public Module mdlCommon1
     Public g_oFrmProg As frmProg
     Public g_oFrmWebLinks As frmTabsWL
     Public g_oFrmIndView As frmIndView
-    Public g_objFrmMktBreadth As Form
+    Public g_objFrmMktBreadth As frmIndView
     Public g_objFrmTicker As frmTicker
     Public g_objFrmSPOTTicker As frmTicker
     Public g_objFrmTickList As frmTickList

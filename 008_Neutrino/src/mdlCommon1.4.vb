@@ -17,7 +17,7 @@ Partial Public Module mdlCommon1
   ' Name       : OpenOrderForm
   ' Purpose    : This routine is used to call the OrderForm
   '*******************************************************************************
-  Public Sub OpenOrderForm(ByVal ActForm As Form, ByVal OrderType As eOrderType, ByVal rect As Rectangle, Optional ByVal bOCOOrder As Boolean = False)
+  Public Sub OpenOrderForm(ByVal ActForm As Form, ByVal OrderType As eOrderType, Optional ByVal rect As Rectangle = Nothing, Optional ByVal bOCOOrder As Boolean = False)
     Try
       Dim iToken As UInt32
       Dim iQty As Int32

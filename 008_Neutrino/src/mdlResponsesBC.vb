@@ -5,7 +5,7 @@ Imports ClassLibrary.mdlCommon
 Imports System.Drawing
 Imports TechStudies.mdlStruct
 Imports ClientServer.mdlCommon
-Module mdlResponsesBC
+Partial Module mdlResponsesBC
     ''' <summary>
     ''' Written on every quote for each open heat map, so it grows with the quote rate.
     ''' </summary>

@@ -97,7 +97,7 @@ Partial Public Module mdlResponsesRC
 
             ' Rejections are always shown. A pass is shown only when the PassedByRMS preference is
             ' on.
-            If ((gblPref.PassedByRMS = True AndAlso RC.Status = Status.PassedByRMS) OrElse RC.Status = Status.Rejected) Then
+            If ((gblPref.PassedByRMS = True AndAlso RC.Status = rmsStatus.Passed) OrElse RC.Status = rmsStatus.Rejected) Then
                 g_objMDINeutrino.ShowMsg(sMsg, eMsgType.ConfMsg, True, False)
             End If
             g_objConfMsgs.Add(GetDate.ToString("dd-MMM-yy HH:mm:ss") & "|" & sMsg.Trim())
@@ -184,7 +184,7 @@ Partial Public Module mdlResponsesRC
             g_oOrdLog.Add("ExchConf Processing finished " & Now.ToString("HH:mm:ss.ffff") & " " & CStr(RC.BrokerOrderID))
             ' The confirmation can change the client's exposure, so margin is requested again
             ' after the books and windows are updated.
-            RequestMargin(RC.ClientCode)
+            RequestMargin(RC.ClientCode, RC.Segment)
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
 
@@ -282,7 +282,7 @@ Partial Public Module mdlResponsesRC
             End If
             ' After an error the client's margin is requested again so the displayed limits follow
             ' the trade book.
-            RequestMargin(RC.ClientCode)
+            RequestMargin(RC.ClientCode, RC.Segment)
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
 
@@ -300,7 +300,7 @@ Partial Public Module mdlResponsesRC
             Dim r As DataRow = Nothing
             sMsg = g_objTradeHistoryBook.UpdateChkdByRMS(RC, MsgCd, r)
 
-            If ((gblPref.PassedByRMS = True AndAlso RC.Status = Status.PassedByRMS) OrElse RC.Status = Status.Rejected) Then
+            If ((gblPref.PassedByRMS = True AndAlso RC.Status = rmsStatus.Passed) OrElse RC.Status = rmsStatus.Rejected) Then
                 g_objMDINeutrino.ShowMsg(sMsg, eMsgType.ConfMsg, True, False)
             End If
 
@@ -366,7 +366,7 @@ Partial Public Module mdlResponsesRC
             ' windows are updated and before margin is requested.
             PlayAlert()
             g_oOrdLog.Add("ExchConf Processing finished " & Now.ToString("HH:mm:ss.ffff") & " " & CStr(RC.BrokerTradeID))
-            RequestMargin(RC.ClientCode)
+            RequestMargin(RC.ClientCode, RC.Segment)
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
 

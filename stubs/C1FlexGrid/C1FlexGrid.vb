@@ -421,6 +421,11 @@ Namespace C1.Win.C1FlexGrid
             End Get
         End Property
 
+        ''' <summary>Moves the cursor to the cell (row, col), as a click on it does.</summary>
+        Public Overloads Sub [Select](ByVal iRow As Integer, ByVal iCol As Integer)
+            SetCursor(iRow, iCol)
+        End Sub
+
         Private Sub SetCursor(ByVal iRow As Integer, ByVal iCol As Integer)
             If iRow = m_iRow AndAlso iRow = m_iRowSel AndAlso iCol = m_iCol Then Exit Sub
             Dim objOld As CellRange = Selection

@@ -1,0 +1,37 @@
+Imports GalneVex.Custom
+
+Partial Public Class frmFNOSelect
+    Private Delegate Sub dgFillActContInGrid(ByVal al As ArrayList)
+
+    ''' <summary>
+    ''' The most active contracts as the server sent them (FNOActConScripResponse packets; unused
+    ''' token slots are 0) replace the list, ready to be added.
+    ''' </summary>
+    Public Sub FillActContInGrid(ByVal al As ArrayList)
+        Try
+            If Me.IsDisposed Then Exit Sub
+            If Me.InvokeRequired Then
+                Me.Invoke(New dgFillActContInGrid(AddressOf FillActContInGrid), al)
+                Exit Sub
+            End If
+            lvwContracts.BeginUpdate()
+            lvwContracts.Items.Clear()
+            For Each stResp As FNOActConScripResponse In al
+                If stResp.Tokens Is Nothing Then Continue For
+                For Each stToken As GalneVex.Custom.Token In stResp.Tokens
+                    If stToken.ScripCode <> 0 Then
+                        Dim oItem As New ListViewItem(New String() {g_objScripMaster.GetSymbol(stToken.ScripCode), g_objScripMaster.GetMarketLot(stToken.ScripCode).ToString})
+                        oItem.Tag = stToken.ScripCode
+                        lvwContracts.Items.Add(oItem)
+                    End If
+                Next
+            Next
+            lvwContracts.EndUpdate()
+            lblCount.Text = lvwContracts.Items.Count & " contracts"
+        Catch ex As Exception
+            lvwContracts.EndUpdate()
+            ErrorLog(ex)
+        End Try
+    End Sub
+
+End Class
