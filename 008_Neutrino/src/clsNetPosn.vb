@@ -1316,11 +1316,6 @@ Public Class clsNetPosn : Inherits clsReports
                                ByVal sngBkdPL As Single) As Double()
         Dim adbl(2) As Double
 
-        ' With no price yet and an open quantity, all three results stay 0. This holds for
-        ' positions loaded by Trd2NetPosn until the first tick arrives. A flat position (net 0) is
-        ' still computed without a price.
-        If sngCurrRate = 0 AndAlso iNetQty <> 0 Then Return adbl
-
         Try
             ' Marks the open quantity at the current price, in the same units as the stored
             ' values: lots x lot size x price x multiplier.
@@ -1340,7 +1335,9 @@ Public Class clsNetPosn : Inherits clsReports
                 adbl(0) = sngBkdPL
                 adbl(1) = adbl(2) - sngBkdPL
             End If
-            adbl(0) = adbl(2)
+            ' With no price yet (positions loaded by Trd2NetPosn until the first tick) the open
+            ' quantity has no MTM: the booked result stands and is the total.
+            If sngCurrRate = 0 AndAlso iNetQty <> 0 Then adbl(1) = 0 : adbl(2) = adbl(0)
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
