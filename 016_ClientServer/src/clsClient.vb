@@ -72,10 +72,12 @@ Public Class clsClient
         End Try
         m_bConnected = True
         RaiseEvent evtWriteLog("Connected to " & oSocket.RemoteEndPoint.ToString)
-        RaiseEvent SocketConnected()
+        ' Receiving starts first: the server may speak as soon as it accepts (the certificate),
+        ' while the handler of SocketConnected waits for it.
         Dim oThread As New Thread(AddressOf ReceiveLoop)
         oThread.IsBackground = True
         oThread.Start(oSocket)
+        RaiseEvent SocketConnected()
     End Sub
 
     Private Sub ReceiveLoop(ByVal oState As Object)
