@@ -22,7 +22,7 @@ Public Class OrderPrefTests
     End Sub
 
     <Fact>
-    Public Sub Preferences_IdleTimeSavedWithOK_IsReadBackIntoGblPrefOnTheNextLoad()
+    Public Sub Preferences_IdleTimeAndChartKeySavedWithOK_AreInForceAfterTheNextLogin()
         gblVar = New GlobalVars
         gblVar.UserID = "PREFTEST"
         gblPref = GlobalPrefs.GetDefault()
@@ -30,21 +30,32 @@ Public Class OrderPrefTests
         If IO.File.Exists(sPrefFile) Then IO.File.Delete(sPrefFile)
 
         Dim iIdle As Integer = gblPref.IdleTime + 7
-        Using frm As New frmPreferences()
-            frm.Show()
-            Ctl(Of xtb.xtb)(frm, "xtbIdleTime").Text = iIdle.ToString
-            Ctl(Of Button)(frm, "btnOK").PerformClick()
-        End Using
+        Try
+            Using frm As New frmPreferences()
+                frm.Show()
+                Ctl(Of xtb.xtb)(frm, "xtbIdleTime").Text = iIdle.ToString
+                Ctl(Of RadioButton)(frm, "optChartKey").Checked = True
+                Dim cmbChartKey As ComboBox = Ctl(Of ComboBox)(frm, "cmbChartKey")
+                cmbChartKey.SelectedIndex = cmbChartKey.FindString(Keys.F7.ToString)
+                Ctl(Of Button)(frm, "btnOK").PerformClick()
+            End Using
 
-        ' A new session starts on the defaults; opening the window reads the saved file.
-        gblPref = GlobalPrefs.GetDefault()
-        Assert.NotEqual(iIdle, gblPref.IdleTime)
-        Using frm As New frmPreferences()
-            frm.Show()
-            frm.Close()
-        End Using
+            ' A new session starts on the defaults; the login reads the saved file (frmLogin.OnLoginResponse).
+            gblPref = GlobalPrefs.GetDefault()
+            Assert.NotEqual(iIdle, gblPref.IdleTime)
+            Using mdi As New MDINeutrino
+                g_objMDINeutrino = mdi
+                Using frm As New frmPreferences()
+                    frm.ReadNAssignGblPref()
+                End Using
 
-        Assert.Equal(iIdle, gblPref.IdleTime)
+                Assert.Equal(iIdle, gblPref.IdleTime)
+                Assert.Equal(Keys.F7, Ctl(Of ToolStripMenuItem)(mdi, "mnuMarket_Chart").ShortcutKeys)
+            End Using
+        Finally
+            g_objMDINeutrino = Nothing
+            If IO.File.Exists(sPrefFile) Then IO.File.Delete(sPrefFile)
+        End Try
     End Sub
 
     <Fact>
@@ -58,14 +69,19 @@ Public Class OrderPrefTests
         stTC.Token = 101UI : stTC.ClientCode = "C1" : stTC.Segment = ExchSegment.NSECM
         stTC.OrderType = eOrderType.Buy : stTC.ProdType = eProdType.IntraDay
         stTC.TrdQty = 10 : stTC.TrdPrice = 100
-        g_objNetPosn.AddUpdate(stTC)
+        g_objNetPosn.AddUpdateOnTrdConf(stTC)
 
         g_objFrmNetPosn = New frmReport(New Drawing.Rectangle, "g_objFrmNetPosn")
         Try
             g_objFrmNetPosn.Name = "g_objFrmNetPosn"
             g_objFrmNetPosn.Show()
-            g_objFrmNetPosn.ShowNetPosn()
             Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(g_objFrmNetPosn, "cfgNetPosn")
+            ' The test host starts outside the program's folder, so the shipped layout's columns are added here.
+            For Each sLine As String In IO.File.ReadAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NetPosn.grd"))
+                Dim asPart() As String = sLine.Split(ControlChars.Tab)
+                If asPart(0) = "Col" AndAlso asPart(1) <> "" AndAlso Not grid.Cols.Contains(asPart(1)) Then grid.Cols.Add().Name = asPart(1)
+            Next
+            g_objFrmNetPosn.ShowNetPosn()
             Dim iRow As Integer = grid.FindRow("101", grid.Rows.Fixed, grid.Cols("Token").Index, False)
             Assert.True(iRow >= grid.Rows.Fixed)
 

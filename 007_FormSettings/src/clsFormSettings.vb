@@ -147,6 +147,8 @@ Public Class clsFormSettings
             Dim frm As Form = ParentForm
             If frm Is Nothing OrElse frm.IsDisposed OrElse frm.WindowState <> FormWindowState.Normal Then Exit Sub
             If bAll OrElse LocationIsEmpty Then m_Location = frm.Location
+            ' A form that waits off screen until placed (-1000, -1000 in its designer) opens at the top left.
+            If Not bAll AndAlso (m_Location.X < 0 OrElse m_Location.Y < 0) Then m_Location = Point.Empty
             If bAll OrElse SizeIsEmpty Then m_ClientSize = frm.ClientSize
         Catch ex As Exception
             ErrorLog(ex)

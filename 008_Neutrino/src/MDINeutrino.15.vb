@@ -4,6 +4,8 @@ Imports ClassLibrary
 Partial Public Class MDINeutrino
 
     Private g_frmMsgs As frmMessages
+    ' Each child's bounds before Minimize All: Mono restores a minimized MDI child to its icon's bounds.
+    Private m_dictNormalBounds As New Dictionary(Of Form, Rectangle)
 
 #Region "Windows"
     Private Sub mnuWindows_TileVertical_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuWindows_TileVertical.Click
@@ -26,7 +28,9 @@ Partial Public Class MDINeutrino
 
     Private Sub mnuWindows_MinimizeAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuWindows_MinimizeAll.Click
         Try
+            m_dictNormalBounds.Clear()
             For Each frm As Form In MdiChildren
+                If frm.WindowState = FormWindowState.Normal Then m_dictNormalBounds(frm) = frm.Bounds
                 frm.WindowState = FormWindowState.Minimized
             Next
             mnuWindows_RestoreAll.Enabled = True
@@ -39,7 +43,9 @@ Partial Public Class MDINeutrino
         Try
             For Each frm As Form In MdiChildren
                 frm.WindowState = FormWindowState.Normal
+                If m_dictNormalBounds.ContainsKey(frm) Then frm.Bounds = m_dictNormalBounds(frm)
             Next
+            m_dictNormalBounds.Clear()
             mnuWindows_RestoreAll.Enabled = False
         Catch ex As Exception
             ErrorLog(ex)
@@ -160,14 +166,29 @@ Partial Public Class MDINeutrino
         End Try
     End Sub
 
-    Private Sub mnuStatus_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRCStatus.MouseHover, mnuBCStatus.MouseHover
+    ' Mono raises no DoubleClick on a menu item: a second Click on the light within the double-click time is one.
+    Private m_objStatusClicked As Object
+    Private m_dtStatusClick As DateTime
+    Private Sub mnuStatus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRCStatus.Click, mnuBCStatus.Click
+        If sender Is m_objStatusClicked AndAlso (Now - m_dtStatusClick).TotalMilliseconds <= SystemInformation.DoubleClickTime Then
+            m_objStatusClicked = Nothing
+            mnuStatus_DoubleClick(sender, e)
+        Else
+            m_objStatusClicked = sender
+            m_dtStatusClick = Now
+        End If
+    End Sub
+
+    ' Mono raises an item's MouseHover only where the strip shows item tool tips; MouseEnter serves there.
+    Private Sub mnuStatus_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRCStatus.MouseHover, mnuBCStatus.MouseHover, mnuRCStatus.MouseEnter, mnuBCStatus.MouseEnter
         Try
             Dim itm As ToolStripItem = CType(sender, ToolStripItem)
             Dim t As clsMDIMenu.MyTag = itm.Tag
             lblToolTip.Text = If(sender Is mnuRCStatus, " Interactive Server ", " Broadcast Server ") & If(t.Connected, "connected", "disconnected")
             pnlToolTip.Width = lblToolTip.Width
             pnlToolTip.Visible = True
-            pnlToolTip.Location = New Point(itm.Bounds.X, itm.Bounds.Y + itm.Bounds.Height + 20)
+            ' The lights sit at the right edge: the panel is kept inside the window.
+            pnlToolTip.Location = New Point(Math.Min(itm.Bounds.X, ClientSize.Width - pnlToolTip.Width), itm.Bounds.Y + itm.Bounds.Height + 20)
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -256,7 +256,7 @@ Partial Public Class MDINeutrino
             cfgLiveCalls.Styles.Normal.Border.Style = BorderStyleEnum.Dotted
             ' Word wrap lets the row autosizing in cfgLiveCalls_Resize grow rows for long
             ' messages.
-            cfgLiveCalls.Cols(cMSG).Style.WordWrap = True
+            cfgLiveCalls.Cols(cMSG).StyleNew.WordWrap = True
             cfgConfMsgs.ContextMenuStrip.Renderer = New clsMenuRenderer(gBrokerRights.ColorScheme)
 
         Catch ex As Exception

@@ -114,11 +114,10 @@ Partial Public Class MDINeutrino
                 Me.Invoke(d, sData, bSelectTab, bShowPopup)
             Else
                 If bShowPopup Then
-                    pnlMsgBox.Visible = True
-                    ' Requires objPnlMsgTimer to exist already, since only ShowPnlMsgBox creates
-                    ' it; before that, this line throws and the message is only written to the
-                    ' error log. Stop then Start restarts the full 2500 ms countdown, so each
-                    ' popup message gets its own display time.
+                    ' ShowPnlMsgBox shows the panel and creates objPnlMsgTimer on first use. Stop
+                    ' then Start restarts the full 2500 ms countdown, so each popup message gets
+                    ' its own display time.
+                    ShowPnlMsgBox()
                     objPnlMsgTimer.Stop()
                     objPnlMsgTimer.Start()
                 End If

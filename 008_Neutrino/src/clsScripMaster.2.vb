@@ -201,7 +201,7 @@ Partial Public Class clsScripMaster
                         If m_bSQLite Then
                             ConvertAL2DTCash(Segment, bFull)
                         Else
-                            ConvertAL2DTCash_Old(ExchSegment.CurrentPrice, bFull)
+                            ConvertAL2DTCash_Old(Segment, bFull)
                         End If
                     Case ExchSegment.NSEFNO
                         If m_bSQLite Then

@@ -517,12 +517,6 @@ Partial Public Class clsScripMaster
     Public Function GetMaxDate() As Int32
         Try
             Dim maxDate As Int32
-            Dim dataRows() As DataRow
-            dataRows = m_dtMerged.Select("name=" & "'DIXON'")
-            Dim dv As DataView
-            Dim dt As DataTable
-            dv = New DataView(m_dtMerged, "name=" & "'DIXON'", "name", DataViewRowState.CurrentRows)
-            dt = dv.ToTable
 
             ' The in-memory table takes priority. SQLite is only queried when m_dtMerged is
             ' Nothing.

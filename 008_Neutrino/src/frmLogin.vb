@@ -130,7 +130,7 @@ Public Class frmLogin
     Private Sub ReadAuthServer()
         Dim sIP As String = "", sPort As String = ""
         Try
-            Dim oCfg As New clsPersistValues(Application.StartupPath & "\config.cfg")
+            Dim oCfg As New clsPersistValues("config.cfg")
             sIP = oCfg.ReadValue(cSERVERPUBLICIP) & ""
             If sIP.Trim.Length = 0 Then sIP = oCfg.ReadValue(cSERVERLOCALIP) & ""
             sPort = oCfg.ReadValue(cSERVERPORT) & ""
@@ -197,6 +197,10 @@ Public Class frmLogin
             Dim stDisc As New GalneVex.Custom.ClientCode
             stDisc.ClientCode = gblVar.UserID
             SendData2AS(Struct2Bytes(stDisc), MessageCodes.ClientDisconnectRequest)
+
+            ' The user's saved preferences replace the defaults before the servers and windows use them.
+            g_objFrmPref = New frmPreferences
+            g_objFrmPref.ReadNAssignGblPref()
 
             Connect2RC()
             Connect2BC()

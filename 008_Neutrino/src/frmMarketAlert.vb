@@ -126,6 +126,8 @@ Public Class frmMarketAlert
             ' from token to alert number to alert, and RowPosnInGrid finds the row by LocalNo.
             m_htAlerts.Add(stMA.AlertNo, stMA)
             UpdateTokensHT(stMA)
+            ' The alert is checked on the scrip's quotes, so the broadcast server is asked for them.
+            RequestBCastData(stMA.ScripCode)
             ClearForm()
         Catch ex As Exception
             ErrorLog(ex)

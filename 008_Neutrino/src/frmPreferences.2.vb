@@ -618,8 +618,9 @@ Partial Public Class frmPreferences
         Try
 
             ' Falls back to the Pref.dat beside the executable when the user's file does not
-            ' exist.
+            ' exist. With neither, m_oldGblPref keeps the preferences in force.
             If Not IO.File.Exists(sFile) Then sFile = Application.StartupPath & "\Pref.dat"
+            If Not IO.File.Exists(sFile) Then Exit Sub
 
             Dim objFileIO As New clsFileIO
             Dim arrlTmp As New ArrayList

@@ -60,6 +60,7 @@ Partial Public Module mdlCommon1
         Dim stPkt As OrderPacket = PopOrdPkt(stAlert.ScripCode, g_objScripMaster.GetSegment(stAlert.ScripCode), OrdType, stAlert.Qty)
         With stPkt
             .SquareOff = False
+            .OrderPlacedFor = stAlert.ClientCode
             .ReqType = eRequestType.Place
             .OrderPrice = If(OrdType = eOrderType.Buy, stMW.OffRate, stMW.BidRate)
             If .OrderPrice = 0 Then .OrderPrice = stMW.LastRate

@@ -226,6 +226,16 @@ Partial Public Module mdlCommon1
                 Next
                 m_abOnline(Mode.Trade, iSeg) = IsBitSet(m_iSeg4Trading, iSeg)
             Next
+            ' The windows' segment lists and menus ask these flags which segments the user may see.
+            AllowNSECash = IsBitSet(m_iSeg4Viewing, ExchSegment.NSECash) : AllowBSECash = IsBitSet(m_iSeg4Viewing, ExchSegment.BSECash)
+            AllowNSEFO = IsBitSet(m_iSeg4Viewing, ExchSegment.NSEFO) : AllowBSEFO = IsBitSet(m_iSeg4Viewing, ExchSegment.BSEFO)
+            AllowMCXFO = IsBitSet(m_iSeg4Viewing, ExchSegment.MCXFO) : AllowNCDEXFO = IsBitSet(m_iSeg4Viewing, ExchSegment.NCDEXFO)
+            AllowICEX = IsBitSet(m_iSeg4Viewing, ExchSegment.ICEX)
+            AllowCMNSLM = IsBitSet(m_iSeg4Viewing, ExchSegment.NSESLB) : AllowCMBSLM = IsBitSet(m_iSeg4Viewing, ExchSegment.BSESLB)
+            PermitCASH = AllowNSECash OrElse AllowBSECash : PermitEquity = PermitCASH
+            PermitFNO = AllowNSEFO OrElse AllowBSEFO
+            PermitCurr = IsBitSet(m_iSeg4Viewing, ExchSegment.NSECurr) OrElse IsBitSet(m_iSeg4Viewing, ExchSegment.MCXCurr) OrElse IsBitSet(m_iSeg4Viewing, ExchSegment.BSECurr)
+            PermitComm = AllowMCXFO OrElse AllowNCDEXFO OrElse AllowICEX
         End Sub
 
     End Class

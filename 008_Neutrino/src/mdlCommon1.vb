@@ -39,7 +39,7 @@ Partial Public Module mdlCommon1
     Public g_sLoginRestriction As String
 
     Public g_bIsTranPwdValidated As Boolean
-    Public g_acsClientCodes() As ClassLibrary.clsValDescPair
+    Public g_acsClientCodes() As ClassLibrary.clsValDescPair = New ClassLibrary.clsValDescPair() {}
 
 #Region " Condition Orders & Alerts Enums Functions "
 

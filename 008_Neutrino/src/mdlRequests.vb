@@ -132,6 +132,10 @@ Public Module mdlRequests
             Dim stOTRR As New OrdersTradesReportRequest
             If (g_objOrderBook Is Nothing) Then g_objOrderBook = New clsOrderBook(gblVar.UserID)
             If (g_objTradeBook Is Nothing) Then g_objTradeBook = New clsTradeBook(gblVar.UserID)
+            If (g_objNetPosn Is Nothing) Then g_objNetPosn = New clsNetPosn(gblVar.UserID)
+            If (g_objSpdOrderBook Is Nothing) Then g_objSpdOrderBook = New clsSpdOrderBook(gblVar.UserID)
+            If (g_objExerciseBook Is Nothing) Then g_objExerciseBook = New clsExerciseBook(gblVar.UserID)
+            If (g_objTradeHistoryBook Is Nothing) Then g_objTradeHistoryBook = New clsTradeHistoryBook(gblVar.UserID)
 
             g_objOrderBook.ClearDT()
             g_objTradeBook.ClearDT()

@@ -187,6 +187,8 @@ Public Module mdlCommon
 #Region "Dates"
     ''' <summary>Seconds since 1-Jan-1980 (the exchanges' time stamp).</summary>
     Public Function SecondsFrom1980(ByVal dt As Date) As Integer
+        ' A date never set (Nothing) is 0, the value the structures read as "no date".
+        If dt = Nothing Then Return 0
         Return CInt(Math.Floor((dt - m_dt1980).TotalSeconds))
     End Function
 

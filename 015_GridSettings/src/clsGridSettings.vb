@@ -210,6 +210,8 @@ Public Class clsGridSettings
         Try
             If m_ParentForm Is Nothing OrElse m_ParentForm.IsDisposed Then Exit Sub
             If m_bCloseOnEscapeKey Then m_ParentForm.KeyPreview = True
+            ' A grid given no menu, here or in its designer, gets one holding the Columns item.
+            If m_mnuContext Is Nothing AndAlso m_Grid IsNot Nothing AndAlso m_Grid.ContextMenuStrip Is Nothing Then ContextMenuStrip = New ContextMenuStrip
             ' The grid's own layout stays when nothing was saved, for this grid or its default.
             If Not ReadSettings(GetSettingsFileName(m_sGridName)) Then ReadSettings(GetSettingsFileName(m_sDefaultGridName))
             RaiseEvent AfterFormLoad()

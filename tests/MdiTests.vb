@@ -1,0 +1,41 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Neutrino
+Imports Xunit
+
+Public Class MdiTests
+
+    ' The form's Friend controls, read by reflection from this other assembly.
+    Private Shared Function Ctl(Of T)(ByVal frm As Form, ByVal sName As String) As T
+        Return CType(frm.GetType().GetProperty(sName, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(frm, Nothing), T)
+    End Function
+
+    <Fact>
+    Public Sub Windows_MinimizeAllThenRestoreAll_ChildrenBackToNormalAndRestoreAllDisabledAgain()
+        If gblVar Is Nothing Then gblVar = New GlobalVars
+        Using mdi As New MDINeutrino
+            mdi.Show()
+            Dim aChild() As Form = {New Form, New Form}
+            For Each frm As Form In aChild
+                frm.MdiParent = mdi
+                frm.Show()
+            Next
+            ' Login enables the menus; Restore All stays disabled until Minimize All.
+            mdi.ChangeMDIMenuStatus(True)
+            Dim mnuRestoreAll As ToolStripMenuItem = Ctl(Of ToolStripMenuItem)(mdi, "mnuWindows_RestoreAll")
+            mnuRestoreAll.Enabled = False
+
+            Dim aBounds() As Drawing.Rectangle = {aChild(0).Bounds, aChild(1).Bounds}
+
+            Ctl(Of ToolStripMenuItem)(mdi, "mnuWindows_MinimizeAll").PerformClick()
+            Assert.All(aChild, Sub(frm) Assert.Equal(FormWindowState.Minimized, frm.WindowState))
+            Assert.True(mnuRestoreAll.Enabled)
+
+            mnuRestoreAll.PerformClick()
+            Assert.All(aChild, Sub(frm) Assert.Equal(FormWindowState.Normal, frm.WindowState))
+            Assert.Equal(aBounds, New Drawing.Rectangle() {aChild(0).Bounds, aChild(1).Bounds})
+            Assert.False(mnuRestoreAll.Enabled)
+        End Using
+    End Sub
+
+End Class
