@@ -102,6 +102,7 @@ Public Class GalneVexTests
         Next
         Assert.Equal("B", eOrderType.Buy.ToString.Substring(0, 1))
         Assert.Equal("Day", eTimeInForce.Day.ToString)
+        Assert.Equal("NSEFO", ExchSegment.NSEFO.ToString)
     End Sub
 
     <Fact>

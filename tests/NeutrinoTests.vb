@@ -9,7 +9,7 @@ Public Class NeutrinoTests
     Private Shared Function Trade(ByVal OrderType As eOrderType, ByVal iQty As Integer, ByVal sngPrice As Single) As TradeConf
         Dim abWire(Marshal.SizeOf(GetType(TradeConf)) - 1) As Byte
         Dim st As TradeConf = CType(ClientServer.mdlCommon.Bytes2Struct(abWire, GetType(TradeConf)), TradeConf)
-        st.Segment = ExchSegment.NSE
+        st.Segment = ExchSegment.NSECash
         st.Token = 22UI
         st.ClientCode = "C001"
         st.OrderType = OrderType

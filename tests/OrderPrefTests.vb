@@ -66,7 +66,7 @@ Public Class OrderPrefTests
 
         ' A buy of 10 at 100.
         Dim stTC As New TradeConf
-        stTC.Token = 101UI : stTC.ClientCode = "C1" : stTC.Segment = ExchSegment.NSECM
+        stTC.Token = 101UI : stTC.ClientCode = "C1" : stTC.Segment = ExchSegment.NSECash
         stTC.OrderType = eOrderType.Buy : stTC.ProdType = eProdType.IntraDay
         stTC.TrdQty = 10 : stTC.TrdPrice = 100
         g_objNetPosn.AddUpdateOnTrdConf(stTC)
@@ -87,7 +87,7 @@ Public Class OrderPrefTests
 
             ' The quote moves to 110: the book reprices on its worker and raises LastRateUpdated.
             Dim stMW As New MktWatch
-            stMW.Segment = ExchSegment.NSECM : stMW.Token = 101UI : stMW.LastRate = 110
+            stMW.Segment = ExchSegment.NSECash : stMW.Token = 101UI : stMW.LastRate = 110
             g_objNetPosn.UpdateCurrRate(stMW)
             PumpUntil(Function() Conv2Dbl(grid(iRow, "MTMPL")) <> 0)
 

@@ -315,27 +315,27 @@ Partial Public Class MDINeutrino
             pnlMgnMtrR.Visible = ((gblVar.ClientType = ClientLoginType.Branch) AndAlso Not gblVar.isDART)
 
 
-            Dim bOMS As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_OPITONS_INDEX, ExchSegment.eMCX) OrElse gblVar.Item(clsNeutrinoVariables.ONLINE_OPITONS_INDEX, ExchSegment.eNCDEX)
-            Dim bImpCur As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_IMPCURR_INDEX, ExchSegment.eMCX)
-            Dim bNBDerv As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_OPITONS_INDEX, ExchSegment.eNCDEX) OrElse gblVar.Item(clsNeutrinoVariables.ONLINE_OPITONS_INDEX, ExchSegment.eNSEFO)
-            Dim bNSX As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_CASH_INDEX, ExchSegment.eNSE)
+            Dim bOMS As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_OPITONS_INDEX, ExchSegment.MCXComm) OrElse gblVar.Item(clsNeutrinoVariables.ONLINE_OPITONS_INDEX, ExchSegment.NCDEXComm)
+            Dim bImpCur As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_IMPCURR_INDEX, ExchSegment.MCXComm)
+            Dim bNBDerv As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_OPITONS_INDEX, ExchSegment.NCDEXComm) OrElse gblVar.Item(clsNeutrinoVariables.ONLINE_OPITONS_INDEX, ExchSegment.NSEFO)
+            Dim bNSX As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_CASH_INDEX, ExchSegment.NSECash)
 
-            Dim bNolEQ As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_NSEEQUITY_INDEX, ExchSegment.eNSE) _
-            OrElse gblVar.Item(clsNeutrinoVariables.ONLINE_BSEEQUITY_INDEX, ExchSegment.eBSE)
+            Dim bNolEQ As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_NSEEQUITY_INDEX, ExchSegment.NSECash) _
+            OrElse gblVar.Item(clsNeutrinoVariables.ONLINE_BSEEQUITY_INDEX, ExchSegment.BSECash)
 
-            Dim bNolFO As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_NSEFUTURES_INDEX, ExchSegment.eNSE) _
-            OrElse gblVar.Item(clsNeutrinoVariables.ONLINE_NSEOPTIONS_INDEX, ExchSegment.eNSE)
+            Dim bNolFO As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_NSEFUTURES_INDEX, ExchSegment.NSECash) _
+            OrElse gblVar.Item(clsNeutrinoVariables.ONLINE_NSEOPTIONS_INDEX, ExchSegment.NSECash)
 
-            Dim bBlnCur As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_BLNCURRENCY_INDEX, ExchSegment.eMCX)
-            Dim bNUCur As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_CAPFLOORCOLLAR_INDEX, ExchSegment.eNSE)
-            Dim bMetal As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_METAL_INDEX, ExchSegment.eMCX)
-            Dim bMCXEq As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_EQUITY_INDEX, ExchSegment.eMCX)
-            Dim bNBUCo As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_UCOMMODITY_INDEX, ExchSegment.eNCDEX)
-            Dim bNUDerv As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_NSEFUTURES_INDEX, ExchSegment.eNSE)
-            Dim bNBBFEq As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_EQUITY_INDEX, ExchSegment.eNCDEX)
+            Dim bBlnCur As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_BLNCURRENCY_INDEX, ExchSegment.MCXComm)
+            Dim bNUCur As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_CAPFLOORCOLLAR_INDEX, ExchSegment.NSECash)
+            Dim bMetal As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_METAL_INDEX, ExchSegment.MCXComm)
+            Dim bMCXEq As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_EQUITY_INDEX, ExchSegment.MCXComm)
+            Dim bNBUCo As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_UCOMMODITY_INDEX, ExchSegment.NCDEXComm)
+            Dim bNUDerv As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_NSEFUTURES_INDEX, ExchSegment.NSECash)
+            Dim bNBBFEq As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_EQUITY_INDEX, ExchSegment.NCDEXComm)
 
             Dim bNCOMDPROGLG As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_PROGLG_INDEX, ExchSegment.eNSECOMD)
-            Dim bNCurDProgLG As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_PROGLG_INDEX, ExchSegment.eNSECURD)
+            Dim bNCurDProgLG As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_PROGLG_INDEX, ExchSegment.NSECurr)
 
 
             Dim bCBT As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_CBT_INDEX, ExchSegment.eCBT)
@@ -345,17 +345,17 @@ Partial Public Class MDINeutrino
 
 
             'U.S
-            Dim bNCM As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_CMB_INDEX, ExchSegment.eNSCM)
+            Dim bNCM As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_CMB_INDEX, ExchSegment.NSECash)
             Dim bNICE As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_NYBOT_INDEX, ExchSegment.eNYBT)
             Dim bNLIFFEC As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_LIFFEC_INDEX, ExchSegment.eLIFFC)
             Dim bNLIFFE As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_LIFFE_INDEX, ExchSegment.eLIFFE)
             Dim bNSGX As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_SGX_INDEX, ExchSegment.eSGX)
             Dim bNSAFEX As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_SAFEX_INDEX, ExchSegment.eSAFEX)
             Dim bNNSEIX As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_NSEIX_INDEX, ExchSegment.eNSEIX)
-            Dim bNMCXSX As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_MCXSX_INDEX, ExchSegment.eMCXSX)
+            Dim bNMCXSX As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_MCXSX_INDEX, ExchSegment.MCXSXCASH)
             'End U.s
 
-            Dim bInternalIP As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_BLNInTRNLIP_INDEX, ExchSegment.eMCX)
+            Dim bInternalIP As Boolean = gblVar.Item(clsNeutrinoVariables.ONLINE_BLNInTRNLIP_INDEX, ExchSegment.MCXComm)
 
             ' The same any-segment-online expression drives Save workspace, Load workspace, Load
             ' layout and their separator; keep all four in step.

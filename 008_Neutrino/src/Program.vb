@@ -34,6 +34,7 @@ Public Module Program
         g_alTickDataReqs = New ArrayList
         g_alEoDDataReqs = New ArrayList
         g_oOrdLog = g_OrdLog
+        g_oTest = New ClassLibrary.clsWriteLog(Application.StartupPath & "\logs\" & Now.ToString("yyMMdd") & "\Test.txt")
     End Sub
 
 End Module

@@ -284,19 +284,19 @@ Public Class ScripSelectionToolBar
             lSegment = beiSegment.EditValue
 
             'NSE
-            beiNSEScrips.Links(0).Visible = (lSegment = ExchSegment.NSECM)
+            beiNSEScrips.Links(0).Visible = (lSegment = ExchSegment.NSECash)
             'BSE
-            beiBSEScrips.Links(0).Visible = (lSegment = ExchSegment.BSECM)
+            beiBSEScrips.Links(0).Visible = (lSegment = ExchSegment.BSECash)
             'Series
-            beiSeries.Links(0).Visible = (lSegment = ExchSegment.NSECM)
+            beiSeries.Links(0).Visible = (lSegment = ExchSegment.NSECash)
             'NM Inst Type
-            beiNMInstType.Links(0).Visible = (lSegment = ExchSegment.NSEFO OrElse lSegment = ExchSegment.NCDEX OrElse _
-                                              lSegment = ExchSegment.MCX OrElse lSegment = ExchSegment.NMCE)
+            beiNMInstType.Links(0).Visible = (lSegment = ExchSegment.NSEFO OrElse lSegment = ExchSegment.NCDEXComm OrElse _
+                                              lSegment = ExchSegment.MCXComm OrElse lSegment = ExchSegment.NCME)
             'Inst Type
             beiInstType.Links(0).Visible = (lSegment = ExchSegment.BSEFO)
 
-            If lSegment = ExchSegment.NSEFO OrElse lSegment = ExchSegment.NCDEX OrElse _
-               lSegment = ExchSegment.MCX OrElse lSegment = ExchSegment.NMCE Then
+            If lSegment = ExchSegment.NSEFO OrElse lSegment = ExchSegment.NCDEXComm OrElse _
+               lSegment = ExchSegment.MCXComm OrElse lSegment = ExchSegment.NCME Then
                 ricmbUnderlying.Items.Clear()
                 ' The bOthers block below clears ricmbUnderlying and refills it again. The list
                 ' left in place comes from GetUnderlyingsDX(lSegment, m_bAddItemAll2Underlying).
@@ -312,10 +312,10 @@ Public Class ScripSelectionToolBar
             End If
 
             'Underlyings
-            beiUnderlying.Links(0).Visible = lSegment <> ExchSegment.NSECM AndAlso lSegment <> ExchSegment.BSECM
+            beiUnderlying.Links(0).Visible = lSegment <> ExchSegment.NSECash AndAlso lSegment <> ExchSegment.BSECash
 
-            bNSECM = (lSegment = ExchSegment.NSECM)
-            bBSECM = (lSegment = ExchSegment.BSECM)
+            bNSECM = (lSegment = ExchSegment.NSECash)
+            bBSECM = (lSegment = ExchSegment.BSECash)
             bOthers = Not (bNSECM Or bBSECM)
 
             If bOthers Then
@@ -329,13 +329,13 @@ Public Class ScripSelectionToolBar
                 If Not m_bFromCode AndAlso ricmbUnderlying.Items.Count > 0 Then
                     beiUnderlying.EditValue = DirectCast(ricmbUnderlying.Items(0), ComboBoxItem).Value
                 End If
-            ElseIf (lSegment = ExchSegment.NSECM) Then
+            ElseIf (lSegment = ExchSegment.NSECash) Then
                 ricmbNSEScrips.Items.Clear()
                 ricmbNSEScrips.Items.AddRange(g_oSMOld.GetNSEScripsDX())
                 If ricmbNSEScrips.Items.Count > 0 Then
                     beiNSEScrips.EditValue = DirectCast(ricmbNSEScrips.Items(0), ComboBoxItem).Value
                 End If
-            ElseIf (lSegment = ExchSegment.BSECM) Then
+            ElseIf (lSegment = ExchSegment.BSECash) Then
                 ricmbBSEScrips.Items.Clear()
                 ricmbBSEScrips.Items.AddRange(g_oSMOld.GetBSEScripsDX())
                 If ricmbBSEScrips.Items.Count > 0 Then
@@ -348,7 +348,7 @@ Public Class ScripSelectionToolBar
 
 
             Select Case lSegment
-                Case ExchSegment.NSEFO, ExchSegment.MCX
+                Case ExchSegment.NSEFO, ExchSegment.MCXComm
                     sNMInstType = beiNMInstType.EditValue.ToString
                     ' For NSEFO and MCX, expiry is shown only when the NM instrument type is "XX"
                     ' or empty.
@@ -1050,10 +1050,10 @@ Public Class ScripSelectionToolBar
                               ByVal sStrikePr As String) As UInt32
 
         Try
-            If SegSel = ExchSegment.NSECD Then
+            If SegSel = ExchSegment.NSECurr Then
                 Return g_objScripMaster.GetToken(SegSel, sUnderlying, _
                                         sExpiry)
-            ElseIf SegSel = ExchSegment.NSEFO Or SegSel = ExchSegment.MCX Then
+            ElseIf SegSel = ExchSegment.NSEFO Or SegSel = ExchSegment.MCXComm Then
                 Return g_objScripMaster.GetToken(SegSel, sUnderlying, _
                                         sNMInstType, sExpiry, sStrikePr)
             Else
@@ -1142,14 +1142,14 @@ Public Class ScripSelectionToolBar
             End If
 
             sInstType = Conv2Str(beiInstType.EditValue)
-            If lSegment = ExchSegment.NSEFO OrElse lSegment = ExchSegment.NCDEX OrElse _
-               lSegment = ExchSegment.MCX OrElse lSegment = ExchSegment.NMCE Then
+            If lSegment = ExchSegment.NSEFO OrElse lSegment = ExchSegment.NCDEXComm OrElse _
+               lSegment = ExchSegment.MCXComm OrElse lSegment = ExchSegment.NCME Then
                 sInstType = beiNMInstType.EditValue.ToString
             End If
 
             If sInstType = "" AndAlso _
-               (lSegment = ExchSegment.UCE OrElse lSegment = ExchSegment.MCXSX OrElse _
-                lSegment = ExchSegment.BSECD OrElse lSegment = ExchSegment.NSECD) Then
+               (lSegment = ExchSegment.UCE OrElse lSegment = ExchSegment.MCXSXCASH OrElse _
+                lSegment = ExchSegment.BSECurr OrElse lSegment = ExchSegment.NSECurr) Then
                 ' Currency segments with no instrument type are looked up as "CurrFut".
                 sInstType = "CurrFut"
             End If
@@ -1302,7 +1302,7 @@ Public Class ScripSelectionToolBar
 
         Try
             eSegment = beiSegment.EditValue
-            If eSegment = ExchSegment.NSECD Then
+            If eSegment = ExchSegment.NSECurr Then
                 iToken = g_objScripMaster.GetToken(eSegment, sNewUnderlying, _
                                              beiExpiry.EditValue.ToString)
             ElseIf eSegment = ExchSegment.NSEFO Then
@@ -1371,7 +1371,7 @@ Public Class ScripSelectionToolBar
         Try
             eSegment = beiSegment.EditValue
 
-            If eSegment = ExchSegment.NSECD Then
+            If eSegment = ExchSegment.NSECurr Then
                 iToken = g_objScripMaster.GetToken(eSegment, beiUnderlying.EditValue.ToString, _
                                                    sNewExpiry)
             ElseIf eSegment = ExchSegment.NSEFO Then
@@ -1412,7 +1412,7 @@ Public Class ScripSelectionToolBar
         Try
             eSegment = beiSegment.EditValue
 
-            If eSegment = ExchSegment.NSECD Then
+            If eSegment = ExchSegment.NSECurr Then
                 iToken = g_objScripMaster.GetToken(eSegment, beiUnderlying.EditValue.ToString, _
                                                    beiExpiry.EditValue.ToString)
             ElseIf eSegment = ExchSegment.NSEFO Then
@@ -1581,9 +1581,9 @@ Public Class ScripSelectionToolBar
                 ' prefilled symbol.
                 m_bFromCode = False
 
-                If stSSTBVal.ExchSeg = ExchSegment.BSECM Then
+                If stSSTBVal.ExchSeg = ExchSegment.BSECash Then
                     beiBSEScrips.EditValue = stSSTBVal.Symbol
-                ElseIf stSSTBVal.ExchSeg = ExchSegment.NSECM Then
+                ElseIf stSSTBVal.ExchSeg = ExchSegment.NSECash Then
                     beiNSEScrips.EditValue = stSSTBVal.Symbol
                     beiSeries.EditValue = stSSTBVal.Series
                 Else

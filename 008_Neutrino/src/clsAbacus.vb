@@ -44,7 +44,7 @@ Public Class clsAbacus
          With m_stOrdPkt
             .ReqType = eRequestType.Place
             .Token = iToken
-            .Segment = ExchSegment.DerivativeNSE
+            .Segment = ExchSegment.NSEFO
             .Symbol = sContract
             .StrikeRate = 0
             .AfterHours = False

@@ -232,8 +232,8 @@ Public Class clsArb
                     m_Leg2.Token = m_ArbToRun.NSEToken
                     OrdPlaced = True
 
-                    m_Leg1.Exch = ExchSegment.BSE
-                    m_Leg2.Exch = ExchSegment.NSE
+                    m_Leg1.Exch = ExchSegment.BSECash
+                    m_Leg2.Exch = ExchSegment.NSECash
                     ' With AtMkt set, limit prices are not written here and keep their current
                     ' value, which is 0 after InitStratVars.
                     If Not m_ArbToRun.AtMkt Then
@@ -250,8 +250,8 @@ Public Class clsArb
                     m_Leg2.Token = m_ArbToRun.BSEToken
                     OrdPlaced = True
 
-                    m_Leg1.Exch = ExchSegment.NSE
-                    m_Leg2.Exch = ExchSegment.BSE
+                    m_Leg1.Exch = ExchSegment.NSECash
+                    m_Leg2.Exch = ExchSegment.BSECash
                     If Not m_ArbToRun.AtMkt Then
                         m_Leg1.LimitPrice = m_NSEBidAsk.AskRate
                         m_Leg2.LimitPrice = m_BSEBidAsk.BidRate
@@ -306,8 +306,8 @@ Public Class clsArb
                     m_SqOffLeg2.Token = m_ArbToRun.NSEToken
                     SqOffOrdPlaced = True
 
-                    m_SqOffLeg1.Exch = ExchSegment.BSE
-                    m_SqOffLeg2.Exch = ExchSegment.NSE
+                    m_SqOffLeg1.Exch = ExchSegment.BSECash
+                    m_SqOffLeg2.Exch = ExchSegment.NSECash
                     If Not m_ArbToRun.AtMkt Then
                         m_SqOffLeg1.LimitPrice = m_BSEBidAsk.AskRate
                         m_SqOffLeg2.LimitPrice = m_NSEBidAsk.BidRate
@@ -318,8 +318,8 @@ Public Class clsArb
                     m_SqOffLeg2.Token = m_ArbToRun.BSEToken
                     SqOffOrdPlaced = True
 
-                    m_SqOffLeg1.Exch = ExchSegment.NSE
-                    m_SqOffLeg2.Exch = ExchSegment.BSE
+                    m_SqOffLeg1.Exch = ExchSegment.NSECash
+                    m_SqOffLeg2.Exch = ExchSegment.BSECash
                     If Not m_ArbToRun.AtMkt Then
                         m_SqOffLeg1.LimitPrice = m_NSEBidAsk.AskRate
                         m_SqOffLeg2.LimitPrice = m_BSEBidAsk.BidRate
@@ -665,8 +665,8 @@ Public Class clsArb
                     If m_Leg2.Phase = 3 Then
                         ' Net position counts only the matched part of the pair, since any excess
                         ' is unwound by Leg3. Positive means long on NSE and short on BSE.
-                        If (m_Leg1.Exch = ExchSegment.NSE And m_Leg1.OrdTyp = eOrderType.Buy) _
-                            OrElse (m_Leg1.Exch = ExchSegment.BSE And m_Leg1.OrdTyp = eOrderType.Sell) Then
+                        If (m_Leg1.Exch = ExchSegment.NSECash And m_Leg1.OrdTyp = eOrderType.Buy) _
+                            OrElse (m_Leg1.Exch = ExchSegment.BSECash And m_Leg1.OrdTyp = eOrderType.Sell) Then
                             'net posn adds up for those two scenarios (+ve) else becomes -ve
                             m_iPosn += Math.Min(m_Leg1.TrdQty, m_Leg2.TrdQty)
                         Else
@@ -675,7 +675,7 @@ Public Class clsArb
 
                         ' Per-exchange positions hold signed share counts, and StopStrat squares
                         ' these off.
-                        If m_Leg1.Exch = ExchSegment.NSE Then
+                        If m_Leg1.Exch = ExchSegment.NSECash Then
                             If m_Leg1.OrdTyp = eOrderType.Buy Then
                                 m_iNSEPosn += m_Leg1.TrdQty
                             Else
@@ -709,15 +709,15 @@ Public Class clsArb
                     'If the traded order is 100% filled and the opp order has already been completed
                     'then reverse the order
                     If m_Leg1.Phase = 3 Then
-                        If (m_Leg1.Exch = ExchSegment.NSE And m_Leg1.OrdTyp = eOrderType.Buy) _
-                            OrElse (m_Leg1.Exch = ExchSegment.BSE And m_Leg1.OrdTyp = eOrderType.Sell) Then
+                        If (m_Leg1.Exch = ExchSegment.NSECash And m_Leg1.OrdTyp = eOrderType.Buy) _
+                            OrElse (m_Leg1.Exch = ExchSegment.BSECash And m_Leg1.OrdTyp = eOrderType.Sell) Then
                             'net posn adds up for those two scenarios (+ve) else becomes -ve
                             m_iPosn += Math.Min(m_Leg1.TrdQty, m_Leg2.TrdQty)
                         Else
                             m_iPosn -= Math.Min(m_Leg1.TrdQty, m_Leg2.TrdQty)
                         End If
 
-                        If m_Leg2.Exch = ExchSegment.NSE Then
+                        If m_Leg2.Exch = ExchSegment.NSECash Then
                             If m_Leg2.OrdTyp = eOrderType.Buy Then
                                 m_iNSEPosn += m_Leg2.TrdQty
                             Else
@@ -748,7 +748,7 @@ Public Class clsArb
                 ' and new entries are allowed.
                 If m_Leg3.OrdQty <= m_Leg3.TrdQty Then
                     m_Leg3.Status = eOrdState.Traded
-                    If m_Leg3.Exch = ExchSegment.NSE Then
+                    If m_Leg3.Exch = ExchSegment.NSECash Then
                         If m_Leg3.OrdTyp = eOrderType.Buy Then
                             m_iNSEPosn += m_Leg3.TrdQty
                         Else
@@ -784,8 +784,8 @@ Public Class clsArb
 
                         'If donestraded, we come to this point and update posn vars
                         'if the orders have been satisfactorily completed
-                        If (m_SqOffLeg1.Exch = ExchSegment.NSE And m_SqOffLeg1.OrdTyp = eOrderType.Buy) _
-                            OrElse (m_SqOffLeg1.Exch = ExchSegment.BSE And m_SqOffLeg1.OrdTyp = eOrderType.Sell) Then
+                        If (m_SqOffLeg1.Exch = ExchSegment.NSECash And m_SqOffLeg1.OrdTyp = eOrderType.Buy) _
+                            OrElse (m_SqOffLeg1.Exch = ExchSegment.BSECash And m_SqOffLeg1.OrdTyp = eOrderType.Sell) Then
                             'net posn adds up for those two scenarios (+ve) else becomes -ve
                             m_iPosn += m_SqOffLeg1.TrdQty
                         Else
@@ -795,7 +795,7 @@ Public Class clsArb
                             m_iPosn -= m_SqOffLeg1.TrdQty
                         End If
 
-                        If m_SqOffLeg1.Exch = ExchSegment.NSE Then
+                        If m_SqOffLeg1.Exch = ExchSegment.NSECash Then
                             If m_SqOffLeg1.OrdTyp = eOrderType.Buy Then
                                 m_iNSEPosn += m_SqOffLeg1.TrdQty
                             Else
@@ -828,15 +828,15 @@ Public Class clsArb
 
                         'If donestraded, we come to this point and update posn vars
                         'if the orders have been satisfactorily completed
-                        If (m_SqOffLeg1.Exch = ExchSegment.NSE And m_SqOffLeg1.OrdTyp = eOrderType.Buy) _
-                            OrElse (m_SqOffLeg1.Exch = ExchSegment.BSE And m_SqOffLeg1.OrdTyp = eOrderType.Sell) Then
+                        If (m_SqOffLeg1.Exch = ExchSegment.NSECash And m_SqOffLeg1.OrdTyp = eOrderType.Buy) _
+                            OrElse (m_SqOffLeg1.Exch = ExchSegment.BSECash And m_SqOffLeg1.OrdTyp = eOrderType.Sell) Then
                             'net posn adds up for those two scenarios (+ve) else becomes -ve
                             m_iPosn += m_SqOffLeg1.TrdQty
                         Else
                             m_iPosn -= m_SqOffLeg1.TrdQty
                         End If
 
-                        If m_SqOffLeg2.Exch = ExchSegment.NSE Then
+                        If m_SqOffLeg2.Exch = ExchSegment.NSECash Then
                             If m_SqOffLeg2.OrdTyp = eOrderType.Buy Then
                                 m_iNSEPosn += m_SqOffLeg2.TrdQty
                             Else
@@ -871,7 +871,7 @@ Public Class clsArb
                 'sqoff NSE position
                 Dim SqOffOrd As New TinyOrdPkt
                 SqOffOrd.Token = m_ArbToRun.NSEToken
-                SqOffOrd.Exch = ExchSegment.NSE
+                SqOffOrd.Exch = ExchSegment.NSECash
                 ' PlaceOrd drops any order above MaxQty, so a per-exchange position larger than
                 ' that is not sent.
                 SqOffOrd.OrdQty = Math.Abs(m_iNSEPosn)
@@ -888,7 +888,7 @@ Public Class clsArb
                 'sqoff BSE position
                 Dim SqOffOrd As New TinyOrdPkt
                 SqOffOrd.Token = m_ArbToRun.BSEToken
-                SqOffOrd.Exch = ExchSegment.BSE
+                SqOffOrd.Exch = ExchSegment.BSECash
                 SqOffOrd.OrdQty = Math.Abs(m_iBSEPosn)
                 If m_iBSEPosn > 0 Then
                     SqOffOrd.OrdTyp = eOrderType.Sell

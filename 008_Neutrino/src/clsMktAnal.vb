@@ -47,9 +47,9 @@ Public Class clsMktAnal
     Public ReadOnly Property Exch() As Byte
         Get
             ' Returns Asc("B") for BSE, Asc("N") for NSE and NFO, and 0 for any other segment.
-            If (m_Segment = ExchSegment.BSE) Then
+            If (m_Segment = ExchSegment.BSECash) Then
                 Return Asc("B")
-            ElseIf (m_Segment = ExchSegment.NSE Or m_Segment = ExchSegment.NFO) Then
+            ElseIf (m_Segment = ExchSegment.NSECash Or m_Segment = ExchSegment.NSEFO) Then
                 Return Asc("N")
             Else
             End If
@@ -58,9 +58,9 @@ Public Class clsMktAnal
     Public ReadOnly Property ExchType() As Byte
         Get
             ' Returns Asc("C") for BSE and NSE, Asc("D") for NFO, and 0 otherwise.
-            If (m_Segment = ExchSegment.BSE Or m_Segment = ExchSegment.NSE) Then
+            If (m_Segment = ExchSegment.BSECash Or m_Segment = ExchSegment.NSECash) Then
                 Return Asc("C")
-            ElseIf (m_Segment = ExchSegment.NFO) Then
+            ElseIf (m_Segment = ExchSegment.NSEFO) Then
                 Return Asc("D")
             Else
             End If
@@ -229,7 +229,7 @@ Public Class clsMktAnal
             Select Case seg
                 ' BFO and NCD rates are shown to four decimals. Other segments use the column's
                 ' own format.
-                Case ExchSegment.BFO, ExchSegment.NCD
+                Case ExchSegment.BSEFO, ExchSegment.NCDEXComm
                     grid.Item(iRow, iCol) = sngNewValue
                     ' The constructor creates this style only when the grid already has a LastRate
                     ' column, so it is created here on first use if it is still missing.

@@ -257,7 +257,7 @@ Public Class clsMsgs
                 ' The commodity segments NCDEX, MCX and NMCE identify orders by IMOrderID; other
                 ' segments use the exchange order ID. The same split picks the ID shown as
                 ' ExchOrderID further down.
-                If stRecd.Segment = ExchSegment.NCDEX OrElse stRecd.Segment = ExchSegment.MCX OrElse stRecd.Segment = ExchSegment.NMCE Then
+                If stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm OrElse stRecd.Segment = ExchSegment.NCME Then
                     dr1 = GetOrderData(0, stRecd.BrokerOrderID, stRecd.IMOrderID, stRecd.Status)
                 Else
                     dr1 = GetOrderData(0, stRecd.BrokerOrderID, stRecd.ExchOrderID.ToString, stRecd.Status)
@@ -302,7 +302,7 @@ Public Class clsMsgs
                 sTemp = sTemp.Replace("<<Scrip>>", mdlCommon1.g_objScripMaster.GetSymbol(stRecd.Token, "L"))
 
                 sTemp = sTemp.Replace("<<Seg>>", stRecd.Segment.ToString)
-                If stRecd.Segment = ExchSegment.NCDEX OrElse stRecd.Segment = ExchSegment.MCX OrElse stRecd.Segment = ExchSegment.NMCE Then
+                If stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm OrElse stRecd.Segment = ExchSegment.NCME Then
                     sTemp = sTemp.Replace("<<EOI>>", stRecd.IMOrderID.ToString)
                 Else
                     sTemp = sTemp.Replace("<<EOI>>", stRecd.ExchOrderID.ToString)
@@ -351,7 +351,7 @@ Public Class clsMsgs
             sTemp = sTemp.Replace("<<PMC>>", GetReqType(stRecd.ReqType))
 
             If dr Is Nothing Then
-                If stRecd.Segment = ExchSegment.NCDEX OrElse stRecd.Segment = ExchSegment.MCX OrElse stRecd.Segment = ExchSegment.NMCE Then
+                If stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm OrElse stRecd.Segment = ExchSegment.NCME Then
                     dr1 = GetOrderData(0, stRecd.BrokerOrderID, stRecd.IMOrderID, 0)
                 Else
                     dr1 = GetOrderData(0, stRecd.BrokerOrderID, stRecd.ExchOrderID.ToString, 0)
@@ -392,7 +392,7 @@ Public Class clsMsgs
                 ' The empty at-market flag forces the plain "Rs." form for the traded price.
                 sTemp = sTemp.Replace("<<TrdRate>>", GetRate("", stRecd.TrdPrice, stRecd.Segment))
 
-                If stRecd.Segment = ExchSegment.NCDEX OrElse stRecd.Segment = ExchSegment.MCX OrElse stRecd.Segment = ExchSegment.NMCE Then
+                If stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm OrElse stRecd.Segment = ExchSegment.NCME Then
                     sTemp = sTemp.Replace("<<EOI>>", stRecd.IMOrderID.ToString).Replace("<<ETI>>", stRecd.IMTradeID.ToString)
                 Else
                     sTemp = sTemp.Replace("<<EOI>>", stRecd.ExchOrderID.ToString).Replace("<<ETI>>", stRecd.ExchTradeID.ToString)
@@ -587,7 +587,7 @@ Public Class clsMsgs
             sTemp = cSPDEXCHCONF
             sTemp = getOrdReqCode(sTemp, stRecd.OrderRequesterCode, stRecd.ClientCode)
             sTemp = sTemp.Replace("<<PMC>>", GetReqType(stRecd.ReqType, TIF))
-            If stRecd.Segment = ExchSegment.NCDEX OrElse stRecd.Segment = ExchSegment.MCX OrElse stRecd.Segment = ExchSegment.NMCE Then
+            If stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm OrElse stRecd.Segment = ExchSegment.NCME Then
                 dr = GetOrderData(0, stRecd.BrokerOrderID, stRecd.IMOrderID, stRecd.Status)
             Else
                 dr = GetOrderData(0, stRecd.BrokerOrderID, stRecd.ExchOrderID.ToString, stRecd.Status)
@@ -734,7 +734,7 @@ Public Class clsMsgs
 
             ' NMCE uses IMOrderID only when one is present. NCDEX and MCX always use it, even when
             ' it is empty.
-            If stRecd.Segment = ExchSegment.NCDEX OrElse stRecd.Segment = ExchSegment.MCX OrElse (stRecd.Segment = ExchSegment.NMCE AndAlso stRecd.IMOrderID <> String.Empty) Then
+            If stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm OrElse (stRecd.Segment = ExchSegment.NCME AndAlso stRecd.IMOrderID <> String.Empty) Then
                 sTemp = sTemp.Replace("<<EOI>>", stRecd.IMOrderID.ToString)
             Else
                 sTemp = sTemp.Replace("<<EOI>>", stRecd.ExchOrderID.ToString)
@@ -767,7 +767,7 @@ Public Class clsMsgs
                 ' Without a table, the quantities in the message are used as received.
                 If Not dt Is Nothing Then
 
-                    If stRecd.Segment = ExchSegment.NCDEX OrElse stRecd.Segment = ExchSegment.MCX OrElse stRecd.Segment = ExchSegment.NMCE Then
+                    If stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm OrElse stRecd.Segment = ExchSegment.NCME Then
                         dr1 = GetOrderData(0, stRecd.BrokerOrderID, stRecd.IMOrderID, 0)
                     Else
                         dr1 = GetOrderData(0, stRecd.BrokerOrderID, stRecd.ExchOrderID.ToString, 0)
@@ -813,7 +813,7 @@ Public Class clsMsgs
 
             sTemp = sTemp.Replace("<<TrdRate>>", GetRate("", stRecd.TrdPrice, stRecd.Segment))
 
-            If stRecd.Segment = ExchSegment.NCDEX OrElse stRecd.Segment = ExchSegment.MCX OrElse (stRecd.Segment = ExchSegment.NMCE AndAlso stRecd.IMOrderID <> String.Empty) Then
+            If stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm OrElse (stRecd.Segment = ExchSegment.NCME AndAlso stRecd.IMOrderID <> String.Empty) Then
                 sTemp = sTemp.Replace("<<EOI>>", stRecd.IMOrderID.ToString).Replace("<<ETI>>", stRecd.IMTradeID.ToString)
             Else
                 sTemp = sTemp.Replace("<<EOI>>", stRecd.ExchOrderID.ToString).Replace("<<ETI>>", stRecd.ExchTradeID.ToString)
@@ -1114,7 +1114,7 @@ Public Class clsMsgs
         Try
             If gblPref.QtyType(Seg) Then
                 sLotOrShr = " lot"
-            ElseIf Seg = ExchSegment.NSE OrElse Seg = ExchSegment.BSE OrElse Seg = ExchSegment.NSEFO Then
+            ElseIf Seg = ExchSegment.NSECash OrElse Seg = ExchSegment.BSECash OrElse Seg = ExchSegment.NSEFO Then
                 sLotOrShr = " share"
                 If iMktLot > 1 Then iQty *= iMktLot
             Else
@@ -1135,7 +1135,7 @@ Public Class clsMsgs
         Dim sFormat As String = "#00.00"
         Try
             Select Case Seg
-                Case ExchSegment.NSECURR, ExchSegment.MCXSX
+                Case ExchSegment.NSECURR, ExchSegment.MCXSXCASH
                     sFormat = "#00.0000"
             End Select
         Catch ex As Exception
@@ -1348,7 +1348,7 @@ Public Class clsMsgs
 
             ' For NCDEX and MCX the exchange-ID lookup gets an empty ID. NMCE is treated like the
             ' other segments in this overload.
-            If stRecd.Segment = ExchSegment.NCDEX OrElse stRecd.Segment = ExchSegment.MCX Then
+            If stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm Then
                 dr = GetTradeData(0, stRecd.BrokerTradeID, "", stRecd.Status)
             Else
                 dr = GetTradeData(0, stRecd.BrokerTradeID, stRecd.ExchTradeID.ToString, stRecd.Status)

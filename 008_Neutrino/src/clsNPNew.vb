@@ -72,7 +72,7 @@ Public Class clsNPNew
             ' built in AddUpdateOnTrdConf and in both UpdateCurrRate overloads, or the m_htPosn
             ' and FIFO stack lookups miss.
             Dim sKey As String = stTrdConf.Token & "|" & stTrdConf.ClientCode
-            If stTrdConf.Segment = ExchSegment.NSECM Or stTrdConf.Segment = ExchSegment.BSECM Then
+            If stTrdConf.Segment = ExchSegment.NSECash Or stTrdConf.Segment = ExchSegment.BSECash Then
                 sKey += "|" & stTrdConf.ProdType
             End If
             ' A zero factor would zero every value and divide the rates by zero, so it falls back
@@ -90,7 +90,7 @@ Public Class clsNPNew
             Select Case stTrdConf.Segment
                 ' These segments keep a single position per token and client regardless of product
                 ' type.
-                Case ExchSegment.NSECurr, ExchSegment.BSECurr, ExchSegment.MCX, ExchSegment.NCX, ExchSegment.MCXSX, ExchSegment.ICEX
+                Case ExchSegment.NSECurr, ExchSegment.BSECurr, ExchSegment.MCXComm, ExchSegment.NCDEXComm, ExchSegment.MCXSXCASH, ExchSegment.ICEXComm
                     cp.ProdType = 0
                 Case Else
                     cp.ProdType = stTrdConf.ProdType
@@ -101,7 +101,7 @@ Public Class clsNPNew
             ' quantity is in units.
             Dim mlot As Integer = 1
             Select Case stTrdConf.Segment
-                Case ExchSegment.NSEFO, ExchSegment.MCX, ExchSegment.NCX
+                Case ExchSegment.NSEFO, ExchSegment.MCXComm, ExchSegment.NCDEXComm
                     mlot = g_objScripMaster.GetMarketLot(stTrdConf.Token)
 
             End Select
@@ -205,7 +205,7 @@ Public Class clsNPNew
             ' ScripCode is a Double column, so the token is compared as a number, while the client
             ' code is quoted as a string.
             Dim sFilter As String = "scripcode=" & stTrdConf.Token & " and clientcode='" & stTrdConf.ClientCode & "'"
-            If stTrdConf.Segment = ExchSegment.NSECM Or stTrdConf.Segment = ExchSegment.BSECM Then
+            If stTrdConf.Segment = ExchSegment.NSECash Or stTrdConf.Segment = ExchSegment.BSECash Then
                 sFilter += "and prodtype=" & stTrdConf.ProdType
             End If
             Dim drows() As DataRow = dt.Select(sFilter)
@@ -225,7 +225,7 @@ Public Class clsNPNew
             dr.Item("ExchType") = GetExchType(stTrdConf.Segment)
 
             Select Case stTrdConf.Segment
-                Case ExchSegment.NSECurr, ExchSegment.BSECurr, ExchSegment.MCX, ExchSegment.NCX, ExchSegment.MCXSX, ExchSegment.ICEX
+                Case ExchSegment.NSECurr, ExchSegment.BSECurr, ExchSegment.MCXComm, ExchSegment.NCDEXComm, ExchSegment.MCXSXCASH, ExchSegment.ICEXComm
                     dr.Item("ProdType") = 0
                 Case Else
                     dr.Item("ProdType") = stTrdConf.ProdType
@@ -234,14 +234,14 @@ Public Class clsNPNew
 
             Dim mlot As Integer = 1
             Select Case stTrdConf.Segment
-                Case ExchSegment.NSEFO, ExchSegment.MCX, ExchSegment.NCX
+                Case ExchSegment.NSEFO, ExchSegment.MCXComm, ExchSegment.NCDEXComm
                     mlot = g_objScripMaster.GetMarketLot(stTrdConf.Token)
             End Select
 
             If stTrdConf.SecID = "" Then dr.Item("ScripCode") = stTrdConf.Token
             dr.Item("Name") = g_objScripMaster.GetSymbol(stTrdConf.Token, "L")
             Dim sSrchKey As String = stTrdConf.Token & "|" & stTrdConf.ClientCode
-            If stTrdConf.Segment = ExchSegment.NSECM Or stTrdConf.Segment = ExchSegment.BSECM Then
+            If stTrdConf.Segment = ExchSegment.NSECash Or stTrdConf.Segment = ExchSegment.BSECash Then
                 sSrchKey += "|" & stTrdConf.ProdType
             End If
             If stTrdConf.OrderType = eOrderType.BUY Then
@@ -426,7 +426,7 @@ Public Class clsNPNew
                     Dim eSeg As ExchSegment = GetSegment(drs(Ctr).Item("Exch").ToString(), drs(Ctr).Item("ExchType").ToString())
                     Dim sSrchKey As String = stMW.Token & "|" & Conv2Str(drs(Ctr).Item("clientCode"))
                     Select Case eSeg
-                        Case ExchSegment.NSECM, ExchSegment.BSECM
+                        Case ExchSegment.NSECash, ExchSegment.BSECash
                             sSrchKey &= "|" & Conv2Str(drs(Ctr).Item("ProdType"))
                     End Select
 
@@ -445,7 +445,7 @@ Public Class clsNPNew
                     If fMultFact = 0 Then fMultFact = 1
                     Dim iMktlot As Integer = 1
                     Select Case eSeg
-                        Case ExchSegment.NSEFO, ExchSegment.MCX, ExchSegment.NCX
+                        Case ExchSegment.NSEFO, ExchSegment.MCXComm, ExchSegment.NCDEXComm
                             iMktlot = g_objScripMaster.GetMarketLot(stMW.Token)
                     End Select
                     Dim dblNetAvgRate As Double = Conv2Dbl(drows(Ctr).Item("NetAvgRate"))
@@ -501,7 +501,7 @@ Public Class clsNPNew
                 Dim eSeg As ExchSegment = GetSegment(drs(0).Item("Exch").ToString(), drs(0).Item("ExchType").ToString())
                 Dim sSrchKey As String = stTL.Token & "|" & Conv2Str(drs(0).Item("clientCode"))
                 Select Case eSeg
-                    Case ExchSegment.NSECM, ExchSegment.BSECM
+                    Case ExchSegment.NSECash, ExchSegment.BSECash
                         sSrchKey &= "|" & Conv2Str(drs(0).Item("ProdType"))
                 End Select
 

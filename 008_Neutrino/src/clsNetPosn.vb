@@ -108,8 +108,8 @@ Public Class clsNetPosn : Inherits clsReports
             m_bInProcess = True
             sKey = stTrdConf.Token & "|" & stTrdConf.ClientCode
 
-            If stTrdConf.Segment = GalneVex.Custom.ExchSegment.NFO OrElse _
-            stTrdConf.Segment = GalneVex.Custom.ExchSegment.BFO Then
+            If stTrdConf.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse _
+            stTrdConf.Segment = GalneVex.Custom.ExchSegment.BSEFO Then
                 ' NFO and BFO positions are split by product type. Other segments keep one
                 ' position per token and client.
                 sKey = sKey & "|" & CInt(stTrdConf.ProdType)
@@ -131,8 +131,8 @@ Public Class clsNetPosn : Inherits clsReports
             np.ClientCode = stTrdConf.ClientCode
             np.Segment = stTrdConf.Segment
             Select Case stTrdConf.Segment
-                Case GalneVex.Custom.ExchSegment.NSE, GalneVex.Custom.ExchSegment.BSE, _
-                GalneVex.Custom.ExchSegment.NCDEX, GalneVex.Custom.ExchSegment.MCX, _
+                Case GalneVex.Custom.ExchSegment.NSECash, GalneVex.Custom.ExchSegment.BSECash, _
+                GalneVex.Custom.ExchSegment.NCDEXComm, GalneVex.Custom.ExchSegment.MCXComm, _
                 GalneVex.Custom.ExchSegment.CME, GalneVex.Custom.ExchSegment.COMEX
                     ' Cash and commodity segments store ProdType 0. GetNetPosn with a product type
                     ' must be passed 0 for these rows.
@@ -144,9 +144,9 @@ Public Class clsNetPosn : Inherits clsReports
             'MarketLot
             iMarketLot = 1
             Select Case stTrdConf.Segment
-                Case GalneVex.Custom.ExchSegment.MCX, GalneVex.Custom.ExchSegment.NCDEX, _
-                GalneVex.Custom.ExchSegment.BFO, GalneVex.Custom.ExchSegment.CDS, _
-                GalneVex.Custom.ExchSegment.NFO
+                Case GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.NCDEXComm, _
+                GalneVex.Custom.ExchSegment.BSEFO, GalneVex.Custom.ExchSegment.NSECurr, _
+                GalneVex.Custom.ExchSegment.NSEFO
                     ' Only these segments trade in lots. Others count quantity in units, with a
                     ' lot of 1.
                     iMarketLot = g_objScripMaster.GetMarketLot(stTrdConf.Token)
@@ -298,8 +298,8 @@ Public Class clsNetPosn : Inherits clsReports
             m_bInProcess = True
             sFilter = "scripcode=" & stTrdConf.Token & " and clientcode='" & _
                                       stTrdConf.ClientCode & "'"
-            If stTrdConf.Segment = GalneVex.Custom.ExchSegment.NFO OrElse _
-                stTrdConf.Segment = GalneVex.Custom.ExchSegment.BFO Then
+            If stTrdConf.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse _
+                stTrdConf.Segment = GalneVex.Custom.ExchSegment.BSEFO Then
                 sFilter = sFilter & "and prodtype=" & CInt(stTrdConf.ProdType)
             End If
 
@@ -328,8 +328,8 @@ Public Class clsNetPosn : Inherits clsReports
             dr("Exch") = GalneVex.Custom.GetExch(stTrdConf.Segment)
             dr("ExchType") = GalneVex.Custom.GetExchType(stTrdConf.Segment)
             Select Case stTrdConf.Segment
-                Case GalneVex.Custom.ExchSegment.NSE, GalneVex.Custom.ExchSegment.BSE, _
-                GalneVex.Custom.ExchSegment.NCDEX, GalneVex.Custom.ExchSegment.MCX, _
+                Case GalneVex.Custom.ExchSegment.NSECash, GalneVex.Custom.ExchSegment.BSECash, _
+                GalneVex.Custom.ExchSegment.NCDEXComm, GalneVex.Custom.ExchSegment.MCXComm, _
                 GalneVex.Custom.ExchSegment.CME, GalneVex.Custom.ExchSegment.COMEX
                     dr("ProdType") = 0
                 Case Else
@@ -339,9 +339,9 @@ Public Class clsNetPosn : Inherits clsReports
             'MarketLot
             iMarketLot = 1
             Select Case stTrdConf.Segment
-                Case GalneVex.Custom.ExchSegment.MCX, GalneVex.Custom.ExchSegment.NCDEX, _
-                GalneVex.Custom.ExchSegment.BFO, GalneVex.Custom.ExchSegment.CDS, _
-                GalneVex.Custom.ExchSegment.NFO
+                Case GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.NCDEXComm, _
+                GalneVex.Custom.ExchSegment.BSEFO, GalneVex.Custom.ExchSegment.NSECurr, _
+                GalneVex.Custom.ExchSegment.NSEFO
                     iMarketLot = g_objScripMaster.GetMarketLot(stTrdConf.Token)
             End Select
 
@@ -640,8 +640,8 @@ Public Class clsNetPosn : Inherits clsReports
             sKey = stTrdConf.Token & "|" & stTrdConf.ClientCode
 
             'FO specific
-            If stTrdConf.Segment = GalneVex.Custom.ExchSegment.NFO OrElse _
-            stTrdConf.Segment = GalneVex.Custom.ExchSegment.BFO Then
+            If stTrdConf.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse _
+            stTrdConf.Segment = GalneVex.Custom.ExchSegment.BSEFO Then
                 sKey = sKey & "|" & CInt(stTrdConf.ProdType)
             End If
         Catch ex As Exception
@@ -668,8 +668,8 @@ Public Class clsNetPosn : Inherits clsReports
             np.ClientCode = stTrdConf.ClientCode
             np.Segment = stTrdConf.Segment
             Select Case stTrdConf.Segment
-                Case GalneVex.Custom.ExchSegment.NSE, GalneVex.Custom.ExchSegment.BSE, _
-                 GalneVex.Custom.ExchSegment.NCDEX, GalneVex.Custom.ExchSegment.MCX, _
+                Case GalneVex.Custom.ExchSegment.NSECash, GalneVex.Custom.ExchSegment.BSECash, _
+                 GalneVex.Custom.ExchSegment.NCDEXComm, GalneVex.Custom.ExchSegment.MCXComm, _
                  GalneVex.Custom.ExchSegment.CME, GalneVex.Custom.ExchSegment.COMEX
                     np.ProdType = 0
                 Case Else
@@ -818,7 +818,7 @@ Public Class clsNetPosn : Inherits clsReports
                         ' stored as an integer, so the text matches CInt(ProdType) from the trade.
                         Dim sKey As String = stLR.Token & "|" & ClassLibrary.mdlCommon.Conv2Str(drs(Iterdr)("clientCode"))
                         Select Case seg
-                            Case GalneVex.Custom.ExchSegment.NFO, GalneVex.Custom.ExchSegment.BFO
+                            Case GalneVex.Custom.ExchSegment.NSEFO, GalneVex.Custom.ExchSegment.BSEFO
                                 sKey = sKey & "|" & ClassLibrary.mdlCommon.Conv2Str(drs(Iterdr)("ProdType"))
                         End Select
 
@@ -842,9 +842,9 @@ Public Class clsNetPosn : Inherits clsReports
                             Dim iMarketLot As Integer = 1
 
                             Select Case seg
-                                Case GalneVex.Custom.ExchSegment.MCX, GalneVex.Custom.ExchSegment.NCDEX, _
-                                GalneVex.Custom.ExchSegment.CDS, GalneVex.Custom.ExchSegment.BFO, _
-                                GalneVex.Custom.ExchSegment.NFO
+                                Case GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.NCDEXComm, _
+                                GalneVex.Custom.ExchSegment.NSECurr, GalneVex.Custom.ExchSegment.BSEFO, _
+                                GalneVex.Custom.ExchSegment.NSEFO
                                     iMarketLot = g_objScripMaster.GetMarketLot(stLR.Token)
                             End Select
                             Dim dOldAvgRate As Double = np.Net.Rate

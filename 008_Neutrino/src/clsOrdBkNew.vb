@@ -71,7 +71,7 @@ Public Class clsOrdBkNew
             data.Add("Exch", GalneVex.Custom.GetExch(OrdReq.Segment))
             data.Add("ExchType", GalneVex.Custom.GetExchType(OrdReq.Segment))
             data.Add("ScripCode", OrdReq.Token)
-            If OrdReq.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.BSEFO OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.NSECDS Then
+            If OrdReq.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.BSEFO OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.NSECurr Then
                 data.Add("Name", SQLite.Escape(Trim(OrdReq.SecID.ToUpper)))
             Else
                 data.Add("Name", SQLite.Escape(g_objScripMaster.GetSymbol(OrdReq.Token, "L")))
@@ -258,7 +258,7 @@ Public Class clsOrdBkNew
             data.Add("ExchType", GalneVex.Custom.GetExchType(OrdReq.Segment))
             data.Add("ScripCode", OrdReq.Token.ToString)
 
-            If OrdReq.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.BSEFO OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.NSECDS Then
+            If OrdReq.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.BSEFO OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.NSECurr Then
                 data.Add("Name", SQLite.Escape(Trim(OrdReq.SecID.ToUpper)))
             Else
                 If OrdReq.ScripName = "" Then
@@ -304,7 +304,7 @@ Public Class clsOrdBkNew
             data.Add("BrokerOrderId", OrdReq.BrokerOrderID)
             data.Add("BrokerOrderTime", OrdReq._BrokerOrderTime)
 
-            If OrdReq.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.BSEFO OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.NSECDS Then
+            If OrdReq.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.BSEFO OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.NSECurr Then
                 data.Add("ExchOrderId", OrdReq.IMOrderID)
             Else
                 data.Add("ExchOrderId", OrdReq.ExchOrderID.ToString)
@@ -777,9 +777,9 @@ Public Class clsOrdBkNew
             dt = SQLite.GetDataTable(sSQL)
             If dt Is Nothing OrElse dt.Rows.Count = 0 Then
 
-                If stRecd.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.BSEFO OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.NSECDS Then
+                If stRecd.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.BSEFO OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.NSECurr Then
                     strPCdn = String.Format("ExchOrderID='{0}'", Replace(stRecd.IMOrderID, "'", "''"))
-                ElseIf stRecd.Segment = GalneVex.Custom.ExchSegment.NSECM OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.BSECM Then
+                ElseIf stRecd.Segment = GalneVex.Custom.ExchSegment.NSECash OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.BSECash Then
                     strPCdn = String.Format("BrokerOrderID='{0}' AND ClientCode='{1}'", stRecd.BrokerOrderID, Replace(stRecd.ClientCode, "'", "''"))
                 ElseIf stRecd.ReqType = GalneVex.Custom.eRequestType.Cancel Then
                     strPCdn = String.Format("ClientCode='{0}' AND ExchOrderId ='{1}'", Replace(stRecd.ClientCode, "'", "''"), stRecd.ExchOrderID)
@@ -860,7 +860,7 @@ Public Class clsOrdBkNew
 
                 Else
 
-                    If stRecd.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.BSEFO OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.NSECDS Then
+                    If stRecd.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.BSEFO OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.NSECurr Then
                         dr("ExchOrderId") = stRecd.IMOrderID
                         oldOrdReq.IMOrderID = stRecd.IMOrderID
                     Else
@@ -1046,7 +1046,7 @@ Public Class clsOrdBkNew
                 OrdReq.LastModifiedTime = stRecd.ExchTradeTime
 
                 data = New Dictionary(Of String, Object)
-                If stRecd.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.BSEFO OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.NSECDS Then
+                If stRecd.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.BSEFO OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.NSECurr Then
                     dr("ExchOrderId") = stRecd.IMOrderID
                     OrdReq.IMOrderID = stRecd.IMOrderID
                     data.Add("ExchOrderID", stRecd.IMOrderID)
@@ -1527,7 +1527,7 @@ Public Class clsOrdBkNew
             OrdReq.Msg = Conv2Str(dr("Reason"))
             OrdReq.SLTriggered = (Conv2Str(dr("SLTrgrd")).ToUpper = "Y")
 
-            If scrip.Segment = GalneVex.Custom.ExchSegment.NSECDS OrElse scrip.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse scrip.Segment = GalneVex.Custom.ExchSegment.BSEFO Then
+            If scrip.Segment = GalneVex.Custom.ExchSegment.NSECurr OrElse scrip.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse scrip.Segment = GalneVex.Custom.ExchSegment.BSEFO Then
                 OrdReq.IMOrderID = CStr(dr("ExchOrderID"))
             Else
                 OrdReq.ExchOrderID = Conv2ULng(dr("ExchOrderID"))

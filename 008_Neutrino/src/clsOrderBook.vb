@@ -85,7 +85,7 @@ Public Class clsOrderBook : Inherits clsReports
                 dr.Item("Exch") = GetExch(OrdReq.Segment)
                 dr.Item("ExchType") = GetExchType(OrdReq.Segment)
                 dr.Item("ScripCode") = OrdReq.Token
-                If OrdReq.Segment = ExchSegment.NCDEX OrElse OrdReq.Segment = ExchSegment.MCX OrElse OrdReq.Segment = ExchSegment.MCXSX Then
+                If OrdReq.Segment = ExchSegment.NCDEXComm OrElse OrdReq.Segment = ExchSegment.MCXComm OrElse OrdReq.Segment = ExchSegment.MCXSXCASH Then
                     dr.Item("Name") = Trim(OrdReq.SecID.ToUpper)
                 Else
                     dr.Item("Name") = g_objScripMaster.GetSymbol(OrdReq.Token, "L")
@@ -227,7 +227,7 @@ Public Class clsOrderBook : Inherits clsReports
             dr.Item("Exch") = GetExch(stOrdPktDet.Segment)
             dr.Item("ExchType") = GetExchType(stOrdPktDet.Segment)
             dr.Item("ScripCode") = stOrdPktDet.Token
-            If (stOrdPktDet.Segment = ExchSegment.NCDEX) OrElse (stOrdPktDet.Segment = ExchSegment.MCX) OrElse (stOrdPktDet.Segment = ExchSegment.MCXSX) Then
+            If (stOrdPktDet.Segment = ExchSegment.NCDEXComm) OrElse (stOrdPktDet.Segment = ExchSegment.MCXComm) OrElse (stOrdPktDet.Segment = ExchSegment.MCXSXCASH) Then
                 dr.Item("Name") = Trim(stOrdPktDet.SecID.ToUpper)
             Else
                 ' For non-commodity segments, Name is filled from the scrip master only when the
@@ -268,7 +268,7 @@ Public Class clsOrderBook : Inherits clsReports
             dr.Item("BrokerOrderTime") = stOrdPktDet.BrokerOrderTime
             ' NCDEX, MCX and MCXSX store their IMOrderID in the ExchOrderId column. Lookups by
             ' exchange id depend on this.
-            If stOrdPktDet.Segment = ExchSegment.NCDEX OrElse stOrdPktDet.Segment = ExchSegment.MCX OrElse stOrdPktDet.Segment = ExchSegment.MCXSX Then
+            If stOrdPktDet.Segment = ExchSegment.NCDEXComm OrElse stOrdPktDet.Segment = ExchSegment.MCXComm OrElse stOrdPktDet.Segment = ExchSegment.MCXSXCASH Then
                 dr.Item("ExchOrderId") = stOrdPktDet.IMOrderID
             Else
                 dr.Item("ExchOrderId") = stOrdPktDet.ExchOrderID
@@ -353,7 +353,7 @@ Public Class clsOrderBook : Inherits clsReports
             dict.Add("Exch", GetExch(OrdReq.Segment))
             dict.Add("ExchType", GetExchType(OrdReq.Segment))
             dict.Add("ScripCode", OrdReq.Token.ToString)
-            If OrdReq.Segment = ExchSegment.NCDEX OrElse OrdReq.Segment = ExchSegment.MCX OrElse OrdReq.Segment = ExchSegment.MCXSX Then
+            If OrdReq.Segment = ExchSegment.NCDEXComm OrElse OrdReq.Segment = ExchSegment.MCXComm OrElse OrdReq.Segment = ExchSegment.MCXSXCASH Then
                 dict.Add("Name", SQLite.Escape(Trim(OrdReq.SecID.ToUpper)))
             Else
                 If OrdReq.ScripName = "" Then
@@ -392,7 +392,7 @@ Public Class clsOrderBook : Inherits clsReports
             dict.Add("DiscQty", OrdReq.DiscQty)
             dict.Add("BrokerOrderId", OrdReq.BrokerOrderID)
             dict.Add("BrokerOrderTime", OrdReq._BrokerOrderTime)
-            If OrdReq.Segment = ExchSegment.NCDEX OrElse OrdReq.Segment = ExchSegment.MCX OrElse OrdReq.Segment = ExchSegment.MCXSX Then
+            If OrdReq.Segment = ExchSegment.NCDEXComm OrElse OrdReq.Segment = ExchSegment.MCXComm OrElse OrdReq.Segment = ExchSegment.MCXSXCASH Then
                 dict.Add("ExchOrderId", OrdReq.IMOrderID)
             Else
                 dict.Add("ExchOrderId", OrdReq.ExchOrderID.ToString)
@@ -806,10 +806,10 @@ Edn:
                 g_oTest.Add("datarow length was 0 on 1st attempt")
                 ' Second attempt: NCDEX, MCX and MCXSX keep their IMOrderID in the ExchOrderID
                 ' column. NCFO and NCCD are matched on broker id and client with no status filter.
-                If stRecd.Segment = ExchSegment.NCDEX OrElse stRecd.Segment = ExchSegment.MCX OrElse stRecd.Segment = ExchSegment.MCXSX Then
+                If stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm OrElse stRecd.Segment = ExchSegment.MCXSXCASH Then
                     sFilter = "ExchOrderID='" & stRecd.IMOrderID & "'"
                     dr = dt.Select(sFilter)
-                ElseIf stRecd.Segment = ExchSegment.NCFO OrElse stRecd.Segment = ExchSegment.NCCD Then
+                ElseIf stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.NCCD Then
                     sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & _
                            "' AND ClientCode='" & stRecd.ClientCode & "'"
                     dr = dt.Select(sFilter)
@@ -914,7 +914,7 @@ Edn:
                             ' cancel rolls back unless its error code is 17070, 17071 or 17080.
                             ' BrokerOrderId is restored only for NCDEX, MCX and MCXSX.
                             If stRecd.ReqType = eRequestType.Modify OrElse (stRecd.ReqType = eRequestType.Cancel AndAlso ((stRecd.ErrCode <> 17070) AndAlso (stRecd.ErrCode <> 17071) AndAlso (stRecd.ErrCode <> 17080))) Then
-                                GetBackEarlierOrderValues(dr(0), stECReq, stECReq.Segment = ExchSegment.NCDEX OrElse stECReq.Segment = ExchSegment.MCX OrElse stECReq.Segment = ExchSegment.MCXSX)
+                                GetBackEarlierOrderValues(dr(0), stECReq, stECReq.Segment = ExchSegment.NCDEXComm OrElse stECReq.Segment = ExchSegment.MCXComm OrElse stECReq.Segment = ExchSegment.MCXSXCASH)
                             End If
                         End If
                     Case MessageCodes.RMSRCON_ORDER_FROZEN
@@ -931,7 +931,7 @@ Edn:
                         stRecd.BrokerOrderID = stECReq.OldBrokerOrderID
                     End If
                 Else
-                    If stRecd.Segment = ExchSegment.NCDEX OrElse stRecd.Segment = ExchSegment.MCX OrElse stRecd.Segment = ExchSegment.MCXSX Then
+                    If stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm OrElse stRecd.Segment = ExchSegment.MCXSXCASH Then
                         dr(0).Item("ExchOrderId") = stRecd.IMOrderID
                         stECReq.IMOrderID = stRecd.IMOrderID
                     Else
@@ -1063,7 +1063,7 @@ Edn:
                 dr(0).Item("TriggerRate") = 0
                 dr(0).Item("LastExchTime") = stRecd.ExchTradeTime
                 dr(0).Item("LastExchTime") = stRecd.ExchTradeTime
-                If stRecd.Segment = ExchSegment.NCDEX OrElse stRecd.Segment = ExchSegment.MCX OrElse stRecd.Segment = ExchSegment.MCXSX Then
+                If stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm OrElse stRecd.Segment = ExchSegment.MCXSXCASH Then
                     dr(0).Item("ExchOrderId") = stRecd.IMOrderID
                     stECReq.IMOrderID = stRecd.IMOrderID
                 Else

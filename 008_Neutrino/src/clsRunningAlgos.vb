@@ -282,12 +282,12 @@ Imports PKInfrastructure
             objReq.OrderType = OrdPkt.OrdTyp
             objReq.ProdType = eProdType.Delivery
             objReq.Token = OrdPkt.Token
-            If objReq.Segment = ExchSegment.BSE OrElse objReq.Segment = ExchSegment.NSE Then
+            If objReq.Segment = ExchSegment.BSECash OrElse objReq.Segment = ExchSegment.NSECash Then
                 objReq.Symbol = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
                 objReq.Series = g_objScripMaster.GetSeries(OrdPkt.Token)
                 ' Cash segments disclose the full quantity. F&O sets zero below.
                 objReq.DiscQty = OrdPkt.OrdQty
-            ElseIf objReq.Segment = ExchSegment.FO Then
+            ElseIf objReq.Segment = ExchSegment.NSEFO Then
                 Dim strSym As String = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
 
                 ' Keeps the text before the first space, e.g. "ABC FUT" gives "ABC". A symbol

@@ -61,8 +61,8 @@ Public Class clsSLPOrderBook
                 row.Item("Exch") = GalneVex.Custom.GetExch(stOrderPacket.Segment)
                 row.Item("ExchType") = GalneVex.Custom.GetExchType(stOrderPacket.Segment)
                 row.Item("ScripCode") = stOrderPacket.Token
-                If OrdReq.Segment = GalneVex.Custom.ExchSegment.CommodityFuture _
-                Or OrdReq.Segment = GalneVex.Custom.ExchSegment.CommodityOption Then
+                If OrdReq.Segment = GalneVex.Custom.ExchSegment.MCXComm _
+                Or OrdReq.Segment = GalneVex.Custom.ExchSegment.MCXComm Then
                     row.Item("Name") = Trim(OrdReq.SecID.ToUpper)
                 Else
                     row.Item("Name") = Trim(stOrderPacket.Symbol.ToUpper)
@@ -180,8 +180,8 @@ Public Class clsSLPOrderBook
             row.Item("Exch") = GalneVex.Custom.GetExch(stOrdPktDet.Segment)
             row.Item("ExchType") = GalneVex.Custom.GetExchType(stOrdPktDet.Segment)
             row.Item("ScripCode") = stOrdPktDet.Token
-            If stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.CommodityFuture _
-            Or stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.CommodityOption Then
+            If stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.MCXComm _
+            Or stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.MCXComm Then
                 row.Item("Name") = Trim(stOrdPktDet.SecID.ToUpper)
             Else
                 row.Item("Name") = stOrdPktDet.ScripName
@@ -210,8 +210,8 @@ Public Class clsSLPOrderBook
             row.Item("DiscQty") = stOrdPktDet.DiscQty
             row.Item("BrokerOrderId") = stOrdPktDet.BrokerOrderID
             row.Item("BrokerOrderTime") = stOrdPktDet.BrokerOrderTime
-            If stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.CommodityFuture _
-            Or stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.CommodityOption Then
+            If stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.MCXComm _
+            Or stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.MCXComm Then
                 row.Item("ExchOrderId") = stOrdPktDet.IMOrderID
             Else
                 row.Item("ExchOrderId") = stOrdPktDet.ExchOrderID
@@ -476,8 +476,8 @@ ByRef dr1 As DataRow) As String
             Dim rowSearches As DataRow() = dt.Select(sTemp)
             ' Commodity orders may carry IMOrderID in ExchOrderID, so they get a second search
             ' on it. That search has no client or status condition.
-            If rowSearches.Length = 0 And (stRecd.Segment = GalneVex.Custom.ExchSegment.CommodityFuture _
-            Or stRecd.Segment = GalneVex.Custom.ExchSegment.CommodityOption) Then
+            If rowSearches.Length = 0 And (stRecd.Segment = GalneVex.Custom.ExchSegment.MCXComm _
+            Or stRecd.Segment = GalneVex.Custom.ExchSegment.MCXComm) Then
                 sTemp = "ExchOrderID='" & stRecd.IMOrderID & "'"
                 rowSearches = dt.Select(sTemp)
             End If
@@ -525,8 +525,8 @@ ByRef dr1 As DataRow) As String
                     ' id. ExchOrderId, ExchReplyCode and Reason are left as they were.
                     stRecd.BrokerOrderID = ordreq.OldBrokerOrderID
                 Else
-                    If stRecd.Segment = GalneVex.Custom.ExchSegment.CommodityFuture _
-                    Or stRecd.Segment = GalneVex.Custom.ExchSegment.CommodityOption Then
+                    If stRecd.Segment = GalneVex.Custom.ExchSegment.MCXComm _
+                    Or stRecd.Segment = GalneVex.Custom.ExchSegment.MCXComm Then
                         rowSearches(0).Item("ExchOrderId") = stRecd.IMOrderID
                         ordreq.IMOrderID = stRecd.IMOrderID
                     Else
@@ -547,8 +547,8 @@ ByRef dr1 As DataRow) As String
                 If stRecd.Price <> 0.0 AndAlso ordreq.AtMarket Then
                     rowSearches(0).Item("Rate") = stRecd.Price
                     ordreq.LimitPrice = stRecd.Price
-                    If ordreq.Segment = GalneVex.Custom.ExchSegment.CommodityFuture _
-                    Or ordreq.Segment = GalneVex.Custom.ExchSegment.CommodityOption Then
+                    If ordreq.Segment = GalneVex.Custom.ExchSegment.MCXComm _
+                    Or ordreq.Segment = GalneVex.Custom.ExchSegment.MCXComm Then
                         rowSearches(0).Item("AtMkt") = "N"
                         ordreq.AtMarket = False
                     End If

@@ -137,8 +137,8 @@ Public Class clsScripMastNew
             m_alMasters(Segment).Clear()
             ' Clearing the list also drops that segment's contract summaries. They must be added
             ' again before the next conversion of FO, CurrencyFO or BSEFO.
-            If Segment = Custom.ExchSegment.FO Then m_htFNOSumm.Clear()
-            If Segment = Custom.ExchSegment.CurrencyFO Then m_htCurrSumm.Clear()
+            If Segment = Custom.ExchSegment.NSEFO Then m_htFNOSumm.Clear()
+            If Segment = Custom.ExchSegment.NSECurr Then m_htCurrSumm.Clear()
             If Segment = Custom.ExchSegment.BSEFO Then m_htBSEFOSumm.Clear()
         Catch ex As Exception
             ErrorLog(ex)
@@ -170,7 +170,7 @@ Public Class clsScripMastNew
 
     Public Sub AddFNOScrips2AL(ByVal stFNOScripDetArray() As Custom.FNOMasterDetArray)
         Try
-            m_alMasters(Custom.ExchSegment.FO).Add(stFNOScripDetArray)
+            m_alMasters(Custom.ExchSegment.NSEFO).Add(stFNOScripDetArray)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -202,7 +202,7 @@ Public Class clsScripMastNew
 
     Public Sub AddCurrScrips2AL(ByVal stFNOScripDetArray() As Custom.FNOMasterDetArray)
         Try
-            m_alMasters(Custom.ExchSegment.CurrencyFO).Add(stFNOScripDetArray)
+            m_alMasters(Custom.ExchSegment.NSECurr).Add(stFNOScripDetArray)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -466,17 +466,17 @@ NEXTELEMENT:
                 Dim bFull As Boolean = CBool(Item(1))
                 ' A segment not listed here is dequeued and dropped without being written.
                 Select Case Segment
-                    Case Custom.ExchSegment.NSE, Custom.ExchSegment.BSE
+                    Case Custom.ExchSegment.NSECash, Custom.ExchSegment.BSECash
                         ConvertAL2DTCash(Segment, bFull)
-                    Case Custom.ExchSegment.FO
+                    Case Custom.ExchSegment.NSEFO
                         ConvertAL2DTFNO(bFull)
-                    Case Custom.ExchSegment.CurrencyFO
+                    Case Custom.ExchSegment.NSECurr
                         ConvertAL2DTCurr(bFull)
                     Case Custom.ExchSegment.BSEFO
                         ConvertAL2DTBSEFNO(bFull)
-                    Case Custom.ExchSegment.ICEX, Custom.ExchSegment.BSECurr
+                    Case Custom.ExchSegment.ICEXComm, Custom.ExchSegment.BSECurr
                         ConvertAL2DTICEX(Segment, bFull)
-                    Case Custom.ExchSegment.MCX, Custom.ExchSegment.NCDEX, Custom.ExchSegment.NCDEXFO, Custom.ExchSegment.BSESME, Custom.ExchSegment.CMFSO2
+                    Case Custom.ExchSegment.MCXComm, Custom.ExchSegment.NCDEXComm, Custom.ExchSegment.NCDEXComm, Custom.ExchSegment.BSESME, Custom.ExchSegment.CMFSO2
                         ConvertAL2DTGeneric(bFull, Segment)
                 End Select
             End While
@@ -489,7 +489,7 @@ NEXTELEMENT:
         Try
             ' Resets the cached list so the next GetNSEScrips or GetBSEScrips rereads SQLite. Any
             ' segment other than NSE resets the BSE list.
-            If Segment = Custom.ExchSegment.NSE Then m_aNSEScrips = New String() {} Else m_aBSEScrips = New String() {}
+            If Segment = Custom.ExchSegment.NSECash Then m_aNSEScrips = New String() {} Else m_aBSEScrips = New String() {}
             Dim oSQLiteDB As New clsSQLiteDB("ScripMaster.s3db", "")
             Dim dt As Date = Now
 
@@ -550,8 +550,8 @@ NEXTELEMENT:
     Public Sub ConvertAL2DTFNO(ByVal bFull As Boolean)
         Try
             Dim oSQLiteDB As New clsSQLiteDB("ScripMaster.s3db", "")
-            For iIdx1 As Integer = 0 To m_alMasters(Custom.ExchSegment.FO).Count - 1
-                Dim stFNOScripDetArray() As Custom.FNOMasterDetArray = m_alMasters(Custom.ExchSegment.FO)(iIdx1)
+            For iIdx1 As Integer = 0 To m_alMasters(Custom.ExchSegment.NSEFO).Count - 1
+                Dim stFNOScripDetArray() As Custom.FNOMasterDetArray = m_alMasters(Custom.ExchSegment.NSEFO)(iIdx1)
 
                 For iIdx As Integer = 0 To stFNOScripDetArray.GetUpperBound(0)
                     With stFNOScripDetArray(iIdx)
@@ -561,9 +561,9 @@ NEXTELEMENT:
                             ' structure with MktLot 0 and Symbol Nothing.
                             Dim stFNOSumm As Custom.FNOMasterSummArray = CType(m_htFNOSumm(.ContractID), Custom.FNOMasterSummArray)
                             Dim dctValue As New Dictionary(Of String, Object)
-                            dctValue.Add("Segment", Conv2Int(Custom.ExchSegment.FO).ToString)
-                            dctValue.Add("Exch", Custom.GetExch(Custom.ExchSegment.FO))
-                            dctValue.Add("ExchType", Custom.GetExchType(Custom.ExchSegment.FO))
+                            dctValue.Add("Segment", Conv2Int(Custom.ExchSegment.NSEFO).ToString)
+                            dctValue.Add("Exch", Custom.GetExch(Custom.ExchSegment.NSEFO))
+                            dctValue.Add("ExchType", Custom.GetExchType(Custom.ExchSegment.NSEFO))
                             dctValue.Add("mktLot", stFNOSumm.MktLot.ToString)
                             dctValue.Add("ScripCode", .ScripCode.ToString)
                             ' Appending "" turns a Nothing symbol into an empty string before
@@ -575,7 +575,7 @@ NEXTELEMENT:
                             dctValue.Add("CPType", .CPType)
                             dctValue.Add("UnderlyingType", .UnderlyingType)
                             dctValue.Add("StrikePrice", .StrikeRate.ToString)
-                            dctValue.Add("TickSize", .TickSize(Custom.ExchSegment.FO).ToString)
+                            dctValue.Add("TickSize", .TickSize(Custom.ExchSegment.NSEFO).ToString)
                             ' MWPLHit is written only for FO rows, as Y or N; IsMWPLHit compares
                             ' with Y.
                             If stFNOSumm.MWPLHit Then
@@ -590,7 +590,7 @@ NEXTELEMENT:
                 Next
             Next
             oSQLiteDB.BulkInsert("ScripMaster")
-            ClearMasterAL(Custom.ExchSegment.FO)
+            ClearMasterAL(Custom.ExchSegment.NSEFO)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -637,17 +637,17 @@ NEXTELEMENT:
     Public Sub ConvertAL2DTCurr(ByVal bFull As Boolean)
         Try
             Dim oSQLiteDB As New clsSQLiteDB("ScripMaster.s3db", "")
-            For iIdx1 As Integer = 0 To m_alMasters(Custom.ExchSegment.CurrencyFO).Count - 1
-                Dim stFNOScripDetArray() As Custom.FNOMasterDetArray = m_alMasters(Custom.ExchSegment.CurrencyFO)(iIdx1)
+            For iIdx1 As Integer = 0 To m_alMasters(Custom.ExchSegment.NSECurr).Count - 1
+                Dim stFNOScripDetArray() As Custom.FNOMasterDetArray = m_alMasters(Custom.ExchSegment.NSECurr)(iIdx1)
 
                 For iIdx As Integer = 0 To stFNOScripDetArray.GetUpperBound(0)
                     With stFNOScripDetArray(iIdx)
                         If .ScripCode <> 0 Then
                             Dim stFNOSumm As Custom.FNOMasterSummArray = CType(m_htCurrSumm(.ContractID), Custom.FNOMasterSummArray)
                             Dim dctValue As New Dictionary(Of String, Object)
-                            dctValue.Add("Segment", Conv2Int(Custom.ExchSegment.CurrencyFO).ToString)
-                            dctValue.Add("Exch", Custom.GetExch(Custom.ExchSegment.CurrencyFO))
-                            dctValue.Add("ExchType", Custom.GetExchType(Custom.ExchSegment.CurrencyFO))
+                            dctValue.Add("Segment", Conv2Int(Custom.ExchSegment.NSECurr).ToString)
+                            dctValue.Add("Exch", Custom.GetExch(Custom.ExchSegment.NSECurr))
+                            dctValue.Add("ExchType", Custom.GetExchType(Custom.ExchSegment.NSECurr))
                             dctValue.Add("mktLot", stFNOSumm.MktLot.ToString)
                             dctValue.Add("ScripCode", .ScripCode.ToString)
                             dctValue.Add("name", stFNOSumm.Symbol.Trim)
@@ -657,7 +657,7 @@ NEXTELEMENT:
                             dctValue.Add("CPType", .CPType)
                             dctValue.Add("UnderlyingType", .UnderlyingType)
                             dctValue.Add("StrikePrice", .StrikeRate.ToString)
-                            dctValue.Add("TickSize", .TickSize(Custom.ExchSegment.CurrencyFO).ToString)
+                            dctValue.Add("TickSize", .TickSize(Custom.ExchSegment.NSECurr).ToString)
                             dctValue.Add("RecordUpdatedOn", .RecordUpdatedOn.ToString)
                             ' Only CurrencyFO rows carry a multiplier from this path.
                             ' GetMultFactor and dr2ContDetails report 0 as 1.
@@ -669,7 +669,7 @@ NEXTELEMENT:
                 Next
             Next
             oSQLiteDB.BulkInsert("ScripMaster")
-            ClearMasterAL(Custom.ExchSegment.CurrencyFO)
+            ClearMasterAL(Custom.ExchSegment.NSECurr)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -900,7 +900,7 @@ NEXTELEMENT:
 
     Public Function GetCurrExpiry(ByVal sSymbol As String) As Integer
         Try
-            Dim Str As String = "SELECT MIN(expiry) FROM ScripMaster WHERE name='" & SqlEsc(sSymbol) & "' and Segment=" & Conv2Int(Custom.ExchSegment.FO)
+            Dim Str As String = "SELECT MIN(expiry) FROM ScripMaster WHERE name='" & SqlEsc(sSymbol) & "' and Segment=" & Conv2Int(Custom.ExchSegment.NSEFO)
             Return Conv2Int(oSQLiteDB.ExecuteScalar(Str))
         Catch ex As Exception
             ErrorLog(ex)
@@ -910,7 +910,7 @@ NEXTELEMENT:
     Public Function GetCurrExpToken(ByVal sSymbol As String) As UInt32
         Try
             Dim ExpiryTime As Integer = GetCurrExpiry(sSymbol)
-            Dim Str As String = "SELECT ScripCode FROM ScripMaster WHERE name='" & SqlEsc(sSymbol) & "' and expiry=" & ExpiryTime & " and strikeprice=0 and segment=" & Conv2Int(Custom.ExchSegment.FO)
+            Dim Str As String = "SELECT ScripCode FROM ScripMaster WHERE name='" & SqlEsc(sSymbol) & "' and expiry=" & ExpiryTime & " and strikeprice=0 and segment=" & Conv2Int(Custom.ExchSegment.NSEFO)
             Return Conv2UInt(oSQLiteDB.ExecuteScalar(Str))
         Catch ex As Exception
             ErrorLog(ex)
@@ -1002,7 +1002,7 @@ NEXTELEMENT:
             Str &= " and (cptype='" & InstType2CPType(sInstType) & "')"
             If sExpiry.ToUpper <> "--ALL--" Then
                 Select Case Segment
-                    Case Custom.ExchSegment.BSEFO, Custom.ExchSegment.MCX
+                    Case Custom.ExchSegment.BSEFO, Custom.ExchSegment.MCXComm
                         ' For BSEFO and MCX the query matches the date's midnight value with no
                         ' time added.
                         Str &= " and expiry=" & SecondsFrom1980(CDate(sExpiry))
@@ -1089,7 +1089,7 @@ NEXTELEMENT:
 
     Public Function GetICEXUnderlyings(Optional ByVal bAddItemALL As Boolean = False) As String()
         Try
-            Dim Str As String = "SELECT Name FROM ScripMaster WHERE Segment=" & Conv2Int(Custom.ExchSegment.ICEX)
+            Dim Str As String = "SELECT Name FROM ScripMaster WHERE Segment=" & Conv2Int(Custom.ExchSegment.ICEXComm)
             Dim dt As DataTable = oSQLiteDB.GetDataTable(Str)
             If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
                 Dim dr() As DataRow = dt.Select("1=1")
@@ -1112,7 +1112,7 @@ NEXTELEMENT:
 
     Public Function GetICEXExpiries(ByVal sUnderLying As String, Optional ByVal bAddItemALL As Boolean = False) As String()
         Try
-            Dim Str As String = "SELECT Expiry FROM ScripMaster WHERE segment=" & Conv2Int(Custom.ExchSegment.ICEX)
+            Dim Str As String = "SELECT Expiry FROM ScripMaster WHERE segment=" & Conv2Int(Custom.ExchSegment.ICEXComm)
             Str &= " and name='" & SqlEsc(sUnderLying) & "'"
             Dim dt As DataTable = oSQLiteDB.GetDataTable(Str)
             If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
@@ -1143,7 +1143,7 @@ NEXTELEMENT:
             Dim Str As String = "SELECT * FROM ScripMaster WHERE 1=1"
             If sUnderlying.ToUpper <> "--ALL--" Then Str &= " and name='" & SqlEsc(sUnderlying) & "'"
             ' The instrument-type filter applies only to FO.
-            If seg = GalneVex.Custom.ExchSegment.FO Then 'For FO Data
+            If seg = GalneVex.Custom.ExchSegment.NSEFO Then 'For FO Data
                 If sInstType.ToUpper <> "--ALL--" Then Str &= " and (cptype='" & InstType2CPType(sInstType) & "')"
             End If
             If sExpiry.ToUpper <> "--ALL--" Then
@@ -1209,9 +1209,9 @@ NEXTELEMENT:
             Dim Str As String = "SELECT ScripCode FROM ScripMaster WHERE name='" & SqlEsc(sUnderlying.Trim) & "' "
             Dim iExpiry As Integer = dt2secs(CDate(sExpiry))
             ' These segments match Expiry at the date's midnight value and ignore sInstType.
-            If Segment = Custom.ExchSegment.ICEX OrElse Segment = Custom.ExchSegment.MCX OrElse Segment = Custom.ExchSegment.NCDEX OrElse Segment = Custom.ExchSegment.BSECurr OrElse Segment = Custom.ExchSegment.BSESME OrElse Segment = Custom.ExchSegment.CMFSO2 Then
+            If Segment = Custom.ExchSegment.ICEXComm OrElse Segment = Custom.ExchSegment.MCXComm OrElse Segment = Custom.ExchSegment.NCDEXComm OrElse Segment = Custom.ExchSegment.BSECurr OrElse Segment = Custom.ExchSegment.BSESME OrElse Segment = Custom.ExchSegment.CMFSO2 Then
                 Str &= "and Expiry=" & iExpiry
-            ElseIf Segment = Custom.ExchSegment.NCDEXFO Then
+            ElseIf Segment = Custom.ExchSegment.NCDEXComm Then
                 ' NCDEXFO accepts either the midnight value or the value 52200 seconds (14 h 30
                 ' min) later.
                 Str &= "and (Expiry=" & iExpiry & " or Expiry=" & iExpiry + 52200 & ")"
@@ -1239,8 +1239,8 @@ NEXTELEMENT:
     ''' </summary>
     Public Function GetToken(ByVal sExch As String, ByVal sScrip As String, ByVal sSeries As String) As UInt32
         Try
-            Dim Seg As Custom.ExchSegment = CType(Custom.ExchSegment.NSE, Custom.ExchSegment)
-            If sExch = "B" Then Seg = CType(Custom.ExchSegment.BSE, Custom.ExchSegment)
+            Dim Seg As Custom.ExchSegment = CType(Custom.ExchSegment.NSECash, Custom.ExchSegment)
+            If sExch = "B" Then Seg = CType(Custom.ExchSegment.BSECash, Custom.ExchSegment)
             Dim Str As String = "SELECT ScripCode FROM ScripMaster WHERE segment=" & Conv2Int(Seg) & " and name='" & SqlEsc(sScrip) & "'"
             ' Series narrows only NSE; BSE matches by name alone.
             If sExch = "N" Then Str &= " and series='" & SqlEsc(sSeries) & "'"
@@ -1404,7 +1404,7 @@ NEXTELEMENT:
             ' Loaded once and kept until ConvertAL2DTCash resets it. An empty result stays
             ' zero-length, so the next call queries again.
             If m_aNSEScrips.Length = 0 Then
-                Dim Str As String = "SELECT DISTINCT Name FROM ScripMaster WHERE Segment=" & Conv2Int(Custom.ExchSegment.NSE)
+                Dim Str As String = "SELECT DISTINCT Name FROM ScripMaster WHERE Segment=" & Conv2Int(Custom.ExchSegment.NSECash)
                 Dim dt As DataTable = oSQLiteDB.GetDataTable(Str)
                 If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
                     Dim dr() As DataRow = dt.Select("1=1")
@@ -1427,14 +1427,14 @@ NEXTELEMENT:
             If m_aBSEScrips.Length = 0 Then
                 Dim aBSEIDScrips(), aBSECDScrips() As String
                 aBSEIDScrips = New String() {} : aBSECDScrips = New String() {}
-                Dim Str As String = "SELECT DISTINCT Name FROM ScripMaster WHERE Segment=" & Conv2Int(Custom.ExchSegment.BSE)
+                Dim Str As String = "SELECT DISTINCT Name FROM ScripMaster WHERE Segment=" & Conv2Int(Custom.ExchSegment.BSECash)
                 Dim dt As DataTable = oSQLiteDB.GetDataTable(Str)
                 If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
                     Dim dr() As DataRow = dt.Select("1=1")
                     aBSEIDScrips = Array.ConvertAll(Of DataRow, String)(dr, AddressOf DR2ScripName)
 
                 End If
-                Str = "SELECT ScripCode FROM ScripMaster WHERE Segment=" & Conv2Int(Custom.ExchSegment.BSE)
+                Str = "SELECT ScripCode FROM ScripMaster WHERE Segment=" & Conv2Int(Custom.ExchSegment.BSECash)
                 dt = oSQLiteDB.GetDataTable(Str)
                 If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
                     Dim dr() As DataRow = dt.Select("1=1")
@@ -1460,7 +1460,7 @@ NEXTELEMENT:
     Public Function GetNSECurrScrips() As String()
         Try
             If m_aNSECurrScrips.Length = 0 Then
-                Dim Str As String = "SELECT DISTINCT Name FROM ScripMaster WHERE Segment=" & Conv2Int(Custom.ExchSegment.CurrencyFO)
+                Dim Str As String = "SELECT DISTINCT Name FROM ScripMaster WHERE Segment=" & Conv2Int(Custom.ExchSegment.NSECurr)
                 Dim dt As DataTable = oSQLiteDB.GetDataTable(Str)
                 If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
                     Dim dr() As DataRow = dt.Select("1=1")
@@ -1515,8 +1515,8 @@ NEXTELEMENT:
     ''' </summary>
     Public Function GetSeries(ByVal sExch As String, ByVal sScrip As String) As String()
         Try
-            Dim Seg As Custom.ExchSegment = CType(Custom.ExchSegment.NSE, Custom.ExchSegment)
-            If sExch = "B" Then Seg = CType(Custom.ExchSegment.BSE, Custom.ExchSegment)
+            Dim Seg As Custom.ExchSegment = CType(Custom.ExchSegment.NSECash, Custom.ExchSegment)
+            If sExch = "B" Then Seg = CType(Custom.ExchSegment.BSECash, Custom.ExchSegment)
             Dim Str As String = "SELECT Series FROM ScripMaster WHERE name='" & SqlEsc(sScrip) & "' and Segment=" & Conv2Int(Seg)
             Dim dt As DataTable = oSQLiteDB.GetDataTable(Str)
             If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
@@ -1550,8 +1550,8 @@ NEXTELEMENT:
 
     Public Function GetCoName(ByVal sExch As String, ByVal sSymbol As String, Optional ByVal sSeries As String = "") As String
         Try
-            Dim Seg As Custom.ExchSegment = CType(Custom.ExchSegment.NSE, Custom.ExchSegment)
-            If sExch = "B" Then Seg = CType(Custom.ExchSegment.BSE, Custom.ExchSegment)
+            Dim Seg As Custom.ExchSegment = CType(Custom.ExchSegment.NSECash, Custom.ExchSegment)
+            If sExch = "B" Then Seg = CType(Custom.ExchSegment.BSECash, Custom.ExchSegment)
             Dim Str As String = "SELECT CoName FROM ScripMaster WHERE "
             If IsNumeric(sSymbol) Then
                 Str &= "scripcode=" & sSymbol

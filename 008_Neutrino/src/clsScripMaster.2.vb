@@ -203,32 +203,32 @@ Partial Public Class clsScripMaster
                         Else
                             ConvertAL2DTCash_Old(Segment, bFull)
                         End If
-                    Case ExchSegment.NSEFNO
+                    Case ExchSegment.NSEFO
                         If m_bSQLite Then
                             ConvertAL2DTFNO(bFull)
                         Else
                             ConvertAL2DTFNO_old(bFull)
                         End If
-                    Case ExchSegment.Currency
+                    Case ExchSegment.NSECurr
                         If m_bSQLite Then
                             ConvertAL2DTCurr(bFull)
                         Else
                             ConvertAL2DTCurr_old(bFull)
                         End If
-                    Case ExchSegment.BSEFNO
+                    Case ExchSegment.BSEFO
                         If m_bSQLite Then
                             ConvertAL2DTBSEFNO(bFull)
                         Else
                             ConvertAL2DTBSEFNO_old(bFull)
                         End If
-                    Case ExchSegment.NSEICEX, ExchSegment.NCDEX
+                    Case ExchSegment.NSEICEX, ExchSegment.NCDEXComm
                         If m_bSQLite Then
                             ConvertAL2DTICEX(Segment, bFull)
                         Else
                             ConvertAL2DTICEX_old(Segment, bFull)
                         End If
-                    Case ExchSegment.MCX, ExchSegment.NSX, ExchSegment.CME, _
-                     ExchSegment.NMCE, ExchSegment.ACE
+                    Case ExchSegment.MCXComm, ExchSegment.NSX, ExchSegment.CME, _
+                     ExchSegment.NCME, ExchSegment.ACEComm
                         If m_bSQLite Then
                             ConvertAL2DTGeneric(bFull, Segment)
                         Else
@@ -311,8 +311,8 @@ Partial Public Class clsScripMaster
         Try
             Dim oSQLiteDB As New clsSQLiteDB("ScripMaster.db", "")
             Dim FNOScrips() As GalneVex.Custom.FNOMasterDetArray
-            For nIndex As Integer = 0 To m_alMasters(CInt(ExchSegment.NSEFNO)).Count - 1
-                FNOScrips = CType(m_alMasters(CInt(ExchSegment.NSEFNO))(nIndex), GalneVex.Custom.FNOMasterDetArray())
+            For nIndex As Integer = 0 To m_alMasters(CInt(ExchSegment.NSEFO)).Count - 1
+                FNOScrips = CType(m_alMasters(CInt(ExchSegment.NSEFO))(nIndex), GalneVex.Custom.FNOMasterDetArray())
                 ' Nothing entries are skipped here. The BSE loop below has no such check.
                 If FNOScrips Is Nothing Then Continue For
                 For n As Integer = 0 To FNOScrips.GetUpperBound(0)
@@ -323,9 +323,9 @@ Partial Public Class clsScripMaster
                         FNOScripSumm = CType(m_htFNOSumm(FNOScrips(n).ContractID), GalneVex.Custom.FNOMasterSummArray)
                         Dim htTemp As Dictionary(Of String, Object) = New Dictionary(Of String, Object)
                         ' Unlike the cash rows, the F&O rows pass their numeric values as strings.
-                        htTemp.Add("Segment", Conv2Int(ExchSegment.NSEFNO).ToString)
-                        htTemp.Add("Exch", GalneVex.Custom.GetExch(ExchSegment.NSEFNO))
-                        htTemp.Add("ExchType", GalneVex.Custom.GetExchType(ExchSegment.NSEFNO))
+                        htTemp.Add("Segment", Conv2Int(ExchSegment.NSEFO).ToString)
+                        htTemp.Add("Exch", GalneVex.Custom.GetExch(ExchSegment.NSEFO))
+                        htTemp.Add("ExchType", GalneVex.Custom.GetExchType(ExchSegment.NSEFO))
                         htTemp.Add("mktLot", FNOScripSumm.MktLot.ToString)
                         htTemp.Add("ScripCode", FNOScrips(n).ScripCode.ToString)
                         ' Concat with "" turns a Nothing symbol into an empty string before Trim
@@ -337,7 +337,7 @@ Partial Public Class clsScripMaster
                         htTemp.Add("CPType", FNOScrips(n).CPType)
                         htTemp.Add("UnderlyingType", FNOScrips(n).UnderlyingType)
                         htTemp.Add("StrikePrice", FNOScrips(n).StrikeRate.ToString)
-                        htTemp.Add("TickSize", FNOScrips(n).TickSize(ExchSegment.NSEFNO).ToString)
+                        htTemp.Add("TickSize", FNOScrips(n).TickSize(ExchSegment.NSEFO).ToString)
                         ' The flag is stored as "Y" or "N" to match the Text column MWPLHit.
                         If FNOScripSumm.MWPLHit Then
                             htTemp.Add("MWPLHit", "Y")
@@ -350,10 +350,10 @@ Partial Public Class clsScripMaster
                 Next
             Next
             oSQLiteDB.BulkInsert("ScripMaster")
-            ClearMasterAL(ExchSegment.NSEFNO)
+            ClearMasterAL(ExchSegment.NSEFO)
             ' The hash tables for the segment are rebuilt only after the rows are stored and the
             ' downloaded list is cleared.
-            CreateHashTables(ExchSegment.NSEFNO)
+            CreateHashTables(ExchSegment.NSEFO)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -362,8 +362,8 @@ Partial Public Class clsScripMaster
         Try
             Dim oSQLiteDB As New clsSQLiteDB("ScripMaster.db", "")
             Dim FNOScrips() As GalneVex.Custom.FNOMasterDetArray
-            For nIndex As Integer = 0 To m_alMasters(ExchSegment.BSEFNO).Count - 1
-                FNOScrips = CType(m_alMasters(ExchSegment.BSEFNO)(nIndex), GalneVex.Custom.FNOMasterDetArray())
+            For nIndex As Integer = 0 To m_alMasters(ExchSegment.BSEFO).Count - 1
+                FNOScrips = CType(m_alMasters(ExchSegment.BSEFO)(nIndex), GalneVex.Custom.FNOMasterDetArray())
                 For n As Integer = 0 To FNOScrips.GetUpperBound(0)
                     If Not FNOScrips(n).ScripCode = 0 Then
                         Dim FNOScripSumm As GalneVex.Custom.FNOMasterSummArray
@@ -371,9 +371,9 @@ Partial Public Class clsScripMaster
                         ' m_htFNOSumm.
                         FNOScripSumm = CType(m_htBSEFOSumm(FNOScrips(n).ContractID), GalneVex.Custom.FNOMasterSummArray)
                         Dim htTemp As Dictionary(Of String, Object) = New Dictionary(Of String, Object)
-                        htTemp.Add("Segment", CInt(ExchSegment.BSEFNO).ToString)
-                        htTemp.Add("Exch", GalneVex.Custom.GetExch(ExchSegment.BSEFNO))
-                        htTemp.Add("ExchType", GalneVex.Custom.GetExchType(ExchSegment.BSEFNO))
+                        htTemp.Add("Segment", CInt(ExchSegment.BSEFO).ToString)
+                        htTemp.Add("Exch", GalneVex.Custom.GetExch(ExchSegment.BSEFO))
+                        htTemp.Add("ExchType", GalneVex.Custom.GetExchType(ExchSegment.BSEFO))
                         htTemp.Add("mktLot", FNOScripSumm.MktLot.ToString)
                         htTemp.Add("ScripCode", FNOScrips(n).ScripCode.ToString)
                         htTemp.Add("name", FNOScripSumm.Symbol.Trim)
@@ -383,17 +383,17 @@ Partial Public Class clsScripMaster
                         htTemp.Add("CPType", FNOScrips(n).CPType)
                         htTemp.Add("UnderlyingType", FNOScrips(n).UnderlyingType)
                         htTemp.Add("StrikePrice", FNOScrips(n).StrikeRate.ToString)
-                        htTemp.Add("TickSize", FNOScrips(n).TickSize(ExchSegment.BSEFNO).ToString)
+                        htTemp.Add("TickSize", FNOScrips(n).TickSize(ExchSegment.BSEFO).ToString)
                         htTemp.Add("RecordUpdatedOn", FNOScrips(n).RecordUpdatedOn.ToString)
                         oSQLiteDB.PrepareBulkInsert(htTemp)
                     End If
                 Next
             Next
             oSQLiteDB.BulkInsert("ScripMaster")
-            ClearMasterAL(ExchSegment.BSEFNO)
+            ClearMasterAL(ExchSegment.BSEFO)
             ' The same order as the NSE path applies here: insert the rows, clear the list, then
             ' rebuild the hash tables.
-            CreateHashTables(ExchSegment.BSEFNO)
+            CreateHashTables(ExchSegment.BSEFO)
         Catch ex As Exception
             ErrorLog(ex)
         End Try

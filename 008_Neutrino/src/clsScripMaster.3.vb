@@ -40,9 +40,9 @@ Partial Public Class clsScripMaster
                         ' exists. Keys are the ScripMaster column names and values are stored as
                         ' text.
                         Dim htNewRecord As New Generic.Dictionary(Of String, Object)
-                        htNewRecord.Add("Segment", Conv2Int(GalneVex.Custom.ExchSegment.Cur).ToString)
-                        htNewRecord.Add("Exch", GalneVex.Custom.GetExch(Custom.ExchSegment.Cur))
-                        htNewRecord.Add("ExchType", GalneVex.Custom.GetExchType(Custom.ExchSegment.Cur))
+                        htNewRecord.Add("Segment", Conv2Int(GalneVex.Custom.ExchSegment.NSECurr).ToString)
+                        htNewRecord.Add("Exch", GalneVex.Custom.GetExch(Custom.ExchSegment.NSECurr))
+                        htNewRecord.Add("ExchType", GalneVex.Custom.GetExchType(Custom.ExchSegment.NSECurr))
                         ' MktLot, symbol and expiry come from the contract summary, not the detail
                         ' record. Strike, option type and tick size come from the detail record.
                         htNewRecord.Add("mktLot", dFNOSumm.MktLot.ToString)
@@ -56,7 +56,7 @@ Partial Public Class clsScripMaster
                         htNewRecord.Add("CPType", aArr(i).CPType)
                         htNewRecord.Add("UnderlyingType", aArr(i).UnderlyingType)
                         htNewRecord.Add("StrikePrice", aArr(i).StrikeRate.ToString)
-                        htNewRecord.Add("TickSize", aArr(i).TickSize(GalneVex.Custom.ExchSegment.Cur).ToString)
+                        htNewRecord.Add("TickSize", aArr(i).TickSize(GalneVex.Custom.ExchSegment.NSECurr).ToString)
                         htNewRecord.Add("RecordUpdatedOn", aArr(i).RecordUpdatedOn.ToString)
                         htNewRecord.Add("multiplier", aArr(i).Multiplier.ToString)
                         mktData.PrepareBulkInsert(htNewRecord)
@@ -68,8 +68,8 @@ Partial Public Class clsScripMaster
 
             ' Reached only after BulkInsert returns. If the insert throws, the catch logs the
             ' error and the downloaded lists stay in place.
-            ClearMasterAL(Custom.ExchSegment.Cur)
-            CreateHashTables(Custom.ExchSegment.Cur)
+            ClearMasterAL(Custom.ExchSegment.NSECurr)
+            CreateHashTables(Custom.ExchSegment.NSECurr)
 
         Catch ex As Exception
             ErrorLog(ex)
@@ -310,56 +310,56 @@ Partial Public Class clsScripMaster
             ' A partial download that arrived in more than one chunk is never applied. The full
             ' download is requested and the method returns before any row, expiry list or
             ' underlying entry is touched.
-            If Not bFull AndAlso m_alMasters(GalneVex.Custom.ExchSegment.Fut).Count > 1 Then
+            If Not bFull AndAlso m_alMasters(GalneVex.Custom.ExchSegment.NSEFO).Count > 1 Then
                 bFull = 0
 
                 If Not bFull Then
-                    RaiseEvent ReqMasterFullDwnld(GalneVex.Custom.ExchSegment.Fut)
+                    RaiseEvent ReqMasterFullDwnld(GalneVex.Custom.ExchSegment.NSEFO)
                     Exit Sub
                 End If
             End If
 
             If bFull Then
-                RemoveRowsInDT(GalneVex.Custom.ExchSegment.Fut)
+                RemoveRowsInDT(GalneVex.Custom.ExchSegment.NSEFO)
             End If
             ' Resizing to -1 leaves a zero-length array, not Nothing, so its length can still be
             ' read.
             ReDim m_aAllExpiries(-1)
             ' Only this segment's cached underlyings are dropped. Entries for other segments stay.
-            If m_htUnderlyings.Contains(GalneVex.Custom.ExchSegment.Fut) Then
-                m_htUnderlyings.Remove(GalneVex.Custom.ExchSegment.Fut)
+            If m_htUnderlyings.Contains(GalneVex.Custom.ExchSegment.NSEFO) Then
+                m_htUnderlyings.Remove(GalneVex.Custom.ExchSegment.NSEFO)
             End If
-            If m_htUnderlyingsDX.Contains(GalneVex.Custom.ExchSegment.Fut) Then
-                m_htUnderlyingsDX.Remove(GalneVex.Custom.ExchSegment.Fut)
+            If m_htUnderlyingsDX.Contains(GalneVex.Custom.ExchSegment.NSEFO) Then
+                m_htUnderlyingsDX.Remove(GalneVex.Custom.ExchSegment.NSEFO)
             End If
 
             Dim dFNOSumm As GalneVex.Custom.FNOMasterSummArray
             Dim iIndex As Integer
             Dim aArr() As GalneVex.Custom.FNOMasterDetArray
             Dim i As Integer
-            For iIndex = 0 To m_alMasters(GalneVex.Custom.ExchSegment.Fut).Count - 1
-                aArr = m_alMasters(GalneVex.Custom.ExchSegment.Fut).Item(iIndex)
+            For iIndex = 0 To m_alMasters(GalneVex.Custom.ExchSegment.NSEFO).Count - 1
+                aArr = m_alMasters(GalneVex.Custom.ExchSegment.NSEFO).Item(iIndex)
                 For i = 0 To aArr.GetUpperBound(0)
                     Dim dr As DataRow
                     If aArr(i).ScripCode <> 0 Then
                         If Not bFull Then
                             Dim drt() As DataRow
-                            drt = m_dt(GalneVex.Custom.ExchSegment.Fut).Select("scripcode=" & aArr(i).ScripCode)
+                            drt = m_dt(GalneVex.Custom.ExchSegment.NSEFO).Select("scripcode=" & aArr(i).ScripCode)
                             If drt.Length = 0 Then
-                                dr = m_dt(GalneVex.Custom.ExchSegment.Fut).NewRow
+                                dr = m_dt(GalneVex.Custom.ExchSegment.NSEFO).NewRow
                             Else
                                 dr = drt(0)
                                 bExists = True
                             End If
                         Else
-                            dr = m_dt(GalneVex.Custom.ExchSegment.Fut).NewRow
+                            dr = m_dt(GalneVex.Custom.ExchSegment.NSEFO).NewRow
                         End If
                         dFNOSumm = Nothing
                         If Not m_htFNOSumm(aArr(i).ContractID) Is Nothing Then
                             dFNOSumm = m_htFNOSumm(aArr(i).ContractID)
                         End If
-                        dr("Exch") = GalneVex.Custom.GetExch(GalneVex.Custom.ExchSegment.Fut)
-                        dr("ExchType") = GalneVex.Custom.GetExchType(GalneVex.Custom.ExchSegment.Fut)
+                        dr("Exch") = GalneVex.Custom.GetExch(GalneVex.Custom.ExchSegment.NSEFO)
+                        dr("ExchType") = GalneVex.Custom.GetExchType(GalneVex.Custom.ExchSegment.NSEFO)
                         dr("mktLot") = dFNOSumm.MktLot
                         dr("ScripCode") = aArr(i).ScripCode
                         ' Concatenating with an empty string turns a missing symbol into "" so
@@ -373,7 +373,7 @@ Partial Public Class clsScripMaster
                         dr("CPType") = aArr(i).CPType
                         dr("UnderlyingType") = aArr(i).UnderlyingType
                         dr("StrikePrice") = aArr(i).StrikeRate
-                        dr("TickSize") = aArr(i).TickSize(GalneVex.Custom.ExchSegment.Fut)
+                        dr("TickSize") = aArr(i).TickSize(GalneVex.Custom.ExchSegment.NSEFO)
                         ' Only the futures loader writes MWPLHit.
                         dr("MWPLHit") = dFNOSumm.MWPLHit
                         dr("RecordUpdatedOn") = aArr(i).RecordUpdatedOn
@@ -381,16 +381,16 @@ Partial Public Class clsScripMaster
                         If bExists Then
                             bExists = False
                         Else
-                            m_dt(GalneVex.Custom.ExchSegment.Fut).Rows.Add(dr)
+                            m_dt(GalneVex.Custom.ExchSegment.NSEFO).Rows.Add(dr)
                         End If
                     End If
                 Next
             Next
             ' Commits the merge so updated and added rows are left Unchanged.
-            m_dt(GalneVex.Custom.ExchSegment.Fut).AcceptChanges()
+            m_dt(GalneVex.Custom.ExchSegment.NSEFO).AcceptChanges()
 
-            ClearMasterAL(GalneVex.Custom.ExchSegment.Fut)
-            CreateHashTables_old(GalneVex.Custom.ExchSegment.Fut)
+            ClearMasterAL(GalneVex.Custom.ExchSegment.NSEFO)
+            CreateHashTables_old(GalneVex.Custom.ExchSegment.NSEFO)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -490,51 +490,51 @@ Partial Public Class clsScripMaster
         Try
             ' Here the event is raised directly. A partial download of one chunk falls through and
             ' is merged row by row.
-            If Not bFull AndAlso m_alMasters(GalneVex.Custom.ExchSegment.Cur).Count > 1 Then
-                RaiseEvent ReqMasterFullDwnld(GalneVex.Custom.ExchSegment.Cur)
+            If Not bFull AndAlso m_alMasters(GalneVex.Custom.ExchSegment.NSECurr).Count > 1 Then
+                RaiseEvent ReqMasterFullDwnld(GalneVex.Custom.ExchSegment.NSECurr)
                 Exit Sub
             End If
 
             If bFull Then
-                RemoveRowsInDT(GalneVex.Custom.ExchSegment.Cur)
+                RemoveRowsInDT(GalneVex.Custom.ExchSegment.NSECurr)
             End If
             ReDim m_aAllExpiries(-1)
             ' Only the currency entries are dropped from both underlying caches.
-            If m_htUnderlyings.Contains(GalneVex.Custom.ExchSegment.Cur) Then
-                m_htUnderlyings.Remove(GalneVex.Custom.ExchSegment.Cur)
+            If m_htUnderlyings.Contains(GalneVex.Custom.ExchSegment.NSECurr) Then
+                m_htUnderlyings.Remove(GalneVex.Custom.ExchSegment.NSECurr)
             End If
-            If m_htUnderlyingsDX.Contains(GalneVex.Custom.ExchSegment.Cur) Then
-                m_htUnderlyingsDX.Remove(GalneVex.Custom.ExchSegment.Cur)
+            If m_htUnderlyingsDX.Contains(GalneVex.Custom.ExchSegment.NSECurr) Then
+                m_htUnderlyingsDX.Remove(GalneVex.Custom.ExchSegment.NSECurr)
             End If
 
             Dim dFNOSumm As GalneVex.Custom.FNOMasterSummArray
             Dim iIndex As Integer
             Dim aArr() As GalneVex.Custom.FNOMasterDetArray
             Dim i As Integer
-            For iIndex = 0 To m_alMasters(GalneVex.Custom.ExchSegment.Cur).Count - 1
-                aArr = m_alMasters(GalneVex.Custom.ExchSegment.Cur).Item(iIndex)
+            For iIndex = 0 To m_alMasters(GalneVex.Custom.ExchSegment.NSECurr).Count - 1
+                aArr = m_alMasters(GalneVex.Custom.ExchSegment.NSECurr).Item(iIndex)
                 For i = 0 To aArr.GetUpperBound(0)
                     Dim dr As DataRow
                     If aArr(i).ScripCode <> 0 Then
                         If Not bFull Then
                             Dim drt() As DataRow
-                            drt = m_dt(GalneVex.Custom.ExchSegment.Cur).Select("scripcode=" & aArr(i).ScripCode)
+                            drt = m_dt(GalneVex.Custom.ExchSegment.NSECurr).Select("scripcode=" & aArr(i).ScripCode)
                             If drt.Length = 0 Then
-                                dr = m_dt(GalneVex.Custom.ExchSegment.Cur).NewRow
+                                dr = m_dt(GalneVex.Custom.ExchSegment.NSECurr).NewRow
                             Else
                                 dr = drt(0)
                                 bExists = True
                             End If
                         Else
-                            dr = m_dt(GalneVex.Custom.ExchSegment.Cur).NewRow
+                            dr = m_dt(GalneVex.Custom.ExchSegment.NSECurr).NewRow
                         End If
                         dFNOSumm = Nothing
                         If Not m_htCurrSumm(aArr(i).ContractID) Is Nothing Then
                             dFNOSumm = m_htCurrSumm(aArr(i).ContractID)
                         End If
 
-                        dr("Exch") = GalneVex.Custom.GetExch(GalneVex.Custom.ExchSegment.Cur)
-                        dr("ExchType") = GalneVex.Custom.GetExchType(GalneVex.Custom.ExchSegment.Cur)
+                        dr("Exch") = GalneVex.Custom.GetExch(GalneVex.Custom.ExchSegment.NSECurr)
+                        dr("ExchType") = GalneVex.Custom.GetExchType(GalneVex.Custom.ExchSegment.NSECurr)
                         dr("mktLot") = dFNOSumm.MktLot
                         dr("ScripCode") = aArr(i).ScripCode
                         dr("name") = dFNOSumm.Symbol.Trim
@@ -545,7 +545,7 @@ Partial Public Class clsScripMaster
                         dr("CPType") = aArr(i).CPType
                         dr("UnderlyingType") = aArr(i).UnderlyingType
                         dr("StrikePrice") = aArr(i).StrikeRate
-                        dr("TickSize") = aArr(i).TickSize(GalneVex.Custom.ExchSegment.Cur)
+                        dr("TickSize") = aArr(i).TickSize(GalneVex.Custom.ExchSegment.NSECurr)
                         dr("RecordUpdatedOn") = aArr(i).RecordUpdatedOn
                         ' Only the currency loaders write a multiplier for these detail records.
                         dr("multiplier") = aArr(i).Multiplier
@@ -553,15 +553,15 @@ Partial Public Class clsScripMaster
                         If bExists Then
                             bExists = False
                         Else
-                            m_dt(GalneVex.Custom.ExchSegment.Cur).Rows.Add(dr)
+                            m_dt(GalneVex.Custom.ExchSegment.NSECurr).Rows.Add(dr)
                         End If
                     End If
                 Next
             Next
 
-            m_dt(GalneVex.Custom.ExchSegment.Cur).AcceptChanges()
+            m_dt(GalneVex.Custom.ExchSegment.NSECurr).AcceptChanges()
 
-            ClearMasterAL(GalneVex.Custom.ExchSegment.Cur)
+            ClearMasterAL(GalneVex.Custom.ExchSegment.NSECurr)
 
         Catch ex As Exception
             ErrorLog(ex)

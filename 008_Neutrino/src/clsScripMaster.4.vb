@@ -175,8 +175,8 @@ Partial Public Class clsScripMaster
                 CreateLocalDTs()
                 MergeDataTables()
                 m_bMastersRead = True
-                CreateHashTables(GalneVex.Custom.ExchSegment.NSECurrency)
-                CreateHashTables(GalneVex.Custom.ExchSegment.MCX)
+                CreateHashTables(GalneVex.Custom.ExchSegment.NSECurr)
+                CreateHashTables(GalneVex.Custom.ExchSegment.MCXComm)
                 CreateHashTables(GalneVex.Custom.ExchSegment.NSEFO)
                 RaiseEvent ReadMasterDone()
             Else
@@ -207,8 +207,8 @@ Partial Public Class clsScripMaster
                 If m_dtMerged.Columns.Contains("CoName") AndAlso m_dtMerged.Columns.Contains("MWPLHit") Then
                     SplitDataTables()
                     RemoveOldExpiries_Old()
-                    CreateHashTables_old(GalneVex.Custom.ExchSegment.NSECurrency)
-                    CreateHashTables_old(GalneVex.Custom.ExchSegment.MCX)
+                    CreateHashTables_old(GalneVex.Custom.ExchSegment.NSECurr)
+                    CreateHashTables_old(GalneVex.Custom.ExchSegment.MCXComm)
                     CreateHashTables_old(GalneVex.Custom.ExchSegment.NSEFO)
                     RaiseEvent ReadMasterDone()
                 Else
@@ -246,10 +246,10 @@ Partial Public Class clsScripMaster
     Public Sub RemoveOldExpiries_Old()
         Try
             Dim blnRemoved As Boolean = False
-            Dim enmArr() As Custom.ExchSegment = {Custom.ExchSegment.NSECurrency, Custom.ExchSegment.BSECurrency, _
-                                                  Custom.ExchSegment.MCX, Custom.ExchSegment.MCXCurrency, _
-                                                  Custom.ExchSegment.NSEFO, Custom.ExchSegment.MCXIndex, _
-                                                  Custom.ExchSegment.NCDEX, Custom.ExchSegment.ICEX, Custom.ExchSegment.NCX}
+            Dim enmArr() As Custom.ExchSegment = {Custom.ExchSegment.NSECurr, Custom.ExchSegment.BSECurr, _
+                                                  Custom.ExchSegment.MCXComm, Custom.ExchSegment.MCXCurr, _
+                                                  Custom.ExchSegment.NSEFO, Custom.ExchSegment.MCXComm, _
+                                                  Custom.ExchSegment.NCDEXComm, Custom.ExchSegment.ICEXComm, Custom.ExchSegment.NCDEXComm}
 
             For Each e As Custom.ExchSegment In enmArr
                 If m_dt(e) IsNot Nothing AndAlso m_dt(e).Rows.Count > 0 Then
@@ -464,27 +464,27 @@ Partial Public Class clsScripMaster
     ''' own.
     ''' </summary>
     Private Function GetSegmentFilt(ByVal Segment As GalneVex.Custom.ExchSegment) As String
-        If Segment = GalneVex.Custom.ExchSegment.BSECapital Then
+        If Segment = GalneVex.Custom.ExchSegment.BSECash Then
             Return “Exch='B' and Exchtype='C'”
-        ElseIf Segment = GalneVex.Custom.ExchSegment.BSECurrency Then
+        ElseIf Segment = GalneVex.Custom.ExchSegment.BSECurr Then
             Return “Exch='N' and Exchtype='U'”
-        ElseIf Segment = GalneVex.Custom.ExchSegment.NCDEX Then
+        ElseIf Segment = GalneVex.Custom.ExchSegment.NCDEXComm Then
             Return “Exch='A' and ExchType='M'”
-        ElseIf Segment = GalneVex.Custom.ExchSegment.MCX Then
+        ElseIf Segment = GalneVex.Custom.ExchSegment.MCXComm Then
             Return “Exch='M' and Exchtype='M'”
-        ElseIf Segment = GalneVex.Custom.ExchSegment.MCXCurrency Then
+        ElseIf Segment = GalneVex.Custom.ExchSegment.MCXCurr Then
             Return “Exch='M' and Exchtype='U'”
-        ElseIf Segment = GalneVex.Custom.ExchSegment.ICEX Then
+        ElseIf Segment = GalneVex.Custom.ExchSegment.ICEXComm Then
             Return “Exch='U' and ExchType='M'”
-        ElseIf Segment = GalneVex.Custom.ExchSegment.NCX Then
+        ElseIf Segment = GalneVex.Custom.ExchSegment.NCDEXComm Then
             Return “Exch='P' and ExchType='M'”
-        ElseIf Segment = GalneVex.Custom.ExchSegment.NSECapital Then
+        ElseIf Segment = GalneVex.Custom.ExchSegment.NSECash Then
             Return “Exch='N' and Exchtype='C'”
-        ElseIf Segment = GalneVex.Custom.ExchSegment.NSECurrency Then
+        ElseIf Segment = GalneVex.Custom.ExchSegment.NSECurr Then
             Return “Exch='N' and Exchtype='D'”
         ElseIf Segment = GalneVex.Custom.ExchSegment.NSEFO Then
             Return “Exch='N' and Exchtype='M'”
-        ElseIf Segment = GalneVex.Custom.ExchSegment.MCXIndex Then
+        ElseIf Segment = GalneVex.Custom.ExchSegment.MCXComm Then
             Return “Exch='I' and Exchtype='M'”
         Else
             Return String.Empty

@@ -20,14 +20,14 @@ Partial Public Class clsScripMaster
             ' in both SQLite and DataTable filter syntax.
             Dim sFilter As String = "name='" & sUnderLying.Replace("'", "''") & "'"
             Select Case Segment
-                Case ExchSegment.NSECUR, ExchSegment.MCXOPT, ExchSegment.NCDOPT, ExchSegment.MCXSXCUR
+                Case ExchSegment.NSECurr, ExchSegment.MCXComm, ExchSegment.NCDEXComm, ExchSegment.MCXSXCUR
                     sFilter &= " and (cptype='" & InstType2CPType(sInstType) & "')"
             End Select
             ' Together with the block above, this applies the cptype filter for every segment
             ' except NSEOPT, NSEFUT and MCXFUT. Those three list expiries for every instrument
             ' type of the name.
             Select Case Segment
-                Case ExchSegment.NSEOPT, ExchSegment.NCDOPT, ExchSegment.NSEFUT, ExchSegment.NSECUR, ExchSegment.MCXFUT, ExchSegment.MCXOPT, ExchSegment.MCXSXCUR
+                Case ExchSegment.NSEFO, ExchSegment.NCDEXComm, ExchSegment.NSEFO, ExchSegment.NSECurr, ExchSegment.MCXComm, ExchSegment.MCXComm, ExchSegment.MCXSXCUR
                     'ignore
                 Case Else
                     sFilter &= " and (cptype='" & InstType2CPType(sInstType) & "')"
@@ -130,11 +130,11 @@ Partial Public Class clsScripMaster
             End If
             Dim sFilter As String = "name='" & sUnderLying & "'"
             Select Case Segment
-                Case ExchSegment.NSECUR, ExchSegment.MCXOPT, ExchSegment.NCDOPT, ExchSegment.MCXSXCUR
+                Case ExchSegment.NSECurr, ExchSegment.MCXComm, ExchSegment.NCDEXComm, ExchSegment.MCXSXCUR
                     sFilter &= " and (cptype='" & sInstType & "')"
             End Select
             Select Case Segment
-                Case ExchSegment.NSEOPT, ExchSegment.NCDOPT, ExchSegment.NSEFUT, ExchSegment.NSECUR, ExchSegment.MCXFUT, ExchSegment.MCXOPT, ExchSegment.MCXSXCUR
+                Case ExchSegment.NSEFO, ExchSegment.NCDEXComm, ExchSegment.NSEFO, ExchSegment.NSECurr, ExchSegment.MCXComm, ExchSegment.MCXComm, ExchSegment.MCXSXCUR
                     'ignore
                 Case Else
                     sFilter &= " and (cptype='" & InstType2CPType(sInstType) & "')"
@@ -276,7 +276,7 @@ Partial Public Class clsScripMaster
             ' are returned.
             If sExpiry.ToUpper() <> "--ALL--" Then
                 Select Case Segment
-                    Case ExchSegment.NCDFUT, ExchSegment.NCDOPT
+                    Case ExchSegment.NCDEXComm, ExchSegment.NCDEXComm
                         sFilter &= " and expiry=" & SecondsFrom1980(sExpiry)
                     Case Else
                         ' For every segment except NCDFUT and NCDOPT, the stored expiry is matched

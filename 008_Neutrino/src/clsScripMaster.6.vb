@@ -19,7 +19,7 @@ Partial Public Class clsScripMaster
             ' For DerivativeCurrency, expiry is compared as SecondsFrom1980 alone; every other
             ' segment adds 52200 to match how those rows store expiry.
             If sExpiry.ToUpper <> "--ALL--" Then
-                If Segment = ExchSegment.DerivativeCurrency Then
+                If Segment = ExchSegment.NSECurr Then
                     sFilter += " and expiry=" & CStr(SecondsFrom1980(sExpiry))
                 Else
                     sFilter += " and expiry=" & CStr(SecondsFrom1980(sExpiry) + 52200)
@@ -140,13 +140,13 @@ Partial Public Class clsScripMaster
                 If m_bSQLite = True Then
                     Dim sSQL As String
                     Dim dt As DataTable
-                    sSQL = "SELECT Name FROM ScripMaster WHERE Segment=" & CStr(Conv2Int(ExchSegment.MCX))
+                    sSQL = "SELECT Name FROM ScripMaster WHERE Segment=" & CStr(Conv2Int(ExchSegment.MCXComm))
                     dt = oSQLiteDB.GetDataTable(sSQL)
                     If dt IsNot Nothing AndAlso dt.Rows.Count > 0 Then
                         aDataRows = dt.Select("1=1")
                     End If
                 Else
-                    aDataRows = GetFilteredData(ExchSegment.MCX, String.Empty, True, New String() {"name"}, bAddItemALL)
+                    aDataRows = GetFilteredData(ExchSegment.MCXComm, String.Empty, True, New String() {"name"}, bAddItemALL)
                 End If
                 If aDataRows.Length > 0 Then m_aICEXUnderlyings = Array.ConvertAll(aDataRows, AddressOf DR2Underlying)
             End If
@@ -161,7 +161,7 @@ Partial Public Class clsScripMaster
     Function GetICEXExpiries(ByVal sUnderLying As String, Optional ByVal bAddItemALL As Boolean = False) As String()
         Try
             Dim sFilter As String = "name='" & sUnderLying & "'"
-            Dim oDataRows() As DataRow = GetFilteredData(ExchSegment.MCX, sFilter, True, New String() {"expiry"}, bAddItemALL)
+            Dim oDataRows() As DataRow = GetFilteredData(ExchSegment.MCXComm, sFilter, True, New String() {"expiry"}, bAddItemALL)
             If bAddItemALL = True Then
                 Dim aItems As String() = New String() {"--All--"}
                 Dim aItems1 As String() = Array.ConvertAll(oDataRows, AddressOf DR2Expiry)
@@ -242,7 +242,7 @@ Partial Public Class clsScripMaster
             If sUnderlying.ToUpper <> "--ALL--" Then
                 sKiteFilter &= " and name='" & sUnderlying & "'"
             End If
-            If seg = ExchSegment.DerivativeEquity Then
+            If seg = ExchSegment.NSEFO Then
                 If sInstType.ToUpper <> "--ALL--" Then
                     sKiteFilter &= " and (" & "cptype='" & InstType2CPType(sInstType) & "')"
                 End If
@@ -270,8 +270,8 @@ Partial Public Class clsScripMaster
         Try
             Dim dt As DataTable
             If Seg = -1 Then
-                dt = m_dt(ExchSegment.NSE).Copy()
-                dt.Merge(m_dt(ExchSegment.BSE))
+                dt = m_dt(ExchSegment.NSECash).Copy()
+                dt.Merge(m_dt(ExchSegment.BSECash))
             Else
                 dt = m_dt(Seg)
             End If
@@ -298,7 +298,7 @@ Partial Public Class clsScripMaster
     Function GetToken(ByVal sUnderlying As String, ByVal sInstType As String, ByVal sExpiry As String, ByVal sStrikePrice As String) As UInt32
         Try
             Dim sKiteFilter As String = "name='" & sUnderlying.Trim & "' and (" & "cptype='" & InstType2CPType(sInstType) & "') and Expiry=" & CStr(SecondsFrom1980(sExpiry) + 52200) & " and strikeprice=" & Conv2Sng("0" & sStrikePrice)
-            Dim aRows() As DataRow = m_dt(ExchSegment.DerivativeEquity).Select(sKiteFilter)
+            Dim aRows() As DataRow = m_dt(ExchSegment.NSEFO).Select(sKiteFilter)
             If Not aRows Is Nothing AndAlso aRows.Length > 0 Then
                 Return CUInt(aRows(0).Item("scripcode"))
             Else
@@ -315,14 +315,14 @@ Partial Public Class clsScripMaster
             Dim sKiteFilter As String = "name='" & sUnderlying.Trim() & "' "
             Dim iExpiry As Integer = dt2secs(CDate(sExpiry))
             ' These segments match on name and expiry only, with no CPType and no offset.
-            If Segment = ExchSegment.MCX OrElse Segment = ExchSegment.Commodity OrElse Segment = ExchSegment.NCDEX OrElse Segment = ExchSegment.DerivativeLong OrElse Segment = ExchSegment.NSEL Then
+            If Segment = ExchSegment.MCXComm OrElse Segment = ExchSegment.MCXComm OrElse Segment = ExchSegment.NCDEXComm OrElse Segment = ExchSegment.NSEFO OrElse Segment = ExchSegment.NSEL Then
                 sKiteFilter &= "and Expiry=" & CStr(iExpiry)
-            ElseIf Segment = ExchSegment.DerivativeEquityLong Then
+            ElseIf Segment = ExchSegment.NSEFO Then
                 sKiteFilter &= "and (" & "cptype='" & InstType2CPType(sInstType) & "') and Expiry=" & CStr(iExpiry)
-            ElseIf Segment = ExchSegment.MCXSX Then
+            ElseIf Segment = ExchSegment.MCXSXCASH Then
                 ' MCXSX accepts an expiry stored either with or without the 52200 offset.
                 sKiteFilter &= "and (Expiry=" & CStr(iExpiry) & " or Expiry=" & CStr(iExpiry + 52200) & ")"
-            ElseIf Segment = ExchSegment.DerivativeCurrency Then
+            ElseIf Segment = ExchSegment.NSECurr Then
                 sKiteFilter &= "and (" & "cptype='" & InstType2CPType(sInstType) & "') and Expiry=" & CStr(iExpiry)
             Else
                 sKiteFilter &= "and (" & "cptype='" & InstType2CPType(sInstType) & "') and Expiry=" & CStr(iExpiry + 52200)
@@ -340,9 +340,9 @@ Partial Public Class clsScripMaster
     Function GetToken(ByVal sExch As String, ByVal sScrip As String, ByVal sSeries As String) As UInt32
         Try
             Dim sKiteFilter As String
-            Dim eSeg As GalneVex.Custom.ExchSegment = ExchSegment.NSE
+            Dim eSeg As GalneVex.Custom.ExchSegment = ExchSegment.NSECash
             ' Only "B" selects BSE; any other exchange code searches NSE.
-            If sExch = "B" Then eSeg = ExchSegment.BSE
+            If sExch = "B" Then eSeg = ExchSegment.BSECash
             sKiteFilter = "name='" & sScrip & "'"
             ' Series narrows the match only for NSE and only when one is given.
             If sExch = "N" And sSeries <> String.Empty Then sKiteFilter &= " and series='" & sSeries & "'"

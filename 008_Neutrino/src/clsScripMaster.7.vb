@@ -78,7 +78,7 @@ Partial Public Class clsScripMaster
             If m_aNSEScrips.Length = 0 Then
                 rows = New DataRow() {}
                 If m_bSQLite = True Then
-                    sQuery = "SELECT Name FROM ScripMaster WHERE Segment=" & Conv2Int(ExchSegment.NSE)
+                    sQuery = "SELECT Name FROM ScripMaster WHERE Segment=" & Conv2Int(ExchSegment.NSECash)
                     dtSQLite = oSQLiteDB.GetDataTable(sQuery)
                     If dtSQLite Is Nothing = False AndAlso dtSQLite.Rows.Count > 0 Then
                         ' Select("1=1") returns every row of the table as an array, which is
@@ -86,7 +86,7 @@ Partial Public Class clsScripMaster
                         rows = dtSQLite.Select("1=1")
                     End If
                 Else
-                    rows = GetFilteredData(ExchSegment.NSE, String.Empty, False, New String() {"name"}, False)
+                    rows = GetFilteredData(ExchSegment.NSECash, String.Empty, False, New String() {"name"}, False)
                 End If
                 If rows.Length > 0 Then
                     m_aNSEScrips = Array.ConvertAll(Of DataRow, String)(rows, AddressOf DR2ScripName)
@@ -108,13 +108,13 @@ Partial Public Class clsScripMaster
                 aCodes = New String() {}
                 rows = New DataRow() {}
                 If m_bSQLite = True Then
-                    sQuery = "SELECT ScripCode, Name FROM ScripMaster WHERE Segment=" & Conv2Int(ExchSegment.BSE)
+                    sQuery = "SELECT ScripCode, Name FROM ScripMaster WHERE Segment=" & Conv2Int(ExchSegment.BSECash)
                     dtSQLite = oSQLiteDB.GetDataTable(sQuery)
                     If dtSQLite Is Nothing = False AndAlso dtSQLite.Rows.Count > 0 Then
                         rows = dtSQLite.Select("1=1")
                     End If
                 Else
-                    rows = GetFilteredData(ExchSegment.BSE, String.Empty, False, New String() {"name"}, False)
+                    rows = GetFilteredData(ExchSegment.BSECash, String.Empty, False, New String() {"name"}, False)
                 End If
                 If rows.Length > 0 Then
                     aNames = Array.ConvertAll(Of DataRow, String)(rows, AddressOf DR2ScripName)
@@ -267,7 +267,7 @@ Partial Public Class clsScripMaster
             If m_aNSEScripsDX.Length = 0 Then
                 ' This always reads the in-memory tables, whatever m_bSQLite says, and the
                 ' result is not sorted.
-                rows = GetFilteredData(ExchSegment.NSE, String.Empty, True, New String() {"name"}, False)
+                rows = GetFilteredData(ExchSegment.NSECash, String.Empty, True, New String() {"name"}, False)
                 m_aNSEScripsDX = Array.ConvertAll(Of DataRow, DevExpress.XtraEditors.Controls.ImageComboBoxItem)(rows, AddressOf DR2ScripNameDX)
             End If
             Return m_aNSEScripsDX
@@ -284,10 +284,10 @@ Partial Public Class clsScripMaster
                 aNames = New DevExpress.XtraEditors.Controls.ImageComboBoxItem() {}
                 aCodes = New DevExpress.XtraEditors.Controls.ImageComboBoxItem() {}
 
-                rows = GetFilteredData(ExchSegment.BSE, String.Empty, False, New String() {"name"}, False)
+                rows = GetFilteredData(ExchSegment.BSECash, String.Empty, False, New String() {"name"}, False)
                 aNames = Array.ConvertAll(Of DataRow, DevExpress.XtraEditors.Controls.ImageComboBoxItem)(rows, AddressOf DR2ScripNameDX)
 
-                rows = GetFilteredData(ExchSegment.BSE, String.Empty, False, New String() {"scripcode"}, False)
+                rows = GetFilteredData(ExchSegment.BSECash, String.Empty, False, New String() {"scripcode"}, False)
                 aiKey = Array.ConvertAll(Of DataRow, Int32)(rows, AddressOf DR2ScripCode)
                 Array.Sort(aiKey)
                 aCodes = Array.ConvertAll(Of Int32, DevExpress.XtraEditors.Controls.ImageComboBoxItem)(aiKey, AddressOf DR2ScripCodeDX)
@@ -310,12 +310,12 @@ Partial Public Class clsScripMaster
         Dim sSeg As ExchSegment, rows() As DataRow, sCriteria As String, dtSQLite As DataTable, sQuery As String
         Try
             'NSE series by scripcode/name
-            sSeg = ExchSegment.NSE
+            sSeg = ExchSegment.NSECash
             ' Any value other than "B", including "U" and an empty string, looks up the NSE
             ' segment.
             If sExch = "B" Then
                 'BSE series by scripcode/name
-                sSeg = ExchSegment.BSE
+                sSeg = ExchSegment.BSECash
             End If
             rows = New DataRow() {}
             ' Matches sScrip as either a name or a scripcode. Quotes are doubled because the
@@ -371,9 +371,9 @@ Partial Public Class clsScripMaster
     Public Function GetSeriesDX(ByVal sExch As String, ByVal sScrip As String) As DevExpress.XtraEditors.Controls.ImageComboBoxItem()
         Dim rows() As DataRow, sSeg As ExchSegment, sCriteria As String
         Try
-            sSeg = ExchSegment.NSE
+            sSeg = ExchSegment.NSECash
             If sExch = "B" Then
-                sSeg = ExchSegment.BSE
+                sSeg = ExchSegment.BSECash
             End If
 
             sCriteria = "name='" & Replace(sScrip, "'", "''") & "'"
@@ -398,9 +398,9 @@ Partial Public Class clsScripMaster
     Public Function GetCoName(ByVal sExch As String, ByVal sSymbol As String, Optional ByVal sSeries As String = "") As String
         Dim rows() As DataRow, sSeg As ExchSegment, sCriteria As String
         Try
-            sSeg = ExchSegment.NSE
+            sSeg = ExchSegment.NSECash
             If sExch = "B" Then
-                sSeg = ExchSegment.BSE
+                sSeg = ExchSegment.BSECash
             End If
 
             ' A numeric symbol is matched as a scripcode without quotes. Any other symbol is

@@ -222,7 +222,7 @@ Partial Public Class clsScripMaster
             sSymbol = GetSymbol1(iToken)
             sFilter = "name='" & sSymbol & "' and Expiry=" & GetCurrExpiry(sSymbol)
             If sInstType <> String.Empty Then sFilter = sFilter & " and (CPType='" & InstType2CPType(sInstType) & "')"
-            drs = m_dt(ExchSegment.NSE_FO).Select(sFilter, "StrikePrice")
+            drs = m_dt(ExchSegment.NSEFO).Select(sFilter, "StrikePrice")
 
             ' A last rate of -1 means no centring: every matching strike is returned, in strike
             ' order.
@@ -271,7 +271,7 @@ Partial Public Class clsScripMaster
                     sFilter = "name='" & drs(0)("name").ToString.Trim & "' and CPType='XX'"
                     ' For a "C" token its own code is left out of the chain. For "D" it stays in.
                     If sType = "C" Then sFilter = sFilter & " and scripcode <> " & iToken
-                    drs1 = m_dt(ExchSegment.NSE_FO).Select(sFilter, "Expiry")
+                    drs1 = m_dt(ExchSegment.NSEFO).Select(sFilter, "Expiry")
                     Return Array.ConvertAll(Of DataRow, UInt32)(drs1, AddressOf DR2Token)
                 ElseIf (sType = "M") Or (sType = "U") Then
                     ' Unlike the C/D branch, the name is not trimmed here, and rows come from the
@@ -308,7 +308,7 @@ Partial Public Class clsScripMaster
                 ' futures below are always read from the NSE_FO table.
                 iExpiry = GetCurrExpiry(sSymbol)
                 sFilter = "CPType='XX' and Expiry=" & iExpiry
-                drs = m_dt(ExchSegment.NSE_FO).Select(sFilter, "Name")
+                drs = m_dt(ExchSegment.NSEFO).Select(sFilter, "Name")
                 If Not drs Is Nothing AndAlso drs.Length > 0 Then
                     ar = Array.ConvertAll(Of DataRow, UInt32)(drs, AddressOf DR2Token)
 

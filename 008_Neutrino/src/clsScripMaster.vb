@@ -119,9 +119,9 @@ Partial Public Class clsScripMaster
 
             ' Only these three segments keep a summary table. Every other segment clears only its
             ' list.
-            If Segment = ExchSegment.NSEFNO Then
+            If Segment = ExchSegment.NSEFO Then
                 m_htFNOSumm.Clear()
-            ElseIf Segment = ExchSegment.NSECURFUT Then
+            ElseIf Segment = ExchSegment.NSECurr Then
                 m_htCurrSumm.Clear()
             ElseIf Segment = ExchSegment.BSEFO Then
                 m_htBSEFOSumm.Clear()
@@ -353,7 +353,7 @@ Partial Public Class clsScripMaster
         Try
             ' The segment is fixed here, whatever the data's own segment is. AddCurrScrips2AL and
             ' AddBSEFOScrips2AL do the same for their segments.
-            m_alMasters(ExchSegment.NSEFNO).Add((stFNOScripDetArray))
+            m_alMasters(ExchSegment.NSEFO).Add((stFNOScripDetArray))
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -380,7 +380,7 @@ Partial Public Class clsScripMaster
     End Sub
     Public Sub AddCurrScrips2AL(ByVal stFNOScripDetArray() As FNOMasterDetArray)
         Try
-            m_alMasters(ExchSegment.NSECURFUT).Add((stFNOScripDetArray))
+            m_alMasters(ExchSegment.NSECurr).Add((stFNOScripDetArray))
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -214,7 +214,7 @@ Public Class clsSpdOrderBook
                 dr.Item("Leg1ScripCode") = stOrderPacket.Leg1Inst.Token
                 ' NCX and BCX legs take the request's security id as their name. Other segments
                 ' look the symbol up by token.
-                If OrdReq.Segment = GalneVex.Custom.ExchSegment.NCX OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.BCX Then
+                If OrdReq.Segment = GalneVex.Custom.ExchSegment.NCDEXComm OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.BCX Then
                     dr.Item("Leg1Name") = Trim(OrdReq.SecID.ToUpper)
                 Else
                     dr.Item("Leg1Name") = g_objScripMaster.GetSymbol(stOrderPacket.Leg1Inst.Token, "L")
@@ -222,7 +222,7 @@ Public Class clsSpdOrderBook
                 ' The buy or sell column keeps only the first letter of the order type name.
                 dr.Item("Leg1BS") = GalneVex.Custom.GetOrderType(stOrderPacket.Leg1Inst.OrderType).Substring(0, 1)
                 dr.Item("Leg2ScripCode") = stOrderPacket.Leg2Inst.Token
-                If OrdReq.Segment = GalneVex.Custom.ExchSegment.NCX OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.BCX Then
+                If OrdReq.Segment = GalneVex.Custom.ExchSegment.NCDEXComm OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.BCX Then
                     dr.Item("Leg2Name") = Trim(OrdReq.SecID.ToUpper)
                 Else
                     dr.Item("Leg2Name") = g_objScripMaster.GetSymbol(stOrderPacket.Leg2Inst.Token, "L")
@@ -368,7 +368,7 @@ Public Class clsSpdOrderBook
             dr.Item("Leg1ScripCode") = stOrdPktDet.Leg1Inst.Token
             ' For other segments the name is looked up only when the request has no symbol.
             ' Otherwise the column keeps whatever it already held.
-            If stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.NCX OrElse stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.BCX Then
+            If stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.NCDEXComm OrElse stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.BCX Then
                 dr.Item("Leg1Name") = Trim(stOrdPktDet.SecID.ToUpper)
             ElseIf stOrdPktDet.Leg1Inst.Symbol = "" Then
                 dr.Item("Leg1Name") = g_objScripMaster.GetSymbol(stOrdPktDet.Leg1Inst.Token, "L")
@@ -377,7 +377,7 @@ Public Class clsSpdOrderBook
             ' throw, and the exception is logged.
             dr.Item("Leg1BS") = "BS".Substring(stOrdPktDet.Leg1Inst.OrderType, 1)
             dr.Item("Leg2ScripCode") = stOrdPktDet.Leg2Inst.Token
-            If stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.NCX OrElse stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.BCX Then
+            If stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.NCDEXComm OrElse stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.BCX Then
                 dr.Item("Leg2Name") = Trim(stOrdPktDet.SecID.ToUpper)
             ElseIf stOrdPktDet.Leg2Inst.Symbol = "" Then
                 dr.Item("Leg2Name") = g_objScripMaster.GetSymbol(stOrdPktDet.Leg2Inst.Token, "L")
@@ -408,7 +408,7 @@ Public Class clsSpdOrderBook
             dr.Item("BrokerOrderTime") = stOrdPktDet.BrokerOrderTime
             ' For NCX and BCX the IM order id is stored in ExchOrderID, which the IM-id lookups
             ' elsewhere depend on.
-            If stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.NCX OrElse stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.BCX Then
+            If stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.NCDEXComm OrElse stOrdPktDet.Segment = GalneVex.Custom.ExchSegment.BCX Then
                 dr.Item("ExchOrderId") = stOrdPktDet.IMOrderID
             Else
                 dr.Item("ExchOrderId") = stOrdPktDet.ExchOrderID
@@ -761,7 +761,7 @@ Public Class clsSpdOrderBook
 
             ' NCX, BCX and FCX confirmations can carry only the IM order id, which is stored in
             ' ExchOrderID. So when the broker id finds nothing, the lookup falls back to that id.
-            If (drows.Length = 0) AndAlso (stRecd.Segment = GalneVex.Custom.ExchSegment.NCX OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.BCX OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.FCX) Then
+            If (drows.Length = 0) AndAlso (stRecd.Segment = GalneVex.Custom.ExchSegment.NCDEXComm OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.BCX OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.FCX) Then
                 'Some conversionbackoffice modify/cancel Reqs recd can be partially done. so conf recd will contain IMOrderId and not BrokerOrderId
                 sFilter = "ExchOrderID='" & stRecd.IMOrderID & "'"
                 drows = dt.Select(sFilter)
@@ -820,7 +820,7 @@ Public Class clsSpdOrderBook
                         If stRecd.ReqType = GalneVex.Custom.eRequestType.Modify OrElse stRecd.ReqType = GalneVex.Custom.eRequestType.Cancel Then
                             sMsgStr = CreateMsgStr(stRecd, MsgCd, OrdReq.TimeInForce, IOC)
                             'Revert back to earlier values for modify and cancel rejected orders
-                            GetBackEarlierOrderValues(drows(0), OrdReq, OrdReq.Segment = GalneVex.Custom.ExchSegment.NCX OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.BCX)
+                            GetBackEarlierOrderValues(drows(0), OrdReq, OrdReq.Segment = GalneVex.Custom.ExchSegment.NCDEXComm OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.BCX)
                         End If
 
 
@@ -840,7 +840,7 @@ Public Class clsSpdOrderBook
                 If MsgCd = GalneVex.Custom.MessageCodes.SP2106 AndAlso (stRecd.ReqType = GalneVex.Custom.eRequestType.Modify OrElse stRecd.ReqType = GalneVex.Custom.eRequestType.Cancel) Then
                     stRecd.BrokerOrderID = OrdReq.OldBrokerOrderID
                 Else
-                    If stRecd.Segment = GalneVex.Custom.ExchSegment.NCX OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.BCX OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.FCX Then
+                    If stRecd.Segment = GalneVex.Custom.ExchSegment.NCDEXComm OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.BCX OrElse stRecd.Segment = GalneVex.Custom.ExchSegment.FCX Then
                         drows(0).Item("ExchOrderId") = stRecd.IMOrderID
                         OrdReq.IMOrderID = stRecd.IMOrderID
                     Else

@@ -83,7 +83,7 @@ Public Class clsSpreadMaster
         Try
             Dim bDeleted As Boolean = False
             ' Only these segments are pruned. Cash segments keep all their rows.
-            Dim aSegs As ExchSegment() = New ExchSegment() {ExchSegment.NFO_Futures, ExchSegment.NFO_Options, ExchSegment.MCX_Futures, ExchSegment.MCX_Opions, ExchSegment.MCXSX_Futures, ExchSegment.BFUT, ExchSegment.ADANI, ExchSegment.NCDEX_Futures, ExchSegment.CDS_Futures}
+            Dim aSegs As ExchSegment() = New ExchSegment() {ExchSegment.NSEFO, ExchSegment.NFO_Options, ExchSegment.MCXComm, ExchSegment.MCX_Opions, ExchSegment.MCXSXFNO, ExchSegment.BSEFO, ExchSegment.ADANI, ExchSegment.NCDEXComm, ExchSegment.NSECurr}
             Dim dt As DataTable
             For Each eSeg As ExchSegment In aSegs
                 If Not m_dt(eSeg) Is Nothing AndAlso m_dt(eSeg).Rows.Count > 0 Then
@@ -145,27 +145,27 @@ Public Class clsSpreadMaster
     ''' </summary>
     Private Function GetSegmentFilt(ByVal Segment As ExchSegment) As String
         Select Case Segment
-            Case ExchSegment.NSECM
+            Case ExchSegment.NSECash
                 Return "Exch='N' and Exchtype='C'"
-            Case ExchSegment.BSECM
+            Case ExchSegment.BSECash
                 Return "Exch='B' and Exchtype='C'"
-            Case ExchSegment.NFO_Futures
+            Case ExchSegment.NSEFO
                 Return "Exch='N' and Exchtype='D'"
             Case ExchSegment.NFO_Options
                 Return "Exch='N' and Exchtype='U'"
-            Case ExchSegment.MCX_Futures
+            Case ExchSegment.MCXComm
                 Return "Exch='M' and Exchtype='M'"
             Case ExchSegment.MCX_Opions
                 Return "Exch='M' and Exchtype='U'"
-            Case ExchSegment.MCXSX_Futures
+            Case ExchSegment.MCXSXFNO
                 Return "Exch='N' and Exchtype='M'"
-            Case ExchSegment.BFUT
+            Case ExchSegment.BSEFO
                 Return "Exch='I' and Exchtype='M'"
             Case ExchSegment.ADANI
                 Return "Exch='A' and ExchType='M'"
-            Case ExchSegment.NCDEX_Futures
+            Case ExchSegment.NCDEXComm
                 Return "Exch='U' and ExchType='M'"
-            Case ExchSegment.CDS_Futures
+            Case ExchSegment.NSECurr
                 Return "Exch='P' and ExchType='M'"
             Case Else
                 Return String.Empty

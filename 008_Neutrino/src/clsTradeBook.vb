@@ -66,7 +66,7 @@ Public Class clsTradeBook : Inherits clsReports
             If stTrdConf.OrderType <> eOrderType.X Then
                 ' On these three segments the exchange IDs are the IM strings. Every other segment
                 ' uses the numeric IDs as text.
-                If stTrdConf.Segment = ExchSegment.MCXSX_FO OrElse stTrdConf.Segment = ExchSegment.MCXSX_COM OrElse stTrdConf.Segment = ExchSegment.NCDEX_COM Then
+                If stTrdConf.Segment = ExchSegment.MCXSXFNO OrElse stTrdConf.Segment = ExchSegment.MCXSXCASH OrElse stTrdConf.Segment = ExchSegment.NCDEXComm Then
                     strExchOrdID = stTrdConf.IMOrderID
                     strExchTrdID = stTrdConf.IMTradeID
                 Else
@@ -108,7 +108,7 @@ Public Class clsTradeBook : Inherits clsReports
                 r("Rate") = stTrdConf.TrdPrice
                 r("OrgQty") = stTrdConf.OrderQty
                 r("PendQty") = stTrdConf.PendQty
-                If stTrdConf.Segment = ExchSegment.MCXSX_FO OrElse stTrdConf.Segment = ExchSegment.MCXSX_COM OrElse stTrdConf.Segment = ExchSegment.NCDEX_COM Then
+                If stTrdConf.Segment = ExchSegment.MCXSXFNO OrElse stTrdConf.Segment = ExchSegment.MCXSXCASH OrElse stTrdConf.Segment = ExchSegment.NCDEXComm Then
                     r("ExchOrderID") = stTrdConf.IMOrderID
                     r("ExchTradeID") = stTrdConf.IMTradeID
                 Else
@@ -156,7 +156,7 @@ Public Class clsTradeBook : Inherits clsReports
             Dim strFilter As String = ""
             If stTrdConf.OrderType <> eOrderType.X Then
 
-                If stTrdConf.Segment = ExchSegment.MCXSX_FO OrElse stTrdConf.Segment = ExchSegment.MCXSX_COM OrElse stTrdConf.Segment = ExchSegment.NCDEX_COM Then
+                If stTrdConf.Segment = ExchSegment.MCXSXFNO OrElse stTrdConf.Segment = ExchSegment.MCXSXCASH OrElse stTrdConf.Segment = ExchSegment.NCDEXComm Then
                     strExchOrdID = stTrdConf.IMOrderID
                     strExchTrdID = stTrdConf.IMTradeID
                 Else
@@ -186,7 +186,7 @@ Public Class clsTradeBook : Inherits clsReports
                 r("Rate") = stTrdConf.TrdPrice
                 r("OrgQty") = stTrdConf.OrderQty
                 r("PendQty") = stTrdConf.PendQty
-                If stTrdConf.Segment = ExchSegment.MCXSX_FO OrElse stTrdConf.Segment = ExchSegment.MCXSX_COM OrElse stTrdConf.Segment = ExchSegment.NCDEX_COM Then
+                If stTrdConf.Segment = ExchSegment.MCXSXFNO OrElse stTrdConf.Segment = ExchSegment.MCXSXCASH OrElse stTrdConf.Segment = ExchSegment.NCDEXComm Then
                     r("ExchOrderID") = stTrdConf.IMOrderID
                     r("ExchTradeID") = stTrdConf.IMTradeID
                 Else
@@ -272,7 +272,7 @@ Public Class clsTradeBook : Inherits clsReports
             htTrdConf.Add("Rate", stTrdConf.TrdPrice)
             htTrdConf.Add("OrgQty", stTrdConf.OrderQty)
             htTrdConf.Add("PendQty", stTrdConf.PendQty)
-            If stTrdConf.Segment = ExchSegment.MCXSX_FO OrElse stTrdConf.Segment = ExchSegment.MCXSX_COM OrElse stTrdConf.Segment = ExchSegment.NCDEX_COM Then
+            If stTrdConf.Segment = ExchSegment.MCXSXFNO OrElse stTrdConf.Segment = ExchSegment.MCXSXCASH OrElse stTrdConf.Segment = ExchSegment.NCDEXComm Then
                 htTrdConf.Add("ExchOrderID", stTrdConf.IMOrderID)
                 htTrdConf.Add("ExchTradeID", stTrdConf.IMTradeID)
             Else
@@ -412,7 +412,7 @@ Public Class clsTradeBook : Inherits clsReports
                                                     {"ExchTradeID", GetType(String), 20}, _
                                                     {"ExchTradeTime", GetType(DateTime), 8}, _
                                                     {"ETT", GetType(Int32), 4}, _
-                                                    {"BrokerOrderID", GetType(Int32), 4}, _
+                                                    {"BrokerOrderID", GetType(ULong), 8}, _
                                                     {"AtMarket", GetType(String), 1}, _
                                                     {"WithSL", GetType(String), 1}, _
                                                     {"OrderReqCode", GetType(String), 10}, _

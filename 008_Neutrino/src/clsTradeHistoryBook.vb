@@ -74,7 +74,7 @@ Public Class clsTradeHistoryBook
                 NewOrd("PendQty") = stTrdConf.PendQty
 
                 ' For NSECM, BSECM and MCXSXCM the exchange IDs come from the IM fields.
-                If stTrdConf.Segment = NSECM OrElse stTrdConf.Segment = BSECM OrElse stTrdConf.Segment = MCXSXCM Then
+                If stTrdConf.Segment = NSECash OrElse stTrdConf.Segment = BSECash OrElse stTrdConf.Segment = MCXSXCASH Then
                     NewOrd("ExchOrderID") = stTrdConf.IMOrderID
                     NewOrd("ExchTradeID") = stTrdConf.IMTradeID
                 Else
@@ -773,7 +773,7 @@ Public Class clsTradeHistoryBook
                         If stRecd.ReqType = eRequestType.Modify OrElse stRecd.ReqType = eRequestType.Cancel Then
                             ' The third argument restores BrokerTradeId only for NSECM, BSECM and
                             ' MCXSXCM; other segments keep the current ID.
-                            GetBackEarlierTradeValues(drCurOrder(0), stOrdReq, (stOrdReq.Segment = NSECM OrElse stOrdReq.Segment = BSECM OrElse stOrdReq.Segment = MCXSXCM))
+                            GetBackEarlierTradeValues(drCurOrder(0), stOrdReq, (stOrdReq.Segment = NSECash OrElse stOrdReq.Segment = BSECash OrElse stOrdReq.Segment = MCXSXCASH))
                         End If
                     Case MessageCodes.MsgMsgReplyNotConf 'Click thru message back 
                         drCurOrder(0)("Status") = "Received by Exchange"

@@ -58,9 +58,9 @@ Public Class clsTrdBkNew
                 ' TrdConf2Dict stores the same pair, so this match must stay in step with it,
                 ' or updates never hit and each confirmation inserts a duplicate.
                 If _
-                stTrdConf.Segment = ExchSegment.MCXFO OrElse _
-                stTrdConf.Segment = ExchSegment.MFO OrElse _
-                stTrdConf.Segment = ExchSegment.NCDEX Then
+                stTrdConf.Segment = ExchSegment.MCXComm OrElse _
+                stTrdConf.Segment = ExchSegment.MCXComm OrElse _
+                stTrdConf.Segment = ExchSegment.NCDEXComm Then
 
                     EOI = stTrdConf.IMOrderID
                     ETI = stTrdConf.IMTradeID
@@ -154,9 +154,9 @@ Public Class clsTrdBkNew
             htTrdConf.Add("OrgQty", stTrdConf.OrderQty)
             htTrdConf.Add("PendQty", stTrdConf.PendQty)
             If _
-            stTrdConf.Segment = ExchSegment.MCXFO OrElse _
-            stTrdConf.Segment = ExchSegment.MFO OrElse _
-            stTrdConf.Segment = ExchSegment.NCDEX Then
+            stTrdConf.Segment = ExchSegment.MCXComm OrElse _
+            stTrdConf.Segment = ExchSegment.MCXComm OrElse _
+            stTrdConf.Segment = ExchSegment.NCDEXComm Then
 
                 htTrdConf.Add("ExchOrderID", stTrdConf.IMOrderID)
                 htTrdConf.Add("ExchTradeID", stTrdConf.IMTradeID)
@@ -217,9 +217,9 @@ Public Class clsTrdBkNew
             Else
 
                 If _
-                stTrdConf.Segment = ExchSegment.MCXFO OrElse _
-                stTrdConf.Segment = ExchSegment.MFO OrElse _
-                stTrdConf.Segment = ExchSegment.NCDEX Then
+                stTrdConf.Segment = ExchSegment.MCXComm OrElse _
+                stTrdConf.Segment = ExchSegment.MCXComm OrElse _
+                stTrdConf.Segment = ExchSegment.NCDEXComm Then
 
                     EOI = stTrdConf.IMOrderID
                     ETI = stTrdConf.IMTradeID
@@ -254,9 +254,9 @@ Public Class clsTrdBkNew
             htTrdConf.Add("OrgQty", stTrdConf.OrderQty.ToString)
             htTrdConf.Add("PendQty", stTrdConf.PendQty.ToString)
             If _
-            stTrdConf.Segment = ExchSegment.MCXFO OrElse _
-            stTrdConf.Segment = ExchSegment.MFO OrElse _
-            stTrdConf.Segment = ExchSegment.NCDEX Then
+            stTrdConf.Segment = ExchSegment.MCXComm OrElse _
+            stTrdConf.Segment = ExchSegment.MCXComm OrElse _
+            stTrdConf.Segment = ExchSegment.NCDEXComm Then
 
                 htTrdConf.Add("ExchOrderID", stTrdConf.IMOrderID)
                 htTrdConf.Add("ExchTradeID", stTrdConf.IMTradeID)

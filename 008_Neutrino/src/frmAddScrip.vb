@@ -112,12 +112,12 @@ Public Class frmAddScrip
                 ' boxes are visible.
                 If tscSegment.Items.Count > 0 Then tscSegment.SelectedIndex = i
 
-                If gblVar.GetEnableSegment(ExchSegment.NSECM) Then
+                If gblVar.GetEnableSegment(ExchSegment.NSECash) Then
                     tscNSEScrips.Items.Clear()
                     tscNSEScrips.Items.AddRange(g_objScripMaster.GetNSEScrips)
                 End If
 
-                If gblVar.GetEnableSegment(ExchSegment.BSECM) Then
+                If gblVar.GetEnableSegment(ExchSegment.BSECash) Then
                     tscBSEScrips.Items.Clear()
                     tscBSEScrips.Items.AddRange(g_objScripMaster.GetBSEScrips)
                 End If
@@ -129,31 +129,31 @@ Public Class frmAddScrip
                     seg = ExchSegment.NSEFO
                 ElseIf gblVar.GetEnableSegment(ExchSegment.BSEFO) Then
                     seg = ExchSegment.BSEFO
-                ElseIf gblVar.GetEnableSegment(ExchSegment.NSECURFO) Then
-                    seg = ExchSegment.NSECURFO
-                ElseIf gblVar.GetEnableSegment(ExchSegment.MCXFO) Then
-                    seg = ExchSegment.MCXFO
-                ElseIf gblVar.GetEnableSegment(ExchSegment.NCDEXFO) Then
-                    seg = ExchSegment.NCDEXFO
+                ElseIf gblVar.GetEnableSegment(ExchSegment.NSECurr) Then
+                    seg = ExchSegment.NSECurr
+                ElseIf gblVar.GetEnableSegment(ExchSegment.MCXComm) Then
+                    seg = ExchSegment.MCXComm
+                ElseIf gblVar.GetEnableSegment(ExchSegment.NCDEXComm) Then
+                    seg = ExchSegment.NCDEXComm
                 ElseIf gblVar.GetEnableSegment(ExchSegment.FCX) Then
                     seg = ExchSegment.FCX
                 ElseIf gblVar.GetEnableSegment(ExchSegment.NSXFO) Then
                     seg = ExchSegment.NSXFO
-                ElseIf gblVar.GetEnableSegment(ExchSegment.BSXFO) Then
-                    seg = ExchSegment.BSXFO
-                ElseIf gblVar.GetEnableSegment(ExchSegment.NDXFO) Then
-                    seg = ExchSegment.NDXFO
-                ElseIf gblVar.GetEnableSegment(ExchSegment.BDXFO) Then
-                    seg = ExchSegment.BDXFO
-                ElseIf gblVar.GetEnableSegment(ExchSegment.NCOMDEXFO) Then
-                    seg = ExchSegment.NCOMDEXFO
-                ElseIf gblVar.GetEnableSegment(ExchSegment.ICEX) Then
-                    seg = ExchSegment.ICEX
+                ElseIf gblVar.GetEnableSegment(ExchSegment.BSEFO) Then
+                    seg = ExchSegment.BSEFO
+                ElseIf gblVar.GetEnableSegment(ExchSegment.NCDEXComm) Then
+                    seg = ExchSegment.NCDEXComm
+                ElseIf gblVar.GetEnableSegment(ExchSegment.BSEFO) Then
+                    seg = ExchSegment.BSEFO
+                ElseIf gblVar.GetEnableSegment(ExchSegment.NCDEXComm) Then
+                    seg = ExchSegment.NCDEXComm
+                ElseIf gblVar.GetEnableSegment(ExchSegment.ICEXComm) Then
+                    seg = ExchSegment.ICEXComm
                 End If
                 ' Only these five segments preload underlyings and instrument types. Every other
                 ' value, including -1, jumps to Skip.
                 Select Case seg
-                    Case ExchSegment.NSEFO, ExchSegment.BSEFO, ExchSegment.MCXFO, ExchSegment.ICEX, ExchSegment.NCDEXFO
+                    Case ExchSegment.NSEFO, ExchSegment.BSEFO, ExchSegment.MCXComm, ExchSegment.ICEXComm, ExchSegment.NCDEXComm
                     Case Else
                         GoTo Skip
                 End Select
@@ -200,17 +200,17 @@ Skip:
             ' throws and is only logged.
             Dim seg As ExchSegment = CInt(CType(tscSegment.SelectedItem, ClassLibrary.clsValDescPair).Value)
 
-            tscNSEScrips.Visible = seg = ExchSegment.NSECM
-            tscBSEScrips.Visible = seg = ExchSegment.BSECM
-            tscSeries.Visible = seg = ExchSegment.NSECM
+            tscNSEScrips.Visible = seg = ExchSegment.NSECash
+            tscBSEScrips.Visible = seg = ExchSegment.BSECash
+            tscSeries.Visible = seg = ExchSegment.NSECash
 
             With tscNMInstType
-                .Visible = seg = ExchSegment.MCXFO Or seg = ExchSegment.ICEX Or seg = ExchSegment.NCDEXFO Or seg = ExchSegment.NSXFO
+                .Visible = seg = ExchSegment.MCXComm Or seg = ExchSegment.ICEXComm Or seg = ExchSegment.NCDEXComm Or seg = ExchSegment.NSXFO
             End With
             ' For these four segments the underlyings depend on the NM instrument type. The list
             ' is reloaded by calling the handler directly, because the type's index may not change
             ' and so would not raise the event.
-            If seg = ExchSegment.MCXFO Or seg = ExchSegment.ICEX Or seg = ExchSegment.NCDEXFO OrElse seg = ExchSegment.NSXFO Then
+            If seg = ExchSegment.MCXComm Or seg = ExchSegment.ICEXComm Or seg = ExchSegment.NCDEXComm OrElse seg = ExchSegment.NSXFO Then
                 tscUnderlying.Items.Clear()
                 tscUnderlying.Text = ""
                 If tscNMInstType.SelectedItem IsNot Nothing Then tscNMInstType_SelectedIndexChanged(sender, e)
@@ -219,12 +219,12 @@ Skip:
             ' tscNMInstType_SelectedIndexChanged, which loads the underlyings.
             If tscNMInstType.Visible And tscNMInstType.SelectedIndex = -1 Then tscNMInstType.SelectedIndex = 0
 
-            tscUnderlying.Visible = Not (seg = ExchSegment.NSECM Or seg = ExchSegment.BSECM)
+            tscUnderlying.Visible = Not (seg = ExchSegment.NSECash Or seg = ExchSegment.BSECash)
 
-            Dim nse As Boolean = seg = ExchSegment.NSECM
-            Dim bse As Boolean = seg = ExchSegment.BSECM
+            Dim nse As Boolean = seg = ExchSegment.NSECash
+            Dim bse As Boolean = seg = ExchSegment.BSECash
             Dim fo As Boolean = Not (nse Or bse)
-            If fo AndAlso seg <> ExchSegment.MCXFO AndAlso seg <> ExchSegment.ICEX AndAlso seg <> ExchSegment.NCDEXFO AndAlso seg <> ExchSegment.NSXFO Then
+            If fo AndAlso seg <> ExchSegment.MCXComm AndAlso seg <> ExchSegment.ICEXComm AndAlso seg <> ExchSegment.NCDEXComm AndAlso seg <> ExchSegment.NSXFO Then
                 tscUnderlying.Items.Clear()
                 Dim strUnderlying() As String = g_objScripMaster.GetUnderlyings(seg, False)
                 tscUnderlying.Items.AddRange(strUnderlying)
@@ -233,7 +233,7 @@ Skip:
             End If
 
             With tscInstType
-                .Visible = fo And (seg = ExchSegment.NSEFO Or seg = ExchSegment.BSEFO Or seg = ExchSegment.NSECURFO)
+                .Visible = fo And (seg = ExchSegment.NSEFO Or seg = ExchSegment.BSEFO Or seg = ExchSegment.NSECurr)
             End With
 
             tscExpiry.Visible = fo
@@ -241,7 +241,7 @@ Skip:
             ' These segments keep expiry visibility as set from fo. The others let the NM type
             ' value decide below.
             Select Case seg
-                Case ExchSegment.NCDEXFO, ExchSegment.NSECM, ExchSegment.BSECM, ExchSegment.NSEFO
+                Case ExchSegment.NCDEXComm, ExchSegment.NSECash, ExchSegment.BSECash, ExchSegment.NSEFO
                     GoTo Skip
             End Select
 
@@ -299,12 +299,12 @@ Skip:
             If underlying <> "" Then
                 Dim seg As ExchSegment = CInt(CType(tscSegment.SelectedItem, ClassLibrary.clsValDescPair).Value)
                 Dim inst As String = tscInstType.Text.Trim
-                If seg = ExchSegment.MCXFO OrElse seg = ExchSegment.ICEX OrElse seg = ExchSegment.NCDEXFO OrElse seg = ExchSegment.NSXFO Then
+                If seg = ExchSegment.MCXComm OrElse seg = ExchSegment.ICEXComm OrElse seg = ExchSegment.NCDEXComm OrElse seg = ExchSegment.NSXFO Then
                     inst = CType(tscNMInstType.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString
                 End If
                 If inst = "" Then
                     ' Currency segments with no type selected are looked up as "CurrFut".
-                    If seg = ExchSegment.BDXFO OrElse seg = ExchSegment.NDXFO OrElse seg = ExchSegment.NSECURFO OrElse seg = ExchSegment.FCX Then inst = "CurrFut"
+                    If seg = ExchSegment.BSEFO OrElse seg = ExchSegment.NCDEXComm OrElse seg = ExchSegment.NSECurr OrElse seg = ExchSegment.FCX Then inst = "CurrFut"
                 End If
 
                 If inst <> "" Then
@@ -407,7 +407,7 @@ Skip:
                         Dim seg As ExchSegment = CInt(CType(tscSegment.SelectedItem, ClassLibrary.clsValDescPair).Value)
                         ' MCXFO uses the NM type text, FCX needs only underlying and expiry, and
                         ' the rest use tscInstType.
-                        If seg = ExchSegment.MCXFO Then
+                        If seg = ExchSegment.MCXComm Then
                             m_iToken = g_objScripMaster.GetToken(seg, tscUnderlying.Text, tscNMInstType.Text, tscExpiry.Text, tscStrikePrice.Text)
                         ElseIf seg = ExchSegment.FCX Then
                             m_iToken = g_objScripMaster.GetToken(seg, tscUnderlying.Text, tscExpiry.Text)
@@ -415,7 +415,7 @@ Skip:
                             m_iToken = g_objScripMaster.GetToken(seg, tscUnderlying.Text, tscInstType.Text, tscExpiry.Text, tscStrikePrice.Text)
                         End If
                     ElseIf tscICEXUnderlying.Visible AndAlso (sender.Equals(tscICEXUnderlying) OrElse sender.Equals(tscExpiry)) Then
-                        m_iToken = g_objScripMaster.GetToken(ExchSegment.BDXFO, tscICEXUnderlying.Text, tscExpiry.Text)
+                        m_iToken = g_objScripMaster.GetToken(ExchSegment.BSEFO, tscICEXUnderlying.Text, tscExpiry.Text)
                     End If
                 End If
 

@@ -113,9 +113,9 @@ Public Class frmArbWatch
     ''' </summary>
     Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAdd.Click
         Try
-            Dim iNSE As UInt32 = PickScrip(ExchSegment.NSE, "NSE scrip")
+            Dim iNSE As UInt32 = PickScrip(ExchSegment.NSECash, "NSE scrip")
             If iNSE = 0 Then Exit Sub
-            Dim iBSE As UInt32 = PickScrip(ExchSegment.BSE, "BSE scrip")
+            Dim iBSE As UInt32 = PickScrip(ExchSegment.BSECash, "BSE scrip")
             If iBSE = 0 Then Exit Sub
             Dim stDet(0) As ArbDetails
             stDet(0).NSEToken = iNSE

@@ -777,7 +777,7 @@ Public Class frmArbWatch_old
                 ElseIf gblVar.AllowMCXFO Then
                     objExSeg = Custom.ExchSegment.ComEx
                 ElseIf gblVar.AllowNCDEXFO Then
-                    objExSeg = Custom.ExchSegment.NCDExFO
+                    objExSeg = Custom.ExchSegment.NCDEXComm
                 ElseIf gblVar.AllowCMNSLM Then
                     objExSeg = Custom.ExchSegment.NseSLB
                 ElseIf gblVar.AllowCMBSLM Then
@@ -785,13 +785,13 @@ Public Class frmArbWatch_old
                 ElseIf gblVar.AllowICEX Then
                     objExSeg = Custom.ExchSegment.ISE
                 ElseIf gblVar.AllowMCXCDS Then
-                    objExSeg = Custom.ExchSegment.MCXCDS
+                    objExSeg = Custom.ExchSegment.MCXCurr
                 ElseIf gblVar.AllowNCDEXCDS Then
                     objExSeg = Custom.ExchSegment.NCDExCDS
                 End If
                 Select Case objExSeg
                     Case Custom.ExchSegment.NSEFO, Custom.ExchSegment.BSEFO, _
-                        Custom.ExchSegment.ComEx, Custom.ExchSegment.NCDExFO, Custom.ExchSegment.MCXCDS, Custom.ExchSegment.NCDExCDS
+                        Custom.ExchSegment.ComEx, Custom.ExchSegment.NCDEXComm, Custom.ExchSegment.MCXCurr, Custom.ExchSegment.NCDExCDS
                         tscUnderlying.Items.Clear()
                         sUnderyings = g_objScripMaster.GetUnderlyings(objExSeg)
                         If Not sUnderyings Is Nothing Then
@@ -819,20 +819,20 @@ Public Class frmArbWatch_old
             ' Each segment item is a clsValDescPair whose Value is the ExchSegment.
             objExSeg = CType(CType(tscSegment.SelectedItem, ClassLibrary.clsValDescPair).Value, Custom.ExchSegment)
 
-            tscNSEScrips.Visible = objExSeg = Custom.ExchSegment.NSECM
-            tscBSEScrips.Visible = objExSeg = Custom.ExchSegment.BSECM
-            tscSeries.Visible = objExSeg = Custom.ExchSegment.NSECM
+            tscNSEScrips.Visible = objExSeg = Custom.ExchSegment.NSECash
+            tscBSEScrips.Visible = objExSeg = Custom.ExchSegment.BSECash
+            tscSeries.Visible = objExSeg = Custom.ExchSegment.NSECash
 
             tscNMInstType.Visible = objExSeg = Custom.ExchSegment.ComEx OrElse _
-                                objExSeg = Custom.ExchSegment.BCD OrElse _
-                                objExSeg = Custom.ExchSegment.NCDExFO OrElse _
+                                objExSeg = Custom.ExchSegment.BSECurr OrElse _
+                                objExSeg = Custom.ExchSegment.NCDEXComm OrElse _
                                 objExSeg = Custom.ExchSegment.NCDExCDS
 
             ' For these segments the underlyings depend on the NM instrument type, so the list is
             ' cleared and refilled from that combo.
             If objExSeg = Custom.ExchSegment.ComEx OrElse _
-               objExSeg = Custom.ExchSegment.BCD OrElse _
-               objExSeg = Custom.ExchSegment.NCDExFO OrElse _
+               objExSeg = Custom.ExchSegment.BSECurr OrElse _
+               objExSeg = Custom.ExchSegment.NCDEXComm OrElse _
                objExSeg = Custom.ExchSegment.NCDExCDS Then
                 tscUnderlying.Items.Clear() : tscUnderlying.Text = ""
                 If Not tscNMInstType.SelectedItem Is Nothing _
@@ -843,27 +843,27 @@ Public Class frmArbWatch_old
             If tscNMInstType.Visible And tscNMInstType.SelectedIndex = -1 _
             Then tscNMInstType.SelectedIndex = 0
 
-            tscUnderlying.Visible = Not (objExSeg = Custom.ExchSegment.NSECM OrElse objExSeg = Custom.ExchSegment.BSECM)
-            bNSE = objExSeg = Custom.ExchSegment.NSECM
-            bBSE = objExSeg = Custom.ExchSegment.BSECM
+            tscUnderlying.Visible = Not (objExSeg = Custom.ExchSegment.NSECash OrElse objExSeg = Custom.ExchSegment.BSECash)
+            bNSE = objExSeg = Custom.ExchSegment.NSECash
+            bBSE = objExSeg = Custom.ExchSegment.BSECash
             bDeriv = Not (bNSE Or bBSE)
             If bDeriv AndAlso objExSeg <> Custom.ExchSegment.ComEx _
-            AndAlso objExSeg <> Custom.ExchSegment.BCD _
-            AndAlso objExSeg <> Custom.ExchSegment.NCDExFO AndAlso objExSeg <> Custom.ExchSegment.NCDExCDS Then
+            AndAlso objExSeg <> Custom.ExchSegment.BSECurr _
+            AndAlso objExSeg <> Custom.ExchSegment.NCDEXComm AndAlso objExSeg <> Custom.ExchSegment.NCDExCDS Then
                 tscUnderlying.Items.Clear()
                 sUnderyings = g_objScripMaster.GetUnderlyings(objExSeg)
                 tscUnderlying.Items.AddRange(sUnderyings)
                 If tscUnderlying.Items.Count > 0 Then tscUnderlying.SelectedIndex = 0
             End If
 
-            tscInstType.Visible = bDeriv AndAlso (objExSeg = Custom.ExchSegment.NSEFO OrElse objExSeg = Custom.ExchSegment.BSEFO OrElse objExSeg = Custom.ExchSegment.NSECDS)
+            tscInstType.Visible = bDeriv AndAlso (objExSeg = Custom.ExchSegment.NSEFO OrElse objExSeg = Custom.ExchSegment.BSEFO OrElse objExSeg = Custom.ExchSegment.NSECurr)
             tscExpiry.Visible = bDeriv
             ' Applies to ComEx and to every segment other than NCDExFO, NSECM, BSECM and NSEFO,
             ' when an NM type is selected. Expiries are then shown only for the NM values "XX" and
             ' empty.
             If (objExSeg = Custom.ExchSegment.ComEx OrElse _
-                Not (objExSeg = Custom.ExchSegment.NCDExFO OrElse objExSeg = Custom.ExchSegment.NSECM OrElse _
-                     objExSeg = Custom.ExchSegment.BSECM OrElse objExSeg = Custom.ExchSegment.NSEFO)) _
+                Not (objExSeg = Custom.ExchSegment.NCDEXComm OrElse objExSeg = Custom.ExchSegment.NSECash OrElse _
+                     objExSeg = Custom.ExchSegment.BSECash OrElse objExSeg = Custom.ExchSegment.NSEFO)) _
                AndAlso Not tscNMInstType.SelectedItem Is Nothing Then
                 sNMInsttype = CType(tscNMInstType.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString()
                 tscExpiry.Visible = (sNMInsttype = "XX" OrElse sNMInsttype = "")
@@ -916,12 +916,12 @@ Public Class frmArbWatch_old
                 ' For these segments the instrument type is the Value of the NM combo, not the
                 ' text of tscInstType.
                 If objEx = Custom.ExchSegment.ComEx OrElse _
-                   objEx = Custom.ExchSegment.BCD OrElse _
-                   objEx = Custom.ExchSegment.NCDExFO OrElse _
+                   objEx = Custom.ExchSegment.BSECurr OrElse _
+                   objEx = Custom.ExchSegment.NCDEXComm OrElse _
                    objEx = Custom.ExchSegment.NCDExCDS Then sInstType = CType(tscNMInstType.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString()
 
                 ' Currency-type segments with no instrument type are looked up as "CurrFut".
-                If sInstType = "" Then If objEx = Custom.ExchSegment.ICE OrElse objEx = Custom.ExchSegment.MCXCDS OrElse objEx = Custom.ExchSegment.NSECDS OrElse objEx = Custom.ExchSegment.IDX Then sInstType = "CurrFut"
+                If sInstType = "" Then If objEx = Custom.ExchSegment.ICE OrElse objEx = Custom.ExchSegment.MCXCurr OrElse objEx = Custom.ExchSegment.NSECurr OrElse objEx = Custom.ExchSegment.NSEFO Then sInstType = "CurrFut"
                 If sInstType <> "" Then
                     sExpiries = g_objScripMaster.GetExpiries(objEx, sUnderlying, sInstType)
 
@@ -1015,7 +1015,7 @@ Public Class frmArbWatch_old
                     objEx = CType(CType(tscSegment.SelectedItem, ClassLibrary.clsValDescPair).Value, Custom.ExchSegment)
                     ' IDX needs only underlying and expiry. ComEx passes the NM combo's displayed
                     ' text as the instrument type.
-                    If objEx = Custom.ExchSegment.IDX Then
+                    If objEx = Custom.ExchSegment.NSEFO Then
                         iToken = g_objScripMaster.GetToken(objEx, tscUnderlying.Text, tscExpiry.Text)
                     Else
                         If objEx = Custom.ExchSegment.ComEx Then

@@ -54,14 +54,14 @@ Partial Public Class frmBulkOrder
                     If optSell.Checked Then ordReq.OrderType = GalneVex.Custom.eOrderType.Sell
 
                     ordReq.MarketLot = Conv2Int(ops(0)("MktLot"))
-                    If ordReq.Segment = GalneVex.Custom.ExchSegment.eCurrency Then
+                    If ordReq.Segment = GalneVex.Custom.ExchSegment.NSECurr Then
                         ' Currency quantity is typed in units and stored as lots, e.g. 3000 with a
                         ' market lot of 1000 gives 3.
                         ordReq.Qty = Conv2Int(xtbQty.Text) / ordReq.MarketLot
                         ordReq.QtyType = GalneVex.Custom.eQtyType.MktLot
                         ' This preference changes only the QtyType flag; Qty above is still the
                         ' lot count.
-                        If gblPref.QtyType(GalneVex.Custom.ExchSegment.eCurrency) Then
+                        If gblPref.QtyType(GalneVex.Custom.ExchSegment.NSECurr) Then
                             ordReq.QtyType = GalneVex.Custom.eQtyType.Qty
                         End If
                     Else
@@ -322,7 +322,7 @@ Partial Public Class frmBulkOrder
                 End If
                 gblVar.ClientCode = strTemp.ToUpper
                 ClientCodeChanged(Me)
-                g_objMDINeutrino.ShowMsg("Requested Reports (BoD+OrdBk+TrdBk) with FullDnld on ClientCode Validated in BulkOrder", eMsgType.SysMsg, True, False, 0, GalneVex.Custom.ExchSegment.eNone)
+                g_objMDINeutrino.ShowMsg("Requested Reports (BoD+OrdBk+TrdBk) with FullDnld on ClientCode Validated in BulkOrder", eMsgType.SysMsg, True, False, 0, GalneVex.Custom.ExchSegment.None)
                 RequestOrdTrdBook(True)
                 RequestCFDPosn("")
             End If

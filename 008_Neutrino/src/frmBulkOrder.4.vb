@@ -219,7 +219,7 @@ Partial Public Class frmBulkOrder
 
             If nToken <> 0 Then nTickSize = g_objScripMaster.GetTickSize(nToken)
 
-            If eExchSegment = Custom.ExchSegment.NSE_CD Then
+            If eExchSegment = Custom.ExchSegment.NSECurr Then
                 ' For NSE_CD the price is checked to 4 decimals. With tick 0.0025, 73.1250 gives
                 ' 731250 Mod 25 = 0 and passes. A zero tick skips the check.
                 If nTickSize <> 0 AndAlso CType(dRate * 10000, Int64) Mod CType(nTickSize * 10000, Int64) <> 0 Then
@@ -270,12 +270,12 @@ Partial Public Class frmBulkOrder
                     tscSegment.SelectedIndex = nPrevSegmentIndex
                 End If
 
-                If gblVar(0, Custom.ExchSegment.NSE_CM) = True Then
+                If gblVar(0, Custom.ExchSegment.NSECash) = True Then
                     tscNSEScrips.Items.Clear()
                     tscNSEScrips.Items.AddRange(g_objScripMaster.GetNSEScrips())
                 End If
 
-                If gblVar(0, Custom.ExchSegment.BSE_CM) = True Then
+                If gblVar(0, Custom.ExchSegment.BSECash) = True Then
                     tscBSEScrips.Items.Clear()
                     tscBSEScrips.Items.AddRange(g_objScripMaster.GetBSEScrips())
                 End If
@@ -284,32 +284,32 @@ Partial Public Class frmBulkOrder
                 ' none is enabled.
                 Dim eSegment As Custom.ExchSegment = -1
 
-                If gblVar(0, Custom.ExchSegment.NSE_FO) = True Then
-                    eSegment = Custom.ExchSegment.NSE_FO
-                ElseIf gblVar(0, Custom.ExchSegment.NSE_CD) = True Then
-                    eSegment = Custom.ExchSegment.NSE_CD
-                ElseIf gblVar(0, Custom.ExchSegment.NCDEX_FO) = True Then
-                    eSegment = Custom.ExchSegment.NCDEX_FO
-                ElseIf gblVar(0, Custom.ExchSegment.NCDEX_CM) = True Then
-                    eSegment = Custom.ExchSegment.NCDEX_CM
-                ElseIf gblVar(0, Custom.ExchSegment.MCX_FO) = True Then
-                    eSegment = Custom.ExchSegment.MCX_FO
-                ElseIf gblVar(0, Custom.ExchSegment.MCX_CM) = True Then
-                    eSegment = Custom.ExchSegment.MCX_CM
-                ElseIf gblVar(0, Custom.ExchSegment.CDS_FX) = True Then
-                    eSegment = Custom.ExchSegment.CDS_FX
-                ElseIf gblVar(0, Custom.ExchSegment.BSE_CD) = True Then
-                    eSegment = Custom.ExchSegment.BSE_CD
-                ElseIf gblVar(0, Custom.ExchSegment.IRD) = True Then
-                    eSegment = Custom.ExchSegment.IRD
-                ElseIf gblVar(0, Custom.ExchSegment.BSE_FO) = True Then
-                    eSegment = Custom.ExchSegment.BSE_FO
+                If gblVar(0, Custom.ExchSegment.NSEFO) = True Then
+                    eSegment = Custom.ExchSegment.NSEFO
+                ElseIf gblVar(0, Custom.ExchSegment.NSECurr) = True Then
+                    eSegment = Custom.ExchSegment.NSECurr
+                ElseIf gblVar(0, Custom.ExchSegment.NCDEXComm) = True Then
+                    eSegment = Custom.ExchSegment.NCDEXComm
+                ElseIf gblVar(0, Custom.ExchSegment.NCDEXComm) = True Then
+                    eSegment = Custom.ExchSegment.NCDEXComm
+                ElseIf gblVar(0, Custom.ExchSegment.MCXComm) = True Then
+                    eSegment = Custom.ExchSegment.MCXComm
+                ElseIf gblVar(0, Custom.ExchSegment.MCXComm) = True Then
+                    eSegment = Custom.ExchSegment.MCXComm
+                ElseIf gblVar(0, Custom.ExchSegment.NSECurr) = True Then
+                    eSegment = Custom.ExchSegment.NSECurr
+                ElseIf gblVar(0, Custom.ExchSegment.BSECurr) = True Then
+                    eSegment = Custom.ExchSegment.BSECurr
+                ElseIf gblVar(0, Custom.ExchSegment.NSECurr) = True Then
+                    eSegment = Custom.ExchSegment.NSECurr
+                ElseIf gblVar(0, Custom.ExchSegment.BSEFO) = True Then
+                    eSegment = Custom.ExchSegment.BSEFO
                 End If
 
                 ' These segments take their underlyings from tscNMInstType_SelectedIndexChanged,
                 ' keyed by instrument type, so they are not filled here.
                 Select Case eSegment
-                    Case Custom.ExchSegment.MCX_FO, Custom.ExchSegment.IRD, Custom.ExchSegment.NCDEX_FO, Custom.ExchSegment.BSE_FO
+                    Case Custom.ExchSegment.MCXComm, Custom.ExchSegment.NSECurr, Custom.ExchSegment.NCDEXComm, Custom.ExchSegment.BSEFO
                     Case Else
 
                         tscUnderlying.Items.Clear()
@@ -323,7 +323,7 @@ Partial Public Class frmBulkOrder
 
                 End Select
 
-                If gblVar(0, Custom.ExchSegment.NSE_FO) = True Then
+                If gblVar(0, Custom.ExchSegment.NSEFO) = True Then
                     tscInstType.Items.Clear()
                     ' "Futures" is compared at the strike-price visibility check. Upper-cased,
                     ' "Calls" and "Puts" match "CALLS" and "PUTS" in the underlying and expiry
@@ -360,20 +360,20 @@ Partial Public Class frmBulkOrder
 
             Dim eSegment As Custom.ExchSegment = CInt(CType(tscSegment.SelectedItem, clsValDescPair).Value)
 
-            tscNSEScrips.Visible = eSegment = Custom.ExchSegment.NSE_CM
-            tscBSEScrips.Visible = eSegment = Custom.ExchSegment.BSE_CM
-            tscSeries.Visible = eSegment = Custom.ExchSegment.NSE_CM
-            tscNMInstType.Visible = eSegment = Custom.ExchSegment.MCX_FO _
-                    OrElse eSegment = Custom.ExchSegment.IRD _
-                    OrElse eSegment = Custom.ExchSegment.NCDEX_FO _
-                    OrElse eSegment = Custom.ExchSegment.BSE_FO
+            tscNSEScrips.Visible = eSegment = Custom.ExchSegment.NSECash
+            tscBSEScrips.Visible = eSegment = Custom.ExchSegment.BSECash
+            tscSeries.Visible = eSegment = Custom.ExchSegment.NSECash
+            tscNMInstType.Visible = eSegment = Custom.ExchSegment.MCXComm _
+                    OrElse eSegment = Custom.ExchSegment.NSECurr _
+                    OrElse eSegment = Custom.ExchSegment.NCDEXComm _
+                    OrElse eSegment = Custom.ExchSegment.BSEFO
 
             ' For these segments the underlying list depends on the instrument type, so it is
             ' cleared and refilled through that handler.
-            If eSegment = Custom.ExchSegment.MCX_FO _
-                OrElse eSegment = Custom.ExchSegment.IRD _
-                OrElse eSegment = Custom.ExchSegment.NCDEX_FO _
-                OrElse eSegment = Custom.ExchSegment.BSE_FO Then
+            If eSegment = Custom.ExchSegment.MCXComm _
+                OrElse eSegment = Custom.ExchSegment.NSECurr _
+                OrElse eSegment = Custom.ExchSegment.NCDEXComm _
+                OrElse eSegment = Custom.ExchSegment.BSEFO Then
 
                 tscUnderlying.Items.Clear()
                 tscUnderlying.Text = ""
@@ -383,21 +383,21 @@ Partial Public Class frmBulkOrder
 
             If tscNMInstType.Visible And tscNMInstType.SelectedIndex = -1 Then tscNMInstType.SelectedIndex = 0
 
-            tscUnderlying.Visible = (eSegment <> Custom.ExchSegment.NSE_CM AndAlso _
-                                                 eSegment <> Custom.ExchSegment.BSE_CM)
+            tscUnderlying.Visible = (eSegment <> Custom.ExchSegment.NSECash AndAlso _
+                                                 eSegment <> Custom.ExchSegment.BSECash)
 
 
-            Dim bIsNSE_CM As Boolean = eSegment = Custom.ExchSegment.NSE_CM
+            Dim bIsNSE_CM As Boolean = eSegment = Custom.ExchSegment.NSECash
 
-            Dim bIsBSE_CM As Boolean = eSegment = Custom.ExchSegment.BSE_CM
+            Dim bIsBSE_CM As Boolean = eSegment = Custom.ExchSegment.BSECash
 
             Dim bIsNotCM As Boolean = Not (bIsNSE_CM Or bIsBSE_CM)
 
             If bIsNotCM AndAlso _
-                eSegment <> Custom.ExchSegment.MCX_FO AndAlso _
-                eSegment <> Custom.ExchSegment.IRD AndAlso _
-                eSegment <> Custom.ExchSegment.NCDEX_FO AndAlso _
-                eSegment <> Custom.ExchSegment.BSE_FO Then
+                eSegment <> Custom.ExchSegment.MCXComm AndAlso _
+                eSegment <> Custom.ExchSegment.NSECurr AndAlso _
+                eSegment <> Custom.ExchSegment.NCDEXComm AndAlso _
+                eSegment <> Custom.ExchSegment.BSEFO Then
 
                 ' Skips the reload while the one-shot guard is set. The guard is left for the next
                 ' selection handler to clear.
@@ -415,16 +415,16 @@ Partial Public Class frmBulkOrder
 
             End If
 
-            tscInstType.Visible = (bIsNotCM AndAlso (eSegment = Custom.ExchSegment.NSE_FO OrElse _
-                               eSegment = Custom.ExchSegment.NSE_CD OrElse _
-                               eSegment = Custom.ExchSegment.CDS_FX))
+            tscInstType.Visible = (bIsNotCM AndAlso (eSegment = Custom.ExchSegment.NSEFO OrElse _
+                               eSegment = Custom.ExchSegment.NSECurr OrElse _
+                               eSegment = Custom.ExchSegment.NSECurr))
 
             tscExpiry.Visible = bIsNotCM
 
             ' For the segments not excluded here, expiry shows only when the selected instrument
             ' type value is "XX" or empty.
-            If eSegment <> Custom.ExchSegment.NCDEX_FO AndAlso eSegment <> Custom.ExchSegment.NSE_CM AndAlso _
-                                eSegment <> Custom.ExchSegment.BSE_CM AndAlso eSegment <> Custom.ExchSegment.NSE_FO Then
+            If eSegment <> Custom.ExchSegment.NCDEXComm AndAlso eSegment <> Custom.ExchSegment.NSECash AndAlso _
+                                eSegment <> Custom.ExchSegment.BSECash AndAlso eSegment <> Custom.ExchSegment.NSEFO Then
 
                 If Not tscNMInstType.SelectedItem Is Nothing Then
                     Dim sInstType As String = (CType(tscNMInstType.SelectedItem, clsValDescPair).Value).ToString
@@ -525,15 +525,15 @@ Partial Public Class frmBulkOrder
 
             ' These segments take the instrument type from the value of the type picker, not its
             ' text.
-            If eSegment = Custom.ExchSegment.MCX_FO OrElse eSegment = Custom.ExchSegment.IRD OrElse _
-                eSegment = Custom.ExchSegment.NCDEX_FO OrElse eSegment = Custom.ExchSegment.BSE_FO Then _
+            If eSegment = Custom.ExchSegment.MCXComm OrElse eSegment = Custom.ExchSegment.NSECurr OrElse _
+                eSegment = Custom.ExchSegment.NCDEXComm OrElse eSegment = Custom.ExchSegment.BSEFO Then _
                 sInstType = CType(tscNMInstType.SelectedItem, clsValDescPair).Value.ToString
 
             ' These segments have no instrument type picker value, so expiries are looked up as
             ' "CurrFut".
             If sInstType = "" Then
-                If eSegment = Custom.ExchSegment.MCX_CM OrElse eSegment = Custom.ExchSegment.NCDEX_CM OrElse _
-                    eSegment = Custom.ExchSegment.CDS_FX OrElse eSegment = Custom.ExchSegment.BSE_CD Then
+                If eSegment = Custom.ExchSegment.MCXComm OrElse eSegment = Custom.ExchSegment.NCDEXComm OrElse _
+                    eSegment = Custom.ExchSegment.NSECurr OrElse eSegment = Custom.ExchSegment.BSECurr Then
                     sInstType = "CurrFut"
                 End If
             End If

@@ -74,9 +74,9 @@ Partial Public Class frmBulkOrder
 
             ' Disclosed qty cannot be entered for nseFO, cdsFO and mcx; IsQtyOK then skips the
             ' disclosed-qty rules.
-            xtbDiscQty.ReadOnly = (eSegment = ExchSegment.nseFO OrElse eSegment = ExchSegment.cdsFO OrElse eSegment = ExchSegment.mcx)
+            xtbDiscQty.ReadOnly = (eSegment = ExchSegment.nseFO OrElse eSegment = ExchSegment.NSECurr OrElse eSegment = ExchSegment.MCXComm)
             xtbDiscQty.TabStop = Not xtbDiscQty.ReadOnly
-            xtbDiscQty.Enabled = Not (eSegment = ExchSegment.nseFO OrElse eSegment = ExchSegment.cdsFO OrElse eSegment = ExchSegment.mcx)
+            xtbDiscQty.Enabled = Not (eSegment = ExchSegment.nseFO OrElse eSegment = ExchSegment.NSECurr OrElse eSegment = ExchSegment.MCXComm)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -129,11 +129,11 @@ Partial Public Class frmBulkOrder
 
             Dim drs As DataRow() = g_objScripMaster.GetScripData([OR].Token)
             If drs IsNot Nothing AndAlso drs.Length > 0 Then
-                If [OR].Segment = ExchSegment.bseEQ Then
+                If [OR].Segment = ExchSegment.BSECash Then
                     m_bFromCode = True
                     tscBSEScrips.SelectedItem = Conv2Str(drs(0)("Name"))
                     m_bFromCode = False
-                ElseIf [OR].Segment = ExchSegment.nseEQ Then
+                ElseIf [OR].Segment = ExchSegment.NSECash Then
                     m_bFromCode = True
                     tscNSEScrips.SelectedItem = Conv2Str(drs(0)("Name"))
                     m_bFromCode = False
@@ -281,7 +281,7 @@ Partial Public Class frmBulkOrder
                 lToken = g_objScripMaster.GetToken("N", tscNSEScrips.Text, tscSeries.Text)
             ElseIf tscUnderlying.Visible Then
                 Dim eSegment As ExchSegment = CType(CType(tscSegment.SelectedItem, clsValDescPair).Value, ExchSegment)
-                If eSegment = ExchSegment.mcxCDS Then
+                If eSegment = ExchSegment.MCXCurr Then
                     lToken = g_objScripMaster.GetToken(eSegment, tscUnderlying.Text, tscExpiry.Text)
                 Else
                     If eSegment = ExchSegment.NMCDS Then
@@ -291,7 +291,7 @@ Partial Public Class frmBulkOrder
                     End If
                 End If
             ElseIf tscICEXUnderlying.Visible Then
-                lToken = g_objScripMaster.GetToken(ExchSegment.ncdex, tscICEXUnderlying.Text, tscExpiry.Text)
+                lToken = g_objScripMaster.GetToken(ExchSegment.NCDEXComm, tscICEXUnderlying.Text, tscExpiry.Text)
             End If
 
             Return lToken
@@ -396,8 +396,8 @@ Partial Public Class frmBulkOrder
 
             If xtbDiscQty.Enabled Then
                 Dim sngDiscPercent As Single = 0.1
-                If eSegment = ExchSegment.cdsFO Then sngDiscPercent = 0.25
-                If eSegment = ExchSegment.mcxFO Then sngDiscPercent = 0.2
+                If eSegment = ExchSegment.NSECurr Then sngDiscPercent = 0.25
+                If eSegment = ExchSegment.MCXComm Then sngDiscPercent = 0.2
                 If intDiscQty > 0 Then
                     If chkIOC.Checked Then
                         xtbDiscQty.ShowError("Disclosed Quantity not allowed in IOC Order")
@@ -443,7 +443,7 @@ Partial Public Class frmBulkOrder
 
             ' Currency ticks are finer than 0.01. With 100, a tick of 0.0025 would scale to
             ' CLng(0.25) = 0, and the Mod would divide by zero. With 10000 it becomes 25.
-            If eSegment = ExchSegment.cdsFO OrElse eSegment = ExchSegment.cdsCD Then intMultiplier = 10000
+            If eSegment = ExchSegment.NSECurr OrElse eSegment = ExchSegment.NSECurr Then intMultiplier = 10000
 
 
             ' Prices are scaled to whole numbers before the Mod, because Mod on fractional Singles

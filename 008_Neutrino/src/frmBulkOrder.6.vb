@@ -265,7 +265,7 @@ Partial Public Class frmBulkOrder
 
                 sTemp = Conv2Str(dr(0)).ToUpper
 
-                OrdReq(iCount).Segment = ExchSegment.BSE_EQ
+                OrdReq(iCount).Segment = ExchSegment.BSECash
                 If sTemp = "B" Then OrdReq(iCount).OrderType = eOrderType.Buy
                 If sTemp = "S" Then OrdReq(iCount).OrderType = eOrderType.Sell
                 OrdReq(iCount).Qty = Conv2Int(dr(1))
@@ -307,7 +307,7 @@ Partial Public Class frmBulkOrder
                 End If
 
                 OrdReq(iCount).TriggerPrice = Conv2Sng(dr(12))
-                OrdReq(iCount).NNFField = GetNNFField(ExchSegment.BSE_EQ)
+                OrdReq(iCount).NNFField = GetNNFField(ExchSegment.BSECash)
                 OrdReq(iCount).MarketLot = g_objScripMaster.GetMarketLot(xid)
 
                 iCount = iCount + 1

@@ -70,7 +70,7 @@ Partial Public Class frmBulkOrder
                 End If
 
                 Dim Series As String = Conv2Str(dr(3))
-                If Token = 0 AndAlso Segment = Custom.ExchSegment.NSECM AndAlso Series = String.Empty Then
+                If Token = 0 AndAlso Segment = Custom.ExchSegment.NSECash AndAlso Series = String.Empty Then
                     Valid_N.Msg &= "Error on Line " & i + 1 & ". Series cannot be blank for NSECash, when Token is not provided" & vbCrLf
                 End If
 
@@ -270,7 +270,7 @@ Partial Public Class frmBulkOrder
                     Dim sType As String = CStr(Conv2Str(dr(6))).ToUpper
                     If sType.EndsWith("IDX") Then tOrdReq(i).UnderlyingType = Custom.eUnderlyingType.Index
                     If sType.EndsWith("STK") Then tOrdReq(i).UnderlyingType = Custom.eUnderlyingType.Stock
-                ElseIf tOrdReq(i).Segment = Custom.ExchSegment.NSECM Then
+                ElseIf tOrdReq(i).Segment = Custom.ExchSegment.NSECash Then
                     tOrdReq(i).Series = Conv2Str(dr(3))
                 End If
 
@@ -335,7 +335,7 @@ Partial Public Class frmBulkOrder
             dr("Symbol") = stOrdReq.Symbol
             dr("Series") = stOrdReq.Series
             ' Cash segments blank the option type and leave Expiry and StrikePrice unwritten.
-            If stOrdReq.Segment = Custom.ExchSegment.NSECM OrElse stOrdReq.Segment = Custom.ExchSegment.BSECM Then
+            If stOrdReq.Segment = Custom.ExchSegment.NSECash OrElse stOrdReq.Segment = Custom.ExchSegment.BSECash Then
                 dr("OptType") = String.Empty
             Else
                 dr("Expiry") = stOrdReq.ExpiryDate

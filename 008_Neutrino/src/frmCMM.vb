@@ -310,7 +310,7 @@ Public Class frmCMM
                             .SegPermitNone()
                             ' The picker offers only the segments from CM to OI that the dealer
                             ' category permits.
-                            For Segment = ExchSegment.CM To ExchSegment.OI
+                            For Segment = ExchSegment.NSECash To ExchSegment.OI
                                 If gblVar.Segments(UserCategory.Dealer, Segment) Then
                                     .SegPermit(Segment) = True
                                 End If
@@ -332,7 +332,7 @@ Public Class frmCMM
                         rsT2AfrmSS = New frmSelScrip(rct, .Row)
                         With rsT2AfrmSS
                             .SegPermitNone()
-                            For Segment = ExchSegment.CM To ExchSegment.OI
+                            For Segment = ExchSegment.NSECash To ExchSegment.OI
                                 If gblVar.Segments(UserCategory.Dealer, Segment) Then
                                     rsT2AfrmSS.SegPermit(Segment) = True
                                 End If
@@ -577,11 +577,11 @@ Public Class frmCMM
             stOrdPkt.Token = OrdPkt.Token
             ' CM and FO orders carry symbol and series and disclose the full quantity. CD orders
             ' carry contract details from the scrip master and disclose nothing.
-            If stOrdPkt.Segment = ExchSegment.CM OrElse stOrdPkt.Segment = ExchSegment.FO Then
+            If stOrdPkt.Segment = ExchSegment.NSECash OrElse stOrdPkt.Segment = ExchSegment.NSEFO Then
                 stOrdPkt.Symbol = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
                 stOrdPkt.Series = g_objScripMaster.GetSeries(OrdPkt.Token)
                 stOrdPkt.DiscQty = OrdPkt.OrdQty
-            ElseIf stOrdPkt.Segment = ExchSegment.CD Then
+            ElseIf stOrdPkt.Segment = ExchSegment.NSECurr Then
                 m_sInstrument = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
                 ' The CD symbol is the text before the first space of the long symbol. A name with
                 ' no space makes Substring throw, and the catch logs it without sending the

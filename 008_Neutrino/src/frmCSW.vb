@@ -235,7 +235,7 @@ Public Class frmCSW
                 Dim frmSSNr As frmSelScrip = New frmSelScrip(rct, ht.Row)
                 With frmSSNr
                     .SegPermitNone()
-                    For exg As Integer = ExchSegment.NSECM To ExchSegment.NSECurFO
+                    For exg As Integer = ExchSegment.NSECash To ExchSegment.NSECurr
                         If gblVar.IsSegmentOpen(0, exg) Then .Segment(exg) = True
                     Next
                     AddHandler frmSSNr.AddScrip, AddressOf OnAddNrToken
@@ -250,7 +250,7 @@ Public Class frmCSW
                 Dim frmSSFar As frmSelScrip = New frmSelScrip(rct, ht.Row)
                 With frmSSFar
                     .SegPermitNone()
-                    For exg As Integer = ExchSegment.NSECM To ExchSegment.NSECurFO
+                    For exg As Integer = ExchSegment.NSECash To ExchSegment.NSECurr
                         If gblVar.IsSegmentOpen(0, exg) Then .Segment(exg) = True
                     Next
                     AddHandler frmSSFar.AddScrip, AddressOf OnAddFarToken
@@ -514,7 +514,7 @@ Public Class frmCSW
             [or].ProdType = eProdType.Delivery
             [or].Token = OrdPkt.Token
 
-            If ([or].Segment = ExchSegment.NSECM OrElse [or].Segment = ExchSegment.NSEFO) Then
+            If ([or].Segment = ExchSegment.NSECash OrElse [or].Segment = ExchSegment.NSEFO) Then
 
                 [or].Symbol = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
                 [or].Series = g_objScripMaster.GetSeries(OrdPkt.Token)
@@ -522,7 +522,7 @@ Public Class frmCSW
                 ' segments send 0.
                 [or].DiscQty = OrdPkt.OrdQty
 
-            ElseIf ([or].Segment = ExchSegment.NSECurFO) Then
+            ElseIf ([or].Segment = ExchSegment.NSECurr) Then
                 scripDet = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
                 ' The short symbol is the text before the first space of the long name. A name
                 ' with no space makes Substring throw; the exception is logged and the order is

@@ -188,12 +188,12 @@ Public Class frmChoiceMM
             objOrdReq.Token = OrdPkt.Token
 
 
-            If objOrdReq.Segment = NSFx.ExchSegment.CM OrElse objOrdReq.Segment = NSFx.ExchSegment.FnO Then
+            If objOrdReq.Segment = NSFx.ExchSegment.NSECash OrElse objOrdReq.Segment = NSFx.ExchSegment.NSEFO Then
                 objOrdReq.Symbol = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
                 objOrdReq.Series = g_objScripMaster.GetSeries(OrdPkt.Token)
                 objOrdReq.DiscQty = OrdPkt.OrdQty
 
-            ElseIf objOrdReq.Segment = NSFx.ExchSegment.CD Then
+            ElseIf objOrdReq.Segment = NSFx.ExchSegment.NSECurr Then
                 Dim sTmpSymbol As String = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
                 ' For currency derivatives the symbol sent is the text before the first space, so
                 ' "ABC XYZ" gives "ABC". A symbol without a space makes IndexOf return -1,

@@ -44,14 +44,14 @@ Partial Public Class frmContractSpec
                     Me.tscSegment.SelectedIndex = iIndex
                 End If
 
-                If gblVar(0, ExchSegment.NSECM) Then
+                If gblVar(0, ExchSegment.NSECash) Then
 
                     Me.tscNSEScrips.Items.Clear()
                     Me.tscNSEScrips.Items.AddRange(g_objScripMaster.GetNSEScrips)
 
                     ' NSE CASH is enabled
                 End If
-                If gblVar(0, ExchSegment.BSECM) Then
+                If gblVar(0, ExchSegment.BSECash) Then
                     ' BSE CASH is enabled
 
                     Me.tscBSEScrips.Items.Clear()
@@ -67,10 +67,10 @@ Partial Public Class frmContractSpec
                     curSegment = ExchSegment.NSEFO
                 ElseIf gblVar(0, ExchSegment.BSEFO) Then
                     curSegment = ExchSegment.BSEFO
-                ElseIf gblVar(0, ExchSegment.MCXFO) Then
-                    curSegment = ExchSegment.MCXFO
-                ElseIf gblVar(0, ExchSegment.NCDEX) Then
-                    curSegment = ExchSegment.NCDEX
+                ElseIf gblVar(0, ExchSegment.MCXComm) Then
+                    curSegment = ExchSegment.MCXComm
+                ElseIf gblVar(0, ExchSegment.NCDEXComm) Then
+                    curSegment = ExchSegment.NCDEXComm
                 ElseIf gblVar(0, ExchSegment.NSECurr) Then
                     curSegment = ExchSegment.NSECurr
                 ElseIf gblVar(0, ExchSegment.BSECurr) Then
@@ -145,18 +145,18 @@ Partial Public Class frmContractSpec
 
             Dim lcCurSegment As ExchSegment = CType(CType(Me.tscSegment.SelectedItem, clsValDescPair).Value, ExchSegment)
 
-            Me.tscNSEScrips.Visible = lcCurSegment = ExchSegment.NSECM
-            Me.tscBSEScrips.Visible = lcCurSegment = ExchSegment.BSECM
+            Me.tscNSEScrips.Visible = lcCurSegment = ExchSegment.NSECash
+            Me.tscBSEScrips.Visible = lcCurSegment = ExchSegment.BSECash
 
-            Me.tscSeries.Visible = lcCurSegment = ExchSegment.NSECM
+            Me.tscSeries.Visible = lcCurSegment = ExchSegment.NSECash
 
-            Me.tscNMInstType.Visible = lcCurSegment = ExchSegment.NCDEX OrElse lcCurSegment = ExchSegment.NMCE OrElse _
-                                       lcCurSegment = ExchSegment.MCXFO OrElse lcCurSegment = ExchSegment.MCXCOMM
+            Me.tscNMInstType.Visible = lcCurSegment = ExchSegment.NCDEXComm OrElse lcCurSegment = ExchSegment.NCME OrElse _
+                                       lcCurSegment = ExchSegment.MCXComm OrElse lcCurSegment = ExchSegment.MCXCOMM
 
             ' Commodity segments list underlyings per NM instrument type. The list is therefore
             ' cleared here and rebuilt through the NM instrument type handler.
-            If lcCurSegment = ExchSegment.NCDEX OrElse lcCurSegment = ExchSegment.NMCE OrElse _
-               lcCurSegment = ExchSegment.MCXFO OrElse lcCurSegment = ExchSegment.MCXCOMM Then
+            If lcCurSegment = ExchSegment.NCDEXComm OrElse lcCurSegment = ExchSegment.NCME OrElse _
+               lcCurSegment = ExchSegment.MCXComm OrElse lcCurSegment = ExchSegment.MCXCOMM Then
 
                 Me.tscUnderlying.Items.Clear()
                 Me.tscUnderlying.Text = ""
@@ -169,15 +169,15 @@ Partial Public Class frmContractSpec
 
             If Me.tscNMInstType.Visible And Me.tscNMInstType.SelectedIndex = -1 Then Me.tscNMInstType.SelectedIndex = 0
 
-            Me.tscUnderlying.Visible = lcCurSegment <> ExchSegment.NSECM AndAlso lcCurSegment <> ExchSegment.BSECM
+            Me.tscUnderlying.Visible = lcCurSegment <> ExchSegment.NSECash AndAlso lcCurSegment <> ExchSegment.BSECash
 
-            Dim InCash As Boolean = lcCurSegment = ExchSegment.NSECM
-            Dim InBSECash As Boolean = lcCurSegment = ExchSegment.BSECM
+            Dim InCash As Boolean = lcCurSegment = ExchSegment.NSECash
+            Dim InBSECash As Boolean = lcCurSegment = ExchSegment.BSECash
             Dim InFuture As Boolean = Not (InCash Or InBSECash)
 
             ' Other derivative segments list underlyings that do not depend on an instrument type.
-            If InFuture AndAlso Not (lcCurSegment = ExchSegment.NCDEX OrElse lcCurSegment = ExchSegment.NMCE OrElse _
-                                      lcCurSegment = ExchSegment.MCXFO OrElse lcCurSegment = ExchSegment.MCXCOMM) Then
+            If InFuture AndAlso Not (lcCurSegment = ExchSegment.NCDEXComm OrElse lcCurSegment = ExchSegment.NCME OrElse _
+                                      lcCurSegment = ExchSegment.MCXComm OrElse lcCurSegment = ExchSegment.MCXCOMM) Then
 
                 Me.tscUnderlying.Items.Clear()
 
@@ -196,8 +196,8 @@ Partial Public Class frmContractSpec
 
             ' 18-sep-2013 End
 
-            If lcCurSegment = ExchSegment.NCDEX OrElse Not (lcCurSegment = ExchSegment.MCXFO OrElse lcCurSegment = ExchSegment.NSECM OrElse _
-               lcCurSegment = ExchSegment.BSECM OrElse lcCurSegment = ExchSegment.NSEFO) Then
+            If lcCurSegment = ExchSegment.NCDEXComm OrElse Not (lcCurSegment = ExchSegment.MCXComm OrElse lcCurSegment = ExchSegment.NSECash OrElse _
+               lcCurSegment = ExchSegment.BSECash OrElse lcCurSegment = ExchSegment.NSEFO) Then
 
                 If Me.tscNMInstType.SelectedItem IsNot Nothing Then
                     Dim strInstType As String = CType(Me.tscNMInstType.SelectedItem, clsValDescPair).Value.ToString
@@ -281,7 +281,7 @@ Partial Public Class frmContractSpec
                 Dim lcInstType As String = Me.tscInstType.Text.Trim
 
 
-                If lcCurSegment = ExchSegment.NCDEX OrElse lcCurSegment = ExchSegment.NMCE OrElse lcCurSegment = ExchSegment.MCXFO OrElse lcCurSegment = ExchSegment.MCXCOMM Then
+                If lcCurSegment = ExchSegment.NCDEXComm OrElse lcCurSegment = ExchSegment.NCME OrElse lcCurSegment = ExchSegment.MCXComm OrElse lcCurSegment = ExchSegment.MCXCOMM Then
 
                     ' For commodity segments the instrument type is the NM combo's value, not the
                     ' tscInstType text. A missing NM selection throws here and is logged.
@@ -469,7 +469,7 @@ Partial Public Class frmContractSpec
 
                     If curSegment = ExchSegment.NSEComm Then
                         nToken = g_objScripMaster.GetToken(curSegment, Me.tscUnderlying.Text, Me.tscExpiry.Text)
-                    ElseIf curSegment = ExchSegment.NCDEX Then
+                    ElseIf curSegment = ExchSegment.NCDEXComm Then
 
                         nToken = g_objScripMaster.GetToken(curSegment, Me.tscUnderlying.Text, Me.tscNMInstType.Text, Me.tscExpiry.Text, Me.tscStrikePrice.Text)
 
@@ -565,10 +565,10 @@ Partial Public Class frmContractSpec
 
                 curSegment = CType(CType(Me.tscSegment.SelectedItem, clsValDescPair).Value, ExchSegment)
 
-                If curSegment = ExchSegment.BSECM Then
+                If curSegment = ExchSegment.BSECash Then
                     Me.tscBSEScrips.Text = stSSTBVal.Symbol
 
-                ElseIf curSegment = ExchSegment.NSECM Then
+                ElseIf curSegment = ExchSegment.NSECash Then
                     Me.tscNSEScrips.Text = stSSTBVal.Symbol
                     Me.tscSeries.Text = stSSTBVal.Series
 

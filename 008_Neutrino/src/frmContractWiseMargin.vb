@@ -16,7 +16,7 @@ Public Class frmContractWiseMargin
         cmbInstType.Items.AddRange([Enum].GetNames(GetType(eInstType)))
         If cmbInstType.Items.Count > 0 Then cmbInstType.SelectedIndex = 0
         cmbSegment.Items.AddRange([Enum].GetNames(GetType(ExchSegment)))
-        cmbSegment.SelectedItem = ExchSegment.NFO.ToString
+        cmbSegment.SelectedItem = ExchSegment.NSEFO.ToString
     End Sub
 
     Private Sub btnGet_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnGet.Click

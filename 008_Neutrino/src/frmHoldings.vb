@@ -49,7 +49,7 @@ Public Class frmHoldings
 
     Public ReadOnly Property Segment() As ExchSegment
         Get
-            Return If(HotHolding.NSECode <> 0, ExchSegment.NSE, ExchSegment.BSE)
+            Return If(HotHolding.NSECode <> 0, ExchSegment.NSECash, ExchSegment.BSECash)
         End Get
     End Property
 

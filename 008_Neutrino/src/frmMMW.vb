@@ -643,15 +643,15 @@ Public Class frmMMW
 
             objOrdReq.Token = OrdPkt.Token
             'Stck trds shld be executing only for Retmkt
-            If objOrdReq.Segment = GalneVex.Custom.ExchSegment.MCX _
-               OrElse objOrdReq.Segment = GalneVex.Custom.ExchSegment.NCDEX Then
+            If objOrdReq.Segment = GalneVex.Custom.ExchSegment.MCXComm _
+               OrElse objOrdReq.Segment = GalneVex.Custom.ExchSegment.NCDEXComm Then
                 objOrdReq.Symbol = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
                 objOrdReq.Series = g_objScripMaster.GetSeries(OrdPkt.Token)
 
                 ' For MCX and NCDEX the disclosed quantity equals the full order quantity. The FO
                 ' and CD branches send 0.
                 objOrdReq.DiscQty = OrdPkt.OrdQty
-            ElseIf objOrdReq.Segment = GalneVex.Custom.ExchSegment.FO Then
+            ElseIf objOrdReq.Segment = GalneVex.Custom.ExchSegment.NSEFO Then
                 'As we cant reload iceberg ord once the open ord is off, to avoid the need of further ModCancel once the ord is off
                 Dim SymbolName As String = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
                 ' Symbol is the text before the first space, so "ABC FUT" gives "ABC". With no
@@ -669,7 +669,7 @@ Public Class frmMMW
                 'this isnt required? indx,fut will alwys hav a na field representing ExchProfile
                 If objOrdReq.StrikePrice = 0 Then objOrdReq.StrikePrice = -0.01
                 objOrdReq.DiscQty = 0
-            ElseIf objOrdReq.Segment = GalneVex.Custom.ExchSegment.CD Then
+            ElseIf objOrdReq.Segment = GalneVex.Custom.ExchSegment.NSECurr Then
                 Dim SymbolName As String = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
                 objOrdReq.Symbol = SymbolName.Substring(0, SymbolName.IndexOf(" "))
                 objOrdReq.ScripName = SymbolName

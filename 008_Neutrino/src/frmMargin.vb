@@ -110,7 +110,7 @@ Public Class frmMargin
             ' ClientCode.
             If Value <> m_sClientCode Then
                 m_sClientCode = Value
-                RequestMargin(m_sClientCode, Custom.ExchSegment.All_ES, Me.m_bFromMgnSumm)
+                RequestMargin(m_sClientCode, Custom.ExchSegment.All, Me.m_bFromMgnSumm)
             End If
         End Set
     End Property
@@ -220,7 +220,7 @@ Public Class frmMargin
             ' Opened from the margin summary, refresh keeps this form's own client and ignores the
             ' picker and global code.
             If m_bFromMgnSumm Then
-                RequestMargin(Me.m_sClientCode, Custom.ExchSegment.All_ES, False)
+                RequestMargin(Me.m_sClientCode, Custom.ExchSegment.All, False)
             Else
                 If cmbClientCode.Visible Then
                     Dim sClientCode As String = String.Empty
@@ -231,7 +231,7 @@ Public Class frmMargin
                 End If
                 Dim sRequestCode As String = gblVar.ClientCode
                 If gblVar.ClientType = ClientTypes.Client Or gblVar.ClientType = ClientTypes.Branch Or gblVar.ClientType = ClientTypes.Sub_Broker Then sRequestCode = gblVar.ClCdForOrder
-                RequestMargin(sRequestCode, Custom.ExchSegment.All_Pref, False)
+                RequestMargin(sRequestCode, Custom.ExchSegment.All, False)
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -325,7 +325,7 @@ Public Class frmMargin
                 SelectClient2Cmb(strClientCode)
                 ' This first load asks for NSE_CM only. Refresh asks for All_Pref, and the summary
                 ' path asks for All_ES.
-                RequestMargin(strClientCode, Custom.ExchSegment.NSE_CM, False)
+                RequestMargin(strClientCode, Custom.ExchSegment.NSECash, False)
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -649,7 +649,7 @@ Public Class frmMargin
                     ' SelectedItem.ToString becomes the requested code, so it depends on how
                     ' clsValDescPair renders itself.
                     Me.m_sClientCode = cmbClientCode.SelectedItem.ToString
-                    RequestMargin(Me.m_sClientCode, Custom.ExchSegment.All_Pref, False)
+                    RequestMargin(Me.m_sClientCode, Custom.ExchSegment.All, False)
                 End If
             End If
         End If

@@ -491,7 +491,7 @@ Public Class frmMarketAlert
                 End If
                 Select Case eSegExch
                     ' Currency derivatives take prices to 4 decimals. Everything else takes 2.
-                    Case ExchSegment.CDX_FUT, ExchSegment.CDX_OPT
+                    Case ExchSegment.NSECurr, ExchSegment.NSECurr
                         xtbPrice.DecimalPlaces = 4
                     Case Else
                         xtbPrice.DecimalPlaces = 2

@@ -15,7 +15,7 @@ Public Class frmMarketAnal
         InitializeComponent()
         If Not rect.Location.IsEmpty Then Me.Location = rect.Location
         If Not rect.Size.IsEmpty Then Me.Size = rect.Size
-        cmbSegment.Items.AddRange(New Object() {ExchSegment.NSE, ExchSegment.BSE, ExchSegment.NFO})
+        cmbSegment.Items.AddRange(New Object() {ExchSegment.NSECash, ExchSegment.BSECash, ExchSegment.NSEFO})
         cmbSegment.SelectedIndex = 0
     End Sub
 

@@ -403,18 +403,18 @@ Public Class frmMarketDepth
         Try
             Dim iSegment As ExchSegment
             iSegment = CInt(CType(tscSegment.SelectedItem, clsValDescPair).Value)
-            Dim bNSeg As Boolean = (iSegment = ExchSegment.NSecurities)
-            Dim bBSeg As Boolean = (iSegment = ExchSegment.BSecurities)
+            Dim bNSeg As Boolean = (iSegment = ExchSegment.NSECash)
+            Dim bBSeg As Boolean = (iSegment = ExchSegment.BSECash)
 
             tscNSEScrips.Visible = bNSeg
             tscBSEScrips.Visible = bBSeg
             tscSeries.Visible = bNSeg
-            tscNMInstType.Visible = (iSegment = ExchSegment.NSeqCurrency OrElse iSegment = ExchSegment.BSeqDerivative OrElse iSegment = ExchSegment.NSeqDerivative OrElse iSegment = ExchSegment.BQDerivative)
+            tscNMInstType.Visible = (iSegment = ExchSegment.NSECurr OrElse iSegment = ExchSegment.BSEFO OrElse iSegment = ExchSegment.NSEFO OrElse iSegment = ExchSegment.BSEFO)
 
             ' For these four segments, underlyings depend on the NM inst type and are reloaded
             ' through its handler. When nothing is selected yet, the index set a few lines below
             ' triggers that handler instead.
-            If iSegment = ExchSegment.NSeqCurrency OrElse iSegment = ExchSegment.BSeqDerivative OrElse iSegment = ExchSegment.NSeqDerivative OrElse iSegment = ExchSegment.BQDerivative Then
+            If iSegment = ExchSegment.NSECurr OrElse iSegment = ExchSegment.BSEFO OrElse iSegment = ExchSegment.NSEFO OrElse iSegment = ExchSegment.BSEFO Then
                 tscUnderlying.Items.Clear()
                 tscUnderlying.Text = ""
                 If Not (tscNMInstType.SelectedItem Is Nothing) Then tscNMInstType_SelectedIndexChanged(sender, e)
@@ -424,15 +424,15 @@ Public Class frmMarketDepth
             'If no need was found  above to populate the tscNMInstType, select the first value.
             If tscNMInstType.Visible And tscNMInstType.SelectedIndex = -1 Then tscNMInstType.SelectedIndex = 0
 
-            tscUnderlying.Visible = iSegment <> ExchSegment.NSecurities AndAlso iSegment <> ExchSegment.BSecurities
+            tscUnderlying.Visible = iSegment <> ExchSegment.NSECash AndAlso iSegment <> ExchSegment.BSECash
 
             Dim bToShowInstType As Boolean = Not (bNSeg Or bBSeg)
-            tscInstType.Visible = bToShowInstType AndAlso (iSegment = ExchSegment.NFutOpt OrElse iSegment = ExchSegment.BFutOpt OrElse iSegment = ExchSegment.MCXSXCurrency)
+            tscInstType.Visible = bToShowInstType AndAlso (iSegment = ExchSegment.NSEFO OrElse iSegment = ExchSegment.BSEFO OrElse iSegment = ExchSegment.MCXSXCurrency)
             tscExpiry.Visible = bToShowInstType
 
             ' For segments other than these four, expiry is shown only when the NM inst type value
             ' is "XX" or empty.
-            If iSegment <> ExchSegment.NSeqDerivative AndAlso iSegment <> ExchSegment.NSecurities AndAlso iSegment <> ExchSegment.BSecurities AndAlso iSegment <> ExchSegment.NFutOpt Then
+            If iSegment <> ExchSegment.NSEFO AndAlso iSegment <> ExchSegment.NSECash AndAlso iSegment <> ExchSegment.BSECash AndAlso iSegment <> ExchSegment.NSEFO Then
                 If tscNMInstType.SelectedItem IsNot Nothing Then
                     Dim sInstType As String = CType(tscNMInstType.SelectedItem, clsValDescPair).Value.ToString
                     tscExpiry.Visible = (sInstType = "XX" OrElse sInstType = "")
@@ -446,7 +446,7 @@ Public Class frmMarketDepth
             ' focus.
             If m_bFromCode Then Exit Sub
 
-            If bToShowInstType AndAlso iSegment <> ExchSegment.NSeqCurrency AndAlso iSegment <> ExchSegment.BSeqDerivative AndAlso iSegment <> ExchSegment.NSeqDerivative AndAlso iSegment <> ExchSegment.BQDerivative Then
+            If bToShowInstType AndAlso iSegment <> ExchSegment.NSECurr AndAlso iSegment <> ExchSegment.BSEFO AndAlso iSegment <> ExchSegment.NSEFO AndAlso iSegment <> ExchSegment.BSEFO Then
                 tscUnderlying.Items.Clear()
                 Dim saUnderlyings() As String = g_objScripMaster.GetUnderlyings(iSegment, False)
                 tscUnderlying.Items.AddRange(saUnderlyings)
@@ -533,15 +533,15 @@ Public Class frmMarketDepth
 
             Dim sUnderlying As String = tscUnderlying.Text.Trim
             Dim iSegment As ExchSegment = CInt(CType(tscSegment.SelectedItem, clsValDescPair).Value)
-            If sUnderlying <> "" AndAlso iSegment <> ExchSegment.NSecurities AndAlso iSegment <> ExchSegment.BSecurities Then
+            If sUnderlying <> "" AndAlso iSegment <> ExchSegment.NSECash AndAlso iSegment <> ExchSegment.BSECash Then
                 ' These four segments take the inst type from tscNMInstType, not from tscInstType.
-                If iSegment = ExchSegment.NSeqCurrency OrElse iSegment = ExchSegment.BSeqDerivative OrElse iSegment = ExchSegment.NSeqDerivative OrElse iSegment = ExchSegment.BQDerivative Then
+                If iSegment = ExchSegment.NSECurr OrElse iSegment = ExchSegment.BSEFO OrElse iSegment = ExchSegment.NSEFO OrElse iSegment = ExchSegment.BSEFO Then
                     sInstType = CType(tscNMInstType.SelectedItem, clsValDescPair).Value.ToString
                 End If
                 ' An empty inst type on the currency or commodity segments is looked up as
                 ' "CurrFut".
                 If sInstType = "" Then
-                    If iSegment = ExchSegment.BSeqCurrency OrElse iSegment = ExchSegment.NCurrFut OrElse iSegment = ExchSegment.MCXSXCurrency OrElse iSegment = ExchSegment.MCXCommodity Then
+                    If iSegment = ExchSegment.BSECurr OrElse iSegment = ExchSegment.NSECurr OrElse iSegment = ExchSegment.MCXSXCurrency OrElse iSegment = ExchSegment.MCXComm Then
                         sInstType = "CurrFut"
                     End If
                 End If
@@ -679,10 +679,10 @@ Public Class frmMarketDepth
                     iSeg = CType(CInt(CType(tscSegment.SelectedItem, clsValDescPair).Value), ExchSegment)
 
                     ' MCX commodity needs only underlying and expiry.
-                    If iSeg = ExchSegment.MCXCommodity Then
+                    If iSeg = ExchSegment.MCXComm Then
                         iToken = g_objScripMaster.GetToken(iSeg, tscUnderlying.Text, tscExpiry.Text)
 
-                    ElseIf iSeg = ExchSegment.NSeqCurrency Then
+                    ElseIf iSeg = ExchSegment.NSECurr Then
                         ' NSeqCurrency takes the inst type from tscNMInstType, while other
                         ' derivative segments use tscInstType.
                         iToken = g_objScripMaster.GetToken(iSeg, tscUnderlying.Text, tscNMInstType.Text, tscExpiry.Text, tscStrikePrice.Text)
@@ -703,7 +703,7 @@ Public Class frmMarketDepth
                 Else
                     ' The ICEX lookup always uses segment BSeqCurrency.
                     If tscICEXUnderlying.Visible AndAlso (sender.Equals(tscICEXUnderlying) OrElse sender.Equals(tscExpiry)) Then
-                        iToken = g_objScripMaster.GetToken(ExchSegment.BSeqCurrency, tscICEXUnderlying.Text, tscExpiry.Text)
+                        iToken = g_objScripMaster.GetToken(ExchSegment.BSECurr, tscICEXUnderlying.Text, tscExpiry.Text)
                     End If
                 End If
             End If
@@ -1216,14 +1216,14 @@ Public Class frmMarketDepth
                 ' with stSSTBVal.Segment is chosen.
                 tscSegment.SelectedIndex = tscSegment.FindString(stSSTBVal.Segment)
                 Dim Seg As ExchSegment = CType(CInt(CType(tscSegment.SelectedItem, clsValDescPair).Value), ExchSegment)
-                If Seg = ExchSegment.BSecurities Then
+                If Seg = ExchSegment.BSECash Then
                     ' m_bFromCode blocks the cascading SelectedIndexChanged handlers, so setting
                     ' the text does not reload the series, underlying or expiry lists.
                     m_bFromCode = True
                     tscBSEScrips.Text = stSSTBVal.Symbol
                     m_bFromCode = False
                     tscBSEScrips.Focus()
-                ElseIf Seg = ExchSegment.NSecurities Then
+                ElseIf Seg = ExchSegment.NSECash Then
                     m_bFromCode = True
                     tscNSEScrips.Text = stSSTBVal.Symbol
                     tscSeries.Text = stSSTBVal.Series

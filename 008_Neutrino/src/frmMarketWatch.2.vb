@@ -353,7 +353,7 @@ Partial Public Class frmMarketWatch
                   ' unchanged.
                   mnuContractInfo.Text = "Contract Info"
                   Select Case eSeg
-                     Case GalneVex.Custom.ExchSegment.CD, GalneVex.Custom.ExchSegment.Equity
+                     Case GalneVex.Custom.ExchSegment.NSECurr, GalneVex.Custom.ExchSegment.NSECash
                         mnuContractInfo.Text = "Security Info"
                   End Select
                End If

@@ -213,7 +213,7 @@ Partial Public Class frmMarketWatch
     Private Function GetCellStyle(ByVal OldValue As Double, ByVal NewValue As Double, Optional ByVal Seg As GalneVex.Custom.ExchSegment = -1) As C1.Win.C1FlexGrid.CellStyle
         ' Only NONMAG and NSUOPT use the m_*StyleCurr styles. Every other segment uses the grid
         ' settings styles.
-        Dim bIsBSE As Boolean = Seg = ExchSegment.NONMAG Or Seg = ExchSegment.NSUOPT
+        Dim bIsBSE As Boolean = Seg = ExchSegment.NONMAG Or Seg = ExchSegment.NSECurr
         If NewValue > OldValue Then
             If bIsBSE Then Return m_UpStyleCurr Else Return m_objGS.UpStyle
         ElseIf NewValue < OldValue Then

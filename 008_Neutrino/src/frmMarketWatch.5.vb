@@ -200,7 +200,7 @@ Partial Public Class frmMarketWatch
 
                 Else 'some unexpected error eg, scripmaster hasn't been downloaded, local database in autostart has something, unhandled error
                     'if scrip is not expired don't delete it from the grid(THIS PREMISE MAY BE WRONG)
-                    If Conv2Str(grTmp.Item(cSEGMENT)) = ExchSegment.DERIVATIVE.ToString AndAlso _
+                    If Conv2Str(grTmp.Item(cSEGMENT)) = ExchSegment.NSEFO.ToString AndAlso _
                        dt2secs(Conv2Date(grTmp.Item(cEXPIRY))) < dt2secs(GetDate) Then
                         cfgMarketWatch.Rows.Remove(grTmp.Index)
                     End If
@@ -214,7 +214,7 @@ Partial Public Class frmMarketWatch
         Try
             ' Only expired derivative rows are rolled to the current-expiry token. If no such
             ' token exists (0), the row is kept.
-            If (Conv2Str(gr.Item(cSEGMENT)) = ExchSegment.DERIVATIVE.ToString AndAlso dt2secs(Conv2Date(gr.Item(cEXPIRY))) < dt2secs(GetDate())) Then
+            If (Conv2Str(gr.Item(cSEGMENT)) = ExchSegment.NSEFO.ToString AndAlso dt2secs(Conv2Date(gr.Item(cEXPIRY))) < dt2secs(GetDate())) Then
                 Dim iToken As UInt32 = g_objScripMaster.GetCurrExpToken(Conv2Str(gr.Item(cSYMBOL)))
                 If iToken > 0 Then
                     'Try to add the new scrip to the marketwatch

@@ -256,7 +256,7 @@ Partial Public Class frmMarketWatch
             stMW = GetRowMW(cfgMarketWatch.Row)
             ' Cash scrips have security info, derivatives a contract spec (as the menu text says).
             Select Case g_objScripMaster.GetSegment(stMW.Token)
-                Case ExchSegment.Equity, ExchSegment.BSECM, ExchSegment.CD
+                Case ExchSegment.NSECash, ExchSegment.BSECash, ExchSegment.NSECurr
                     mdlCommon1.OpenSecurityInfo(stMW.Token, stMW)
                 Case Else
                     If sender Is mnuScripInfo Then mdlCommon1.OpenSecurityInfo(stMW.Token, stMW) Else mdlCommon1.OpenContractSpec(stMW.Token, stMW)
@@ -498,7 +498,7 @@ Partial Public Class frmMarketWatch
             End If
             If gblVar.AllowICEX Then
                 tscICEXUnderlying.Items.Clear()
-                tscICEXUnderlying.Items.AddRange(g_objScripMaster.GetUnderlyings(ExchSegment.ICEX))
+                tscICEXUnderlying.Items.AddRange(g_objScripMaster.GetUnderlyings(ExchSegment.ICEXComm))
             End If
             tscInstType.Items.Clear()
             tscInstType.Items.AddRange(New String() {"Futures", "Calls", "Puts"}) : tscInstType.SelectedIndex = 0
@@ -522,8 +522,8 @@ Partial Public Class frmMarketWatch
 
     ' The segments whose underlyings depend on the commodity instrument type box.
     Private Function IsNMSegment(ByVal objExSeg As ExchSegment) As Boolean
-        Return objExSeg = ExchSegment.MCXFO OrElse objExSeg = ExchSegment.BCD OrElse _
-               objExSeg = ExchSegment.NCDEXFO OrElse objExSeg = ExchSegment.NCDExCDS
+        Return objExSeg = ExchSegment.MCXComm OrElse objExSeg = ExchSegment.BSECurr OrElse _
+               objExSeg = ExchSegment.NCDEXComm OrElse objExSeg = ExchSegment.NCDExCDS
     End Function
 
     Private Sub tscSegment_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tscSegment.SelectedIndexChanged
@@ -531,15 +531,15 @@ Partial Public Class frmMarketWatch
         Try
             objExSeg = SelSegment()
             If objExSeg = ExchSegment.None Then Exit Sub
-            bDeriv = Not (objExSeg = ExchSegment.NSECM OrElse objExSeg = ExchSegment.BSECM)
+            bDeriv = Not (objExSeg = ExchSegment.NSECash OrElse objExSeg = ExchSegment.BSECash)
 
-            tscNSEScrips.Visible = objExSeg = ExchSegment.NSECM
-            tscSeries.Visible = objExSeg = ExchSegment.NSECM
-            tscBSEScrips.Visible = objExSeg = ExchSegment.BSECM
-            tscICEXUnderlying.Visible = objExSeg = ExchSegment.ICEX
+            tscNSEScrips.Visible = objExSeg = ExchSegment.NSECash
+            tscSeries.Visible = objExSeg = ExchSegment.NSECash
+            tscBSEScrips.Visible = objExSeg = ExchSegment.BSECash
+            tscICEXUnderlying.Visible = objExSeg = ExchSegment.ICEXComm
             tscNMInstType.Visible = IsNMSegment(objExSeg)
-            tscUnderlying.Visible = bDeriv AndAlso objExSeg <> ExchSegment.ICEX
-            tscInstType.Visible = objExSeg = ExchSegment.NSEFO OrElse objExSeg = ExchSegment.BSEFO OrElse objExSeg = ExchSegment.NSECDS
+            tscUnderlying.Visible = bDeriv AndAlso objExSeg <> ExchSegment.ICEXComm
+            tscInstType.Visible = objExSeg = ExchSegment.NSEFO OrElse objExSeg = ExchSegment.BSEFO OrElse objExSeg = ExchSegment.NSECurr
             tscExpiry.Visible = bDeriv
 
             If IsNMSegment(objExSeg) Then
@@ -605,7 +605,7 @@ Partial Public Class frmMarketWatch
             sInstType = tscInstType.Text.Trim()
             If IsNMSegment(objEx) AndAlso Not tscNMInstType.SelectedItem Is Nothing Then sInstType = CType(tscNMInstType.SelectedItem, clsValDescPair).Value.ToString()
             ' Currency segments without an instrument type list their futures.
-            If sInstType = "" AndAlso (objEx = ExchSegment.ICE OrElse objEx = ExchSegment.MCXCDS OrElse objEx = ExchSegment.NSECDS) Then sInstType = "CurrFut"
+            If sInstType = "" AndAlso (objEx = ExchSegment.ICE OrElse objEx = ExchSegment.MCXCurr OrElse objEx = ExchSegment.NSECurr) Then sInstType = "CurrFut"
             If sInstType = "" Then sInstType = "Futures"
             sExpiries = g_objScripMaster.GetExpiries(objEx, sUnderlying, sInstType)
             tscExpiry.Items.Clear() : tscExpiry.Text = ""
@@ -680,12 +680,12 @@ Partial Public Class frmMarketWatch
     Private Sub AddSelScrip(ByVal sender As Object)
         Dim iToken As UInt32, objEx As ExchSegment
         objEx = SelSegment()
-        If objEx = ExchSegment.BSECM Then
+        If objEx = ExchSegment.BSECash Then
             ' A number is the BSE scrip code itself.
             If IsNumeric(tscBSEScrips.Text) Then iToken = Conv2UInt(tscBSEScrips.Text) Else iToken = g_objScripMaster.GetToken("B", tscBSEScrips.Text, "")
-        ElseIf objEx = ExchSegment.NSECM Then
+        ElseIf objEx = ExchSegment.NSECash Then
             iToken = g_objScripMaster.GetToken("N", tscNSEScrips.Text, tscSeries.Text)
-        ElseIf objEx = ExchSegment.ICEX Then
+        ElseIf objEx = ExchSegment.ICEXComm Then
             iToken = g_objScripMaster.GetToken(ExchSegment.ICE, tscICEXUnderlying.Text, tscExpiry.Text)
         ElseIf objEx <> ExchSegment.None AndAlso tscUnderlying.Text.Trim <> "" Then
             Dim sInstType As String = If(tscNMInstType.Visible, tscNMInstType.Text, tscInstType.Text)

@@ -257,7 +257,7 @@ Partial Public Class frmMarketWatch
         Try
             If iCol = -1 Then Exit Sub
             cfgMarketWatch(iRow, iCol) = sngNewValue
-            If (Seg = ExchSegment.NONMAG OrElse Seg = ExchSegment.NSUOPT) AndAlso Not m_EqStyleCurr Is Nothing Then cfgMarketWatch.SetCellStyle(iRow, iCol, m_EqStyleCurr)
+            If (Seg = ExchSegment.NONMAG OrElse Seg = ExchSegment.NSECurr) AndAlso Not m_EqStyleCurr Is Nothing Then cfgMarketWatch.SetCellStyle(iRow, iCol, m_EqStyleCurr)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -433,7 +433,7 @@ Partial Public Class frmMarketWatch
             If Not IsScripRow(iRow) Then Exit Sub
             stMW = GetRowMW(iRow)
             Select Case g_objScripMaster.GetSegment(stMW.Token)
-                Case ExchSegment.Equity, ExchSegment.BSECM, ExchSegment.CD
+                Case ExchSegment.NSECash, ExchSegment.BSECash, ExchSegment.NSECurr
                     mdlCommon1.OpenSecurityInfo(stMW.Token, stMW)
                 Case Else
                     mdlCommon1.OpenContractSpec(stMW.Token, stMW)

@@ -263,11 +263,11 @@ Public Class frmMktMvmt
                 If iSelSegment = -1 Then iSelSegment = 0
                 If tscSegment.Items.Count > 0 Then tscSegment.SelectedIndex = iSelSegment
 
-                If gblVar.CheckPermission(eNSE_ALLOW, Custom.ExchSegment.NSECM) Then
+                If gblVar.CheckPermission(eNSE_ALLOW, Custom.ExchSegment.NSECash) Then
                     tscNSEScrips.Items.Clear()
                     tscNSEScrips.Items.AddRange(g_objScripMaster.GetNSEScrips)
                 End If
-                If gblVar.CheckPermission(eBSE_ALLOW, Custom.ExchSegment.BSECM) Then
+                If gblVar.CheckPermission(eBSE_ALLOW, Custom.ExchSegment.BSECash) Then
                     tscBSEScrips.Items.Clear()
                     tscBSEScrips.Items.AddRange(g_objScripMaster.GetBSEScrips)
                 End If
@@ -280,25 +280,25 @@ Public Class frmMktMvmt
                     seg = Custom.ExchSegment.BSEFO
                 ElseIf gblVar.CheckPermission(eNFX_ALLOW, Custom.ExchSegment.NSEFO) Then
                     seg = Custom.ExchSegment.NSEFO
-                ElseIf gblVar.CheckPermission(eNDX_ALLOW, Custom.ExchSegment.NSECDS) Then
-                    seg = Custom.ExchSegment.NSECDS
-                ElseIf gblVar.CheckPermission(eMCX_ALLOW, Custom.ExchSegment.MCXFO) Then
-                    seg = Custom.ExchSegment.MCXFO
+                ElseIf gblVar.CheckPermission(eNDX_ALLOW, Custom.ExchSegment.NSECurr) Then
+                    seg = Custom.ExchSegment.NSECurr
+                ElseIf gblVar.CheckPermission(eMCX_ALLOW, Custom.ExchSegment.MCXComm) Then
+                    seg = Custom.ExchSegment.MCXComm
                 ElseIf gblVar.CheckPermission(eNCX_ALLOW, Custom.ExchSegment.NSX) Then
                     seg = Custom.ExchSegment.NSX
-                ElseIf gblVar.CheckPermission(eNSX_ALLOW, Custom.ExchSegment.NCDEX) Then
-                    seg = Custom.ExchSegment.NCDEX
-                ElseIf gblVar.CheckPermission(eUCX_ALLOW, Custom.ExchSegment.USDFO) Then
-                    seg = Custom.ExchSegment.USDFO
-                ElseIf gblVar.CheckPermission(10003, Custom.ExchSegment.MCXCOMDTY) Then
-                    seg = Custom.ExchSegment.MCXCOMDTY
+                ElseIf gblVar.CheckPermission(eNSX_ALLOW, Custom.ExchSegment.NCDEXComm) Then
+                    seg = Custom.ExchSegment.NCDEXComm
+                ElseIf gblVar.CheckPermission(eUCX_ALLOW, Custom.ExchSegment.NSECurr) Then
+                    seg = Custom.ExchSegment.NSECurr
+                ElseIf gblVar.CheckPermission(10003, Custom.ExchSegment.MCXComm) Then
+                    seg = Custom.ExchSegment.MCXComm
                 ElseIf gblVar.CheckPermission(SAUDI_ALLOW, Custom.ExchSegment.TAD) Then
                     seg = Custom.ExchSegment.TAD
                 End If
                 ' Only these segments preload underlyings here; the others fill theirs when the
                 ' segment is selected.
                 Select Case seg
-                    Case Custom.ExchSegment.NSEFO, Custom.ExchSegment.MCXFO, Custom.ExchSegment.NCDEX, Custom.ExchSegment.USDFO, Custom.ExchSegment.BSEFO
+                    Case Custom.ExchSegment.NSEFO, Custom.ExchSegment.MCXComm, Custom.ExchSegment.NCDEXComm, Custom.ExchSegment.NSECurr, Custom.ExchSegment.BSEFO
                     Case Else
                         GoTo SK_01
                 End Select
@@ -345,37 +345,37 @@ SK_01:
     Private Sub tscSegment_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tscSegment.SelectedIndexChanged
         Try
             Dim seg As Custom.ExchSegment = CType(tscSegment.SelectedItem, clsValDescPair).Value
-            tscNSEScrips.Visible = (seg = Custom.ExchSegment.NSECM)
-            tscBSEScrips.Visible = (seg = Custom.ExchSegment.BSECM)
-            tscSeries.Visible = (seg = Custom.ExchSegment.NSECM)
-            tscNMInstType.Visible = (seg = Custom.ExchSegment.MCXFO OrElse seg = Custom.ExchSegment.USDFO OrElse seg = Custom.ExchSegment.NCDEX OrElse seg = Custom.ExchSegment.TAD)
+            tscNSEScrips.Visible = (seg = Custom.ExchSegment.NSECash)
+            tscBSEScrips.Visible = (seg = Custom.ExchSegment.BSECash)
+            tscSeries.Visible = (seg = Custom.ExchSegment.NSECash)
+            tscNMInstType.Visible = (seg = Custom.ExchSegment.MCXComm OrElse seg = Custom.ExchSegment.NSECurr OrElse seg = Custom.ExchSegment.NCDEXComm OrElse seg = Custom.ExchSegment.TAD)
             ' These four segments fill underlyings by instrument type, so the list is cleared and
             ' reloaded through tscNMInstType_SelectedIndexChanged.
-            If seg = Custom.ExchSegment.MCXFO OrElse seg = Custom.ExchSegment.USDFO OrElse seg = Custom.ExchSegment.NCDEX OrElse seg = Custom.ExchSegment.TAD Then
+            If seg = Custom.ExchSegment.MCXComm OrElse seg = Custom.ExchSegment.NSECurr OrElse seg = Custom.ExchSegment.NCDEXComm OrElse seg = Custom.ExchSegment.TAD Then
                 tscUnderlying.Items.Clear()
                 tscUnderlying.Text = ""
                 If Not tscNMInstType.SelectedItem Is Nothing Then tscNMInstType_SelectedIndexChanged(sender, e)
             End If
             If tscNMInstType.Visible And tscNMInstType.SelectedIndex = -1 Then tscNMInstType.SelectedIndex = 0
-            tscUnderlying.Visible = Not (seg = Custom.ExchSegment.NSECM OrElse seg = Custom.ExchSegment.BSECM)
-            Dim bIsNSE As Boolean = (seg = Custom.ExchSegment.NSECM)
-            Dim bIsBSE As Boolean = (seg = Custom.ExchSegment.BSECM)
+            tscUnderlying.Visible = Not (seg = Custom.ExchSegment.NSECash OrElse seg = Custom.ExchSegment.BSECash)
+            Dim bIsNSE As Boolean = (seg = Custom.ExchSegment.NSECash)
+            Dim bIsBSE As Boolean = (seg = Custom.ExchSegment.BSECash)
             Dim bIsNSEBSE As Boolean = (Not (bIsNSE Or bIsBSE))
 
-            If bIsNSEBSE AndAlso seg <> Custom.ExchSegment.MCXFO AndAlso seg <> Custom.ExchSegment.NCDEX AndAlso seg <> Custom.ExchSegment.USDFO AndAlso Not seg = Custom.ExchSegment.TAD Then
+            If bIsNSEBSE AndAlso seg <> Custom.ExchSegment.MCXComm AndAlso seg <> Custom.ExchSegment.NCDEXComm AndAlso seg <> Custom.ExchSegment.NSECurr AndAlso Not seg = Custom.ExchSegment.TAD Then
                 tscUnderlying.Items.Clear()
                 Dim sUnderlyings() As String = g_objScripMaster.GetUnderlyings(seg, False)
                 tscUnderlying.Items.AddRange(sUnderlyings)
                 If tscUnderlying.Items.Count > 0 Then tscUnderlying.SelectedIndex = 0
             End If
 
-            tscInstType.Visible = bIsNSEBSE AndAlso (seg = Custom.ExchSegment.NSEFO OrElse seg = Custom.ExchSegment.BSEFO OrElse seg = Custom.ExchSegment.NSECDS)
+            tscInstType.Visible = bIsNSEBSE AndAlso (seg = Custom.ExchSegment.NSEFO OrElse seg = Custom.ExchSegment.BSEFO OrElse seg = Custom.ExchSegment.NSECurr)
             tscExpiry.Visible = bIsNSEBSE
 
             ' For segments outside this list, expiry is shown only when the instrument type code
             ' is "XX" or empty.
             Select Case seg
-                Case Custom.ExchSegment.NCDEX, Custom.ExchSegment.NSECM, Custom.ExchSegment.BSECM, Custom.ExchSegment.NSEFO
+                Case Custom.ExchSegment.NCDEXComm, Custom.ExchSegment.NSECash, Custom.ExchSegment.BSECash, Custom.ExchSegment.NSEFO
                 Case Else
                     If tscNMInstType.SelectedItem IsNot Nothing Then
                         Dim sNMIT As String = CType(tscNMInstType.SelectedItem, clsValDescPair).Value.ToString()
@@ -431,11 +431,11 @@ SK_01:
             If sUL <> "" Then
                 Dim seg As Custom.ExchSegment = CType(tscSegment.SelectedItem, clsValDescPair).Value
                 Dim sInstType As String = tscInstType.Text.Trim
-                If seg = Custom.ExchSegment.MCXFO OrElse seg = Custom.ExchSegment.USDFO OrElse seg = Custom.ExchSegment.NCDEX OrElse seg = Custom.ExchSegment.TAD Then
+                If seg = Custom.ExchSegment.MCXComm OrElse seg = Custom.ExchSegment.NSECurr OrElse seg = Custom.ExchSegment.NCDEXComm OrElse seg = Custom.ExchSegment.TAD Then
                     sInstType = CType(tscNMInstType.SelectedItem, clsValDescPair).Value.ToString()
                 End If
                 ' Currency segments with no instrument type look up expiries as "CurrFut".
-                If sInstType = "" AndAlso (seg = Custom.ExchSegment.NSX OrElse seg = Custom.ExchSegment.BSECDS OrElse seg = Custom.ExchSegment.NSECDS OrElse seg = Custom.ExchSegment.MCXCOMDTY) Then sInstType = "CurrFut"
+                If sInstType = "" AndAlso (seg = Custom.ExchSegment.NSX OrElse seg = Custom.ExchSegment.BSECurr OrElse seg = Custom.ExchSegment.NSECurr OrElse seg = Custom.ExchSegment.MCXComm) Then sInstType = "CurrFut"
                 If sInstType <> "" Then
                     Dim sa_Exp() As String = g_objScripMaster.GetExpiries(seg, sUL, sInstType, False)
                     If tscExpiry.Items.Count > 0 Then
@@ -523,9 +523,9 @@ SK_01:
                 ElseIf tscUnderlying.Visible AndAlso (sender.Equals(tscNMInstType) OrElse sender.Equals(tscUnderlying) OrElse _
                     sender.Equals(tscInstType) OrElse sender.Equals(tscExpiry) OrElse sender.Equals(tscStrikePrice)) Then
                     Dim seg As Custom.ExchSegment = CType(tscSegment.SelectedItem, clsValDescPair).Value
-                    If seg = Custom.ExchSegment.MCXCOMDTY Then
+                    If seg = Custom.ExchSegment.MCXComm Then
                         iToken = g_objScripMaster.GetToken(seg, tscUnderlying.Text, tscExpiry.Text)
-                    ElseIf seg = Custom.ExchSegment.MCXFO Then
+                    ElseIf seg = Custom.ExchSegment.MCXComm Then
                         iToken = g_objScripMaster.GetToken(seg, tscUnderlying.Text, tscNMInstType.Text, tscExpiry.Text, tscStrikePrice.Text)
                     Else
                         iToken = g_objScripMaster.GetToken(seg, tscUnderlying.Text, tscInstType.Text, tscExpiry.Text, tscStrikePrice.Text)
@@ -774,9 +774,9 @@ SK_01:
                 ' filled.
                 tscSegment.Text = stSSTBVal.Segment
                 Dim seg As Custom.ExchSegment = CType(tscSegment.SelectedItem, clsValDescPair).Value
-                If seg = Custom.ExchSegment.BSECM Then
+                If seg = Custom.ExchSegment.BSECash Then
                     tscBSEScrips.Text = stSSTBVal.Symbol
-                ElseIf seg = Custom.ExchSegment.NSECM Then
+                ElseIf seg = Custom.ExchSegment.NSECash Then
                     tscNSEScrips.Text = stSSTBVal.Symbol
                     tscSeries.Text = stSSTBVal.Series
                 Else

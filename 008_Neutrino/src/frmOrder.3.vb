@@ -32,12 +32,12 @@ Partial Public Class frmOrder
 
     Private Sub SetVisibility()
         Try
-            cmbNSEScrip.Visible = m_OrderPacket.Segment = ExchSegment.NSE
+            cmbNSEScrip.Visible = m_OrderPacket.Segment = ExchSegment.NSECash
             cmbSeries.Visible = cmbNSEScrip.Visible
-            txtSeries.Visible = m_OrderPacket.Segment <> ExchSegment.BSE
+            txtSeries.Visible = m_OrderPacket.Segment <> ExchSegment.BSECash
 
             lblSeries.Visible = cmbSeries.Visible
-            cmbBSEScrip.Visible = m_OrderPacket.Segment = ExchSegment.BSE
+            cmbBSEScrip.Visible = m_OrderPacket.Segment = ExchSegment.BSECash
             lblScripName.Visible = cmbBSEScrip.Visible
 
             lblScripName.ForeColor = Color.White
@@ -98,15 +98,15 @@ Partial Public Class frmOrder
             m_tooltip.SetToolTip(xtbBuySell, "Press 'F1' or '+' for Buy, 'F2' or '-' for Sell")
             ' Compares against the enum names, so cmbExch text must match them exactly. For other
             ' segments the quantity, limit and disclosed tooltips keep whatever was set before.
-            If cmbExch.Text = ExchSegment.NSE.ToString OrElse cmbExch.Text = ExchSegment.BSE.ToString Then
+            If cmbExch.Text = ExchSegment.NSECash.ToString OrElse cmbExch.Text = ExchSegment.BSECash.ToString Then
                 m_tooltip.SetToolTip(xtbQty, "Enter Order Quantity")
                 m_tooltip.SetToolTip(xtbLimitPrice, "Enter Limit Price. For Market Orders enter 0")
                 m_tooltip.SetToolTip(xtbDiscQty, "Enter Disclosed/ Revealed quantity. Should be atleast 10% of Order Quantity")
-            ElseIf cmbExch.Text = ExchSegment.FNO.ToString Then
+            ElseIf cmbExch.Text = ExchSegment.NSEFO.ToString Then
                 m_tooltip.SetToolTip(xtbQty, "Enter Order Quantity in multiples of Market Lot")
                 m_tooltip.SetToolTip(xtbLimitPrice, "Enter Limit Price. In FNO Market Orders cannot be placed")
 
-            ElseIf cmbExch.Text = ExchSegment.MCD.ToString OrElse cmbExch.Text = ExchSegment.MCX.ToString Then
+            ElseIf cmbExch.Text = ExchSegment.MCXCurr.ToString OrElse cmbExch.Text = ExchSegment.MCXComm.ToString Then
                 m_tooltip.SetToolTip(xtbQty, "Enter Order Quantity in multiples of Market Lot")
                 m_tooltip.SetToolTip(xtbLimitPrice, "Enter Limit Price. For Market Orders enter 0")
                 m_tooltip.SetToolTip(xtbDiscQty, "Enter Disclosed/ Revealed quantity")
@@ -162,10 +162,10 @@ Partial Public Class frmOrder
             xtbLimitPrice.TabStop = Not xtbLimitPrice.ReadOnly
 
             'DiscQty
-            xtbDiscQty.ReadOnly = bModifyOrder OrElse m_OrderPacket.Segment = ExchSegment.FNO OrElse _
-                            m_OrderPacket.Segment = ExchSegment.CUR OrElse m_OrderPacket.Segment = ExchSegment.CDS OrElse bConvertOrder
+            xtbDiscQty.ReadOnly = bModifyOrder OrElse m_OrderPacket.Segment = ExchSegment.NSEFO OrElse _
+                            m_OrderPacket.Segment = ExchSegment.NSECurr OrElse m_OrderPacket.Segment = ExchSegment.NSECurr OrElse bConvertOrder
             xtbDiscQty.TabStop = Not xtbDiscQty.ReadOnly
-            xtbDiscQty.Enabled = m_OrderPacket.Segment <> ExchSegment.FNO AndAlso m_OrderPacket.Segment <> ExchSegment.CUR AndAlso m_OrderPacket.Segment <> ExchSegment.CDS
+            xtbDiscQty.Enabled = m_OrderPacket.Segment <> ExchSegment.NSEFO AndAlso m_OrderPacket.Segment <> ExchSegment.NSECurr AndAlso m_OrderPacket.Segment <> ExchSegment.NSECurr
 
             'Trigger Price
             xtbTriggerPrice.ReadOnly = bModifyOrder OrElse bConvertOrder OrElse m_bOCOOrder OrElse (m_ReqType = eRequestType.Split AndAlso m_OrderPacket.Segment = ExchSegment.CAP AndAlso Not m_OrderPacket.StopLoss)
@@ -177,8 +177,8 @@ Partial Public Class frmOrder
 
             ' In MCD and MCX the limit price is editable only for at-market orders that are not a
             ' Split.
-            xtbLimitPrice.Enabled = (m_OrderPacket.Segment <> ExchSegment.MCD AndAlso _
-                                    m_OrderPacket.Segment <> ExchSegment.MCX) OrElse _
+            xtbLimitPrice.Enabled = (m_OrderPacket.Segment <> ExchSegment.MCXCurr AndAlso _
+                                    m_OrderPacket.Segment <> ExchSegment.MCXComm) OrElse _
                                     (m_OrderPacket.AtMarket AndAlso m_ReqType <> eRequestType.Split)
 
             lblLimitPrice.Enabled = xtbLimitPrice.Enabled
@@ -310,7 +310,7 @@ Partial Public Class frmOrder
                 ' OffPrice. The Delivery branch formats BidPrice with whatever format was last
                 ' set.
                 If m_ReqType = eRequestType.Place AndAlso m_OrderPacket.OffPrice <> 0 Then
-                    If m_OrderPacket.Segment = ExchSegment.CUR Then
+                    If m_OrderPacket.Segment = ExchSegment.NSECurr Then
                         xtbLimitPrice.DecimalPlaces = 4
                         xtbTriggerPrice.DecimalPlaces = 4
                         m_sRateFormat = "#.0000"
@@ -448,7 +448,7 @@ Partial Public Class frmOrder
 
                 m_OrderPacket.OptionType = drScrip(0)("cptype").ToString
 
-                If m_OrderPacket.Segment <> ExchSegment.NSE AndAlso m_OrderPacket.Segment <> ExchSegment.BSE Then
+                If m_OrderPacket.Segment <> ExchSegment.NSECash AndAlso m_OrderPacket.Segment <> ExchSegment.BSECash Then
                     ' Blank or "XX" maps to XX. A value starting with C or P maps to CA or PA, and
                     ' "ST" maps to FU. Any other cptype leaves InstType unchanged.
                     If drScrip(0)("cptype").ToString = "XX" OrElse drScrip(0)("cptype").ToString = "" Then
@@ -470,12 +470,12 @@ Partial Public Class frmOrder
                     ' A zero strike becomes a small negative value here, so StrikeRate stays
                     ' nonzero while SetVisibility, which tests StrikeRate > 0, still hides the
                     ' strike price field.
-                    If (m_OrderPacket.StrikeRate = 0) And (m_OrderPacket.Segment = ExchSegment.FNO) Then
+                    If (m_OrderPacket.StrikeRate = 0) And (m_OrderPacket.Segment = ExchSegment.NSEFO) Then
                         m_OrderPacket.StrikeRate = -0.01
                     End If
 
                     ' Same as FNO, but with a much smaller offset for the CUR segment.
-                    If (m_OrderPacket.StrikeRate = 0) And (m_OrderPacket.Segment = ExchSegment.CUR) Then
+                    If (m_OrderPacket.StrikeRate = 0) And (m_OrderPacket.Segment = ExchSegment.NSECurr) Then
                         m_OrderPacket.StrikeRate = -0.0000001
                     End If
 

@@ -13,9 +13,9 @@ Partial Public Class frmOrder
         Try
 
             Select Case Seg
-                Case ExchSegment.BSECD
+                Case ExchSegment.BSECurr
                     Return New clsValDescPair() {New clsValDescPair(eTimeInForce.Day, "Day"), New clsValDescPair(eTimeInForce.IOC, "IOC")}
-                Case ExchSegment.NSECD
+                Case ExchSegment.NSECurr
                     Return New clsValDescPair() {New clsValDescPair(eTimeInForce.Day, "Day"), New clsValDescPair(eTimeInForce.IOC, "IOC")}
             End Select
 

@@ -118,7 +118,7 @@ Partial Public Class frmOrder
             xtbLimitPrice.Focus()
             Return False
         End If
-        If sngLimit = 0 AndAlso m_OrderPacket.Segment = ExchSegment.FNO Then
+        If sngLimit = 0 AndAlso m_OrderPacket.Segment = ExchSegment.NSEFO Then
             MsgBox("In FNO Market Orders cannot be placed")
             xtbLimitPrice.Focus()
             Return False
@@ -154,7 +154,7 @@ Partial Public Class frmOrder
     ''' The tick check of xtbPrice_Validating: CUR prices at four decimals, the rest at two.
     ''' </summary>
     Private Function OnTickGrid(ByVal sngPrice As Single) As Boolean
-        Dim dMultiplier As Double = If(m_OrderPacket.Segment = ExchSegment.CUR, 10000, 100)
+        Dim dMultiplier As Double = If(m_OrderPacket.Segment = ExchSegment.NSECurr, 10000, 100)
         If m_OrderPacket.TickSize = 0 Then Return True
         Return CLng(sngPrice * dMultiplier) Mod CLng(m_OrderPacket.TickSize * dMultiplier) = 0
     End Function

@@ -181,7 +181,7 @@ Partial Public Class frmOrder
         txtExch.Text = m_OrderPacket.Segment.ToString
         txtScrip.Text = m_OrderPacket.Symbol
         txtSeries.Text = m_OrderPacket.Series
-        If m_OrderPacket.Segment <> ExchSegment.NSE AndAlso m_OrderPacket.Segment <> ExchSegment.BSE Then
+        If m_OrderPacket.Segment <> ExchSegment.NSECash AndAlso m_OrderPacket.Segment <> ExchSegment.BSECash Then
             txtExpiry.Text = m_OrderPacket.ExpiryDate.ToString("dd-MMM-yyyy")
             txtStrikePrice.Text = m_OrderPacket.StrikeRate.ToString
         End If
@@ -192,9 +192,9 @@ Partial Public Class frmOrder
         If iQty <= 0 Then
             Select Case gblPref.DefOrdQty
                 Case eOrdQty.UDQty
-                    If m_OrderPacket.Segment = ExchSegment.NSE Then
+                    If m_OrderPacket.Segment = ExchSegment.NSECash Then
                         iQty = gblPref.NSEDefQty
-                    ElseIf m_OrderPacket.Segment = ExchSegment.BSE Then
+                    ElseIf m_OrderPacket.Segment = ExchSegment.BSECash Then
                         iQty = gblPref.BSEDefQty
                     Else
                         iQty = gblPref.FNODefQty * m_OrderPacket.MarketLot
@@ -242,7 +242,7 @@ Partial Public Class frmOrder
     ''' else the best offer for a buy and best bid for a sell, or the last rate.
     ''' </summary>
     Private Function GetDefLimitPrice() As Single
-        If gblPref.DefOrdType = eLimitMkt.Market AndAlso m_OrderPacket.Segment <> ExchSegment.FNO Then Return 0
+        If gblPref.DefOrdType = eLimitMkt.Market AndAlso m_OrderPacket.Segment <> ExchSegment.NSEFO Then Return 0
         Dim sngPrice As Single = m_OrderPacket.MarketPrice
         If gblPref.DefLimitPr = eLimitPrice.BestBO Then
             Dim sngBO As Single = If(m_OrderPacket.OrderType = eOrderType.Buy, m_OrderPacket.OffPrice, m_OrderPacket.BidPrice)

@@ -218,7 +218,7 @@ Partial Public Class frmReport
                 Dim strIMOrdID As String = String.Empty
                 ' CM and SPc trades are keyed by IMOrderID. Every other segment is keyed by the
                 ' exchange order ID. The trade row below follows the same split.
-                If TrdPkt.Segment = ExchSegment.CM OrElse TrdPkt.Segment = ExchSegment.SPc Then
+                If TrdPkt.Segment = ExchSegment.NSECash OrElse TrdPkt.Segment = ExchSegment.SPc Then
                     iLnNo = 2
                     strIMOrdID = TrdPkt.IMOrderID
                     ' An empty literal is passed for the status, so strStatus stays empty for CM
@@ -323,7 +323,7 @@ Partial Public Class frmReport
                 Display(cfgTrades, iNewRow, cfgTrades.Cols.IndexOf(cRate), TrdPkt.TrdPrice, TrdPkt.Segment, False)
                 ' The order and trade IDs shown follow the same CM/SPc split as the lookup, so the
                 ' trade row matches its order row.
-                If TrdPkt.Segment = ExchSegment.CM OrElse TrdPkt.Segment = ExchSegment.SPc Then
+                If TrdPkt.Segment = ExchSegment.NSECash OrElse TrdPkt.Segment = ExchSegment.SPc Then
                     rwNew.Item(cExchangeOrderID) = TrdPkt.IMOrderID
                     rwNew.Item(cExchTradeID) = TrdPkt.IMTradeID
                 Else

@@ -353,7 +353,7 @@ Partial Public Class frmReport
             If ordRow Is Nothing = False Then CriteriaRow = CType(ordRow.UserData, Custom.TradeConf)
 
 
-            If CriteriaRow.Segment <> Custom.ExchSegment.NseCm AndAlso CriteriaRow.Segment <> Custom.ExchSegment.BseCm Then
+            If CriteriaRow.Segment <> Custom.ExchSegment.NSECash AndAlso CriteriaRow.Segment <> Custom.ExchSegment.BSECash Then
                 MsgBox("Product Type of only Cash Market Trades can be changed")
                 Exit Sub
             End If
@@ -371,7 +371,7 @@ Partial Public Class frmReport
                     If ordRow.Visible AndAlso ordRow.Selected Then
                         NoOfRowsSel += 1
                         Dim tc As Custom.TradeConf = CType(ordRow.UserData, Custom.TradeConf)
-                        If tc.Segment <> Custom.ExchSegment.NseCm AndAlso tc.Segment <> Custom.ExchSegment.BseCm Then
+                        If tc.Segment <> Custom.ExchSegment.NSECash AndAlso tc.Segment <> Custom.ExchSegment.BSECash Then
                             MsgBox("Product Type of only Cash Market Trades can be changed")
                             Exit For
                         End If

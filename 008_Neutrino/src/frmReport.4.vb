@@ -144,7 +144,7 @@ Partial Public Class frmReport
             Dim rect As Rectangle
             ' CD positions take a delivery intention instead of an exercise. This needs the
             ' contract to be in its tender period and allowed to trade.
-            If TradeConf.Segment = ExchSegment.CD Then
+            If TradeConf.Segment = ExchSegment.NSECurr Then
                 Dim bInTenderPeriod As Boolean = g_objScripMaster.IsInTenderPeriod(objCurRow(cToken))
                 Dim bAllowToTrade As Boolean = g_objScripMaster.IsAllwd2Trd(objCurRow(cToken))
                 If bInTenderPeriod AndAlso bAllowToTrade Then
@@ -468,7 +468,7 @@ Partial Public Class frmReport
 
                     TradeConf = CType(objCurRow.UserData, TradeConf)
 
-                    If TradeConf.Segment = ExchSegment.CD Then
+                    If TradeConf.Segment = ExchSegment.NSECurr Then
                         btnExercise.Enabled = True
                         btnExercise.Text = "DelvIntention"
                     End If

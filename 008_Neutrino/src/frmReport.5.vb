@@ -419,7 +419,7 @@ Partial Public Class frmReport
             tmeFrom.Time = New Date(Now.Year, Now.Month, Now.Day, 0, 0, 0)
             tmeTo.Time = New Date(Now.Year, Now.Month, Now.Day, 23, 59, 0)
             cmbInstSymbol.Sorted = True
-            PopInstrument("0", cALLOPT, ExchSegment.eES_None)
+            PopInstrument("0", cALLOPT, ExchSegment.None)
 
             If m_iToken = 0 Then cmbInstSymbol.SelectedIndex = 0
 

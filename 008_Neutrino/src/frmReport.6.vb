@@ -48,7 +48,7 @@ Partial Public Class frmReport
         Try
             If gr.UserData IsNot Nothing Then
                 objOrigOrd = CType(gr.UserData, Custom.OrderRequest)
-                If objOrigOrd.Segment = Custom.ExchSegment.NSE_FNO Or objOrigOrd.Segment = Custom.ExchSegment.BSE_FNO Then
+                If objOrigOrd.Segment = Custom.ExchSegment.NSEFO Or objOrigOrd.Segment = Custom.ExchSegment.BSEFO Then
 
                     sStatus = gr(cStatus).ToString
 
@@ -85,12 +85,12 @@ Partial Public Class frmReport
 
                 ' A zero strike rate in NSE_CUR is replaced with -0.01 before sending; nonzero
                 ' strikes are left as they are.
-                If pOrderPkt.StrikeRate = 0 And pOrderPkt.Segment = Custom.ExchSegment.NSE_CUR Then
+                If pOrderPkt.StrikeRate = 0 And pOrderPkt.Segment = Custom.ExchSegment.NSECurr Then
                     pOrderPkt.StrikeRate = -0.01
                 End If
 
                 ' A zero strike rate in NSE_IRD is replaced with -0.0000001.
-                If pOrderPkt.StrikeRate = 0 And pOrderPkt.Segment = Custom.ExchSegment.NSE_IRD Then
+                If pOrderPkt.StrikeRate = 0 And pOrderPkt.Segment = Custom.ExchSegment.NSECurr Then
                     pOrderPkt.StrikeRate = -0.0000001
                 End If
 
@@ -130,19 +130,19 @@ Partial Public Class frmReport
                     Dim pOrderPkt As SPDOrderPacket = PopOrdPkt(CType(gr.UserData, Custom.SPDOrderRequest))
 
                     ' The same zero-strike replacement is applied to each spread leg separately.
-                    If pOrderPkt.Segment = Custom.ExchSegment.NSE_CUR AndAlso pOrderPkt.Leg1Inst.StrikeRate = 0 Then
+                    If pOrderPkt.Segment = Custom.ExchSegment.NSECurr AndAlso pOrderPkt.Leg1Inst.StrikeRate = 0 Then
                         pOrderPkt.Leg1Inst.StrikeRate = -0.01
                     End If
 
-                    If pOrderPkt.Segment = Custom.ExchSegment.NSE_CUR AndAlso pOrderPkt.Leg2Inst.StrikeRate = 0 Then
+                    If pOrderPkt.Segment = Custom.ExchSegment.NSECurr AndAlso pOrderPkt.Leg2Inst.StrikeRate = 0 Then
                         pOrderPkt.Leg2Inst.StrikeRate = -0.01
                     End If
 
-                    If pOrderPkt.Segment = Custom.ExchSegment.NSE_IRD AndAlso pOrderPkt.Leg1Inst.StrikeRate = 0 Then
+                    If pOrderPkt.Segment = Custom.ExchSegment.NSECurr AndAlso pOrderPkt.Leg1Inst.StrikeRate = 0 Then
                         pOrderPkt.Leg1Inst.StrikeRate = -0.0000001
                     End If
 
-                    If pOrderPkt.Segment = Custom.ExchSegment.NSE_IRD AndAlso pOrderPkt.Leg2Inst.StrikeRate = 0 Then
+                    If pOrderPkt.Segment = Custom.ExchSegment.NSECurr AndAlso pOrderPkt.Leg2Inst.StrikeRate = 0 Then
                         pOrderPkt.Leg2Inst.StrikeRate = -0.0000001
                     End If
 
@@ -372,7 +372,7 @@ Partial Public Class frmReport
                         ' Items are cleared first, PopInstrument is called next, and the collected
                         ' symbols are appended after that.
                         cmbInstSymbol.Items.Clear()
-                        PopInstrument("0", cALLOPT, Custom.ExchSegment._ALL)
+                        PopInstrument("0", cALLOPT, Custom.ExchSegment.All)
                         cmbInstSymbol.Items.AddRange(colInstSymbol)
 
                         If cmbInstSymbol.Items.Count > 0 Then

@@ -165,7 +165,7 @@ Partial Public Class frmReport
             End If
             ' Futures and options values get the currency style unless the column name is listed
             ' in aCurrFmtNot2Apply.
-            If (Seg = Custom.ExchSegment.NseFut OrElse Seg = Custom.ExchSegment.NseOpt) AndAlso _
+            If (Seg = Custom.ExchSegment.NSEFO OrElse Seg = Custom.ExchSegment.NSEFO) AndAlso _
                         (Array.IndexOf(Me.aCurrFmtNot2Apply, cfgGrid.Cols.Item(iCol).Name) = -1) Then
                 cfgGrid.SetCellStyle(iRow, iCol, m_EqStyleCurr)
             End If

@@ -112,7 +112,7 @@ Partial Public Class frmReport
                     r(cLocalOrderID) = OrdPkt.LocalOrderID
                     r(cStatus) = "Sent to Broker"
                     r(cLocalOrderID) = OrdPkt.LocalOrderID
-                    If OrdPkt.Segment = ExchSegment.NSECM OrElse OrdPkt.Segment = ExchSegment.BSECM Then
+                    If OrdPkt.Segment = ExchSegment.NSECash OrElse OrdPkt.Segment = ExchSegment.BSECash Then
                         r(cProdType) = OrdPkt.ProdType
                     End If
                     r(cPreOpen) = GalneVex.mdlCommon.Conv2YN(OrdPkt.PreOpen)

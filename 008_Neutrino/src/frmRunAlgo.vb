@@ -355,7 +355,7 @@ Public Class frmRunAlgo
             stOrdReq.ProdType = eProdType.IntraDay 'Intraday
             stOrdReq.Token = iToken
 
-            If stOrdReq.Segment = ExchSegment.Cash Then
+            If stOrdReq.Segment = ExchSegment.NSECash Then
                 stOrdReq.Symbol = sSymbol
                 stOrdReq.Series = "EQ"
                 stOrdReq.DiscQty = iQty

@@ -104,11 +104,11 @@ Public Class frmScripLevel
                     tscSegment.SelectedIndex = iLastSelectedSegment
                 End If
 
-                If gblVar(0, ExchSegment.NseCM) = True Then
+                If gblVar(0, ExchSegment.NSECash) = True Then
                     tscNSEScrips.Items.Clear()
                     tscNSEScrips.Items.AddRange(g_objScripMaster.GetNSEScrips)
                 End If
-                If gblVar(0, ExchSegment.BseCM) = True Then
+                If gblVar(0, ExchSegment.BSECash) = True Then
                     tscBSEScrips.Items.Clear()
                     tscBSEScrips.Items.AddRange(g_objScripMaster.GetBSEScrips)
                 End If
@@ -120,28 +120,28 @@ Public Class frmScripLevel
                     eAllSegsAllowed = ExchSegment.NseFO
                 ElseIf gblVar(0, ExchSegment.BseFo) = True Then
                     eAllSegsAllowed = ExchSegment.BseFo
-                ElseIf gblVar(0, ExchSegment.MCXSX) = True Then
-                    eAllSegsAllowed = ExchSegment.MCXSX
-                ElseIf gblVar(0, ExchSegment.FxCM) = True Then
-                    eAllSegsAllowed = ExchSegment.FxCM
-                ElseIf gblVar(0, ExchSegment.NseCD) = True Then
-                    eAllSegsAllowed = ExchSegment.NseCD
-                ElseIf gblVar(0, ExchSegment.ICEX) = True Then
-                    eAllSegsAllowed = ExchSegment.ICEX
-                ElseIf gblVar(0, ExchSegment.McxSxFO) = True Then
-                    eAllSegsAllowed = ExchSegment.McxSxFO
-                ElseIf gblVar(0, ExchSegment.Mcx) = True Then
-                    eAllSegsAllowed = ExchSegment.Mcx
+                ElseIf gblVar(0, ExchSegment.MCXSXCASH) = True Then
+                    eAllSegsAllowed = ExchSegment.MCXSXCASH
+                ElseIf gblVar(0, ExchSegment.NSECurr) = True Then
+                    eAllSegsAllowed = ExchSegment.NSECurr
+                ElseIf gblVar(0, ExchSegment.NSECurr) = True Then
+                    eAllSegsAllowed = ExchSegment.NSECurr
+                ElseIf gblVar(0, ExchSegment.ICEXComm) = True Then
+                    eAllSegsAllowed = ExchSegment.ICEXComm
+                ElseIf gblVar(0, ExchSegment.MCXSXFNO) = True Then
+                    eAllSegsAllowed = ExchSegment.MCXSXFNO
+                ElseIf gblVar(0, ExchSegment.MCXComm) = True Then
+                    eAllSegsAllowed = ExchSegment.MCXComm
                 ElseIf gblVar(0, ExchSegment.CDSL) = True Then
                     eAllSegsAllowed = ExchSegment.CDSL
-                ElseIf gblVar(0, ExchSegment.NCDEX) = True Then
-                    eAllSegsAllowed = ExchSegment.NCDEX
+                ElseIf gblVar(0, ExchSegment.NCDEXComm) = True Then
+                    eAllSegsAllowed = ExchSegment.NCDEXComm
                 End If
 
                 Select Case eAllSegsAllowed
                     ' These segments get their underlyings per instrument type in
                     ' tscNMInstType_SelectedIndexChanged, so none are loaded here.
-                    Case ExchSegment.NseCD, ExchSegment.CDSL, ExchSegment.MCXSX, ExchSegment.NCDEX
+                    Case ExchSegment.NSECurr, ExchSegment.CDSL, ExchSegment.MCXSXCASH, ExchSegment.NCDEXComm
                     Case Else
                         Dim strMarketSegs() As String
                         tscUnderlying.Items.Clear()
@@ -175,11 +175,11 @@ Public Class frmScripLevel
 
             'Show the Scrip selection list dynamically that user has selected
             Dim eSeg As ExchSegment = CType(CType(tscSegment.SelectedItem, ClassLibrary.clsValDescPair).Value, Integer)
-            tscNSEScrips.Visible = (eSeg = ExchSegment.NseCM)
-            tscBSEScrips.Visible = (eSeg = ExchSegment.BseCM)
-            tscSeries.Visible = (eSeg = ExchSegment.NseCM)
-            tscNMInstType.Visible = (eSeg = ExchSegment.NseCD OrElse eSeg = ExchSegment.CDSL OrElse eSeg = ExchSegment.MCXSX OrElse eSeg = ExchSegment.NCDEX)
-            If eSeg = ExchSegment.NseCD OrElse eSeg = ExchSegment.CDSL OrElse eSeg = ExchSegment.MCXSX OrElse eSeg = ExchSegment.NCDEX Then
+            tscNSEScrips.Visible = (eSeg = ExchSegment.NSECash)
+            tscBSEScrips.Visible = (eSeg = ExchSegment.BSECash)
+            tscSeries.Visible = (eSeg = ExchSegment.NSECash)
+            tscNMInstType.Visible = (eSeg = ExchSegment.NSECurr OrElse eSeg = ExchSegment.CDSL OrElse eSeg = ExchSegment.MCXSXCASH OrElse eSeg = ExchSegment.NCDEXComm)
+            If eSeg = ExchSegment.NSECurr OrElse eSeg = ExchSegment.CDSL OrElse eSeg = ExchSegment.MCXSXCASH OrElse eSeg = ExchSegment.NCDEXComm Then
                 ' For these segments the underlyings depend on the instrument type. The list is
                 ' cleared and refilled from the tscNMInstType handler.
                 tscUnderlying.Items.Clear()
@@ -195,12 +195,12 @@ Public Class frmScripLevel
             End If
 
             'Underlying
-            tscUnderlying.Visible = (eSeg <> ExchSegment.NseCM AndAlso eSeg <> ExchSegment.BseCM)
-            Dim bNseCM_BseCM As Boolean = (eSeg = ExchSegment.NseCM)
-            Dim bBseCM As Boolean = (eSeg = ExchSegment.BseCM)
+            tscUnderlying.Visible = (eSeg <> ExchSegment.NSECash AndAlso eSeg <> ExchSegment.BSECash)
+            Dim bNseCM_BseCM As Boolean = (eSeg = ExchSegment.NSECash)
+            Dim bBseCM As Boolean = (eSeg = ExchSegment.BSECash)
             ' bFO is true for every segment other than NseCM and BseCM.
             Dim bFO As Boolean = Not (bNseCM_BseCM Or bBseCM)
-            If bFO AndAlso eSeg <> ExchSegment.NseCD AndAlso eSeg <> ExchSegment.CDSL AndAlso eSeg <> ExchSegment.MCXSX AndAlso eSeg <> ExchSegment.NCDEX Then
+            If bFO AndAlso eSeg <> ExchSegment.NSECurr AndAlso eSeg <> ExchSegment.CDSL AndAlso eSeg <> ExchSegment.MCXSXCASH AndAlso eSeg <> ExchSegment.NCDEXComm Then
                 tscUnderlying.Items.Clear()
                 Dim objUL() As String = g_objScripMaster.GetUnderlyings(eSeg, False)
                 tscUnderlying.Items.AddRange(objUL)
@@ -210,13 +210,13 @@ Public Class frmScripLevel
             End If
 
             'Instrument Type
-            tscInstType.Visible = (bFO AndAlso (eSeg = ExchSegment.NseFO OrElse eSeg = ExchSegment.BseFo OrElse eSeg = ExchSegment.McxSxFO))
+            tscInstType.Visible = (bFO AndAlso (eSeg = ExchSegment.NseFO OrElse eSeg = ExchSegment.BseFo OrElse eSeg = ExchSegment.MCXSXFNO))
 
             'Expiry
             tscExpiry.Visible = bFO
 
             Select Case eSeg
-                Case ExchSegment.MCXSX, ExchSegment.NseCM, ExchSegment.BseCM, ExchSegment.NseFO
+                Case ExchSegment.MCXSXCASH, ExchSegment.NSECash, ExchSegment.BSECash, ExchSegment.NseFO
                 Case Else
                     If Not tscNMInstType.SelectedItem Is Nothing Then
                         Dim sSegType As String = CType(tscNMInstType.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString
@@ -274,12 +274,12 @@ Public Class frmScripLevel
             If sUnderlying <> "" Then
                 Dim eSeg As ExchSegment = CType(CType(tscSegment.SelectedItem, ClassLibrary.clsValDescPair).Value, Integer)
                 Dim sInstType As String = tscInstType.Text.Trim
-                If eSeg = ExchSegment.NseCD OrElse eSeg = ExchSegment.CDSL OrElse eSeg = ExchSegment.MCXSX OrElse eSeg = ExchSegment.NCDEX Then
+                If eSeg = ExchSegment.NSECurr OrElse eSeg = ExchSegment.CDSL OrElse eSeg = ExchSegment.MCXSXCASH OrElse eSeg = ExchSegment.NCDEXComm Then
                     sInstType = CType(tscNMInstType.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString
                 End If
                 ' These segments fall back to "CurrFut" when no instrument type is chosen, so
                 ' expiries still load.
-                If sInstType = "" AndAlso (eSeg = ExchSegment.ICEX OrElse eSeg = ExchSegment.FxCM OrElse eSeg = ExchSegment.McxSxFO OrElse eSeg = ExchSegment.Mcx) Then
+                If sInstType = "" AndAlso (eSeg = ExchSegment.ICEXComm OrElse eSeg = ExchSegment.NSECurr OrElse eSeg = ExchSegment.MCXSXFNO OrElse eSeg = ExchSegment.MCXComm) Then
                     sInstType = "CurrFut"
                 End If
                 If sInstType <> "" Then
@@ -397,15 +397,15 @@ Public Class frmScripLevel
                     Dim eSeg As ExchSegment = CType(CType(tscSegment.SelectedItem, ClassLibrary.clsValDescPair).Value, Integer)
                     ' Mcx tokens are keyed by underlying and expiry only. NseCD takes its
                     ' instrument type from tscNMInstType instead of tscInstType.
-                    If eSeg = ExchSegment.Mcx Then
+                    If eSeg = ExchSegment.MCXComm Then
                         iToken = g_objScripMaster.GetToken(eSeg, tscUnderlying.Text, tscExpiry.Text)
-                    ElseIf eSeg = ExchSegment.NseCD Then
+                    ElseIf eSeg = ExchSegment.NSECurr Then
                         iToken = g_objScripMaster.GetToken(eSeg, tscUnderlying.Text, tscNMInstType.Text, tscExpiry.Text, tscStrikePrice.Text)
                     Else
                         iToken = g_objScripMaster.GetToken(eSeg, tscUnderlying.Text, tscInstType.Text, tscExpiry.Text, tscStrikePrice.Text)
                     End If
                 ElseIf tscICEXUnderlying.Visible AndAlso (sender.Equals(tscICEXUnderlying) OrElse sender.Equals(tscExpiry)) Then
-                    iToken = g_objScripMaster.GetToken(ExchSegment.ICEX, tscICEXUnderlying.Text, tscExpiry.Text)
+                    iToken = g_objScripMaster.GetToken(ExchSegment.ICEXComm, tscICEXUnderlying.Text, tscExpiry.Text)
                 End If
                 ' When no branch matches, iToken keeps its default of 0, and that value is stored
                 ' and requested.

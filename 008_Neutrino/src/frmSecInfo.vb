@@ -146,12 +146,12 @@ Public Class frmSecInfo
 
                 If tscSegment.Items.Count > 0 Then tscSegment.SelectedIndex = intIndex
 
-                If gblVar(0, ExchSegment.NSECDX) Then
+                If gblVar(0, ExchSegment.NSECurr) Then
                     tscNSEScrips.Items.Clear()
                     tscNSEScrips.Items.AddRange(g_objScripMaster.GetNSEScrips)
                 End If
 
-                If gblVar(0, ExchSegment.BSECDX) Then
+                If gblVar(0, ExchSegment.BSECurr) Then
                     tscBSEScrips.Items.Clear()
                     tscBSEScrips.Items.AddRange(g_objScripMaster.GetBSEScrips)
                 End If
@@ -164,28 +164,28 @@ Public Class frmSecInfo
                     enmSegment = ExchSegment.NSEFO
                 ElseIf gblVar(0, ExchSegment.NSECURR) Then
                     enmSegment = ExchSegment.NSECURR
-                ElseIf gblVar(0, ExchSegment.MCDX) Then
-                    enmSegment = ExchSegment.MCDX
+                ElseIf gblVar(0, ExchSegment.MCXCurr) Then
+                    enmSegment = ExchSegment.MCXCurr
                 ElseIf gblVar(0, ExchSegment.BSEFO) Then
                     enmSegment = ExchSegment.BSEFO
-                ElseIf gblVar(0, ExchSegment.NCDX) Then
-                    enmSegment = ExchSegment.NCDX
-                ElseIf gblVar(0, ExchSegment.MCXSX) Then
-                    enmSegment = ExchSegment.MCXSX
+                ElseIf gblVar(0, ExchSegment.NCDEXComm) Then
+                    enmSegment = ExchSegment.NCDEXComm
+                ElseIf gblVar(0, ExchSegment.MCXSXCASH) Then
+                    enmSegment = ExchSegment.MCXSXCASH
                 ElseIf gblVar(0, ExchSegment.CBOT) Then
                     enmSegment = ExchSegment.CBOT
-                ElseIf gblVar(0, ExchSegment.NCDEX) Then
-                    enmSegment = ExchSegment.NCDEX
-                ElseIf gblVar(0, ExchSegment.MCX) Then
-                    enmSegment = ExchSegment.MCX
-                ElseIf gblVar(0, ExchSegment.MF) Then
-                    enmSegment = ExchSegment.MF
+                ElseIf gblVar(0, ExchSegment.NCDEXComm) Then
+                    enmSegment = ExchSegment.NCDEXComm
+                ElseIf gblVar(0, ExchSegment.MCXComm) Then
+                    enmSegment = ExchSegment.MCXComm
+                ElseIf gblVar(0, ExchSegment.NSEMF) Then
+                    enmSegment = ExchSegment.NSEMF
                 End If
 
                 Select Case enmSegment
                     ' These segments load underlyings per NM instrument type in
                     ' tscNMInstType_SelectedIndexChanged, so nothing is preloaded here.
-                    Case ExchSegment.NCDX, ExchSegment.MCX, ExchSegment.MCDX, ExchSegment.MF
+                    Case ExchSegment.NCDEXComm, ExchSegment.MCXComm, ExchSegment.MCXCurr, ExchSegment.NSEMF
                     Case Else
                         tscUnderlying.Items.Clear()
                         Dim strUnderlyings() As String
@@ -223,19 +223,19 @@ Public Class frmSecInfo
             ' records it and the rest of the handler is skipped. The same holds for every handler
             ' that reads tscSegment.SelectedItem.
             Dim enmSegment As ExchSegment = CInt(DirectCast(tscSegment.SelectedItem, ClassLibrary.clsValDescPair).Value)
-            tscNSEScrips.Visible = (enmSegment = ExchSegment.NSECDX)
-            tscBSEScrips.Visible = (enmSegment = ExchSegment.BSECDX)
-            tscSeries.Visible = (enmSegment = ExchSegment.NSECDX)
+            tscNSEScrips.Visible = (enmSegment = ExchSegment.NSECurr)
+            tscBSEScrips.Visible = (enmSegment = ExchSegment.BSECurr)
+            tscSeries.Visible = (enmSegment = ExchSegment.NSECurr)
 
-            tscNMInstType.Visible = enmSegment = ExchSegment.NCDX OrElse _
-                                    enmSegment = ExchSegment.MCX OrElse _
-                                    enmSegment = ExchSegment.MCDX OrElse _
-                                    enmSegment = ExchSegment.MF
+            tscNMInstType.Visible = enmSegment = ExchSegment.NCDEXComm OrElse _
+                                    enmSegment = ExchSegment.MCXComm OrElse _
+                                    enmSegment = ExchSegment.MCXCurr OrElse _
+                                    enmSegment = ExchSegment.NSEMF
 
-            If enmSegment = ExchSegment.NCDX OrElse _
-               enmSegment = ExchSegment.MCX OrElse _
-               enmSegment = ExchSegment.MCDX OrElse _
-               enmSegment = ExchSegment.MF Then
+            If enmSegment = ExchSegment.NCDEXComm OrElse _
+               enmSegment = ExchSegment.MCXComm OrElse _
+               enmSegment = ExchSegment.MCXCurr OrElse _
+               enmSegment = ExchSegment.NSEMF Then
                 tscUnderlying.Items.Clear()
                 tscUnderlying.Text = ""
 
@@ -250,17 +250,17 @@ Public Class frmSecInfo
                 tscNMInstType.SelectedIndex = 0
             End If
 
-            tscUnderlying.Visible = (enmSegment <> ExchSegment.NSECDX AndAlso enmSegment <> ExchSegment.BSECDX)
+            tscUnderlying.Visible = (enmSegment <> ExchSegment.NSECurr AndAlso enmSegment <> ExchSegment.BSECurr)
 
 
-            Dim blNCX As Boolean = enmSegment = ExchSegment.NSECDX
-            Dim blBCX As Boolean = enmSegment = ExchSegment.BSECDX
+            Dim blNCX As Boolean = enmSegment = ExchSegment.NSECurr
+            Dim blBCX As Boolean = enmSegment = ExchSegment.BSECurr
             Dim blNeither As Boolean = Not (blNCX Or blBCX)
 
-            If blNeither AndAlso Not (enmSegment = ExchSegment.NCDX OrElse _
-                enmSegment = ExchSegment.MCX OrElse _
-                enmSegment = ExchSegment.MCDX OrElse _
-                enmSegment = ExchSegment.MF) Then
+            If blNeither AndAlso Not (enmSegment = ExchSegment.NCDEXComm OrElse _
+                enmSegment = ExchSegment.MCXComm OrElse _
+                enmSegment = ExchSegment.MCXCurr OrElse _
+                enmSegment = ExchSegment.NSEMF) Then
                 tscUnderlying.Items.Clear()
 
                 Dim strUnderlyings() As String
@@ -280,10 +280,10 @@ Public Class frmSecInfo
             ' For NCDX and every segment outside MCDX, NSECDX, BSECDX and NSEFO, this overrides
             ' the expiry visibility set above. Expiry then shows only when the selected NM
             ' instrument value is "XX" or empty.
-            If enmSegment = ExchSegment.NCDX OrElse _
-               Not (enmSegment = ExchSegment.MCDX OrElse _
-               enmSegment = ExchSegment.NSECDX OrElse _
-               enmSegment = ExchSegment.BSECDX OrElse _
+            If enmSegment = ExchSegment.NCDEXComm OrElse _
+               Not (enmSegment = ExchSegment.MCXCurr OrElse _
+               enmSegment = ExchSegment.NSECurr OrElse _
+               enmSegment = ExchSegment.BSECurr OrElse _
                enmSegment = ExchSegment.NSEFO) Then
                 If Not tscNMInstType.SelectedItem Is Nothing Then
                     Dim strInstType As String = DirectCast(tscNMInstType.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString
@@ -352,17 +352,17 @@ Public Class frmSecInfo
                 Dim strInstType As String = tscInstType.Text.Trim()
                 ' For NM segments the instrument type is the selected item's value, not the
                 ' tscInstType text.
-                If enmSegment = ExchSegment.NCDX OrElse _
-                    enmSegment = ExchSegment.MCX OrElse _
-                    enmSegment = ExchSegment.MCDX OrElse _
-                    enmSegment = ExchSegment.MF Then strInstType = DirectCast(tscNMInstType.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString
+                If enmSegment = ExchSegment.NCDEXComm OrElse _
+                    enmSegment = ExchSegment.MCXComm OrElse _
+                    enmSegment = ExchSegment.MCXCurr OrElse _
+                    enmSegment = ExchSegment.NSEMF Then strInstType = DirectCast(tscNMInstType.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString
                 ' MCXSX, BSEFO, CBOT and NCDEX fall back to "CurrFut" when no instrument type is
                 ' chosen. For any other segment an empty type skips the expiry load.
                 If strInstType = "" Then
-                    If enmSegment = ExchSegment.MCXSX OrElse _
+                    If enmSegment = ExchSegment.MCXSXCASH OrElse _
                         enmSegment = ExchSegment.BSEFO OrElse _
                         enmSegment = ExchSegment.CBOT OrElse _
-                        enmSegment = ExchSegment.NCDEX Then strInstType = "CurrFut"
+                        enmSegment = ExchSegment.NCDEXComm Then strInstType = "CurrFut"
                 End If
                 If strInstType <> "" Then
 
@@ -475,9 +475,9 @@ Public Class frmSecInfo
 
                     ' NCDEX tokens are keyed by underlying and expiry only. NCDX uses the NM
                     ' instrument type text in place of tscInstType.
-                    If enmSegment = ExchSegment.NCDEX Then
+                    If enmSegment = ExchSegment.NCDEXComm Then
                         iToken = g_objScripMaster.GetToken(enmSegment, tscUnderlying.Text, tscExpiry.Text)
-                    ElseIf enmSegment = ExchSegment.NCDX Then
+                    ElseIf enmSegment = ExchSegment.NCDEXComm Then
                         iToken = g_objScripMaster.GetToken(enmSegment, tscUnderlying.Text, tscNMInstType.Text, tscExpiry.Text, tscStrikePrice.Text)
                     Else
                         iToken = g_objScripMaster.GetToken(enmSegment, tscUnderlying.Text, tscInstType.Text, tscExpiry.Text, tscStrikePrice.Text)
@@ -485,7 +485,7 @@ Public Class frmSecInfo
                 ElseIf tscICEXUnderlying.Visible AndAlso (sender.Equals(tscICEXUnderlying) OrElse _
                  sender.Equals(tscExpiry)) Then
                     ' ICEX lookups use the MCXSX segment.
-                    iToken = g_objScripMaster.GetToken(ExchSegment.MCXSX, tscICEXUnderlying.Text, tscExpiry.Text)
+                    iToken = g_objScripMaster.GetToken(ExchSegment.MCXSXCASH, tscICEXUnderlying.Text, tscExpiry.Text)
                 End If
 
                 blFound = True
@@ -626,9 +626,9 @@ Public Class frmSecInfo
                 Dim enmSegment As ExchSegment = CInt(DirectCast(tscSegment.SelectedItem, _
                                                      ClassLibrary.clsValDescPair).Value)
 
-                If enmSegment = ExchSegment.BSECDX Then
+                If enmSegment = ExchSegment.BSECurr Then
                     tscBSEScrips.Text = stSSTBVal.Symbol
-                ElseIf enmSegment = ExchSegment.NSECDX Then
+                ElseIf enmSegment = ExchSegment.NSECurr Then
                     tscNSEScrips.Text = stSSTBVal.Symbol : tscSeries.Text = stSSTBVal.Series
                 Else
                     tscUnderlying.Text = stSSTBVal.Symbol

@@ -304,7 +304,7 @@ Public Class frmSnapQuote
             ' Only NSE_Cash and BSE_Cash use the cash panel; every other segment uses the
             ' derivatives panel. Both panels fill the form, so only visibility decides which one
             ' is seen.
-            If m_Segment = Custom.ExchSegment.NSE_Cash OrElse m_Segment = Custom.ExchSegment.BSE_Cash Then
+            If m_Segment = Custom.ExchSegment.NSECash OrElse m_Segment = Custom.ExchSegment.BSECash Then
                 '
                 ' Dealing with Cash Segment
                 Fill4Cash()
@@ -325,7 +325,7 @@ Public Class frmSnapQuote
 
         Try
 
-            If m_Segment = Custom.ExchSegment.NSE_Cash OrElse m_Segment = Custom.ExchSegment.BSE_Cash Then
+            If m_Segment = Custom.ExchSegment.NSECash OrElse m_Segment = Custom.ExchSegment.BSECash Then
                 ' The last cash field ends at x = 531 + 77 = 608, giving width 615. The last
                 ' derivatives field ends at 657 + 77 = 734, giving width 741.
                 Me.Width = 615
@@ -401,7 +401,7 @@ Public Class frmSnapQuote
             ' an exchange cascades into loading scrips and then series.
             cmbExch.Items.AddRange(New String() {"NSE", "BSE"})
 
-            If m_Segment = Custom.ExchSegment.NSE_Cash Then
+            If m_Segment = Custom.ExchSegment.NSECash Then
                 cmbExch.SelectedIndex = 0
             Else
                 cmbExch.SelectedIndex = 1
@@ -414,7 +414,7 @@ Public Class frmSnapQuote
         Try
             ' Underlyings always come from NSE_FAndO, while expiries and strikes are looked up
             ' with m_Segment.
-            cmbUnderlying.Items.AddRange(g_objScripMaster.GetUnderlyings(Custom.ExchSegment.NSE_FAndO, False))
+            cmbUnderlying.Items.AddRange(g_objScripMaster.GetUnderlyings(Custom.ExchSegment.NSEFO, False))
             If cmbUnderlying.Items.Count > 0 Then
                 cmbUnderlying.SelectedIndex = 0
             End If
@@ -438,7 +438,7 @@ Public Class frmSnapQuote
         Try
             ' Only NSE_FAndO fills the derivatives fields; every other segment writes to the cash
             ' fields.
-            If m_Segment = Custom.ExchSegment.NSE_FAndO Then
+            If m_Segment = Custom.ExchSegment.NSEFO Then
                 ' The format "#" prints an empty string for a zero quantity. The format "#,##0.00"
                 ' turns 12345.5 into "12,345.50" and 0 into "0.00".
                 xtbBestBidQty1.Text = stQuote.BidQty.ToString("#")

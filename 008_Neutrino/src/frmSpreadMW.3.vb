@@ -461,7 +461,7 @@ Partial Public Class frmSpreadMW
             ' Only Equity and Bse cells get the four-decimal equal style here. Other segments keep
             ' whatever style the cell had.
             Select Case Seg
-                Case Custom.ExchSegment.Equity, Custom.ExchSegment.Bse
+                Case Custom.ExchSegment.NSECash, Custom.ExchSegment.BSECash
                     cfgMarketWatch.SetCellStyle(iRow, iCol, m_EqStyleCurr)
             End Select
 

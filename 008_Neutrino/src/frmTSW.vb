@@ -634,11 +634,11 @@ Public Class frmTSW
 
                 ' DiscQty equals the full quantity for NFO and BSE and is 0 for NCE. Other
                 ' segments leave DiscQty, Symbol and Series unset.
-                If .Segment = GalneVex.Custom.ExchSegment._NFO OrElse .Segment = GalneVex.Custom.ExchSegment._BSE Then
+                If .Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse .Segment = GalneVex.Custom.ExchSegment.BSECash Then
                     .Symbol = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
                     .Series = g_objScripMaster.GetSeries(OrdPkt.Token)
                     .DiscQty = OrdPkt.OrdQty
-                ElseIf .Segment = GalneVex.Custom.ExchSegment._NCE Then
+                ElseIf .Segment = GalneVex.Custom.ExchSegment.NCME Then
                     Dim sSymbol As String = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
                     ' The symbol is the text before the first space, e.g. "ABC 25JAN" gives "ABC".
                     ' A symbol with no space throws, and the order is not sent.

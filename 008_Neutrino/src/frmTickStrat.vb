@@ -190,14 +190,14 @@ Public Class frmTickStrat
             ordReq.ProdType = GalneVex.Custom.eProdType.Delivery
             ordReq.Token = OrdPkt.Token
 
-            If ordReq.Segment = GalneVex.Custom.ExchSegment.NSE Or ordReq.Segment = GalneVex.Custom.ExchSegment.BSE Then
+            If ordReq.Segment = GalneVex.Custom.ExchSegment.NSECash Or ordReq.Segment = GalneVex.Custom.ExchSegment.BSECash Then
                 ordReq.Symbol = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
                 ordReq.Series = g_objScripMaster.GetSeries(OrdPkt.Token)
                 ' NSE and BSE disclose the full quantity; NFO discloses 0. Other segments leave
                 ' the symbol and disclosed fields unset.
                 ordReq.DiscQty = OrdPkt.OrdQty
 
-            ElseIf ordReq.Segment = GalneVex.Custom.ExchSegment.NFO Then
+            ElseIf ordReq.Segment = GalneVex.Custom.ExchSegment.NSEFO Then
                 Dim sSym As String = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
                 ' Symbol keeps the text before the first space, so "ABC XYZ" gives "ABC". With no
                 ' space IndexOf returns -1, Substring throws, the Catch logs it and no order is

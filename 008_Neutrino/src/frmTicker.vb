@@ -328,8 +328,8 @@ Public Class frmTicker
 
         sSymbol = g_objScripMaster.GetSymbol(td.Token, "L")
 
-        If enumSeg = GalneVex.Custom.ExchSegment.BSECM Or enumSeg = GalneVex.Custom.ExchSegment.NSECM _
-         Or enumSeg = GalneVex.Custom.ExchSegment.NSECurr Or enumSeg = GalneVex.Custom.ExchSegment.MF Then
+        If enumSeg = GalneVex.Custom.ExchSegment.BSECash Or enumSeg = GalneVex.Custom.ExchSegment.NSECash _
+         Or enumSeg = GalneVex.Custom.ExchSegment.NSECurr Or enumSeg = GalneVex.Custom.ExchSegment.NSEMF Then
             ' Each segment ends with the "«|»" separator. ScrollCash and ScrollDeriv key on its
             ' "|" to append the next item, so the "|" must stay in the format.
             sTicker = "  " & sSymbol & " " & td.LastRate.ToString("#0.00") & " (" & td.PerChg.ToString("#0.00 %") & ")  " & Chr(171) & "|" & Chr(187) & "  "

@@ -56,9 +56,9 @@ Partial Public Module mdlCommon1
                 stSym.Symbol = rows(0)(cDB_NAME).ToString()
                 ' Only NSECM rows fill Series. BSECM fills neither Series nor the derivative
                 ' fields below. Every other segment is read as a derivative.
-                If stExchSeg = ExchSegment.NSECM Then
+                If stExchSeg = ExchSegment.NSECash Then
                     stSym.Series = rows(0)("Series").ToString()
-                ElseIf stExchSeg <> ExchSegment.BSECM Then 'NSEFO
+                ElseIf stExchSeg <> ExchSegment.BSECash Then 'NSEFO
                     ' An unrecognised CPType leaves InstType empty. That is not "Futures", so
                     ' StrikePrice is still read below.
                     Select Case rows(0)("CPType").ToString()
@@ -170,9 +170,9 @@ Partial Public Module mdlCommon1
                             End If
                         Next
                         stSym.Symbol = rows(0)(cDB_NAME).ToString()
-                        If stExchSeg = ExchSegment.NSECM Then
+                        If stExchSeg = ExchSegment.NSECash Then
                             stSym.Series = rows(0)("Series").ToString()
-                        ElseIf stExchSeg <> ExchSegment.BSECM Then 'NSEFO
+                        ElseIf stExchSeg <> ExchSegment.BSECash Then 'NSEFO
                             Select Case rows(0)("CPType").ToString()
                                 Case "XX"
                                     stSym.InstType = "Futures"
@@ -249,9 +249,9 @@ Partial Public Module mdlCommon1
                             End If
                         Next
                         stSym.Symbol = rows(0)(cDB_NAME).ToString()
-                        If stExchSeg = ExchSegment.NSECM Then
+                        If stExchSeg = ExchSegment.NSECash Then
                             stSym.Series = rows(0)("Series").ToString()
-                        ElseIf stExchSeg <> ExchSegment.BSECM Then 'NSEFO
+                        ElseIf stExchSeg <> ExchSegment.BSECash Then 'NSEFO
                             Select Case rows(0)("CPType").ToString()
                                 Case "XX"
                                     stSym.InstType = "Futures"
@@ -320,9 +320,9 @@ Partial Public Module mdlCommon1
                             End If
                         Next
                         stSym.Symbol = rows(0)(cDB_NAME).ToString()
-                        If stExchSeg = ExchSegment.NSECM Then
+                        If stExchSeg = ExchSegment.NSECash Then
                             stSym.Series = rows(0)("Series").ToString()
-                        ElseIf stExchSeg <> ExchSegment.BSECM Then 'NSEFO
+                        ElseIf stExchSeg <> ExchSegment.BSECash Then 'NSEFO
                             Select Case rows(0)("CPType").ToString()
                                 Case "XX"
                                     stSym.InstType = "Futures"
@@ -460,7 +460,7 @@ Partial Public Module mdlCommon1
             Select Case CType(Seg, ExchSegment)
                 ' Only the segments listed here count as futures. Any other value, or an
                 ' exception, falls out without a Return, so the function yields False.
-                Case ExchSegment.NSEFO, ExchSegment.BSEFO, ExchSegment.CDS_FUT, ExchSegment.CDS_PUT, ExchSegment.CDS_CAL, ExchSegment.BSECDS_FUT, ExchSegment.BSECDS_PUT, ExchSegment.BSECDS_CAL, ExchSegment.MCXCOMM, ExchSegment.NYMEX, ExchSegment.NYMEX_D, ExchSegment.COMEX, ExchSegment.TOCOM
+                Case ExchSegment.NSEFO, ExchSegment.BSEFO, ExchSegment.NSECurr, ExchSegment.NSECurr, ExchSegment.NSECurr, ExchSegment.BSECurr, ExchSegment.BSECurr, ExchSegment.BSECurr, ExchSegment.MCXCOMM, ExchSegment.NYMEX, ExchSegment.NYMEX_D, ExchSegment.COMEX, ExchSegment.TOCOM
                     Return True
             End Select
         Catch ex As Exception

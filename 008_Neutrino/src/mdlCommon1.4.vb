@@ -297,7 +297,7 @@ Partial Public Module mdlCommon1
         PopOrdPkt.OldOrderNumber = .ExchOrderID
         ' The IM order number is carried only for NSEFO, NSECM and MCXFO; other segments leave it
         ' at the packet default.
-        If .Segment = ExchSegment.NSEFO OrElse .Segment = ExchSegment.NSECM OrElse .Segment = ExchSegment.MCXFO Then
+        If .Segment = ExchSegment.NSEFO OrElse .Segment = ExchSegment.NSECash OrElse .Segment = ExchSegment.MCXComm Then
           PopOrdPkt.OldIMOrdNo = .IMOrderID
         End If
         PopOrdPkt.OldOrderVolume = .Qty
@@ -307,8 +307,8 @@ Partial Public Module mdlCommon1
         ' For these four segments the last modification time, when non-zero, is sent as the
         ' exchange order time. Other segments, or a zero modification time, use the original
         ' exchange order time.
-        If (PopOrdPkt.Segment = ExchSegment.NSECX OrElse PopOrdPkt.Segment = ExchSegment.BSEFO OrElse _
-           PopOrdPkt.Segment = ExchSegment.BSECX OrElse PopOrdPkt.Segment = ExchSegment.MCXSX) AndAlso ._LastModifiedTime <> 0 Then
+        If (PopOrdPkt.Segment = ExchSegment.NSECurr OrElse PopOrdPkt.Segment = ExchSegment.BSEFO OrElse _
+           PopOrdPkt.Segment = ExchSegment.BSECurr OrElse PopOrdPkt.Segment = ExchSegment.MCXSXCASH) AndAlso ._LastModifiedTime <> 0 Then
           PopOrdPkt.ExchOrderTime = ._LastModifiedTime
         Else
           PopOrdPkt.ExchOrderTime = ._ExchOrderTime
@@ -429,15 +429,15 @@ Partial Public Module mdlCommon1
         PopOrdPkt.TradeToTrade = g_objScripMaster.IsTrade2Trade(PopOrdPkt.Leg1Inst.Token)
 
         PopOrdPkt.OldOrderNumber = .ExchOrderID
-        If .Segment = ExchSegment.NSEFO OrElse .Segment = ExchSegment.NSECM OrElse .Segment = ExchSegment.MCXFO Then
+        If .Segment = ExchSegment.NSEFO OrElse .Segment = ExchSegment.NSECash OrElse .Segment = ExchSegment.MCXComm Then
           PopOrdPkt.OldIMOrdNo = .IMOrderID
         End If
         PopOrdPkt.OldOrderVolume = .Qty
         PopOrdPkt.OldTradedQty = .TrdQty
         PopOrdPkt.OldBrokerOrderID = .BrokerOrderID
 
-        If (PopOrdPkt.Segment = ExchSegment.NSECX OrElse PopOrdPkt.Segment = ExchSegment.BSEFO OrElse _
-           PopOrdPkt.Segment = ExchSegment.BSECX OrElse PopOrdPkt.Segment = ExchSegment.MCXSX) AndAlso ._LastModifiedTime <> 0 Then
+        If (PopOrdPkt.Segment = ExchSegment.NSECurr OrElse PopOrdPkt.Segment = ExchSegment.BSEFO OrElse _
+           PopOrdPkt.Segment = ExchSegment.BSECurr OrElse PopOrdPkt.Segment = ExchSegment.MCXSXCASH) AndAlso ._LastModifiedTime <> 0 Then
           PopOrdPkt.ExchOrderTime = ._LastModifiedTime
         Else
           PopOrdPkt.ExchOrderTime = ._ExchOrderTime

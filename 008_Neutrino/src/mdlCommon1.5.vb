@@ -321,7 +321,7 @@ Partial Public Module mdlCommon1
             OEPkt.Token = iToken
             OEPkt.Symbol = g_objScripMaster.GetSymbol(iToken, "L")
             ' Instrument type, expiry and strike are filled only for the FX segment.
-            If OEPkt.Segment = ExchSegment.FX Then
+            If OEPkt.Segment = ExchSegment.NSECurr Then
                 OEPkt.InstType = g_objScripMaster.InstType(iToken)
                 OEPkt.UnderlyingType = eUnderlyingType.None
                 OEPkt._ExpiryDate = g_objScripMaster.GetValue(iToken, "Expiry")

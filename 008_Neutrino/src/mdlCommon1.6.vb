@@ -396,8 +396,8 @@ Partial Public Module mdlCommon1
       Get
         ' BSECD, NSECD and MCXCOMM always report MktLots whatever was set. The stored value is
         ' still kept and comes back if Segment changes.
-        If Segment = ExchSegment.BSECD OrElse _
-         Segment = ExchSegment.NSECD OrElse _
+        If Segment = ExchSegment.BSECurr OrElse _
+         Segment = ExchSegment.NSECurr OrElse _
          Segment = ExchSegment.MCXCOMM Then
           Return eQtyType.MktLot
         Else
@@ -501,8 +501,8 @@ Partial Public Module mdlCommon1
     Public Property QtyType() As eQtyType
       Get
         ' Same segment rule as SPDOrderPacket.QtyType.
-        If Segment = ExchSegment.BSECD OrElse _
-         Segment = ExchSegment.NSECD OrElse _
+        If Segment = ExchSegment.BSECurr OrElse _
+         Segment = ExchSegment.NSECurr OrElse _
          Segment = ExchSegment.MCXCOMM Then
           Return eQtyType.MktLot
         Else
@@ -588,7 +588,7 @@ Partial Public Module mdlCommon1
         ' CPType is neither "XX" nor empty. "#.##" prints 75.5 as "75.5" and 0 as an empty string.
         If CPType <> "XX" AndAlso CPType <> "" Then Ret &= " " & CPType : Ret &= " " & StrikePrice.ToString("#.##")
         ' For BSECD and NSECD every space is removed, so the name becomes one unbroken run.
-        If Segment = ExchSegment.BSECD OrElse Segment = ExchSegment.NSECD Then Ret = Ret.Replace(" ", "")
+        If Segment = ExchSegment.BSECurr OrElse Segment = ExchSegment.NSECurr Then Ret = Ret.Replace(" ", "")
         Return Ret
       End Get
     End Property
@@ -625,7 +625,7 @@ Partial Public Module mdlCommon1
         If _FrMonExpiry Then Ret &= " & " & FrMonExpiry.ToString("ddMMMyy")
         If CPType <> "XX" AndAlso CPType <> "" Then Ret &= " " & CPType : Ret &= " " & StrikePrice.ToString("#.##")
         ' Same space removal as ContDetails.Name.
-        If Segment = ExchSegment.BSECD OrElse Segment = ExchSegment.NSECD Then Ret = Ret.Replace(" ", "")
+        If Segment = ExchSegment.BSECurr OrElse Segment = ExchSegment.NSECurr Then Ret = Ret.Replace(" ", "")
         Return Ret
       End Get
     End Property

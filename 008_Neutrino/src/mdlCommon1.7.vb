@@ -229,8 +229,8 @@ Partial Public Module mdlCommon1
             ' The windows' segment lists and menus ask these flags which segments the user may see.
             AllowNSECash = IsBitSet(m_iSeg4Viewing, ExchSegment.NSECash) : AllowBSECash = IsBitSet(m_iSeg4Viewing, ExchSegment.BSECash)
             AllowNSEFO = IsBitSet(m_iSeg4Viewing, ExchSegment.NSEFO) : AllowBSEFO = IsBitSet(m_iSeg4Viewing, ExchSegment.BSEFO)
-            AllowMCXFO = IsBitSet(m_iSeg4Viewing, ExchSegment.MCXFO) : AllowNCDEXFO = IsBitSet(m_iSeg4Viewing, ExchSegment.NCDEXFO)
-            AllowICEX = IsBitSet(m_iSeg4Viewing, ExchSegment.ICEX)
+            AllowMCXFO = IsBitSet(m_iSeg4Viewing, ExchSegment.MCXComm) : AllowNCDEXFO = IsBitSet(m_iSeg4Viewing, ExchSegment.NCDEXComm)
+            AllowICEX = IsBitSet(m_iSeg4Viewing, ExchSegment.ICEXComm)
             AllowCMNSLM = IsBitSet(m_iSeg4Viewing, ExchSegment.NSESLB) : AllowCMBSLM = IsBitSet(m_iSeg4Viewing, ExchSegment.BSESLB)
             PermitCASH = AllowNSECash OrElse AllowBSECash : PermitEquity = PermitCASH
             PermitFNO = AllowNSEFO OrElse AllowBSEFO

@@ -393,7 +393,7 @@ Public Module mdlRequests
         Try
             g_objScripMaster.DwnldComp = False
             ' Only segments enabled for viewing, from BSECM to MCXSX, are marked Requested.
-            For iCntr As ExchSegment = ExchSegment.BSECM To ExchSegment.MCXSX
+            For iCntr As ExchSegment = ExchSegment.BSECash To ExchSegment.MCXSXCASH
                 If gblVar.Seg4Viewing(iCntr) Then g_objScripMaster.DwnldStatus(iCntr) = eDwnldStatus.Requested
             Next
 
@@ -1215,7 +1215,7 @@ Public Module mdlRequests
             Else
                 stOER.ExchOrderID = stOrdPkt.OldOrderNumber
                 ' IMOrderID is carried only for the MCX, NCDEX and NMCE segments.
-                If stOrdPkt.Segment = ExchSegment.MCX OrElse stOrdPkt.Segment = ExchSegment.NCDEX OrElse stOrdPkt.Segment = ExchSegment.NMCE Then
+                If stOrdPkt.Segment = ExchSegment.MCXComm OrElse stOrdPkt.Segment = ExchSegment.NCDEXComm OrElse stOrdPkt.Segment = ExchSegment.NCME Then
                     stOER.IMOrderID = stOrdPkt.OldIMOrdNo
                 End If
             End If
@@ -1869,7 +1869,7 @@ Public Module mdlRequests
                 stOER.ExchOrderID = 0
             Else
                 stOER.ExchOrderID = stOrdPkt.OldOrderNumber
-                If stOrdPkt.Segment = ExchSegment.MCX OrElse stOrdPkt.Segment = ExchSegment.NCDEX OrElse stOrdPkt.Segment = ExchSegment.NMCE Then
+                If stOrdPkt.Segment = ExchSegment.MCXComm OrElse stOrdPkt.Segment = ExchSegment.NCDEXComm OrElse stOrdPkt.Segment = ExchSegment.NCME Then
                     stOER.IMOrderID = stOrdPkt.OldIMOrdNo
                 End If
             End If

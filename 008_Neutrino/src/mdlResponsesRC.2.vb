@@ -71,7 +71,7 @@ Partial Public Module mdlResponsesRC
             If g_sdtSendRecdByExcError.SendComp Then
                 Dim dt As DataTable
                 dt = g_sdtSendRecdByExcError.GetDT(True)
-                g_objSpreadMaster(ExchSegment.CD) = dt
+                g_objSpreadMaster(ExchSegment.NSECurr) = dt
                 g_sdtSendRecdByExcError.Clear()
             End If
         Catch ex As Exception
@@ -91,7 +91,7 @@ Partial Public Module mdlResponsesRC
             If g_sdtSendRecdByExcError.SendComp Then
                 Dim dt As DataTable
                 dt = g_sdtSendRecdByExcError.GetDT(True)
-                g_objSpreadMaster(ExchSegment.FO) = dt
+                g_objSpreadMaster(ExchSegment.NSEFO) = dt
                 g_sdtSendRecdByExcError.Clear()
             End If
         Catch ex As Exception

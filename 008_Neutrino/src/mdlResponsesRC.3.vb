@@ -78,7 +78,7 @@ Partial Public Module mdlResponsesRC
             LineNo += 1
             ' These error codes, or 8029 only in the Commodity segment, replace the exchange text
             ' with the self-trade message before it is logged or shown.
-            If stRecd.ErrCode = 17080 OrElse (stRecd.ErrCode = 8029 AndAlso stRecd.Segment = ExchSegment.Commodity) Then
+            If stRecd.ErrCode = 17080 OrElse (stRecd.ErrCode = 8029 AndAlso stRecd.Segment = ExchSegment.MCXComm) Then
                 stRecd.Msg = "the Order could have resulted in self trade"
                 g_oTest.Add("ExchConf:," & stRecd.Qty & "," & stRecd.TrdQty & ",?")
             End If

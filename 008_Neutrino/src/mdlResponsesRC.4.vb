@@ -158,7 +158,7 @@ Partial Public Module mdlResponsesRC
                 lineNo += 1
                 SendOrder2Client(stTradeConf)
                 lineNo += 1
-                RequestMargin(stTradeConf.ClientCode, ExchSegment.CD, False)
+                RequestMargin(stTradeConf.ClientCode, ExchSegment.NSECurr, False)
                 lineNo += 1
             End If
         Catch ex As Exception
@@ -410,7 +410,7 @@ Partial Public Module mdlResponsesRC
                 If dr IsNot Nothing Then
                     UpdSPDConf(dr)
                 End If
-                RequestMargin(stSpdOrderConf.ClientCode, ExchSegment.CD, False)
+                RequestMargin(stSpdOrderConf.ClientCode, ExchSegment.NSECurr, False)
             End If
         Catch ex As Exception
             ErrorLog(ex)

@@ -64,7 +64,7 @@ Partial Public Module mdlResponsesRC
 			Dim i As ExchSegment
 			' Walks every segment from NSECM to NSECUR, which relies on these enum values being
 			' contiguous. gblVar(0, i) selects the segments to report.
-			For i = ExchSegment.NSECM To ExchSegment.NSECUR
+			For i = ExchSegment.NSECash To ExchSegment.NSECurr
 				If gblVar(0, i) Then
 					strMsg = GetExchStatusMsg(i, Status)
 					g_objMDINeutrino.ShowMsg(GetSegment(i) & strMsg, eMsgType.SysMsg, True)

@@ -712,7 +712,6 @@ Public Structure MasterDownloadResponseSize
         BSEMF = 21
         Segments = 22
         Last = BSEMF
-        MCXFO = MCXComm : NCDEXFO = NCDEXComm : MCXSX = MCXSXCASH : NMCE = NCME : ICEX = ICEXComm
         ''' <summary>
         ''' These group values sit below None so they never collide with a segment index.
         ''' </summary>
@@ -723,38 +722,13 @@ Public Structure MasterDownloadResponseSize
         AllComm = -6
         AllCurr = -7
         ''' <summary>
-        ''' Other names of the values above used by the terminal; from 100 on, markets and selectors
-        ''' that this server does not serve, outside 0 to Last so that segment loops skip them.
+        ''' Markets and selectors the terminal names that this server does not serve: from 100 on,
+        ''' outside 0 to Last so that segment loops skip them.
         ''' </summary>
-        NSE = NSECash : NSE_Cash = NSECash : NSE_CM = NSECash : NSECM = NSECash : NSECapital = NSECash
-        NSecurities = NSECash : nseEQ = NSECash : eNSE = NSECash : eNSCM = NSECash : CM = NSECash : Cash = NSECash
-        Equity = NSECash : BSE = BSECash : _BSE = BSECash : BSE_Cash = BSECash : BSE_CM = BSECash : BSE_EQ = BSECash
-        BSECM = BSECash : BSECapital = BSECash : BSecurities = BSECash : bseEQ = BSECash : eBSE = BSECash
-        BSESME = 142 : _NFO = NSEFO : NFO = NSEFO : NSE_FO = NSEFO : NSE_FNO = NSEFO : NSE_FAndO = NSEFO
-        NSEFNO = NSEFO : FO = NSEFO : FnO = NSEFO : Fut = NSEFO : NSEFUT = NSEFO : NSEOPT = NSEFO : NFutOpt = NSEFO
-        NFO_Futures = NSEFO : NFO_Options = 143 : NSeqDerivative = NSEFO : DerivativeNSE = NSEFO
-        DerivativeEquity = NSEFO : DERIVATIVE = NSEFO : eNSEFO = NSEFO : DerivativeLong = NSEFO
-        DerivativeEquityLong = NSEFO : IDX = NSEFO : BFO = BSEFO : BSE_FO = BSEFO : BSE_FNO = BSEFO : BSEFNO = BSEFO
-        BFUT = BSEFO : BFutOpt = BSEFO : BSeqDerivative = BSEFO : BQDerivative = BSEFO : BDXFO = BSEFO : BSXFO = BSEFO
-        NSECDS = NSECurr : NSECD = NSECurr : NSE_CD = NSECurr : CD = NSECurr : CDS = NSECurr : Cur = NSECurr
-        NSECUR = NSECurr : NSE_CUR = NSECurr : NSECurrency = NSECurr : NSECURFO = NSECurr : NSECURFUT = NSECurr
-        NSUOPT = NSECurr : CurrencyFO = NSECurr : CurrencyFutures = NSECurr : CurrencyOptions = NSECurr
-        NSeqCurrency = NSECurr : DerivativeCurrency = NSECurr : eCurrency = NSECurr : Currency = NSECurr
-        USDFO = NSECurr : cdsFO = NSECurr : cdsCD = NSECurr : CDS_FX = NSECurr : CDS_FUT = NSECurr : CDS_PUT = NSECurr
-        CDS_CAL = NSECurr : CDS_Futures = NSECurr : CDX_FUT = NSECurr : CDX_OPT = NSECurr : NSECDX = NSECurr
-        NSECX = NSECurr : NCurrFut = NSECurr : IRD = NSECurr : NSE_IRD = NSECurr : FX = NSECurr : FxCM = NSECurr
-        eNSECURD = NSECurr : BSECD = BSECurr : BSE_CD = BSECurr : BCD = BSECurr : BSECDS = BSECurr
-        BSECDS_FUT = BSECurr : BSECDS_PUT = BSECurr : BSECDS_CAL = BSECurr : BSECDX = BSECurr : BSECurrency = BSECurr
-        BSeqCurrency = BSECurr : BSECX = BSECurr : MCX = MCXComm : eMCX = MCXComm : MCX_FO = MCXComm
-        MCX_CM = MCXComm : MCXCOMDTY = MCXComm : MCXCommodity = MCXComm : MCXFUT = MCXComm : MCXOPT = MCXComm
-        MCX_Futures = MCXComm : MCX_Opions = 144 : MFO = MCXComm : MCXIndex = MCXComm : CommodityFuture = MCXComm
-        CommodityOption = MCXComm : Commodity = MCXComm : MCXCurrency = MCXCurr : MCXCDS = MCXCurr : MCD = MCXCurr
-        MCDX = MCXCurr : MCXSXCM = MCXSXCASH : MCXSX_FO = MCXSXFNO : McxSxFO = MCXSXFNO : MCXSX_Futures = MCXSXFNO : MCXSX_COM = MCXSXCASH
-        eMCXSX = MCXSXCASH : NCDEX = NCDEXComm : eNCDEX = NCDEXComm : NCDX = NCDEXComm : NCX = NCDEXComm
-        NCD = NCDEXComm : NCDEX_FO = NCDEXComm : NCOMDEXFO = NCDEXComm : NCDEX_COM = NCDEXComm : NCDEX_CM = NCDEXComm
-        NCDEX_Futures = NCDEXComm : NCDFUT = NCDEXComm : NCDOPT = NCDEXComm : NCFO = NCDEXComm : NDXFO = NCDEXComm
-        ACE = ACEComm : _NCE = NCME : MF = NSEMF : _ALL = All : All_ES = All : All_Pref = All : eNone = None
-        eES_None = None : ADANI = 100 : BCX = 101 : CAP = 102 : CBOT = 103 : CDSL = 104 : CME = 105 : CMFSO2 = 106
+        BSESME = 142
+        NFO_Options = 143
+        MCX_Opions = 144
+        ADANI = 100 : BCX = 101 : CAP = 102 : CBOT = 103 : CDSL = 104 : CME = 105 : CMFSO2 = 106
         COMEX = 107 : CurrentPrice = 108 : eCBT = 109 : eCME = 110 : eLIFFC = 111 : eLIFFE = 112 : eNSECOMD = 113
         eNSEIX = 114 : eNYBT = 115 : ePM = 116 : eSAFEX = 117 : eSGX = 118 : FCX = 119 : ICE = 120 : ISE = 121
         LC = 122 : MCXSXCUR = 123 : MCXSXCurrency = 124 : NCCD = 125 : NCDExCDS = 126 : NetPosition = 127

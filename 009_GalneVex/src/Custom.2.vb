@@ -203,17 +203,17 @@ Partial Public Module Custom
                         lngAddValue = lngAddValue + 10000000
                     Case ExchSegment.BSEFO
                         lngAddValue = lngAddValue + 20000000
-                    Case ExchSegment.MCXFO
+                    Case ExchSegment.MCXComm
                         lngAddValue = lngAddValue + 30000000
-                    Case ExchSegment.NCDEXFO
+                    Case ExchSegment.NCDEXComm
                         lngAddValue = lngAddValue + 40000000
-                    Case ExchSegment.MCXSX
+                    Case ExchSegment.MCXSXCASH
                         lngAddValue = lngAddValue + 50000000
                     Case ExchSegment.NSESLB
                         lngAddValue = lngAddValue + 60000000
-                    Case ExchSegment.NMCE
+                    Case ExchSegment.NCME
                         lngAddValue = lngAddValue + 70000000
-                    Case ExchSegment.ICEX
+                    Case ExchSegment.ICEXComm
                         lngAddValue = lngAddValue + 80000000
                     Case ExchSegment.BSESLB
                         lngAddValue = lngAddValue + 90000000

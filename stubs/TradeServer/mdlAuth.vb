@@ -133,6 +133,8 @@ Public Module mdlAuth
         stResp.IntPort = CUShort(g_iRCPort)
         stResp.BCastPort = CUShort(g_iBCPort)
         stResp.ClientType = oUser.ClientType
+        ' ATS mode (Rights bit 16): the client shows its Books menu and book buttons only then.
+        stResp.Rights = 16
         stResp.BrokerID = "STANDIN"
         stResp.Msg = "Login successful"
         stResp.IsTMDefined = If(oUser.TrustedMachine = "", "N", "Y")
