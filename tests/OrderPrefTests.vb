@@ -12,6 +12,12 @@ Public Class OrderPrefTests
         Return CType(frm.GetType().GetProperty(sName, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(frm, Nothing), T)
     End Function
 
+    ' Application.StartupPath is the test host's folder, which a CI user may not write: the
+    ' preferences window keeps its file in a temporary folder instead.
+    Private Shared Sub SetPrefFile(ByVal frm As frmPreferences, ByVal sFile As String)
+        GetType(frmPreferences).GetField("m_sPrefFile", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(frm, sFile)
+    End Sub
+
     ' Lets the queued work and the Invokes back onto this thread run until bDone says so.
     Private Shared Sub PumpUntil(ByVal bDone As Func(Of Boolean))
         Dim dtEnd As DateTime = Now.AddSeconds(10)
@@ -26,12 +32,14 @@ Public Class OrderPrefTests
         gblVar = New GlobalVars
         gblVar.UserID = "PREFTEST"
         gblPref = GlobalPrefs.GetDefault()
-        Dim sPrefFile As String = Application.StartupPath & "\" & gblVar.UserID & "\Pref.dat"
+        Dim sPrefDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "PrefTests" & Process.GetCurrentProcess().Id)
+        Dim sPrefFile As String = sPrefDir & "\Pref.dat"
         If IO.File.Exists(sPrefFile) Then IO.File.Delete(sPrefFile)
 
         Dim iIdle As Integer = gblPref.IdleTime + 7
         Try
             Using frm As New frmPreferences()
+                SetPrefFile(frm, sPrefFile)
                 frm.Show()
                 Ctl(Of xtb.xtb)(frm, "xtbIdleTime").Text = iIdle.ToString
                 Ctl(Of RadioButton)(frm, "optChartKey").Checked = True
@@ -46,6 +54,7 @@ Public Class OrderPrefTests
             Using mdi As New MDINeutrino
                 g_objMDINeutrino = mdi
                 Using frm As New frmPreferences()
+                    SetPrefFile(frm, sPrefFile)
                     frm.ReadNAssignGblPref()
                 End Using
 
@@ -55,6 +64,7 @@ Public Class OrderPrefTests
         Finally
             g_objMDINeutrino = Nothing
             If IO.File.Exists(sPrefFile) Then IO.File.Delete(sPrefFile)
+            If IO.Directory.Exists(sPrefDir) Then IO.Directory.Delete(sPrefDir)
         End Try
     End Sub
 

@@ -235,9 +235,9 @@ Partial Public Class clsScripMaster
 
     Public Sub RemoveOldExpiries()
         Try
-            ' Expiry is stored as seconds, so the cut-off is converted with dt2secs before the
-            ' compare. Every segment is purged in one statement.
-            oSQLiteDB.Delete("ScripMaster", "Expiry < " & dt2secs(GetDate))
+            ' Expiry is stored as seconds from 1980, so the cut-off is converted with
+            ' SecondsFrom1980 before the compare. Every segment is purged in one statement.
+            oSQLiteDB.Delete("ScripMaster", "Expiry < " & SecondsFrom1980(GetDate))
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -109,11 +109,13 @@ Public Class clsSpreadMaster
     Public Sub MergeDataTables()
         Try
             m_InProcess = True
-            ' Index 0 is copied as the base table and the other segments are merged into it, so
-            ' they need a schema compatible with it.
-            If Not m_dt(0) Is Nothing Then m_dtMerged = m_dt(0).Copy()
-            For iCnt As Integer = 1 To m_dt.Length - 1
-                If Not m_dt(iCnt) Is Nothing Then m_dtMerged.Merge(m_dt(iCnt))
+            ' The first segment that has a table is copied as the base table and the other
+            ' segments are merged into it, so they need a schema compatible with it.
+            m_dtMerged = Nothing
+            For iCnt As Integer = 0 To m_dt.Length - 1
+                If Not m_dt(iCnt) Is Nothing Then
+                    If m_dtMerged Is Nothing Then m_dtMerged = m_dt(iCnt).Copy() Else m_dtMerged.Merge(m_dt(iCnt))
+                End If
             Next
             m_InProcess = False
         Catch ex As Exception
@@ -405,7 +407,7 @@ Public Class clsSpreadMaster
             ' The date string carries no time of day. Adding 14*3600 + 30*60 = 52200 seconds moves
             ' midnight to 14:30, so the equality filter only matches rows whose NrMonExpiry is
             ' exactly 14:30 on that day.
-            Dim iNrMonExpiry As Integer = dt2secs(mdlCommon1.Conv2Date(sNrMonExpiry)) + (14 * 3600 + 30 * 60)
+            Dim iNrMonExpiry As Integer = SecondsFrom1980(mdlCommon1.Conv2Date(sNrMonExpiry)) + (14 * 3600 + 30 * 60)
             Dim sFilt As String = "name='" & sUnderLying.Replace("'", "''") & "' and NrMonExpiry=" & iNrMonExpiry
             Dim foundRows() As DataRow = GetFilteredData(Segment, sFilt, True, New String() {"FrMonExpiry"}, bAddItemALL)
             If bAddItemALL Then

@@ -7,7 +7,7 @@ Imports GalneVex.Custom
 ''' </summary>
 Public Class frmFNOSelect
     Private Const cALLEXP As String = "--All--"
-    Private m_Segment As ExchSegment = CType(-1, ExchSegment)
+    Private m_Segment As ExchSegment = ExchSegment.NSEFO
     Private m_bLoading As Boolean
 
     Public Event AddScrips(ByVal aTokens() As UInt32)

@@ -165,6 +165,9 @@ Public Class frmLogin
 
             With gblVar
                 .ClientName = resp.ClientName
+                ' The logged-in code is the client the orders go for until another is chosen.
+                .ClientCode = resp.ClientCode
+                .ClCdForOrder = .ClientCode
                 .RCH_IP = resp.RCH_IP
                 .BCH_IP = resp.BCH_IP
                 .IntPort = resp.IntPort
@@ -209,7 +212,7 @@ Public Class frmLogin
                 .ChangeMDIMenuStatus(True)
                 .onLoginDone()
                 .AssignMenuPermissions()
-                .ShowCaption()
+                .CreateMDIForm()
                 .RestoreWorkSpace()
             End With
 

@@ -31,6 +31,11 @@ Partial Public Class frmMarketWatch
     Private Sub frmMarketWatch_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             tlsAddScrip.Renderer = New clsMenuRenderer(gBrokerRights.ColorScheme)
+            ' The boxes keep their size in a narrow watch (Mono would move them to an overflow
+            ' button drawn as a thin line).
+            tlsAddScrip.CanOverflow = False
+            ' A new watch takes an ID no open watch has, so that each is saved under its own key.
+            If m_iID = 0 Then m_iID = GetSettingsID()
             ChgMenuState()
             PopulateScripSelToolBar()
         Catch ex As Exception
@@ -144,7 +149,7 @@ Partial Public Class frmMarketWatch
     Private Sub mnuSaveStockList_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSaveStockList.Click
         Try
             If g_objSL Is Nothing Then g_objSL = New CollectionMgmt.clsSL(m_sStkListFile, m_sDefStkList)
-            g_objSL.DialogTitle = "Save StockList"
+            g_objSL.DialogTitle = "StockList"
             g_objSL.ColumnName = "Stock List Name"
             g_objSL.SaveList(AllTokens, m_sStockListName)
             ' An empty key means the dialog was cancelled.
@@ -161,7 +166,7 @@ Partial Public Class frmMarketWatch
     Private Sub mnuLoadStockList_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuLoadStockList.Click
         Try
             If g_objSL Is Nothing Then g_objSL = New CollectionMgmt.clsSL(m_sStkListFile, m_sDefStkList)
-            g_objSL.DialogTitle = "Load StockList"
+            g_objSL.DialogTitle = "StockList"
             g_objSL.ColumnName = "Stock List Name"
             g_objSL.LoadList()
             If g_objSL.SelectedKey = String.Empty Then Exit Sub
@@ -670,6 +675,18 @@ Partial Public Class frmMarketWatch
             ElseIf e.KeyCode = Keys.Escape Then
                 cfgMarketWatch.Focus()
             End If
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+    End Sub
+
+    ' Enter where no KeyDown comes for it (Mono's auto-complete boxes); after the KeyDown above
+    ' the key press is suppressed, so the scrip is not added twice.
+    Private Sub tsc_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tscBSEScrips.KeyPress, _
+        tscNSEScrips.KeyPress, tscSeries.KeyPress, tscUnderlying.KeyPress, tscInstType.KeyPress, tscNMInstType.KeyPress, _
+        tscExpiry.KeyPress, tscStrikePrice.KeyPress, tscICEXUnderlying.KeyPress
+        Try
+            If e.KeyChar = ChrW(Keys.Enter) Then AddSelScrip(sender) : e.Handled = True
         Catch ex As Exception
             ErrorLog(ex)
         End Try

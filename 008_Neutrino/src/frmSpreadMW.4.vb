@@ -567,7 +567,8 @@ Partial Public Class frmSpreadMW
             ' The segment keeps its place when the list is rebuilt; choosing it fills the rest.
             iPrev = tscSegment.SelectedIndex
             tscSegment.Items.Clear()
-            tscSegment.Items.AddRange(GetAllSegmentsAllowed())
+            ' Spreads are of futures: only the futures segments are offered.
+            tscSegment.Items.AddRange(GetAllFutureSegmentsAllowed())
             If iPrev = -1 OrElse iPrev >= tscSegment.Items.Count Then iPrev = 0
             If tscSegment.Items.Count > 0 Then tscSegment.SelectedIndex = iPrev
         Catch ex As Exception
@@ -591,7 +592,8 @@ Partial Public Class frmSpreadMW
     Private Sub tscSegment_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tscSegment.SelectedIndexChanged
         Try
             If SelSegment() = ExchSegment.None Then Exit Sub
-            FillBox(tscUnderlying, g_objSpreadMaster.GetUnderlyings(SelSegment()))
+            ' A segment the spread master has no table for has no underlyings.
+            FillBox(tscUnderlying, If(g_objSpreadMaster(SelSegment()) Is Nothing, Nothing, g_objSpreadMaster.GetUnderlyings(SelSegment())))
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -196,13 +196,14 @@ Public Module mdlCommon
         Return m_dt1980.AddSeconds(secs)
     End Function
 
-    ''' <summary>Seconds since 1-Jan-1970; a different encoding from SecondsFrom1980.</summary>
+    ''' <summary>Seconds since 1-Jan-1980, as the scrip master keeps its expiries (the scrip master
+    ''' drops and matches expiries with it).</summary>
     Public Function dt2secs(ByVal dt As Date) As Integer
-        Return CInt(Math.Floor((dt - m_dt1970).TotalSeconds))
+        Return CInt(Math.Floor((dt - m_dt1980).TotalSeconds))
     End Function
 
     Public Function secs2dt(ByVal secs As Long) As Date
-        Return m_dt1970.AddSeconds(secs)
+        Return m_dt1980.AddSeconds(secs)
     End Function
 
     ''' <summary>Whole days since 1-Jan-1980.</summary>

@@ -12,13 +12,11 @@ Public Module mdlAuth
     Public Class clsUser
         Public UserID, Password, PAN, Name, TrustedMachine As String
         Public ClientType As UShort
+        Public Rights As Byte
         Public IDBound As Boolean
     End Class
 
     Private m_htUsers As New Hashtable(StringComparer.OrdinalIgnoreCase)
-    ''' <summary>Users that passed the login, by user ID: the interactive and broadcast servers
-    ''' take only these.</summary>
-    Private m_htSessions As Hashtable = Hashtable.Synchronized(New Hashtable(StringComparer.OrdinalIgnoreCase))
     Private m_oRSA As RSACryptoServiceProvider
     Private m_byCert() As Byte
     Private m_htSessionKeys As Hashtable = Hashtable.Synchronized(New Hashtable)
@@ -28,17 +26,9 @@ Public Module mdlAuth
             If sLine.Trim = "" OrElse sLine.TrimStart.StartsWith("#") Then Continue For
             Dim s() As String = sLine.Split(","c)
             Dim oUser As New clsUser With {.UserID = s(0).Trim, .Password = s(1).Trim, .PAN = s(2).Trim, .Name = s(3).Trim,
-                .ClientType = CUShort(s(4)), .TrustedMachine = s(5).Trim, .IDBound = s(6).Trim.ToUpper = "Y"}
+                .ClientType = CUShort(s(4)), .TrustedMachine = s(5).Trim, .IDBound = s(6).Trim.ToUpper = "Y", .Rights = CByte(s(7))}
             m_htUsers(oUser.UserID) = oUser
         Next
-    End Sub
-
-    Public Function IsLoggedIn(ByVal sUserID As String) As Boolean
-        Return m_htSessions.ContainsKey(sUserID)
-    End Function
-
-    Public Sub EndSession(ByVal sUserID As String)
-        m_htSessions.Remove(sUserID)
     End Sub
 
     Public Function GetUser(ByVal sUserID As String) As clsUser
@@ -110,12 +100,16 @@ Public Module mdlAuth
             SendError(oConn, stReq.ClientCode, "Invalid User ID or Password")
             Return
         End If
-        m_htSessions(oUser.UserID) = Now
-
         Dim stRights As New BrokerRights
         stRights.ShortBrokerName = "STANDIN"
         stRights.BrokerName = "Trade Server Stand-in"
         stRights.AllowSpread = True
+        ' The terminal's panes: messages below, research on the right, indices strip, icon bar.
+        stRights.BottHorizSplitterVisible = True
+        stRights.RtSplitterVisible = True
+        stRights.SeparateIndicesToolBar = True
+        stRights.ICONTabVisible = True
+        stRights.DockICONTabAt = eDockStyle.Left
         oConn.Send(MessageCodes.BrokerRights, stRights)
 
         Dim stResp As New ClientLoginResponse
@@ -133,8 +127,7 @@ Public Module mdlAuth
         stResp.IntPort = CUShort(g_iRCPort)
         stResp.BCastPort = CUShort(g_iBCPort)
         stResp.ClientType = oUser.ClientType
-        ' ATS mode (Rights bit 16): the client shows its Books menu and book buttons only then.
-        stResp.Rights = 16
+        stResp.Rights = oUser.Rights
         stResp.BrokerID = "STANDIN"
         stResp.Msg = "Login successful"
         stResp.IsTMDefined = If(oUser.TrustedMachine = "", "N", "Y")

@@ -8,8 +8,8 @@ Public Module mdlBC
         Select Case MsgCd
             Case MessageCodes.LOGIN
                 Dim sUserID As String = CType(Bytes2Struct(byBody, GetType(ClientCode)), ClientCode).ClientCode
-                If Not IsLoggedIn(sUserID) Then
-                    SendError(oConn, sUserID, "User not logged in")
+                If GetUser(sUserID) Is Nothing Then
+                    SendError(oConn, sUserID, "Unknown user")
                     oConn.Close()
                     Return
                 End If

@@ -8,10 +8,12 @@ Imports GalneVex.Custom
 Public Module mdlRC
     Public Sub OnMessage(ByVal oConn As clsConn, ByVal MsgCd As MessageCodes, ByVal byBody() As Byte)
         Log(oConn.Name & " <- " & MsgCd.ToString & " (" & byBody.Length & " bytes)")
+        ' The terminal names only its user ID, also when it reconnects to a restarted server:
+        ' a user of users.txt is taken.
         If MsgCd = MessageCodes.RCCONN Then
             Dim sUserID As String = CType(Bytes2Struct(byBody, GetType(ClientCode)), ClientCode).ClientCode
-            If Not IsLoggedIn(sUserID) Then
-                SendError(oConn, sUserID, "User not logged in")
+            If GetUser(sUserID) Is Nothing Then
+                SendError(oConn, sUserID, "Unknown user")
                 oConn.Close()
             Else
                 oConn.UserID = sUserID
@@ -44,7 +46,6 @@ Public Module mdlRC
                 stResp.ClientCode = oConn.UserID
                 stResp.Msg = "Logged off"
                 oConn.Send(MessageCodes.Logoff, stResp)
-                EndSession(oConn.UserID)
         End Select
     End Sub
 
@@ -68,6 +69,7 @@ Public Module mdlRC
             Dim lScrips As List(Of clsMarket.clsScrip) = If(bNew, g_objMarket.GetScrips(Seg), New List(Of clsMarket.clsScrip))
             If Seg = ExchSegment.NSEFO Then
                 SendFNOMaster(oConn, Seg, lScrips, bFull, iUpdated)
+                SendSpreadMaster(oConn, g_objMarket.GetScrips(Seg))
                 Continue For
             End If
             Dim iSent As Integer = 0
@@ -144,6 +146,32 @@ Public Module mdlRC
         stComp.Segment = Seg
         stComp.Full = bFull
         oConn.Send(MessageCodes.FNOMasterDwnldComplete, stComp)
+    End Sub
+
+    ''' <summary>The F&O spread master, whole at every login (the client keeps no copy it reads
+    ''' back): a row per two futures of one underlying, the earlier expiry the near month, as the
+    ''' chunks of a compressed table.</summary>
+    Private Sub SendSpreadMaster(ByVal oConn As clsConn, ByVal lScrips As List(Of clsMarket.clsScrip))
+        Dim dt As New DataTable("SpreadMaster")
+        dt.Columns.Add("NrMonToken", GetType(UInteger))
+        dt.Columns.Add("FrMonToken", GetType(UInteger))
+        For Each sCol As String In New String() {"Exch", "ExchType", "name", "cptype"}
+            dt.Columns.Add(sCol, GetType(String))
+        Next
+        dt.Columns.Add("NrMonExpiry", GetType(Integer))
+        dt.Columns.Add("FrMonExpiry", GetType(Integer))
+        dt.Columns.Add("strikerate", GetType(Single))
+        dt.Columns.Add("MktLot", GetType(Integer))
+        For Each oNear As clsMarket.clsScrip In lScrips
+            For Each oFar As clsMarket.clsScrip In lScrips
+                If oNear.CPType = "XX" AndAlso oFar.CPType = "XX" AndAlso oNear.Symbol = oFar.Symbol AndAlso oNear.Expiry < oFar.Expiry Then
+                    dt.Rows.Add(oNear.Token, oFar.Token, "N", "D", oNear.Symbol, "XX", SecondsFrom1980(oNear.Expiry) + 52200, SecondsFrom1980(oFar.Expiry) + 52200, 0, oNear.MktLot)
+                End If
+            Next
+        Next
+        For Each stChunk As ByteData In New clsSendRecvDT().dt2byteData(dt, True)
+            oConn.Send(MessageCodes.NSEFOSpreadMaster, stChunk)
+        Next
     End Sub
 
     ''' <summary>A client sees only itself as its mapped client.</summary>
