@@ -20,7 +20,7 @@ End Class
 <Collection("Neutrino start")>
 Public Class LoginTests
 
-    Friend Shared Function FreePorts(ByVal n As Integer) As Integer()
+    Private Shared Function FreePorts(ByVal n As Integer) As Integer()
         Dim aListeners(n - 1) As TcpListener, aiPorts(n - 1) As Integer
         For i As Integer = 0 To n - 1
             aListeners(i) = New TcpListener(IPAddress.Loopback, 0)
@@ -33,7 +33,7 @@ Public Class LoginTests
         Return aiPorts
     End Function
 
-    Friend Shared Sub WaitFor(ByVal fnDone As Func(Of Boolean), ByVal sWhat As String, Optional ByVal iSecs As Integer = 30)
+    Private Shared Sub WaitFor(ByVal fnDone As Func(Of Boolean), ByVal sWhat As String, Optional ByVal iSecs As Integer = 30)
         Dim dtEnd As Date = Now.AddSeconds(iSecs)
         While Not fnDone()
             If Now > dtEnd Then Throw New TimeoutException(sWhat)
@@ -41,7 +41,7 @@ Public Class LoginTests
         End While
     End Sub
 
-    Friend Shared Function OnUI(Of T)(ByVal fn As Func(Of T)) As T
+    Private Shared Function OnUI(Of T)(ByVal fn As Func(Of T)) As T
         Return CType(g_objMDINeutrino.Invoke(fn), T)
     End Function
 
@@ -50,7 +50,7 @@ Public Class LoginTests
         Return CType(GetType(frmLogin).GetProperty(sName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(g_objFrmLogin, Nothing), Control)
     End Function
 
-    Friend Shared Sub Login(ByVal sPassword As String)
+    Private Shared Sub Login(ByVal sPassword As String)
         OnUI(Function()
                  LoginCtl("txtUserID").Text = "DEMO1"
                  LoginCtl("txtPassword").Text = sPassword
@@ -60,22 +60,16 @@ Public Class LoginTests
              End Function)
     End Sub
 
-
-    Private Shared m_sOldDir As String
-
-    ' Starts the stand-in server on free ports and Neutrino on its own STA thread, in a start folder
-    ' whose config.cfg points the login at the stand-in; returns that folder once the login window
-    ' shows. EndNeutrino ends the session.
-    Friend Shared Function StartNeutrino() As String
+    <Fact>
+    Public Sub Login_WrongPasswordIsRefused_RightOneLogsInConnectsAndDownloadsTheMasters()
         Dim aiPorts() As Integer = FreePorts(3)
         Dim sDataDir As String = AppDomain.CurrentDomain.BaseDirectory
-        ' A stand-in of an earlier test runs on; this one is up when it has replaced the globals.
-        Dim oOldOrders As Object = TradeServer.mdlMain.g_objOrders
         Dim oServer As New Thread(Sub() TradeServer.mdlMain.Main(New String() {"--auth", aiPorts(0).ToString, "--rc", aiPorts(1).ToString, "--bc", aiPorts(2).ToString, "--seed", "1", "--data", sDataDir}))
         oServer.IsBackground = True
         oServer.Start()
-        WaitFor(Function() TradeServer.mdlMain.g_objOrders IsNot Nothing AndAlso TradeServer.mdlMain.g_objOrders IsNot oOldOrders, "stand-in server start")
+        WaitFor(Function() TradeServer.mdlMain.g_objOrders IsNot Nothing, "stand-in server start")
 
+        ' The start folder of this run: config.cfg points the login at the stand-in.
         Dim sStartDir As String = Path.Combine(Path.GetTempPath(), "LoginTests" & aiPorts(0))
         Directory.CreateDirectory(sStartDir)
         Dim asCfg As New List(Of String)
@@ -84,42 +78,19 @@ Public Class LoginTests
         Next
         asCfg.Add("SERVERPORT=" & aiPorts(0))
         File.WriteAllLines(Path.Combine(sStartDir, "config.cfg"), asCfg)
-        m_sOldDir = Environment.CurrentDirectory
+        Dim sOldDir As String = Environment.CurrentDirectory
         Environment.CurrentDirectory = sStartDir
-
-        Neutrino.Program.CreateGlobals()
-        Dim oUI As New Thread(Sub()
-                                  g_objMDINeutrino = New MDINeutrino
-                                  Application.Run(g_objMDINeutrino)
-                              End Sub)
-        oUI.SetApartmentState(ApartmentState.STA)
-        oUI.IsBackground = True
-        oUI.Start()
-        WaitFor(Function() g_objMDINeutrino IsNot Nothing AndAlso g_objMDINeutrino.IsHandleCreated AndAlso g_objFrmLogin IsNot Nothing, "login window")
-        WaitFor(Function() OnUI(Function() g_objFrmLogin.Visible), "login window shown")
-        Return sStartDir
-    End Function
-
-    ' Ends the session, so that the tests after this one meet no live window or link.
-    Friend Shared Sub EndNeutrino(ByVal sStartDir As String)
-        If g_objRC IsNot Nothing AndAlso g_objRC.IsConnected Then g_objRC.Disconnect("Test over")
-        If g_objBC IsNot Nothing AndAlso g_objBC.IsConnected Then g_objBC.Disconnect("Test over")
-        If g_objMDINeutrino IsNot Nothing AndAlso g_objMDINeutrino.IsHandleCreated Then
-            g_objMDINeutrino.Invoke(New MethodInvoker(AddressOf Application.ExitThread))
-        End If
-        g_objMDINeutrino = Nothing
-        If m_sOldDir IsNot Nothing Then Environment.CurrentDirectory = m_sOldDir
         Try
-            If sStartDir IsNot Nothing Then Directory.Delete(sStartDir, True)
-        Catch
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub Login_WrongPasswordIsRefused_RightOneLogsInConnectsAndDownloadsTheMasters()
-        Dim sStartDir As String = Nothing
-        Try
-            sStartDir = StartNeutrino()
+            Neutrino.Program.CreateGlobals()
+            Dim oUI As New Thread(Sub()
+                                      g_objMDINeutrino = New MDINeutrino
+                                      Application.Run(g_objMDINeutrino)
+                                  End Sub)
+            oUI.SetApartmentState(ApartmentState.STA)
+            oUI.IsBackground = True
+            oUI.Start()
+            WaitFor(Function() g_objMDINeutrino IsNot Nothing AndAlso g_objMDINeutrino.IsHandleCreated AndAlso g_objFrmLogin IsNot Nothing, "login window")
+            WaitFor(Function() OnUI(Function() g_objFrmLogin.Visible), "login window shown")
 
             ' A wrong password: the server's message comes in a message box; once it is closed
             ' the login window takes input again.
@@ -143,7 +114,18 @@ Public Class LoginTests
             ' The masters come down and the market watch's NSE list takes the stand-in's scrips.
             WaitFor(Function() g_objScripMaster.GetNSEScrips().Contains("RELIANCE"), "masters")
         Finally
-            EndNeutrino(sStartDir)
+            ' The session ends here, so that the tests after this one meet no live window or link.
+            If g_objRC IsNot Nothing AndAlso g_objRC.IsConnected Then g_objRC.Disconnect("Test over")
+            If g_objBC IsNot Nothing AndAlso g_objBC.IsConnected Then g_objBC.Disconnect("Test over")
+            If g_objMDINeutrino IsNot Nothing AndAlso g_objMDINeutrino.IsHandleCreated Then
+                g_objMDINeutrino.Invoke(New MethodInvoker(AddressOf Application.ExitThread))
+            End If
+            g_objMDINeutrino = Nothing
+            Environment.CurrentDirectory = sOldDir
+            Try
+                Directory.Delete(sStartDir, True)
+            Catch
+            End Try
         End Try
     End Sub
 
