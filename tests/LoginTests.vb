@@ -10,15 +10,32 @@ Imports Xunit
 ' WinForms under Mono is not safe to drive from several test threads at once: the test classes
 ' run one after another.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: TestCollectionOrderer("Tests.NeutrinoStartFirst", "Tests")>
 
-' Neutrino's start sets process-wide state (globals, the working folder, one message loop), so
-' this runs alone, after the other tests.
+' One Neutrino session a test run, shared by the tests of this collection: a second session in
+' one process would meet the links and timers of the first.
 <CollectionDefinition("Neutrino start", DisableParallelization:=True)>
 Public Class NeutrinoStartCollection
+    Implements ICollectionFixture(Of NeutrinoSession)
 End Class
 
-<Collection("Neutrino start")>
-Public Class LoginTests
+' The session runs first, as the program starts: on globals that no other test has set (a
+' window another test left, made on a thread with no message loop, would hang its Invokes).
+Public Class NeutrinoStartFirst
+    Implements ITestCollectionOrderer
+    Public Function OrderTestCollections(ByVal aColl As IEnumerable(Of Abstractions.ITestCollection)) As IEnumerable(Of Abstractions.ITestCollection) Implements ITestCollectionOrderer.OrderTestCollections
+        Return aColl.OrderBy(Function(c) c.DisplayName <> "Neutrino start")
+    End Function
+End Class
+
+' Starts the stand-in server on free ports and Neutrino on its own STA thread, in a start folder
+' whose config.cfg points the login at the stand-in; ends both when the collection is done.
+Public Class NeutrinoSession
+    Implements IDisposable
+
+    Private m_sStartDir As String, m_sOldDir As String
+    Private m_bLoggedIn As Boolean
+    Public WrongPasswordRefused As Boolean
 
     Private Shared Function FreePorts(ByVal n As Integer) As Integer()
         Dim aListeners(n - 1) As TcpListener, aiPorts(n - 1) As Integer
@@ -33,7 +50,7 @@ Public Class LoginTests
         Return aiPorts
     End Function
 
-    Private Shared Sub WaitFor(ByVal fnDone As Func(Of Boolean), ByVal sWhat As String, Optional ByVal iSecs As Integer = 30)
+    Public Shared Sub WaitFor(ByVal fnDone As Func(Of Boolean), ByVal sWhat As String, Optional ByVal iSecs As Integer = 30)
         Dim dtEnd As Date = Now.AddSeconds(iSecs)
         While Not fnDone()
             If Now > dtEnd Then Throw New TimeoutException(sWhat)
@@ -41,7 +58,7 @@ Public Class LoginTests
         End While
     End Sub
 
-    Private Shared Function OnUI(Of T)(ByVal fn As Func(Of T)) As T
+    Public Shared Function OnUI(Of T)(ByVal fn As Func(Of T)) As T
         Return CType(g_objMDINeutrino.Invoke(fn), T)
     End Function
 
@@ -50,7 +67,7 @@ Public Class LoginTests
         Return CType(GetType(frmLogin).GetProperty(sName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(g_objFrmLogin, Nothing), Control)
     End Function
 
-    Private Shared Sub Login(ByVal sPassword As String)
+    Private Shared Sub TryLogin(ByVal sPassword As String)
         OnUI(Function()
                  LoginCtl("txtUserID").Text = "DEMO1"
                  LoginCtl("txtPassword").Text = sPassword
@@ -60,8 +77,7 @@ Public Class LoginTests
              End Function)
     End Sub
 
-    <Fact>
-    Public Sub Login_WrongPasswordIsRefused_RightOneLogsInConnectsAndDownloadsTheMasters()
+    Public Sub New()
         Dim aiPorts() As Integer = FreePorts(3)
         Dim sDataDir As String = AppDomain.CurrentDomain.BaseDirectory
         Dim oServer As New Thread(Sub() TradeServer.mdlMain.Main(New String() {"--auth", aiPorts(0).ToString, "--rc", aiPorts(1).ToString, "--bc", aiPorts(2).ToString, "--seed", "1", "--data", sDataDir}))
@@ -69,64 +85,87 @@ Public Class LoginTests
         oServer.Start()
         WaitFor(Function() TradeServer.mdlMain.g_objOrders IsNot Nothing, "stand-in server start")
 
-        ' The start folder of this run: config.cfg points the login at the stand-in.
-        Dim sStartDir As String = Path.Combine(Path.GetTempPath(), "LoginTests" & aiPorts(0))
-        Directory.CreateDirectory(sStartDir)
+        m_sStartDir = Path.Combine(Path.GetTempPath(), "LoginTests" & aiPorts(0))
+        Directory.CreateDirectory(m_sStartDir)
         Dim asCfg As New List(Of String)
         For Each sLine As String In File.ReadAllLines(Path.Combine(sDataDir, "config.cfg"))
             If Not sLine.StartsWith("SERVERPORT=") Then asCfg.Add(sLine)
         Next
         asCfg.Add("SERVERPORT=" & aiPorts(0))
-        File.WriteAllLines(Path.Combine(sStartDir, "config.cfg"), asCfg)
-        Dim sOldDir As String = Environment.CurrentDirectory
-        Environment.CurrentDirectory = sStartDir
+        File.WriteAllLines(Path.Combine(m_sStartDir, "config.cfg"), asCfg)
+        m_sOldDir = Environment.CurrentDirectory
+        Environment.CurrentDirectory = m_sStartDir
+
+        Neutrino.Program.CreateGlobals()
+        Dim oUI As New Thread(Sub()
+                                  g_objMDINeutrino = New MDINeutrino
+                                  Application.Run(g_objMDINeutrino)
+                              End Sub)
+        oUI.SetApartmentState(ApartmentState.STA)
+        oUI.IsBackground = True
+        oUI.Start()
+        WaitFor(Function() g_objMDINeutrino IsNot Nothing AndAlso g_objMDINeutrino.IsHandleCreated AndAlso g_objFrmLogin IsNot Nothing, "login window")
+        WaitFor(Function() OnUI(Function() g_objFrmLogin.Visible), "login window shown")
+    End Sub
+
+    ' The first call tries a wrong password (the server's message comes in a message box; once it
+    ' is closed the login window takes input again), then the right one; later calls find the
+    ' session logged in. Whichever test runs first, the wrong password meets a fresh login window.
+    Public Sub LogIn()
+        If m_bLoggedIn Then Exit Sub
+        TryLogin("wrong")
+        Dim frmMsg As Form = Nothing
+        WaitFor(Function()
+                    frmMsg = OnUI(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal))
+                    Return frmMsg IsNot Nothing
+                End Function, "refusal message")
+        OnUI(Function()
+                 frmMsg.Close()
+                 Return True
+             End Function)
+        WaitFor(Function() OnUI(Function() LoginCtl("btnLogin").Enabled), "login window back")
+        WrongPasswordRefused = Not gblVar.AppLoginStatus AndAlso Not g_objRC.IsConnected
+
+        TryLogin("demo@123")
+        WaitFor(Function() gblVar.AppLoginStatus AndAlso g_objRC.IsConnected, "login and interactive server")
+        m_bLoggedIn = True
+    End Sub
+
+    ' As Neutrino's own logout: no reconnect once the links are closed.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        gblPref.AutoReconnectRC = False
+        gblPref.AutoReconnectBC = False
+        If g_objRC IsNot Nothing AndAlso g_objRC.IsConnected Then g_objRC.Disconnect("Test over")
+        If g_objBC IsNot Nothing AndAlso g_objBC.IsConnected Then g_objBC.Disconnect("Test over")
+        If g_objMDINeutrino IsNot Nothing AndAlso g_objMDINeutrino.IsHandleCreated Then
+            g_objMDINeutrino.Invoke(New MethodInvoker(AddressOf Application.ExitThread))
+        End If
+        g_objMDINeutrino = Nothing
+        Environment.CurrentDirectory = m_sOldDir
         Try
-            Neutrino.Program.CreateGlobals()
-            Dim oUI As New Thread(Sub()
-                                      g_objMDINeutrino = New MDINeutrino
-                                      Application.Run(g_objMDINeutrino)
-                                  End Sub)
-            oUI.SetApartmentState(ApartmentState.STA)
-            oUI.IsBackground = True
-            oUI.Start()
-            WaitFor(Function() g_objMDINeutrino IsNot Nothing AndAlso g_objMDINeutrino.IsHandleCreated AndAlso g_objFrmLogin IsNot Nothing, "login window")
-            WaitFor(Function() OnUI(Function() g_objFrmLogin.Visible), "login window shown")
-
-            ' A wrong password: the server's message comes in a message box; once it is closed
-            ' the login window takes input again.
-            Login("wrong")
-            Dim frmMsg As Form = Nothing
-            WaitFor(Function()
-                        frmMsg = OnUI(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal))
-                        Return frmMsg IsNot Nothing
-                    End Function, "refusal message")
-            OnUI(Function()
-                     frmMsg.Close()
-                     Return True
-                 End Function)
-            WaitFor(Function() OnUI(Function() LoginCtl("btnLogin").Enabled), "login window back")
-            Assert.False(gblVar.AppLoginStatus)
-            Assert.False(g_objRC.IsConnected)
-
-            ' The right password.
-            Login("demo@123")
-            WaitFor(Function() gblVar.AppLoginStatus AndAlso g_objRC.IsConnected, "login and interactive server")
-            ' The masters come down and the market watch's NSE list takes the stand-in's scrips.
-            WaitFor(Function() g_objScripMaster.GetNSEScrips().Contains("RELIANCE"), "masters")
-        Finally
-            ' The session ends here, so that the tests after this one meet no live window or link.
-            If g_objRC IsNot Nothing AndAlso g_objRC.IsConnected Then g_objRC.Disconnect("Test over")
-            If g_objBC IsNot Nothing AndAlso g_objBC.IsConnected Then g_objBC.Disconnect("Test over")
-            If g_objMDINeutrino IsNot Nothing AndAlso g_objMDINeutrino.IsHandleCreated Then
-                g_objMDINeutrino.Invoke(New MethodInvoker(AddressOf Application.ExitThread))
-            End If
-            g_objMDINeutrino = Nothing
-            Environment.CurrentDirectory = sOldDir
-            Try
-                Directory.Delete(sStartDir, True)
-            Catch
-            End Try
+            Directory.Delete(m_sStartDir, True)
+        Catch
         End Try
+    End Sub
+
+End Class
+
+<Collection("Neutrino start")>
+Public Class LoginTests
+
+    Private ReadOnly m_oSession As NeutrinoSession
+
+    Public Sub New(ByVal oSession As NeutrinoSession)
+        m_oSession = oSession
+    End Sub
+
+    <Fact>
+    Public Sub Login_WrongPasswordIsRefused_RightOneLogsInConnectsAndDownloadsTheMasters()
+        ' LogIn waits for the login and the interactive server's link.
+        m_oSession.LogIn()
+        Assert.True(m_oSession.WrongPasswordRefused)
+        ' The masters come down and the market watch's NSE list takes the stand-in's scrips.
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetNSEScrips().Contains("RELIANCE"), "masters")
     End Sub
 
 End Class

@@ -30,4 +30,20 @@ Public Class MarketWatchTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TabsMW_ClosedWithTwoWatches_SavesBoth()
+        Program.CreateGlobals()
+        Dim sFile As String = Application.StartupPath & "\" & gblVar.UserID & "\frmTabsMW.dat"
+        If IO.File.Exists(sFile) Then IO.File.Delete(sFile)
+        Dim frmTabs As New frmTabsMW(New Drawing.Rectangle(0, 0, 0, 0))
+        frmTabs.Show()
+        frmTabs.OpenMarketWatch(New UInteger() {101UI}, "", False, "", 1)
+        frmTabs.OpenMarketWatch(New UInteger() {202UI}, "", False, "", 2)
+        ' Each watch's close removes its tab page while the pages are being saved.
+        frmTabs.Close()
+        Dim al As New ArrayList
+        Call New ClassLibrary.clsFileIO().ReadBinaryFile(sFile, al)
+        Assert.Equal(2, CType(al(0), Hashtable).Count)
+    End Sub
+
 End Class

@@ -33,4 +33,35 @@ Public Class NeutrinoTests
         Assert.Equal(1, objNP.GetNetPosn(22UI).Length)
     End Sub
 
+    <Fact>
+    Public Sub TradeBook_ATradeOfTheUser_ShowsWithItsOrderNoAndRateFormat()
+        Program.CreateGlobals()
+        gblVar.UserID = "TBTEST" : gblVar.ClientCode = "DEMO1"
+        ' The shipped layout, as the user's own, names the grid's columns and their formats.
+        Dim sUserDir As String = IO.Path.Combine(Windows.Forms.Application.StartupPath, "TBTEST")
+        IO.Directory.CreateDirectory(sUserDir)
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Trades.grd"), IO.Path.Combine(sUserDir, "Trades.grd"), True)
+        g_objTradeBook = New clsTradeBook("TBTEST")
+        ' The server sends the client code padded to its 10 bytes.
+        Dim stTC As TradeConf = Trade(eOrderType.Buy, 10, 604.4F)
+        stTC.ClientCode = "DEMO1" : stTC.BrokerOrderID = 261215000001UL : stTC.ExchTradeID = 1
+        g_objTradeBook.Add(stTC)
+
+        g_objFrmTrdBook = New frmReport(New Drawing.Rectangle, "g_objFrmTrdBook")
+        Try
+            g_objFrmTrdBook.RepType = GalneVex.Custom.eRepType.TradeBook
+            g_objFrmTrdBook.Show()
+            g_objFrmTrdBook.ShowTrades()
+            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = CType(g_objFrmTrdBook.GetType().GetProperty("cfgTrades", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).GetValue(g_objFrmTrdBook, Nothing), C1.Win.C1FlexGrid.C1FlexGrid)
+            Dim iRow As Integer = grid.Rows.Fixed
+            Assert.Equal(grid.Rows.Fixed + 1, grid.Rows.Count)
+            Assert.True(grid.Rows(iRow).Visible)
+            Assert.Equal(261215000001UL, CULng(grid(iRow, "BrokerOrderID")))
+            Assert.Equal("0.00", grid.Cols("Rate").Format)
+        Finally
+            g_objFrmTrdBook.Close()
+            IO.Directory.Delete(sUserDir, True)
+        End Try
+    End Sub
+
 End Class

@@ -30,6 +30,8 @@ Public Module Program
         g_objScripMaster.ReadFromFile()
         g_objSpreadMaster = New clsSpreadMaster
         g_objRngAlgos = New clsRunningAlgos
+        g_objMDWnds = New clsMDWnds
+        g_slIndices = New SortedList
         g_htReqAfterScripMastDwnld = New Hashtable
         g_alTickDataReqs = New ArrayList
         g_alEoDDataReqs = New ArrayList

@@ -154,11 +154,12 @@ Partial Public Class frmOrder
             txtClientCode.TabStop = txtClientCode.Enabled
 
             'Qty
-            xtbQty.ReadOnly = bModifyOrder OrElse bConvertOrder
+            ' A modify changes quantity and price; a product-type change keeps both.
+            xtbQty.ReadOnly = bConvertOrder
             xtbQty.TabStop = Not xtbQty.ReadOnly
 
             'Limit Price
-            xtbLimitPrice.ReadOnly = bModifyOrder OrElse bConvertOrder
+            xtbLimitPrice.ReadOnly = bConvertOrder
             xtbLimitPrice.TabStop = Not xtbLimitPrice.ReadOnly
 
             'DiscQty

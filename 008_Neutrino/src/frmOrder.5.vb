@@ -203,6 +203,8 @@ Partial Public Class frmOrder
         End If
 
         m_OrdReq = OrdPkt2OER(m_OrderPacket)
+        ' As ReqPlaceOrd does: the book's first message reads "... is Sent to Broker".
+        m_OrdReq.Status = "Sent to Broker"
         ' A modify rolls back to the book's snapshot if the server refuses it.
         If m_OrderPacket.ReqType = eRequestType.Modify Then g_objOrderBook.UpdateBeforeModifyCancel(m_OrderPacket.OldBrokerOrderID)
         Add2OrdBook(m_OrderPacket, m_OrdReq)

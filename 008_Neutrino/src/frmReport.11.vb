@@ -61,7 +61,7 @@ Partial Public Class frmReport
             If cfg.Cols.Contains(cClientCode) Then
                 Dim sClCd As String = IIf(sKind = "NETPOSN", cmbClientCode.Text, txtClientCode.Text).ToString.Trim
                 If sClCd <> String.Empty AndAlso sClCd <> cALLCLIENTS AndAlso sClCd <> cALLOPT AndAlso _
-                   String.Compare(Conv2Str(gr(cClientCode)), sClCd.Split("|"c)(0), True) <> 0 Then Return False
+                   String.Compare(Conv2Str(gr(cClientCode)).Trim, sClCd.Split("|"c)(0), True) <> 0 Then Return False
             End If
             Return True
         Catch ex As Exception
@@ -104,6 +104,9 @@ Partial Public Class frmReport
 #Region " Filling the grids "
 
     Public Sub ShowOrders()
+        ' The filters fire from InitializeComponent and frmReport_Load, before the grid settings
+        ' name the columns on Load; the book is filled once they have (Shown, AfterFormLoad).
+        If Not cfgOrders.Cols.Contains(cExchTime) Then Exit Sub
         If m_sQryClCd = String.Empty Then DisplayOrdBook(g_objOrderBook.GetAllOrders) Else DisplayOrdBook(g_QryOrdBk.GetAllOrders)
     End Sub
 
@@ -173,6 +176,9 @@ Partial Public Class frmReport
         gr(cExchangeOrderID) = Conv2Str(dr("ExchOrderID"))
         gr(cExchTradeID) = tc.ExchTradeID
         gr(cTradeTime) = tc.ExchTradeTime
+        gr(cBrokerOrderID) = dr("BrokerOrderID")
+        gr(cAtMarket) = Conv2Str(dr("AtMarket"))
+        gr(cWithSL) = Conv2Str(dr("WithSL"))
         If cfgTrades.Cols.Contains(cProdType) Then gr(cProdType) = tc.ProdType.ToString
         If cfgTrades.Cols.Contains(cOrdReqCode) Then gr(cOrdReqCode) = tc.OrderRequesterCode
         gr.UserData = tc

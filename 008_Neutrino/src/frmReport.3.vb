@@ -96,7 +96,8 @@ Partial Public Class frmReport
     Private Sub btnModify_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnModify.Click
 
         Try
-            If m_RepType = eRepType.OrdQuery OrElse m_RepType = eRepType.None Then
+            ' The Order Book (F3) window's type is eORDER_BOOK (OrderBook).
+            If m_RepType = eRepType.OrdQuery OrElse m_RepType = eRepType.OrderBook Then
                 Dim rowMW As C1.Win.C1FlexGrid.Row
                 Dim bAtMkt As Boolean
                 Dim sExchOrdID, sStatus As String

@@ -69,7 +69,9 @@ Public Class frmTabsMW
             If e.CloseReason = CloseReason.UserClosing Then
                 Dim hshMW As Hashtable
                 hshMW = New Hashtable
-                For Each tp As TabPage In tabForms.TabPages
+                ' A copy is walked: each watch's Close removes its page (OnMWClosed), and Mono's
+                ' page collection skips the next page when one is removed during the walk.
+                For Each tp As TabPage In New ArrayList(tabForms.TabPages)
                     If tp.Controls.Count > 0 AndAlso TypeOf tp.Controls.Item(0) Is frmMarketWatch Then
                         Dim frm As frmMarketWatch = CType(tp.Controls.Item(0), frmMarketWatch)
                         Dim m_MWDetails As MWDetails = New MWDetails
@@ -261,6 +263,9 @@ Public Class frmTabsMW
             ' Needed for spread pages, since only market watches get the OnMWClosed handler. For a
             ' market watch the page is already gone, and removing it again does nothing.
             tabForms.TabPages.Remove(m_tpgRtClk)
+            ' Mono keeps the selected index when the selected page goes, and leaves the page now
+            ' at that index hidden.
+            If Not tabForms.SelectedTab Is Nothing Then tabForms.SelectedTab.Show()
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -272,6 +277,10 @@ Public Class frmTabsMW
             ' Removes the page only while the form still sits on one.
             If TypeOf frm.Parent Is TabPage Then
                 Dim tp As TabPage = CType(frm.Parent, TabPage)
+                ' The form (holding the focus) leaves the page first: Mono moves the focus to the
+                ' tab control while its selected index still points past the removed page, throws,
+                ' and keeps that stale index.
+                tp.Controls.Remove(frm)
                 tabForms.TabPages.Remove(tp)
             End If
         Catch ex As Exception

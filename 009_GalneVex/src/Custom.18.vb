@@ -762,7 +762,7 @@ Partial Public Module Custom
         ePromError = SpdOrderError : eRMSOrdRejected = 1112 : ErrorMessage = OrderError : eSLTriggerd = SLTriggered
         eSpdCancelled = SPDOrderCancelRecdByExch : eSpdConfirmed = SpdExchConf
         eSpdModified = SPDOrderModifyRecdByExch : eTrdConf = TradeConf : eTriggerdOrder = ExchFreeze
-        ExchCanConf = ExchConf : ExchConfMod = ExchConf : ExGM_F = ExchGenMsg : FileData = TradeFileDownload
+        ExchCanConf = ExchKilled : ExchConfMod = ExchConf : ExGM_F = ExchGenMsg : FileData = TradeFileDownload
         FORGOT_PASSWORD = ForgotPwd : ForgotPwdRequest = ForgotPwd : ForgotPwdResponse = ForgotPwd
         GenericLogin = LoginRequest2 : GET_ADST = ADST : GET_BAD_ORDERS = BadOrders : GetTickData = TickDataResponse
         GroupDetail = GroupDetailsResponse : GroupMaster = GroupMasterResponse : HOF_RT_Rep = NewHOMsg

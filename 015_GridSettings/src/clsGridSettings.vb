@@ -251,7 +251,7 @@ Public Class clsGridSettings
 
     ''' <summary>
     ''' Applies a layout file: a "Dirty" line, a "Cols" line with the count of fixed columns, then one
-    ''' "Col" line per column (name, caption, width, visible). Columns are found by name, moved into
+    ''' "Col" line per column (name, caption, width, visible, number format). Columns are found by name, moved into
     ''' the saved order and, where the grid has no column of that name, the one in that place is named.
     ''' </summary>
     Private Function ReadSettings(ByVal sFile As String) As Boolean
@@ -276,6 +276,7 @@ Public Class clsGridSettings
                                 If m_Grid.Rows.Fixed > 0 Then .Caption = asPart(2)
                                 .Width = CInt(asPart(3))
                                 .Visible = CBool(asPart(4))
+                                If asPart.Length > 5 AndAlso asPart(5) <> "" Then .Format = asPart(5)
                             End With
                             iCol += 1
                     End Select
@@ -308,7 +309,7 @@ Public Class clsGridSettings
             lstLines.Add("Cols" & ControlChars.Tab & m_Grid.Cols.Fixed.ToString)
             For Each col As Column In m_Grid.Cols
                 Dim sCaption As String = If(m_Grid.Rows.Fixed > 0, col.Caption, "")
-                lstLines.Add(String.Join(ControlChars.Tab, New String() {"Col", col.Name, sCaption.Replace(ControlChars.Tab, " "), col.Width.ToString, col.Visible.ToString}))
+                lstLines.Add(String.Join(ControlChars.Tab, New String() {"Col", col.Name, sCaption.Replace(ControlChars.Tab, " "), col.Width.ToString, col.Visible.ToString, If(col.Format, "")}))
             Next
             File.WriteAllLines(sSettingsFileName, lstLines.ToArray)
         Catch ex As Exception

@@ -133,6 +133,8 @@ Public Module mdlAuth
         stResp.IsTMDefined = If(oUser.TrustedMachine = "", "N", "Y")
         stResp.IsTM = If(oUser.TrustedMachine = "*" OrElse String.Compare(oUser.TrustedMachine, stReq.MachineID, True) = 0, "Y", "N")
         stResp.IsIDBound = If(oUser.IDBound, "Y", "N")
+        ' The transaction password (asked before modify/cancel from the books) is the login password.
+        stResp.TransPwd = GetMD5Hash(oUser.Password)
         oConn.Send(MessageCodes.AuthClientLoginResponse, stResp)
         Log(oConn.Name & " login of " & oUser.UserID)
     End Sub
