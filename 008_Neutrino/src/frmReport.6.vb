@@ -119,6 +119,7 @@ Partial Public Class frmReport
                 ' The pre-market flag is taken from the segment's current status, not copied from
                 ' the original order.
                 oReq.PreMarket = GetPreMktStatus(oReq.Segment)
+                oReq.Status = "Sent to Broker"
 
                 Add2OrdBook(pOrderPkt, oReq)
 
@@ -331,7 +332,7 @@ Partial Public Class frmReport
                             bShow = Not (bShowIntraOnly AndAlso dBQ = 0 AndAlso dSQ = 0)
                         End If
 
-                        Dim sCode As String = Conv2Str(riNetPosn(cClientCode)).ToUpper
+                        Dim sCode As String = Conv2Str(riNetPosn(cClientCode)).Trim.ToUpper
                         Dim bShowNP As Boolean = (bShow AndAlso ShowRow(riNetPosn, "NETPOSN"))
                         ' Change in client code on ccbclient sel index change event
                         ' calls applyfilter2postngrid leading to disabling scroll bar
