@@ -186,7 +186,7 @@ Public Class clsExerciseBook
                     ' OldOrderStatus and BrokerOrderId with OldBrokerOrderId. This overrides
                     ' "Rejected by Broker" and the id set above, while Reason keeps
                     ' stRecd.Msg.
-                    If stRecd.ReqType <> eRequestType.NewOrder Then GetBackEarlierOrderValues(drRow(0), OrderReq)
+                    If stRecd.ReqType <> eRequestType.Place Then GetBackEarlierOrderValues(drRow(0), OrderReq)
                 End If
                 drRow(0)("userdata") = OrderReq
                 drRow(0).EndEdit()
@@ -262,18 +262,18 @@ Public Class clsExerciseBook
                 OrderReq = CType(drRow(0)("userdata"), OrderRequest)
                 drRow(0).BeginEdit()
                 Select Case MsgCd
-                    Case MessageCodes.NEW_REQ_CONFIRM
+                    Case MessageCodes.ExchConf
                         drRow(0)("Status") = "Placed"
-                    Case MessageCodes.REJECTED_EXCH_NEW, MessageCodes.REJECTED_EXCH_MOD
+                    Case MessageCodes.OrderRejection, MessageCodes.ExchRej
                         drRow(0)("Status") = "Rejected By Exchange"
-                    Case MessageCodes.MOD_CONFIRM
+                    Case MessageCodes.OrderModifConf
                         drRow(0)("Status") = "Modified"
-                    Case MessageCodes.CANCEL_CONFIRM
+                    Case MessageCodes.OrderCancel
                         drRow(0)("Status") = "Cancelled"
                     ' bChgBOI = False keeps the current BrokerOrderId, because rows here are
                     ' found by that id. Message codes not listed leave Status as it was, but
                     ' the exchange fields below are still written.
-                    Case MessageCodes.OLD_MOD_CANCEL_REQ_RJCT_BY_KC, MessageCodes.REJECTED_EXCH_CANCEL
+                    Case MessageCodes.OrderConfAlertExercised, MessageCodes.AlertPartExercised
                         GetBackEarlierOrderValues(drRow(0), OrderReq, False)
                 End Select
                 OrderReq.Status = drRow(0)("Status").ToString

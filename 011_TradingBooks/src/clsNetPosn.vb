@@ -96,7 +96,7 @@ Public Class clsNetPosn
 
 
     '===== Updates PL after each MW
-    Public Sub UpdateCurrRate(ByVal stMW As GalneVex.MCastTransmit.CashNSE_Trans.CashNSE_BCast)
+    Public Sub UpdateCurrRate(ByVal stMW As GalneVex.CashNSE_Trans.CashNSE_BCast)
         Try
             While m_bInProcess
                 System.Threading.Thread.Sleep(1)

@@ -61,7 +61,7 @@ Public Class clsOrderBook
             End While
             m_bInProcess = True
             Dim dr As DataRow
-            If stOrderPacket.ReqType = eRequestType.NewOrder Then
+            If stOrderPacket.ReqType = eRequestType.Place Then
                 ' The new row is added to the table before its fields are filled, and
                 ' AcceptChanges below commits it.
                 dr = dt.Rows.Add
@@ -72,9 +72,9 @@ Public Class clsOrderBook
                 dr.Item("Exch") = GetExch(stOrderPacket.Segment)
                 dr.Item("ExchType") = GetExchType(stOrderPacket.Segment)
                 dr.Item("ScripCode") = stOrderPacket.Token
-                ' Currency orders take their name from SecID; all others take it from the
+                ' NCDEX, MCX and MCXSX cash orders take their name from SecID; all others take it from the
                 ' packet symbol.
-                If OrdReq.Segment = ExchSegment.Currency Then
+                If OrdReq.Segment = ExchSegment.NCDEXComm OrElse OrdReq.Segment = ExchSegment.MCXComm OrElse OrdReq.Segment = ExchSegment.MCXSXCASH Then
                     dr.Item("Name") = Trim(OrdReq.SecID.ToUpper)
                 Else
                     dr.Item("Name") = Trim(stOrderPacket.Symbol.ToUpper)
@@ -199,7 +199,7 @@ Public Class clsOrderBook
             dr.Item("Exch") = GetExch(stOrdPktDet.Segment)
             dr.Item("ExchType") = GetExchType(stOrdPktDet.Segment)
             dr.Item("ScripCode") = stOrdPktDet.Token
-            If stOrdPktDet.Segment = ExchSegment.Currency Then
+            If stOrdPktDet.Segment = ExchSegment.NCDEXComm OrElse stOrdPktDet.Segment = ExchSegment.MCXComm OrElse stOrdPktDet.Segment = ExchSegment.MCXSXCASH Then
                 dr.Item("Name") = Trim(stOrdPktDet.SecID.ToUpper)
             Else
                 dr.Item("Name") = stOrdPktDet.ScripName
@@ -232,9 +232,9 @@ Public Class clsOrderBook
             dr.Item("BrokerOrderTime") = stOrdPktDet.BrokerOrderTime
 
 
-            ' For currency orders the exchange order id column holds IMOrderID, which is the
+            ' For NCDEX, MCX and MCXSX cash orders the exchange order id column holds IMOrderID, which is the
             ' key UpdateTradeConf and UpdateConfByExch look up for them.
-            If stOrdPktDet.Segment = ExchSegment.Currency Then
+            If stOrdPktDet.Segment = ExchSegment.NCDEXComm OrElse stOrdPktDet.Segment = ExchSegment.MCXComm OrElse stOrdPktDet.Segment = ExchSegment.MCXSXCASH Then
                 dr.Item("ExchOrderId") = stOrdPktDet.IMOrderID
             Else
                 dr.Item("ExchOrderId") = stOrdPktDet.ExchOrderID
@@ -291,7 +291,7 @@ Public Class clsOrderBook
                 drs(0).BeginEdit()
                 ' Rejected modifies and cancels are rolled back to their earlier values
                 ' instead of being marked rejected, because the original order is still live.
-                If stRecd.ReqType = eRequestType.ModifyOrder OrElse stRecd.ReqType = eRequestType.CancelOrder Then
+                If stRecd.ReqType = eRequestType.Modify OrElse stRecd.ReqType = eRequestType.Cancel Then
                     GetBackEarlierOrderValues(drs(0), OrdReq, True)
                 Else
                     drs(0).Item("Status") = "Rejected by Broker"
@@ -389,7 +389,7 @@ Public Class clsOrderBook
                     ' On a rejected modify or cancel, the rollback replaces Status with the
                     ' snapshot value. The row then shows its earlier status while Reason keeps
                     ' the rejection text.
-                    If stRecd.ReqType <> eRequestType.NewOrder Then
+                    If stRecd.ReqType <> eRequestType.Place Then
                         GetBackEarlierOrderValues(drs(0), OrdReq, True)
                     End If
                 End If
@@ -505,9 +505,9 @@ Public Class clsOrderBook
             Dim drs As DataRow()
             drs = dt.Select(sMsgStr)
 
-            ' Currency confirmations can fail the broker-id match, so a second lookup uses
+            ' NCDEX, MCX and MCXSX cash confirmations can fail the broker-id match, so a second lookup uses
             ' IMOrderID against ExchOrderID, with no status or client filter.
-            If drs.Length = 0 And stRecd.Segment = ExchSegment.Currency Then
+            If drs.Length = 0 And (stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm OrElse stRecd.Segment = ExchSegment.MCXSXCASH) Then
                 sMsgStr = "ExchOrderID='" & CStr(stRecd.IMOrderID) & "'"
                 drs = dt.Select(sMsgStr)
             End If
@@ -525,24 +525,24 @@ Public Class clsOrderBook
                 Dim OrdReq As OrderRequest = CType(drs(0).Item("userdata"), OrderRequest)
                 drs(0).BeginEdit()
                 Select Case MsgCd
-                    Case MessageCodes.LConfirmExch
-                        If stRecd.ReqType = eRequestType.NewOrder Then
+                    Case MessageCodes.RMSRCON_ORDER_PLACED
+                        If stRecd.ReqType = eRequestType.Place Then
                             drs(0).Item("Status") = "Placed"
-                        ElseIf stRecd.ReqType = eRequestType.ModifyOrder Then
+                        ElseIf stRecd.ReqType = eRequestType.Modify Then
                             drs(0).Item("Status") = "Modified"
-                        ElseIf stRecd.ReqType = eRequestType.CancelOrder Then
+                        ElseIf stRecd.ReqType = eRequestType.Cancel Then
                             drs(0).Item("Status") = "Cancelled"
                         End If
-                    Case MessageCodes.LConflictExch
+                    Case MessageCodes.RMSRCON_ORDER_REJECT
                         ' Status is always set to 'Rejected By Exchange' first, then a modify
                         ' or cancel overwrites it with the restored earlier status.
                         drs(0).Item("Status") = "Rejected By Exchange"
-                        If stRecd.ReqType = eRequestType.ModifyOrder OrElse stRecd.ReqType = eRequestType.CancelOrder Then
+                        If stRecd.ReqType = eRequestType.Modify OrElse stRecd.ReqType = eRequestType.Cancel Then
                             GetBackEarlierOrderValues(drs(0), OrdReq, False)
                         End If
-                    Case MessageCodes.LConflictFrzExch
+                    Case MessageCodes.RMSRCON_ORDER_FROZEN
                         drs(0).Item("Status") = "Frozen"
-                    Case MessageCodes.LConflictKillExch
+                    Case MessageCodes.RMSRCON_ORDER_KILLED
                         drs(0).Item("Status") = "Killed"
                 End Select
                 ' OrdReq takes whatever Status the row now holds, including a restored one.
@@ -550,11 +550,11 @@ Public Class clsOrderBook
                 ' After a rejected modify or cancel, the message is built with the pre-change
                 ' broker order id. ExchOrderId, reply code and reason on the row are left as
                 ' they were.
-                If MsgCd = MessageCodes.LConflictExch AndAlso _
-                    (stRecd.ReqType = eRequestType.ModifyOrder OrElse stRecd.ReqType = eRequestType.CancelOrder) Then
+                If MsgCd = MessageCodes.RMSRCON_ORDER_REJECT AndAlso _
+                    (stRecd.ReqType = eRequestType.Modify OrElse stRecd.ReqType = eRequestType.Cancel) Then
                     stRecd.BrokerOrderID = OrdReq.OldBrokerOrderID
                 Else
-                    If stRecd.Segment = ExchSegment.Currency Then
+                    If stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm OrElse stRecd.Segment = ExchSegment.MCXSXCASH Then
                         drs(0).Item("ExchOrderId") = stRecd.IMOrderID
                         OrdReq.IMOrderID = stRecd.IMOrderID
                     Else

@@ -209,10 +209,10 @@ Public Class clsReports
             End If
             strTemp = strTemp.Replace("<<PMC>>", GetReqType(stRecd.ReqType, stRecd.Status, bIOC))
 
-            ' Currency-segment orders match on IMOrderID and other segments on ExchOrderID as
+            ' NCDEX, MCX and MCXSX cash orders match on IMOrderID and other segments on ExchOrderID as
             ' text. LocalOrderID is passed as 0, so only BrokerOrderID or the exchange id can
             ' find the row.
-            If stRecd.Segment = ExchSegment.CURRENCY Then
+            If stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm OrElse stRecd.Segment = ExchSegment.MCXSXCASH Then
                 drOrder = GetOrderData(0, stRecd.BrokerOrderID, stRecd.IMOrderID, stRecd.Status)
             Else
                 drOrder = GetOrderData(0, stRecd.BrokerOrderID, stRecd.ExchOrderID.ToString, stRecd.Status)
@@ -269,7 +269,7 @@ Public Class clsReports
                 strTemp = strTemp.Replace(" <<clcd>>", "")
             End If
             strTemp = strTemp.Replace("<<PMC>>", GetReqType(stRecd.ReqType, 0))
-            If stRecd.Segment = ExchSegment.CURRENCY Then
+            If stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm OrElse stRecd.Segment = ExchSegment.MCXSXCASH Then
                 ' Status 0 is passed, so a non-zero BrokerOrderID is the first key tried.
                 drOrder = GetOrderData(0, stRecd.BrokerOrderID, stRecd.IMOrderID, 0)
             Else

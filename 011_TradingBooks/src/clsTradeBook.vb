@@ -35,8 +35,8 @@ Public Class clsTradeBook : Inherits clsReports
             NewRow.Item("Rate") = stTrdConf.TrdPrice
             NewRow.Item("OrgQty") = stTrdConf.OrderQty
             NewRow.Item("PendQty") = stTrdConf.PendQty
-            ' IM trades carry their order and trade IDs in their own fields.
-            If stTrdConf.Segment = GalneVex.Custom.ExchSegment.IM Then
+            ' MCXSX and NCDEX trades carry their order and trade IDs in their own fields.
+            If stTrdConf.Segment = GalneVex.Custom.ExchSegment.MCXSXFNO OrElse stTrdConf.Segment = GalneVex.Custom.ExchSegment.MCXSXCASH OrElse stTrdConf.Segment = GalneVex.Custom.ExchSegment.NCDEXComm Then
                 NewRow.Item("ExchOrderID") = stTrdConf.IMOrderID
                 NewRow.Item("ExchTradeID") = stTrdConf.IMTradeID
             Else

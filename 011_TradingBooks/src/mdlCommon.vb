@@ -100,11 +100,11 @@ Public Module mdlCommon
         ''' Any request type other than place, modify or cancel gives an empty string.
         ''' </summary>
         Public Function strRequestType() As String
-            If ReqType = GalneVex.Custom.eRequestType.ReqType_Place Then
+            If ReqType = GalneVex.Custom.eRequestType.Place Then
                 Return "Place"
-            ElseIf ReqType = GalneVex.Custom.eRequestType.ReqType_Modify Then
+            ElseIf ReqType = GalneVex.Custom.eRequestType.Modify Then
                 Return "Modify"
-            ElseIf ReqType = GalneVex.Custom.eRequestType.ReqType_Cancel Then
+            ElseIf ReqType = GalneVex.Custom.eRequestType.Cancel Then
                 Return "Cancel"
             Else
                 Return ""
@@ -116,9 +116,9 @@ Public Module mdlCommon
         ''' Order types other than buy or sell give an empty string.
         ''' </summary>
         Public Function strOrderType() As String
-            If OrderType = GalneVex.Custom.eOrderType.OrderType_Buy Then
+            If OrderType = GalneVex.Custom.eOrderType.Buy Then
                 Return "BUY"
-            ElseIf OrderType = GalneVex.Custom.eOrderType.OrderType_Sell Then
+            ElseIf OrderType = GalneVex.Custom.eOrderType.Sell Then
                 Return "SELL"
             Else
                 Return ""
@@ -132,7 +132,7 @@ Public Module mdlCommon
         Public Function GetOrderPrice() As Single
             If AtMarket Then
                 Return 0
-            ElseIf OrderType = GalneVex.Custom.eOrderType.OrderType_Buy Then
+            ElseIf OrderType = GalneVex.Custom.eOrderType.Buy Then
                 Return OffPrice
             Else
                 Return BidPrice
