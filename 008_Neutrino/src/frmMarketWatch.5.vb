@@ -34,7 +34,7 @@ Partial Public Class frmMarketWatch
                 End If
                 If MsgBox(sMsg, vbYesNo) = vbYes Then
                     If g_objSL Is Nothing Then g_objSL = New clsSL(m_sStkListFile, m_sDefStkList)
-                    g_objSL.DialogTitle = "Save StockList"
+                    g_objSL.DialogTitle = "StockList"
                     g_objSL.ColumnName = "Stock List Name"
                     ' The parentheses pass AllTokens by value, so SaveList cannot replace it
                     ' through a ByRef parameter.
