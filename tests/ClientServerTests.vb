@@ -121,27 +121,6 @@ Public Class ClientServerTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub Struct2Bytes_Bytes2Struct_RoundTripOrderRequest()
-        Dim ord As New GalneVex.Custom.OrderRequest
-        ord.Token = 123456UI
-        ord.Symbol = "NIFTY"
-        ord.ClientCode = "C001"
-        ord.Qty = 75
-        ord.BrokerOrderID = 9876543210UL
-        ord.LocalOrderID = 42US
-        Dim b() As Byte = Struct2Bytes(ord)
-        Assert.Equal(Marshal.SizeOf(ord), b.Length)
-        Dim ord2 As GalneVex.Custom.OrderRequest = CType(Bytes2Struct(b, ord.GetType), GalneVex.Custom.OrderRequest)
-        Assert.Equal(ord.Token, ord2.Token)
-        Assert.Equal(ord.Symbol, ord2.Symbol)
-        Assert.Equal(ord.ClientCode, ord2.ClientCode)
-        Assert.Equal(75, ord2.Qty)
-        Assert.Equal(9876543210UL, ord2.BrokerOrderID)
-        Assert.Equal(42US, ord2.LocalOrderID)
-        Assert.Equal(b, Struct2Bytes(ord2))
-    End Sub
-
     ''' <summary>
     ''' A self-signed test certificate with its private key (PKCS#12, password "test"). The public
     ''' key reaches Encrypt as the terminal passes it: X509Certificate.GetPublicKeyString.

@@ -1,30 +1,9 @@
-Imports System.Runtime.InteropServices
+Imports ClientServer.mdlCommon
 Imports GalneVex
 Imports GalneVex.Custom
 Imports Xunit
 
 Public Class GalneVexTests
-
-    Private Shared Function ToBytes(ByVal o As Object) As Byte()
-        Dim b(Marshal.SizeOf(o) - 1) As Byte
-        Dim p As IntPtr = Marshal.AllocHGlobal(b.Length)
-        Try
-            Marshal.StructureToPtr(o, p, False)
-            Marshal.Copy(p, b, 0, b.Length)
-        Finally
-            Marshal.FreeHGlobal(p)
-        End Try
-        Return b
-    End Function
-
-    Private Shared Function FromBytes(Of T)(ByVal b() As Byte) As T
-        Dim h As GCHandle = GCHandle.Alloc(b, GCHandleType.Pinned)
-        Try
-            Return CType(Marshal.PtrToStructure(h.AddrOfPinnedObject(), GetType(T)), T)
-        Finally
-            h.Free()
-        End Try
-    End Function
 
     <Fact>
     Public Sub OrderRequest_MarshalsToWireLayoutAndBack()
@@ -42,7 +21,7 @@ Public Class GalneVexTests
         o.ExchOrderID = 1100000000000042UL
         o.StopLoss = True
 
-        Dim b() As Byte = ToBytes(o)
+        Dim b() As Byte = Struct2Bytes(o)
         Assert.Equal(415, b.Length)
         ' Offsets the order server reads.
         Assert.Equal(CUInt(35001), BitConverter.ToUInt32(b, 8))
@@ -53,7 +32,7 @@ Public Class GalneVexTests
         Assert.Equal(900000000123UL, BitConverter.ToUInt64(b, 140))
         Assert.Equal(1100000000000042UL, BitConverter.ToUInt64(b, 277))
 
-        Dim r As OrderRequest = FromBytes(Of OrderRequest)(b)
+        Dim r As OrderRequest = CType(Bytes2Struct(b, GetType(OrderRequest)), OrderRequest)
         Assert.Equal(ExchSegment.NSEFO, r.Segment)
         Assert.Equal("NIFTY", r.Symbol.Trim())
         Assert.Equal("CL0001", r.ClientCode.Trim())
@@ -113,9 +92,9 @@ Public Class GalneVexTests
         abContent(0) = 65 : abContent(2) = 67
         f.FileContent = abContent
         f.DownloadComplete = True
-        Dim b() As Byte = ToBytes(f)
+        Dim b() As Byte = Struct2Bytes(f)
         Assert.Equal(255 + 8 + 4 + 4 + 8000 + 1, b.Length)
-        Dim r As FileData = FromBytes(Of FileData)(b)
+        Dim r As FileData = CType(Bytes2Struct(b, GetType(FileData)), FileData)
         Assert.Equal("161214\OrdLog.txt", r.FileName)
         Assert.Equal(12345L, r.FileSize)
         Assert.Equal(3, r.NoOfBytes)

@@ -1,14 +1,8 @@
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Neutrino
 Imports Xunit
 
 Public Class MarketWatchTests
-
-    ' The form's Friend controls, read by reflection from this other assembly.
-    Private Shared Function Ctl(Of T)(ByVal frm As Form, ByVal sName As String) As T
-        Return CType(frm.GetType().GetProperty(sName, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(frm, Nothing), T)
-    End Function
 
     <Fact>
     Public Sub MarketWatch_AddTwoTokensRemoveOne_LeavesOneRowWithTheOther()
@@ -22,9 +16,9 @@ Public Class MarketWatchTests
             frm.AddScrip2MW(101UI)
             Assert.Equal(2, frm.Tokens.Length)
 
-            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "cfgMarketWatch")
+            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "cfgMarketWatch")
             grid.Row = Array.IndexOf(frm.Tokens, 101UI) + grid.Rows.Fixed
-            Ctl(Of ToolStripMenuItem)(frm, "mnuScrip_RemoveScrip").PerformClick()
+            MdiTests.Ctl(Of ToolStripMenuItem)(frm, "mnuScrip_RemoveScrip").PerformClick()
 
             Assert.Equal(New UInteger() {202UI}, frm.Tokens)
         End Using

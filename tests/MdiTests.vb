@@ -5,8 +5,8 @@ Imports Xunit
 
 Public Class MdiTests
 
-    ' The form's Friend controls, read by reflection from this other assembly.
-    Private Shared Function Ctl(Of T)(ByVal frm As Form, ByVal sName As String) As T
+    ' The form's Friend controls, read by reflection from this other assembly (the other test classes use it too).
+    Friend Shared Function Ctl(Of T)(ByVal frm As Form, ByVal sName As String) As T
         Return CType(frm.GetType().GetProperty(sName, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(frm, Nothing), T)
     End Function
 

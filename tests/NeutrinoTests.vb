@@ -52,7 +52,7 @@ Public Class NeutrinoTests
             g_objFrmTrdBook.RepType = GalneVex.Custom.eRepType.TradeBook
             g_objFrmTrdBook.Show()
             g_objFrmTrdBook.ShowTrades()
-            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = CType(g_objFrmTrdBook.GetType().GetProperty("cfgTrades", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic).GetValue(g_objFrmTrdBook, Nothing), C1.Win.C1FlexGrid.C1FlexGrid)
+            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(g_objFrmTrdBook, "cfgTrades")
             Dim iRow As Integer = grid.Rows.Fixed
             Assert.Equal(grid.Rows.Fixed + 1, grid.Rows.Count)
             Assert.True(grid.Rows(iRow).Visible)

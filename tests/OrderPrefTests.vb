@@ -7,11 +7,6 @@ Imports Xunit
 
 Public Class OrderPrefTests
 
-    ' The form's Friend controls, read by reflection from this other assembly.
-    Private Shared Function Ctl(Of T)(ByVal frm As Form, ByVal sName As String) As T
-        Return CType(frm.GetType().GetProperty(sName, BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic).GetValue(frm, Nothing), T)
-    End Function
-
     ' Application.StartupPath is the test host's folder, which a CI user may not write: the
     ' preferences window keeps its file in a temporary folder instead.
     Private Shared Sub SetPrefFile(ByVal frm As frmPreferences, ByVal sFile As String)
@@ -41,11 +36,11 @@ Public Class OrderPrefTests
             Using frm As New frmPreferences()
                 SetPrefFile(frm, sPrefFile)
                 frm.Show()
-                Ctl(Of xtb.xtb)(frm, "xtbIdleTime").Text = iIdle.ToString
-                Ctl(Of RadioButton)(frm, "optChartKey").Checked = True
-                Dim cmbChartKey As ComboBox = Ctl(Of ComboBox)(frm, "cmbChartKey")
+                MdiTests.Ctl(Of xtb.xtb)(frm, "xtbIdleTime").Text = iIdle.ToString
+                MdiTests.Ctl(Of RadioButton)(frm, "optChartKey").Checked = True
+                Dim cmbChartKey As ComboBox = MdiTests.Ctl(Of ComboBox)(frm, "cmbChartKey")
                 cmbChartKey.SelectedIndex = cmbChartKey.FindString(Keys.F7.ToString)
-                Ctl(Of Button)(frm, "btnOK").PerformClick()
+                MdiTests.Ctl(Of Button)(frm, "btnOK").PerformClick()
             End Using
 
             ' A new session starts on the defaults; the login reads the saved file (frmLogin.OnLoginResponse).
@@ -59,7 +54,7 @@ Public Class OrderPrefTests
                 End Using
 
                 Assert.Equal(iIdle, gblPref.IdleTime)
-                Assert.Equal(Keys.F7, Ctl(Of ToolStripMenuItem)(mdi, "mnuMarket_Chart").ShortcutKeys)
+                Assert.Equal(Keys.F7, MdiTests.Ctl(Of ToolStripMenuItem)(mdi, "mnuMarket_Chart").ShortcutKeys)
             End Using
         Finally
             g_objMDINeutrino = Nothing
@@ -85,7 +80,7 @@ Public Class OrderPrefTests
         Try
             g_objFrmNetPosn.Name = "g_objFrmNetPosn"
             g_objFrmNetPosn.Show()
-            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(g_objFrmNetPosn, "cfgNetPosn")
+            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(g_objFrmNetPosn, "cfgNetPosn")
             ' The test host starts outside the program's folder, so the shipped layout's columns are added here.
             For Each sLine As String In IO.File.ReadAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NetPosn.grd"))
                 Dim asPart() As String = sLine.Split(ControlChars.Tab)

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports GalneVex.Custom
 Imports Neutrino
 Imports Xunit
@@ -30,7 +29,7 @@ Public Class SpreadMWTests
             frm.ProcessMW_F(stNear)
             frm.ProcessMW_F(stFar)
 
-            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = CType(frm.GetType().GetProperty("cfgMarketWatch", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(frm, Nothing), C1.Win.C1FlexGrid.C1FlexGrid)
+            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "cfgMarketWatch")
             Assert.Equal(New String() {"3001,3002"}, frm.AllTokens)
             Assert.Equal(2.75, CDbl(grid(grid.Rows.Fixed, "LegSpread")), 2)
         End Using

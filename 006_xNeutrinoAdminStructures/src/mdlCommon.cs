@@ -77,5 +77,10 @@ namespace xNeutrinoAdminStructures
 
             return GetIPAddressRet;
         }
+
+        // The shared error log and date encoding, under the names mdlCustom calls them by.
+        public static void ErrorLog(Exception ex) => ClassLibrary.mdlCommon.ErrorLog(ex);
+        public static int SecondsFrom1980(DateTime dt) => ClassLibrary.mdlCommon.SecondsFrom1980(dt);
+        public static DateTime SecondsFrom1980ToDt(long secs) => ClassLibrary.mdlCommon.SecondsFrom1980ToDt(secs);
     }
 }

@@ -49,7 +49,7 @@ namespace xNeutrinoAdminStructures
             }
             catch (Exception ex)
             {
-                ClassLibrary.mdlCommon.ErrorLog(ex);
+                mdlCommon.ErrorLog(ex);
                 returnVal = new string[0];
             }
             return returnVal;
@@ -102,7 +102,7 @@ namespace xNeutrinoAdminStructures
             }
             catch (Exception ex)
             {
-                ClassLibrary.mdlCommon.ErrorLog(ex);
+                mdlCommon.ErrorLog(ex);
             }
             return returnVal;
         }
@@ -125,7 +125,7 @@ namespace xNeutrinoAdminStructures
             }
             catch (Exception ex)
             {
-                ClassLibrary.mdlCommon.ErrorLog(ex);
+                mdlCommon.ErrorLog(ex);
                 returnVal = string.Empty;
             }
 
@@ -191,7 +191,7 @@ namespace xNeutrinoAdminStructures
             }
             catch (Exception ex)
             {
-                ClassLibrary.mdlCommon.ErrorLog(ex);
+                mdlCommon.ErrorLog(ex);
             }
             return returnVal;
         }
@@ -226,7 +226,7 @@ namespace xNeutrinoAdminStructures
             }
             catch (Exception ex)
             {
-                ClassLibrary.mdlCommon.ErrorLog(ex);
+                mdlCommon.ErrorLog(ex);
             }
             return returnVal;
         }
@@ -256,7 +256,7 @@ namespace xNeutrinoAdminStructures
             }
             catch (Exception ex)
             {
-                ClassLibrary.mdlCommon.ErrorLog(ex);
+                mdlCommon.ErrorLog(ex);
                 // A string[] is returned through an object[] result, which array covariance
                 // allows. It is empty, so any index into it fails.
                 returnVal = new string[0];
@@ -306,7 +306,7 @@ namespace xNeutrinoAdminStructures
             }
             catch (Exception ex)
             {
-                ClassLibrary.mdlCommon.ErrorLog(ex);
+                mdlCommon.ErrorLog(ex);
                 returnVal = ExchSegment.None;
             }
 
@@ -329,7 +329,7 @@ namespace xNeutrinoAdminStructures
             }
             catch (Exception ex)
             {
-                ClassLibrary.mdlCommon.ErrorLog(ex);
+                mdlCommon.ErrorLog(ex);
             }
 
             return returnVal;
@@ -371,7 +371,7 @@ namespace xNeutrinoAdminStructures
             }
             catch (Exception ex)
             {
-                ClassLibrary.mdlCommon.ErrorLog(ex);
+                mdlCommon.ErrorLog(ex);
                 returnVal = string.Empty;
             }
 
@@ -406,7 +406,7 @@ namespace xNeutrinoAdminStructures
             }
             catch (Exception ex)
             {
-                ClassLibrary.mdlCommon.ErrorLog(ex);
+                mdlCommon.ErrorLog(ex);
             }
 
             return returnVal;
@@ -448,7 +448,7 @@ namespace xNeutrinoAdminStructures
             }
             catch (Exception ex)
             {
-                ClassLibrary.mdlCommon.ErrorLog(ex);
+                mdlCommon.ErrorLog(ex);
             }
 
             return string.Empty;
@@ -481,7 +481,7 @@ namespace xNeutrinoAdminStructures
             }
             catch (Exception ex)
             {
-                ClassLibrary.mdlCommon.ErrorLog(ex);
+                mdlCommon.ErrorLog(ex);
             }
 
             return returnVal;
@@ -516,7 +516,7 @@ namespace xNeutrinoAdminStructures
             }
             catch (Exception ex)
             {
-                ClassLibrary.mdlCommon.ErrorLog(ex);
+                mdlCommon.ErrorLog(ex);
             }
 
             return returnVal;
@@ -551,7 +551,7 @@ namespace xNeutrinoAdminStructures
             }
             catch (Exception ex)
             {
-                ClassLibrary.mdlCommon.ErrorLog(ex);
+                mdlCommon.ErrorLog(ex);
             }
 
             return returnVal;
@@ -765,18 +765,18 @@ namespace xNeutrinoAdminStructures
             int _ServerDt;
             /// <summary>
             /// Times in these structs travel as a count of seconds held in an int or uint.
-            /// Conversion goes through ClassLibrary.mdlCommon.SecondsFrom1980 and SecondsFrom1980ToDt, so both
+            /// Conversion goes through mdlCommon.SecondsFrom1980 and SecondsFrom1980ToDt, so both
             /// ends must use the same reference point.
             /// </summary>
             public DateTime ServerDt
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_ServerDt);
+                    return mdlCommon.SecondsFrom1980ToDt(_ServerDt);
                 }
                 set
                 {
-                    _ServerDt = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _ServerDt = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -789,11 +789,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_LastLogin);
+                    return mdlCommon.SecondsFrom1980ToDt(_LastLogin);
                 }
                 set
                 {
-                    _LastLogin = checked((uint)ClassLibrary.mdlCommon.SecondsFrom1980(value));
+                    _LastLogin = checked((uint)mdlCommon.SecondsFrom1980(value));
                 }
             }
 
@@ -843,11 +843,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_LastPasswordModify);
+                    return mdlCommon.SecondsFrom1980ToDt(_LastPasswordModify);
                 }
                 set
                 {
-                    _LastPasswordModify = checked((uint)ClassLibrary.mdlCommon.SecondsFrom1980(value));
+                    _LastPasswordModify = checked((uint)mdlCommon.SecondsFrom1980(value));
                 }
             }
 
@@ -1460,11 +1460,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_AcctExp);
+                    return mdlCommon.SecondsFrom1980ToDt(_AcctExp);
                 }
                 set
                 {
-                    _AcctExp = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _AcctExp = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -1620,11 +1620,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_IssueDate);
+                    return mdlCommon.SecondsFrom1980ToDt(_IssueDate);
                 }
                 set
                 {
-                    _IssueDate = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _IssueDate = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -1633,11 +1633,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_ExpiryDate);
+                    return mdlCommon.SecondsFrom1980ToDt(_ExpiryDate);
                 }
                 set
                 {
-                    _ExpiryDate = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _ExpiryDate = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -2201,11 +2201,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_LoginTime);
+                    return mdlCommon.SecondsFrom1980ToDt(_LoginTime);
                 }
                 set
                 {
-                    _LoginTime = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _LoginTime = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -2214,11 +2214,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_LogoutTime);
+                    return mdlCommon.SecondsFrom1980ToDt(_LogoutTime);
                 }
                 set
                 {
-                    _LogoutTime = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _LogoutTime = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -2324,11 +2324,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_ChangeTime);
+                    return mdlCommon.SecondsFrom1980ToDt(_ChangeTime);
                 }
                 set
                 {
-                    _ChangeTime = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _ChangeTime = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -2422,11 +2422,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_LoginTime);
+                    return mdlCommon.SecondsFrom1980ToDt(_LoginTime);
                 }
                 set
                 {
-                    _LoginTime = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _LoginTime = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -2563,11 +2563,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_ActivityOn);
+                    return mdlCommon.SecondsFrom1980ToDt(_ActivityOn);
                 }
                 set
                 {
-                    _ActivityOn = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _ActivityOn = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -2631,11 +2631,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_LoginTime);
+                    return mdlCommon.SecondsFrom1980ToDt(_LoginTime);
                 }
                 set
                 {
-                    _LoginTime = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _LoginTime = mdlCommon.SecondsFrom1980(value);
                 }
             }
             [MarshalAs(UnmanagedType.ByValArray, SizeConst = 15)]
@@ -2942,11 +2942,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_ExpiryDate);
+                    return mdlCommon.SecondsFrom1980ToDt(_ExpiryDate);
                 }
                 set
                 {
-                    _ExpiryDate = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _ExpiryDate = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -3106,11 +3106,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_LocalOrderTime);
+                    return mdlCommon.SecondsFrom1980ToDt(_LocalOrderTime);
                 }
                 set
                 {
-                    _LocalOrderTime = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _LocalOrderTime = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -3121,11 +3121,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_BrokerOrderTime);
+                    return mdlCommon.SecondsFrom1980ToDt(_BrokerOrderTime);
                 }
                 set
                 {
-                    _BrokerOrderTime = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _BrokerOrderTime = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -3183,11 +3183,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_ExchOrderTime);
+                    return mdlCommon.SecondsFrom1980ToDt(_ExchOrderTime);
                 }
                 set
                 {
-                    _ExchOrderTime = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _ExchOrderTime = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -3196,11 +3196,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_LastModifiedTime);
+                    return mdlCommon.SecondsFrom1980ToDt(_LastModifiedTime);
                 }
                 set
                 {
-                    _LastModifiedTime = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _LastModifiedTime = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -3209,11 +3209,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_LastTradedTime);
+                    return mdlCommon.SecondsFrom1980ToDt(_LastTradedTime);
                 }
                 set
                 {
-                    _LastTradedTime = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _LastTradedTime = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -3357,11 +3357,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_BrokerOrderTime);
+                    return mdlCommon.SecondsFrom1980ToDt(_BrokerOrderTime);
                 }
                 set
                 {
-                    _BrokerOrderTime = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _BrokerOrderTime = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -3548,11 +3548,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_ExchOrderTime);
+                    return mdlCommon.SecondsFrom1980ToDt(_ExchOrderTime);
                 }
                 set
                 {
-                    _ExchOrderTime = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _ExchOrderTime = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -3689,11 +3689,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_ExchTradeTime);
+                    return mdlCommon.SecondsFrom1980ToDt(_ExchTradeTime);
                 }
                 set
                 {
-                    _ExchTradeTime = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _ExchTradeTime = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -4085,11 +4085,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_ReqDateTime);
+                    return mdlCommon.SecondsFrom1980ToDt(_ReqDateTime);
                 }
                 set
                 {
-                    _ReqDateTime = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _ReqDateTime = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -4358,11 +4358,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_OrderTime);
+                    return mdlCommon.SecondsFrom1980ToDt(_OrderTime);
                 }
                 set
                 {
-                    _OrderTime = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _OrderTime = mdlCommon.SecondsFrom1980(value);
                 }
             }
 
@@ -6183,11 +6183,11 @@ namespace xNeutrinoAdminStructures
             {
                 get
                 {
-                    return ClassLibrary.mdlCommon.SecondsFrom1980ToDt(_LastExchTime);
+                    return mdlCommon.SecondsFrom1980ToDt(_LastExchTime);
                 }
                 set
                 {
-                    _LastExchTime = ClassLibrary.mdlCommon.SecondsFrom1980(value);
+                    _LastExchTime = mdlCommon.SecondsFrom1980(value);
                 }
             }
 

@@ -47,7 +47,6 @@ Public Enum eRepType As Integer
     SpreadOrdBk = SPDOrderBook
     SpreadOrderBook = SPDOrderBook
     SpreadOrders = SPDOrderBook
-    RepType_SPDOrdBook = SPDOrderBook
     SpdOrdRep = SPDOrderBook
     SprTrdOrd = SPDOrderBook
     eSPD_ORDER_BOOK = SPDOrderBook

@@ -23,12 +23,6 @@ Public Class frmAddStkList2Grid
         End Set
     End Property
 
-    Public ReadOnly Property Replace() As Boolean
-        Get
-            Return optRepl.Checked
-        End Get
-    End Property
-
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Try
             RaiseEvent AddList(m_sListName, optRepl.Checked)

@@ -9,7 +9,6 @@ Imports xCharts.mdlCommon
 ''' </summary>
 Public Class frmArbWatch
 
-    Private Const cCOLSCRIP As Integer = 0
     Private Const cCOLNSE As Integer = 1
     Private Const cCOLBSE As Integer = 2
     Private Const cCOLDIFF As Integer = 3

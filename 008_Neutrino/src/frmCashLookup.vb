@@ -94,8 +94,4 @@ Public Class frmCashLookup
         If e.KeyCode = Keys.Escape Then Me.Close()
     End Sub
 
-    Private Function Conv2UInt(ByVal o As Object) As UInt32
-        Return CUInt(Val(o & ""))
-    End Function
-
 End Class

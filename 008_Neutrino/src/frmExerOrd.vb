@@ -84,7 +84,6 @@ Public Class frmExerOrd
                 stPkt.SquareOff = False
             Else
                 stPkt = m_stOrdPkt
-                stPkt.OldBrokerOrderID = m_stOrdPkt.OldBrokerOrderID
             End If
             stPkt.ReqType = ReqType
             stPkt.Exercise = True

@@ -8,9 +8,6 @@ Imports GalneVex.Custom
 ''' </summary>
 Public Class frmHoldings
 
-    Private Const cCOLSCRIP As Integer = 0
-    Private Const cCOLBODQTY As Integer = 3
-    Private Const cCOLFREEQTY As Integer = 6
     Private Const cCOLLTP As Integer = 11
     Private Const cCOLVALUE As Integer = 12
 

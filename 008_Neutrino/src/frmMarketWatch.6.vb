@@ -46,7 +46,7 @@ Partial Public Class frmMarketWatch
     ' Raised by the grid settings once the saved column layout is applied (AddHandler in New).
     Private Sub AfterFormLoad()
         Try
-            SetUpMWGrid() : ApplyAmtFormat()
+            SetUpWatchGrid(cfgMarketWatch, m_aMWCols, m_aMWHiddenCols) : ApplyAmtFormat()
             SetUpCurrStyles()
             ' A watch that restores its tokens from MWTokens.dat also saves them there on close.
             m_bSaveMWDef = m_bRestoreTokens
@@ -355,20 +355,10 @@ Partial Public Class frmMarketWatch
     End Sub
 
     Private Sub mnuTickList_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTickList.Click
-        Dim iRow As Integer, iToken As UInt32
+        Dim iRow As Integer
         Try
             iRow = cfgMarketWatch.Selection.r1
-            If Not IsScripRow(iRow) Then Exit Sub
-            iToken = Conv2UInt(cfgMarketWatch(iRow, cTOKEN))
-            If g_objFrmTickList Is Nothing OrElse g_objFrmTickList.IsDisposed Then g_objFrmTickList = New frmTickList(New Rectangle)
-            With g_objFrmTickList
-                .Token = iToken : .ScripName = Conv2Str(cfgMarketWatch(iRow, cSYMBOL))
-                .IntraDay = True : .TimeInterval = 0
-                .Segment = GetExch(g_objScripMaster.GetSegment(iToken)) & GetExchType(g_objScripMaster.GetSegment(iToken))
-                .MdiParent = g_objMDINeutrino : .Show() : .BringToFront()
-                ' Ticks already received are shown at once; otherwise they are asked for.
-                If g_htTickData.Contains(iToken) Then .DisplayData(g_htTickData(iToken)) Else RequestTickData(iToken, 0, 0)
-            End With
+            If IsScripRow(iRow) Then OpenTickList(Conv2UInt(cfgMarketWatch(iRow, cTOKEN)), Conv2Str(cfgMarketWatch(iRow, cSYMBOL)))
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -385,15 +375,7 @@ Partial Public Class frmMarketWatch
 
     Private Sub mnuMarketAlert_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMarketAlert.Click, mnuMarketAlert_Simple.Click, mnuMarketAlert_Order.Click
         Try
-            If Not IsScripRow(cfgMarketWatch.Row) Then Exit Sub
-            If g_objfrmMktAlert Is Nothing OrElse g_objfrmMktAlert.IsDisposed Then g_objfrmMktAlert = New frmMarketAlert(New Rectangle(0, 0, 0, 0))
-            With g_objfrmMktAlert
-                .MdiParent = g_objMDINeutrino
-                .StartPosition = FormStartPosition.Manual
-                .Name = "g_objfrmMktAlert"
-                .ScripCode = Conv2UInt(cfgMarketWatch(cfgMarketWatch.Row, cTOKEN))
-                .Show() : .BringToFront()
-            End With
+            If IsScripRow(cfgMarketWatch.Row) Then OpenMktAlert(Conv2UInt(cfgMarketWatch(cfgMarketWatch.Row, cTOKEN)))
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -445,39 +427,6 @@ Partial Public Class frmMarketWatch
             m_xlSheet = Nothing : m_xlWB = Nothing : m_xlApp = Nothing
         Catch ex As Exception
             ErrorLog(ex)
-        End Try
-    End Sub
-#End Region
-
-#Region " Grid set-up "
-    Private Sub SetUpMWGrid()
-        Dim iCol As Integer
-        Try
-            With cfgMarketWatch
-                .Redraw = False
-                .AllowAddNew = False : .AllowEditing = False : .AllowDelete = False
-                .AllowSorting = AllowSortingEnum.SingleColumn
-                .AutoSearch = AutoSearchEnum.FromCursor
-                .ExtendLastCol = False : .FocusRect = FocusRectEnum.Light : .SelectionMode = SelectionModeEnum.Row
-                .ShowCellLabels = True : .ShowCursor = True
-                ' Columns missing from the layout take the unnamed columns first, then new ones.
-                For i As Integer = 0 To m_aMWCols.GetUpperBound(0)
-                    If .Cols.IndexOf(m_aMWCols(i, 0)) = -1 Then
-                        iCol = -1
-                        For j As Integer = .Cols.Fixed To .Cols.Count - 1
-                            If String.IsNullOrEmpty(.Cols(j).Name) AndAlso .Cols(j).Caption <> cSeparator Then iCol = j : Exit For
-                        Next
-                        If iCol = -1 Then iCol = .Cols.Add().Index
-                        .Cols(iCol).Name = m_aMWCols(i, 0)
-                        .Cols(iCol).Caption = m_aMWCols(i, 1)
-                        .Cols(iCol).Visible = Array.IndexOf(m_aMWHiddenCols, m_aMWCols(i, 0)) = -1
-                    End If
-                Next
-                .Redraw = True
-            End With
-        Catch ex As Exception
-            ErrorLog(ex)
-            cfgMarketWatch.Redraw = True
         End Try
     End Sub
 #End Region

@@ -520,7 +520,7 @@ Partial Public Class frmMarketWatch
     ''' </summary>
     Public Sub ApplyGridSettings()
         Try
-            SetUpMWGrid()
+            SetUpWatchGrid(cfgMarketWatch, m_aMWCols, m_aMWHiddenCols)
             ApplyAmtFormat()
             UpdateCaption()
         Catch ex As Exception

@@ -46,7 +46,7 @@ Partial Public Class frmSpreadMW
     ' Raised by the grid settings once the saved column layout is applied (AddHandler in New).
     Private Sub AfterFormLoad()
         Try
-            SetUpSpdGrid()
+            SetUpWatchGrid(cfgMarketWatch, m_aSpdCols, m_aSpdHiddenCols)
             SetUpCurrStyles()
             ' A watch that restores its spreads from SpdMWTokens.dat also saves them there on close.
             m_bSaveMWDef = m_bRestoreTokens
@@ -356,37 +356,6 @@ Partial Public Class frmSpreadMW
         End Try
     End Sub
 
-    Private Sub SetUpSpdGrid()
-        Dim iCol As Integer
-        Try
-            With cfgMarketWatch
-                .Redraw = False
-                .AllowAddNew = False : .AllowEditing = False : .AllowDelete = False
-                .AllowSorting = AllowSortingEnum.SingleColumn
-                .AutoSearch = AutoSearchEnum.FromCursor
-                .ExtendLastCol = False : .FocusRect = FocusRectEnum.Light : .SelectionMode = SelectionModeEnum.Row
-                .ShowCellLabels = True : .ShowCursor = True
-                ' Columns missing from the layout take the unnamed columns first, then new ones.
-                For i As Integer = 0 To m_aSpdCols.GetUpperBound(0)
-                    If .Cols.IndexOf(m_aSpdCols(i, 0)) = -1 Then
-                        iCol = -1
-                        For j As Integer = .Cols.Fixed To .Cols.Count - 1
-                            If String.IsNullOrEmpty(.Cols(j).Name) Then iCol = j : Exit For
-                        Next
-                        If iCol = -1 Then iCol = .Cols.Add().Index
-                        .Cols(iCol).Name = m_aSpdCols(i, 0)
-                        .Cols(iCol).Caption = m_aSpdCols(i, 1)
-                        .Cols(iCol).Visible = Array.IndexOf(m_aSpdHiddenCols, m_aSpdCols(i, 0)) = -1
-                    End If
-                Next
-                .Redraw = True
-            End With
-        Catch ex As Exception
-            ErrorLog(ex)
-            cfgMarketWatch.Redraw = True
-        End Try
-    End Sub
-
     Private Sub ShowToolbar(ByVal bShow As Boolean)
         pnlToolbar.Visible = bShow : tlsAddScrip.Visible = bShow
         picLogo.Visible = bShow : picSpace.Visible = bShow : picRAF.Visible = bShow
@@ -474,14 +443,7 @@ Partial Public Class frmSpreadMW
         Try
             If Not IsSpreadRow(cfgMarketWatch.Row) Then Exit Sub
             iToken = Conv2UInt(cfgMarketWatch(cfgMarketWatch.Row, cNRMONTOKEN))
-            If g_objFrmTickList Is Nothing OrElse g_objFrmTickList.IsDisposed Then g_objFrmTickList = New frmTickList(New Rectangle)
-            With g_objFrmTickList
-                .Token = iToken : .ScripName = g_objScripMaster.GetSymbol(iToken)
-                .IntraDay = True : .TimeInterval = 0
-                .Segment = GetExch(g_objScripMaster.GetSegment(iToken)) & GetExchType(g_objScripMaster.GetSegment(iToken))
-                .MdiParent = g_objMDINeutrino : .Show() : .BringToFront()
-                If g_htTickData.Contains(iToken) Then .DisplayData(g_htTickData(iToken)) Else RequestTickData(iToken, 0, 0)
-            End With
+            OpenTickList(iToken, g_objScripMaster.GetSymbol(iToken))
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -497,15 +459,7 @@ Partial Public Class frmSpreadMW
 
     Private Sub mnuMarketAlert_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMarketAlert.Click, mnuMarketAlert_Simple.Click, mnuMarketAlert_Order.Click
         Try
-            If Not IsSpreadRow(cfgMarketWatch.Row) Then Exit Sub
-            If g_objfrmMktAlert Is Nothing OrElse g_objfrmMktAlert.IsDisposed Then g_objfrmMktAlert = New frmMarketAlert(New Rectangle(0, 0, 0, 0))
-            With g_objfrmMktAlert
-                .MdiParent = g_objMDINeutrino
-                .StartPosition = FormStartPosition.Manual
-                .Name = "g_objfrmMktAlert"
-                .ScripCode = Conv2UInt(cfgMarketWatch(cfgMarketWatch.Row, cNRMONTOKEN))
-                .Show() : .BringToFront()
-            End With
+            If IsSpreadRow(cfgMarketWatch.Row) Then OpenMktAlert(Conv2UInt(cfgMarketWatch(cfgMarketWatch.Row, cNRMONTOKEN)))
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -126,7 +126,7 @@ Partial Public Class frmSpreadMW
     ''' </summary>
     Public Sub ApplyGridSettings()
         Try
-            SetUpSpdGrid()
+            SetUpWatchGrid(cfgMarketWatch, m_aSpdCols, m_aSpdHiddenCols)
             UpdateCaption()
         Catch ex As Exception
             ErrorLog(ex)

@@ -1,3 +1,4 @@
+Imports C1.Win.C1FlexGrid
 Imports GalneVex.Custom
 
 Partial Public Module mdlCommon1
@@ -141,6 +142,63 @@ Partial Public Module mdlCommon1
     Public g_ofrmSW2 As frmSW2
     Public g_ofrmTS As frmTSW
     Public g_ofrmUpdMargin As frmUpdMargin
+
+#End Region
+
+#Region " Row actions of the market and spread watches "
+
+    ' The tick list of a scrip: ticks already received are shown at once; otherwise they are asked for.
+    Public Sub OpenTickList(ByVal iToken As UInt32, ByVal sScripName As String)
+        If g_objFrmTickList Is Nothing OrElse g_objFrmTickList.IsDisposed Then g_objFrmTickList = New frmTickList(New Rectangle)
+        With g_objFrmTickList
+            .Token = iToken : .ScripName = sScripName
+            .IntraDay = True : .TimeInterval = 0
+            .Segment = GetExch(g_objScripMaster.GetSegment(iToken)) & GetExchType(g_objScripMaster.GetSegment(iToken))
+            .MdiParent = g_objMDINeutrino : .Show() : .BringToFront()
+            If g_htTickData.Contains(iToken) Then .DisplayData(g_htTickData(iToken)) Else RequestTickData(iToken, 0, 0)
+        End With
+    End Sub
+
+    ' The market alert window, set to the scrip.
+    Public Sub OpenMktAlert(ByVal iToken As UInt32)
+        If g_objfrmMktAlert Is Nothing OrElse g_objfrmMktAlert.IsDisposed Then g_objfrmMktAlert = New frmMarketAlert(New Rectangle(0, 0, 0, 0))
+        With g_objfrmMktAlert
+            .MdiParent = g_objMDINeutrino : .StartPosition = FormStartPosition.Manual
+            .Name = "g_objfrmMktAlert" : .ScripCode = iToken
+            .Show() : .BringToFront()
+        End With
+    End Sub
+
+    ' Sets a watch grid's options and adds the columns of aCols (name, caption) that its saved layout
+    ' lacks: unnamed columns (not the market watch's separator columns) are taken first, then new
+    ' ones; those named in aHidden are added hidden.
+    Public Sub SetUpWatchGrid(ByVal cfg As C1FlexGrid, ByVal aCols(,) As String, ByVal aHidden() As String)
+        Dim iCol As Integer
+        Try
+            With cfg
+                .Redraw = False
+                .AllowAddNew = False : .AllowEditing = False : .AllowDelete = False
+                .AllowSorting = AllowSortingEnum.SingleColumn
+                .AutoSearch = AutoSearchEnum.FromCursor
+                .ExtendLastCol = False : .FocusRect = FocusRectEnum.Light : .SelectionMode = SelectionModeEnum.Row
+                .ShowCellLabels = True : .ShowCursor = True
+                For i As Integer = 0 To aCols.GetUpperBound(0)
+                    If .Cols.IndexOf(aCols(i, 0)) <> -1 Then Continue For
+                    iCol = -1
+                    For j As Integer = .Cols.Fixed To .Cols.Count - 1
+                        If String.IsNullOrEmpty(.Cols(j).Name) AndAlso .Cols(j).Caption <> "Separator" Then iCol = j : Exit For
+                    Next
+                    If iCol = -1 Then iCol = .Cols.Add().Index
+                    .Cols(iCol).Name = aCols(i, 0) : .Cols(iCol).Caption = aCols(i, 1)
+                    .Cols(iCol).Visible = Array.IndexOf(aHidden, aCols(i, 0)) = -1
+                Next
+                .Redraw = True
+            End With
+        Catch ex As Exception
+            ErrorLog(ex)
+            cfg.Redraw = True
+        End Try
+    End Sub
 
 #End Region
 

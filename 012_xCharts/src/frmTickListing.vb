@@ -128,7 +128,7 @@ Public Class frmTickListing
       ErrorLog(excp)
     End Try
   End Sub
-  Private Sub c1fgTickList_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+  Private Sub c1fgTickList_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cfgTickList.KeyUp
     Try
       If e.KeyCode = Keys.Escape Then
         Me.Close()

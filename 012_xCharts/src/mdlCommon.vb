@@ -337,9 +337,9 @@ Public Module mdlCommon
                 ElseIf Me.Ind1.ParamDefn & String.Empty <> String.Empty Then
                     sInd = Me.Ind1.ParamDefn & String.Empty
                 End If
-                ' The enum member name is printed as is, so renaming an eIndChkType member changes
-                ' this text.
-                Return CType(Me.IndChkType, eIndChkType).ToString & " with " & sInd
+                ' The group's first eIndChkType name is printed: ToString could pick one of the
+                ' other names its value has (Bw2Inds for MovingAverageCrossover).
+                Return New String() {"None", "PriceCrossover", "MovingAverageCrossover", "BandsSingal", "OtherIndSignal", "BreakOut"}(Me.IndChkType) & " with " & sInd
             End Get
         End Property
     End Structure
@@ -1669,7 +1669,7 @@ Public Module mdlCommon
     End Function
 
     ''' <summary>
-    ''' These groups match the Get*Signals lists. Algo.Text prints the member name.
+    ''' These groups match the Get*Signals lists. Algo.Text prints the first name of each value.
     ''' </summary>
     Public Enum eIndChkType As Int16
         None

@@ -61,49 +61,33 @@ Public Module mdlCommon
 #End Region
 
 #Region "Conversions"
-    Private Function IsNum(ByVal v As Object) As Boolean
-        If v Is Nothing OrElse IsDBNull(v) Then Return False
-        Return IsNumeric(v)
+    ''' <summary>The numeric value converted by fConv; 0 when it is no number or does not fit.</summary>
+    Private Function ConvNum(Of T)(ByVal v As Object, ByVal fConv As Func(Of Object, T)) As T
+        Try
+            If v IsNot Nothing AndAlso Not IsDBNull(v) AndAlso IsNumeric(v) Then Return fConv(v)
+        Catch
+        End Try
+        Return Nothing
     End Function
 
     Public Function Conv2Int(ByVal v As Object) As Integer
-        Try
-            If IsNum(v) Then Return CInt(v)
-        Catch
-        End Try
-        Return 0
+        Return ConvNum(v, Function(o) CInt(o))
     End Function
 
     Public Function Conv2UInt(ByVal v As Object) As UInteger
-        Try
-            If IsNum(v) Then Return CUInt(v)
-        Catch
-        End Try
-        Return 0
+        Return ConvNum(v, Function(o) CUInt(o))
     End Function
 
     Public Function Conv2Int16(ByVal v As Object) As Short
-        Try
-            If IsNum(v) Then Return CShort(v)
-        Catch
-        End Try
-        Return 0
+        Return ConvNum(v, Function(o) CShort(o))
     End Function
 
     Public Function Conv2UShort(ByVal v As Object) As UShort
-        Try
-            If IsNum(v) Then Return CUShort(v)
-        Catch
-        End Try
-        Return 0
+        Return ConvNum(v, Function(o) CUShort(o))
     End Function
 
     Public Function Conv2Lng(ByVal v As Object) As Long
-        Try
-            If IsNum(v) Then Return CLng(v)
-        Catch
-        End Try
-        Return 0
+        Return ConvNum(v, Function(o) CLng(o))
     End Function
 
     Public Function Conv2Int64(ByVal v As Object) As Long
@@ -111,27 +95,15 @@ Public Module mdlCommon
     End Function
 
     Public Function Conv2ULng(ByVal v As Object) As ULong
-        Try
-            If IsNum(v) Then Return CULng(v)
-        Catch
-        End Try
-        Return 0
+        Return ConvNum(v, Function(o) CULng(o))
     End Function
 
     Public Function Conv2Dbl(ByVal v As Object) As Double
-        Try
-            If IsNum(v) Then Return CDbl(v)
-        Catch
-        End Try
-        Return 0
+        Return ConvNum(v, Function(o) CDbl(o))
     End Function
 
     Public Function Conv2Sng(ByVal v As Object) As Single
-        Try
-            If IsNum(v) Then Return CSng(v)
-        Catch
-        End Try
-        Return 0
+        Return ConvNum(v, Function(o) CSng(o))
     End Function
 
     Public Function Conv2Str(ByVal v As Object) As String

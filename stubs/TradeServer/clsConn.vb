@@ -107,6 +107,19 @@ Public Class clsConn
         Return Send(MsgCd, Struct2Bytes(oStruct))
     End Function
 
+    ''' <summary>Sends the rows in pages of iPageSize, at least one page; fnPage makes a page's
+    ''' message from its rows and whether it is the last.</summary>
+    Public Sub SendPages(Of T)(ByVal MsgCd As MessageCodes, ByVal al As List(Of T), ByVal iPageSize As Integer, ByVal fnPage As Func(Of T(), Boolean, Object))
+        Dim i As Integer = 0
+        Do
+            Dim aPage(iPageSize - 1) As T
+            Dim iCount As Integer = Math.Min(iPageSize, al.Count - i)
+            al.CopyTo(i, aPage, 0, iCount)
+            i += iCount
+            Send(MsgCd, fnPage(aPage, i >= al.Count))
+        Loop While i < al.Count
+    End Sub
+
     Public Sub Close()
         If Not IsOpen Then Return
         IsOpen = False

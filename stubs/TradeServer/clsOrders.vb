@@ -363,63 +363,27 @@ Public Class clsOrders
 
 #Region "Books"
     Public Sub SendOrderBook(ByVal oConn As clsConn, ByVal sClientCode As String)
-        Dim al As New List(Of OrderRequest)
+        Dim al As List(Of OrderRequest)
         SyncLock m_oLock
-            For Each o As clsOrder In m_alOrders
-                If SameClient(o.Req.ClientCode, sClientCode) Then al.Add(o.Req)
-            Next
+            al = m_alOrders.Select(Function(o) o.Req).Where(Function(st) SameClient(st.ClientCode, sClientCode)).ToList
         End SyncLock
-        Dim i As Integer = 0
-        Do
-            Dim st As New OrdersReportRes
-            ReDim st.Data(14)
-            For j As Integer = 0 To 14
-                If i < al.Count Then st.Data(j) = al(i) : i += 1
-            Next
-            st.DownloadComplete = i >= al.Count
-            oConn.Send(MessageCodes.OrderReport, st)
-            If st.DownloadComplete Then Exit Do
-        Loop
+        oConn.SendPages(MessageCodes.OrderReport, al, OrdersReportRes.cNOOFRECS, Function(a, b) New OrdersReportRes With {.Data = a, .DownloadComplete = b})
     End Sub
 
     Public Sub SendTradeBook(ByVal oConn As clsConn, ByVal sClientCode As String)
-        Dim al As New List(Of TradeConf)
+        Dim al As List(Of TradeConf)
         SyncLock m_oLock
-            For Each st As TradeConf In m_alTrades
-                If SameClient(st.ClientCode, sClientCode) Then al.Add(st)
-            Next
+            al = m_alTrades.Where(Function(st) SameClient(st.ClientCode, sClientCode)).ToList
         End SyncLock
-        Dim i As Integer = 0
-        Do
-            Dim st As New TradesReportRes
-            ReDim st.Data(19)
-            For j As Integer = 0 To 19
-                If i < al.Count Then st.Data(j) = al(i) : i += 1
-            Next
-            st.DownloadComplete = i >= al.Count
-            oConn.Send(MessageCodes.TradeReport, st)
-            If st.DownloadComplete Then Exit Do
-        Loop
+        oConn.SendPages(MessageCodes.TradeReport, al, TradesReportRes.cNOOFRECS, Function(a, b) New TradesReportRes With {.Data = a, .DownloadComplete = b})
     End Sub
 
     Public Sub SendSpdOrderBook(ByVal oConn As clsConn, ByVal sClientCode As String)
-        Dim al As New List(Of SPDOrderRequest)
+        Dim al As List(Of SPDOrderRequest)
         SyncLock m_oLock
-            For Each st As SPDOrderRequest In m_alSpdOrders
-                If SameClient(st.ClientCode, sClientCode) Then al.Add(st)
-            Next
+            al = m_alSpdOrders.Where(Function(st) SameClient(st.ClientCode, sClientCode)).ToList
         End SyncLock
-        Dim i As Integer = 0
-        Do
-            Dim st As New SPDOrdersReportRes
-            ReDim st.Data(14)
-            For j As Integer = 0 To 14
-                If i < al.Count Then st.Data(j) = al(i) : i += 1
-            Next
-            st.DownloadComplete = i >= al.Count
-            oConn.Send(MessageCodes.SpdOrderReport, st)
-            If st.DownloadComplete Then Exit Do
-        Loop
+        oConn.SendPages(MessageCodes.SpdOrderReport, al, SPDOrdersReportRes.cNOOFRECS, Function(a, b) New SPDOrdersReportRes With {.Data = a, .DownloadComplete = b})
     End Sub
 #End Region
 End Class

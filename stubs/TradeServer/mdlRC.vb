@@ -72,34 +72,11 @@ Public Module mdlRC
                 SendSpreadMaster(oConn, g_objMarket.GetScrips(Seg))
                 Continue For
             End If
-            Dim iSent As Integer = 0
-            Do
-                Dim stResp As New MasterDownloadResponse
-                stResp.Segment = Seg
-                ReDim stResp.scripDetails(MasterDownloadResponse.cNOOFRECS - 1)
-                For i As Integer = 0 To stResp.scripDetails.Length - 1
-                    If iSent >= lScrips.Count Then Exit For
-                    Dim o As clsMarket.clsScrip = lScrips(iSent)
-                    Dim st As New MasterDnldScripDetails
-                    st.ScripCode = o.Token
-                    st.MktLot = CUInt(o.MktLot)
-                    st.PreviousClose = o.PrevClose
-                    st.TickSize = o.TickSize
-                    st.Series = o.Series
-                    st.Symbol = o.Symbol
-                    st.ISIN = o.ISIN
-                    st.CoName = o.Name
-                    st.FaceValue = 1
-                    st.Group = "A"
-                    st.RecordUpdatedOn = iUpdated
-                    stResp.scripDetails(i) = st
-                    iSent += 1
-                Next
-                stResp.Full = bFull
-                stResp.DownloadComplete = iSent >= lScrips.Count
-                oConn.Send(MessageCodes.CASHmasterDwnldResp, stResp)
-                If stResp.DownloadComplete Then Exit Do
-            Loop
+            Dim alRows As List(Of MasterDnldScripDetails) = lScrips.Select(Function(o) New MasterDnldScripDetails With {
+                .ScripCode = o.Token, .MktLot = CUInt(o.MktLot), .PreviousClose = o.PrevClose, .TickSize = o.TickSize, .Series = o.Series,
+                .Symbol = o.Symbol, .ISIN = o.ISIN, .CoName = o.Name, .FaceValue = 1, .Group = "A", .RecordUpdatedOn = iUpdated}).ToList
+            oConn.SendPages(MessageCodes.CASHmasterDwnldResp, alRows, MasterDownloadResponse.cNOOFRECS,
+                      Function(a, b) New MasterDownloadResponse With {.Segment = Seg, .scripDetails = a, .Full = bFull, .DownloadComplete = b})
         Next
     End Sub
 

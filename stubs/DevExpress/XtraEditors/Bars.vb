@@ -134,18 +134,12 @@ Namespace DevExpress.XtraBars
     End Class
 
     Public Class Bars
-        Inherits System.Collections.ObjectModel.Collection(Of Bar)
+        Inherits ItemCollection(Of Bar)
 
         Private ReadOnly m_oManager As BarManager
 
         Friend Sub New(ByVal oManager As BarManager)
             m_oManager = oManager
-        End Sub
-
-        Public Sub AddRange(ByVal aBars() As Bar)
-            For Each oBar As Bar In aBars
-                Add(oBar)
-            Next
         End Sub
 
         Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As Bar)
@@ -302,18 +296,12 @@ Namespace DevExpress.XtraBars
 
     ''' <summary>The links a bar is made of; adding one adds the item's link to the bar.</summary>
     Public Class LinksInfo
-        Inherits System.Collections.ObjectModel.Collection(Of LinkPersistInfo)
+        Inherits ItemCollection(Of LinkPersistInfo)
 
         Private ReadOnly m_oBar As Bar
 
         Friend Sub New(ByVal oBar As Bar)
             m_oBar = oBar
-        End Sub
-
-        Public Sub AddRange(ByVal aInfo() As LinkPersistInfo)
-            For Each oInfo As LinkPersistInfo In aInfo
-                Add(oInfo)
-            Next
         End Sub
 
         Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As LinkPersistInfo)
@@ -342,13 +330,7 @@ Namespace DevExpress.XtraBars
     End Class
 
     Public Class BarItems
-        Inherits System.Collections.ObjectModel.Collection(Of BarItem)
-
-        Public Sub AddRange(ByVal aItems() As BarItem)
-            For Each oItem As BarItem In aItems
-                Add(oItem)
-            Next
-        End Sub
+        Inherits ItemCollection(Of BarItem)
     End Class
 
     ''' <summary>
@@ -419,8 +401,7 @@ Namespace DevExpress.XtraBars
             End Set
         End Property
 
-        Public Overridable Sub Focus()
-        End Sub
+        Public MustOverride Sub Focus()
 
         Friend Function CreateToolStripItem() As ToolStripItem
             m_tsi = NewToolStripItem()

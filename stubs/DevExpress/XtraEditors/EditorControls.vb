@@ -50,17 +50,48 @@ Namespace DevExpress.XtraEditors.Controls
         End Function
     End Class
 
-    ''' <summary>The items of an image combo; the editors showing them follow every change.</summary>
-    Public Class ImageComboBoxItemCollection
-        Inherits System.Collections.ObjectModel.Collection(Of ImageComboBoxItem)
+    ''' <summary>The stand-ins' collections: AddRange, and Changed after every change.</summary>
+    Public Class ItemCollection(Of T)
+        Inherits System.Collections.ObjectModel.Collection(Of T)
 
         Friend Event Changed As EventHandler
 
-        Public Sub AddRange(ByVal aItems() As ImageComboBoxItem)
+        Public Sub AddRange(ByVal aItems() As T)
+            For Each oItem As T In aItems
+                Add(oItem)
+            Next
+        End Sub
+
+        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As T)
+            MyBase.InsertItem(index, item)
+            OnChanged()
+        End Sub
+
+        Protected Overrides Sub RemoveItem(ByVal index As Integer)
+            MyBase.RemoveItem(index)
+            OnChanged()
+        End Sub
+
+        Protected Overrides Sub ClearItems()
+            MyBase.ClearItems()
+            OnChanged()
+        End Sub
+
+        Protected Sub OnChanged()
+            RaiseEvent Changed(Me, EventArgs.Empty)
+        End Sub
+    End Class
+
+    ''' <summary>The items of an image combo; the editors showing them follow every change.</summary>
+    Public Class ImageComboBoxItemCollection
+        Inherits ItemCollection(Of ImageComboBoxItem)
+
+        ''' <summary>One Changed for the whole range.</summary>
+        Public Shadows Sub AddRange(ByVal aItems() As ImageComboBoxItem)
             For Each oItem As ImageComboBoxItem In aItems
                 Items.Add(oItem)
             Next
-            RaiseEvent Changed(Me, EventArgs.Empty)
+            OnChanged()
         End Sub
 
         ''' <summary>Position of the item that is, or whose Value equals, the given object; -1 if none.</summary>
@@ -74,21 +105,6 @@ Namespace DevExpress.XtraEditors.Controls
         Public Overloads Function Contains(ByVal value As Object) As Boolean
             Return IndexOf(value) >= 0
         End Function
-
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As ImageComboBoxItem)
-            MyBase.InsertItem(index, item)
-            RaiseEvent Changed(Me, EventArgs.Empty)
-        End Sub
-
-        Protected Overrides Sub RemoveItem(ByVal index As Integer)
-            MyBase.RemoveItem(index)
-            RaiseEvent Changed(Me, EventArgs.Empty)
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            MyBase.ClearItems()
-            RaiseEvent Changed(Me, EventArgs.Empty)
-        End Sub
     End Class
 
     Public Enum ButtonPredefines
@@ -109,13 +125,7 @@ Namespace DevExpress.XtraEditors.Controls
     End Class
 
     Public Class EditorButtonCollection
-        Inherits System.Collections.ObjectModel.Collection(Of EditorButton)
-
-        Public Sub AddRange(ByVal buttons() As EditorButton)
-            For Each oButton As EditorButton In buttons
-                Add(oButton)
-            Next
-        End Sub
+        Inherits ItemCollection(Of EditorButton)
     End Class
 
     Public Enum PopupCloseMode

@@ -114,10 +114,6 @@ Namespace DevExpress.XtraEditors
             RaiseEvent EditValueChanged(Me, e)
         End Sub
 
-        Public Overridable Function GetViewInfo() As Object
-            Return Nothing
-        End Function
-
         Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
             MyBase.OnGotFocus(e)
             If m_ctlInner IsNot Nothing AndAlso m_ctlInner.CanFocus Then m_ctlInner.Focus()
@@ -189,7 +185,7 @@ Namespace DevExpress.XtraEditors
     End Class
 
     ''' <summary>An editor with a drop-down; PopupClosed tells the bar that owns it when the drop-down closes.</summary>
-    Public Class PopupBaseEdit
+    Public MustInherit Class PopupBaseEdit
         Inherits TextEdit
 
         Friend Event PopupClosed(ByVal sender As Object, ByVal e As ClosedEventArgs)
@@ -198,11 +194,9 @@ Namespace DevExpress.XtraEditors
             MyBase.New(ctlInner)
         End Sub
 
-        Public Overridable Sub ShowPopup()
-        End Sub
+        Public MustOverride Sub ShowPopup()
 
-        Public Overridable Sub ClosePopup()
-        End Sub
+        Public MustOverride Sub ClosePopup()
 
         Protected Sub OnPopupClosed(ByVal eCloseMode As PopupCloseMode)
             RaiseEvent PopupClosed(Me, New ClosedEventArgs(eCloseMode))
@@ -246,7 +240,7 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
-        Public Overrides Function GetViewInfo() As Object
+        Public Function GetViewInfo() As Object
             Return m_oViewInfo
         End Function
 
@@ -303,11 +297,9 @@ Namespace DevExpress.XtraEditors
             Dim sText As String = m_cbo.Text
             Dim oValue As Object = sText
             m_sAutoSearchText = sText
-            m_oViewInfo.MatchedString = String.Empty
             For Each oItem As ImageComboBoxItem In m_ricmb.Items
                 If String.Compare(oItem.Description, sText, True) = 0 Then
                     oValue = oItem.Value
-                    m_oViewInfo.MatchedString = oItem.Description
                     Exit For
                 End If
             Next

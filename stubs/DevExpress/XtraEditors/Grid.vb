@@ -125,13 +125,7 @@ Namespace DevExpress.XtraGrid
     End Class
 
     Public Class ViewRepositoryCollection
-        Inherits System.Collections.ObjectModel.Collection(Of BaseView)
-
-        Public Sub AddRange(ByVal aViews() As BaseView)
-            For Each oView As BaseView In aViews
-                Add(oView)
-            Next
-        End Sub
+        Inherits DevExpress.XtraEditors.Controls.ItemCollection(Of BaseView)
     End Class
 
     ''' <summary>Which columns a restored layout adds (RemoveOldColumns False) or drops (AddNewColumns False).</summary>
@@ -299,9 +293,7 @@ Namespace DevExpress.XtraGrid.Columns
 
     ''' <summary>The columns of a view; Item(fieldName) finds a column by its FieldName.</summary>
     Public Class GridColumnCollection
-        Inherits System.Collections.ObjectModel.Collection(Of GridColumn)
-
-        Friend Event Changed As EventHandler
+        Inherits DevExpress.XtraEditors.Controls.ItemCollection(Of GridColumn)
 
         Default Public Overloads ReadOnly Property Item(ByVal fieldName As String) As GridColumn
             Get
@@ -311,21 +303,6 @@ Namespace DevExpress.XtraGrid.Columns
                 Return Nothing
             End Get
         End Property
-
-        Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As GridColumn)
-            MyBase.InsertItem(index, item)
-            RaiseEvent Changed(Me, EventArgs.Empty)
-        End Sub
-
-        Protected Overrides Sub RemoveItem(ByVal index As Integer)
-            MyBase.RemoveItem(index)
-            RaiseEvent Changed(Me, EventArgs.Empty)
-        End Sub
-
-        Protected Overrides Sub ClearItems()
-            MyBase.ClearItems()
-            RaiseEvent Changed(Me, EventArgs.Empty)
-        End Sub
     End Class
 
 End Namespace

@@ -137,13 +137,7 @@ Namespace DevExpress.XtraEditors.Repository
     End Class
 
     Public Class RepositoryItemCollection
-        Inherits System.Collections.ObjectModel.Collection(Of RepositoryItem)
-
-        Public Sub AddRange(ByVal items() As RepositoryItem)
-            For Each oItem As RepositoryItem In items
-                Add(oItem)
-            Next
-        End Sub
+        Inherits ItemCollection(Of RepositoryItem)
     End Class
 
 End Namespace
