@@ -21,6 +21,7 @@ Public Class ClassLibraryTests
         Dim b() As Byte = mdlCommon.String2Byte("ABCDEFGHIJKL", 10)
         Assert.Equal(10, b.Length)
         Assert.Equal("AB" & New String(ChrW(0), 3), mdlCommon.Byte2String(mdlCommon.String2Byte("AB", 5)))
+        Assert.Equal("Placed", mdlCommon.Byte2String(Text.Encoding.ASCII.GetBytes("Placed".PadRight(20))))
         Dim dt As New Date(2026, 12, 14, 9, 15, 0)
         Assert.Equal(dt, mdlCommon.SecondsFrom1980ToDt(mdlCommon.SecondsFrom1980(dt)))
         Assert.Equal(0, mdlCommon.SecondsFrom1980(New Date(1980, 1, 1)))

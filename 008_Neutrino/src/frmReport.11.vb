@@ -115,6 +115,8 @@ Partial Public Class frmReport
     End Sub
 
     Public Sub ShowTrades()
+        ' As ShowOrders: nothing to fill before the grid settings name the columns.
+        If Not cfgTrades.Cols.Contains(cClientCode) Then Exit Sub
         DisplayTrdBook(g_objTradeBook.GetAllTrades)
     End Sub
 

@@ -129,10 +129,12 @@ Public Module mdlCommon
 #End Region
 
 #Region "Fixed-width text"
-    ''' <summary>ASCII text of a fixed-width field; NULs are kept (callers strip them).</summary>
+    ''' <summary>ASCII text of a fixed-width field without the spaces the structures' setters pad it
+    ''' with (their getters compare it with plain text, e.g. Status = "Placed"); NULs are kept
+    ''' (callers strip them).</summary>
     Public Function Byte2String(ByVal b() As Byte) As String
         If b Is Nothing Then Return String.Empty
-        Return Encoding.ASCII.GetString(b)
+        Return Encoding.ASCII.GetString(b).TrimEnd(" "c)
     End Function
 
     ''' <summary>Exactly iLen bytes of ASCII text, NUL-padded or truncated.</summary>
