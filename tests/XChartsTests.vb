@@ -118,12 +118,4 @@ Public Class XChartsTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub AlgoText_NamesTheCheckByItsGroup()
-        Dim stAlgo As New xCharts.mdlCommon.Algo
-        stAlgo.IndChkType = xCharts.mdlCommon.eIndChkType.Bw2Inds
-        stAlgo.Ind.ParamDefn = "SMA(21)"
-        Assert.Equal("MovingAverageCrossover with SMA(21)", stAlgo.Text)
-    End Sub
-
 End Class

@@ -596,33 +596,38 @@ Public Class clsAlgo
     End Function
     ''' <summary>
     ''' Builds a text expression from the TRUE/FALSE result of each AlgoDefn and the paren/AND/OR
-    ''' tokens, e.g. " TRUE  AND ( FALSE  OR  TRUE )", and hands it to clsBooleanEval. Returns False
-    ''' for Nothing, an empty list or an exception. Only the first Algo in al is evaluated, because
-    ''' the Return inside the loop ends the function on its first pass.
+    ''' tokens, e.g. " TRUE  AND ( FALSE  OR  TRUE )", and hands it to clsBooleanEval. Each Algo of al
+    ''' is so reduced to TRUE or FALSE, and these are joined by the tokens between them in al.
+    ''' Returns False for Nothing, an empty list or an exception.
     ''' </summary>
     Private Function MatchCond(ByVal al As ArrayList, ByVal Ticks() As TickData, ByVal stPP As PivotWatchDet) As Boolean
         Dim iIndx As Integer
-        Dim strVal As String
+        Dim strVal, strCond As String
         Dim obool As clsBooleanEval
         Dim algoToChk As Algo
-        Dim enTokenType As eTokenType
         Try
             If al Is Nothing Then
                 Return False
             End If
-            For Each algoToChk In al
+            strCond = String.Empty
+            For Each oItem As Object In al
+                If Not TypeOf oItem Is Algo Then
+                    strCond &= TokenText(oItem)
+                    Continue For
+                End If
+                algoToChk = CType(oItem, Algo)
                 If algoToChk.Ind.Study <> eStudies.Unknown Then
                     ' Studies are recomputed over the current candles on every call.
                     algoToChk.Ind = CalcStudy(Ticks, algoToChk.Ind)
                 End If
-                If algoToChk.IndChkType = eIndChkType.Bw2Inds Then
+                If algoToChk.IndChkType = eIndChkType.MovingAverageCrossover Then
                     algoToChk.Ind1 = CalcStudy(Ticks, algoToChk.Ind1)
                 End If
                 strVal = String.Empty
                 For iIndx = 0 To algoToChk.al.Count - 1
                     If TypeOf (algoToChk.al(iIndx)) Is AlgoDefn Then
                         ' Breakout checks use the pivot data instead of the indicator values.
-                        If algoToChk.IndChkType = eIndChkType.BreakoutSupRes Then
+                        If algoToChk.IndChkType = eIndChkType.BreakOut Then
                             If ChkBrkOut(CType(algoToChk.al(iIndx), AlgoDefn), Ticks, stPP) = True Then
                                 strVal &= " TRUE "
                             Else
@@ -636,28 +641,37 @@ Public Class clsAlgo
                             End If
                         End If
                     Else
-                        ' Token kinds other than the four below add nothing to the expression.
-                        enTokenType = CType(algoToChk.al(iIndx), eTokenType)
-                        Select Case enTokenType
-                            Case eTokenType.OpenParen
-                                strVal &= "("
-                            Case eTokenType.CloseParen
-                                strVal &= ")"
-                            Case eTokenType.AND
-                                strVal &= " AND "
-                            Case eTokenType.OR
-                                strVal &= " OR "
-                        End Select
+                        strVal &= TokenText(algoToChk.al(iIndx))
                     End If
                 Next
                 obool = New clsBooleanEval()
-                Return obool.Eval(strVal)
+                strCond &= If(obool.Eval(strVal), " TRUE ", " FALSE ")
             Next
+            obool = New clsBooleanEval()
+            Return obool.Eval(strCond)
 
         Catch ex As Exception
             'Log the Message
             ErrorLog(ex)
         End Try
+    End Function
+    ''' <summary>
+    ''' Token kinds other than the five below add nothing to the expression.
+    ''' </summary>
+    Private Function TokenText(ByVal oToken As Object) As String
+        Select Case CType(oToken, eTokenType)
+            Case eTokenType.OpenParen
+                Return "("
+            Case eTokenType.CloseParen
+                Return ")"
+            Case eTokenType.AND
+                Return " AND "
+            Case eTokenType.OR
+                Return " OR "
+            Case eTokenType.operator_not
+                Return " NOT "
+        End Select
+        Return String.Empty
     End Function
     ''' <summary>
     ''' Quantity is MaxValue/Close rounded by CInt (to nearest, ties to even), capped by MaxQty when

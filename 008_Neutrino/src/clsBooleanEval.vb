@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Evaluates a text expression of TRUE and FALSE joined by AND and OR, with brackets, e.g.
-''' " TRUE  AND ( FALSE  OR  TRUE )"; case is ignored and AND binds before OR. An expression that
+''' " TRUE  AND ( FALSE  OR  TRUE )"; case is ignored and AND binds before OR.
+''' NOT between two conditions reads as AND NOT (the definition grid's operator column). An expression that
 ''' is empty, has unbalanced brackets, a missing operand or an unknown word throws.
 ''' </summary>
 Public Class clsBooleanEval
@@ -31,10 +32,11 @@ Public Class clsBooleanEval
 
     Private Function EvalAnd() As Boolean
         Dim bResult As Boolean = EvalTerm()
-        While NextIs("AND")
+        While NextIs("AND") OrElse NextIs("NOT")
+            Dim bNot As Boolean = NextIs("NOT")
             m_iPos += 1
             Dim bRight As Boolean = EvalTerm()
-            bResult = bResult AndAlso bRight
+            bResult = bResult AndAlso (bRight Xor bNot)
         End While
         Return bResult
     End Function

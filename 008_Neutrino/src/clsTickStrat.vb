@@ -636,7 +636,8 @@ Public Class clsTickStrat
             ' cleared Leg2 as live.
             m_Leg1 = Nothing : m_Leg1.Status = eOrdState.Unrecognised : m_Leg1.Leg = 1
             m_Leg2 = Nothing : m_Leg2.Status = eOrdState.Unrecognised : m_Leg2.Leg = 2
-            m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Initialised variables")
+            ' The log is opened once both scrips are set; a row added before that has none yet.
+            If m_log IsNot Nothing Then m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Initialised variables")
         Catch ex As Exception
             ErrorLog(ex)
         End Try

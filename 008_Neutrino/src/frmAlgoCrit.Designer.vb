@@ -27,6 +27,10 @@ Partial Class frmAlgoCrit
         Me.cmbStudy1 = New System.Windows.Forms.ComboBox
         Me.lblParams1 = New System.Windows.Forms.Label
         Me.txtParams1 = New System.Windows.Forms.TextBox
+        Me.lblSignal = New System.Windows.Forms.Label
+        Me.cmbSignal = New System.Windows.Forms.ComboBox
+        Me.lblN = New System.Windows.Forms.Label
+        Me.txtN = New System.Windows.Forms.TextBox
         Me.btnOK = New System.Windows.Forms.Button
         Me.btnCancel = New System.Windows.Forms.Button
         Me.SuspendLayout()
@@ -93,29 +97,58 @@ Partial Class frmAlgoCrit
         Me.txtParams1.Name = "txtParams1"
         Me.txtParams1.TabIndex = 7
         '
+        'lblSignal
+        '
+        Me.lblSignal.Location = New System.Drawing.Point(8, 119)
+        Me.lblSignal.Text = "Signal"
+        Me.lblSignal.AutoSize = True
+        Me.lblSignal.Name = "lblSignal"
+        '
+        'cmbSignal
+        '
+        Me.cmbSignal.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cmbSignal.Location = New System.Drawing.Point(90, 116)
+        Me.cmbSignal.Size = New System.Drawing.Size(220, 21)
+        Me.cmbSignal.Name = "cmbSignal"
+        Me.cmbSignal.TabIndex = 8
+        '
+        'lblN
+        '
+        Me.lblN.Location = New System.Drawing.Point(8, 145)
+        Me.lblN.Text = "n, x"
+        Me.lblN.AutoSize = True
+        Me.lblN.Name = "lblN"
+        '
+        'txtN
+        '
+        Me.txtN.Location = New System.Drawing.Point(90, 142)
+        Me.txtN.Size = New System.Drawing.Size(220, 20)
+        Me.txtN.Name = "txtN"
+        Me.txtN.TabIndex = 9
+        '
         'btnOK
         '
-        Me.btnOK.Location = New System.Drawing.Point(154, 122)
+        Me.btnOK.Location = New System.Drawing.Point(154, 172)
         Me.btnOK.Size = New System.Drawing.Size(75, 24)
         Me.btnOK.Text = "OK"
         Me.btnOK.UseVisualStyleBackColor = True
         Me.btnOK.Name = "btnOK"
-        Me.btnOK.TabIndex = 8
+        Me.btnOK.TabIndex = 10
         '
         'btnCancel
         '
-        Me.btnCancel.Location = New System.Drawing.Point(235, 122)
+        Me.btnCancel.Location = New System.Drawing.Point(235, 172)
         Me.btnCancel.Size = New System.Drawing.Size(75, 24)
         Me.btnCancel.Text = "Cancel"
         Me.btnCancel.UseVisualStyleBackColor = True
         Me.btnCancel.Name = "btnCancel"
-        Me.btnCancel.TabIndex = 9
+        Me.btnCancel.TabIndex = 11
         '
         'frmAlgoCrit
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(320, 156)
+        Me.ClientSize = New System.Drawing.Size(320, 206)
         Me.Controls.Add(Me.lblStudy)
         Me.Controls.Add(Me.cmbStudy)
         Me.Controls.Add(Me.lblParams)
@@ -124,6 +157,10 @@ Partial Class frmAlgoCrit
         Me.Controls.Add(Me.cmbStudy1)
         Me.Controls.Add(Me.lblParams1)
         Me.Controls.Add(Me.txtParams1)
+        Me.Controls.Add(Me.lblSignal)
+        Me.Controls.Add(Me.cmbSignal)
+        Me.Controls.Add(Me.lblN)
+        Me.Controls.Add(Me.txtN)
         Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.btnCancel)
         Me.KeyPreview = True
@@ -142,6 +179,10 @@ Partial Class frmAlgoCrit
     Friend WithEvents cmbStudy1 As System.Windows.Forms.ComboBox
     Friend WithEvents lblParams1 As System.Windows.Forms.Label
     Friend WithEvents txtParams1 As System.Windows.Forms.TextBox
+    Friend WithEvents lblSignal As System.Windows.Forms.Label
+    Friend WithEvents cmbSignal As System.Windows.Forms.ComboBox
+    Friend WithEvents lblN As System.Windows.Forms.Label
+    Friend WithEvents txtN As System.Windows.Forms.TextBox
     Friend WithEvents btnOK As System.Windows.Forms.Button
     Friend WithEvents btnCancel As System.Windows.Forms.Button
 End Class

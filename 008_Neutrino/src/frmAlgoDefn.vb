@@ -130,15 +130,15 @@ Public Class frmAlgoDefn
 
             Dim IndChkType As eIndChkType
             If sender.Equals(btnPrAlgoC) OrElse sender.Equals(lblPrice) Then
-                IndChkType = eIndChkType.ePriceCrossOver
+                IndChkType = eIndChkType.PriceCrossover
             ElseIf sender.Equals(btnMAAlgoC) OrElse sender.Equals(lblMA) Then
-                IndChkType = eIndChkType.eMACrossOver
+                IndChkType = eIndChkType.MovingAverageCrossover
             ElseIf sender.Equals(btnBandAlgoC) OrElse sender.Equals(lblBands) Then
-                IndChkType = eIndChkType.eBands_Channels_Overlays
+                IndChkType = eIndChkType.BandsSingal
             ElseIf sender.Equals(btnIndAlgoC) OrElse sender.Equals(lblInd) Then
-                IndChkType = eIndChkType.eOtherIndicators
+                IndChkType = eIndChkType.OtherIndSignal
             ElseIf sender.Equals(btnBOAlgoC) OrElse sender.Equals(lblBO) Then
-                IndChkType = eIndChkType.eBreakOut_PP_Supp_Res
+                IndChkType = eIndChkType.BreakOut
             End If
 
             Dim stAlgo As New Algo()
@@ -153,7 +153,7 @@ Public Class frmAlgoDefn
 
             ' A row that already holds a criterion is never overwritten; a fresh row is appended
             ' and flagged so Cancel can remove it again.
-            If stAlgo.IndChkType <> eIndChkType.eNone Then
+            If stAlgo.IndChkType <> eIndChkType.None Then
                 cfgAlgo.Rows.Count += 1
                 m_iCurrRow = cfgAlgo.Rows.Count - 1
                 cfgAlgo.Row = m_iCurrRow
@@ -187,7 +187,7 @@ Public Class frmAlgoDefn
             ' An empty key means the list dialog was closed without a choice, so the current
             ' definition stays.
             If m_objSL.SelectedKey <> String.Empty Then
-                m_aAlgo = m_objSL.GetValue(m_objSL.SelectedKey)
+                m_aAlgo = CType(m_objSL.GetValue(m_objSL.SelectedKey), ArrayList()).Clone()
                 m_sAlgoName = m_objSL.SelectedKey
                 PopTpg(m_aAlgo(tabAlgo.SelectedIndex))
             End If
@@ -208,7 +208,8 @@ Public Class frmAlgoDefn
                 If m_objSL Is Nothing Then m_objSL = New CollectionMgmt.clsSL(Application.StartupPath & "\" & gblVar.UserID & "\AlgoDefn.dat", "")
                 m_objSL.DialogTitle = "Defined Algos"
                 m_objSL.ColumnName = "Algo Name"
-                m_objSL.SaveList(m_aAlgo, m_sAlgoName, True)
+                ' The list keeps a copy, so later edits of this definition leave the saved one alone.
+                m_objSL.SaveList(m_aAlgo.Clone(), m_sAlgoName, True)
                 m_objSL.Save2File()
             End If
 
@@ -227,7 +228,7 @@ Public Class frmAlgoDefn
                 stAlgo = CType(cfgAlgo(ht.Row, cALGO), Algo)
             End If
 
-            If stAlgo.IndChkType <> eIndChkType.eNone Then
+            If stAlgo.IndChkType <> eIndChkType.None Then
                 If m_ofrmAlgoCrit Is Nothing OrElse m_ofrmAlgoCrit.IsDisposed = True Then _
                     m_ofrmAlgoCrit = New frmAlgoCrit()
                 m_ofrmAlgoCrit.Algo = stAlgo
@@ -251,7 +252,7 @@ Public Class frmAlgoDefn
                     End If
                     Dim Res As MsgBoxResult = MsgBoxResult.Yes
                     ' Rows without a criterion are removed without asking.
-                    If stAlgo.IndChkType <> eIndChkType.eNone Then _
+                    If stAlgo.IndChkType <> eIndChkType.None Then _
                         Res = MsgBox("Delete current row?", MsgBoxStyle.YesNo)
                     If Res = MsgBoxResult.Yes Then cfgAlgo.Rows.Remove(cfgAlgo.Row)
 
@@ -266,7 +267,8 @@ Public Class frmAlgoDefn
     End Sub
     Private Sub frmAlgoDefn_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            cfgAlgo.Rows.Count = 1
+            ' A definition opened by name (AlgoName) has drawn its rows already.
+            If m_sAlgoName = String.Empty Then cfgAlgo.Rows.Count = 1
             cfgAlgo.AllowEditing = True
             cfgAlgo.AllowAddNew = False
             ' Grid editing stays on so the bracket columns can be typed into; criterion text and
@@ -374,6 +376,9 @@ Public Class frmAlgoDefn
                     ElseIf TypeOf al(i) Is eTokenType AndAlso CType(al(i), eTokenType) = eTokenType.eTokOR Then 'OR
                         cfgAlgo(iCurrRow - 1, cOPER) = "OR"
                         bNewOpCycle = False : bCloseBrkt = False
+                    ElseIf TypeOf al(i) Is eTokenType AndAlso CType(al(i), eTokenType) = eTokenType.operator_not Then 'NOT
+                        cfgAlgo(iCurrRow - 1, cOPER) = "NOT"
+                        bNewOpCycle = False : bCloseBrkt = False
                     End If
                 Next
 
@@ -418,6 +423,9 @@ Public Class frmAlgoDefn
                     If r(cOPER).ToString.ToLower = "and" Then
                         alAlgo.Add(eTokenType.eTokAND)
                         s &= " AND "
+                    ElseIf r(cOPER).ToString.ToLower = "not" Then
+                        alAlgo.Add(eTokenType.operator_not)
+                        s &= " NOT "
                     Else
                         alAlgo.Add(eTokenType.eTokOR)
                         s &= " OR "

@@ -11,6 +11,7 @@ Public Class frmBkTestRep
     Private m_sSymbol As String = String.Empty
     Private m_iTotDataPkts As Integer
     Private m_iDataPktRecd As Integer
+    Private m_alBars As New List(Of TechStudies.mdlStruct.TickData)
 
     Private Delegate Sub dgPopData(ByVal alTicks As ArrayList, ByVal iBkTestID As Integer)
     Private Delegate Sub dgShowProgress()
@@ -65,16 +66,13 @@ Public Class frmBkTestRep
                 Exit Sub
             End If
             Dim iInterval As Integer = 0
+            Dim stDet As New BkTestDet
             lstStudies.Items.Clear()
             If g_htBkTestIDs IsNot Nothing AndAlso g_htBkTestIDs.Contains(iBkTestID) Then
-                Dim stDet As BkTestDet = CType(g_htBkTestIDs(iBkTestID), BkTestDet)
+                stDet = CType(g_htBkTestIDs(iBkTestID), BkTestDet)
                 iInterval = stDet.Interval
-                If stDet.IndDet IsNot Nothing Then
-                    For Each stInd As xCharts.mdlCommon.Indicator In stDet.IndDet
-                        lstStudies.Items.Add(If(String.IsNullOrEmpty(stInd.ParamDefn), stInd.Study.ToString, stInd.ParamDefn))
-                    Next
-                End If
             End If
+            m_alBars.Clear()
             lvwBars.BeginUpdate()
             lvwBars.Items.Clear()
             Dim dtSlot As Date = Date.MinValue
@@ -95,6 +93,23 @@ Public Class frmBkTestRep
                 lVol += stT.LastQty
             Next
             If dtSlot <> Date.MinValue Then AddBar(dtSlot, sngO, sngH, sngL, sngC, lVol)
+            ' Each study is computed on the bars and gets a column of its values.
+            If stDet.IndDet IsNot Nothing Then
+                For Each stInd As xCharts.mdlCommon.Indicator In stDet.IndDet
+                    lstStudies.Items.Add(If(String.IsNullOrEmpty(stInd.ParamDefn), stInd.Study.ToString, stInd.ParamDefn))
+                    Dim stCalc As xCharts.mdlCommon.Indicator = xCharts.mdlCommon.CalcStudy(m_alBars.ToArray, stInd)
+                    lvwBars.Columns.Add(CStr(lstStudies.Items(lstStudies.Items.Count - 1)), 90, HorizontalAlignment.Right)
+                    For i As Integer = 0 To lvwBars.Items.Count - 1
+                        Dim sngVal As Single = 0
+                        If stCalc.DrawInd.HasData AndAlso stCalc.DrawInd.Data IsNot Nothing AndAlso i < stCalc.DrawInd.Data.Length Then
+                            sngVal = stCalc.DrawInd.Data(i)
+                        ElseIf stCalc.DrawInds.HasData AndAlso i <= stCalc.DrawInds.Data.GetUpperBound(0) Then
+                            sngVal = stCalc.DrawInds.Data(i, 0)
+                        End If
+                        lvwBars.Items(i).SubItems.Add(sngVal.ToString("0.00"))
+                    Next
+                Next
+            End If
             lvwBars.EndUpdate()
             prgDownload.Value = prgDownload.Maximum
             lblStatus.Text = alTicks.Count & " ticks, " & lvwBars.Items.Count & " bars" & If(iInterval > 0, " of " & iInterval & " min", "")
@@ -105,6 +120,9 @@ Public Class frmBkTestRep
     End Sub
 
     Private Sub AddBar(ByVal dt As Date, ByVal sngO As Single, ByVal sngH As Single, ByVal sngL As Single, ByVal sngC As Single, ByVal lVol As Long)
+        Dim stBar As New TechStudies.mdlStruct.TickData
+        stBar.dt = dt : stBar.Open = sngO : stBar.High = sngH : stBar.Low = sngL : stBar.Close = sngC : stBar.Vol = lVol : stBar.Interval = "1"
+        m_alBars.Add(stBar)
         Dim sngChg As Single = 0
         If lvwBars.Items.Count > 0 Then sngChg = sngC - Conv2Sng(lvwBars.Items(lvwBars.Items.Count - 1).SubItems(4).Text)
         lvwBars.Items.Add(New ListViewItem(New String() {dt.ToString("dd-MMM-yy HH:mm"), sngO.ToString("0.00"), sngH.ToString("0.00"), _

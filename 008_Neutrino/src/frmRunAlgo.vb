@@ -180,6 +180,7 @@ Public Class frmRunAlgo
             If g_ofrmRAlgos Is Nothing OrElse g_ofrmRAlgos.IsDisposed = True Then
                 Dim rectBounds As Rectangle = New Rectangle(0, 0, 0, 0)
                 g_ofrmRAlgos = New frmRunningAlgos(rectBounds)
+                g_objMDINeutrino.ShowForm(g_ofrmRAlgos)
             End If
 
             g_ofrmRAlgos.DispData(g_objRngAlgos.item(g_iAlgoID))

@@ -224,7 +224,6 @@ Public Class frmRunningAlgos
                 frmATS.Show()
                 frmATS.PopForm(objAlgoToRun, cfgAlgos(htInfo.Row, cALGONAME).ToString, cfgAlgos(htInfo.Row, cSTOCKLIST).ToString, Conv2Int(cfgAlgos(htInfo.Row, cSTRATID)))
                 frmATS.Editing = True
-                frmATS.ShowDialog()
             End If
         Catch ex As Exception : ClassLibrary.mdlCommon.ErrorLog(ex) : End Try
     End Sub

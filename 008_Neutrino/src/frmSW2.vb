@@ -548,6 +548,9 @@ Public Class frmSW2
             frm.ClientSize = New Size(320, aFlds.Length * 28 + 50)
             If frm.ShowDialog() <> DialogResult.OK Then Return False
             Try
+                ' VB copies a boxed structure passed as Object, so the fields are set on one
+                ' ValueType reference and that is handed back.
+                Dim vt As ValueType = DirectCast(oValue, ValueType)
                 For i As Integer = 0 To aFlds.Length - 1
                     Dim fld As Reflection.FieldInfo = aFlds(i)
                     Dim oNew As Object
@@ -558,8 +561,9 @@ Public Class frmSW2
                     Else
                         oNew = Convert.ChangeType(aCtl(i).Text, fld.FieldType, Globalization.CultureInfo.CurrentCulture)
                     End If
-                    fld.SetValue(oValue, oNew)
+                    fld.SetValue(vt, oNew)
                 Next
+                oValue = vt
                 Return True
             Catch ex As Exception
                 MsgBox("Invalid value: " & ex.Message, MsgBoxStyle.Exclamation)

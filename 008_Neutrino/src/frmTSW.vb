@@ -320,6 +320,7 @@ Public Class frmTSW
                 ' only when the dialog returns OK.
                 objfrmTS.TStoRun = objTS.TickStratToRun
                 objfrmTS.Token = objTS.Token2Apply
+                objfrmTS.TickStrat = objTS
 
                 If objfrmTS.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     objTS.TickStratToRun = objfrmTS.TStoRun

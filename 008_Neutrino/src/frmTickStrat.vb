@@ -16,6 +16,18 @@ Public Class frmTickStrat
         End Set
     End Property
 
+    ''' <summary>
+    ''' The strategy whose parameters are edited; the square-off choice goes to it at once.
+    ''' </summary>
+    Public Property TickStrat() As clsTickStrat
+        Get
+            Return m_objTS
+        End Get
+        Set(ByVal value As clsTickStrat)
+            m_objTS = value
+        End Set
+    End Property
+
     Public Property Token() As UInt32
         Get
             Return m_iToken

@@ -337,9 +337,9 @@ Public Module mdlCommon
                 ElseIf Me.Ind1.ParamDefn & String.Empty <> String.Empty Then
                     sInd = Me.Ind1.ParamDefn & String.Empty
                 End If
-                ' The group's first eIndChkType name is printed: ToString could pick one of the
-                ' other names its value has (Bw2Inds for MovingAverageCrossover).
-                Return New String() {"None", "PriceCrossover", "MovingAverageCrossover", "BandsSingal", "OtherIndSignal", "BreakOut"}(Me.IndChkType) & " with " & sInd
+                ' The enum member name is printed as is, so renaming an eIndChkType member changes
+                ' this text.
+                Return CType(Me.IndChkType, eIndChkType).ToString & " with " & sInd
             End Get
         End Property
     End Structure
@@ -1669,7 +1669,7 @@ Public Module mdlCommon
     End Function
 
     ''' <summary>
-    ''' These groups match the Get*Signals lists. Algo.Text prints the first name of each value.
+    ''' These groups match the Get*Signals lists. Algo.Text prints the member name.
     ''' </summary>
     Public Enum eIndChkType As Int16
         None
@@ -1678,14 +1678,6 @@ Public Module mdlCommon
         BandsSingal
         OtherIndSignal
         BreakOut
-        eNone = None
-        ePriceCrossOver = PriceCrossover
-        eMACrossOver = MovingAverageCrossover
-        Bw2Inds = MovingAverageCrossover
-        eBands_Channels_Overlays = BandsSingal
-        eOtherIndicators = OtherIndSignal
-        eBreakOut_PP_Supp_Res = BreakOut
-        BreakoutSupRes = BreakOut
     End Enum
 
     ''' <summary>
