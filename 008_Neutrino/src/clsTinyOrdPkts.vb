@@ -86,18 +86,20 @@ Public Class clsTinyOrdPkts
         GetPendEntryOrders = New clsTinyOrdPkt() {}
         Try
             Dim Ords() As clsTinyOrdPkt = Values
-            ReDim GetPendEntryOrders(Ords.Length - 1)
+            ' A local array: the function's own name with an index would call it again.
+            Dim aPend(Ords.Length - 1) As clsTinyOrdPkt
             Dim i As Integer = 0
             For ii As Integer = 0 To Ords.Length - 1
                 If Ords(ii).SSOrdType <> eSSOrdType.Entry OrElse _
                     Ords(ii).OrdPkt.Status = xCharts.mdlCommon.eOrdState.Completed OrElse _
                     Ords(ii).OrdPkt.Status = xCharts.mdlCommon.eOrdState.Partial_Trade Then Continue For
-                GetPendEntryOrders(i) = Ords(ii)
+                aPend(i) = Ords(ii)
                 i += 1
             Next
             ' Trims to the matches. For example, 5 orders with 2 matching give i = 2 and ReDim
             ' (1), which is two slots. With i = 0, ReDim (-1) gives an empty array.
-            ReDim Preserve GetPendEntryOrders(i - 1)
+            ReDim Preserve aPend(i - 1)
+            GetPendEntryOrders = aPend
         Catch ex As Exception
             ErrorLog(ex)
         End Try
