@@ -173,6 +173,8 @@ Public Class frmRunAlgo
                 objAlgo.AlgoID = g_iAlgoID
                 ' A new algo is added inactive. It does not run until activated elsewhere.
                 objAlgo.Active = False
+                ' Its tokens start in the phase that takes entries (as Stop/Start does).
+                objAlgo.StartStrat()
 
                 g_objRngAlgos.Add(g_iAlgoID, objAlgo)
             End If
