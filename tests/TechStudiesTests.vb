@@ -23,6 +23,12 @@ Public Class TechStudiesTests
     End Sub
 
     <Fact>
+    Public Sub CalcWilliamsR_TakesTheLastNBars()
+        ' By hand, n = 3 at bar 3: bars 1..3 give high 15, low 10, close 14: (15-14)/(15-10)*-100.
+        Assert.Equal(-20.0F, mdlBusLogic.CalcWilliamsR(Bars(10, 12, 11, 14), 3)(3))
+    End Sub
+
+    <Fact>
     Public Sub CalcSMA_TooFewBarsGivesZeros()
         Assert.Equal(New Single() {0, 0}, mdlBusLogic.CalcSMA(Bars(1, 2), 3))
     End Sub

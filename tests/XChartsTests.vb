@@ -119,6 +119,50 @@ Public Class XChartsTests
     End Sub
 
     <Fact>
+    Public Sub WeeklyPeriod_GroupsDailyBarsIntoTheWeeksOHLC()
+        ' The week of 20-24 Mar 2023 from the program's own "reliance eod.csv", then the next Monday.
+        Dim aRows(,) As Single = {{2380.92F, 2403.24F, 2371.49F, 2392.06F, 6328729}, _
+                                  {2381.16F, 2434.49F, 2375.89F, 2420.33F, 5967442}, _
+                                  {2421.38F, 2425.81F, 2416.73F, 2420.94F, 8895238}, _
+                                  {2420.89F, 2427.09F, 2383.81F, 2401.22F, 3403315}, _
+                                  {2402.96F, 2422.36F, 2381.63F, 2398.69F, 5641527}, _
+                                  {2404.67F, 2435.0F, 2398.55F, 2420.0F, 4000000}}
+        Dim aTicks(5) As TickData
+        For i As Integer = 0 To 5
+            aTicks(i).dt = New Date(2023, 3, 20).AddDays(If(i = 5, 7, i))
+            aTicks(i).Open = aRows(i, 0)
+            aTicks(i).High = aRows(i, 1)
+            aTicks(i).Low = aRows(i, 2)
+            aTicks(i).Close = aRows(i, 3)
+            aTicks(i).Vol = CInt(aRows(i, 4))
+        Next
+        Dim frm As New xCharts.frmChart("", 1, New Rectangle(0, 0, 900, 600))
+        Try
+            frm.ChartPeriod = eChartPeriod.PERIOD_DAILY
+            frm.ChartType = eChartType.ctBar
+            frm.Ticks = aTicks
+            frm.StartDataPoint = 0
+            frm.EndDataPoint = 5
+            frm.TotDataPkts = 1
+            frm.DataPktRecd = 1
+            frm.Show()
+            ' The period menu's Weekly item sets this interval.
+            frm.TimeInterval = 10080
+            Dim aWeeks() As TickData = CType(Member(frm, "m_Ticks2Plot"), TickData())
+            Assert.Equal(2, aWeeks.Length)
+            ' By hand: Monday's open, the week's high and low, Friday's close, the volumes summed.
+            Assert.Equal(2380.92F, aWeeks(0).Open)
+            Assert.Equal(2434.49F, aWeeks(0).High)
+            Assert.Equal(2371.49F, aWeeks(0).Low)
+            Assert.Equal(2398.69F, aWeeks(0).Close)
+            Assert.Equal(30236251, CInt(aWeeks(0).Vol))
+        Finally
+            frm.Close()
+            frm.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AlgoText_NamesTheCheckByItsGroup()
         Dim stAlgo As New xCharts.mdlCommon.Algo
         stAlgo.IndChkType = xCharts.mdlCommon.eIndChkType.Bw2Inds

@@ -643,9 +643,9 @@ Partial Public Module mdlBusLogic
 
             For i As Integer = n To iTicks
 
-                ' The window i - n to i is n + 1 bars. Hi and Low are read as its high and low
+                ' The window i - n + 1 to i is n bars. Hi and Low are read as its high and low
                 ' after the call.
-                GetHighLow(Ticks, i - n, i, Hi, Low)
+                GetHighLow(Ticks, i - n + 1, i, Hi, Low)
                 ' The result runs from 0 (close at the high) to -100 (close at the low). High 20,
                 ' low 10 and close 12 give -80.
                 R(i) = (Hi - Ticks(i).Close) / (Hi - Low) * -100

@@ -255,7 +255,10 @@ Partial Public Class frmChart
             Next
             ' If neither index is found, both point at the last tick.
             If m_iIDDataPt = 0 Then
-                If m_iTDDataPt = 0 Then
+                If m_ChartPeriod = eChartPeriod.EoD Then
+                    ' A daily chart without intraday ticks: every tick is a whole-day bar.
+                    m_iIDDataPt = m_Ticks.Length
+                ElseIf m_iTDDataPt = 0 Then
                     m_iIDDataPt = m_Ticks.Length - 1
                     m_iTDDataPt = m_iIDDataPt
                 Else

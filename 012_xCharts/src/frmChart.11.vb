@@ -20,7 +20,7 @@ Partial Public Class frmChart
     ''' interval above 1440). Intervals up to 1440 return ticks 0 to iElem ungrouped. Each
     ''' grouped bar records in StartDataPt and EndDataPt the range of source indices it covers, and
     ''' GetNewDataPt searches that range. aHH and aLL carry each bar's intraday high and low beside
-    ''' the close-based High and Low.
+    ''' the High and Low.
     ''' </summary>
     Private Function GroupEoDData(ByVal Ticks() As TickData, _
                                                ByVal iInterval As Integer, _
@@ -61,7 +61,7 @@ Partial Public Class frmChart
                             If nRetElem > 1 Then
                                 'Set the High and Low for the Previous Week
                                 If aHH(nRetElem) > aHH(nRetElem - 1) Then RetTicks(nRetElem).High = aHH(nRetElem)
-                                ' With the line above, this widens the finishing bar's close-based
+                                ' With the line above, this widens the finishing bar's
                                 ' High or Low to its intraday extreme only when that extreme beats
                                 ' the previous bar's. It runs only once nRetElem is above 1.
                                 If aLL(nRetElem) < aLL(nRetElem - 1) Then RetTicks(nRetElem).Low = aLL(nRetElem)
@@ -81,13 +81,11 @@ Partial Public Class frmChart
                                 .dt = m_Ticks(iTick).dt
                                 .StartDataPt = iTick
                                 .EndDataPt = iTick
-                                ' Open is the first day's close, not its open, and High and Low
-                                ' also start from that close.
-                                .Open = m_Ticks(iTick).Close
+                                .Open = m_Ticks(iTick).Open
                                 .Close = m_Ticks(iTick).Close
 
-                                .High = m_Ticks(iTick).Close
-                                .Low = m_Ticks(iTick).Close
+                                .High = m_Ticks(iTick).High
+                                .Low = m_Ticks(iTick).Low
 
                                 aHH(nRetElem) = m_Ticks(iTick).High
                                 aLL(nRetElem) = m_Ticks(iTick).Low
@@ -101,8 +99,8 @@ Partial Public Class frmChart
                                 .dt = m_Ticks(iTick).dt
                                 .EndDataPt = iTick
 
-                                .High = Math.Max(.High, m_Ticks(iTick).Close)
-                                .Low = Math.Min(.Low, m_Ticks(iTick).Close)
+                                .High = Math.Max(.High, m_Ticks(iTick).High)
+                                .Low = Math.Min(.Low, m_Ticks(iTick).Low)
 
                                 ' A zero High or Low is skipped as missing so it cannot pull the
                                 ' extreme to zero. The first tick of a bar is copied into aHH and
@@ -160,11 +158,11 @@ Partial Public Class frmChart
                                 .dt = m_Ticks(iTick).dt
                                 .StartDataPt = iTick
                                 .EndDataPt = iTick
-                                .Open = m_Ticks(iTick).Close
+                                .Open = m_Ticks(iTick).Open
                                 .Close = m_Ticks(iTick).Close
 
-                                .High = m_Ticks(iTick).Close
-                                .Low = m_Ticks(iTick).Close
+                                .High = m_Ticks(iTick).High
+                                .Low = m_Ticks(iTick).Low
 
                                 aHH(nRetElem) = m_Ticks(iTick).High
                                 aLL(nRetElem) = m_Ticks(iTick).Low
@@ -176,8 +174,8 @@ Partial Public Class frmChart
                                 .dt = m_Ticks(iTick).dt
                                 .EndDataPt = iTick
 
-                                .High = Math.Max(.High, m_Ticks(iTick).Close)
-                                .Low = Math.Min(.Low, m_Ticks(iTick).Close)
+                                .High = Math.Max(.High, m_Ticks(iTick).High)
+                                .Low = Math.Min(.Low, m_Ticks(iTick).Low)
 
                                 If Not (m_Ticks(iTick).High) = 0 Then
                                     aHH(nRetElem) = Math.Max(aHH(nRetElem), m_Ticks(iTick).High)

@@ -138,7 +138,9 @@ Partial Public Class frmChart
         Try
             If m_bShowCrossHair Then
                 Dim PointF As System.Drawing.PointF = CType(e.Location, Drawing.PointF)
-                Dim dtsel = m_Ticks2Plot(GetDataPointAtPos(e.X)).dt.ToString("HH:mm:ss")
+                Dim iPt As Integer = GetDataPointAtPos(e.X)
+                ' Intraday ticks show the time, and earlier ticks show the date as the status strip does.
+                Dim dtsel = m_Ticks2Plot(iPt).dt.ToString(If(m_Ticks2Plot(iPt).StartDataPt >= m_iIDDataPt, "HH:mm:ss", "ddMMMyy"))
                 ' The price axis runs downward, so DrawLow - DrawHigh is negative and fs is
                 ' negative. With height 200, high 110 and low 100, fs = -20, and a point 50 pixels
                 ' below the top padding reads 50 / -20 + 110 = 107.5.

@@ -128,7 +128,7 @@ Public Class frmDataWnd
                 cfgDataWnd(1, 1) = m_DataAtMouse.PriceAtPosn.ToString(m_AmtFormat)
 
                 cfgDataWnd(2, 0) = "Price" 'cPRICE
-                DisplayRow(cOPEN, "  Open", m_DataAtMouse.Tick.Open.ToString(m_AmtFormat), Color.Black)
+                DisplayRow(cOPEN, "  Open", m_DataAtMouse.Tick.Open.ToString(m_AmtFormat), m_ChartProp.ChartText)
                 DisplayRow(cHIGH, "  High", m_DataAtMouse.Tick.High.ToString(m_AmtFormat), m_ChartProp.TickUp)
                 DisplayRow(cLOW, "  Low", m_DataAtMouse.Tick.Low.ToString(m_AmtFormat), m_ChartProp.TickDown)
                 DisplayRow(cCLOSE, "  Close", m_DataAtMouse.Tick.Close.ToString(m_AmtFormat), m_ChartProp.LTPFore)

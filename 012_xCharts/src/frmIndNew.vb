@@ -372,7 +372,7 @@ Partial Public Class frmIndNew
 
 
             m_htDefn.Add(eStudies.RSICutler, "T,1,F,1|RSI Bars,6,0,0,14")
-            m_htDefn.Add(eStudies.RMI, "T,2,T,1|Period,6,0,0,14|Momntm Per,6,0,0,7|E,6,0,0,9")
+            m_htDefn.Add(eStudies.RMI, "T,2,T,2|Period,6,0,0,14|Momntm Per,6,0,0,7|E,6,0,0,9")
             m_htDefn.Add(eStudies.RSI, "T,1,T,2|RSI Bars,6,0,0,14|E,6,0,0,9")
             m_htDefn.Add(eStudies.RSISmooth, "T,2,T,2|RSI Bars,6,0,0,14|Smooth Bars,6,0,0,5|S,6,0,0,9")
 
@@ -393,7 +393,7 @@ Partial Public Class frmIndNew
             m_htDefn.Add(eStudies.ADX, "F,1,F,3|ADX Period,6,0,0,14")
             m_htDefn.Add(eStudies.ADXR, "F,1,F,1|Period,6,0,0,14")
             m_htDefn.Add(eStudies.MACDh, "T,2,T,2|Fast Bars,6,0,0,9|Slow Bars,6,0,0,24|S,6,0,0,9")
-            m_htDefn.Add(eStudies.MACD, "T,2,T,1|Fast Bars,6,0,0,9|Slow Bars,6,0,0,24|S,6,0,0,9")
+            m_htDefn.Add(eStudies.MACD, "T,2,T,2|Fast Bars,6,0,0,9|Slow Bars,6,0,0,24|S,6,0,0,9")
 
             m_htDefn.Add(eStudies.OBV, "T,0,F,1") ' Std Error in subchart
         Catch ex As Exception

@@ -23,7 +23,9 @@ Public Class frmManageStudies
         Try
             'update chk'd items in listbox - THIS listbox!
             'remove checked items from the hashtable
+            Dim alSubCharts As New ArrayList
             For Each curItem As ClassLibrary.clsValDescPair In lstStudies.CheckedItems
+                alSubCharts.Add(CType(m_htInds(CInt(curItem.Value)), Indicator).SubChart)
                 ' Removing a key that is not present leaves the table unchanged.
                 m_htInds.Remove(CInt(curItem.Value))
             Next
@@ -38,8 +40,11 @@ Public Class frmManageStudies
             ' bucket order rather than the studies' old order.
             For Each kvEntry As DictionaryEntry In htTmp
                 Dim curItem As Indicator = CType(kvEntry.Value, Indicator)
-                ' SubChart is one above the new key, e.g. key 0 gets SubChart 1.
-                curItem.SubChart = iSubChartID + 1
+                ' Sub-charts above a removed one move down by one, as the Delete key does.
+                Dim iSubChart As Integer = curItem.SubChart
+                For Each iRemoved As Integer In alSubCharts
+                    If iRemoved <> -1 AndAlso iSubChart > iRemoved Then curItem.SubChart -= 1
+                Next
                 m_htInds.Add(iSubChartID, curItem)
                 iSubChartID += 1
             Next
