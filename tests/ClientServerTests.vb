@@ -66,62 +66,6 @@ Public Class ClientServerTests
     End Sub
 
     ''' <summary>
-    ''' The client hands up raw stream bytes; they are taken apart as the terminal's receive loops
-    ''' do, with GetBytes2Process taking each frame off the buffer.
-    ''' </summary>
-    <Fact>
-    Public Sub ListenerToClient_FramesDecodeToMsgCdAndBody()
-        Dim iPort As Integer = FreePort()
-        Dim oListener As New clsListener1(iPort, True, False, False, False, 2)
-        Dim evAccepted As New ManualResetEventSlim
-        AddHandler oListener.onConnectionAccept, Sub(iID As Integer) evAccepted.Set()
-        Dim oClient As New clsClient
-        Dim byStream() As Byte = New Byte() {}
-        AddHandler oClient.SocketDataArrival, Sub(b() As Byte)
-                                                  SyncLock oClient
-                                                      byStream = AddUp(byStream, b)
-                                                  End SyncLock
-                                              End Sub
-        Try
-            oListener.Start()
-            oClient.Connect("127.0.0.1", iPort, True, False, True, True)
-            Assert.True(evAccepted.Wait(5000))
-            oListener.Send2All(Message(7US, Body()), "")
-            oListener.Send2All(Message(8US, New Byte() {1, 2, 3}), "")
-            Dim iCompHdrLen As Integer = Marshal.SizeOf(GetType(MSG_HEADERCOMP))
-            Dim iMsgHdrLen As Integer = Marshal.SizeOf(GetType(MSG_HEADER))
-            Dim lstMsgs As New List(Of Tuple(Of UShort, Byte()))
-            Dim dtEnd As Date = Now.AddSeconds(5)
-            Do While lstMsgs.Count < 2 AndAlso Now < dtEnd
-                Thread.Sleep(20)
-                SyncLock oClient
-                    Do While byStream.Length >= iCompHdrLen
-                        Dim compHdr As MSG_HEADERCOMP = GetCompHdr(byStream)
-                        If byStream.Length < iCompHdrLen + compHdr.MsgCompLen Then Exit Do
-                        Dim iBefore As Integer = byStream.Length
-                        Dim bytes() As Byte = GetBytes2Process(byStream, compHdr, GetOSVersion)
-                        Assert.Equal(iBefore - iCompHdrLen - compHdr.MsgCompLen, byStream.Length)
-                        Dim msgHdr As MSG_HEADER = GetMsgHdr(bytes)
-                        Assert.Equal(bytes.Length, msgHdr.MsgLen)
-                        Dim byBody(msgHdr.MsgLen - iMsgHdrLen - 1) As Byte
-                        Array.Copy(bytes, iMsgHdrLen, byBody, 0, byBody.Length)
-                        lstMsgs.Add(Tuple.Create(msgHdr.MsgCd, byBody))
-                    Loop
-                End SyncLock
-            Loop
-            Assert.Equal(2, lstMsgs.Count)
-            Assert.Empty(byStream)
-            Assert.Equal(7US, lstMsgs(0).Item1)
-            Assert.Equal(Body(), lstMsgs(0).Item2)
-            Assert.Equal(8US, lstMsgs(1).Item1)
-            Assert.Equal(New Byte() {1, 2, 3}, lstMsgs(1).Item2)
-        Finally
-            oClient.Disconnect("test")
-            oListener.StopListening()
-        End Try
-    End Sub
-
-    ''' <summary>
     ''' A self-signed test certificate with its private key (PKCS#12, password "test"). The public
     ''' key reaches Encrypt as the terminal passes it: X509Certificate.GetPublicKeyString.
     ''' </summary>

@@ -21,7 +21,7 @@ Public Class FormsLibTests
     End Class
 
     <Fact>
-    Public Sub Xtb_NumericRefusesLetter_KeepsDecimalPlaces()
+    Public Sub Xtb_RefusesBadKeys_ChecksDecimalsRangeAndRequiredOnLeaving()
         Using x As New xtbProbe
             x.DataType = xtb.xtb.eDataType.Decimal
             x.DecimalPlaces = 2
@@ -45,12 +45,7 @@ Public Class FormsLibTests
             Assert.False(x.Press("."c))
             Assert.False(x.Press("x"c))
             Assert.True(x.Press("0"c))
-        End Using
-    End Sub
 
-    <Fact>
-    Public Sub Xtb_RangeAndRequiredCheckedOnLeaving()
-        Using x As New xtbProbe
             x.DataType = xtb.xtb.eDataType.Integer
             x.RangeMin = 1
             x.RangeMax = 100

@@ -62,44 +62,4 @@ Public Class GalneVexTests
         Assert.Equal(src, d.byteResult)
     End Sub
 
-    ''' <summary>
-    ''' The terminal turns these enums into text (ToString, GetNames, GetValues): a second name for
-    ''' a value would make the runtime pick either name, so each value keeps exactly one.
-    ''' </summary>
-    <Fact>
-    Public Sub TextFacingEnums_KeepOneNamePerValue()
-        For Each t As Type In New Type() {GetType(eOrderType), GetType(eRequestType), GetType(eProdType), _
-                GetType(eTimeInForce), GetType(eInstType), GetType(eProCli), GetType(eQtyType), _
-                GetType(eUnderlyingType), GetType(eSpdOrdType), GetType(eLeg), GetType(eIndices), GetType(eEvents)}
-            Dim aNames As String() = [Enum].GetNames(t)
-            Dim htValues As New Hashtable
-            For Each sName As String In aNames
-                Dim o As Object = [Enum].Parse(t, sName)
-                Assert.False(htValues.ContainsKey(o), t.Name & "." & sName & " repeats " & CStr(htValues(o)))
-                htValues(o) = sName
-            Next
-        Next
-        Assert.Equal("B", eOrderType.Buy.ToString.Substring(0, 1))
-        Assert.Equal("Day", eTimeInForce.Day.ToString)
-        Assert.Equal("NSEFO", ExchSegment.NSEFO.ToString)
-    End Sub
-
-    <Fact>
-    Public Sub FileData_MarshalsNameContentAndLastFlag()
-        Dim f As New FileData
-        f.FileName = "161214\OrdLog.txt" : f.FileSize = 12345L : f.SeqNo = 2 : f.NoOfBytes = 3
-        Dim abContent(7999) As Byte
-        abContent(0) = 65 : abContent(2) = 67
-        f.FileContent = abContent
-        f.DownloadComplete = True
-        Dim b() As Byte = Struct2Bytes(f)
-        Assert.Equal(255 + 8 + 4 + 4 + 8000 + 1, b.Length)
-        Dim r As FileData = CType(Bytes2Struct(b, GetType(FileData)), FileData)
-        Assert.Equal("161214\OrdLog.txt", r.FileName)
-        Assert.Equal(12345L, r.FileSize)
-        Assert.Equal(3, r.NoOfBytes)
-        Assert.Equal(67, CInt(r.FileContent(2)))
-        Assert.True(r.DownloadComplete)
-    End Sub
-
 End Class

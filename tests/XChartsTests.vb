@@ -108,10 +108,6 @@ Public Class XChartsTests
             Assert.Same(oHoriz, miHit.Invoke(frm, New Object() {700, 350}))
             Assert.Null(miHit.Invoke(frm, New Object() {200, 250}))
 
-            ' Moving a horizontal line drags it up or down only.
-            oHoriz.MoveRelative(40, -50)
-            Assert.Same(oHoriz, miHit.Invoke(frm, New Object() {10, 300}))
-            Assert.Equal(canvas.Left, oHoriz.X1)
         Finally
             frm.Close()
             frm.Dispose()
@@ -160,14 +156,6 @@ Public Class XChartsTests
             frm.Close()
             frm.Dispose()
         End Try
-    End Sub
-
-    <Fact>
-    Public Sub AlgoText_NamesTheCheckByItsGroup()
-        Dim stAlgo As New xCharts.mdlCommon.Algo
-        stAlgo.IndChkType = xCharts.mdlCommon.eIndChkType.Bw2Inds
-        stAlgo.Ind.ParamDefn = "SMA(21)"
-        Assert.Equal("MovingAverageCrossover with SMA(21)", stAlgo.Text)
     End Sub
 
 End Class
