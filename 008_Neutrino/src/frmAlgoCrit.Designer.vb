@@ -163,7 +163,6 @@ Partial Class frmAlgoCrit
         Me.Controls.Add(Me.txtN)
         Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.btnCancel)
-        Me.KeyPreview = True
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
         Me.Name = "frmAlgoCrit"
         Me.Text = "Algo Criteria"

@@ -16,6 +16,11 @@ Public Class frmAlgoCrit
 
     Public Sub New()
         InitializeComponent()
+        Dim objForm As New FormSettings.clsFormSettings
+        objForm.ParentForm = Me
+        objForm.FormName = Me.Name
+        objForm.UserId = gblVar.UserID
+        objForm.CloseOnEscapeKey = True
         cmbStudy.Items.AddRange([Enum].GetNames(GetType(TechStudies.mdlBusLogic.eStudies)))
         cmbStudy1.Items.AddRange([Enum].GetNames(GetType(TechStudies.mdlBusLogic.eStudies)))
     End Sub
@@ -86,7 +91,11 @@ Public Class frmAlgoCrit
     End Property
 
     Private Sub Changed(ByVal sender As Object, ByVal e As EventArgs) Handles cmbStudy.SelectedIndexChanged, cmbStudy1.SelectedIndexChanged, txtParams.TextChanged, txtParams1.TextChanged, cmbSignal.SelectedIndexChanged, txtN.TextChanged
-        If Not m_bLoading Then m_bDirty = True
+        Try
+            If Not m_bLoading Then m_bDirty = True
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Function MakeInd(ByVal cmb As ComboBox, ByVal txt As TextBox, ByVal stOld As Indicator) As Indicator
@@ -111,43 +120,55 @@ Public Class frmAlgoCrit
     End Function
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOK.Click
-        If cmbStudy.SelectedItem Is Nothing Then
-            MsgBox("Select the study to check", MsgBoxStyle.Exclamation)
-            Exit Sub
-        End If
-        If cmbStudy1.Enabled AndAlso cmbStudy1.SelectedItem Is Nothing Then
-            MsgBox("Select the study to cross", MsgBoxStyle.Exclamation)
-            Exit Sub
-        End If
-        If cmbSignal.SelectedItem Is Nothing Then
-            MsgBox("Select the signal to check", MsgBoxStyle.Exclamation)
-            Exit Sub
-        End If
-        m_stAlgo.IndChkType = m_IndChkType
-        m_stAlgo.Ind = MakeInd(cmbStudy, txtParams, m_stAlgo.Ind)
-        If cmbStudy1.Enabled Then m_stAlgo.Ind1 = MakeInd(cmbStudy1, txtParams1, m_stAlgo.Ind1)
-        ' The algo's rule list, which clsAlgo.MatchCond checks on every candle.
-        Dim stAD As New AlgoDefn
-        stAD.AlgoID = CInt(CType(cmbSignal.SelectedItem, clsValDescPair).Value)
-        stAD.HLC = TechStudies.mdlBusLogic.eHLC.Close
-        stAD.n = Nums(txtN.Text)
-        stAD.ParamDefn = m_stAlgo.Ind.ParamDefn & If(cmbStudy1.Enabled, ";" & m_stAlgo.Ind1.ParamDefn, "")
-        m_stAlgo.al = New ArrayList(New Object() {stAD})
-        m_dlgRes = DialogResult.OK
-        m_bDirty = False
-        Me.Close()
+        Try
+            If cmbStudy.SelectedItem Is Nothing Then
+                MsgBox("Select the study to check", MsgBoxStyle.Exclamation)
+                Exit Sub
+            End If
+            If cmbStudy1.Enabled AndAlso cmbStudy1.SelectedItem Is Nothing Then
+                MsgBox("Select the study to cross", MsgBoxStyle.Exclamation)
+                Exit Sub
+            End If
+            If cmbSignal.SelectedItem Is Nothing Then
+                MsgBox("Select the signal to check", MsgBoxStyle.Exclamation)
+                Exit Sub
+            End If
+            m_stAlgo.IndChkType = m_IndChkType
+            m_stAlgo.Ind = MakeInd(cmbStudy, txtParams, m_stAlgo.Ind)
+            If cmbStudy1.Enabled Then m_stAlgo.Ind1 = MakeInd(cmbStudy1, txtParams1, m_stAlgo.Ind1)
+            ' The algo's rule list, which clsAlgo.MatchCond checks on every candle.
+            Dim stAD As New AlgoDefn
+            stAD.AlgoID = CInt(CType(cmbSignal.SelectedItem, clsValDescPair).Value)
+            stAD.HLC = TechStudies.mdlBusLogic.eHLC.Close
+            stAD.n = Nums(txtN.Text)
+            stAD.ParamDefn = m_stAlgo.Ind.ParamDefn & If(cmbStudy1.Enabled, ";" & m_stAlgo.Ind1.ParamDefn, "")
+            m_stAlgo.al = New ArrayList(New Object() {stAD})
+            m_dlgRes = DialogResult.OK
+            m_bDirty = False
+            Me.Close()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancel.Click
-        m_dlgRes = DialogResult.Cancel
-        Me.Close()
+        Try
+            m_dlgRes = DialogResult.Cancel
+            Me.Close()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>
     ''' Closing with the box counts as Cancel.
     ''' </summary>
     Private Sub frmAlgoCrit_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        If m_dlgRes = DialogResult.None Then m_dlgRes = DialogResult.Cancel
+        Try
+            If m_dlgRes = DialogResult.None Then m_dlgRes = DialogResult.Cancel
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class

@@ -25,15 +25,7 @@ Partial Class frmArbWatch
         Me.btnPause = New System.Windows.Forms.Button
         Me.btnStop = New System.Windows.Forms.Button
         Me.btnDelete = New System.Windows.Forms.Button
-        Me.lvwStrat = New System.Windows.Forms.ListView
-        Me.colScrip = New System.Windows.Forms.ColumnHeader
-        Me.colNSE = New System.Windows.Forms.ColumnHeader
-        Me.colBSE = New System.Windows.Forms.ColumnHeader
-        Me.colDiff = New System.Windows.Forms.ColumnHeader
-        Me.colPosn = New System.Windows.Forms.ColumnHeader
-        Me.colPL = New System.Windows.Forms.ColumnHeader
-        Me.colState = New System.Windows.Forms.ColumnHeader
-        Me.colParams = New System.Windows.Forms.ColumnHeader
+        Me.cfgStrat = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.SuspendLayout()
         '
         'pnlTop
@@ -91,57 +83,40 @@ Partial Class frmArbWatch
         '
         'lvwStrat
         '
-        Me.lvwStrat.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colScrip, Me.colNSE, Me.colBSE, Me.colDiff, Me.colPosn, Me.colPL, Me.colState, Me.colParams})
-        Me.lvwStrat.FullRowSelect = True
-        Me.lvwStrat.GridLines = True
-        Me.lvwStrat.HideSelection = False
-        Me.lvwStrat.MultiSelect = False
-        Me.lvwStrat.View = System.Windows.Forms.View.Details
-        Me.lvwStrat.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lvwStrat.Location = New System.Drawing.Point(0, 30)
-        Me.lvwStrat.Size = New System.Drawing.Size(600, 250)
-        Me.lvwStrat.Name = "lvwStrat"
-        Me.lvwStrat.TabIndex = 6
+        Me.cfgStrat.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cfgStrat.ColumnInfo = "9,1,0,0,0,85,Columns:"
+        Me.cfgStrat.Rows.Count = 1
+        Me.cfgStrat.Rows.DefaultSize = 17
+        Me.cfgStrat.AllowEditing = False
+        Me.cfgStrat.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
+        Me.cfgStrat.Location = New System.Drawing.Point(0, 30)
+        Me.cfgStrat.Size = New System.Drawing.Size(600, 250)
+        Me.cfgStrat.Name = "cfgStrat"
+        Me.cfgStrat.TabIndex = 6
         '
         'colScrip
         '
-        Me.colScrip.Text = "Scrip"
-        Me.colScrip.Width = 120
         '
         'colNSE
         '
-        Me.colNSE.Text = "NSE Bid/Offer"
-        Me.colNSE.Width = 110
         '
         'colBSE
         '
-        Me.colBSE.Text = "BSE Bid/Offer"
-        Me.colBSE.Width = 110
         '
         'colDiff
         '
-        Me.colDiff.Text = "Diff"
-        Me.colDiff.Width = 60
         '
         'colPosn
         '
-        Me.colPosn.Text = "Posn"
-        Me.colPosn.Width = 50
         '
         'colPL
         '
-        Me.colPL.Text = "P&L"
-        Me.colPL.Width = 80
         '
         'colState
         '
-        Me.colState.Text = "State"
-        Me.colState.Width = 70
         '
         'colParams
         '
-        Me.colParams.Text = "Parameters"
-        Me.colParams.Width = 350
         Me.pnlTop.Controls.Add(Me.btnAdd)
         Me.pnlTop.Controls.Add(Me.btnParams)
         Me.pnlTop.Controls.Add(Me.btnPause)
@@ -153,9 +128,8 @@ Partial Class frmArbWatch
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(760, 280)
-        Me.Controls.Add(Me.lvwStrat)
+        Me.Controls.Add(Me.cfgStrat)
         Me.Controls.Add(Me.pnlTop)
-        Me.KeyPreview = True
         Me.Name = "frmArbWatch"
         Me.Text = "Arbitrage Watch"
         Me.ResumeLayout(False)
@@ -168,13 +142,5 @@ Partial Class frmArbWatch
     Friend WithEvents btnPause As System.Windows.Forms.Button
     Friend WithEvents btnStop As System.Windows.Forms.Button
     Friend WithEvents btnDelete As System.Windows.Forms.Button
-    Friend WithEvents lvwStrat As System.Windows.Forms.ListView
-    Friend WithEvents colScrip As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colNSE As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colBSE As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colDiff As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colPosn As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colPL As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colState As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colParams As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgStrat As C1.Win.C1FlexGrid.C1FlexGrid
 End Class

@@ -9,13 +9,13 @@ Imports xCharts.mdlCommon
 ''' </summary>
 Public Class frmArbWatch
 
-    Private Const cCOLNSE As Integer = 1
-    Private Const cCOLBSE As Integer = 2
-    Private Const cCOLDIFF As Integer = 3
-    Private Const cCOLPOSN As Integer = 4
-    Private Const cCOLPL As Integer = 5
-    Private Const cCOLSTATE As Integer = 6
-    Private Const cCOLPARAMS As Integer = 7
+    Private Const cCOLNSE As String = "NSE"
+    Private Const cCOLBSE As String = "BSE"
+    Private Const cCOLDIFF As String = "Diff"
+    Private Const cCOLPOSN As String = "Posn"
+    Private Const cCOLPL As String = "PL"
+    Private Const cCOLSTATE As String = "State"
+    Private Const cCOLPARAMS As String = "Params"
 
     ''' <summary>
     ''' Last quote per token, so a depth or touchline update can be turned into a full quote.
@@ -32,15 +32,45 @@ Public Class frmArbWatch
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objForm As New FormSettings.clsFormSettings
+        With objForm
+            .ParentForm = Me
+            .FormName = Me.Name
+            .Location = rect.Location
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+            .UserId = gblVar.UserID
+        End With
+        Dim objGrid As New GridSettings.clsGridSettings
+        With objGrid
+            .ParentForm = Me
+            .GridName = "ArbWatch"
+            .Grid = Me.cfgStrat
+            .UserId = gblVar.UserID
+            .CloseOnEscapeKey = True
+        End With
     End Sub
+
+    ''' <summary>
+    ''' The data rows of the grid, below its header row; the strategy is each row's UserData.
+    ''' </summary>
+    Private Function DataRows() As List(Of C1.Win.C1FlexGrid.Row)
+        Dim lst As New List(Of C1.Win.C1FlexGrid.Row)
+        For i As Integer = cfgStrat.Rows.Fixed To cfgStrat.Rows.Count - 1
+            lst.Add(cfgStrat.Rows(i))
+        Next
+        Return lst
+    End Function
+
+    Private Function SelRow() As C1.Win.C1FlexGrid.Row
+        If cfgStrat.Row < cfgStrat.Rows.Fixed Then Return Nothing
+        Return cfgStrat.Rows(cfgStrat.Row)
+    End Function
 
     Public ReadOnly Property ArbDetails() As ArbDetails()
         Get
-            Dim aDet(lvwStrat.Items.Count - 1) As ArbDetails
-            For i As Integer = 0 To lvwStrat.Items.Count - 1
-                Dim objArb As clsArb = DirectCast(lvwStrat.Items(i).Tag, clsArb)
+            Dim aDet(DataRows().Count - 1) As ArbDetails
+            For i As Integer = 0 To DataRows().Count - 1
+                Dim objArb As clsArb = DirectCast(DataRows()(i).UserData, clsArb)
                 aDet(i).NSEToken = objArb.NSEToken
                 aDet(i).BSEToken = objArb.BSEToken
                 aDet(i).ArbToRun = objArb.ArbStratToRun
@@ -52,18 +82,18 @@ Public Class frmArbWatch
     ''' <summary>
     ''' Rows whose NSE or BSE leg is this token.
     ''' </summary>
-    Private Function RowsOf(ByVal iToken As UInt32) As List(Of ListViewItem)
-        Dim lst As New List(Of ListViewItem)
-        For Each oItem As ListViewItem In lvwStrat.Items
-            Dim objArb As clsArb = DirectCast(oItem.Tag, clsArb)
+    Private Function RowsOf(ByVal iToken As UInt32) As List(Of C1.Win.C1FlexGrid.Row)
+        Dim lst As New List(Of C1.Win.C1FlexGrid.Row)
+        For Each oItem As C1.Win.C1FlexGrid.Row In DataRows()
+            Dim objArb As clsArb = DirectCast(oItem.UserData, clsArb)
             If objArb.NSEToken = iToken OrElse objArb.BSEToken = iToken Then lst.Add(oItem)
         Next
         Return lst
     End Function
 
     Private Function SelArb() As clsArb
-        If lvwStrat.SelectedItems.Count = 0 Then Return Nothing
-        Return DirectCast(lvwStrat.SelectedItems(0).Tag, clsArb)
+        If SelRow() Is Nothing Then Return Nothing
+        Return DirectCast(SelRow().UserData, clsArb)
     End Function
 
     Public Sub PopulateGrid(ByVal stArbDet() As ArbDetails, Optional ByVal bAppend As Boolean = False)
@@ -84,26 +114,26 @@ Public Class frmArbWatch
                 objArb.Pause = True
                 Dim sName As String = g_objScripMaster.GetSymbol(stDet.NSEToken, "L")
                 If sName = String.Empty Then sName = g_objScripMaster.GetSymbol(stDet.BSEToken, "L")
-                Dim oItem As New ListViewItem(New String() {sName, "", "", "", "0", "0.00", "", ""})
-                oItem.Tag = objArb
-                lvwStrat.Items.Add(oItem)
+                Dim oItem As C1.Win.C1FlexGrid.Row = cfgStrat.Rows.Add()
+                oItem.UserData = objArb
+                oItem(1) = sName
                 ShowRow(oItem)
                 If stDet.NSEToken <> 0 Then RequestBCastData(stDet.NSEToken)
                 If stDet.BSEToken <> 0 Then RequestBCastData(stDet.BSEToken)
             Next
-            Me.Text = "Arbitrage Watch :: [" & lvwStrat.Items.Count & " Scrips]"
+            Me.Text = "Arbitrage Watch :: [" & DataRows().Count & " Scrips]"
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
 
-    Private Sub ShowRow(ByVal oItem As ListViewItem)
-        Dim objArb As clsArb = DirectCast(oItem.Tag, clsArb)
-        oItem.SubItems(cCOLPOSN).Text = objArb.Posn.ToString
-        oItem.SubItems(cCOLPARAMS).Text = objArb.ArbStratToRun.Text.Replace(vbCrLf, "; ")
-        oItem.SubItems(cCOLSTATE).Text = If(objArb.Pause, "Paused", "Running")
-        oItem.BackColor = If(objArb.Pause, Color.Yellow, Color.DarkGreen)
-        oItem.ForeColor = If(objArb.Pause, Color.Black, Color.White)
+    Private Sub ShowRow(ByVal oItem As C1.Win.C1FlexGrid.Row)
+        Dim objArb As clsArb = DirectCast(oItem.UserData, clsArb)
+        oItem(cCOLPOSN) = objArb.Posn.ToString
+        oItem(cCOLPARAMS) = objArb.ArbStratToRun.Text.Replace(vbCrLf, "; ")
+        oItem(cCOLSTATE) = If(objArb.Pause, "Paused", "Running")
+        oItem.StyleNew.BackColor = If(objArb.Pause, Color.Yellow, Color.DarkGreen)
+        oItem.StyleNew.ForeColor = If(objArb.Pause, Color.Black, Color.White)
         btnPause.Text = If(objArb.Pause, "Continue", "Pause")
     End Sub
 
@@ -145,7 +175,7 @@ Public Class frmArbWatch
         DirectCast(sender, Form).Close()
     End Sub
 
-    Private Sub btnParams_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnParams.Click, lvwStrat.DoubleClick
+    Private Sub btnParams_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnParams.Click, cfgStrat.DoubleClick
         Try
             Dim objArb As clsArb = SelArb()
             If objArb Is Nothing Then Exit Sub
@@ -153,7 +183,7 @@ Public Class frmArbWatch
             ofrmArb.ArbToRun = objArb.ArbStratToRun
             If ofrmArb.ShowDialog() = DialogResult.OK Then
                 objArb.ArbStratToRun = ofrmArb.ArbToRun
-                ShowRow(lvwStrat.SelectedItems(0))
+                ShowRow(SelRow())
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -169,7 +199,7 @@ Public Class frmArbWatch
                 Exit Sub
             End If
             objArb.Pause = Not objArb.Pause
-            ShowRow(lvwStrat.SelectedItems(0))
+            ShowRow(SelRow())
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -204,25 +234,37 @@ Public Class frmArbWatch
             RemoveHandler objArb.PlaceSellOrd, AddressOf PlaceOrd
             RemoveHandler objArb.ModifyOrder, AddressOf ModifyOrd
             RemoveHandler objArb.UpdatedPL, AddressOf UpdatePL
-            lvwStrat.Items.Remove(lvwStrat.SelectedItems(0))
+            cfgStrat.Rows.Remove(cfgStrat.Row)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
 
-    Private Sub lvwStrat_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lvwStrat.SelectedIndexChanged
-        If lvwStrat.SelectedItems.Count > 0 Then ShowRow(lvwStrat.SelectedItems(0))
+    Private Sub cfgStrat_RowColChange(ByVal sender As Object, ByVal e As EventArgs) Handles cfgStrat.RowColChange
+        Try
+            If SelRow() IsNot Nothing Then ShowRow(SelRow())
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
-    Private Sub lvwStrat_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles lvwStrat.KeyDown
-        If e.KeyCode = Keys.Delete Then btnDelete.PerformClick()
+    Private Sub cfgStrat_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles cfgStrat.KeyDown
+        Try
+            If e.KeyCode = Keys.Delete Then btnDelete.PerformClick()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub frmArbWatch_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing AndAlso gblVar.AppLoginStatus Then
-            Me.Hide()
-            e.Cancel = True
-        End If
+        Try
+            If e.CloseReason = CloseReason.UserClosing AndAlso gblVar.AppLoginStatus Then
+                Me.Hide()
+                e.Cancel = True
+            End If
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 #Region " Market data "
@@ -233,17 +275,17 @@ Public Class frmArbWatch
     Public Function ProcessMW(ByVal stMW As MktWatch) As Boolean
         Try
             If Me.InvokeRequired Then Return CBool(Me.Invoke(New dgProcessMW(AddressOf ProcessMW), stMW))
-            Dim lstRows As List(Of ListViewItem) = RowsOf(stMW.Token)
+            Dim lstRows As List(Of C1.Win.C1FlexGrid.Row) = RowsOf(stMW.Token)
             If lstRows.Count = 0 Then Return False
             m_htQuotes(stMW.Token) = stMW
-            For Each oItem As ListViewItem In lstRows
-                Dim objArb As clsArb = DirectCast(oItem.Tag, clsArb)
+            For Each oItem As C1.Win.C1FlexGrid.Row In lstRows
+                Dim objArb As clsArb = DirectCast(oItem.UserData, clsArb)
                 Dim sQuote As String = stMW.BidRate.ToString("0.00") & " / " & stMW.OffRate.ToString("0.00")
-                If stMW.Token = objArb.NSEToken Then oItem.SubItems(cCOLNSE).Text = sQuote Else oItem.SubItems(cCOLBSE).Text = sQuote
+                If stMW.Token = objArb.NSEToken Then oItem(cCOLNSE) = sQuote Else oItem(cCOLBSE) = sQuote
                 If m_htQuotes.Contains(objArb.NSEToken) AndAlso m_htQuotes.Contains(objArb.BSEToken) Then
                     Dim stN As MktWatch = DirectCast(m_htQuotes(objArb.NSEToken), MktWatch)
                     Dim stB As MktWatch = DirectCast(m_htQuotes(objArb.BSEToken), MktWatch)
-                    oItem.SubItems(cCOLDIFF).Text = Math.Max(stN.BidRate - stB.OffRate, stB.BidRate - stN.OffRate).ToString("0.00")
+                    oItem(cCOLDIFF) = Math.Max(stN.BidRate - stB.OffRate, stB.BidRate - stN.OffRate).ToString("0.00")
                 End If
                 objArb.CheckStrat(stMW)
             Next
@@ -323,8 +365,8 @@ Public Class frmArbWatch
     ''' Order events are matched to a pair by strategy ID, since both legs' tokens may be shared.
     ''' </summary>
     Private Function ArbOf(ByVal iStratID As Integer, ByVal iToken As UInt32) As clsArb
-        For Each oItem As ListViewItem In lvwStrat.Items
-            Dim objArb As clsArb = DirectCast(oItem.Tag, clsArb)
+        For Each oItem As C1.Win.C1FlexGrid.Row In DataRows()
+            Dim objArb As clsArb = DirectCast(oItem.UserData, clsArb)
             If objArb.NSEToken = iToken OrElse objArb.BSEToken = iToken Then
                 If iStratID = 0 OrElse objArb.StratID = 0 OrElse objArb.StratID = iStratID Then Return objArb
             End If
@@ -392,8 +434,8 @@ Public Class frmArbWatch
                 Me.Invoke(New dgOnMkt2Lmt(AddressOf OnMkt2Lmt), stM2L)
                 Exit Sub
             End If
-            For Each oItem As ListViewItem In RowsOf(stM2L.Token)
-                DirectCast(oItem.Tag, clsArb).OnMkt2Lmt(stM2L.BrokerOrderID, stM2L.ExchOrderID.ToString, stM2L.TrdPrice)
+            For Each oItem As C1.Win.C1FlexGrid.Row In RowsOf(stM2L.Token)
+                DirectCast(oItem.UserData, clsArb).OnMkt2Lmt(stM2L.BrokerOrderID, stM2L.ExchOrderID.ToString, stM2L.TrdPrice)
             Next
         Catch ex As Exception
             ErrorLog(ex)
@@ -412,8 +454,8 @@ Public Class frmArbWatch
                 Me.Invoke(New dgOnTradeConf(AddressOf OnTradeConf), stTrdConf)
                 Exit Sub
             End If
-            For Each oItem As ListViewItem In RowsOf(stTrdConf.Token)
-                DirectCast(oItem.Tag, clsArb).OnTrade(stTrdConf.OrderType, stTrdConf.ExchOrderID.ToString, stTrdConf.TrdQty, stTrdConf.TrdPrice)
+            For Each oItem As C1.Win.C1FlexGrid.Row In RowsOf(stTrdConf.Token)
+                DirectCast(oItem.UserData, clsArb).OnTrade(stTrdConf.OrderType, stTrdConf.ExchOrderID.ToString, stTrdConf.TrdQty, stTrdConf.TrdPrice)
                 ShowRow(oItem)
             Next
         Catch ex As Exception
@@ -422,9 +464,9 @@ Public Class frmArbWatch
     End Sub
 
     Public Sub StopAllStrat()
-        For Each oItem As ListViewItem In lvwStrat.Items
+        For Each oItem As C1.Win.C1FlexGrid.Row In DataRows()
             Try
-                DirectCast(oItem.Tag, clsArb).StopStrat()
+                DirectCast(oItem.UserData, clsArb).StopStrat()
             Catch ex As Exception
                 ErrorLog(ex)
             End Try
@@ -438,8 +480,8 @@ Public Class frmArbWatch
             Me.BeginInvoke(New dgIDSng(AddressOf UpdatePL), iStratID, sngPL)
             Exit Sub
         End If
-        For Each oItem As ListViewItem In lvwStrat.Items
-            If DirectCast(oItem.Tag, clsArb).StratID = iStratID Then oItem.SubItems(cCOLPL).Text = sngPL.ToString("#,##0.00")
+        For Each oItem As C1.Win.C1FlexGrid.Row In DataRows()
+            If DirectCast(oItem.UserData, clsArb).StratID = iStratID Then oItem(cCOLPL) = sngPL.ToString("#,##0.00")
         Next
     End Sub
 

@@ -23,14 +23,7 @@ Partial Class frmBkTestRep
         Me.prgDownload = New System.Windows.Forms.ProgressBar
         Me.lblStatus = New System.Windows.Forms.Label
         Me.lstStudies = New System.Windows.Forms.ListBox
-        Me.lvwBars = New System.Windows.Forms.ListView
-        Me.colTime = New System.Windows.Forms.ColumnHeader
-        Me.colOpen = New System.Windows.Forms.ColumnHeader
-        Me.colHigh = New System.Windows.Forms.ColumnHeader
-        Me.colLow = New System.Windows.Forms.ColumnHeader
-        Me.colClose = New System.Windows.Forms.ColumnHeader
-        Me.colVol = New System.Windows.Forms.ColumnHeader
-        Me.colChg = New System.Windows.Forms.ColumnHeader
+        Me.cfgBars = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.SuspendLayout()
         '
         'pnlTop
@@ -61,52 +54,16 @@ Partial Class frmBkTestRep
         Me.lstStudies.Name = "lstStudies"
         Me.lstStudies.TabIndex = 3
         '
-        'lvwBars
+        'cfgBars
         '
-        Me.lvwBars.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colTime, Me.colOpen, Me.colHigh, Me.colLow, Me.colClose, Me.colVol, Me.colChg})
-        Me.lvwBars.FullRowSelect = True
-        Me.lvwBars.GridLines = True
-        Me.lvwBars.HideSelection = False
-        Me.lvwBars.MultiSelect = False
-        Me.lvwBars.View = System.Windows.Forms.View.Details
-        Me.lvwBars.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lvwBars.Name = "lvwBars"
-        Me.lvwBars.TabIndex = 4
-        '
-        'colTime
-        '
-        Me.colTime.Text = "Time"
-        Me.colTime.Width = 110
-        '
-        'colOpen
-        '
-        Me.colOpen.Text = "Open"
-        Me.colOpen.Width = 65
-        '
-        'colHigh
-        '
-        Me.colHigh.Text = "High"
-        Me.colHigh.Width = 65
-        '
-        'colLow
-        '
-        Me.colLow.Text = "Low"
-        Me.colLow.Width = 65
-        '
-        'colClose
-        '
-        Me.colClose.Text = "Close"
-        Me.colClose.Width = 65
-        '
-        'colVol
-        '
-        Me.colVol.Text = "Volume"
-        Me.colVol.Width = 70
-        '
-        'colChg
-        '
-        Me.colChg.Text = "Change"
-        Me.colChg.Width = 60
+        Me.cfgBars.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cfgBars.ColumnInfo = "8,1,0,0,0,85,Columns:"
+        Me.cfgBars.Rows.Count = 1
+        Me.cfgBars.Rows.DefaultSize = 17
+        Me.cfgBars.AllowEditing = False
+        Me.cfgBars.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
+        Me.cfgBars.Name = "cfgBars"
+        Me.cfgBars.TabIndex = 4
         Me.pnlTop.Controls.Add(Me.prgDownload)
         Me.pnlTop.Controls.Add(Me.lblStatus)
         '
@@ -115,10 +72,9 @@ Partial Class frmBkTestRep
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(680, 320)
-        Me.Controls.Add(Me.lvwBars)
+        Me.Controls.Add(Me.cfgBars)
         Me.Controls.Add(Me.pnlTop)
         Me.Controls.Add(Me.lstStudies)
-        Me.KeyPreview = True
         Me.Name = "frmBkTestRep"
         Me.Text = "Back Test"
         Me.ResumeLayout(False)
@@ -129,12 +85,5 @@ Partial Class frmBkTestRep
     Friend WithEvents prgDownload As System.Windows.Forms.ProgressBar
     Friend WithEvents lblStatus As System.Windows.Forms.Label
     Friend WithEvents lstStudies As System.Windows.Forms.ListBox
-    Friend WithEvents lvwBars As System.Windows.Forms.ListView
-    Friend WithEvents colTime As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colOpen As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colHigh As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colLow As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colClose As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colVol As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colChg As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgBars As C1.Win.C1FlexGrid.C1FlexGrid
 End Class

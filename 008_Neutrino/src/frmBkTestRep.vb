@@ -18,8 +18,22 @@ Public Class frmBkTestRep
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objForm As New FormSettings.clsFormSettings
+        With objForm
+            .ParentForm = Me
+            .FormName = Me.Name
+            .Location = rect.Location
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+            .UserId = gblVar.UserID
+        End With
+        Dim objGrid As New GridSettings.clsGridSettings
+        With objGrid
+            .ParentForm = Me
+            .GridName = "BkTestBars"
+            .Grid = Me.cfgBars
+            .UserId = gblVar.UserID
+            .CloseOnEscapeKey = True
+        End With
     End Sub
 
     Public Property Symbol() As String
@@ -73,8 +87,7 @@ Public Class frmBkTestRep
                 iInterval = stDet.Interval
             End If
             m_alBars.Clear()
-            lvwBars.BeginUpdate()
-            lvwBars.Items.Clear()
+            cfgBars.Rows.Count = cfgBars.Rows.Fixed
             Dim dtSlot As Date = Date.MinValue
             Dim sngO, sngH, sngL, sngC As Single, lVol As Long
             For Each o As Object In alTicks
@@ -98,23 +111,23 @@ Public Class frmBkTestRep
                 For Each stInd As xCharts.mdlCommon.Indicator In stDet.IndDet
                     lstStudies.Items.Add(If(String.IsNullOrEmpty(stInd.ParamDefn), stInd.Study.ToString, stInd.ParamDefn))
                     Dim stCalc As xCharts.mdlCommon.Indicator = xCharts.mdlCommon.CalcStudy(m_alBars.ToArray, stInd)
-                    lvwBars.Columns.Add(CStr(lstStudies.Items(lstStudies.Items.Count - 1)), 90, HorizontalAlignment.Right)
-                    For i As Integer = 0 To lvwBars.Items.Count - 1
+                    Dim oCol As C1.Win.C1FlexGrid.Column = cfgBars.Cols.Add()
+                    oCol.Caption = CStr(lstStudies.Items(lstStudies.Items.Count - 1))
+                    oCol.Width = 90
+                    For i As Integer = 0 To m_alBars.Count - 1
                         Dim sngVal As Single = 0
                         If stCalc.DrawInd.HasData AndAlso stCalc.DrawInd.Data IsNot Nothing AndAlso i < stCalc.DrawInd.Data.Length Then
                             sngVal = stCalc.DrawInd.Data(i)
                         ElseIf stCalc.DrawInds.HasData AndAlso i <= stCalc.DrawInds.Data.GetUpperBound(0) Then
                             sngVal = stCalc.DrawInds.Data(i, 0)
                         End If
-                        lvwBars.Items(i).SubItems.Add(sngVal.ToString("0.00"))
+                        cfgBars(cfgBars.Rows.Fixed + i, oCol.Index) = sngVal.ToString("0.00")
                     Next
                 Next
             End If
-            lvwBars.EndUpdate()
             prgDownload.Value = prgDownload.Maximum
-            lblStatus.Text = alTicks.Count & " ticks, " & lvwBars.Items.Count & " bars" & If(iInterval > 0, " of " & iInterval & " min", "")
+            lblStatus.Text = alTicks.Count & " ticks, " & m_alBars.Count & " bars" & If(iInterval > 0, " of " & iInterval & " min", "")
         Catch ex As Exception
-            lvwBars.EndUpdate()
             ErrorLog(ex)
         End Try
     End Sub
@@ -122,15 +135,12 @@ Public Class frmBkTestRep
     Private Sub AddBar(ByVal dt As Date, ByVal sngO As Single, ByVal sngH As Single, ByVal sngL As Single, ByVal sngC As Single, ByVal lVol As Long)
         Dim stBar As New TechStudies.mdlStruct.TickData
         stBar.dt = dt : stBar.Open = sngO : stBar.High = sngH : stBar.Low = sngL : stBar.Close = sngC : stBar.Vol = lVol : stBar.Interval = "1"
-        m_alBars.Add(stBar)
         Dim sngChg As Single = 0
-        If lvwBars.Items.Count > 0 Then sngChg = sngC - Conv2Sng(lvwBars.Items(lvwBars.Items.Count - 1).SubItems(4).Text)
-        lvwBars.Items.Add(New ListViewItem(New String() {dt.ToString("dd-MMM-yy HH:mm"), sngO.ToString("0.00"), sngH.ToString("0.00"), _
-            sngL.ToString("0.00"), sngC.ToString("0.00"), lVol.ToString, sngChg.ToString("0.00")}))
-    End Sub
-
-    Private Sub frmBkTestRep_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then Me.Close()
+        If m_alBars.Count > 0 Then sngChg = sngC - m_alBars(m_alBars.Count - 1).Close
+        m_alBars.Add(stBar)
+        Dim oRow As C1.Win.C1FlexGrid.Row = cfgBars.Rows.Add()
+        oRow("Time") = dt.ToString("dd-MMM-yy HH:mm") : oRow("Open") = sngO.ToString("0.00") : oRow("High") = sngH.ToString("0.00")
+        oRow("Low") = sngL.ToString("0.00") : oRow("Close") = sngC.ToString("0.00") : oRow("Vol") = lVol.ToString : oRow("Chg") = sngChg.ToString("0.00")
     End Sub
 
 End Class

@@ -26,13 +26,7 @@ Partial Class frmSSW
         Me.btnStop = New System.Windows.Forms.Button
         Me.btnSqOff = New System.Windows.Forms.Button
         Me.btnDelete = New System.Windows.Forms.Button
-        Me.lvwStrat = New System.Windows.Forms.ListView
-        Me.colSymbol = New System.Windows.Forms.ColumnHeader
-        Me.colLTP = New System.Windows.Forms.ColumnHeader
-        Me.colPosn = New System.Windows.Forms.ColumnHeader
-        Me.colPL = New System.Windows.Forms.ColumnHeader
-        Me.colState = New System.Windows.Forms.ColumnHeader
-        Me.colParams = New System.Windows.Forms.ColumnHeader
+        Me.cfgStrat = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.SuspendLayout()
         '
         'pnlTop
@@ -99,47 +93,34 @@ Partial Class frmSSW
         '
         'lvwStrat
         '
-        Me.lvwStrat.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colSymbol, Me.colLTP, Me.colPosn, Me.colPL, Me.colState, Me.colParams})
-        Me.lvwStrat.FullRowSelect = True
-        Me.lvwStrat.GridLines = True
-        Me.lvwStrat.HideSelection = False
-        Me.lvwStrat.MultiSelect = False
-        Me.lvwStrat.View = System.Windows.Forms.View.Details
-        Me.lvwStrat.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lvwStrat.Location = New System.Drawing.Point(0, 30)
-        Me.lvwStrat.Size = New System.Drawing.Size(600, 250)
-        Me.lvwStrat.Name = "lvwStrat"
-        Me.lvwStrat.TabIndex = 7
+        Me.cfgStrat.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cfgStrat.ColumnInfo = "7,1,0,0,0,85,Columns:"
+        Me.cfgStrat.Rows.Count = 1
+        Me.cfgStrat.Rows.DefaultSize = 17
+        Me.cfgStrat.AllowEditing = False
+        Me.cfgStrat.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
+        Me.cfgStrat.Location = New System.Drawing.Point(0, 30)
+        Me.cfgStrat.Size = New System.Drawing.Size(600, 250)
+        Me.cfgStrat.Name = "cfgStrat"
+        Me.cfgStrat.TabIndex = 7
         '
         'colSymbol
         '
-        Me.colSymbol.Text = "Symbol"
-        Me.colSymbol.Width = 140
         '
         'colLTP
         '
-        Me.colLTP.Text = "LTP"
-        Me.colLTP.Width = 70
         '
         'colPosn
         '
-        Me.colPosn.Text = "Posn"
-        Me.colPosn.Width = 50
         '
         'colPL
         '
-        Me.colPL.Text = "MTM P&L"
-        Me.colPL.Width = 80
         '
         'colState
         '
-        Me.colState.Text = "State"
-        Me.colState.Width = 90
         '
         'colParams
         '
-        Me.colParams.Text = "Parameters"
-        Me.colParams.Width = 400
         Me.pnlTop.Controls.Add(Me.btnAdd)
         Me.pnlTop.Controls.Add(Me.btnParams)
         Me.pnlTop.Controls.Add(Me.btnStart)
@@ -152,9 +133,8 @@ Partial Class frmSSW
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(720, 280)
-        Me.Controls.Add(Me.lvwStrat)
+        Me.Controls.Add(Me.cfgStrat)
         Me.Controls.Add(Me.pnlTop)
-        Me.KeyPreview = True
         Me.Name = "frmSSW"
         Me.Text = "Stepping Strategy Watch"
         Me.ResumeLayout(False)
@@ -168,11 +148,5 @@ Partial Class frmSSW
     Friend WithEvents btnStop As System.Windows.Forms.Button
     Friend WithEvents btnSqOff As System.Windows.Forms.Button
     Friend WithEvents btnDelete As System.Windows.Forms.Button
-    Friend WithEvents lvwStrat As System.Windows.Forms.ListView
-    Friend WithEvents colSymbol As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colLTP As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colPosn As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colPL As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colState As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colParams As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgStrat As C1.Win.C1FlexGrid.C1FlexGrid
 End Class

@@ -9,12 +9,12 @@ Imports xCharts.mdlCommon
 ''' </summary>
 Public Class frmSSW
 
-    Private Const cCOLSYMBOL As Integer = 0
-    Private Const cCOLLTP As Integer = 1
-    Private Const cCOLPOSN As Integer = 2
-    Private Const cCOLPL As Integer = 3
-    Private Const cCOLSTATE As Integer = 4
-    Private Const cCOLPARAMS As Integer = 5
+    Private Const cCOLSYMBOL As String = "Symbol"
+    Private Const cCOLLTP As String = "LTP"
+    Private Const cCOLPOSN As String = "Posn"
+    Private Const cCOLPL As String = "PL"
+    Private Const cCOLSTATE As String = "State"
+    Private Const cCOLPARAMS As String = "Params"
 
     ''' <summary>
     ''' Last price per token; the ladder and square-off are priced off it.
@@ -31,15 +31,45 @@ Public Class frmSSW
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objForm As New FormSettings.clsFormSettings
+        With objForm
+            .ParentForm = Me
+            .FormName = Me.Name
+            .Location = rect.Location
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+            .UserId = gblVar.UserID
+        End With
+        Dim objGrid As New GridSettings.clsGridSettings
+        With objGrid
+            .ParentForm = Me
+            .GridName = "StepStratWatch"
+            .Grid = Me.cfgStrat
+            .UserId = gblVar.UserID
+            .CloseOnEscapeKey = True
+        End With
     End Sub
+
+    ''' <summary>
+    ''' The data rows of the grid, below its header row; the strategy is each row's UserData.
+    ''' </summary>
+    Private Function DataRows() As List(Of C1.Win.C1FlexGrid.Row)
+        Dim lst As New List(Of C1.Win.C1FlexGrid.Row)
+        For i As Integer = cfgStrat.Rows.Fixed To cfgStrat.Rows.Count - 1
+            lst.Add(cfgStrat.Rows(i))
+        Next
+        Return lst
+    End Function
+
+    Private Function SelRow() As C1.Win.C1FlexGrid.Row
+        If cfgStrat.Row < cfgStrat.Rows.Fixed Then Return Nothing
+        Return cfgStrat.Rows(cfgStrat.Row)
+    End Function
 
     Public ReadOnly Property SSDetails() As SSDetails()
         Get
-            Dim aDet(lvwStrat.Items.Count - 1) As SSDetails
-            For i As Integer = 0 To lvwStrat.Items.Count - 1
-                Dim objSS As clsStepStrat = DirectCast(lvwStrat.Items(i).Tag, clsStepStrat)
+            Dim aDet(DataRows().Count - 1) As SSDetails
+            For i As Integer = 0 To DataRows().Count - 1
+                Dim objSS As clsStepStrat = DirectCast(DataRows()(i).UserData, clsStepStrat)
                 aDet(i).Token = objSS.Token
                 aDet(i).SStoRun = objSS.StepStratToRun
             Next
@@ -47,22 +77,22 @@ Public Class frmSSW
         End Get
     End Property
 
-    Private Function RowOf(ByVal iToken As UInt32) As ListViewItem
-        For Each oItem As ListViewItem In lvwStrat.Items
-            If DirectCast(oItem.Tag, clsStepStrat).Token = iToken Then Return oItem
+    Private Function RowOf(ByVal iToken As UInt32) As C1.Win.C1FlexGrid.Row
+        For Each oItem As C1.Win.C1FlexGrid.Row In DataRows()
+            If DirectCast(oItem.UserData, clsStepStrat).Token = iToken Then Return oItem
         Next
         Return Nothing
     End Function
 
     Private Function StratOf(ByVal iToken As UInt32) As clsStepStrat
-        Dim oItem As ListViewItem = RowOf(iToken)
+        Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(iToken)
         If oItem Is Nothing Then Return Nothing
-        Return DirectCast(oItem.Tag, clsStepStrat)
+        Return DirectCast(oItem.UserData, clsStepStrat)
     End Function
 
     Private Function SelStrat() As clsStepStrat
-        If lvwStrat.SelectedItems.Count = 0 Then Return Nothing
-        Return DirectCast(lvwStrat.SelectedItems(0).Tag, clsStepStrat)
+        If SelRow() Is Nothing Then Return Nothing
+        Return DirectCast(SelRow().UserData, clsStepStrat)
     End Function
 
     Private Function LTP(ByVal iToken As UInt32) As Single
@@ -92,33 +122,33 @@ Public Class frmSSW
                 AddHandler objSS.EnableStopStartBtn, AddressOf RefreshRow
                 AddHandler objSS.OnContinue, AddressOf RefreshRow
                 objSS.Pause = True
-                Dim oItem As New ListViewItem(New String() {g_objScripMaster.GetSymbol(stDet.Token, "L"), "", "0", "0.00", "", ""})
-                oItem.Tag = objSS
-                lvwStrat.Items.Add(oItem)
+                Dim oItem As C1.Win.C1FlexGrid.Row = cfgStrat.Rows.Add()
+                oItem.UserData = objSS
+                oItem(1) = g_objScripMaster.GetSymbol(stDet.Token, "L")
                 ShowRow(oItem)
                 RequestBCastData(stDet.Token)
             Next
-            Me.Text = "Stepping Strategy Watch :: [" & lvwStrat.Items.Count & " Scrips]"
+            Me.Text = "Stepping Strategy Watch :: [" & DataRows().Count & " Scrips]"
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
 
-    Private Sub ShowRow(ByVal oItem As ListViewItem)
-        Dim objSS As clsStepStrat = DirectCast(oItem.Tag, clsStepStrat)
-        oItem.SubItems(cCOLPOSN).Text = objSS.Posn.ToString
-        oItem.SubItems(cCOLPARAMS).Text = objSS.StepStratToRun.Text.Replace(vbNewLine, "; ")
+    Private Sub ShowRow(ByVal oItem As C1.Win.C1FlexGrid.Row)
+        Dim objSS As clsStepStrat = DirectCast(oItem.UserData, clsStepStrat)
+        oItem(cCOLPOSN) = objSS.Posn.ToString
+        oItem(cCOLPARAMS) = objSS.StepStratToRun.Text.Replace(vbNewLine, "; ")
         If objSS.Pause Then
-            oItem.SubItems(cCOLSTATE).Text = "Not started"
-            oItem.BackColor = Color.Yellow
+            oItem(cCOLSTATE) = "Not started"
+            oItem.StyleNew.BackColor = Color.Yellow
         ElseIf objSS.StratStopped Then
-            oItem.SubItems(cCOLSTATE).Text = "Stopped"
-            oItem.BackColor = Color.Orange
+            oItem(cCOLSTATE) = "Stopped"
+            oItem.StyleNew.BackColor = Color.Orange
         Else
-            oItem.SubItems(cCOLSTATE).Text = "Running"
-            oItem.BackColor = Color.DarkGreen
+            oItem(cCOLSTATE) = "Running"
+            oItem.StyleNew.BackColor = Color.DarkGreen
         End If
-        oItem.ForeColor = If(oItem.BackColor = Color.DarkGreen, Color.White, Color.Black)
+        oItem.StyleNew.ForeColor = If(oItem.StyleNew.BackColor = Color.DarkGreen, Color.White, Color.Black)
     End Sub
 
     Private Sub RefreshRow(ByVal iToken As UInt32)
@@ -126,7 +156,7 @@ Public Class frmSSW
             Me.BeginInvoke(New dgToken(AddressOf RefreshRow), iToken)
             Exit Sub
         End If
-        Dim oItem As ListViewItem = RowOf(iToken)
+        Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(iToken)
         If oItem IsNot Nothing Then ShowRow(oItem)
     End Sub
 
@@ -166,18 +196,18 @@ Public Class frmSSW
     ''' A running strategy takes the new parameters through OnParamChange, which moves its ladder
     ''' and its stop-loss and take-profit orders.
     ''' </summary>
-    Private Sub btnParams_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnParams.Click, lvwStrat.DoubleClick
+    Private Sub btnParams_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnParams.Click, cfgStrat.DoubleClick
         Try
             Dim objSS As clsStepStrat = SelStrat()
             If objSS Is Nothing Then Exit Sub
             Dim oParams As Object = objSS.StepStratToRun
-            If frmSW2.EditFields(oParams, "Stepping Parameters - " & lvwStrat.SelectedItems(0).Text) Then
+            If frmSW2.EditFields(oParams, "Stepping Parameters - " & CStr(SelRow()(1))) Then
                 If objSS.Pause Then
                     objSS.StepStratToRun = DirectCast(oParams, SSToRun)
                 Else
                     objSS.OnParamChange(DirectCast(oParams, SSToRun))
                 End If
-                ShowRow(lvwStrat.SelectedItems(0))
+                ShowRow(SelRow())
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -201,7 +231,7 @@ Public Class frmSSW
                 Exit Sub
             End If
             objSS.StartStrat(LTP(objSS.Token))
-            ShowRow(lvwStrat.SelectedItems(0))
+            ShowRow(SelRow())
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -212,7 +242,7 @@ Public Class frmSSW
             Dim objSS As clsStepStrat = SelStrat()
             If objSS Is Nothing Then Exit Sub
             objSS.StopStrat()
-            ShowRow(lvwStrat.SelectedItems(0))
+            ShowRow(SelRow())
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -225,7 +255,7 @@ Public Class frmSSW
             If MsgBox("Square off the position of this strategy?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                 objSS.StopStrat()
                 objSS.SqOff(LTP(objSS.Token))
-                ShowRow(lvwStrat.SelectedItems(0))
+                ShowRow(SelRow())
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -247,21 +277,29 @@ Public Class frmSSW
             RemoveHandler objSS.TrigStopStrat, AddressOf OnTrigStopStrat
             RemoveHandler objSS.EnableStopStartBtn, AddressOf RefreshRow
             RemoveHandler objSS.OnContinue, AddressOf RefreshRow
-            lvwStrat.Items.Remove(lvwStrat.SelectedItems(0))
+            cfgStrat.Rows.Remove(cfgStrat.Row)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
 
-    Private Sub lvwStrat_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles lvwStrat.KeyDown
-        If e.KeyCode = Keys.Delete Then btnDelete.PerformClick()
+    Private Sub cfgStrat_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles cfgStrat.KeyDown
+        Try
+            If e.KeyCode = Keys.Delete Then btnDelete.PerformClick()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub frmSSW_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing AndAlso gblVar.AppLoginStatus Then
-            Me.Hide()
-            e.Cancel = True
-        End If
+        Try
+            If e.CloseReason = CloseReason.UserClosing AndAlso gblVar.AppLoginStatus Then
+                Me.Hide()
+                e.Cancel = True
+            End If
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>
@@ -270,11 +308,11 @@ Public Class frmSSW
     Public Function ProcMW(ByVal stMW As MktWatch) As Boolean
         Try
             If Me.InvokeRequired Then Return CBool(Me.Invoke(New dgProcMW(AddressOf ProcMW), stMW))
-            Dim oItem As ListViewItem = RowOf(stMW.Token)
+            Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(stMW.Token)
             If oItem Is Nothing Then Return False
             m_htLTP(stMW.Token) = stMW.LastRate
-            oItem.SubItems(cCOLLTP).Text = stMW.LastRate.ToString("0.00")
-            Dim objSS As clsStepStrat = DirectCast(oItem.Tag, clsStepStrat)
+            oItem(cCOLLTP) = stMW.LastRate.ToString("0.00")
+            Dim objSS As clsStepStrat = DirectCast(oItem.UserData, clsStepStrat)
             If Not objSS.Pause Then objSS.OnNewPrice(stMW.LastRate)
             Return True
         Catch ex As Exception
@@ -380,9 +418,9 @@ Public Class frmSSW
                 Me.Invoke(New dgOnTradeConf(AddressOf OnTradeConf), stTrdConf)
                 Exit Sub
             End If
-            Dim oItem As ListViewItem = RowOf(stTrdConf.Token)
+            Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(stTrdConf.Token)
             If oItem Is Nothing Then Exit Sub
-            DirectCast(oItem.Tag, clsStepStrat).OnTrade(stTrdConf.OrderType, stTrdConf.ExchOrderID.ToString, stTrdConf.TrdQty, stTrdConf.TrdPrice)
+            DirectCast(oItem.UserData, clsStepStrat).OnTrade(stTrdConf.OrderType, stTrdConf.ExchOrderID.ToString, stTrdConf.TrdQty, stTrdConf.TrdPrice)
             ShowRow(oItem)
         Catch ex As Exception
             ErrorLog(ex)
@@ -390,9 +428,9 @@ Public Class frmSSW
     End Sub
 
     Public Sub StopAllStrat()
-        For Each oItem As ListViewItem In lvwStrat.Items
+        For Each oItem As C1.Win.C1FlexGrid.Row In DataRows()
             Try
-                DirectCast(oItem.Tag, clsStepStrat).StopStrat()
+                DirectCast(oItem.UserData, clsStepStrat).StopStrat()
             Catch ex As Exception
                 ErrorLog(ex)
             End Try
@@ -406,8 +444,8 @@ Public Class frmSSW
             Me.BeginInvoke(New dgTokenSng(AddressOf UpdatePL), iToken, sngPL)
             Exit Sub
         End If
-        Dim oItem As ListViewItem = RowOf(iToken)
-        If oItem IsNot Nothing Then oItem.SubItems(cCOLPL).Text = sngPL.ToString("#,##0.00")
+        Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(iToken)
+        If oItem IsNot Nothing Then oItem(cCOLPL) = sngPL.ToString("#,##0.00")
     End Sub
 
     Private Sub UpdPosn(ByVal iToken As UInt32, ByVal iPosn As Integer)

@@ -9,12 +9,12 @@ Imports xCharts.mdlCommon
 ''' </summary>
 Public Class frmSW2
 
-    Private Const cCOLSYMBOL As Integer = 0
-    Private Const cCOLLTP As Integer = 1
-    Private Const cCOLPOSN As Integer = 2
-    Private Const cCOLPL As Integer = 3
-    Private Const cCOLSTATE As Integer = 4
-    Private Const cCOLPARAMS As Integer = 5
+    Private Const cCOLSYMBOL As String = "Symbol"
+    Private Const cCOLLTP As String = "LTP"
+    Private Const cCOLPOSN As String = "Posn"
+    Private Const cCOLPL As String = "PL"
+    Private Const cCOLSTATE As String = "State"
+    Private Const cCOLPARAMS As String = "Params"
 
     Private Delegate Sub dgPopulateGrid(ByVal stSWDet() As SWDetails, ByVal bAppend As Boolean)
     Private Delegate Function dgProcMW(ByVal stMW As MktWatch) As Boolean
@@ -26,18 +26,48 @@ Public Class frmSW2
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objForm As New FormSettings.clsFormSettings
+        With objForm
+            .ParentForm = Me
+            .FormName = Me.Name
+            .Location = rect.Location
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+            .UserId = gblVar.UserID
+        End With
+        Dim objGrid As New GridSettings.clsGridSettings
+        With objGrid
+            .ParentForm = Me
+            .GridName = "JobStratWatch"
+            .Grid = Me.cfgStrat
+            .UserId = gblVar.UserID
+            .CloseOnEscapeKey = True
+        End With
     End Sub
+
+    ''' <summary>
+    ''' The data rows of the grid, below its header row; the strategy is each row's UserData.
+    ''' </summary>
+    Private Function DataRows() As List(Of C1.Win.C1FlexGrid.Row)
+        Dim lst As New List(Of C1.Win.C1FlexGrid.Row)
+        For i As Integer = cfgStrat.Rows.Fixed To cfgStrat.Rows.Count - 1
+            lst.Add(cfgStrat.Rows(i))
+        Next
+        Return lst
+    End Function
+
+    Private Function SelRow() As C1.Win.C1FlexGrid.Row
+        If cfgStrat.Row < cfgStrat.Rows.Fixed Then Return Nothing
+        Return cfgStrat.Rows(cfgStrat.Row)
+    End Function
 
     ''' <summary>
     ''' The rows as saved with the workspace; the parameters are the strategy's current ones.
     ''' </summary>
     Public ReadOnly Property SWDetails() As SWDetails()
         Get
-            Dim aDet(lvwStrat.Items.Count - 1) As SWDetails
-            For i As Integer = 0 To lvwStrat.Items.Count - 1
-                Dim objJS As clsJobStrat = DirectCast(lvwStrat.Items(i).Tag, clsJobStrat)
+            Dim aDet(DataRows().Count - 1) As SWDetails
+            For i As Integer = 0 To DataRows().Count - 1
+                Dim objJS As clsJobStrat = DirectCast(DataRows()(i).UserData, clsJobStrat)
                 aDet(i).Token = objJS.Token
                 aDet(i).JStoRun = objJS.JobStratToRun
             Next
@@ -45,22 +75,22 @@ Public Class frmSW2
         End Get
     End Property
 
-    Private Function RowOf(ByVal iToken As UInt32) As ListViewItem
-        For Each oItem As ListViewItem In lvwStrat.Items
-            If DirectCast(oItem.Tag, clsJobStrat).Token = iToken Then Return oItem
+    Private Function RowOf(ByVal iToken As UInt32) As C1.Win.C1FlexGrid.Row
+        For Each oItem As C1.Win.C1FlexGrid.Row In DataRows()
+            If DirectCast(oItem.UserData, clsJobStrat).Token = iToken Then Return oItem
         Next
         Return Nothing
     End Function
 
     Private Function StratOf(ByVal iToken As UInt32) As clsJobStrat
-        Dim oItem As ListViewItem = RowOf(iToken)
+        Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(iToken)
         If oItem Is Nothing Then Return Nothing
-        Return DirectCast(oItem.Tag, clsJobStrat)
+        Return DirectCast(oItem.UserData, clsJobStrat)
     End Function
 
     Private Function SelStrat() As clsJobStrat
-        If lvwStrat.SelectedItems.Count = 0 Then Return Nothing
-        Return DirectCast(lvwStrat.SelectedItems(0).Tag, clsJobStrat)
+        If SelRow() Is Nothing Then Return Nothing
+        Return DirectCast(SelRow().UserData, clsJobStrat)
     End Function
 
     ''' <summary>
@@ -83,13 +113,9 @@ Public Class frmSW2
                 AddHandler objJS.EnableStopStartBtn, AddressOf EnableStopStartBtn
                 AddHandler objJS.UpdatedPL, AddressOf UpdatePL
                 objJS.Pause = True
-                Dim oItem As New ListViewItem(New String() {g_objScripMaster.GetSymbol(stDet.Token, "L"), "", "0", "0.00", "", ""})
-                oItem.Tag = objJS
-                If bAppend OrElse lvwStrat.SelectedIndices.Count = 0 Then
-                    lvwStrat.Items.Add(oItem)
-                Else
-                    lvwStrat.Items.Insert(lvwStrat.SelectedIndices(0) + 1, oItem)
-                End If
+                Dim oItem As C1.Win.C1FlexGrid.Row = If(bAppend OrElse SelRow() Is Nothing, cfgStrat.Rows.Add(), cfgStrat.Rows.Insert(cfgStrat.Row + 1))
+                oItem.UserData = objJS
+                oItem(1) = g_objScripMaster.GetSymbol(stDet.Token, "L")
                 ShowRow(oItem)
                 RequestBCastData(stDet.Token)
             Next
@@ -103,24 +129,24 @@ Public Class frmSW2
     ''' State colours as in the other strategy watches: paused and stopped red, paused yellow,
     ''' stopped orange, running dark green.
     ''' </summary>
-    Private Sub ShowRow(ByVal oItem As ListViewItem)
-        Dim objJS As clsJobStrat = DirectCast(oItem.Tag, clsJobStrat)
-        oItem.SubItems(cCOLPOSN).Text = objJS.Posn.ToString
-        oItem.SubItems(cCOLPARAMS).Text = objJS.JobStratToRun.Text.Replace(vbCrLf, "; ")
+    Private Sub ShowRow(ByVal oItem As C1.Win.C1FlexGrid.Row)
+        Dim objJS As clsJobStrat = DirectCast(oItem.UserData, clsJobStrat)
+        oItem(cCOLPOSN) = objJS.Posn.ToString
+        oItem(cCOLPARAMS) = objJS.JobStratToRun.Text.Replace(vbCrLf, "; ")
         If objJS.Pause Then
-            oItem.SubItems(cCOLSTATE).Text = If(objJS.StratStopped, "Paused/Stopped", "Paused")
-            oItem.BackColor = If(objJS.StratStopped, Color.Red, Color.Yellow)
+            oItem(cCOLSTATE) = If(objJS.StratStopped, "Paused/Stopped", "Paused")
+            oItem.StyleNew.BackColor = If(objJS.StratStopped, Color.Red, Color.Yellow)
         Else
-            oItem.SubItems(cCOLSTATE).Text = If(objJS.StratStopped, "Stopped", "Running")
-            oItem.BackColor = If(objJS.StratStopped, Color.Orange, Color.DarkGreen)
+            oItem(cCOLSTATE) = If(objJS.StratStopped, "Stopped", "Running")
+            oItem.StyleNew.BackColor = If(objJS.StratStopped, Color.Orange, Color.DarkGreen)
         End If
-        oItem.ForeColor = If(oItem.BackColor = Color.DarkGreen, Color.White, Color.Black)
+        oItem.StyleNew.ForeColor = If(oItem.StyleNew.BackColor = Color.DarkGreen, Color.White, Color.Black)
         btnStop.Text = If(objJS.StratStopped, "Start", "Stop Algo")
         btnPause.Text = If(objJS.Pause, "Continue", "Pause")
     End Sub
 
     Private Sub UpdateCaption()
-        Me.Text = "Jobbing Strategy Watch :: [" & lvwStrat.Items.Count & " Scrips]"
+        Me.Text = "Jobbing Strategy Watch :: [" & DataRows().Count & " Scrips]"
     End Sub
 
     Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAdd.Click
@@ -154,14 +180,14 @@ Public Class frmSW2
         End Try
     End Sub
 
-    Private Sub btnParams_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnParams.Click, lvwStrat.DoubleClick
+    Private Sub btnParams_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnParams.Click, cfgStrat.DoubleClick
         Try
             Dim objJS As clsJobStrat = SelStrat()
             If objJS Is Nothing Then Exit Sub
             Dim oParams As Object = objJS.JobStratToRun
-            If EditFields(oParams, "Jobbing Parameters - " & lvwStrat.SelectedItems(0).Text) Then
+            If EditFields(oParams, "Jobbing Parameters - " & CStr(SelRow()(1))) Then
                 objJS.JobStratToRun = DirectCast(oParams, JSToRun)
-                ShowRow(lvwStrat.SelectedItems(0))
+                ShowRow(SelRow())
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -180,7 +206,7 @@ Public Class frmSW2
                 Exit Sub
             End If
             objJS.Pause = Not objJS.Pause
-            ShowRow(lvwStrat.SelectedItems(0))
+            ShowRow(SelRow())
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -199,7 +225,7 @@ Public Class frmSW2
             Else
                 btnStop.Enabled = objJS.StopStrat()
             End If
-            ShowRow(lvwStrat.SelectedItems(0))
+            ShowRow(SelRow())
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -217,38 +243,50 @@ Public Class frmSW2
             RemoveHandler objJS.CancelOrder, AddressOf CancelOrder
             RemoveHandler objJS.EnableStopStartBtn, AddressOf EnableStopStartBtn
             RemoveHandler objJS.UpdatedPL, AddressOf UpdatePL
-            lvwStrat.Items.Remove(lvwStrat.SelectedItems(0))
+            cfgStrat.Rows.Remove(cfgStrat.Row)
             UpdateCaption()
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
 
-    Private Sub lvwStrat_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles lvwStrat.SelectedIndexChanged
-        If lvwStrat.SelectedItems.Count > 0 Then ShowRow(lvwStrat.SelectedItems(0))
-        btnStop.Enabled = True
+    Private Sub cfgStrat_RowColChange(ByVal sender As Object, ByVal e As EventArgs) Handles cfgStrat.RowColChange
+        Try
+            If SelRow() IsNot Nothing Then ShowRow(SelRow())
+            btnStop.Enabled = True
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
-    Private Sub lvwStrat_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles lvwStrat.KeyDown
-        If e.KeyCode = Keys.Delete Then btnDelete.PerformClick()
+    Private Sub cfgStrat_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles cfgStrat.KeyDown
+        Try
+            If e.KeyCode = Keys.Delete Then btnDelete.PerformClick()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>
     ''' While logged in a user close only hides the window, so running strategies stay alive.
     ''' </summary>
     Private Sub frmSW2_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        If e.CloseReason = CloseReason.UserClosing AndAlso gblVar.AppLoginStatus Then
-            Me.Hide()
-            e.Cancel = True
-        End If
+        Try
+            If e.CloseReason = CloseReason.UserClosing AndAlso gblVar.AppLoginStatus Then
+                Me.Hide()
+                e.Cancel = True
+            End If
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 #Region " Market data "
     Private Sub OnTick(ByVal iToken As UInt32, ByVal dt As Date, ByVal sngRate As Single, ByVal iQty As UInt32)
-        Dim oItem As ListViewItem = RowOf(iToken)
+        Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(iToken)
         If oItem Is Nothing Then Exit Sub
-        oItem.SubItems(cCOLLTP).Text = sngRate.ToString("0.00")
-        Dim objJS As clsJobStrat = DirectCast(oItem.Tag, clsJobStrat)
+        oItem(cCOLLTP) = sngRate.ToString("0.00")
+        Dim objJS As clsJobStrat = DirectCast(oItem.UserData, clsJobStrat)
         Dim stTick As New TechStudies.mdlStruct.TickData With {.dt = dt, .Close = sngRate, .Vol = iQty}
         ' The check runs off the UI thread, as in the tick strategy watch.
         Threading.ThreadPool.QueueUserWorkItem(Sub(state As Object)
@@ -394,9 +432,9 @@ Public Class frmSW2
                 Me.Invoke(New dgOnTradeConf(AddressOf OnTradeConf), stTrdConf)
                 Exit Sub
             End If
-            Dim oItem As ListViewItem = RowOf(stTrdConf.Token)
+            Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(stTrdConf.Token)
             If oItem Is Nothing Then Exit Sub
-            DirectCast(oItem.Tag, clsJobStrat).OnTrade(stTrdConf.OrderType, stTrdConf.ExchOrderID.ToString, stTrdConf.TrdQty, stTrdConf.TrdPrice)
+            DirectCast(oItem.UserData, clsJobStrat).OnTrade(stTrdConf.OrderType, stTrdConf.ExchOrderID.ToString, stTrdConf.TrdQty, stTrdConf.TrdPrice)
             ShowRow(oItem)
         Catch ex As Exception
             ErrorLog(ex)
@@ -407,9 +445,9 @@ Public Class frmSW2
     ''' Stops every row (the server asked for all strategies to stop).
     ''' </summary>
     Public Sub StopAllStrat()
-        For Each oItem As ListViewItem In lvwStrat.Items
+        For Each oItem As C1.Win.C1FlexGrid.Row In DataRows()
             Try
-                DirectCast(oItem.Tag, clsJobStrat).StopStrat()
+                DirectCast(oItem.UserData, clsJobStrat).StopStrat()
             Catch ex As Exception
                 ErrorLog(ex)
             End Try
@@ -423,8 +461,8 @@ Public Class frmSW2
             Me.BeginInvoke(New dgTokenSng(AddressOf UpdatePL), iToken, sngPL)
             Exit Sub
         End If
-        Dim oItem As ListViewItem = RowOf(iToken)
-        If oItem IsNot Nothing Then oItem.SubItems(cCOLPL).Text = sngPL.ToString("#,##0.00")
+        Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(iToken)
+        If oItem IsNot Nothing Then oItem(cCOLPL) = sngPL.ToString("#,##0.00")
     End Sub
 
     Private Sub EnableStopStartBtn(ByVal iToken As UInt32)
@@ -433,7 +471,7 @@ Public Class frmSW2
             Exit Sub
         End If
         btnStop.Enabled = True
-        Dim oItem As ListViewItem = RowOf(iToken)
+        Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(iToken)
         If oItem IsNot Nothing Then ShowRow(oItem)
     End Sub
 
