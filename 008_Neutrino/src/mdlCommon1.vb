@@ -15,7 +15,7 @@ Partial Public Module mdlCommon1
     Public g_objMDINeutrino As MDINeutrino
     Public g_objFrmSplMsgBox As frmSplMsgBox
 
-    Public WithEvents g_objChartForms As clsChartForm
+    Public WithEvents g_objChartForms As New clsChartForm
     Public WithEvents g_objfrmMktAlert As frmMarketAlert
     Public WithEvents g_objAbacus As clsAbacus
 

@@ -1,5 +1,6 @@
 ' Stand-in for the exchange feed behind the broker's broadcast server: the scrips of scrips.csv,
 ' each quoted by a random walk that starts from its previous close (a fixed seed repeats it).
+' It keeps every tick it makes and a year of earlier daily bars, walked back from the previous close.
 Imports System.IO
 Imports ClassLibrary.mdlCommon
 Imports GalneVex.Custom
@@ -17,6 +18,9 @@ Public Class clsMarket
         Public LastQty, TotalQty, BidQty, AskQty As UInteger
         Public TickNo As Integer
         Public Updated As Date
+        ' The day's ticks (as the quote stood after each) and the earlier days' bars, oldest first.
+        Public Ticks As New List(Of Tick_Data)
+        Public Bars As New List(Of EOD_Data)
 
         Public Function RoundToTick(ByVal sngPrice As Single) As Single
             Return CSng(Math.Round(Math.Round(sngPrice / TickSize) * TickSize, 2))
@@ -30,6 +34,7 @@ Public Class clsMarket
 
     Public Sub New(ByVal sFile As String, ByVal iSeed As Integer)
         m_oRnd = If(iSeed >= 0, New Random(iSeed), New Random)
+        Dim oHistRnd As Random = If(iSeed >= 0, New Random(iSeed), New Random)
         FileDate = File.GetLastWriteTime(sFile)
         Dim aCols() As String = Nothing
         For Each sLine As String In File.ReadAllLines(sFile)
@@ -59,7 +64,29 @@ Public Class clsMarket
             o.High = o.PrevClose
             o.Low = o.PrevClose
             SetTouchline(o)
+            MakeBars(o, oHistRnd)
             m_htScrips(o.Token) = o
+        Next
+    End Sub
+
+    ''' <summary>250 trading days before today: each close walks back at most 2% from the next
+    ''' day's, ending at the previous close; each day opens near the close before it.</summary>
+    Private Sub MakeBars(ByVal o As clsScrip, ByVal oRnd As Random)
+        Dim dt As Date = Today, sngClose As Single = o.PrevClose
+        For i As Integer = 1 To 250
+            Do
+                dt = dt.AddDays(-1)
+            Loop While dt.DayOfWeek = DayOfWeek.Saturday OrElse dt.DayOfWeek = DayOfWeek.Sunday
+            Dim sngOpen As Single = o.RoundToTick(CSng(sngClose * (1 + (oRnd.NextDouble * 2 - 1) * 0.02)))
+            Dim st As New EOD_Data
+            st.TradeDt = dt
+            st.Close = sngClose
+            st.Open = sngOpen
+            st.High = o.RoundToTick(CSng(Math.Max(sngOpen, sngClose) * (1 + oRnd.NextDouble * 0.01)))
+            st.Low = o.RoundToTick(CSng(Math.Min(sngOpen, sngClose) * (1 - oRnd.NextDouble * 0.01)))
+            st.Qty = CUInt(o.MktLot * oRnd.Next(1000, 5000))
+            o.Bars.Insert(0, st)
+            sngClose = o.RoundToTick(CSng(sngOpen * (1 + (oRnd.NextDouble * 2 - 1) * 0.005)))
         Next
     End Sub
 
@@ -120,9 +147,50 @@ Public Class clsMarket
                 o.LastQty = CUInt(o.MktLot * m_oRnd.Next(1, 10))
                 o.TotalQty += o.LastQty
                 SetTouchline(o)
+                o.Ticks.Add(GetTick(o))
             Next
         End SyncLock
     End Sub
+
+    ''' <summary>A tick as the terminal keeps one from a quote: the trade's price and quantity,
+    ''' the day's range, volume and average at that time.</summary>
+    Private Function GetTick(ByVal o As clsScrip) As Tick_Data
+        Dim st As New Tick_Data
+        st.Segment = o.Segment
+        st.TickDt = o.Updated
+        st.LastTime = o.Updated
+        st.Open = o.Last
+        st.Close = o.Last
+        st.High = o.High
+        st.Low = o.Low
+        st.ATP = o.RoundToTick((o.High + o.Low + o.Last) / 3)
+        st.LastQty = o.LastQty
+        st.TotalQty = o.TotalQty
+        st.Interval = "0"
+        Return st
+    End Function
+
+    ''' <summary>The ticks made so far, or the daily bars ending with today's.</summary>
+    Public Function GetTicks(ByVal o As clsScrip) As List(Of Tick_Data)
+        SyncLock m_oLock
+            Return New List(Of Tick_Data)(o.Ticks)
+        End SyncLock
+    End Function
+
+    Public Function GetBars(ByVal o As clsScrip) As List(Of EOD_Data)
+        Dim st As New EOD_Data
+        SyncLock m_oLock
+            st.TradeDt = Today
+            st.Open = o.Open
+            st.High = o.High
+            st.Low = o.Low
+            st.Close = o.Last
+            st.Qty = o.TotalQty
+        End SyncLock
+        Dim l As New List(Of EOD_Data)(o.Bars)
+        l.Add(st)
+        Return l
+    End Function
 
     Private Sub SetTouchline(ByVal o As clsScrip)
         o.Bid = Math.Max(o.TickSize, o.Last - o.TickSize * m_oRnd.Next(1, 4))

@@ -59,6 +59,9 @@ Public Module mdlBC
                     oConn.htSpreadDepth(aLegs(0).Token & "," & aLegs(1).Token) = aLegs
                 End SyncLock
                 oConn.Send(MessageCodes.SpdMD, g_objMarket.GetSpdMD(aLegs(0), aLegs(1)))
+            Case MessageCodes.REQ_TICKDATA : mdlHistory.SendTicks(oConn, MessageCodes.GetTickData, byBody)
+            Case MessageCodes.REQ_MARKET_MOVEMENT : mdlHistory.SendTicks(oConn, MessageCodes.MarketMvmt, byBody)
+            Case MessageCodes.REQ_HIST_DATA : mdlHistory.SendBars(oConn, byBody)
             Case MessageCodes.BCAST_SECURITY_STATUS
                 Dim stStatus As New MarketStatusResponse
                 For Each Seg As ExchSegment In g_objMarket.Segments
