@@ -656,10 +656,10 @@ SK_01:
                             m_aTicks(iTickIndx).Low = afLows(iTickIndx)
                         End If
                     End If
-                    ' The bar start is rounded down to a multiple of the interval: 557 \ 5 * 5 =
+                    ' The bar start is rounded down to a multiple of the interval: (557 \ 5) * 5 =
                     ' 555. Comparing against this, not the tick's own minute, keeps bars on clock
                     ' boundaries.
-                    iOldMins = iNewMins \ iMins * iMins
+                    iOldMins = (iNewMins \ iMins) * iMins
                     iTickIndx = iTickIndx + 1
                     ' m_aTicks is resized from index 0 on every call, so bars from an earlier
                     ' grouping are cut off. afHighs and afLows share the index and must grow with
@@ -701,7 +701,7 @@ SK_01:
 
     ''' <summary>
     ''' Rounds up to the next multiple of iSecs after midnight. A time already on a boundary still
-    ''' moves a full step. 09:29:42 is 34182 s, and 34182 \ 60 * 60 + 60 = 34200, which is 09:30:00;
+    ''' moves a full step. 09:29:42 is 34182 s, and (34182 \ 60) * 60 + 60 = 34200, which is 09:30:00;
     ''' 09:30:00 becomes 09:31:00.
     ''' </summary>
     Private Function RoundOffTime(ByVal dtTm As Date, ByVal iSecs As Integer) As Date
@@ -709,7 +709,7 @@ SK_01:
             ' Converting TotalSeconds to Integer rounds fractional seconds instead of cutting them
             ' off.
             Dim iRndSec As Integer = CType(dtTm.Subtract(dtTm.Date).TotalSeconds, Integer)
-            iRndSec = iRndSec \ iSecs * iSecs + iSecs
+            iRndSec = (iRndSec \ iSecs) * iSecs + iSecs
             Return dtTm.Date.AddSeconds(iRndSec)
         Catch ex As Exception
             ErrorLog(ex)
@@ -746,7 +746,7 @@ SK_01:
     Private Sub ResetTimeInt()
         Try
             m_bFromCode = True
-            tscTimeInt.SelectedItem = "30"
+            tscTimeInt.SelectedItem = 30
             m_bFromCode = False
         Catch ex As Exception
             ErrorLog(ex)

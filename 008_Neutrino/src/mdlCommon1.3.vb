@@ -374,6 +374,8 @@ Partial Public Module mdlCommon1
                 .StartPosition = FormStartPosition.Manual
                 .TopMost = True
                 .Name = "g_ofrmMktMvmt"
+                ' Shown before the request, so that a quick reply finds the loaded form.
+                .Show()
                 Dim blnPopSTB As Boolean = False
                 If .Token <> iToken Then
                     ' Token 0 sends no market-movement request, but the window is still retitled
@@ -391,7 +393,6 @@ Partial Public Module mdlCommon1
 
                     blnPopSTB = Not IsNothing(stSym)
                 End If
-                .Show()
                 .BringToFront()
                 If blnPopSTB Then
                     .PopSSTB(stSym)
