@@ -213,7 +213,8 @@ Module mdlChart
                         Case eChartPeriod.TICK, eChartPeriod.BTICK
                             If Not g_htTickData.Contains(iTokenNo) Then
                                 'Request data now and then once reply is received form new chart
-                                RequestTickData(iTokenNo, 0, 0)
+                                ' (posted, so that the reply finds the chart shown and its period set)
+                                g_objMDINeutrino.BeginInvoke(Sub() RequestTickData(iTokenNo, 0, 0))
                             Else
                                 stTickData = TickData2ChartData(g_htTickData(iTokenNo))
                                 bDoNotDownLoadData = True
@@ -221,7 +222,7 @@ Module mdlChart
                         Case Else
                             If Not g_htEoDData.Contains(iTokenNo) Then
                                 'Request data now and then once reply is received form new chart
-                                RequestEoDData(iTokenNo, 0, 0)
+                                g_objMDINeutrino.BeginInvoke(Sub() RequestEoDData(iTokenNo, 0, 0))
                             Else
                                 stTickData = EoDData2ChartData(g_htEoDData(iTokenNo))
                                 bDoNotDownLoadData = True
