@@ -19,7 +19,7 @@ Public Class clsMarket
         Public Updated As Date
 
         Public Function RoundToTick(ByVal sngPrice As Single) As Single
-            Return CSng(Math.Round(Math.Round(sngPrice / TickSize) * TickSize, 2))
+            Return CSng(Math.Round(Math.Round(sngPrice / TickSize) * TickSize, 4))
         End Function
     End Class
 

@@ -72,6 +72,7 @@ Public Module mdlRC
                 SendSpreadMaster(oConn, g_objMarket.GetScrips(Seg))
                 Continue For
             End If
+            If mdlMarketInfo.SendMaster(oConn, Seg, lScrips, bFull, iUpdated) Then Continue For
             Dim alRows As List(Of MasterDnldScripDetails) = lScrips.Select(Function(o) New MasterDnldScripDetails With {
                 .ScripCode = o.Token, .MktLot = CUInt(o.MktLot), .PreviousClose = o.PrevClose, .TickSize = o.TickSize, .Series = o.Series,
                 .Symbol = o.Symbol, .ISIN = o.ISIN, .CoName = o.Name, .FaceValue = 1, .Group = "A", .RecordUpdatedOn = iUpdated}).ToList
