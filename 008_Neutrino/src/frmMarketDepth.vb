@@ -327,7 +327,7 @@ Public Class frmMarketDepth
     Private Sub AfterFormLoad()
         Try
             If Not m_rect.Location.IsEmpty Then Me.Location = m_rect.Location
-            If m_rect.Size.IsEmpty Then Me.Size = m_rect.Size
+            If Not m_rect.Size.IsEmpty Then Me.Size = m_rect.Size
             PopulateScripSelToolBar()
             SetUpGrids()
             Me.FormBorderStyle = Windows.Forms.FormBorderStyle.SizableToolWindow

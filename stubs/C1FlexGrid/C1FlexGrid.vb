@@ -79,6 +79,8 @@ Namespace C1.Win.C1FlexGrid
             m_Rows = New RowCollection(Me)
             m_Cols = New ColumnCollection(Me)
             m_Styles = New CellStyleCollection(Nothing)
+            m_Styles.Normal.Owner = Me
+            m_Styles.Fixed.Owner = Me
             m_Rows.Count = 50
             m_Cols.Count = 10
             BackColor = SystemColors.AppWorkspace
@@ -118,6 +120,8 @@ Namespace C1.Win.C1FlexGrid
             End Get
             Set(ByVal value As CellStyleCollection)
                 m_Styles = If(value, New CellStyleCollection(Nothing))
+                m_Styles.Normal.Owner = Me
+                m_Styles.Fixed.Owner = Me
                 GridChanged(False)
             End Set
         End Property

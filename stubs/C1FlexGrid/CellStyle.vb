@@ -22,6 +22,8 @@ Namespace C1.Win.C1FlexGrid
         Private m_bWordWrap As Nullable(Of Boolean)
         Private m_eTextAlign As Nullable(Of TextAlignEnum)
         Private m_Border As CellBorder
+        ' The grid whose font the Normal and Fixed styles give while they set none.
+        Friend Owner As Control
 
         Friend Sub New(ByVal sName As String, ByVal objBase As CellStyle)
             m_sName = sName
@@ -57,6 +59,7 @@ Namespace C1.Win.C1FlexGrid
         Public Property Font() As Font
             Get
                 If m_Font Is Nothing AndAlso m_Base IsNot Nothing Then Return m_Base.Font
+                If m_Font Is Nothing AndAlso Owner IsNot Nothing Then Return Owner.Font
                 Return m_Font
             End Get
             Set(ByVal value As Font)
