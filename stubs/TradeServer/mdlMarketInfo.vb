@@ -1,6 +1,7 @@
 ' Stand-in for the broker's market information answers: the commodity (MCXComm) and currency
 ' (NSECurr) scrip masters in the layouts the terminal reads, contract descriptions and the spread
 ' comparison, all computed from the scrips of clsMarket.
+Imports ClassLibrary
 Imports ClassLibrary.mdlCommon
 Imports ClientServer.mdlCommon
 Imports GalneVex.Custom
@@ -43,6 +44,62 @@ Public Module mdlMarketInfo
         End Select
         Return True
     End Function
+
+    ''' <summary>The spread comparison: a row per underlying with futures, its cash scrip as the spot and
+    ''' its futures by expiry as near, next and far, at their last prices. The tokens are subscribed, so
+    ''' the window's cells follow the quotes.</summary>
+    Public Sub SendSpdComp(ByVal oConn As clsConn)
+        Dim dt As New DataTable("SpdComp")
+        For Each sCol As String In New String() {"Name", "SpotToken", "Spot", "NearToken", "Near", "NextToken", "Next", "FarToken", "Far"}
+            dt.Columns.Add(sCol, If(sCol = "Name", GetType(String), If(sCol.EndsWith("Token"), GetType(UInteger), GetType(Single))))
+        Next
+        Dim lFut As List(Of clsMarket.clsScrip) = g_objMarket.GetScrips(ExchSegment.NSEFO).Where(Function(o) o.CPType = "XX").OrderBy(Function(o) o.Expiry).ToList
+        For Each sSymbol As String In lFut.Select(Function(o) o.Symbol).Distinct
+            Dim aRow As New List(Of Object) From {sSymbol}
+            Dim lLegs As New List(Of clsMarket.clsScrip) From {g_objMarket.GetScrips(ExchSegment.NSECash).FirstOrDefault(Function(o) o.Symbol = sSymbol)}
+            lLegs.AddRange(lFut.Where(Function(o) o.Symbol = sSymbol).Take(3))
+            While lLegs.Count < 4 : lLegs.Add(Nothing) : End While
+            For Each o As clsMarket.clsScrip In lLegs
+                aRow.Add(If(o Is Nothing, 0UI, o.Token))
+                aRow.Add(If(o Is Nothing, 0.0F, g_objMarket.GetMktWatch(o).LastRate))
+                If o Is Nothing Then Continue For
+                SyncLock oConn.htTokens
+                    oConn.htTokens(o.Token) = o
+                End SyncLock
+            Next
+            dt.Rows.Add(aRow.ToArray)
+        Next
+        For Each stChunk As ByteData In New clsSendRecvDT().dt2byteData(dt, True)
+            oConn.Send(MessageCodes.SpdComp, stChunk)
+        Next
+    End Sub
+
+    ''' <summary>The contract description of the scrip asked for, from its line in scrips.csv: lot, tick,
+    ''' the day's price band (as the watch's circuits, 20% either way), margins of a tenth of the contract value, and
+    ''' the futures of its underlying before and after it as near and far products.</summary>
+    Public Sub SendContractDesc(ByVal oConn As clsConn, ByVal byBody() As Byte)
+        Dim o As clsMarket.clsScrip = g_objMarket.GetScrip(CType(Bytes2Struct(byBody, GetType(ScripDetailRequest)), ScripDetailRequest).ScripCode(0))
+        If o Is Nothing Then Return
+        Dim stMW As MktWatch = g_objMarket.GetMktWatch(o)
+        Dim sBand As String = stMW.LowerCircuit.ToString("0.00##") & " - " & stMW.UpperCircuit.ToString("0.00##")
+        Dim sngMargin As Single = CSng(Math.Round(o.PrevClose * o.MktLot * 0.1, 2))
+        Dim lFut As List(Of clsMarket.clsScrip) = g_objMarket.GetScrips(o.Segment).Where(Function(f) f.Symbol = o.Symbol AndAlso f.CPType = "XX").OrderBy(Function(f) f.Expiry).ToList
+        Dim st As New ContractDesc With {.ScripCode = o.Token, .Name = o.Symbol, .Information = o.Name, .ULAsset = o.Symbol, .CommGrp = o.Series,
+            .DeliveryUnit = "1", .DeliverableQty = o.MktLot, .TradingCurrency = "INR", .SettingCurrency = "INR", .BasePrice = o.PrevClose,
+            .QuotationUnit = "1", .TradingLot = o.MktLot.ToString, .TradingUnit = "1", .PriceTick = o.TickSize, .DPR = sBand, .LifeTimePriceRange = "20%",
+            .MktLot = o.MktLot.ToString, .PriceNumerator = 1, .PriceDenominator = 1, .GeneralNumerator = 1, .GeneralDenominator = 1, .PriceQuotation = "1",
+            .InitMargin = 10, .InitBuyMargin = sngMargin, .InitSellMargin = sngMargin, .Multiplier = 1, .MaxOrderSize = o.MktLot * 100,
+            .MaxOrderValue = CInt(Math.Min(Integer.MaxValue, o.PrevClose * o.MktLot * 100)), .Specification = o.Name, .LifeTimePR = sBand, .Location = "",
+            .BoardLotQty = o.MktLot, .MinLotQty = o.MktLot, .FreezeQty = o.MktLot * 100}
+        If o.Expiry <> Nothing Then
+            st.ContStartDt = o.Expiry.AddMonths(-3)
+            st.ContEndDt = o.Expiry
+            Dim i As Integer = lFut.FindIndex(Function(f) f.Expiry >= o.Expiry)
+            If i > 0 Then st.Near_Month_Inst = CInt(lFut(i - 1).Token)
+            If i >= 0 AndAlso i + 1 < lFut.Count Then st.Far_Month_Inst = CInt(lFut(i + 1).Token)
+        End If
+        oConn.Send(MessageCodes.ContractDesc, st)
+    End Sub
 
     ''' <summary>Expiries are stored as seconds from 1980 at 14:30 of the expiry day.</summary>
     Private Function ExpirySecs(ByVal o As clsMarket.clsScrip) As UInteger
