@@ -53,6 +53,10 @@ Partial Public Class frmMarketWatch
             m_LastKey = e.KeyCode
             m_bAltPressed = e.Alt
             m_bShiftPressed = e.Shift : m_bCtrlPressed = e.Control
+            ' The context menu's shortcut keys (Mono registers none of them for a menu that is not open).
+            For Each oItem As ToolStripMenuItem In mnuMarketWatch.Items.OfType(Of ToolStripMenuItem)()
+                If oItem.ShortcutKeys = e.KeyData AndAlso oItem.Enabled Then oItem.PerformClick() : Exit Sub
+            Next
 
             With cfgMarketWatch
                 If m_bCtrlPressed Then

@@ -259,6 +259,7 @@ Partial Public Class frmSpreadMW
 
             i = 0
             For Each tabTab In tbTabForMW.tabForms.TabPages
+                If Not TypeOf tabTab.Controls(0) Is frmSpreadMW Then Continue For
                 frm = CType(tabTab.Controls(0), frmSpreadMW)
                 ' Fixed (header) rows are excluded so only contract rows count toward the limit.
                 i += (frm.cfgMarketWatch.Rows.Count - frm.cfgMarketWatch.Rows.Fixed)

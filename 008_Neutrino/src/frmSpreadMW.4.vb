@@ -165,6 +165,10 @@ Partial Public Class frmSpreadMW
         Dim bShow As Boolean
         Try
             m_LastKey = e.KeyCode : m_bAltPressed = e.Alt : m_bShiftPressed = e.Shift : m_bCtrlPressed = e.Control
+            ' The context menu's shortcut keys (Mono registers none of them for a menu that is not open).
+            For Each oItem As ToolStripMenuItem In mnuMarketWatch.Items.OfType(Of ToolStripMenuItem)()
+                If oItem.ShortcutKeys = e.KeyData AndAlso oItem.Enabled Then oItem.PerformClick() : Exit Sub
+            Next
             With cfgMarketWatch
                 If e.Control AndAlso e.KeyCode = Keys.X Then
                     m_iPrevRow = .Row
