@@ -708,6 +708,14 @@ Namespace C1.Win.C1FlexGrid
             MyBase.OnResize(e)
             If m_bRedraw AndAlso Not m_bInInit Then UpdateScrollBars()
         End Sub
+
+        ' Mono leaves the scroll bars' old windows on screen when the grid's handle is made again
+        ' (a form taken into a tab page): they are hidden first; the next resize shows them again.
+        Protected Overrides Sub OnHandleDestroyed(ByVal e As EventArgs)
+            m_vsb.Visible = False
+            m_hsb.Visible = False
+            MyBase.OnHandleDestroyed(e)
+        End Sub
 #End Region
 
 #Region " Sizing rows "
