@@ -23,7 +23,7 @@ Public Class clsMarket
         Public Bars As New List(Of EOD_Data)
 
         Public Function RoundToTick(ByVal sngPrice As Single) As Single
-            Return CSng(Math.Round(Math.Round(sngPrice / TickSize) * TickSize, 2))
+            Return CSng(Math.Round(Math.Round(sngPrice / TickSize) * TickSize, 4))
         End Function
     End Class
 

@@ -41,6 +41,7 @@ Public Module mdlRC
                 g_objOrders.OnOrderRequest(oConn, CType(Bytes2Struct(byBody, GetType(OrderRequest)), OrderRequest))
             Case MessageCodes.REQ_PLCSPD_ORDER, MessageCodes.REQ_MODSPD_ORDER, MessageCodes.REQ_CNCLSPD_ORDER
                 g_objOrders.OnSpdOrderRequest(oConn, CType(Bytes2Struct(byBody, GetType(SPDOrderRequest)), SPDOrderRequest))
+            Case MessageCodes.CONT_DESCRIPTN : mdlMarketInfo.SendContractDesc(oConn, byBody)
             Case MessageCodes.REQ_LOGOUT
                 Dim stResp As New ClientLogOffResponse
                 stResp.ClientCode = oConn.UserID
@@ -72,6 +73,7 @@ Public Module mdlRC
                 SendSpreadMaster(oConn, g_objMarket.GetScrips(Seg))
                 Continue For
             End If
+            If mdlMarketInfo.SendMaster(oConn, Seg, lScrips, bFull, iUpdated) Then Continue For
             Dim alRows As List(Of MasterDnldScripDetails) = lScrips.Select(Function(o) New MasterDnldScripDetails With {
                 .ScripCode = o.Token, .MktLot = CUInt(o.MktLot), .PreviousClose = o.PrevClose, .TickSize = o.TickSize, .Series = o.Series,
                 .Symbol = o.Symbol, .ISIN = o.ISIN, .CoName = o.Name, .FaceValue = 1, .Group = "A", .RecordUpdatedOn = iUpdated}).ToList
