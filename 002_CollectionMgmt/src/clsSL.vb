@@ -195,7 +195,7 @@ Public Class clsSL
         End Try
     End Sub
     ''' <summary>
-    ''' m_DefaultSL must exist. m_SL keeps the old default until the next merge.
+    ''' m_DefaultSL must exist. m_SL gets the list at once, under its marked name.
     ''' </summary>
     Public Sub SaveDefList(ByVal Value As Object, ByVal sListName As String)
         Try
@@ -204,6 +204,7 @@ Public Class clsSL
             Else
                 m_DefaultSL.Add(sListName, Value) 'Either Add a new key in
             End If
+            m_SL("<<" & sListName & ">>") = Value
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -165,7 +165,7 @@ Partial Public Class MDINeutrino
 
 #Region "Market Place: Indices"
     Private Sub mnuMarket_Indices_Click(ByVal sender As System.Object, _
-        ByVal e As System.EventArgs) Handles mnuMarket_Indices.Click
+        ByVal e As System.EventArgs) Handles mnuMarket_Indices.Click, cmnuIndices.Click
         Try
             OpenIndicesWindow(sender, New Rectangle())
         Catch ex As Exception

@@ -621,6 +621,7 @@ Public Class frmHeatMap
                 Dim cols As Integer = ClientRectangle.Width \ 100
                 cfgScrips.Cols.Count = cols
                 cfgScrips.Cols.DefaultSize = 100
+                cfgScrips.Rows.DefaultSize = 50
                 ' For example, 23 tokens in 4 columns need Ceiling(23 / 4) = 6 rows.
                 cfgScrips.Rows.Count = Math.Ceiling(aTokens.Length / cols)
                 For jLoop As Integer = 0 To aTokens.Length - 1
@@ -758,10 +759,11 @@ Public Class frmHeatMap
                 Dim cols As Integer = Me.ClientRectangle.Width \ 100
                 For jLoop As Integer = 0 To aToken.Length - 1
                     Dim ud As HtMapData = m_HtMapElem(aToken(jLoop))
-                    m_HtMapElem(aToken(jLoop)) = ud
                     Dim rowSorted, colSorted As Integer
                     rowSorted = jLoop \ cols
                     colSorted = jLoop Mod cols
+                    ud.row = rowSorted : ud.col = colSorted
+                    m_HtMapElem(aToken(jLoop)) = ud
                     Dim cr As CellRange = cfgScrips.GetCellRange(rowSorted, colSorted)
                     cr.UserData = ud
                 Next

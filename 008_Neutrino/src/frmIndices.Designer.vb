@@ -32,6 +32,7 @@ Partial Class frmIndices
         'lvwIndices
         '
         Me.lvwIndices.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colName, Me.colValue, Me.colChg, Me.colPct, Me.colOpen, Me.colHigh, Me.colLow})
+        Me.lvwIndices.CheckBoxes = True
         Me.lvwIndices.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.lvwIndices.Dock = System.Windows.Forms.DockStyle.Fill
         Me.lvwIndices.FullRowSelect = True

@@ -33,8 +33,10 @@ Public Class frmIndices
         Dim oItem As ListViewItem = CType(m_htItems(iCode), ListViewItem)
         If oItem Is Nothing Then
             oItem = New ListViewItem(New String() {sName, "", "", "", "", "", ""})
+            oItem.Tag = iCode
             lvwIndices.Items.Add(oItem)
             m_htItems(iCode) = oItem
+            oItem.Checked = g_slIndices.Contains(iCode) AndAlso CType(g_slIndices(iCode), stMDIIndex).ShowIndex
         End If
         Return oItem
     End Function
@@ -90,6 +92,20 @@ Public Class frmIndices
             oItem.SubItems(4).Text = stIdx.OpeningIndex.ToString("0.00")
             oItem.SubItems(5).Text = stIdx.HighIndexValue.ToString("0.00")
             oItem.SubItems(6).Text = stIdx.LowIndexValue.ToString("0.00")
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+    End Sub
+
+    ''' <summary>A ticked index is shown on the indices toolbar with its change and percent.</summary>
+    Private Sub lvwIndices_ItemChecked(ByVal sender As Object, ByVal e As ItemCheckedEventArgs) Handles lvwIndices.ItemChecked
+        Try
+            If e.Item.Tag Is Nothing OrElse Not g_slIndices.Contains(e.Item.Tag) Then Exit Sub
+            Dim stMDIIdx As stMDIIndex = CType(g_slIndices(e.Item.Tag), stMDIIndex)
+            If stMDIIdx.ShowIndex = e.Item.Checked Then Exit Sub
+            stMDIIdx.ShowIndex = e.Item.Checked : stMDIIdx.ShowChg = e.Item.Checked : stMDIIdx.ShowPerc = e.Item.Checked
+            g_slIndices(e.Item.Tag) = stMDIIdx
+            g_objMDINeutrino.ShowIndexOnToolBar(stMDIIdx)
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -258,12 +258,15 @@ NextMW:
             If MwDataSent = True Then
                 'Add to Tick data
                 AddMW2TickData(MW)
-                If g_MWData.ContainsKey(MW.Token) = True Then
-                    ' Holds only the latest quote per token.
-                    g_MWData.Item(MW.Token) = MW
-                Else
-                    g_MWData.Add(MW.Token, MW)
-                End If
+                ' Quotes are processed on pool threads, so the cache is written by one at a time.
+                SyncLock g_MWData
+                    If g_MWData.ContainsKey(MW.Token) = True Then
+                        ' Holds only the latest quote per token.
+                        g_MWData.Item(MW.Token) = MW
+                    Else
+                        g_MWData.Add(MW.Token, MW)
+                    End If
+                End SyncLock
             Else
                 RequestStopBCastData(MW.Token)
 

@@ -65,6 +65,7 @@ Public Module mdlBC
                     stStatus.Normalmkt(Seg) = True
                 Next
                 oConn.Send(MessageCodes.MktStatus, stStatus)
+            Case MessageCodes.REQ_INDICES, MessageCodes.TopGainerRequest, MessageCodes.TopLoserRequest, MessageCodes.REQ_TOP_FIVE, MessageCodes.REQ_PIVOT_WATCH, MessageCodes.REQ_MKT_WATCH_LIST : mdlMarketStats.OnBC(oConn, MsgCd, byBody)
         End Select
     End Sub
 
@@ -90,6 +91,7 @@ Public Module mdlBC
                 oConn.Send(MessageCodes.SpdMD, g_objMarket.GetSpdMD(aLegs(0), aLegs(1)))
             Next
         Next
+        mdlMarketStats.Publish(aConns)
     End Sub
 
     Private Function Snapshot(ByVal ht As Hashtable) As ArrayList

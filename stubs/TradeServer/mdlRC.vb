@@ -46,6 +46,7 @@ Public Module mdlRC
                 stResp.ClientCode = oConn.UserID
                 stResp.Msg = "Logged off"
                 oConn.Send(MessageCodes.Logoff, stResp)
+            Case MessageCodes.REQ_GROUPS, MessageCodes.REQ_GROUP_TOKENS, MessageCodes.MKT_CLOSE_STATS, MessageCodes.SPAN_EXP_MGN : mdlMarketStats.OnRC(oConn, MsgCd, byBody)
         End Select
     End Sub
 
