@@ -248,7 +248,7 @@ Public Class frmMarketAlert
     Private Sub frmMarketAlert_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             If m_iScripCode <> 0 Then PopulateScripDetails(m_iScripCode)
-            pnlAlert.Enabled = False
+            pnlAlert.Enabled = (m_iScripCode <> 0)
             btnAddAlert.Visible = True
             btnUpdate.Visible = False
             ' Order options are only available when a trading segment is set.
