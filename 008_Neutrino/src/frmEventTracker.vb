@@ -65,7 +65,7 @@ Public Class frmEventTracker
     Private m_aTokens() As UInteger
 
 
-    Private m_htSelEvents As Hashtable
+    Private m_htSelEvents As New Hashtable
     Private m_objSL As CollectionMgmt.clsSL
 
 #End Region

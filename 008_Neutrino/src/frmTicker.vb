@@ -349,9 +349,9 @@ Public Class frmTicker
     ''' </summary>
     Public Sub AddToken(ByVal iToken As UInt32)
         Try
-            ' Presence is checked only in the cash list. Tokens of any type other than "C" or "D"
-            ' are ignored.
-            If Not m_slTickerCash.Contains(iToken) Then
+            ' Presence is checked in both lists. Tokens of any type other than "C" or "D" are
+            ' ignored.
+            If Not m_slTickerCash.Contains(iToken) AndAlso Not m_slTickerDeriv.Contains(iToken) Then
                 If g_objScripMaster.GetValue(iToken, "ExchType").ToString = "C" Then
                     Dim oTickerData As New GalneVex.Custom.TickerData
                     oTickerData.LastRate = 0
@@ -427,9 +427,10 @@ Public Class frmTicker
                 If stMW.PClose = 0 Then
                     oTickerData.PerChg = 0
                 Else
-                    ' PerChg is stored as a fraction and the "%" format multiplies it by 100. For
-                    ' example, LastRate 105 with PClose 100 gives 0.05, shown as "5.00 %".
-                    oTickerData.PerChg = (oTickerData.LastRate - stMW.PClose) / stMW.PClose
+                    ' PerChg is set as a percent and read back as a fraction, which the "%" format
+                    ' multiplies by 100. For example, LastRate 105 with PClose 100 sets 5, shown as
+                    ' "5.00 %".
+                    oTickerData.PerChg = (oTickerData.LastRate - stMW.PClose) / stMW.PClose * 100
                 End If
 
                 oTickerData.Token = stMW.Token
@@ -444,7 +445,7 @@ Public Class frmTicker
                 If stMW.PClose = 0 Then
                     oTickerData.PerChg = 0
                 Else
-                    oTickerData.PerChg = (oTickerData.LastRate - stMW.PClose) / stMW.PClose
+                    oTickerData.PerChg = (oTickerData.LastRate - stMW.PClose) / stMW.PClose * 100
                 End If
                 oTickerData.Token = stMW.Token
                 m_slTickerDeriv(stMW.Token) = oTickerData
