@@ -428,13 +428,10 @@ Partial Public Class clsScripMaster
             If oDRs.Length > 0 Then
                 sName = oDRs(0).Item("name").ToString().Trim()
                 sUnderlyingType = oDRs(0).Item("underlyingtype").ToString().Trim
-                ' Only rows whose underlyingtype is "S" get a call token; any other type returns
-                ' 0.
-                If sUnderlyingType = "S" Then
-                    sKiteFilter = "name='" & sName & "' and exch='N' and exchtype='D' and cptype='CA' and expiry=" & oDRs(0).Item("expiry").ToString & " and strikeprice=" & oDRs(0).Item("strikeprice").ToString
-                    oDRs = m_dtMerged.Select(sKiteFilter)
-                    If oDRs.Length > 0 Then Return Conv2UInt(oDRs(0).Item("scripcode"))
-                End If
+                ' Any underlying; a call is of type CE or CA, as GetPutToken looks up its put.
+                sKiteFilter = "name='" & sName & "' and exch='N' and exchtype='D' and cptype IN ('CE','CA') and expiry=" & oDRs(0).Item("expiry").ToString & " and strikeprice=" & oDRs(0).Item("strikeprice").ToString
+                oDRs = m_dtMerged.Select(sKiteFilter)
+                If oDRs.Length > 0 Then Return Conv2UInt(oDRs(0).Item("scripcode"))
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -452,7 +449,7 @@ Partial Public Class clsScripMaster
             sKiteFilter = "scripcode=" & iToken.ToString
             'Look it up in the merged DT
             oDRs = m_dtMerged.Select(sKiteFilter)
-            ' Unlike GetCallToken, no underlyingtype check is made; expiry and strike come from
+            ' As in GetCallToken, no underlyingtype check is made; expiry and strike come from
             ' the source row.
             If oDRs.Length > 0 Then
                 sName = oDRs(0).Item("name").ToString().Trim()
