@@ -17,36 +17,46 @@ Public Class OptionCalcTests
     Public Sub OptionCalculator_FilledFromAnOptionRow_GivesTheCallAndPutOfClsGreeksForThatStrike()
         m_oSession.LogIn()
         NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(NIFTY_CE_19800).Length > 0, "derivatives master")
+        ' The grid's layout is read from the program's folder, which for a test is the test host's:
+        ' the shipped one goes there as the user's copy.
+        Dim sUserDir As String = IO.Path.Combine(Application.StartupPath, gblVar.UserID)
+        IO.Directory.CreateDirectory(sUserDir)
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "OptCalc.grd"), IO.Path.Combine(sUserDir, "OptCalc.grd"), True)
 
-        ' A market watch with the call's row selected, then Market > Option Calculator (Ctrl+PgUp).
-        NeutrinoSession.OnUI(Function()
-                                 Dim frmMW As New frmMarketWatch(0)
-                                 frmMW.RestoreTokens = False
-                                 frmMW.MdiParent = g_objMDINeutrino
-                                 frmMW.Show()
-                                 frmMW.AddScrip2MW(NIFTY_CE_19800)
-                                 Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frmMW, "cfgMarketWatch")
-                                 grid.Row = grid.Rows.Fixed
-                                 frmMW.Activate()
-                                 MdiTests.Ctl(Of ToolStripMenuItem)(g_objMDINeutrino, "mnuMarket_OptionCalculator").PerformClick()
-                                 Return True
-                             End Function)
-        Dim frm As frmBlackScholes = g_ofrmOptCalc
-        Dim txt As Func(Of String, String) = Function(sName) MdiTests.Ctl(Of TextBox)(frm, sName).Text
-        Dim lvw As ListView = MdiTests.Ctl(Of ListView)(frm, "lvwResult")
-        NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() Val(txt("txtSpot")) > 0 AndAlso lvw.Items(0).SubItems(2).Text <> ""), "underlying's rate and a result")
+        Try
+            ' A market watch with the call's row selected, then Market > Option Calculator (Ctrl+PgUp).
+            NeutrinoSession.OnUI(Function()
+                                     Dim frmMW As New frmMarketWatch(0)
+                                     frmMW.RestoreTokens = False
+                                     frmMW.MdiParent = g_objMDINeutrino
+                                     frmMW.Show()
+                                     frmMW.AddScrip2MW(NIFTY_CE_19800)
+                                     Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frmMW, "cfgMarketWatch")
+                                     grid.Row = grid.Rows.Fixed
+                                     frmMW.Activate()
+                                     MdiTests.Ctl(Of ToolStripMenuItem)(g_objMDINeutrino, "mnuMarket_OptionCalculator").PerformClick()
+                                     Return True
+                                 End Function)
+            Dim frm As frmBlackScholes = g_ofrmOptCalc
+            Dim txt As Func(Of String, String) = Function(sName) MdiTests.Ctl(Of TextBox)(frm, sName).Text
+            Dim cfg As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "cfgResult")
+            Dim fnTheo As Func(Of Integer, String) = Function(i) If(cfg(cfg.Rows.Fixed + i, "Theo") Is Nothing, "", CDbl(cfg(cfg.Rows.Fixed + i, "Theo")).ToString("0.00"))
+            NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() Val(txt("txtSpot")) > 0 AndAlso fnTheo(0) <> ""), "underlying's rate and a result")
 
-        NeutrinoSession.OnUI(Function()
-                                 Assert.Equal(NIFTY_CE_19800, frm.CallToken)
-                                 Assert.Equal(NIFTY_PE_19800, frm.PutToken)
-                                 Assert.Equal(19800.0, Val(txt("txtStrike")))
-                                 Assert.True(Val(txt("txtDays")) > 0, "days to expiry")
-                                 Dim a() As Double = {Val(txt("txtSpot")), Val(txt("txtStrike")), Val(txt("txtRate")) / 100, Val(txt("txtDays")) / 365, Val(txt("txtVolatility")) / 100, Val(txt("txtYield")) / 100}
-                                 Dim oGreeks As New clsGreeks
-                                 Assert.Equal(oGreeks.blsCall(a(0), a(1), a(2), a(3), a(4), a(5)).ToString("0.00"), lvw.Items(0).SubItems(2).Text)
-                                 Assert.Equal(oGreeks.blsPut(a(0), a(1), a(2), a(3), a(4), a(5)).ToString("0.00"), lvw.Items(1).SubItems(2).Text)
-                                 Return True
-                             End Function)
+            NeutrinoSession.OnUI(Function()
+                                     Assert.Equal(NIFTY_CE_19800, frm.CallToken)
+                                     Assert.Equal(NIFTY_PE_19800, frm.PutToken)
+                                     Assert.Equal(19800.0, Val(txt("txtStrike")))
+                                     Assert.True(Val(txt("txtDays")) > 0, "days to expiry")
+                                     Dim a() As Double = {Val(txt("txtSpot")), Val(txt("txtStrike")), Val(txt("txtRate")) / 100, Val(txt("txtDays")) / 365, Val(txt("txtVolatility")) / 100, Val(txt("txtYield")) / 100}
+                                     Dim oGreeks As New clsGreeks
+                                     Assert.Equal(oGreeks.blsCall(a(0), a(1), a(2), a(3), a(4), a(5)).ToString("0.00"), fnTheo(0))
+                                     Assert.Equal(oGreeks.blsPut(a(0), a(1), a(2), a(3), a(4), a(5)).ToString("0.00"), fnTheo(1))
+                                     Return True
+                                 End Function)
+        Finally
+            IO.File.Delete(IO.Path.Combine(sUserDir, "OptCalc.grd"))
+        End Try
     End Sub
 
 End Class

@@ -38,16 +38,8 @@ Partial Class frmBlackScholes
         Me.lblPutCap = New System.Windows.Forms.Label
         Me.txtPutPrice = New System.Windows.Forms.TextBox
         Me.btnCalc = New System.Windows.Forms.Button
-        Me.lvwResult = New System.Windows.Forms.ListView
-        Me.colOpt = New System.Windows.Forms.ColumnHeader
-        Me.colContract = New System.Windows.Forms.ColumnHeader
-        Me.colTheo = New System.Windows.Forms.ColumnHeader
-        Me.colIV = New System.Windows.Forms.ColumnHeader
-        Me.colDelta = New System.Windows.Forms.ColumnHeader
-        Me.colGamma = New System.Windows.Forms.ColumnHeader
-        Me.colVega = New System.Windows.Forms.ColumnHeader
-        Me.colTheta = New System.Windows.Forms.ColumnHeader
-        Me.colRho = New System.Windows.Forms.ColumnHeader
+        Me.cfgResult = New C1.Win.C1FlexGrid.C1FlexGrid
+        CType(Me.cfgResult, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'lblUndCap
@@ -198,63 +190,16 @@ Partial Class frmBlackScholes
         Me.btnCalc.Name = "btnCalc"
         Me.btnCalc.TabIndex = 18
         '
-        'lvwResult
+        'cfgResult
         '
-        Me.lvwResult.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colOpt, Me.colContract, Me.colTheo, Me.colIV, Me.colDelta, Me.colGamma, Me.colVega, Me.colTheta, Me.colRho})
-        Me.lvwResult.FullRowSelect = True
-        Me.lvwResult.GridLines = True
-        Me.lvwResult.HideSelection = False
-        Me.lvwResult.MultiSelect = False
-        Me.lvwResult.View = System.Windows.Forms.View.Details
-        Me.lvwResult.Location = New System.Drawing.Point(10, 145)
-        Me.lvwResult.Size = New System.Drawing.Size(620, 70)
-        Me.lvwResult.Name = "lvwResult"
-        Me.lvwResult.TabIndex = 19
-        '
-        'colOpt
-        '
-        Me.colOpt.Text = ""
-        Me.colOpt.Width = 45
-        '
-        'colContract
-        '
-        Me.colContract.Text = "Contract"
-        Me.colContract.Width = 150
-        '
-        'colTheo
-        '
-        Me.colTheo.Text = "Theo. Price"
-        Me.colTheo.Width = 70
-        '
-        'colIV
-        '
-        Me.colIV.Text = "Impl. Vol"
-        Me.colIV.Width = 65
-        '
-        'colDelta
-        '
-        Me.colDelta.Text = "Delta"
-        Me.colDelta.Width = 60
-        '
-        'colGamma
-        '
-        Me.colGamma.Text = "Gamma"
-        Me.colGamma.Width = 60
-        '
-        'colVega
-        '
-        Me.colVega.Text = "Vega"
-        Me.colVega.Width = 60
-        '
-        'colTheta
-        '
-        Me.colTheta.Text = "Theta"
-        Me.colTheta.Width = 60
-        '
-        'colRho
-        '
-        Me.colRho.Text = "Rho"
-        Me.colRho.Width = 60
+        Me.cfgResult.AllowEditing = False
+        Me.cfgResult.ColumnInfo = "9,0,0,0,0,90,Columns:"
+        Me.cfgResult.Rows.Count = 1
+        Me.cfgResult.Rows.DefaultSize = 18
+        Me.cfgResult.Location = New System.Drawing.Point(10, 145)
+        Me.cfgResult.Size = New System.Drawing.Size(620, 70)
+        Me.cfgResult.Name = "cfgResult"
+        Me.cfgResult.TabIndex = 19
         '
         'frmBlackScholes
         '
@@ -280,11 +225,12 @@ Partial Class frmBlackScholes
         Me.Controls.Add(Me.lblPutCap)
         Me.Controls.Add(Me.txtPutPrice)
         Me.Controls.Add(Me.btnCalc)
-        Me.Controls.Add(Me.lvwResult)
+        Me.Controls.Add(Me.cfgResult)
         Me.KeyPreview = True
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
         Me.Name = "frmBlackScholes"
         Me.Text = "Option Calculator"
+        CType(Me.cfgResult, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -308,14 +254,5 @@ Partial Class frmBlackScholes
     Friend WithEvents lblPutCap As System.Windows.Forms.Label
     Friend WithEvents txtPutPrice As System.Windows.Forms.TextBox
     Friend WithEvents btnCalc As System.Windows.Forms.Button
-    Friend WithEvents lvwResult As System.Windows.Forms.ListView
-    Friend WithEvents colOpt As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colContract As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colTheo As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colIV As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colDelta As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colGamma As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colVega As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colTheta As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colRho As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgResult As C1.Win.C1FlexGrid.C1FlexGrid
 End Class

@@ -16,10 +16,26 @@ Public Class frmBlackScholes
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
-        lvwResult.Items.Add(New ListViewItem(New String() {"Call", "", "", "", "", "", "", "", ""}))
-        lvwResult.Items.Add(New ListViewItem(New String() {"Put", "", "", "", "", "", "", "", ""}))
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .Location = rect.Location
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+            .UserId = gblVar.UserID
+        End With
+        Dim objGridSettings As New GridSettings.clsGridSettings
+        With objGridSettings
+            .ParentForm = Me
+            .GridName = "OptCalc"
+            .Grid = cfgResult
+            .UserId = gblVar.UserID
+            .CloseOnEscapeKey = True
+        End With
+        ' A row for the call and one for the put, below the header.
+        cfgResult.Rows.Count = cfgResult.Rows.Fixed + 2
+        cfgResult(cfgResult.Rows.Fixed, 0) = "Call"
+        cfgResult(cfgResult.Rows.Fixed + 1, 0) = "Put"
     End Sub
 
     Public Property FutToken() As UInt32
@@ -77,8 +93,8 @@ Public Class frmBlackScholes
     Private Sub ShowScrips()
         Dim iUnd As UInt32 = If(m_iFutToken <> 0, m_iFutToken, m_iCashToken)
         lblUnderlying.Text = If(iUnd = 0, "", g_objScripMaster.GetSymbol(iUnd, "L"))
-        lvwResult.Items(0).SubItems(1).Text = If(m_iCallToken = 0, "", g_objScripMaster.GetSymbol(m_iCallToken, "L"))
-        lvwResult.Items(1).SubItems(1).Text = If(m_iPutToken = 0, "", g_objScripMaster.GetSymbol(m_iPutToken, "L"))
+        cfgResult(cfgResult.Rows.Fixed, "Contract") = If(m_iCallToken = 0, "", g_objScripMaster.GetSymbol(m_iCallToken, "L"))
+        cfgResult(cfgResult.Rows.Fixed + 1, "Contract") = If(m_iPutToken = 0, "", g_objScripMaster.GetSymbol(m_iPutToken, "L"))
     End Sub
 
     ''' <summary>
@@ -131,12 +147,12 @@ Public Class frmBlackScholes
             Dim dYield As Double = Conv2Dbl(txtYield.Text) / 100
             If dSpot <= 0 OrElse dStrike <= 0 OrElse dTime <= 0 OrElse dVol <= 0 Then Exit Sub
             With m_objGreeks
-                ShowResult(lvwResult.Items(0), .blsCall(dSpot, dStrike, dRate, dTime, dVol, dYield), Conv2Dbl(txtCallPrice.Text), _
+                ShowResult(cfgResult.Rows.Fixed, .blsCall(dSpot, dStrike, dRate, dTime, dVol, dYield), Conv2Dbl(txtCallPrice.Text), _
                     .DeltaCall(dSpot, dStrike, dRate, dTime, dVol, dYield), .Gamma(dSpot, dStrike, dRate, dTime, dVol, dYield), _
                     .Vega(dSpot, dStrike, dRate, dTime, dVol, dYield), .ThetaCall(dSpot, dStrike, dRate, dTime, dVol, dYield), _
                     .RhoCall(dSpot, dStrike, dRate, dTime, dVol, dYield), _
                     If(Conv2Dbl(txtCallPrice.Text) > 0, .IVCall(dSpot, dStrike, dRate, dTime, Conv2Dbl(txtCallPrice.Text), dYield), 0))
-                ShowResult(lvwResult.Items(1), .blsPut(dSpot, dStrike, dRate, dTime, dVol, dYield), Conv2Dbl(txtPutPrice.Text), _
+                ShowResult(cfgResult.Rows.Fixed + 1, .blsPut(dSpot, dStrike, dRate, dTime, dVol, dYield), Conv2Dbl(txtPutPrice.Text), _
                     .DeltaPut(dSpot, dStrike, dRate, dTime, dVol, dYield), .Gamma(dSpot, dStrike, dRate, dTime, dVol, dYield), _
                     .Vega(dSpot, dStrike, dRate, dTime, dVol, dYield), .ThetaPut(dSpot, dStrike, dRate, dTime, dVol, dYield), _
                     .RhoPut(dSpot, dStrike, dRate, dTime, dVol, dYield), _
@@ -147,24 +163,33 @@ Public Class frmBlackScholes
         End Try
     End Sub
 
-    Private Sub ShowResult(ByVal oItem As ListViewItem, ByVal dTheo As Double, ByVal dMkt As Double, ByVal dDelta As Double, _
+    Private Sub ShowResult(ByVal iRow As Integer, ByVal dTheo As Double, ByVal dMkt As Double, ByVal dDelta As Double, _
                            ByVal dGamma As Double, ByVal dVega As Double, ByVal dTheta As Double, ByVal dRho As Double, ByVal dIV As Double)
-        oItem.SubItems(2).Text = dTheo.ToString("0.00")
-        oItem.SubItems(3).Text = If(dMkt > 0, (dIV * 100).ToString("0.00") & "%", "")
-        oItem.SubItems(4).Text = dDelta.ToString("0.0000")
-        oItem.SubItems(5).Text = dGamma.ToString("0.0000")
-        oItem.SubItems(6).Text = dVega.ToString("0.0000")
-        oItem.SubItems(7).Text = dTheta.ToString("0.0000")
-        oItem.SubItems(8).Text = dRho.ToString("0.0000")
+        With cfgResult.Rows(iRow)
+            .Item("Theo") = dTheo
+            .Item("IV") = If(dMkt > 0, (dIV * 100).ToString("0.00") & "%", "")
+            .Item("Delta") = dDelta
+            .Item("Gamma") = dGamma
+            .Item("Vega") = dVega
+            .Item("Theta") = dTheta
+            .Item("Rho") = dRho
+        End With
     End Sub
 
     Private Sub btnCalc_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCalc.Click
-        Calculate()
+        Try
+            Calculate()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub frmBlackScholes_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then Me.Close()
-        If e.KeyCode = Keys.Enter Then Calculate()
+        Try
+            If e.KeyCode = Keys.Enter Then Calculate()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class

@@ -26,14 +26,8 @@ Partial Class frmContractWiseMargin
         Me.dtpExpiry = New System.Windows.Forms.DateTimePicker
         Me.cmbSegment = New System.Windows.Forms.ComboBox
         Me.btnGet = New System.Windows.Forms.Button
-        Me.lvwMargin = New System.Windows.Forms.ListView
-        Me.colContract = New System.Windows.Forms.ColumnHeader
-        Me.colSPANLong = New System.Windows.Forms.ColumnHeader
-        Me.colExpLong = New System.Windows.Forms.ColumnHeader
-        Me.colTotLong = New System.Windows.Forms.ColumnHeader
-        Me.colSPANShort = New System.Windows.Forms.ColumnHeader
-        Me.colExpShort = New System.Windows.Forms.ColumnHeader
-        Me.colTotShort = New System.Windows.Forms.ColumnHeader
+        Me.cfgMargin = New C1.Win.C1FlexGrid.C1FlexGrid
+        CType(Me.cfgMargin, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'pnlTop
@@ -92,52 +86,15 @@ Partial Class frmContractWiseMargin
         Me.btnGet.Name = "btnGet"
         Me.btnGet.TabIndex = 6
         '
-        'lvwMargin
+        'cfgMargin
         '
-        Me.lvwMargin.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colContract, Me.colSPANLong, Me.colExpLong, Me.colTotLong, Me.colSPANShort, Me.colExpShort, Me.colTotShort})
-        Me.lvwMargin.FullRowSelect = True
-        Me.lvwMargin.GridLines = True
-        Me.lvwMargin.HideSelection = False
-        Me.lvwMargin.MultiSelect = False
-        Me.lvwMargin.View = System.Windows.Forms.View.Details
-        Me.lvwMargin.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lvwMargin.Name = "lvwMargin"
-        Me.lvwMargin.TabIndex = 7
-        '
-        'colContract
-        '
-        Me.colContract.Text = "Contract"
-        Me.colContract.Width = 160
-        '
-        'colSPANLong
-        '
-        Me.colSPANLong.Text = "SPAN Long"
-        Me.colSPANLong.Width = 85
-        '
-        'colExpLong
-        '
-        Me.colExpLong.Text = "Exposure Long"
-        Me.colExpLong.Width = 85
-        '
-        'colTotLong
-        '
-        Me.colTotLong.Text = "Total Long"
-        Me.colTotLong.Width = 85
-        '
-        'colSPANShort
-        '
-        Me.colSPANShort.Text = "SPAN Short"
-        Me.colSPANShort.Width = 85
-        '
-        'colExpShort
-        '
-        Me.colExpShort.Text = "Exposure Short"
-        Me.colExpShort.Width = 85
-        '
-        'colTotShort
-        '
-        Me.colTotShort.Text = "Total Short"
-        Me.colTotShort.Width = 85
+        Me.cfgMargin.AllowEditing = False
+        Me.cfgMargin.ColumnInfo = "8,0,0,0,0,90,Columns:"
+        Me.cfgMargin.Rows.Count = 1
+        Me.cfgMargin.Rows.DefaultSize = 18
+        Me.cfgMargin.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cfgMargin.Name = "cfgMargin"
+        Me.cfgMargin.TabIndex = 7
         Me.pnlTop.Controls.Add(Me.lblSymbol)
         Me.pnlTop.Controls.Add(Me.txtSymbol)
         Me.pnlTop.Controls.Add(Me.cmbInstType)
@@ -150,11 +107,11 @@ Partial Class frmContractWiseMargin
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(700, 320)
-        Me.Controls.Add(Me.lvwMargin)
+        Me.Controls.Add(Me.cfgMargin)
         Me.Controls.Add(Me.pnlTop)
-        Me.KeyPreview = True
         Me.Name = "frmContractWiseMargin"
         Me.Text = "SPAN / Exposure Margin"
+        CType(Me.cfgMargin, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -166,12 +123,5 @@ Partial Class frmContractWiseMargin
     Friend WithEvents dtpExpiry As System.Windows.Forms.DateTimePicker
     Friend WithEvents cmbSegment As System.Windows.Forms.ComboBox
     Friend WithEvents btnGet As System.Windows.Forms.Button
-    Friend WithEvents lvwMargin As System.Windows.Forms.ListView
-    Friend WithEvents colContract As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colSPANLong As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colExpLong As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colTotLong As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colSPANShort As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colExpShort As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colTotShort As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgMargin As C1.Win.C1FlexGrid.C1FlexGrid
 End Class

@@ -11,8 +11,22 @@ Public Class frmContractWiseMargin
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .Location = rect.Location
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+            .UserId = gblVar.UserID
+        End With
+        Dim objGridSettings As New GridSettings.clsGridSettings
+        With objGridSettings
+            .ParentForm = Me
+            .GridName = "ContractWiseMargin"
+            .Grid = cfgMargin
+            .UserId = gblVar.UserID
+            .CloseOnEscapeKey = True
+        End With
         cmbInstType.Items.AddRange([Enum].GetNames(GetType(eInstType)))
         If cmbInstType.Items.Count > 0 Then cmbInstType.SelectedIndex = 0
         cmbSegment.Items.AddRange([Enum].GetNames(GetType(ExchSegment)))
@@ -30,7 +44,7 @@ Public Class frmContractWiseMargin
             stReq.InstType = CType([Enum].Parse(GetType(eInstType), cmbInstType.Text), eInstType)
             stReq.ExpiryDate = dtpExpiry.Value.Date
             stReq.Seg = CType([Enum].Parse(GetType(ExchSegment), cmbSegment.Text), ExchSegment)
-            lvwMargin.Items.Clear()
+            cfgMargin.Rows.Count = cfgMargin.Rows.Fixed
             ReqSPANExpMgn(stReq)
         Catch ex As Exception
             ErrorLog(ex)
@@ -43,24 +57,25 @@ Public Class frmContractWiseMargin
                 Me.Invoke(New dgDisplay(AddressOf DisplayRecords), New Object() {aData, sSymbol})
                 Exit Sub
             End If
-            lvwMargin.Items.Clear()
+            cfgMargin.Rows.Count = cfgMargin.Rows.Fixed
             If aData Is Nothing Then Exit Sub
             For Each stD As SPANExpMgnData In aData
                 If stD.Token = 0 Then Continue For
-                Dim oItem As New ListViewItem(New String() {g_objScripMaster.GetSymbol(stD.Token, "L"), _
-                    stD.SPANMgnLong.ToString("#,##0.00"), stD.ExpMgnLong.ToString("#,##0.00"), (stD.SPANMgnLong + stD.ExpMgnLong).ToString("#,##0.00"), _
-                    stD.SPANMgnShort.ToString("#,##0.00"), stD.ExpMgnShort.ToString("#,##0.00"), (stD.SPANMgnShort + stD.ExpMgnShort).ToString("#,##0.00")})
-                oItem.Tag = stD
-                lvwMargin.Items.Add(oItem)
+                With cfgMargin.Rows.Add
+                    .Item("Token") = stD.Token
+                    .Item("Contract") = g_objScripMaster.GetSymbol(stD.Token, "L")
+                    .Item("SPANLong") = stD.SPANMgnLong
+                    .Item("ExpLong") = stD.ExpMgnLong
+                    .Item("TotLong") = stD.SPANMgnLong + stD.ExpMgnLong
+                    .Item("SPANShort") = stD.SPANMgnShort
+                    .Item("ExpShort") = stD.ExpMgnShort
+                    .Item("TotShort") = stD.SPANMgnShort + stD.ExpMgnShort
+                End With
             Next
             Me.Text = "SPAN / Exposure Margin - " & sSymbol
         Catch ex As Exception
             ErrorLog(ex)
         End Try
-    End Sub
-
-    Private Sub frmContractWiseMargin_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then Me.Close()
     End Sub
 
 End Class

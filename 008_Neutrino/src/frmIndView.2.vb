@@ -2,39 +2,50 @@ Imports GalneVex.Custom
 
 Partial Public Class frmIndView
 
+    Private m_aIdxIDs() As Int16
+
     ''' <summary>
     ''' The indices shown, top to bottom (the workspace keeps them). Set, it lays out their rows
     ''' in that order before any value arrives.
     ''' </summary>
     Public Property IdxIDs() As Int16()
         Get
-            Dim alIDs As New List(Of KeyValuePair(Of Integer, Int16))
-            For Each de As DictionaryEntry In m_htItems
-                If TypeOf de.Key Is eIndices Then
-                    alIDs.Add(New KeyValuePair(Of Integer, Int16)(CType(de.Value, ListViewItem).Index, CShort(de.Key)))
-                End If
+            Dim alIDs As New List(Of Int16)
+            If cfgIndView.Cols.IndexOf("Key") < 0 Then Return If(m_aIdxIDs, alIDs.ToArray)
+            For iRow As Integer = cfgIndView.Rows.Fixed To cfgIndView.Rows.Count - 1
+                If TypeOf cfgIndView(iRow, "Key") Is eIndices Then alIDs.Add(CShort(cfgIndView(iRow, "Key")))
             Next
-            alIDs.Sort(Function(a, b) a.Key.CompareTo(b.Key))
-            Return alIDs.ConvertAll(Function(kv) kv.Value).ToArray
+            Return alIDs.ToArray
         End Get
         Set(ByVal value As Int16())
-            For Each iID As Int16 In value
-                Dim eIdx As eIndices = CType(iID, eIndices)
-                If Not m_htItems.ContainsKey(eIdx) Then
-                    Dim oItem As New ListViewItem(New String() {eIdx.ToString, "", ""})
-                    lvwIndices.Items.Add(oItem)
-                    m_htItems(eIdx) = oItem
-                End If
-            Next
+            m_aIdxIDs = value
+            If cfgIndView.Cols.IndexOf("Key") >= 0 Then AfterFormLoad()
         End Set
     End Property
 
+    ''' <summary>Once the columns have their names, the rows of the indices kept by the workspace.</summary>
+    Private Sub AfterFormLoad()
+        Try
+            If m_aIdxIDs Is Nothing Then Exit Sub
+            For Each iID As Int16 In m_aIdxIDs
+                Dim eIdx As eIndices = CType(iID, eIndices)
+                KeyRow(eIdx, eIdx.ToString)
+            Next
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+    End Sub
+
     ''' <summary>A packet of several indices: each is shown as ProcessIndex shows one.</summary>
     Public Sub ProcessIndices(ByVal stIndices As Indices)
-        If stIndices.Indices Is Nothing Then Exit Sub
-        For Each stIdx As Index In stIndices.Indices
-            ProcessIndex(stIdx)
-        Next
+        Try
+            If stIndices.Indices Is Nothing Then Exit Sub
+            For Each stIdx As Index In stIndices.Indices
+                ProcessIndex(stIdx)
+            Next
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Delegate Sub dgUpdateADSDetails1(ByVal stADS As ADST)
@@ -50,15 +61,11 @@ Partial Public Class frmIndView
                 Me.BeginInvoke(New dgUpdateADSDetails1(AddressOf UpdateADSDetails1), stADS)
                 Exit Sub
             End If
-            Dim oItem As ListViewItem = CType(m_htItems(stADS.ADSName), ListViewItem)
-            If oItem Is Nothing Then
-                oItem = New ListViewItem(New String() {stADS.ADSName, "", ""})
-                lvwIndices.Items.Add(oItem)
-                m_htItems(stADS.ADSName) = oItem
-            End If
-            oItem.SubItems(1).Text = "A " & stADS.Adv & " / D " & stADS.Dec
-            oItem.SubItems(2).Text = "S " & stADS.Same
-            oItem.ForeColor = If(stADS.Adv >= stADS.Dec, Color.Lime, Color.Red)
+            If cfgIndView.Cols.IndexOf("Key") < 0 Then Exit Sub
+            Dim oRow As C1.Win.C1FlexGrid.Row = KeyRow(stADS.ADSName, stADS.ADSName)
+            oRow("Value") = "A " & stADS.Adv & " / D " & stADS.Dec
+            oRow("Pct") = "S " & stADS.Same
+            oRow.StyleNew.ForeColor = If(stADS.Adv >= stADS.Dec, Color.Lime, Color.Red)
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -19,62 +19,39 @@ Partial Class frmIndView
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.lvwIndices = New System.Windows.Forms.ListView
-        Me.colName = New System.Windows.Forms.ColumnHeader
-        Me.colValue = New System.Windows.Forms.ColumnHeader
-        Me.colPct = New System.Windows.Forms.ColumnHeader
+        Me.cfgIndView = New C1.Win.C1FlexGrid.C1FlexGrid
+        CType(Me.cfgIndView, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
-        'lvwIndices
+        'cfgIndView
         '
-        Me.lvwIndices.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colName, Me.colValue, Me.colPct})
-        Me.lvwIndices.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.lvwIndices.BackColor = System.Drawing.Color.Black
-        Me.lvwIndices.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lvwIndices.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Bold)
-        Me.lvwIndices.ForeColor = System.Drawing.Color.White
-        Me.lvwIndices.FullRowSelect = True
-        Me.lvwIndices.HideSelection = False
-        Me.lvwIndices.Location = New System.Drawing.Point(0, 0)
-        Me.lvwIndices.Name = "lvwIndices"
-        Me.lvwIndices.Size = New System.Drawing.Size(300, 240)
-        Me.lvwIndices.TabIndex = 0
-        Me.lvwIndices.View = System.Windows.Forms.View.Details
-        '
-        'colName
-        '
-        Me.colName.Name = "colName"
-        Me.colName.Text = "Index"
-        Me.colName.Width = 130
-        '
-        'colValue
-        '
-        Me.colValue.Name = "colValue"
-        Me.colValue.Text = "Value"
-        Me.colValue.Width = 80
-        '
-        'colPct
-        '
-        Me.colPct.Name = "colPct"
-        Me.colPct.Text = "% Chg"
-        Me.colPct.Width = 70
+        Me.cfgIndView.AllowEditing = False
+        Me.cfgIndView.ColumnInfo = "4,0,0,0,0,90,Columns:"
+        Me.cfgIndView.Rows.Count = 1
+        Me.cfgIndView.Rows.DefaultSize = 24
+        Me.cfgIndView.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cfgIndView.BackColor = System.Drawing.Color.Black
+        Me.cfgIndView.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cfgIndView.Font = New System.Drawing.Font("Microsoft Sans Serif", 12.0!, System.Drawing.FontStyle.Bold)
+        Me.cfgIndView.ForeColor = System.Drawing.Color.White
+        Me.cfgIndView.Location = New System.Drawing.Point(0, 0)
+        Me.cfgIndView.Name = "cfgIndView"
+        Me.cfgIndView.Size = New System.Drawing.Size(300, 240)
+        Me.cfgIndView.TabIndex = 0
         '
         'frmIndView
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(300, 240)
-        Me.Controls.Add(Me.lvwIndices)
+        Me.Controls.Add(Me.cfgIndView)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.SizableToolWindow
-        Me.KeyPreview = True
         Me.Name = "frmIndView"
         Me.Text = "Indices View"
+        CType(Me.cfgIndView, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents lvwIndices As System.Windows.Forms.ListView
-    Friend WithEvents colName As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colValue As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colPct As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgIndView As C1.Win.C1FlexGrid.C1FlexGrid
 End Class

@@ -3,22 +3,42 @@ Imports GalneVex.Custom
 
 ''' <summary>
 ''' Live indices: one line per index with value, change and the day's range, updated from the
-''' broadcast (ProcessIndex, ProcessIndices) and from the stored figures in g_slIndices.
+''' broadcast (ProcessIndex, ProcessIndices) and from the stored figures in g_slIndices. A ticked
+''' Bar shows the index on the indices toolbar.
 ''' </summary>
 Public Class frmIndices
-    Private m_htItems As New Hashtable
 
     Private Delegate Sub dgProcessIndex(ByVal stIdx As GalneVex.Custom.Index)
     Private Delegate Sub dgProcessIdxID(ByVal iIndexID As Short)
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .Location = rect.Location
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+            .UserId = gblVar.UserID
+        End With
+        Dim objGridSettings As New GridSettings.clsGridSettings
+        With objGridSettings
+            .ParentForm = Me
+            .GridName = "Indices"
+            .Grid = cfgIndices
+            .UserId = gblVar.UserID
+            .CloseOnEscapeKey = True
+            AddHandler .AfterFormLoad, AddressOf AfterFormLoad
+        End With
     End Sub
 
-    Private Sub frmIndices_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    ''' <summary>Once the columns have their names: only Bar is edited, and the stored indices are shown.</summary>
+    Private Sub AfterFormLoad()
         Try
+            For iCol As Integer = 0 To cfgIndices.Cols.Count - 1
+                cfgIndices.Cols(iCol).AllowEditing = (cfgIndices.Cols(iCol).Name = "Show")
+            Next
+            cfgIndices.Cols("Show").DataType = GetType(Boolean)
             If Not g_slIndices Is Nothing Then
                 For Each oKey As Object In g_slIndices.Keys
                     ProcessIndices(CShort(oKey))
@@ -29,23 +49,21 @@ Public Class frmIndices
         End Try
     End Sub
 
-    Private Function IdxItem(ByVal iCode As Short, ByVal sName As String) As ListViewItem
-        Dim oItem As ListViewItem = CType(m_htItems(iCode), ListViewItem)
-        If oItem Is Nothing Then
-            oItem = New ListViewItem(New String() {sName, "", "", "", "", "", ""})
-            oItem.Tag = iCode
-            lvwIndices.Items.Add(oItem)
-            m_htItems(iCode) = oItem
-            oItem.Checked = g_slIndices.Contains(iCode) AndAlso CType(g_slIndices(iCode), stMDIIndex).ShowIndex
-        End If
-        Return oItem
+    Private Function IdxRow(ByVal iCode As Short, ByVal sName As String) As C1.Win.C1FlexGrid.Row
+        Dim iRow As Integer = cfgIndices.FindRow(iCode, cfgIndices.Rows.Fixed, cfgIndices.Cols("Code").Index, False)
+        If iRow >= 0 Then Return cfgIndices.Rows(iRow)
+        Dim oRow As C1.Win.C1FlexGrid.Row = cfgIndices.Rows.Add
+        oRow("Code") = iCode
+        oRow("Name") = sName
+        oRow("Show") = g_slIndices.Contains(iCode) AndAlso CType(g_slIndices(iCode), stMDIIndex).ShowIndex
+        Return oRow
     End Function
 
-    Private Sub ShowIdx(ByVal oItem As ListViewItem, ByVal sngValue As Single, ByVal sngChg As Single, ByVal sngPct As Single)
-        oItem.SubItems(1).Text = sngValue.ToString("0.00")
-        oItem.SubItems(2).Text = sngChg.ToString("0.00")
-        oItem.SubItems(3).Text = sngPct.ToString("0.00")
-        oItem.ForeColor = If(sngChg < 0, Color.Red, If(sngChg > 0, Color.Green, lvwIndices.ForeColor))
+    Private Sub ShowIdx(ByVal oRow As C1.Win.C1FlexGrid.Row, ByVal sngValue As Single, ByVal sngChg As Single, ByVal sngPct As Single)
+        oRow("Value") = sngValue
+        oRow("Chg") = sngChg
+        oRow("Pct") = sngPct
+        oRow.StyleNew.ForeColor = If(sngChg < 0, Color.Red, If(sngChg > 0, Color.Green, cfgIndices.ForeColor))
     End Sub
 
     Public Sub ProcessIndices(ByVal stIndices As GalneVex.Custom.Indices)
@@ -69,10 +87,10 @@ Public Class frmIndices
                 Me.BeginInvoke(New dgProcessIdxID(AddressOf ProcessIndices), iIndexID)
                 Exit Sub
             End If
-            If g_slIndices Is Nothing OrElse Not g_slIndices.Contains(iIndexID) Then Exit Sub
+            If g_slIndices Is Nothing OrElse Not g_slIndices.Contains(iIndexID) OrElse cfgIndices.Cols.IndexOf("Code") < 0 Then Exit Sub
             Dim stMDIIdx As stMDIIndex = CType(g_slIndices(iIndexID), stMDIIndex)
             With stMDIIdx.Index
-                ShowIdx(IdxItem(iIndexID, .IndexName.Trim), .IndexValue, .Change, .PercentChange)
+                ShowIdx(IdxRow(iIndexID, .IndexName.Trim), .IndexValue, .Change, .PercentChange)
             End With
         Catch ex As Exception
             ErrorLog(ex)
@@ -86,33 +104,33 @@ Public Class frmIndices
                 Me.BeginInvoke(New dgProcessIndex(AddressOf ProcessIndex), stIdx)
                 Exit Sub
             End If
-            Dim oItem As ListViewItem = IdxItem(CShort(stIdx.IndexCode), stIdx.IndexName)
+            If cfgIndices.Cols.IndexOf("Code") < 0 Then Exit Sub
+            Dim oRow As C1.Win.C1FlexGrid.Row = IdxRow(CShort(stIdx.IndexCode), stIdx.IndexName)
             Dim sngPrev As Single = stIdx.ClosingIndex
-            ShowIdx(oItem, stIdx.IndexValue, If(sngPrev = 0, 0, stIdx.IndexValue - sngPrev), stIdx.PercentChange)
-            oItem.SubItems(4).Text = stIdx.OpeningIndex.ToString("0.00")
-            oItem.SubItems(5).Text = stIdx.HighIndexValue.ToString("0.00")
-            oItem.SubItems(6).Text = stIdx.LowIndexValue.ToString("0.00")
+            ShowIdx(oRow, stIdx.IndexValue, If(sngPrev = 0, 0, stIdx.IndexValue - sngPrev), stIdx.PercentChange)
+            oRow("Open") = stIdx.OpeningIndex
+            oRow("High") = stIdx.HighIndexValue
+            oRow("Low") = stIdx.LowIndexValue
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
 
     ''' <summary>A ticked index is shown on the indices toolbar with its change and percent.</summary>
-    Private Sub lvwIndices_ItemChecked(ByVal sender As Object, ByVal e As ItemCheckedEventArgs) Handles lvwIndices.ItemChecked
+    Private Sub cfgIndices_AfterEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles cfgIndices.AfterEdit
         Try
-            If e.Item.Tag Is Nothing OrElse Not g_slIndices.Contains(e.Item.Tag) Then Exit Sub
-            Dim stMDIIdx As stMDIIndex = CType(g_slIndices(e.Item.Tag), stMDIIndex)
-            If stMDIIdx.ShowIndex = e.Item.Checked Then Exit Sub
-            stMDIIdx.ShowIndex = e.Item.Checked : stMDIIdx.ShowChg = e.Item.Checked : stMDIIdx.ShowPerc = e.Item.Checked
-            g_slIndices(e.Item.Tag) = stMDIIdx
+            If cfgIndices.Cols(e.Col).Name <> "Show" Then Exit Sub
+            Dim oKey As Object = CShort(cfgIndices(e.Row, "Code"))
+            If Not g_slIndices.Contains(oKey) Then Exit Sub
+            Dim bShow As Boolean = CBool(cfgIndices(e.Row, "Show"))
+            Dim stMDIIdx As stMDIIndex = CType(g_slIndices(oKey), stMDIIndex)
+            If stMDIIdx.ShowIndex = bShow Then Exit Sub
+            stMDIIdx.ShowIndex = bShow : stMDIIdx.ShowChg = bShow : stMDIIdx.ShowPerc = bShow
+            g_slIndices(oKey) = stMDIIdx
             g_objMDINeutrino.ShowIndexOnToolBar(stMDIIdx)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
-    End Sub
-
-    Private Sub frmIndices_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then Me.Close()
     End Sub
 
 End Class

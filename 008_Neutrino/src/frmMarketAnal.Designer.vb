@@ -24,24 +24,14 @@ Partial Class frmMarketAnal
         Me.btnRefresh = New System.Windows.Forms.Button
         Me.tabAnal = New System.Windows.Forms.TabControl
         Me.tpgGainers = New System.Windows.Forms.TabPage
-        Me.lvwGainers = New System.Windows.Forms.ListView
-        Me.colGScrip = New System.Windows.Forms.ColumnHeader
-        Me.colGLTP = New System.Windows.Forms.ColumnHeader
-        Me.colGPClose = New System.Windows.Forms.ColumnHeader
-        Me.colGChg = New System.Windows.Forms.ColumnHeader
-        Me.colGPChg = New System.Windows.Forms.ColumnHeader
+        Me.cfgGainers = New C1.Win.C1FlexGrid.C1FlexGrid
+        CType(Me.cfgGainers, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.tpgLosers = New System.Windows.Forms.TabPage
-        Me.lvwLosers = New System.Windows.Forms.ListView
-        Me.colLScrip = New System.Windows.Forms.ColumnHeader
-        Me.colLLTP = New System.Windows.Forms.ColumnHeader
-        Me.colLPClose = New System.Windows.Forms.ColumnHeader
-        Me.colLChg = New System.Windows.Forms.ColumnHeader
-        Me.colLPChg = New System.Windows.Forms.ColumnHeader
+        Me.cfgLosers = New C1.Win.C1FlexGrid.C1FlexGrid
+        CType(Me.cfgLosers, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.tpgTraded = New System.Windows.Forms.TabPage
-        Me.lvwTraded = New System.Windows.Forms.ListView
-        Me.colTScrip = New System.Windows.Forms.ColumnHeader
-        Me.colTLTP = New System.Windows.Forms.ColumnHeader
-        Me.colTValue = New System.Windows.Forms.ColumnHeader
+        Me.cfgTraded = New C1.Win.C1FlexGrid.C1FlexGrid
+        CType(Me.cfgTraded, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'pnlTop
@@ -80,42 +70,15 @@ Partial Class frmMarketAnal
         Me.tpgGainers.UseVisualStyleBackColor = True
         Me.tpgGainers.Name = "tpgGainers"
         '
-        'lvwGainers
+        'cfgGainers
         '
-        Me.lvwGainers.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colGScrip, Me.colGLTP, Me.colGPClose, Me.colGChg, Me.colGPChg})
-        Me.lvwGainers.FullRowSelect = True
-        Me.lvwGainers.GridLines = True
-        Me.lvwGainers.HideSelection = False
-        Me.lvwGainers.MultiSelect = False
-        Me.lvwGainers.View = System.Windows.Forms.View.Details
-        Me.lvwGainers.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lvwGainers.Name = "lvwGainers"
-        Me.lvwGainers.TabIndex = 4
-        '
-        'colGScrip
-        '
-        Me.colGScrip.Text = "Scrip"
-        Me.colGScrip.Width = 140
-        '
-        'colGLTP
-        '
-        Me.colGLTP.Text = "Last Rate"
-        Me.colGLTP.Width = 70
-        '
-        'colGPClose
-        '
-        Me.colGPClose.Text = "Prev. Close"
-        Me.colGPClose.Width = 70
-        '
-        'colGChg
-        '
-        Me.colGChg.Text = "Change"
-        Me.colGChg.Width = 60
-        '
-        'colGPChg
-        '
-        Me.colGPChg.Text = "% Chg"
-        Me.colGPChg.Width = 55
+        Me.cfgGainers.AllowEditing = False
+        Me.cfgGainers.ColumnInfo = "7,0,0,0,0,90,Columns:"
+        Me.cfgGainers.Rows.Count = 1
+        Me.cfgGainers.Rows.DefaultSize = 18
+        Me.cfgGainers.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cfgGainers.Name = "cfgGainers"
+        Me.cfgGainers.TabIndex = 4
         '
         'tpgLosers
         '
@@ -123,42 +86,15 @@ Partial Class frmMarketAnal
         Me.tpgLosers.UseVisualStyleBackColor = True
         Me.tpgLosers.Name = "tpgLosers"
         '
-        'lvwLosers
+        'cfgLosers
         '
-        Me.lvwLosers.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colLScrip, Me.colLLTP, Me.colLPClose, Me.colLChg, Me.colLPChg})
-        Me.lvwLosers.FullRowSelect = True
-        Me.lvwLosers.GridLines = True
-        Me.lvwLosers.HideSelection = False
-        Me.lvwLosers.MultiSelect = False
-        Me.lvwLosers.View = System.Windows.Forms.View.Details
-        Me.lvwLosers.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lvwLosers.Name = "lvwLosers"
-        Me.lvwLosers.TabIndex = 5
-        '
-        'colLScrip
-        '
-        Me.colLScrip.Text = "Scrip"
-        Me.colLScrip.Width = 140
-        '
-        'colLLTP
-        '
-        Me.colLLTP.Text = "Last Rate"
-        Me.colLLTP.Width = 70
-        '
-        'colLPClose
-        '
-        Me.colLPClose.Text = "Prev. Close"
-        Me.colLPClose.Width = 70
-        '
-        'colLChg
-        '
-        Me.colLChg.Text = "Change"
-        Me.colLChg.Width = 60
-        '
-        'colLPChg
-        '
-        Me.colLPChg.Text = "% Chg"
-        Me.colLPChg.Width = 55
+        Me.cfgLosers.AllowEditing = False
+        Me.cfgLosers.ColumnInfo = "7,0,0,0,0,90,Columns:"
+        Me.cfgLosers.Rows.Count = 1
+        Me.cfgLosers.Rows.DefaultSize = 18
+        Me.cfgLosers.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cfgLosers.Name = "cfgLosers"
+        Me.cfgLosers.TabIndex = 5
         '
         'tpgTraded
         '
@@ -166,40 +102,23 @@ Partial Class frmMarketAnal
         Me.tpgTraded.UseVisualStyleBackColor = True
         Me.tpgTraded.Name = "tpgTraded"
         '
-        'lvwTraded
+        'cfgTraded
         '
-        Me.lvwTraded.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colTScrip, Me.colTLTP, Me.colTValue})
-        Me.lvwTraded.FullRowSelect = True
-        Me.lvwTraded.GridLines = True
-        Me.lvwTraded.HideSelection = False
-        Me.lvwTraded.MultiSelect = False
-        Me.lvwTraded.View = System.Windows.Forms.View.Details
-        Me.lvwTraded.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lvwTraded.Name = "lvwTraded"
-        Me.lvwTraded.TabIndex = 6
-        '
-        'colTScrip
-        '
-        Me.colTScrip.Text = "Scrip"
-        Me.colTScrip.Width = 140
-        '
-        'colTLTP
-        '
-        Me.colTLTP.Text = "Last Rate"
-        Me.colTLTP.Width = 70
-        '
-        'colTValue
-        '
-        Me.colTValue.Text = "Traded Value"
-        Me.colTValue.Width = 100
+        Me.cfgTraded.AllowEditing = False
+        Me.cfgTraded.ColumnInfo = "7,0,0,0,0,90,Columns:"
+        Me.cfgTraded.Rows.Count = 1
+        Me.cfgTraded.Rows.DefaultSize = 18
+        Me.cfgTraded.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cfgTraded.Name = "cfgTraded"
+        Me.cfgTraded.TabIndex = 6
         Me.pnlTop.Controls.Add(Me.cmbSegment)
         Me.pnlTop.Controls.Add(Me.btnRefresh)
         Me.tabAnal.Controls.Add(Me.tpgGainers)
-        Me.tpgGainers.Controls.Add(Me.lvwGainers)
+        Me.tpgGainers.Controls.Add(Me.cfgGainers)
         Me.tabAnal.Controls.Add(Me.tpgLosers)
-        Me.tpgLosers.Controls.Add(Me.lvwLosers)
+        Me.tpgLosers.Controls.Add(Me.cfgLosers)
         Me.tabAnal.Controls.Add(Me.tpgTraded)
-        Me.tpgTraded.Controls.Add(Me.lvwTraded)
+        Me.tpgTraded.Controls.Add(Me.cfgTraded)
         '
         'frmMarketAnal
         '
@@ -208,9 +127,11 @@ Partial Class frmMarketAnal
         Me.ClientSize = New System.Drawing.Size(420, 340)
         Me.Controls.Add(Me.tabAnal)
         Me.Controls.Add(Me.pnlTop)
-        Me.KeyPreview = True
         Me.Name = "frmMarketAnal"
         Me.Text = "Market Activity"
+        CType(Me.cfgGainers, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.cfgLosers, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.cfgTraded, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -220,22 +141,9 @@ Partial Class frmMarketAnal
     Friend WithEvents btnRefresh As System.Windows.Forms.Button
     Friend WithEvents tabAnal As System.Windows.Forms.TabControl
     Friend WithEvents tpgGainers As System.Windows.Forms.TabPage
-    Friend WithEvents lvwGainers As System.Windows.Forms.ListView
-    Friend WithEvents colGScrip As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colGLTP As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colGPClose As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colGChg As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colGPChg As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgGainers As C1.Win.C1FlexGrid.C1FlexGrid
     Friend WithEvents tpgLosers As System.Windows.Forms.TabPage
-    Friend WithEvents lvwLosers As System.Windows.Forms.ListView
-    Friend WithEvents colLScrip As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colLLTP As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colLPClose As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colLChg As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colLPChg As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgLosers As C1.Win.C1FlexGrid.C1FlexGrid
     Friend WithEvents tpgTraded As System.Windows.Forms.TabPage
-    Friend WithEvents lvwTraded As System.Windows.Forms.ListView
-    Friend WithEvents colTScrip As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colTLTP As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colTValue As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgTraded As C1.Win.C1FlexGrid.C1FlexGrid
 End Class

@@ -13,8 +13,26 @@ Public Class frmMarketAnal
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .Location = rect.Location
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+            .UserId = gblVar.UserID
+            .CloseOnEscapeKey = True
+        End With
+        ' Gainers and losers share one shipped layout.
+        For Each oGrid As Object() In New Object()() {New Object() {cfgGainers, "TopGainers", "TopGainLose"}, New Object() {cfgLosers, "TopLosers", "TopGainLose"}, New Object() {cfgTraded, "TopTraded", "TopTraded"}}
+            Dim objGridSettings As New GridSettings.clsGridSettings
+            With objGridSettings
+                .ParentForm = Me
+                .GridName = CStr(oGrid(1))
+                .DefaultGridName = CStr(oGrid(2))
+                .Grid = CType(oGrid(0), C1.Win.C1FlexGrid.C1FlexGrid)
+                .UserId = gblVar.UserID
+            End With
+        Next
         cmbSegment.Items.AddRange(New Object() {ExchSegment.NSECash, ExchSegment.BSECash, ExchSegment.NSEFO})
         cmbSegment.SelectedIndex = 0
     End Sub
@@ -36,27 +54,37 @@ Public Class frmMarketAnal
     End Sub
 
     Private Sub btnRefresh_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRefresh.Click, cmbSegment.SelectionChangeCommitted
-        RequestAll()
+        Try
+            RequestAll()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub frmMarketAnal_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
-        RequestAll()
+        Try
+            RequestAll()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
-    Private Sub FillGL(ByVal lvw As ListView, ByVal Seg As ExchSegment, ByVal aGL() As stTopGainerLoser)
+    Private Sub FillGL(ByVal cfg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal Seg As ExchSegment, ByVal aGL() As stTopGainerLoser)
         If Seg <> Segment OrElse aGL Is Nothing Then Exit Sub
-        lvw.BeginUpdate()
-        lvw.Items.Clear()
+        cfg.Rows.Count = cfg.Rows.Fixed
         For Each stGL As stTopGainerLoser In aGL
             If stGL.Token = 0 Then Continue For
             Dim sngChg As Single = stGL.LastRate - stGL.PrevClose
-            Dim oItem As New ListViewItem(New String() {g_objScripMaster.GetSymbol(stGL.Token, "L"), stGL.LastRate.ToString("0.00"), _
-                stGL.PrevClose.ToString("0.00"), sngChg.ToString("0.00"), (Divide(sngChg, stGL.PrevClose) * 100).ToString("0.00")})
-            oItem.Tag = stGL.Token
-            lvw.Items.Add(oItem)
+            With cfg.Rows.Add
+                .Item("Token") = stGL.Token
+                .Item("Scrip") = g_objScripMaster.GetSymbol(stGL.Token, "L")
+                .Item("LastRate") = stGL.LastRate
+                .Item("PClose") = stGL.PrevClose
+                .Item("Chg") = sngChg
+                .Item("PChg") = Divide(sngChg, stGL.PrevClose) * 100
+            End With
             RequestBCastData(stGL.Token)
         Next
-        lvw.EndUpdate()
     End Sub
 
     Public Sub DispTopGainer(ByVal Seg As ExchSegment, ByVal aGL() As stTopGainerLoser)
@@ -64,7 +92,7 @@ Public Class frmMarketAnal
             Me.Invoke(New dgDispGL(AddressOf DispTopGainer), Seg, aGL)
             Exit Sub
         End If
-        FillGL(lvwGainers, Seg, aGL)
+        FillGL(cfgGainers, Seg, aGL)
     End Sub
 
     Public Sub DispTopLoser(ByVal Seg As ExchSegment, ByVal aGL() As stTopGainerLoser)
@@ -72,7 +100,7 @@ Public Class frmMarketAnal
             Me.Invoke(New dgDispGL(AddressOf DispTopLoser), Seg, aGL)
             Exit Sub
         End If
-        FillGL(lvwLosers, Seg, aGL)
+        FillGL(cfgLosers, Seg, aGL)
     End Sub
 
     ''' <summary>
@@ -84,17 +112,16 @@ Public Class frmMarketAnal
             Exit Sub
         End If
         If Seg <> Segment OrElse aTrd Is Nothing Then Exit Sub
-        lvwTraded.BeginUpdate()
-        lvwTraded.Items.Clear()
+        cfgTraded.Rows.Count = cfgTraded.Rows.Fixed
         For Each stT As stTopTraded In aTrd
             If stT.Token = 0 Then Continue For
-            Dim oItem As New ListViewItem(New String() {g_objScripMaster.GetSymbol(stT.Token, "L"), "", _
-                Divide(stT.TradedValue, gblPref.TrdValDivisor).ToString("#,##0.00")})
-            oItem.Tag = stT.Token
-            lvwTraded.Items.Add(oItem)
+            With cfgTraded.Rows.Add
+                .Item("Token") = stT.Token
+                .Item("Scrip") = g_objScripMaster.GetSymbol(stT.Token, "L")
+                .Item("Value") = Divide(stT.TradedValue, gblPref.TrdValDivisor)
+            End With
             RequestBCastData(stT.Token)
         Next
-        lvwTraded.EndUpdate()
     End Sub
 
     ''' <summary>
@@ -104,15 +131,15 @@ Public Class frmMarketAnal
         Try
             If Me.InvokeRequired Then Return CBool(Me.Invoke(New dgProcessMW(AddressOf ProcessMW_F), stMW))
             Dim bFound As Boolean
-            For Each lvw As ListView In New ListView() {lvwGainers, lvwLosers, lvwTraded}
-                For Each oItem As ListViewItem In lvw.Items
-                    If CUInt(oItem.Tag) <> stMW.Token Then Continue For
+            For Each cfg As C1.Win.C1FlexGrid.C1FlexGrid In New C1.Win.C1FlexGrid.C1FlexGrid() {cfgGainers, cfgLosers, cfgTraded}
+                For iRow As Integer = cfg.Rows.Fixed To cfg.Rows.Count - 1
+                    If Conv2UInt(cfg(iRow, "Token")) <> stMW.Token Then Continue For
                     bFound = True
-                    oItem.SubItems(1).Text = stMW.LastRate.ToString("0.00")
-                    If lvw IsNot lvwTraded AndAlso stMW.PClose > 0 Then
-                        oItem.SubItems(2).Text = stMW.PClose.ToString("0.00")
-                        oItem.SubItems(3).Text = (stMW.LastRate - stMW.PClose).ToString("0.00")
-                        oItem.SubItems(4).Text = ((stMW.LastRate - stMW.PClose) / stMW.PClose * 100).ToString("0.00")
+                    cfg(iRow, "LastRate") = stMW.LastRate
+                    If cfg IsNot cfgTraded AndAlso stMW.PClose > 0 Then
+                        cfg(iRow, "PClose") = stMW.PClose
+                        cfg(iRow, "Chg") = stMW.LastRate - stMW.PClose
+                        cfg(iRow, "PChg") = (stMW.LastRate - stMW.PClose) / stMW.PClose * 100
                     End If
                 Next
             Next
@@ -122,9 +149,5 @@ Public Class frmMarketAnal
             Return False
         End Try
     End Function
-
-    Private Sub frmMarketAnal_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then Me.Close()
-    End Sub
 
 End Class

@@ -24,7 +24,8 @@ Partial Class frmMktCloseStat
         Me.cmbSession = New System.Windows.Forms.ComboBox
         Me.btnGet = New System.Windows.Forms.Button
         Me.lblStatus = New System.Windows.Forms.Label
-        Me.lvwStats = New System.Windows.Forms.ListView
+        Me.cfgStats = New C1.Win.C1FlexGrid.C1FlexGrid
+        CType(Me.cfgStats, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'pnlTop
@@ -67,17 +68,15 @@ Partial Class frmMktCloseStat
         Me.lblStatus.Name = "lblStatus"
         Me.lblStatus.TabIndex = 4
         '
-        'lvwStats
+        'cfgStats
         '
-        Me.lvwStats.Columns.Clear()
-        Me.lvwStats.FullRowSelect = True
-        Me.lvwStats.GridLines = True
-        Me.lvwStats.HideSelection = False
-        Me.lvwStats.MultiSelect = False
-        Me.lvwStats.View = System.Windows.Forms.View.Details
-        Me.lvwStats.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lvwStats.Name = "lvwStats"
-        Me.lvwStats.TabIndex = 5
+        Me.cfgStats.AllowEditing = False
+        Me.cfgStats.ColumnInfo = "11,0,0,0,0,90,Columns:"
+        Me.cfgStats.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cfgStats.Name = "cfgStats"
+        Me.cfgStats.Rows.Count = 1
+        Me.cfgStats.Rows.DefaultSize = 18
+        Me.cfgStats.TabIndex = 5
         Me.pnlTop.Controls.Add(Me.lblSession)
         Me.pnlTop.Controls.Add(Me.cmbSession)
         Me.pnlTop.Controls.Add(Me.btnGet)
@@ -88,11 +87,11 @@ Partial Class frmMktCloseStat
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(700, 320)
-        Me.Controls.Add(Me.lvwStats)
+        Me.Controls.Add(Me.cfgStats)
         Me.Controls.Add(Me.pnlTop)
-        Me.KeyPreview = True
         Me.Name = "frmMktCloseStat"
         Me.Text = "Market Close Statistics"
+        CType(Me.cfgStats, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -102,5 +101,5 @@ Partial Class frmMktCloseStat
     Friend WithEvents cmbSession As System.Windows.Forms.ComboBox
     Friend WithEvents btnGet As System.Windows.Forms.Button
     Friend WithEvents lblStatus As System.Windows.Forms.Label
-    Friend WithEvents lvwStats As System.Windows.Forms.ListView
+    Friend WithEvents cfgStats As C1.Win.C1FlexGrid.C1FlexGrid
 End Class

@@ -11,14 +11,28 @@ Public Class frmMktCloseStat
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .Location = rect.Location
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+            .UserId = gblVar.UserID
+        End With
+        Dim objGridSettings As New GridSettings.clsGridSettings
+        With objGridSettings
+            .ParentForm = Me
+            .GridName = "MktCloseStat"
+            .Grid = cfgStats
+            .UserId = gblVar.UserID
+            .CloseOnEscapeKey = True
+        End With
         cmbSession.SelectedIndex = 0
     End Sub
 
     Private Sub btnGet_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnGet.Click
         Try
-            lvwStats.Items.Clear()
+            cfgStats.Rows.Count = cfgStats.Rows.Fixed
             lblStatus.Text = "Requesting..."
             RequestMktCloseStats(CShort(cmbSession.SelectedIndex + 1))
         Catch ex As Exception
@@ -27,11 +41,15 @@ Public Class frmMktCloseStat
     End Sub
 
     Private Sub frmMktCloseStat_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
-        btnGet.PerformClick()
+        Try
+            btnGet.PerformClick()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>
-    ''' The whole download at once; the scrip name is shown ahead of the raw fields.
+    ''' The whole download at once: a row per scrip with its day's prices, volume and open interest.
     ''' </summary>
     Public Sub PopulateMktCloseStats(ByVal aStats() As MKTCLOSESTATISTICS)
         Try
@@ -39,21 +57,26 @@ Public Class frmMktCloseStat
                 Me.Invoke(New dgPopulate(AddressOf PopulateMktCloseStats), New Object() {aStats})
                 Exit Sub
             End If
-            frmGlobalReps.FillList(lvwStats, aStats, True)
-            If lvwStats.Columns.Count > 0 AndAlso lvwStats.Columns(0).Text <> "Scrip" Then lvwStats.Columns.Insert(0, "Scrip", 140)
-            For Each oItem As ListViewItem In lvwStats.Items
-                If oItem.SubItems.Count < lvwStats.Columns.Count Then
-                    oItem.SubItems.Insert(0, New ListViewItem.ListViewSubItem(oItem, g_objScripMaster.GetSymbol(DirectCast(oItem.Tag, MKTCLOSESTATISTICS).ScripCode, "L")))
-                End If
+            cfgStats.Rows.Count = cfgStats.Rows.Fixed
+            For Each st As MKTCLOSESTATISTICS In aStats
+                With cfgStats.Rows.Add
+                    .Item("ScripCode") = st.ScripCode
+                    .Item("Scrip") = g_objScripMaster.GetSymbol(st.ScripCode, "L")
+                    .Item("Open") = st.OpenPrice
+                    .Item("High") = st.HighPrice
+                    .Item("Low") = st.LowPrice
+                    .Item("Close") = st.ClosePrice
+                    .Item("PClose") = st.PreviousDaysClosePrice
+                    .Item("Qty") = st.TotalQuantityTraded
+                    .Item("Value") = st.TotalValueTraded
+                    .Item("AvgRate") = st.AverageTradedPrice
+                    .Item("OI") = st.CurrentOpenInterest
+                End With
             Next
-            lblStatus.Text = lvwStats.Items.Count & " scrips"
+            lblStatus.Text = aStats.Length & " scrips"
         Catch ex As Exception
             ErrorLog(ex)
         End Try
-    End Sub
-
-    Private Sub frmMktCloseStat_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then Me.Close()
     End Sub
 
 End Class

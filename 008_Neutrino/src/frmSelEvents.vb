@@ -11,7 +11,13 @@ Public Class frmSelEvents
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .Location = rect.Location
+            .UserId = gblVar.UserID
+        End With
         For Each ev As eEvents In [Enum].GetValues(GetType(eEvents))
             If ev <> eEvents.None Then clbEvents.Items.Add(ev)
         Next
@@ -39,28 +45,40 @@ Public Class frmSelEvents
     End Property
 
     Private Sub btnColour_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnColour.Click
-        If clbEvents.SelectedItem Is Nothing Then Exit Sub
-        Dim ev As eEvents = CType(clbEvents.SelectedItem, eEvents)
-        Using dlg As New ColorDialog
-            If m_htColours.Contains(ev) Then dlg.Color = CType(m_htColours(ev), Color)
-            If dlg.ShowDialog() = DialogResult.OK Then
-                m_htColours(ev) = dlg.Color
-                clbEvents.SetItemChecked(clbEvents.SelectedIndex, True)
-                lblColour.BackColor = dlg.Color
-            End If
-        End Using
+        Try
+            If clbEvents.SelectedItem Is Nothing Then Exit Sub
+            Dim ev As eEvents = CType(clbEvents.SelectedItem, eEvents)
+            Using dlg As New ColorDialog
+                If m_htColours.Contains(ev) Then dlg.Color = CType(m_htColours(ev), Color)
+                If dlg.ShowDialog() = DialogResult.OK Then
+                    m_htColours(ev) = dlg.Color
+                    clbEvents.SetItemChecked(clbEvents.SelectedIndex, True)
+                    lblColour.BackColor = dlg.Color
+                End If
+            End Using
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub clbEvents_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles clbEvents.SelectedIndexChanged
-        If clbEvents.SelectedItem Is Nothing Then Exit Sub
-        Dim ev As eEvents = CType(clbEvents.SelectedItem, eEvents)
-        lblColour.BackColor = If(m_htColours.Contains(ev), CType(m_htColours(ev), Color), Color.Black)
+        Try
+            If clbEvents.SelectedItem Is Nothing Then Exit Sub
+            Dim ev As eEvents = CType(clbEvents.SelectedItem, eEvents)
+            lblColour.BackColor = If(m_htColours.Contains(ev), CType(m_htColours(ev), Color), Color.Black)
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub btnAll_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAll.Click
-        For i As Integer = 0 To clbEvents.Items.Count - 1
-            clbEvents.SetItemChecked(i, True)
-        Next
+        Try
+            For i As Integer = 0 To clbEvents.Items.Count - 1
+                clbEvents.SetItemChecked(i, True)
+            Next
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class
