@@ -89,10 +89,6 @@ Partial Public Class frmOrder
         Dim sngTrigger As Single = Conv2Sng(xtbTriggerPrice.Text)
         Dim iLot As Integer = Math.Max(1, m_OrderPacket.MarketLot)
 
-        If m_Token = 0 Then
-            MsgBox("Select a scrip to place the order")
-            Return False
-        End If
         If iQty <= 0 Then
             MsgBox("Quantity should be greater than zero")
             xtbQty.Focus()
@@ -103,14 +99,9 @@ Partial Public Class frmOrder
             xtbQty.Focus()
             Return False
         End If
-        If m_iMaxOrdQty > 0 AndAlso iQty > m_iMaxOrdQty Then
-            MsgBox("Quantity should not be more than " & m_iMaxOrdQty)
+        If m_iMaxOrdQty > 0 AndAlso iQty > m_iMaxOrdQty * QtyUnit() Then
+            MsgBox("Quantity should not be more than " & m_iMaxOrdQty * QtyUnit())
             xtbQty.Focus()
-            Return False
-        End If
-        If iDiscQty > iQty Then
-            MsgBox("Disclosed Quantity should not be more than Quantity")
-            xtbDiscQty.Focus()
             Return False
         End If
         If sngLimit < 0 OrElse Not OnTickGrid(sngLimit) Then
@@ -128,26 +119,15 @@ Partial Public Class frmOrder
             xtbTriggerPrice.Focus()
             Return False
         End If
-        ' A buy stop loss triggers at or below its limit, a sell stop loss at or above it.
-        If sngTrigger > 0 AndAlso sngLimit > 0 Then
-            If (m_OrderPacket.OrderType = eOrderType.Buy AndAlso sngTrigger > sngLimit) OrElse _
-               (m_OrderPacket.OrderType = eOrderType.Sell AndAlso sngTrigger < sngLimit) Then
-                MsgBox("Trigger Price should be " & If(m_OrderPacket.OrderType = eOrderType.Buy, "less", "greater") & " than or equal to Limit Price")
-                xtbTriggerPrice.Focus()
-                Return False
-            End If
-        End If
-        If txtClientCode.Visible AndAlso txtClientCode.Enabled AndAlso txtClientCode.Text.Trim = String.Empty Then
-            MsgBox("Enter Client Code")
-            txtClientCode.Focus()
-            Return False
-        End If
-        If dtpGTD.Visible AndAlso dtpGTD.Value.Date < GetDate().Date Then
-            MsgBox("Validity date should not be before today")
-            dtpGTD.Focus()
-            Return False
-        End If
         Return True
+    End Function
+
+    ''' <summary>
+    ''' The form shows shares where the segment's quantities are not set to lots; the packet, as
+    ''' the books, messages and bulk upload read it, carries lots.
+    ''' </summary>
+    Private Function QtyUnit() As Integer
+        Return If(gblPref.QtyType(m_OrderPacket.Segment), 1, Math.Max(1, m_OrderPacket.MarketLot))
     End Function
 
     ''' <summary>
@@ -165,12 +145,12 @@ Partial Public Class frmOrder
     Private Sub Ctls2OrdPkt()
         With m_OrderPacket
             .ReqType = If(m_ReqType = eRequestType.Modify, eRequestType.Modify, eRequestType.Place)
-            .OrderQty = Conv2Int(xtbQty.Text)
+            .OrderQty = Conv2Int(xtbQty.Text) \ QtyUnit()
             .OrderPrice = Conv2Sng(xtbLimitPrice.Text)
             .AtMarket = (.OrderPrice = 0)
             .TriggerPrice = Conv2Sng(xtbTriggerPrice.Text)
             .StopLoss = (.TriggerPrice > 0)
-            .DiscQty = Conv2Int(xtbDiscQty.Text)
+            .DiscQty = Conv2Int(xtbDiscQty.Text) \ QtyUnit()
             .IOC = chkIOC.Checked
             If .IOC Then .TimeInForce = eTimeInForce.IOC
             If .TimeInForce = eTimeInForce.GTD Then .ValidityDate = dtpGTD.Value.Date

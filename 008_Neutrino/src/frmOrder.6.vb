@@ -188,7 +188,7 @@ Partial Public Class frmOrder
         lblScripName.Text = g_objScripMaster.GetSymbol(m_Token, "L")
         Me.Text = If(m_ReqType = eRequestType.Modify, "Modify Order - ", "Order Entry - ") & lblScripName.Text
 
-        Dim iQty As Integer = m_OrderPacket.OrderQty
+        Dim iQty As Integer = m_OrderPacket.OrderQty * QtyUnit()
         If iQty <= 0 Then
             Select Case gblPref.DefOrdQty
                 Case eOrdQty.UDQty
@@ -205,7 +205,7 @@ Partial Public Class frmOrder
             If iQty <= 0 Then iQty = m_OrderPacket.MarketLot
         End If
         xtbQty.Text = iQty.ToString
-        xtbDiscQty.Text = If(m_OrderPacket.DiscQty > 0, m_OrderPacket.DiscQty.ToString, String.Empty)
+        xtbDiscQty.Text = If(m_OrderPacket.DiscQty > 0, (m_OrderPacket.DiscQty * QtyUnit()).ToString, String.Empty)
         m_bDiscQtyChgdByUser = False
         xtbTriggerPrice.Text = If(m_OrderPacket.StopLoss, m_OrderPacket.TriggerPrice.ToString, String.Empty)
 

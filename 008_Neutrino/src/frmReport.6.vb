@@ -90,7 +90,7 @@ Partial Public Class frmReport
                 End If
 
                 ' A zero strike rate in NSE_IRD is replaced with -0.0000001.
-                If pOrderPkt.StrikeRate = 0 And pOrderPkt.Segment = Custom.ExchSegment.NSECurr Then
+                If pOrderPkt.StrikeRate = 0 And pOrderPkt.Segment = Custom.ExchSegment.NSE_IRD Then
                     pOrderPkt.StrikeRate = -0.0000001
                 End If
 

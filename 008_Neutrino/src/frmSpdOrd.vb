@@ -110,8 +110,7 @@ Public Class frmSpdOrd
             lblMkt.Text = "Bid " & BidQty & " @ " & BidPrice.ToString("0.00") & "   Offer " & OffQty & " @ " & OffPrice.ToString("0.00") & "   Last " & LastRate.ToString("0.00")
             If txtClientCode.Text.Length = 0 Then txtClientCode.Text = gblVar.ClientCode
             If m_bHasPkt AndAlso m_ReqType = eRequestType.Modify Then
-                Dim iLot As Integer = Math.Max(g_objScripMaster.GetMarketLot(m_iLeg1Token), 1)
-                nudQty.Value = Math.Max(1, m_SpdPkt.OrderQty \ iLot)
+                nudQty.Value = Math.Max(1, m_SpdPkt.OrderQty)
                 txtPrice.Text = m_SpdPkt.OrderPrice.ToString("0.00")
                 chkAtMkt.Checked = m_SpdPkt.AtMarket
             ElseIf txtPrice.Text.Length = 0 Then
@@ -154,7 +153,7 @@ Public Class frmSpdOrd
                 .Leg2Inst.Token = m_iLeg2Token
                 .Leg2Inst.OrderType = If(IsBuy, eOrderType.Sell, eOrderType.Buy)
                 .MarketLot = g_objScripMaster.GetMarketLot(m_iLeg1Token)
-                .OrderQty = CInt(nudQty.Value) * Math.Max(.MarketLot, 1)
+                .OrderQty = CInt(nudQty.Value)
                 .AtMarket = chkAtMkt.Checked
                 .OrderPrice = If(chkAtMkt.Checked, 0, CSng(txtPrice.Text))
                 .BidPrice = BidPrice : .BidQty = BidQty
@@ -170,6 +169,7 @@ Public Class frmSpdOrd
 
             Dim stOER As SPDOrderRequest = OrdPkt2OER(stPkt)
             If cmbProCli.Text <> "Client" Then stOER.ProCli = eProCli.Pro
+            Add2SPDOrdBook(stPkt, stOER)
             If RequestPlaceOrder(stOER) Then
                 g_objMDINeutrino.WriteSysMsg("Spread order sent: " & lblLeg1.Text & " / " & lblLeg2.Text & ", " & stPkt.OrderQty & " @ " & If(stPkt.AtMarket, "MKT", stPkt.OrderPrice.ToString("0.00")), False, False)
                 Me.Close()

@@ -728,6 +728,7 @@ Public Structure MasterDownloadResponseSize
         BSESME = 142
         NFO_Options = 143
         MCX_Opions = 144
+        NSE_IRD = 145
         ADANI = 100 : BCX = 101 : CAP = 102 : CBOT = 103 : CDSL = 104 : CME = 105 : CMFSO2 = 106
         COMEX = 107 : CurrentPrice = 108 : eCBT = 109 : eCME = 110 : eLIFFC = 111 : eLIFFE = 112 : eNSECOMD = 113
         eNSEIX = 114 : eNYBT = 115 : ePM = 116 : eSAFEX = 117 : eSGX = 118 : FCX = 119 : ICE = 120 : ISE = 121

@@ -112,8 +112,8 @@ Public Class clsOrders
         Return Nothing
     End Function
 
-    ''' <summary>The broker's checks: the client, the scrip, the quantity in whole lots and a limit
-    ''' price on the tick and inside the day's band (previous close ±20%).</summary>
+    ''' <summary>The broker's checks: the client, the scrip, the quantity (in lots, as the terminal's
+    ''' books read it) and a limit price on the tick and inside the day's band (previous close ±20%).</summary>
     Private Function CheckOrder(ByVal oConn As clsConn, ByVal stReq As OrderRequest, ByVal oOrder As clsOrder) As String
         If Not SameClient(stReq.ClientCode, oConn.UserID) Then Return "Client " & stReq.ClientCode & " is not mapped to " & oConn.UserID
         If stReq.ReqType <> eRequestType.Place AndAlso (oOrder Is Nothing OrElse Not oOrder.IsOpen) Then Return "Order not found or no longer open"
@@ -121,7 +121,6 @@ Public Class clsOrders
         Dim oScrip As clsMarket.clsScrip = g_objMarket.GetScrip(stReq.Token)
         If oScrip Is Nothing Then Return "Scrip " & stReq.Token & " not found"
         If stReq.Qty <= 0 Then Return "Quantity should be greater than zero"
-        If stReq.Qty Mod oScrip.MktLot <> 0 Then Return "Quantity should be in multiples of market lot " & oScrip.MktLot
         If Not stReq.AtMarket Then
             Dim sngLow As Single = oScrip.RoundToTick(oScrip.PrevClose * 0.8F), sngHigh As Single = oScrip.RoundToTick(oScrip.PrevClose * 1.2F)
             If stReq.LimitPrice <= 0 Then Return "Price should be greater than zero"
@@ -188,7 +187,7 @@ Public Class clsOrders
         st.ClientType = stOrd.ClientType
         st.Status = "Fully Executed"
         m_alTrades.Add(st)
-        Log("Trade " & m_iTradeID & ": " & stOrd.ClientCode & " " & stOrd.OrderType.ToString & " " & iTrdQty & " " & oScrip.Symbol & " @ " & sngPrice)
+        Log("Trade " & m_iTradeID & ": " & stOrd.ClientCode & " " & stOrd.OrderType.ToString & " " & iTrdQty * oScrip.MktLot & " " & oScrip.Symbol & " @ " & sngPrice)
         If oConn IsNot Nothing Then oConn.Send(MessageCodes.TrdConf, st)
     End Sub
 
@@ -281,8 +280,8 @@ Public Class clsOrders
                 sErr = "Spread order not found or no longer open"
             ElseIf oLeg1 Is Nothing OrElse oLeg2 Is Nothing OrElse oLeg1.Token = oLeg2.Token Then
                 sErr = "Spread legs not found"
-            ElseIf stReq.ReqType <> eRequestType.Cancel AndAlso (stReq.Qty <= 0 OrElse stReq.Qty Mod oLeg1.MktLot <> 0) Then
-                sErr = "Quantity should be in multiples of market lot " & oLeg1.MktLot
+            ElseIf stReq.ReqType <> eRequestType.Cancel AndAlso stReq.Qty <= 0 Then
+                sErr = "Quantity should be greater than zero"
             End If
             If sErr <> "" Then
                 oConn.Send(MessageCodes.SpdOrderError, ToSpdConf(stReq, 2, sErr))
