@@ -1126,6 +1126,7 @@ Edn:
 
                 dr(0).Item("LastExchTime") = stRecd.ExchTradeTime
                 ''--NEUT-2119
+                dr(0).Item("AvgTrdRate") = frmReport.GetAvgTrdRate(Conv2Int(dr(0).Item("TradedQty")), Conv2Sng(dr(0).Item("AvgTrdRate")), stRecd.TrdQty, stRecd.TrdPrice)
                 dr(0).Item("TradedQty") = Conv2Int(dr(0).Item("TradedQty")) + stRecd.TrdQty
                 ' An at-market order takes the latest trade price as its rate.
                 If stECReq.AtMarket Then

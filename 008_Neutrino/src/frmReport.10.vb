@@ -257,6 +257,7 @@ Partial Public Class frmReport
                             iLnNo += 1
                             Dim iPendQty As Integer = GetQty(OrdReq.PendQty, gblPref.QtyType(TrdPkt.Segment), iQty)
                             iLnNo += 1
+                            If .Cols.Contains(cAvgTradedRate) Then rw.Item(cAvgTradedRate) = GetAvgTrdRate(Conv2Int(rw.Item(cTradedQty)), Conv2Sng(rw.Item(cAvgTradedRate)), iTrdQty - Conv2Int(rw.Item(cTradedQty)), TrdPkt.TrdPrice)
                             rw.Item(cTradedQty) = iTrdQty
                             rw.Item(cPendingQty) = iPendQty
                             If strStatus <> "Cancelled" AndAlso strStatus <> "Killed by Exchange" Then

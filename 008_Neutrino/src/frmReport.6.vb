@@ -353,7 +353,7 @@ Partial Public Class frmReport
                         ' Symbols are gathered from every row of the selected client, hidden or
                         ' not, de-duplicated by token. Rows with an empty name are skipped, e.g.
                         ' tokens 101, 101, 202 give two entries.
-                        If Not (blnNeedNotRefreshInstSymbBox) AndAlso sCode = cmbClientCode.SelectedItem.ToString Then
+                        If Not (blnNeedNotRefreshInstSymbBox) AndAlso sCode = Conv2Str(cmbClientCode.SelectedItem) Then
                             Dim lToken As UInteger = Conv2UInt(riNetPosn(cToken))
                             Dim sSymbol As String = Conv2Str(riNetPosn(cName))
 

@@ -284,7 +284,7 @@ Partial Public Class frmReport
         End Try
     End Sub
 
-    Private Function GetAvgTrdRate(ByVal iOldQty As Integer, ByVal sngOldAvgPrice As Single, ByVal iTrdQty As Integer, ByVal sngPrice As Single) As Single
+    Friend Shared Function GetAvgTrdRate(ByVal iOldQty As Integer, ByVal sngOldAvgPrice As Single, ByVal iTrdQty As Integer, ByVal sngPrice As Single) As Single
         Try
             ' Integer times Single promotes to Single, so a zero total quantity gives NaN or
             ' Infinity rather than an exception. Example: 10 at 100 plus 5 at 106 gives 1530 / 15

@@ -39,6 +39,7 @@ Public Class clsGridSettings
     Private m_UpColor As CellStyle
     Private m_DnColor As CellStyle
     Private m_Content As CellStyle
+    Private m_bLayoutRead As Boolean
 
     Public Sub New()
         Try
@@ -58,6 +59,7 @@ Public Class clsGridSettings
             ' Set this once per form: every set adds the handlers again.
             m_ParentForm = Value
             With m_ParentForm
+                AddHandler .HandleCreated, AddressOf OnHandleCreated
                 AddHandler .Load, AddressOf OnLoad
                 AddHandler .Closing, AddressOf OnClosing
                 AddHandler .KeyDown, AddressOf OnKeyDown
@@ -206,14 +208,26 @@ Public Class clsGridSettings
 #End Region
 
 #Region " Form events "
+    ''' <summary>The columns are named from the layout once, as the form's window is made: before the
+    ''' form's own Load handlers fill and filter the grid by column name.</summary>
+    Private Sub OnHandleCreated(ByVal sender As Object, ByVal e As System.EventArgs)
+        Try
+            If m_bLayoutRead OrElse m_ParentForm Is Nothing Then Exit Sub
+            m_bLayoutRead = True
+            ' The grid's own layout stays when nothing was saved, for this grid or its default.
+            If Not ReadSettings(GetSettingsFileName(m_sGridName)) Then ReadSettings(GetSettingsFileName(m_sDefaultGridName))
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+    End Sub
+
     Public Overridable Sub OnLoad(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             If m_ParentForm Is Nothing OrElse m_ParentForm.IsDisposed Then Exit Sub
             If m_bCloseOnEscapeKey Then m_ParentForm.KeyPreview = True
             ' A grid given no menu, here or in its designer, gets one holding the Columns item.
             If m_mnuContext Is Nothing AndAlso m_Grid IsNot Nothing AndAlso m_Grid.ContextMenuStrip Is Nothing Then ContextMenuStrip = New ContextMenuStrip
-            ' The grid's own layout stays when nothing was saved, for this grid or its default.
-            If Not ReadSettings(GetSettingsFileName(m_sGridName)) Then ReadSettings(GetSettingsFileName(m_sDefaultGridName))
+            If Not m_bLayoutRead Then OnHandleCreated(sender, e)
             RaiseEvent AfterFormLoad()
         Catch ex As Exception
             ErrorLog(ex)
