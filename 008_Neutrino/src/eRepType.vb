@@ -69,8 +69,9 @@ Public Enum eRepType As Integer
     All = -1
     Both = All
     eRT_All = All
+    ''' <summary>No report named: the combined window (OpenReportWindow's default).</summary>
+    eNONE = All
 
     None = -2
     Unknown = None
-    eNONE = None
 End Enum

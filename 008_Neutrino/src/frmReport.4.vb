@@ -61,6 +61,8 @@ Partial Public Class frmReport
                 
                 g_ofrmProdChg.isTrade = False
                 g_ofrmProdChg.Qty = TradeConf.TrdQty
+                g_ofrmProdChg.ClientCode = TradeConf.ClientCode
+                g_ofrmProdChg.TradeIDs = New Integer(ChgProdType.cNOOFRECS - 1) {}
 
                 g_ofrmProdChg.MdiParent = g_objMDINeutrino
                 g_ofrmProdChg.Name = "g_ofrmProdChg"

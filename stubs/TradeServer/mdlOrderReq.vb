@@ -1,12 +1,13 @@
 ' Stand-in for the broker's further order replies, as a part of clsOrders: the orders and trades
-' of one exchange order ID.
+' of one exchange order ID; a product change of a position or of chosen trades.
 Imports ClassLibrary
 Imports ClientServer.mdlCommon
 Imports GalneVex.Custom
 
 Partial Public Class clsOrders
     ''' <summary>The order of the exchange order ID the terminal names, then its trades, as one
-    ''' table (the columns frmOrdTrdByEOI lays out), in the compressed chunks of a table.</summary>
+    ''' table (the columns frmOrdTrdByEOI lays out, quantities in shares), in the compressed chunks
+    ''' of a table.</summary>
     Public Sub SendOrdTrdByEOI(ByVal oConn As clsConn, ByVal byBody() As Byte)
         Dim sEOI As String = CType(Bytes2Struct(byBody, GetType(EOI)), EOI).ExchOrderID
         Dim dt As New DataTable("OrdTrdByEOI")
@@ -19,17 +20,50 @@ Partial Public Class clsOrders
                 If st.ExchOrderID.ToString <> sEOI OrElse Not SameClient(st.ClientCode, oConn.UserID) Then Continue For
                 Dim aTrades() As TradeConf = m_alTrades.Where(Function(t) t.ExchOrderID = st.ExchOrderID).ToArray
                 Dim sngAvg As Single = If(aTrades.Length = 0, 0, CSng(aTrades.Sum(Function(t) t.TrdQty * t.TrdPrice) / aTrades.Sum(Function(t) t.TrdQty)))
-                Dim sSymbol As String = g_objMarket.GetScrip(st.Token).Symbol
-                dt.Rows.Add("Order", st.ClientCode, st.BrokerOrderID, st.ExchOrderID, "", st.Segment.ToString, sSymbol, If(st.OrderType = eOrderType.Buy, "B", "S"), st.Qty, If(st.AtMarket, 0, st.LimitPrice), st.TriggerPrice,
-                            st.PendQty, st.TrdQty, sngAvg, If(st.LastModifiedTime > st.ExchOrderTime, st.LastModifiedTime, st.ExchOrderTime), st.Status, If(st.AtMarket, "Y", "N"), If(st.StopLoss, "Y", "N"), st.ProdType.ToString, st.Msg, st.Token)
+                Dim sSymbol As String = g_objMarket.GetScrip(st.Token).Symbol, iLot As Integer = g_objMarket.GetScrip(st.Token).MktLot
+                dt.Rows.Add("Order", st.ClientCode, st.BrokerOrderID, st.ExchOrderID, "", st.Segment.ToString, sSymbol, If(st.OrderType = eOrderType.Buy, "B", "S"), st.Qty * iLot, If(st.AtMarket, 0, st.LimitPrice), st.TriggerPrice,
+                            st.PendQty * iLot, st.TrdQty * iLot, sngAvg, If(st.LastModifiedTime > st.ExchOrderTime, st.LastModifiedTime, st.ExchOrderTime), st.Status, If(st.AtMarket, "Y", "N"), If(st.StopLoss, "Y", "N"), st.ProdType.ToString, st.Msg, st.Token)
                 For Each t As TradeConf In aTrades
-                    dt.Rows.Add("Trade", t.ClientCode, t.BrokerOrderID, t.ExchOrderID, t.ExchTradeID, t.Segment.ToString, sSymbol, If(t.OrderType = eOrderType.Buy, "B", "S"), t.OrderQty, t.TrdPrice, 0,
-                                t.PendQty, t.TrdQty, t.TrdPrice, t.ExchTradeTime, t.Status, If(t.AtMarket, "Y", "N"), If(t.WithSL, "Y", "N"), t.ProdType.ToString, "", t.Token)
+                    dt.Rows.Add("Trade", t.ClientCode, t.BrokerOrderID, t.ExchOrderID, t.ExchTradeID, t.Segment.ToString, sSymbol, If(t.OrderType = eOrderType.Buy, "B", "S"), t.OrderQty * iLot, t.TrdPrice, 0,
+                                t.PendQty * iLot, t.TrdQty * iLot, t.TrdPrice, t.ExchTradeTime, t.Status, If(t.AtMarket, "Y", "N"), If(t.WithSL, "Y", "N"), t.ProdType.ToString, "", t.Token)
                 Next
             Next
         End SyncLock
         For Each stChunk As ByteData In New clsSendRecvDT().dt2byteData(dt, True)
             oConn.Send(MessageCodes.REQ_OT_EOI, stChunk)
         Next
+    End Sub
+
+    ''' <summary>Moves the client's trades in the token (the ones named, else all of the position not
+    ''' yet in the new product) and their orders to the other product, intraday or delivery, and confirms each
+    ''' order; the terminal then fetches its books again.</summary>
+    Public Sub ChangeProduct(ByVal oConn As clsConn, ByVal byBody() As Byte)
+        Dim stReq As ChgProdType = CType(Bytes2Struct(byBody, GetType(ChgProdType)), ChgProdType)
+        Dim NewProd As eProdType = If(stReq.ProdType = eProdType.Delivery, eProdType.IntraDay, eProdType.Delivery)
+        Dim aTrdIDs() As Integer = If(stReq.ExchTrdIDs, New Integer() {}).Take(Math.Max(0, CInt(stReq.NoOfTrdIDs))).ToArray
+        Dim lOrders As New List(Of ULong)
+        SyncLock m_oLock
+            For i As Integer = 0 To m_alTrades.Count - 1
+                Dim st As TradeConf = m_alTrades(i)
+                If st.Token <> stReq.Token OrElse Not SameClient(st.ClientCode, oConn.UserID) Then Continue For
+                If If(aTrdIDs.Length > 0, Not aTrdIDs.Contains(CInt(st.ExchTradeID)), st.ProdType = NewProd) Then Continue For
+                st.ProdType = NewProd
+                m_alTrades(i) = st
+                If Not lOrders.Contains(st.ExchOrderID) Then lOrders.Add(st.ExchOrderID)
+            Next
+            For Each o As clsOrder In m_alOrders
+                If Not lOrders.Contains(o.Req.ExchOrderID) Then Continue For
+                Dim stOrd As OrderRequest = o.Req
+                stOrd.ProdType = NewProd
+                o.Req = stOrd
+                Dim stConf As New ChgProdTypeConf
+                stConf.BrokerOrderID = stOrd.BrokerOrderID
+                stConf.ExchOrderID = stOrd.ExchOrderID
+                stConf.ProdType = NewProd
+                stConf.Msg = "Product changed to " & NewProd.ToString
+                oConn.Send(MessageCodes.ChgProdTypeConf, stConf)
+            Next
+        End SyncLock
+        Log(oConn.Name & " product change " & stReq.Token & " to " & NewProd.ToString & ": " & lOrders.Count & " order(s)")
     End Sub
 End Class
