@@ -40,7 +40,7 @@ Partial Public Class clsOrders
     Public Sub ChangeProduct(ByVal oConn As clsConn, ByVal byBody() As Byte)
         Dim stReq As ChgProdType = CType(Bytes2Struct(byBody, GetType(ChgProdType)), ChgProdType)
         Dim NewProd As eProdType = If(stReq.ProdType = eProdType.Delivery, eProdType.IntraDay, eProdType.Delivery)
-        Dim aTrdIDs() As Integer = If(stReq.ExchTrdIDs, New Integer() {}).Take(Math.Max(0, CInt(stReq.NoOfTrdIDs))).ToArray
+        Dim aTrdIDs() As Integer = If(stReq.ExchTrdIDs, New Integer() {}).Take(Math.Max(0, CInt(stReq.NoOfTrdIDs))).Where(Function(i) i <> 0).ToArray
         Dim lOrders As New List(Of ULong)
         SyncLock m_oLock
             For i As Integer = 0 To m_alTrades.Count - 1
