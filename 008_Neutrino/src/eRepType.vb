@@ -51,6 +51,8 @@ Public Enum eRepType As Integer
     SprTrdOrd = SPDOrderBook
     eSPD_ORDER_BOOK = SPDOrderBook
     eRT_SpdOrdrs = SPDOrderBook
+    ''' <summary>The spread order book's value as the book's spread confirmations and trades test it.</summary>
+    MDSWise = SPDOrderBook
 
     ''' <summary>Orders and trades of one client asked for through Query Books.</summary>
     OrdQuery = 6
@@ -59,10 +61,9 @@ Public Enum eRepType As Integer
     PreOpen = 8
     ''' <summary>Orders of the clients mapped to the user.</summary>
     ORDERCLIENTS = 9
-    ''' <summary>Margin reports: gross exposure, net exposure, scrip (MDS) wise.</summary>
+    ''' <summary>Margin reports: gross exposure, net exposure.</summary>
     GrossExp = 10
     NETExp = 11
-    MDSWise = 12
     ''' <summary>The net position opened to square off one scrip.</summary>
     SquareOff = 13
 

@@ -104,8 +104,7 @@ Partial Public Class frmReport
 #Region " Filling the grids "
 
     Public Sub ShowOrders()
-        ' The filters fire from InitializeComponent and frmReport_Load, before the grid settings
-        ' name the columns on Load; the book is filled once they have (Shown, AfterFormLoad).
+        ' Nothing to fill before the grid settings name the columns (Shown, AfterFormLoad).
         If Not cfgOrders.Cols.Contains(cExchTime) Then Exit Sub
         If m_sQryClCd = String.Empty Then DisplayOrdBook(g_objOrderBook.GetAllOrders) Else DisplayOrdBook(g_QryOrdBk.GetAllOrders)
     End Sub
@@ -242,7 +241,8 @@ Partial Public Class frmReport
             lblMsgSPDOB.Visible = False
             cfgSpdOrders.Rows.Count = cfgSpdOrders.Rows.Fixed
             For j As Integer = 0 To dr.Length - 1
-                If TypeOf dr(j)("UserData") Is SPDOrderRequest Then AddSpdOrder(CType(dr(j)("UserData"), SPDOrderRequest))
+                ' A row is added as a new order, then takes the book's status, numbers and times.
+                If TypeOf dr(j)("UserData") Is SPDOrderRequest Then AddSpdOrder(CType(dr(j)("UserData"), SPDOrderRequest)) : UpdConfSpd(dr(j))
             Next
             EnableModifyCancelButtonSpd()
         Catch ex As Exception

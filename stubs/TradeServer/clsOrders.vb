@@ -136,6 +136,9 @@ Partial Public Class clsOrders
             For Each o As clsOrder In m_alOrders.ToArray
                 If o.IsOpen Then TryFill(o, GetRCConn(o.Req.ClientCode))
             Next
+            For i As Integer = 0 To m_alSpdOrders.Count - 1
+                If m_alSpdOrders(i).PendQty > 0 Then TrySpdFill(i, GetRCConn(m_alSpdOrders(i).ClientCode))
+            Next
         End SyncLock
     End Sub
 
@@ -246,8 +249,8 @@ Partial Public Class clsOrders
     End Function
 
 #Region "Spread orders"
-    ''' <summary>A spread order goes through the same steps and is confirmed by the exchange; the
-    ''' stand-in does not trade spreads.</summary>
+    ''' <summary>A spread order goes through the same steps and is confirmed by the exchange; it
+    ''' trades once the spread crosses (TrySpdFill).</summary>
     Public Sub OnSpdOrderRequest(ByVal oConn As clsConn, ByVal stReq As SPDOrderRequest)
         SyncLock m_oLock
             Dim aCodes() As MessageCodes
@@ -331,7 +334,51 @@ Partial Public Class clsOrders
             stConf.ClientType = stReq.ClientType
             oConn.Send(MessageCodes.SpdExchConf, stConf)
             Log(oConn.Name & " spread " & stReq.ReqType.ToString & " " & stReq.BrokerOrderID & " " & stReq.Status)
+            If stReq.PendQty > 0 Then TrySpdFill(m_alSpdOrders.FindIndex(Function(o) o.BrokerOrderID = stReq.BrokerOrderID), oConn)
         End SyncLock
+    End Sub
+
+    ''' <summary>A spread order whose first leg buys trades once the spread's offer (far offer less
+    ''' near bid, as the spread watch shows it) is at or below its price, one whose first leg sells
+    ''' once the spread's bid is at or above it; a market spread at once. Each leg trades in full at
+    ''' its touch, one trade each under the spread's exchange order ID.</summary>
+    Private Sub TrySpdFill(ByVal iIndex As Integer, ByVal oConn As clsConn)
+        Dim stOrd As SPDOrderRequest = m_alSpdOrders(iIndex)
+        Dim oLeg1 As clsMarket.clsScrip = g_objMarket.GetScrip(stOrd.Leg1Inst.Token), oLeg2 As clsMarket.clsScrip = g_objMarket.GetScrip(stOrd.Leg2Inst.Token)
+        Dim stSpd As SpdMW = If(oLeg1.Expiry <= oLeg2.Expiry, g_objMarket.GetSpdMW(oLeg1, oLeg2), g_objMarket.GetSpdMW(oLeg2, oLeg1))
+        Dim bBuy As Boolean = stOrd.Leg1Inst.OrderType = eOrderType.Buy
+        If Not stOrd.AtMarket AndAlso If(bBuy, stSpd.OffRate > stOrd.LimitPrice, stSpd.BidRate < stOrd.LimitPrice) Then Return
+        Dim iTrdQty As Integer = stOrd.PendQty
+        stOrd.TrdQty += iTrdQty
+        stOrd.PendQty = 0
+        stOrd.Status = "Fully Executed"
+        stOrd.LastTradedTime = Now
+        m_alSpdOrders(iIndex) = stOrd
+        For Each stLeg As InstrumentInfo In New InstrumentInfo() {stOrd.Leg1Inst, stOrd.Leg2Inst}
+            Dim oScrip As clsMarket.clsScrip = g_objMarket.GetScrip(stLeg.Token)
+            m_iTradeID += 1
+            Dim st As New TradeConf
+            st.ReqType = eRequestType.Place
+            st.Segment = stOrd.Segment
+            st.OrderType = stLeg.OrderType
+            st.Token = stLeg.Token
+            st.OrderQty = stOrd.Qty
+            st.TrdQty = iTrdQty
+            st.TrdPrice = g_objMarket.GetFillPrice(oScrip, stLeg.OrderType = eOrderType.Buy, True, 0)
+            st.ClientCode = stOrd.ClientCode
+            st.OrderRequesterCode = stOrd.OrderRequesterCode
+            st.BrokerOrderID = stOrd.BrokerOrderID
+            st.ExchOrderID = stOrd.ExchOrderID
+            st.ExchTradeID = m_iTradeID
+            st.ExchTradeTime = Now
+            st.OrdUpdTime = Now
+            st.ProdType = stOrd.ProdType
+            st.ClientType = stOrd.ClientType
+            st.Status = "Fully Executed"
+            m_alTrades.Add(st)
+            Log("Trade " & m_iTradeID & " (spread " & stOrd.BrokerOrderID & "): " & stOrd.ClientCode & " " & stLeg.OrderType.ToString & " " & iTrdQty * oScrip.MktLot & " " & oScrip.Symbol & " @ " & st.TrdPrice)
+            If oConn IsNot Nothing Then oConn.Send(MessageCodes.TrdConf, st)
+        Next
     End Sub
 
     Private Function ToSpdConf(ByVal stReq As SPDOrderRequest, ByVal iStatus As Short, ByVal sMsg As String) As SpdOrderConf
