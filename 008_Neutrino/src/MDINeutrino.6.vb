@@ -20,6 +20,11 @@ Partial Public Class MDINeutrino
     End Sub
 
     Private Sub mnuUpdMargin_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuUpdMargin.Click
+        Try
+            ModifyMargin()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub mnuReports_Holdings_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuReports_Holdings.Click

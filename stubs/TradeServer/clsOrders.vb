@@ -4,7 +4,7 @@
 ' act on the open order. The day's orders, trades and spread orders make up the books.
 Imports GalneVex.Custom
 
-Public Class clsOrders
+Partial Public Class clsOrders
     Private Class clsOrder
         Public Req As OrderRequest
         Public IsOpen As Boolean

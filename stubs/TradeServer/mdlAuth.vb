@@ -35,6 +35,10 @@ Public Module mdlAuth
         Return CType(m_htUsers(sUserID), clsUser)
     End Function
 
+    Public Function AllUsers() As ICollection
+        Return m_htUsers.Values
+    End Function
+
     Public Sub Init()
         m_oRSA = New RSACryptoServiceProvider(1024)
         m_byCert = MakeCertificate(m_oRSA, "Trade Server Stand-in")
@@ -110,6 +114,12 @@ Public Module mdlAuth
         stRights.SeparateIndicesToolBar = True
         stRights.ICONTabVisible = True
         stRights.DockICONTabAt = eDockStyle.Left
+        ' Margin summaries, and the broker's addresses (placeholders on this machine).
+        stRights.ShowMgnSumm = True
+        stRights.BrokerWebSite = "http://127.0.0.1/broker"
+        stRights.BackOffURL = "http://127.0.0.1/backoffice"
+        stRights.PayinSite = "http://127.0.0.1/funds"
+        stRights.PayoutSite = "http://127.0.0.1/funds"
         oConn.Send(MessageCodes.BrokerRights, stRights)
 
         Dim stResp As New ClientLoginResponse

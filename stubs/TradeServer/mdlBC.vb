@@ -59,6 +59,7 @@ Public Module mdlBC
                     oConn.htSpreadDepth(aLegs(0).Token & "," & aLegs(1).Token) = aLegs
                 End SyncLock
                 oConn.Send(MessageCodes.SpdMD, g_objMarket.GetSpdMD(aLegs(0), aLegs(1)))
+            Case MessageCodes.REQ_HO_MESSAGES : If oConn.UserID <> "" Then mdlReports.SendHOMsgs(oConn)
             Case MessageCodes.BCAST_SECURITY_STATUS
                 Dim stStatus As New MarketStatusResponse
                 For Each Seg As ExchSegment In g_objMarket.Segments

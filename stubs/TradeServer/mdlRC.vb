@@ -17,6 +17,7 @@ Public Module mdlRC
                 oConn.Close()
             Else
                 oConn.UserID = sUserID
+                mdlReports.OnLogin(oConn)
             End If
             Return
         End If
@@ -41,6 +42,7 @@ Public Module mdlRC
                 g_objOrders.OnOrderRequest(oConn, CType(Bytes2Struct(byBody, GetType(OrderRequest)), OrderRequest))
             Case MessageCodes.REQ_PLCSPD_ORDER, MessageCodes.REQ_MODSPD_ORDER, MessageCodes.REQ_CNCLSPD_ORDER
                 g_objOrders.OnSpdOrderRequest(oConn, CType(Bytes2Struct(byBody, GetType(SPDOrderRequest)), SPDOrderRequest))
+            Case MessageCodes.REQ_MARGIN, MessageCodes.REQ_MARGIN_DETAILS, MessageCodes.REQ_HOLDING, MessageCodes.ACTIVITY, MessageCodes.QRY_BOOKS, MessageCodes.ProcessComboReport, MessageCodes.BadOrders, MessageCodes.REQ_CLIENT_MARGIN_DETAILS, MessageCodes.REQ_LIMITS, MessageCodes.REQ_MAX_PEND_LIMIT, MessageCodes.REQ_MODIFY_MARGIN, MessageCodes.UPD_LIMITS, MessageCodes.UPD_PEND_ORD_LIMIT, MessageCodes.AdHocLimit : mdlReports.OnMessage(oConn, MsgCd, byBody)
             Case MessageCodes.REQ_LOGOUT
                 Dim stResp As New ClientLogOffResponse
                 stResp.ClientCode = oConn.UserID
@@ -151,13 +153,13 @@ Public Module mdlRC
         Next
     End Sub
 
-    ''' <summary>A client sees only itself as its mapped client.</summary>
+    ''' <summary>A client sees only itself as its mapped client; a proprietary or super user every client.</summary>
     Private Sub SendMappedClients(ByVal oConn As clsConn)
         Dim dt As New DataTable("Clients")
         dt.Columns.Add("ClientCode", GetType(String))
         dt.Columns.Add("ClientName", GetType(String))
         dt.Columns.Add("Status", GetType(String))
-        dt.Rows.Add(oConn.UserID, GetUser(oConn.UserID).Name, "Active")
+        mdlReports.Clients(oConn.UserID).ForEach(Sub(s) dt.Rows.Add(s, GetUser(s).Name, "Active"))
         For Each stChunk As ByteData In New clsSendRecvDT().dt2byteData(dt, True)
             oConn.Send(MessageCodes.UserGroupsResponse, stChunk)
         Next
