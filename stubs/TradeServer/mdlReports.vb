@@ -249,10 +249,10 @@ Public Module mdlReports
     End Function
 
     ''' <summary>The order book, trade book or net position (built by the terminal from the
-    ''' trades) of one client in one segment and product.</summary>
+    ''' trades) of one client in one segment and product (an order placed with none counts as any).</summary>
     Private Sub SendQryBook(ByVal oConn As clsConn, ByVal stQB As QryBooks)
         If Not Allowed(oConn, stQB.ClientCode) Then Return
-        Dim fnSeg = Function(Seg As ExchSegment, Prod As eProdType) (stQB.Seg = ExchSegment.All OrElse Seg = stQB.Seg) AndAlso Prod = stQB.ProdType
+        Dim fnSeg = Function(Seg As ExchSegment, Prod As eProdType) (stQB.Seg = ExchSegment.All OrElse Seg = stQB.Seg) AndAlso (Prod = stQB.ProdType OrElse Prod = eProdType.None)
         If stQB.Rep = eRepType.OrderBook Then
             Dim al As List(Of OrderRequest) = g_objOrders.GetOrders(stQB.ClientCode).Where(Function(st) fnSeg(st.Segment, st.ProdType)).ToList
             oConn.SendPages(MessageCodes.QryOrdBk, al, OrdersReportRes.cNOOFRECS, Function(a, b) New OrdersReportRes With {.Data = a, .DownloadComplete = b})
@@ -432,6 +432,7 @@ Public Module mdlReports
         SyncLock m_htHOMsgs.SyncRoot
             If m_htHOMsgs.ContainsKey(oConn.UserID) Then al.InsertRange(0, CType(m_htHOMsgs(oConn.UserID), List(Of HOMsgsStruct)))
         End SyncLock
+        Log(oConn.Name & " HO messages: " & al.Count)
         For i As Integer = 0 To al.Count - 1
             oConn.Send(CType(391, MessageCodes), New AllHOMsgsResponse With {.Msgs = New HOMsgsStruct() {al(i)}, .DownloadComplete = (i = al.Count - 1)})
         Next
