@@ -70,30 +70,80 @@ Public Class frmGlobalReps
         lvw.EndUpdate()
     End Sub
 
+    ''' <summary>
+    ''' Lists records in a ListView under the given captions, one row per record as fnRow gives
+    ''' it. Records whose first value is empty or zero (the unused tail of a packet) are skipped.
+    ''' </summary>
+    Private Sub FillList(Of T)(ByVal lvw As ListView, ByVal aData() As T, ByVal bClear As Boolean, ByVal asCaptions() As String, ByVal fnRow As Func(Of T, Object()))
+        If lvw.InvokeRequired Then
+            lvw.Invoke(New MethodInvoker(Sub() FillList(lvw, aData, bClear, asCaptions, fnRow)))
+            Exit Sub
+        End If
+        If bClear Then lvw.Items.Clear()
+        If lvw.Columns.Count = 0 Then
+            For Each sCaption As String In asCaptions
+                lvw.Columns.Add(sCaption, 90)
+            Next
+        End If
+        If aData Is Nothing Then Exit Sub
+        lvw.BeginUpdate()
+        For Each oRec As T In aData
+            Dim aText() As String = fnRow(oRec).Select(Function(o) If(TypeOf o Is Double OrElse TypeOf o Is Single, CDbl(o).ToString("#,##0.00"), Convert.ToString(o))).ToArray
+            If aText(0) Is Nothing OrElse aText(0).Trim = "" OrElse aText(0) = "0" Then Continue For
+            lvw.Items.Add(New ListViewItem(aText) With {.Tag = oRec})
+        Next
+        lvw.EndUpdate()
+    End Sub
+
+    ''' <summary>
+    ''' The exposure columns of the dealer-wise and client-wise tabs, named as the margin summary
+    ''' and the net position name theirs.
+    ''' </summary>
+    Private Shared ReadOnly m_asExpCols() As String = {"Buy Value", "Sell Value", "Gross Traded", "Exposure", "Booked P/L", "MTM P/L",
+        "Open Margin", "Addl Margin", "Margin on Open", "Margin on Pending", "Avlb Margin"}
+
     Public Sub PopulateCfgDlrwiseExp(ByVal stDlrExp As DlrwiseExp, ByVal bNew As Boolean)
-        FillList(lvwDlrExp, stDlrExp.Data, bNew)
+        FillList(lvwDlrExp, stDlrExp.Data, bNew, New String() {"Dealer", "Dealer Name", "Clients"}.Concat(m_asExpCols).ToArray,
+                 Function(d As DlrwiseExp_Data) New Object() {d.DealerCode, d.DealerName, d.Clients, d.BuyVal, d.SellVal, d.GrossTrd, d.Exposure,
+                                                              d.BkdPL, d.MTMPL, d.OpenMgn, d.AddlMgn, d.MgnOnOpen, d.MgnOnPend, d.AvlbMgn})
     End Sub
 
     Public Sub PopulateCfgClwiseExp(ByVal stClExp As ClwiseExp, ByVal bNew As Boolean)
-        FillList(lvwClExp, stClExp.Data, bNew)
+        FillList(lvwClExp, stClExp.Data, bNew, New String() {"Client", "Client Name", "Dealer"}.Concat(m_asExpCols).ToArray,
+                 Function(d As ClwiseExp_Data) New Object() {d.ClientCode, d.ClientName, d.DealerCode, d.BuyVal, d.SellVal, d.GrossTrd, d.Exposure,
+                                                             d.BkdPL, d.MTMPL, d.OpenMgn, d.AddlMgn, d.MgnOnOpen, d.MgnOnPend, d.AvlbMgn})
     End Sub
 
     Public Sub PopulateCfgScripwiseNetPosn(ByVal stNetPosn As ScripwiseNetPosn, ByVal bNew As Boolean)
-        FillList(lvwScripNP, stNetPosn.Data, bNew)
+        FillList(lvwScripNP, stNetPosn.Data, bNew, New String() {"Token", "Contract", "Our Qty", "Exch Qty"},
+                 Function(d As ScripwiseNetPosn_Data) New Object() {d.ScripCode, g_objScripMaster.GetSymbol(d.ScripCode, "L"), d.OurQty, d.ExchQty})
+    End Sub
+
+    ''' <summary>
+    ''' The positions of the client-scrip and scrip-client drill-downs, named as the net position
+    ''' names its columns.
+    ''' </summary>
+    Private Sub FillNetPosn(ByVal lvw As ListView, ByVal stNetPosn As AllNetPosn, ByVal bNew As Boolean)
+        FillList(lvw, stNetPosn.Data, bNew, New String() {"Token", "Client", "Client Name", "Contract", "Exch", "Category", "Hold Qty", "Hold Rate",
+                 "Hold Value", "Buy Qty", "Avg Buy", "Buy Value", "Sell Qty", "Avg Sell", "Sell Value", "Net Qty", "LTP", "Liq Value", "Gross Traded",
+                 "Exposure", "Booked P/L", "MTM P/L"},
+                 Function(d As AllNetPosn_Data) New Object() {d.ScripCode, d.ClientCode, d.ClientName, d.ScripName, d.Segment, d.Category, d.HoldQty,
+                 d.HoldRate, d.HoldVal, d.BuyQty, d.BuyRate, d.BuyVal, d.SellQty, d.SellRate, d.SellVal, d.NetQty, d.LTP, d.LiqVal, d.GrossTrd,
+                 d.Exposure, d.BkdPL, d.MTMPL})
     End Sub
 
     ''' <summary>
     ''' One client's positions (asked for from the client-wise tab).
     ''' </summary>
     Public Sub PopulateCfgCSNetPosn(ByVal stNetPosn As AllNetPosn, ByVal bNew As Boolean)
-        FillList(lvwCSNP, stNetPosn.Data, bNew)
+        FillNetPosn(lvwCSNP, stNetPosn, bNew)
     End Sub
 
     ''' <summary>
     ''' One scrip's positions across clients (asked for from the scrip-wise tab).
     ''' </summary>
     Public Sub PopulateCfgSCNetPosn(ByVal stNetPosn As AllNetPosn, ByVal bNew As Boolean)
-        FillList(lvwSCNP, stNetPosn.Data, bNew)
+        FillNetPosn(lvwSCNP, stNetPosn, bNew)
     End Sub
 
     Private Sub btnRefresh_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRefresh.Click

@@ -60,7 +60,8 @@ Public Class frmUpdMargin
     End Sub
 
     ''' <summary>
-    ''' Lists every readable property of the margin record and fills the editable fields.
+    ''' Lists the margin record under the names the margin statement uses and fills the editable
+    ''' fields.
     ''' </summary>
     Public Sub PopulateMarginDetails(ByVal stMgn As MarginDetails)
         Try
@@ -70,10 +71,15 @@ Public Class frmUpdMargin
             End If
             m_stMgnDet = stMgn
             lvwMargin.Items.Clear()
-            For Each pi As Reflection.PropertyInfo In GetType(MarginDetails).GetProperties()
-                If pi.GetIndexParameters.Length > 0 Then Continue For
-                lvwMargin.Items.Add(New ListViewItem(New String() {pi.Name, Convert.ToString(pi.GetValue(stMgn, Nothing))}))
+            Dim asDesc() As String = {"Ledger Balance", "Value of Holdings", "Receipts", "Payouts", "Adjustments by ADMIN", "Booked PL +/- MTMPL",
+                "Initial Margin Available for Trading", "Total Margin for Pending Orders", "Total Margin for Open Positions",
+                "Net Margin now Available for further Trading", "Manager Margin", "Margin Multiplier"}
+            Dim adAmt() As Double = {stMgn.LedBal, stMgn.BoDValue, stMgn.Receipts, stMgn.Payouts, stMgn.Adhoc, stMgn.PL, stMgn.InitMgn, stMgn.MBPO,
+                stMgn.MBOP, stMgn.AvlbMgn, stMgn.MgrMgn, stMgn.ExpMult}
+            For i As Integer = 0 To asDesc.Length - 1
+                lvwMargin.Items.Add(New ListViewItem(New String() {asDesc(i), adAmt(i).ToString("#,##0.00")}))
             Next
+            lvwMargin.Items.Add(New ListViewItem(New String() {"Suspended", If(stMgn.Suspended, "Yes", "No")}))
             txtAdhoc.Text = stMgn.Adhoc.ToString("0.00")
             txtAvlbMgn.Text = stMgn.AvlbMgn.ToString("0.00")
             txtMgrMgn.Text = stMgn.MgrMgn.ToString("0.00")
