@@ -63,6 +63,7 @@ Public Module mdlBC
             Case MessageCodes.REQ_MARKET_MOVEMENT : mdlHistory.SendTicks(oConn, MessageCodes.MarketMvmt, byBody)
             Case MessageCodes.REQ_HIST_DATA : mdlHistory.SendBars(oConn, byBody)
             Case MessageCodes.BCAST_SPD_COMPLETE : mdlMarketInfo.SendSpdComp(oConn)
+            Case MessageCodes.REQ_HO_MESSAGES : If oConn.UserID <> "" Then mdlReports.SendHOMsgs(oConn)
             Case MessageCodes.BCAST_SECURITY_STATUS
                 Dim stStatus As New MarketStatusResponse
                 For Each Seg As ExchSegment In g_objMarket.Segments

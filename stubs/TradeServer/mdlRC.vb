@@ -17,6 +17,7 @@ Public Module mdlRC
                 oConn.Close()
             Else
                 oConn.UserID = sUserID
+                mdlReports.OnLogin(oConn)
             End If
             Return
         End If
@@ -44,6 +45,7 @@ Public Module mdlRC
             Case MessageCodes.CONT_DESCRIPTN : mdlMarketInfo.SendContractDesc(oConn, byBody)
             Case MessageCodes.REQ_OT_EOI : g_objOrders.SendOrdTrdByEOI(oConn, byBody)
             Case MessageCodes.HOLD_EX_ORDER_MODIFY : g_objOrders.ChangeProduct(oConn, byBody)
+            Case MessageCodes.REQ_MARGIN, MessageCodes.REQ_MARGIN_DETAILS, MessageCodes.REQ_HOLDING, MessageCodes.ACTIVITY, MessageCodes.QRY_BOOKS, MessageCodes.ProcessComboReport, MessageCodes.BadOrders, MessageCodes.REQ_CLIENT_MARGIN_DETAILS, MessageCodes.REQ_LIMITS, MessageCodes.REQ_MAX_PEND_LIMIT, MessageCodes.REQ_MODIFY_MARGIN, MessageCodes.UPD_LIMITS, MessageCodes.UPD_PEND_ORD_LIMIT, MessageCodes.AdHocLimit : mdlReports.OnMessage(oConn, MsgCd, byBody)
             Case MessageCodes.REQ_LOGOUT
                 Dim stResp As New ClientLogOffResponse
                 stResp.ClientCode = oConn.UserID
@@ -156,13 +158,13 @@ Public Module mdlRC
         Next
     End Sub
 
-    ''' <summary>A client sees only itself as its mapped client.</summary>
+    ''' <summary>A client sees only itself as its mapped client; a proprietary or super user every client.</summary>
     Private Sub SendMappedClients(ByVal oConn As clsConn)
         Dim dt As New DataTable("Clients")
         dt.Columns.Add("ClientCode", GetType(String))
         dt.Columns.Add("ClientName", GetType(String))
         dt.Columns.Add("Status", GetType(String))
-        dt.Rows.Add(oConn.UserID, GetUser(oConn.UserID).Name, "Active")
+        mdlReports.Clients(oConn.UserID).ForEach(Sub(s) dt.Rows.Add(s, GetUser(s).Name, "Active"))
         For Each stChunk As ByteData In New clsSendRecvDT().dt2byteData(dt, True)
             oConn.Send(MessageCodes.UserGroupsResponse, stChunk)
         Next
