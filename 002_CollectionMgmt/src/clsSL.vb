@@ -171,6 +171,7 @@ Public Class clsSL
                 objSD.xtbKey.Text = sListName
 
                 objSD.ShowDialog()
+                objSD.Dispose()
             Else
                 ' The default SortedList comparer is case-sensitive, so upper-casing keeps "abc"
                 ' and "ABC" from becoming two entries.
@@ -248,6 +249,7 @@ Public Class clsSL
             objSD.ColumnName = m_sColumnName
 
             objSD.ShowDialog()
+            objSD.Dispose()
         Catch ex As Exception
             ErrorLog(ex)
         End Try

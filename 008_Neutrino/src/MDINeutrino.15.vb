@@ -160,7 +160,14 @@ Partial Public Class MDINeutrino
         Try
             Dim t As clsMDIMenu.MyTag = CType(sender, ToolStripItem).Tag
             If t.Connected Then Exit Sub
-            If sender Is mnuRCStatus Then Connect2RC() Else Connect2BC()
+            ' As the automatic reconnect does: only the connection is renewed and the open scrips subscribed again.
+            If sender Is mnuRCStatus Then
+                gblVar.ReConnectRC = True
+                Connect2RC()
+            Else
+                gblVar.ReConnectBC = True
+                Connect2BC()
+            End If
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -34,43 +34,15 @@ Partial Public Class MDINeutrino
     End Sub
 
     ''' <summary>
-    ''' Notes which menu item or button opened the window named sKey, so that the item shows a
-    ''' check mark while the window is open (see MarkOpenWindow).
+    ''' Notes which menu item or button opened the window named sKey.
     ''' </summary>
     Public Sub Add2HT(ByVal sKey As String, ByVal Opener As Object)
         Try
             If m_htChildForms Is Nothing Then m_htChildForms = New Hashtable
-            sKey = sKey.ToUpper
-            Dim alOpeners As ArrayList = TryCast(m_htChildForms(sKey), ArrayList)
-            If alOpeners Is Nothing Then
-                alOpeners = New ArrayList
-                m_htChildForms(sKey) = alOpeners
-            End If
-            If Opener IsNot Nothing AndAlso Not alOpeners.Contains(Opener) Then alOpeners.Add(Opener)
+            m_htChildForms(sKey) = Opener
         Catch ex As Exception
             ErrorLog(ex)
         End Try
-    End Sub
-
-    Private Sub MarkOpenWindow(ByVal sKey As String, ByVal bOpen As Boolean)
-        If m_htChildForms Is Nothing OrElse String.IsNullOrEmpty(sKey) Then Exit Sub
-        Dim alOpeners As ArrayList = TryCast(m_htChildForms(sKey.ToUpper), ArrayList)
-        If alOpeners Is Nothing Then Exit Sub
-        For Each o As Object In alOpeners
-            If TypeOf o Is ToolStripMenuItem Then DirectCast(o, ToolStripMenuItem).Checked = bOpen
-        Next
-    End Sub
-
-    Private Sub MarkOpenWindow_MdiChildActivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MdiChildActivate
-        Dim frm As Form = Me.ActiveMdiChild
-        If frm Is Nothing Then Exit Sub
-        MarkOpenWindow(frm.Name, True)
-        RemoveHandler frm.FormClosed, AddressOf OnChildClosed
-        AddHandler frm.FormClosed, AddressOf OnChildClosed
-    End Sub
-
-    Private Sub OnChildClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
-        MarkOpenWindow(DirectCast(sender, Form).Name, False)
     End Sub
 
     ''' <summary>The token on the selected row of the active market watch (tabbed or not), else 0.</summary>

@@ -204,6 +204,7 @@ Partial Public Class MDINeutrino
             UpdateChartMktDepthHotKeys()
             Dim objMDIClient As MdiClient = GetMDIClient()
             If objMDIClient IsNot Nothing Then objMDIClient.BackColor = Color.Black
+            AddHandler objMDIClient.ControlRemoved, AddressOf MdiClient_ControlRemoved
 
             Me.Show()
             txtDisclaimer.Visible = False
@@ -259,6 +260,15 @@ Partial Public Class MDINeutrino
             cfgLiveCalls.Cols(cMSG).StyleNew.WordWrap = True
             cfgConfMsgs.ContextMenuStrip.Renderer = New clsMenuRenderer(gBrokerRights.ColorScheme)
 
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+    End Sub
+
+    ' Mono leaves the keyboard focus with a closed child (the login, a progress window): with none left the frame takes it.
+    Private Sub MdiClient_ControlRemoved(ByVal sender As Object, ByVal e As ControlEventArgs)
+        Try
+            If Me.MdiChildren.Length = 0 Then BeginInvoke(New MethodInvoker(Sub() GetMDIClient().Focus()))
         Catch ex As Exception
             ErrorLog(ex)
         End Try

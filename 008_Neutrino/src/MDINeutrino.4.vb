@@ -272,6 +272,11 @@ Partial Public Class MDINeutrino
     End Sub
 
     Private Sub mnuFile_LogOut_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuFile_LogOut.Click, tsbLogout.Click
+        ' The logout hides this item; Mono still reads the item after the click (its mouse-up), so it runs after that.
+        BeginInvoke(New MethodInvoker(AddressOf LogOut))
+    End Sub
+
+    Private Sub LogOut()
         ' -       -------------------------------------------------------------------------------------------
         '   Purpose : Logout from the LAN Server.
         ' -       -------------------------------------------------------------------------------------------

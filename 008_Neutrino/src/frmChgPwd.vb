@@ -65,20 +65,10 @@ Public Class frmChgPwd
                 txtOldPwd.Focus()
                 Exit Sub
             End If
-            If txtNewPwd.Text.Length < 6 Then
-                lblMsg.Text = "The new password needs at least 6 characters"
-                txtNewPwd.Focus()
-                Exit Sub
-            End If
             If txtNewPwd.Text <> txtConfirmPwd.Text Then
                 lblMsg.Text = "New and confirmed passwords differ"
                 txtConfirmPwd.SelectAll()
                 txtConfirmPwd.Focus()
-                Exit Sub
-            End If
-            If txtNewPwd.Text = txtOldPwd.Text Then
-                lblMsg.Text = "The new password must differ from the old one"
-                txtNewPwd.Focus()
                 Exit Sub
             End If
 

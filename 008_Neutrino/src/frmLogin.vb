@@ -213,7 +213,6 @@ Public Class frmLogin
                 .onLoginDone()
                 .AssignMenuPermissions()
                 .CreateMDIForm()
-                .RestoreWorkSpace()
             End With
 
             Me.Close()

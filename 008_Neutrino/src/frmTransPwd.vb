@@ -2,12 +2,10 @@ Imports ClassLibrary
 
 ''' <summary>
 ''' Asks for the transaction password before an order is modified or cancelled or books are
-''' fetched again. OK only when it matches; three misses cancel.
+''' fetched again. OK only when it matches.
 ''' </summary>
 Public Class frmTransPwd
-    Private Const cMAXTRIES As Integer = 3
     Private Shared m_sTransPwd As String = ""
-    Private m_iTries As Integer
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
@@ -42,15 +40,9 @@ Public Class frmTransPwd
                 Me.DialogResult = DialogResult.OK
                 Me.Close()
             Else
-                m_iTries += 1
-                If m_iTries >= cMAXTRIES Then
-                    Me.DialogResult = DialogResult.Cancel
-                    Me.Close()
-                Else
-                    lblMsg.Text = "Wrong transaction password"
-                    txtPwd.Text = ""
-                    txtPwd.Focus()
-                End If
+                lblMsg.Text = "Wrong transaction password"
+                txtPwd.Text = ""
+                txtPwd.Focus()
             End If
         Catch ex As Exception
             ErrorLog(ex)

@@ -5,9 +5,7 @@ Imports ClassLibrary
 ''' password unlocks it and restarts the idle check.
 ''' </summary>
 Public Class frmUnlock
-    Private Const cMAXTRIES As Integer = 3
     Private m_bUnlocked As Boolean
-    Private m_iTries As Integer
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
@@ -18,7 +16,6 @@ Public Class frmUnlock
     Private Sub frmUnlock_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             m_bUnlocked = False
-            m_iTries = 0
             lblUserID.Text = "User ID: " & gblVar.UserID
             txtPassword.Text = ""
             lblMsg.Text = ""
@@ -38,15 +35,9 @@ Public Class frmUnlock
                 g_objMDINeutrino.RestartChkLockPC()
                 Me.Close()
             Else
-                m_iTries += 1
                 txtPassword.Text = ""
                 txtPassword.Focus()
-                If m_iTries >= cMAXTRIES Then
-                    MsgBox("Wrong password entered " & cMAXTRIES & " times. The application will close.", MsgBoxStyle.Exclamation, g_sAppName)
-                    ExitApp()
-                Else
-                    lblMsg.Text = "Wrong password (" & (cMAXTRIES - m_iTries) & " tries left)"
-                End If
+                lblMsg.Text = "Wrong password"
             End If
         Catch ex As Exception
             ErrorLog(ex)

@@ -63,8 +63,8 @@ Partial Public Module mdlCommon1
     Public g_aMgnSumm() As MgnSumm = New MgnSumm() {}
     Public g_BrokerRightslnks As DataTable
 
-    ' Quotes, ticks and chart data by token.
-    Public g_MWData As New Dictionary(Of UInt32, MktWatch)
+    ' Quotes, ticks and chart data by token; quotes are written by ProcessMW_F on thread-pool threads.
+    Public g_MWData As Hashtable = Hashtable.Synchronized(New Hashtable)
     Public g_htTickData As Hashtable = Hashtable.Synchronized(New Hashtable)
     Public g_htLastTick As Hashtable = Hashtable.Synchronized(New Hashtable)
     Public g_htEoDData As Hashtable = Hashtable.Synchronized(New Hashtable)

@@ -24,6 +24,7 @@ Partial Module mdlCommon1
 
         Try
             gblVar.RCConnected = True
+            Dim bFirstConnect As Boolean = Not gblVar.ReConnectRC
 
             ' A reconnect only resends the connection message. The user details, scrip master
             ' increments and groups are requested only on a first connect.
@@ -42,6 +43,8 @@ Partial Module mdlCommon1
             g_objMDINeutrino.ShowMsg("Requested Reports (BoD+OrdBk+TrdBk) OnRCConnect", eMsgType.SysMsg, True, False, 0, GalneVex.Custom.ExchSegment.None)
             RequestCFDPosn("")
             RequestOrdTrdBook(False)
+            ' The last workspace comes back once the books it may show exist.
+            If bFirstConnect Then g_objMDINeutrino.RestoreWorkSpace()
             ' These three client types skip the mapped-clients request; every other type gets the
             ' real-time risk and PnL of all clients.
             If gblVar.ClientType = eClientTypes.eCT_DISCIPLE OrElse gblVar.ClientType = eClientTypes.eCT_SENSI_TRG OrElse _

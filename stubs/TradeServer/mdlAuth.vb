@@ -11,6 +11,8 @@ Imports GalneVex.Custom
 Public Module mdlAuth
     Public Class clsUser
         Public UserID, Password, PAN, Name, TrustedMachine As String
+        ' The passwords as the terminal sends them (MD5), changed by mdlSession; the machine of the last login.
+        Public PwdHash, TransPwdHash, MachineID As String
         Public ClientType As UShort
         Public Rights As Byte
         Public IDBound As Boolean
@@ -27,6 +29,8 @@ Public Module mdlAuth
             Dim s() As String = sLine.Split(","c)
             Dim oUser As New clsUser With {.UserID = s(0).Trim, .Password = s(1).Trim, .PAN = s(2).Trim, .Name = s(3).Trim,
                 .ClientType = CUShort(s(4)), .TrustedMachine = s(5).Trim, .IDBound = s(6).Trim.ToUpper = "Y", .Rights = CByte(s(7))}
+            oUser.PwdHash = GetMD5Hash(oUser.Password)
+            oUser.TransPwdHash = oUser.PwdHash
             m_htUsers(oUser.UserID) = oUser
         Next
     End Sub
@@ -51,6 +55,7 @@ Public Module mdlAuth
                 TakeSessionKey(oConn, byBody)
             Case MessageCodes.LoginRequest
                 CheckLogin(oConn, CType(Bytes2Struct(byBody, GetType(ClientLoginRequest)), ClientLoginRequest))
+            Case MessageCodes.ForgotPwdRequest : mdlSession.ForgotPassword(oConn, byBody)
             Case MessageCodes.ClientDisconnectRequest
                 oConn.Close()
         End Select
@@ -94,7 +99,7 @@ Public Module mdlAuth
             SendError(oConn, stReq.ClientCode, "Session key not exchanged")
             Return
         End If
-        If oUser Is Nothing OrElse String.Compare(stReq.Password, GetMD5Hash(oUser.Password), True) <> 0 _
+        If oUser Is Nothing OrElse String.Compare(stReq.Password, oUser.PwdHash, True) <> 0 _
             OrElse (stReq.PanNo <> "" AndAlso oUser.PAN <> "" AndAlso String.Compare(stReq.PanNo, oUser.PAN, True) <> 0) Then
             Log(oConn.Name & " login refused for " & stReq.ClientCode)
             SendError(oConn, stReq.ClientCode, "Invalid User ID or Password")
@@ -133,8 +138,9 @@ Public Module mdlAuth
         stResp.IsTMDefined = If(oUser.TrustedMachine = "", "N", "Y")
         stResp.IsTM = If(oUser.TrustedMachine = "*" OrElse String.Compare(oUser.TrustedMachine, stReq.MachineID, True) = 0, "Y", "N")
         stResp.IsIDBound = If(oUser.IDBound, "Y", "N")
-        ' The transaction password (asked before modify/cancel from the books) is the login password.
-        stResp.TransPwd = GetMD5Hash(oUser.Password)
+        ' The transaction password (asked before modify/cancel from the books), at first the login password.
+        stResp.TransPwd = oUser.TransPwdHash
+        oUser.MachineID = stReq.MachineID
         oConn.Send(MessageCodes.AuthClientLoginResponse, stResp)
         Log(oConn.Name & " login of " & oUser.UserID)
     End Sub

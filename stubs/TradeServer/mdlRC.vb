@@ -41,6 +41,9 @@ Public Module mdlRC
                 g_objOrders.OnOrderRequest(oConn, CType(Bytes2Struct(byBody, GetType(OrderRequest)), OrderRequest))
             Case MessageCodes.REQ_PLCSPD_ORDER, MessageCodes.REQ_MODSPD_ORDER, MessageCodes.REQ_CNCLSPD_ORDER
                 g_objOrders.OnSpdOrderRequest(oConn, CType(Bytes2Struct(byBody, GetType(SPDOrderRequest)), SPDOrderRequest))
+            Case MessageCodes.PwdChg, MessageCodes.TransPwdChg : mdlSession.ChangePassword(oConn, MsgCd, byBody)
+            Case MessageCodes.RegisterTM, MessageCodes.RemoveTM, MessageCodes.BindID, MessageCodes.RemoveBind : mdlSession.SetTrustedMachine(oConn, MsgCd)
+            Case MessageCodes.REQ_MASTER : SendMasters(oConn, mdlSession.FullMasterRequest(byBody))
             Case MessageCodes.REQ_LOGOUT
                 Dim stResp As New ClientLogOffResponse
                 stResp.ClientCode = oConn.UserID
