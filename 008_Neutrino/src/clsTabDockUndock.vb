@@ -65,11 +65,13 @@ Partial Public Class clsTabDockUndock
 
             TransferControls(tpg, frm)
 
-            'DONE: Handles the close to DockBack 
-            AddHandler frm.FormClosed, AddressOf DockBack
+            'DONE: Handles the close to DockBack (on closing: Mono has taken the controls off a closed window)
+            AddHandler frm.FormClosing, AddressOf DockBack
 
 
             tcTbl.TabPages.Remove(tpg)
+            ' Mono leaves the page now at the selected index hidden (as frmTabsMW's close does).
+            If Not tcTbl.SelectedTab Is Nothing Then tcTbl.SelectedTab.Show()
 
             frm.MdiParent = g_objMDINeutrino
             frm.ShowInTaskbar = False
@@ -134,7 +136,7 @@ Partial Public Class clsTabDockUndock
         End Try
     End Sub
 
-    Private Sub DockBack(ByVal sender As Object, ByVal e As FormClosedEventArgs)
+    Private Sub DockBack(ByVal sender As Object, ByVal e As FormClosingEventArgs)
         Try
             Dim frm As Form
             frm = sender
