@@ -9,7 +9,7 @@ Imports ClassLibrary.mdlCommon
 ''' <summary>
 ''' Saves a form's location and client size under FormName in the user's settings file (an
 ''' ArrayList holding one Hashtable of FormName to Rectangle) and restores them on the next Load.
-''' Location and ClientSize set before Load are the values used when nothing is saved yet.
+''' Location and ClientSize set before Load are used; the saved values fill what the caller left unset.
 ''' </summary>
 Public Class clsFormSettings
     Inherits clsSettings
@@ -97,8 +97,9 @@ Public Class clsFormSettings
             Dim ht As Hashtable = ReadTable(GetFile(sSettingsFileName))
             If ht.ContainsKey(m_sFormName) AndAlso TypeOf ht(m_sFormName) Is Rectangle Then
                 Dim rect As Rectangle = CType(ht(m_sFormName), Rectangle)
-                m_Location = rect.Location
-                m_ClientSize = rect.Size
+                ' What the caller gave (a layout's or a workspace's place) stays; the saved values fill the rest.
+                If LocationIsEmpty Then m_Location = rect.Location
+                If SizeIsEmpty Then m_ClientSize = rect.Size
                 HasData = True
             End If
         Catch ex As Exception
