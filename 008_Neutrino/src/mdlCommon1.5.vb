@@ -24,7 +24,7 @@ Partial Public Module mdlCommon1
     Public g_objFrmAbacus As frmAbacus
     Public g_htReqAfterScripMastDwnld As Hashtable
     Public g_objLog As clsWriteLog
-    Private m_htLog As Hashtable
+    Private m_htLog As New Hashtable
 #End Region
 
 #Region " Public Functions "
