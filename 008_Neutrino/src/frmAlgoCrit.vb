@@ -3,8 +3,8 @@ Imports xCharts.mdlCommon
 
 ''' <summary>
 ''' One criterion of an algo definition: the study (and, for a moving-average crossover, the
-''' second study) with their parameters, and the signal checked on them. Shown modeless by frmAlgoDefn, which reads dlgRes, Algo and AlgoText
-''' when it closes.
+''' second study) with their parameters, and the signal checked on them. Shown modeless by
+''' frmAlgoDefn, which reads dlgRes, Algo and AlgoText when it closes.
 ''' </summary>
 Public Class frmAlgoCrit
 
