@@ -308,6 +308,8 @@ Namespace C1.Win.C1FlexGrid
             End Get
             Set(ByVal value As Integer)
                 If value < 0 Then value = 0
+                ' As the grid does, fixed ones past the new count go with them.
+                If m_iFixed > value Then m_iFixed = value
                 If value < m_alRows.Count Then
                     m_alRows.RemoveRange(value, m_alRows.Count - value)
                 Else
@@ -423,6 +425,8 @@ Namespace C1.Win.C1FlexGrid
             End Get
             Set(ByVal value As Integer)
                 If value < 0 Then value = 0
+                ' As the grid does, fixed ones past the new count go with them.
+                If m_iFixed > value Then m_iFixed = value
                 If value < m_alCols.Count Then
                     m_alCols.RemoveRange(value, m_alCols.Count - value)
                 Else
