@@ -24,12 +24,17 @@ Partial Public Class frmTickList
     End Property
 
     ''' <summary>Colours a new line by its move from the line before it; the first stays plain.</summary>
-    Private Sub ColourTick(ByVal oItem As ListViewItem, ByVal sngRate As Single)
-        If lvwTicks.Items.Count > 0 Then
-            If sngRate > m_sngLastRate AndAlso Not m_clrUp.IsEmpty Then oItem.BackColor = m_clrUp
-            If sngRate < m_sngLastRate AndAlso Not m_clrDn.IsEmpty Then oItem.BackColor = m_clrDn
-        End If
-        m_sngLastRate = sngRate
+    Private Sub ColourTick(ByVal oRow As C1.Win.C1FlexGrid.Row, ByVal sngRate As Single)
+        Try
+            ' The new row is already in the grid: the first tick is alone under the header.
+            If cfgTicks.Rows.Count > cfgTicks.Rows.Fixed + 1 Then
+                If sngRate > m_sngLastRate AndAlso Not m_clrUp.IsEmpty Then oRow.StyleNew.BackColor = m_clrUp
+                If sngRate < m_sngLastRate AndAlso Not m_clrDn.IsEmpty Then oRow.StyleNew.BackColor = m_clrDn
+            End If
+            m_sngLastRate = sngRate
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class

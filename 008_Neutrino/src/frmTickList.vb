@@ -14,14 +14,28 @@ Public Class frmTickList
     Private m_iTimeInterval As Integer
     Private m_sSegment As String = ""
     Private m_iLastTotQty As UInt32
+    Private m_objFS As New FormSettings.clsFormSettings
+    Private m_objGS As New GridSettings.clsGridSettings
 
     Private Delegate Sub dgDisplayData(ByVal oData As Object)
     Private Delegate Sub dgAddTick(ByVal dtTime As Date, ByVal sngRate As Single, ByVal iQty As UInt32, ByVal iTotQty As UInt32, ByVal bTop As Boolean)
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+
+        m_objFS.ParentForm = Me
+        m_objFS.FormName = Me.Name
+        m_objFS.UserId = gblVar.UserID
+        m_objFS.Location = rect.Location
+        m_objFS.CloseOnEscapeKey = True
+        If Not rect.Size.IsEmpty Then
+            m_objFS.ClientSize = System.Drawing.Size.Subtract(rect.Size, System.Drawing.Size.Subtract(Me.Size, Me.ClientSize))
+        End If
+
+        m_objGS.ParentForm = Me
+        m_objGS.GridName = "Ticks"
+        m_objGS.Grid = cfgTicks
+        m_objGS.UserId = gblVar.UserID
     End Sub
 
     Public Property Token() As UInt32
@@ -29,11 +43,15 @@ Public Class frmTickList
             Return m_iToken
         End Get
         Set(ByVal value As UInt32)
-            If value <> m_iToken Then
-                lvwTicks.Items.Clear()
-                m_iLastTotQty = 0
-            End If
-            m_iToken = value
+            Try
+                If value <> m_iToken Then
+                    cfgTicks.Rows.Count = cfgTicks.Rows.Fixed
+                    m_iLastTotQty = 0
+                End If
+                m_iToken = value
+            Catch ex As Exception
+                ErrorLog(ex)
+            End Try
         End Set
     End Property
 
@@ -79,7 +97,11 @@ Public Class frmTickList
     End Property
 
     Private Sub UpdCaption()
-        Me.Text = "Tick List - " & m_sScripName & If(m_sSegment.Length > 0, " [" & m_sSegment & "]", "")
+        Try
+            Me.Text = "Tick List - " & m_sScripName & If(m_sSegment.Length > 0, " [" & m_sSegment & "]", "")
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>
@@ -92,8 +114,8 @@ Public Class frmTickList
                 Me.Invoke(New dgDisplayData(AddressOf DisplayData), oData)
                 Exit Sub
             End If
-            lvwTicks.BeginUpdate()
-            lvwTicks.Items.Clear()
+            cfgTicks.Redraw = False
+            cfgTicks.Rows.Count = cfgTicks.Rows.Fixed
             m_iLastTotQty = 0
             Dim dtLastSlot As Date = Date.MinValue
             For Each o As Object In CType(oData, IEnumerable)
@@ -102,29 +124,37 @@ Public Class frmTickList
                     If m_iTimeInterval > 0 Then
                         ' One line per interval: the last tick of each slot.
                         Dim dtSlot As Date = stT.LastTime.Date.AddMinutes(Math.Floor(stT.LastTime.TimeOfDay.TotalMinutes / m_iTimeInterval) * m_iTimeInterval)
-                        If dtSlot = dtLastSlot AndAlso lvwTicks.Items.Count > 0 Then lvwTicks.Items.RemoveAt(0)
+                        If dtSlot = dtLastSlot AndAlso cfgTicks.Rows.Count > cfgTicks.Rows.Fixed Then cfgTicks.Rows.Remove(cfgTicks.Rows.Fixed)
                         dtLastSlot = dtSlot
                     End If
                     AddTick(stT.LastTime, stT.Close, stT.LastQty, stT.TotalQty, True)
                 End If
             Next
-            lvwTicks.EndUpdate()
+            cfgTicks.Redraw = True
         Catch ex As Exception
-            lvwTicks.EndUpdate()
+            cfgTicks.Redraw = True
             ErrorLog(ex)
         End Try
     End Sub
 
     Private Sub AddTick(ByVal dtTime As Date, ByVal sngRate As Single, ByVal iQty As UInt32, ByVal iTotQty As UInt32, ByVal bTop As Boolean)
-        If Me.InvokeRequired Then
-            Me.BeginInvoke(New dgAddTick(AddressOf AddTick), dtTime, sngRate, iQty, iTotQty, bTop)
-            Exit Sub
-        End If
-        Dim oItem As New ListViewItem(New String() {dtTime.ToString("HH:mm:ss"), sngRate.ToString("0.00##"), iQty.ToString, iTotQty.ToString})
-        ColourTick(oItem, sngRate)
-        lvwTicks.Items.Insert(0, oItem)
-        If lvwTicks.Items.Count > cMAXROWS Then lvwTicks.Items.RemoveAt(lvwTicks.Items.Count - 1)
-        m_iLastTotQty = iTotQty
+        Try
+            If Me.InvokeRequired Then
+                Me.BeginInvoke(New dgAddTick(AddressOf AddTick), dtTime, sngRate, iQty, iTotQty, bTop)
+                Exit Sub
+            End If
+            ' The newest tick is the first row under the header.
+            Dim oRow As C1.Win.C1FlexGrid.Row = cfgTicks.Rows.Insert(cfgTicks.Rows.Fixed)
+            ColourTick(oRow, sngRate)
+            oRow("Time") = dtTime.ToString("HH:mm:ss")
+            oRow("Rate") = sngRate.ToString("0.00##")
+            oRow("Qty") = iQty.ToString
+            oRow("TotQty") = iTotQty.ToString
+            If cfgTicks.Rows.Count - cfgTicks.Rows.Fixed > cMAXROWS Then cfgTicks.Rows.Remove(cfgTicks.Rows.Count - 1)
+            m_iLastTotQty = iTotQty
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>
@@ -151,9 +181,5 @@ Public Class frmTickList
             Return False
         End Try
     End Function
-
-    Private Sub frmTickList_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then Me.Close()
-    End Sub
 
 End Class
