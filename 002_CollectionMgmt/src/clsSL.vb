@@ -171,6 +171,7 @@ Public Class clsSL
                 objSD.xtbKey.Text = sListName
 
                 objSD.ShowDialog()
+                objSD.Dispose()
             Else
                 ' The default SortedList comparer is case-sensitive, so upper-casing keeps "abc"
                 ' and "ABC" from becoming two entries.
@@ -195,7 +196,7 @@ Public Class clsSL
         End Try
     End Sub
     ''' <summary>
-    ''' m_DefaultSL must exist. m_SL keeps the old default until the next merge.
+    ''' m_DefaultSL must exist. m_SL gets the list at once, under its marked name.
     ''' </summary>
     Public Sub SaveDefList(ByVal Value As Object, ByVal sListName As String)
         Try
@@ -204,6 +205,7 @@ Public Class clsSL
             Else
                 m_DefaultSL.Add(sListName, Value) 'Either Add a new key in
             End If
+            m_SL("<<" & sListName & ">>") = Value
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -248,6 +250,7 @@ Public Class clsSL
             objSD.ColumnName = m_sColumnName
 
             objSD.ShowDialog()
+            objSD.Dispose()
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -62,12 +62,15 @@ Public Module mdlBC
             Case MessageCodes.REQ_TICKDATA : mdlHistory.SendTicks(oConn, MessageCodes.GetTickData, byBody)
             Case MessageCodes.REQ_MARKET_MOVEMENT : mdlHistory.SendTicks(oConn, MessageCodes.MarketMvmt, byBody)
             Case MessageCodes.REQ_HIST_DATA : mdlHistory.SendBars(oConn, byBody)
+            Case MessageCodes.BCAST_SPD_COMPLETE : mdlMarketInfo.SendSpdComp(oConn)
+            Case MessageCodes.REQ_HO_MESSAGES : If oConn.UserID <> "" Then mdlReports.SendHOMsgs(oConn)
             Case MessageCodes.BCAST_SECURITY_STATUS
                 Dim stStatus As New MarketStatusResponse
                 For Each Seg As ExchSegment In g_objMarket.Segments
                     stStatus.Normalmkt(Seg) = True
                 Next
                 oConn.Send(MessageCodes.MktStatus, stStatus)
+            Case MessageCodes.REQ_INDICES, MessageCodes.TopGainerRequest, MessageCodes.TopLoserRequest, MessageCodes.REQ_TOP_FIVE, MessageCodes.REQ_PIVOT_WATCH, MessageCodes.REQ_MKT_WATCH_LIST : mdlMarketStats.OnBC(oConn, MsgCd, byBody)
         End Select
     End Sub
 
@@ -93,6 +96,7 @@ Public Module mdlBC
                 oConn.Send(MessageCodes.SpdMD, g_objMarket.GetSpdMD(aLegs(0), aLegs(1)))
             Next
         Next
+        mdlMarketStats.Publish(aConns)
     End Sub
 
     Private Function Snapshot(ByVal ht As Hashtable) As ArrayList
