@@ -22,13 +22,11 @@ Partial Class frmCashLookup
         Me.cmbSegment = New System.Windows.Forms.ComboBox
         Me.txtFind = New System.Windows.Forms.TextBox
         Me.btnFind = New System.Windows.Forms.Button
-        Me.lvwScrips = New System.Windows.Forms.ListView
-        Me.colSymbol = New System.Windows.Forms.ColumnHeader
-        Me.colSeries = New System.Windows.Forms.ColumnHeader
-        Me.colCoName = New System.Windows.Forms.ColumnHeader
+        Me.cfgScrips = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.lblCount = New System.Windows.Forms.Label
         Me.btnAdd = New System.Windows.Forms.Button
         Me.btnClose = New System.Windows.Forms.Button
+        CType(Me.cfgScrips, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'cmbSegment
@@ -56,35 +54,18 @@ Partial Class frmCashLookup
         Me.btnFind.Text = "&Find"
         Me.btnFind.UseVisualStyleBackColor = True
         '
-        'lvwScrips
+        'cfgScrips
         '
-        Me.lvwScrips.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colSymbol, Me.colSeries, Me.colCoName})
-        Me.lvwScrips.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.lvwScrips.FullRowSelect = True
-        Me.lvwScrips.HideSelection = False
-        Me.lvwScrips.Location = New System.Drawing.Point(8, 36)
-        Me.lvwScrips.Name = "lvwScrips"
-        Me.lvwScrips.Size = New System.Drawing.Size(404, 288)
-        Me.lvwScrips.TabIndex = 3
-        Me.lvwScrips.View = System.Windows.Forms.View.Details
-        '
-        'colSymbol
-        '
-        Me.colSymbol.Name = "colSymbol"
-        Me.colSymbol.Text = "Symbol"
-        Me.colSymbol.Width = 90
-        '
-        'colSeries
-        '
-        Me.colSeries.Name = "colSeries"
-        Me.colSeries.Text = "Series"
-        Me.colSeries.Width = 50
-        '
-        'colCoName
-        '
-        Me.colCoName.Name = "colCoName"
-        Me.colCoName.Text = "Company"
-        Me.colCoName.Width = 240
+        Me.cfgScrips.AllowEditing = False
+        Me.cfgScrips.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cfgScrips.Cols.Count = 4
+        Me.cfgScrips.Cols.Fixed = 0
+        Me.cfgScrips.Location = New System.Drawing.Point(8, 36)
+        Me.cfgScrips.Name = "cfgScrips"
+        Me.cfgScrips.Rows.Count = 1
+        Me.cfgScrips.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.ListBox
+        Me.cfgScrips.Size = New System.Drawing.Size(404, 288)
+        Me.cfgScrips.TabIndex = 3
         '
         'lblCount
         '
@@ -123,7 +104,7 @@ Partial Class frmCashLookup
         Me.Controls.Add(Me.btnClose)
         Me.Controls.Add(Me.btnAdd)
         Me.Controls.Add(Me.lblCount)
-        Me.Controls.Add(Me.lvwScrips)
+        Me.Controls.Add(Me.cfgScrips)
         Me.Controls.Add(Me.btnFind)
         Me.Controls.Add(Me.txtFind)
         Me.Controls.Add(Me.cmbSegment)
@@ -131,6 +112,7 @@ Partial Class frmCashLookup
         Me.KeyPreview = True
         Me.Name = "frmCashLookup"
         Me.Text = "Lookup Cash Scrip"
+        CType(Me.cfgScrips, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -138,10 +120,7 @@ Partial Class frmCashLookup
     Friend WithEvents cmbSegment As System.Windows.Forms.ComboBox
     Friend WithEvents txtFind As System.Windows.Forms.TextBox
     Friend WithEvents btnFind As System.Windows.Forms.Button
-    Friend WithEvents lvwScrips As System.Windows.Forms.ListView
-    Friend WithEvents colSymbol As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colSeries As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colCoName As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgScrips As C1.Win.C1FlexGrid.C1FlexGrid
     Friend WithEvents lblCount As System.Windows.Forms.Label
     Friend WithEvents btnAdd As System.Windows.Forms.Button
     Friend WithEvents btnClose As System.Windows.Forms.Button

@@ -9,12 +9,29 @@ Public Class frmCashLookup
     Private Const cMAXROWS As Integer = 500
     Private m_Segment As ExchSegment = CType(-1, ExchSegment)
 
+    Private m_objGS As GridSettings.clsGridSettings
+
     Public Event AddScrips(ByVal aTokens() As UInt32)
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Me.StartPosition = FormStartPosition.Manual
+        Dim objFS As New FormSettings.clsFormSettings
+        With objFS
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            .CloseOnEscapeKey = True
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+        End With
+        m_objGS = New GridSettings.clsGridSettings
+        With m_objGS
+            .ParentForm = Me
+            .GridName = "CashLookup"
+            .Grid = cfgScrips
+            .UserId = gblVar.UserID
+        End With
     End Sub
 
     Public Property Segment() As ExchSegment
@@ -40,46 +57,53 @@ Public Class frmCashLookup
     End Sub
 
     Private Sub cmbSegment_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSegment.SelectedIndexChanged
-        m_Segment = CType(cmbSegment.SelectedItem, ExchSegment)
-        If txtFind.Text.Trim.Length > 0 Then FindScrips()
+        Try
+            m_Segment = CType(cmbSegment.SelectedItem, ExchSegment)
+            If txtFind.Text.Trim.Length > 0 Then FindScrips()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub btnFind_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFind.Click
-        FindScrips()
+        Try
+            FindScrips()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub FindScrips()
         Try
-            lvwScrips.BeginUpdate()
-            lvwScrips.Items.Clear()
+            cfgScrips.Rows.Count = cfgScrips.Rows.Fixed
             Dim dt As DataTable = g_objScripMaster.GetMasterDT(m_Segment)
             If Not dt Is Nothing Then
                 Dim sFind As String = txtFind.Text.Trim.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]")
                 Dim sFilter As String = If(sFind.Length = 0, "", "Name LIKE '" & sFind & "*' OR CoName LIKE '*" & sFind & "*'")
                 Dim drs() As DataRow = dt.Select(sFilter, "Name, Series")
+                cfgScrips.Rows.Count = cfgScrips.Rows.Fixed + Math.Min(drs.Length, cMAXROWS)
                 For i As Integer = 0 To Math.Min(drs.Length, cMAXROWS) - 1
-                    Dim oItem As New ListViewItem(New String() {drs(i)("Name") & "", drs(i)("Series") & "", drs(i)("CoName") & ""})
-                    oItem.Tag = Conv2UInt(drs(i)("ScripCode"))
-                    lvwScrips.Items.Add(oItem)
+                    With cfgScrips.Rows(cfgScrips.Rows.Fixed + i)
+                        .Item("Symbol") = drs(i)("Name") & ""
+                        .Item("Series") = drs(i)("Series") & ""
+                        .Item("CoName") = drs(i)("CoName") & ""
+                        .Item("Token") = Conv2UInt(drs(i)("ScripCode"))
+                    End With
                 Next
                 lblCount.Text = If(drs.Length > cMAXROWS, cMAXROWS & " of " & drs.Length, drs.Length.ToString) & " scrips"
             Else
                 lblCount.Text = "No scrip master for " & m_Segment.ToString
             End If
-            lvwScrips.EndUpdate()
         Catch ex As Exception
-            lvwScrips.EndUpdate()
             ErrorLog(ex)
         End Try
     End Sub
 
-    Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd.Click, lvwScrips.DoubleClick
+    Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd.Click, cfgScrips.DoubleClick
         Try
-            If lvwScrips.SelectedItems.Count = 0 Then Exit Sub
-            Dim aTokens(lvwScrips.SelectedItems.Count - 1) As UInt32
-            For i As Integer = 0 To aTokens.Length - 1
-                aTokens(i) = CType(lvwScrips.SelectedItems(i).Tag, UInt32)
-            Next
+            Dim aTokens() As UInt32 = (From r As Integer In Enumerable.Range(cfgScrips.Rows.Fixed, cfgScrips.Rows.Count - cfgScrips.Rows.Fixed)
+                                       Where cfgScrips.Rows(r).Selected Select Conv2UInt(cfgScrips.Rows(r)("Token"))).ToArray
+            If aTokens.Length = 0 Then Exit Sub
             RaiseEvent AddScrips(aTokens)
         Catch ex As Exception
             ErrorLog(ex)
@@ -87,11 +111,11 @@ Public Class frmCashLookup
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClose.Click
-        Me.Close()
-    End Sub
-
-    Private Sub frmCashLookup_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then Me.Close()
+        Try
+            Me.Close()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class
