@@ -14,22 +14,17 @@ Partial Public Class frmFNOSelect
                 Me.Invoke(New dgFillActContInGrid(AddressOf FillActContInGrid), al)
                 Exit Sub
             End If
-            lvwContracts.BeginUpdate()
-            lvwContracts.Items.Clear()
+            cfgContracts.Rows.Count = cfgContracts.Rows.Fixed
             For Each stResp As FNOActConScripResponse In al
                 If stResp.Tokens Is Nothing Then Continue For
                 For Each stToken As GalneVex.Custom.Token In stResp.Tokens
                     If stToken.ScripCode <> 0 Then
-                        Dim oItem As New ListViewItem(New String() {g_objScripMaster.GetSymbol(stToken.ScripCode), g_objScripMaster.GetMarketLot(stToken.ScripCode).ToString})
-                        oItem.Tag = stToken.ScripCode
-                        lvwContracts.Items.Add(oItem)
+                        AddContract(stToken.ScripCode, g_objScripMaster.GetMarketLot(stToken.ScripCode).ToString)
                     End If
                 Next
             Next
-            lvwContracts.EndUpdate()
-            lblCount.Text = lvwContracts.Items.Count & " contracts"
+            lblCount.Text = cfgContracts.Rows.Count - cfgContracts.Rows.Fixed & " contracts"
         Catch ex As Exception
-            lvwContracts.EndUpdate()
             ErrorLog(ex)
         End Try
     End Sub

@@ -22,12 +22,11 @@ Partial Class frmFNOSelect
         Me.cmbSegment = New System.Windows.Forms.ComboBox
         Me.cmbUnderlying = New System.Windows.Forms.ComboBox
         Me.cmbExpiry = New System.Windows.Forms.ComboBox
-        Me.lvwContracts = New System.Windows.Forms.ListView
-        Me.colContract = New System.Windows.Forms.ColumnHeader
-        Me.colLot = New System.Windows.Forms.ColumnHeader
+        Me.cfgContracts = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.lblCount = New System.Windows.Forms.Label
         Me.btnAdd = New System.Windows.Forms.Button
         Me.btnClose = New System.Windows.Forms.Button
+        CType(Me.cfgContracts, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'cmbSegment
@@ -55,29 +54,18 @@ Partial Class frmFNOSelect
         Me.cmbExpiry.Size = New System.Drawing.Size(152, 21)
         Me.cmbExpiry.TabIndex = 2
         '
-        'lvwContracts
+        'cfgContracts
         '
-        Me.lvwContracts.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colContract, Me.colLot})
-        Me.lvwContracts.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.lvwContracts.FullRowSelect = True
-        Me.lvwContracts.HideSelection = False
-        Me.lvwContracts.Location = New System.Drawing.Point(8, 36)
-        Me.lvwContracts.Name = "lvwContracts"
-        Me.lvwContracts.Size = New System.Drawing.Size(404, 288)
-        Me.lvwContracts.TabIndex = 3
-        Me.lvwContracts.View = System.Windows.Forms.View.Details
-        '
-        'colContract
-        '
-        Me.colContract.Name = "colContract"
-        Me.colContract.Text = "Contract"
-        Me.colContract.Width = 260
-        '
-        'colLot
-        '
-        Me.colLot.Name = "colLot"
-        Me.colLot.Text = "Lot"
-        Me.colLot.Width = 60
+        Me.cfgContracts.AllowEditing = False
+        Me.cfgContracts.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cfgContracts.Cols.Count = 3
+        Me.cfgContracts.Cols.Fixed = 0
+        Me.cfgContracts.Location = New System.Drawing.Point(8, 36)
+        Me.cfgContracts.Name = "cfgContracts"
+        Me.cfgContracts.Rows.Count = 1
+        Me.cfgContracts.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.ListBox
+        Me.cfgContracts.Size = New System.Drawing.Size(404, 288)
+        Me.cfgContracts.TabIndex = 3
         '
         'lblCount
         '
@@ -115,7 +103,7 @@ Partial Class frmFNOSelect
         Me.Controls.Add(Me.btnClose)
         Me.Controls.Add(Me.btnAdd)
         Me.Controls.Add(Me.lblCount)
-        Me.Controls.Add(Me.lvwContracts)
+        Me.Controls.Add(Me.cfgContracts)
         Me.Controls.Add(Me.cmbExpiry)
         Me.Controls.Add(Me.cmbUnderlying)
         Me.Controls.Add(Me.cmbSegment)
@@ -123,6 +111,7 @@ Partial Class frmFNOSelect
         Me.KeyPreview = True
         Me.Name = "frmFNOSelect"
         Me.Text = "Add F&O Scrip"
+        CType(Me.cfgContracts, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -130,9 +119,7 @@ Partial Class frmFNOSelect
     Friend WithEvents cmbSegment As System.Windows.Forms.ComboBox
     Friend WithEvents cmbUnderlying As System.Windows.Forms.ComboBox
     Friend WithEvents cmbExpiry As System.Windows.Forms.ComboBox
-    Friend WithEvents lvwContracts As System.Windows.Forms.ListView
-    Friend WithEvents colContract As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colLot As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgContracts As C1.Win.C1FlexGrid.C1FlexGrid
     Friend WithEvents lblCount As System.Windows.Forms.Label
     Friend WithEvents btnAdd As System.Windows.Forms.Button
     Friend WithEvents btnClose As System.Windows.Forms.Button

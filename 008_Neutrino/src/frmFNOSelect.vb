@@ -10,12 +10,29 @@ Public Class frmFNOSelect
     Private m_Segment As ExchSegment = ExchSegment.NSEFO
     Private m_bLoading As Boolean
 
+    Private m_objGS As GridSettings.clsGridSettings
+
     Public Event AddScrips(ByVal aTokens() As UInt32)
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Me.StartPosition = FormStartPosition.Manual
+        Dim objFS As New FormSettings.clsFormSettings
+        With objFS
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            .CloseOnEscapeKey = True
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+        End With
+        m_objGS = New GridSettings.clsGridSettings
+        With m_objGS
+            .ParentForm = Me
+            .GridName = "FNOSelect"
+            .Grid = cfgContracts
+            .UserId = gblVar.UserID
+        End With
     End Sub
 
     Public Property Segment() As ExchSegment
@@ -57,7 +74,7 @@ Public Class frmFNOSelect
             cmbUnderlying.Items.Clear()
             cmbUnderlying.Items.AddRange(g_objScripMaster.GetUnderlyings(m_Segment))
             cmbExpiry.Items.Clear()
-            lvwContracts.Items.Clear()
+            cfgContracts.Rows.Count = cfgContracts.Rows.Fixed
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -86,23 +103,26 @@ Public Class frmFNOSelect
 
     Private Sub cmbExpiry_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbExpiry.SelectedIndexChanged
         Try
-            lvwContracts.BeginUpdate()
-            lvwContracts.Items.Clear()
+            cfgContracts.Rows.Count = cfgContracts.Rows.Fixed
             Dim sExp As String = cmbExpiry.Text
             For Each dr As DataRow In UnderlyingRows("")
                 If sExp = cALLEXP OrElse ExpiryText(dr("Expiry")) = sExp Then
-                    Dim iToken As UInt32 = CUInt(Val(dr("ScripCode") & ""))
-                    Dim oItem As New ListViewItem(New String() {g_objScripMaster.GetSymbol(iToken), dr("MktLot") & ""})
-                    oItem.Tag = iToken
-                    lvwContracts.Items.Add(oItem)
+                    AddContract(CUInt(Val(dr("ScripCode") & "")), dr("MktLot") & "")
                 End If
             Next
-            lvwContracts.EndUpdate()
-            lblCount.Text = lvwContracts.Items.Count & " contracts"
+            lblCount.Text = cfgContracts.Rows.Count - cfgContracts.Rows.Fixed & " contracts"
         Catch ex As Exception
-            lvwContracts.EndUpdate()
             ErrorLog(ex)
         End Try
+    End Sub
+
+    ''' <summary>A row for the contract at the foot of the list.</summary>
+    Private Sub AddContract(ByVal iToken As UInt32, ByVal sLot As String)
+        With cfgContracts.Rows.Add()
+            .Item("Contract") = g_objScripMaster.GetSymbol(iToken)
+            .Item("Lot") = sLot
+            .Item("Token") = iToken
+        End With
     End Sub
 
     Private Function ExpiryText(ByVal oExpiry As Object) As String
@@ -111,13 +131,11 @@ Public Class frmFNOSelect
         Return SecondsFrom1980ToDt(iExp).ToString("dd-MMM-yyyy")
     End Function
 
-    Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd.Click, lvwContracts.DoubleClick
+    Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd.Click, cfgContracts.DoubleClick
         Try
-            If lvwContracts.SelectedItems.Count = 0 Then Exit Sub
-            Dim aTokens(lvwContracts.SelectedItems.Count - 1) As UInt32
-            For i As Integer = 0 To aTokens.Length - 1
-                aTokens(i) = CType(lvwContracts.SelectedItems(i).Tag, UInt32)
-            Next
+            Dim aTokens() As UInt32 = (From r As Integer In Enumerable.Range(cfgContracts.Rows.Fixed, cfgContracts.Rows.Count - cfgContracts.Rows.Fixed)
+                                       Where cfgContracts.Rows(r).Selected Select Conv2UInt(cfgContracts.Rows(r)("Token"))).ToArray
+            If aTokens.Length = 0 Then Exit Sub
             RaiseEvent AddScrips(aTokens)
         Catch ex As Exception
             ErrorLog(ex)
@@ -125,11 +143,11 @@ Public Class frmFNOSelect
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClose.Click
-        Me.Close()
-    End Sub
-
-    Private Sub frmFNOSelect_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then Me.Close()
+        Try
+            Me.Close()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class
