@@ -22,11 +22,10 @@ Partial Class frmSelScrip
         Me.cmbSegment = New System.Windows.Forms.ComboBox
         Me.txtFind = New System.Windows.Forms.TextBox
         Me.btnFind = New System.Windows.Forms.Button
-        Me.lvwScrips = New System.Windows.Forms.ListView
-        Me.colSymbol = New System.Windows.Forms.ColumnHeader
-        Me.colLot = New System.Windows.Forms.ColumnHeader
+        Me.cfgScrips = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.btnAdd = New System.Windows.Forms.Button
         Me.btnClose = New System.Windows.Forms.Button
+        CType(Me.cfgScrips, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'cmbSegment
@@ -54,30 +53,18 @@ Partial Class frmSelScrip
         Me.btnFind.Text = "&Find"
         Me.btnFind.UseVisualStyleBackColor = True
         '
-        'lvwScrips
+        'cfgScrips
         '
-        Me.lvwScrips.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colSymbol, Me.colLot})
-        Me.lvwScrips.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.lvwScrips.FullRowSelect = True
-        Me.lvwScrips.HideSelection = False
-        Me.lvwScrips.Location = New System.Drawing.Point(8, 36)
-        Me.lvwScrips.MultiSelect = False
-        Me.lvwScrips.Name = "lvwScrips"
-        Me.lvwScrips.Size = New System.Drawing.Size(404, 268)
-        Me.lvwScrips.TabIndex = 3
-        Me.lvwScrips.View = System.Windows.Forms.View.Details
-        '
-        'colSymbol
-        '
-        Me.colSymbol.Name = "colSymbol"
-        Me.colSymbol.Text = "Scrip"
-        Me.colSymbol.Width = 260
-        '
-        'colLot
-        '
-        Me.colLot.Name = "colLot"
-        Me.colLot.Text = "Lot"
-        Me.colLot.Width = 60
+        Me.cfgScrips.AllowEditing = False
+        Me.cfgScrips.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cfgScrips.Cols.Count = 3
+        Me.cfgScrips.Cols.Fixed = 0
+        Me.cfgScrips.Location = New System.Drawing.Point(8, 36)
+        Me.cfgScrips.Name = "cfgScrips"
+        Me.cfgScrips.Rows.Count = 1
+        Me.cfgScrips.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
+        Me.cfgScrips.Size = New System.Drawing.Size(404, 268)
+        Me.cfgScrips.TabIndex = 3
         '
         'btnAdd
         '
@@ -107,7 +94,7 @@ Partial Class frmSelScrip
         Me.ClientSize = New System.Drawing.Size(420, 340)
         Me.Controls.Add(Me.btnClose)
         Me.Controls.Add(Me.btnAdd)
-        Me.Controls.Add(Me.lvwScrips)
+        Me.Controls.Add(Me.cfgScrips)
         Me.Controls.Add(Me.btnFind)
         Me.Controls.Add(Me.txtFind)
         Me.Controls.Add(Me.cmbSegment)
@@ -116,6 +103,7 @@ Partial Class frmSelScrip
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Name = "frmSelScrip"
         Me.Text = "Select Scrip"
+        CType(Me.cfgScrips, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -123,9 +111,7 @@ Partial Class frmSelScrip
     Friend WithEvents cmbSegment As System.Windows.Forms.ComboBox
     Friend WithEvents txtFind As System.Windows.Forms.TextBox
     Friend WithEvents btnFind As System.Windows.Forms.Button
-    Friend WithEvents lvwScrips As System.Windows.Forms.ListView
-    Friend WithEvents colSymbol As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colLot As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgScrips As C1.Win.C1FlexGrid.C1FlexGrid
     Friend WithEvents btnAdd As System.Windows.Forms.Button
     Friend WithEvents btnClose As System.Windows.Forms.Button
 End Class

@@ -14,13 +14,27 @@ Public Class frmSelScrip
 
     Public Event AddScrip(ByVal sender As Object, ByVal iToken As UInt32, ByVal iRowID As Integer)
 
+    Private m_objGS As GridSettings.clsGridSettings
+
     Public Sub New(ByVal rect As Rectangle, ByVal iRowID As Integer)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then
-            Me.StartPosition = FormStartPosition.Manual
-            Me.Location = rect.Location
-        End If
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Me.StartPosition = FormStartPosition.Manual
+        Dim objFS As New FormSettings.clsFormSettings
+        With objFS
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            .CloseOnEscapeKey = True
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+        End With
+        m_objGS = New GridSettings.clsGridSettings
+        With m_objGS
+            .ParentForm = Me
+            .GridName = "SelScrip"
+            .Grid = cfgScrips
+            .UserId = gblVar.UserID
+        End With
         m_iRowID = iRowID
         For i As Integer = 0 To m_abPermit.Length - 1
             m_abPermit(i) = True
@@ -108,51 +122,58 @@ Public Class frmSelScrip
     End Sub
 
     Private Sub cmbSegment_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSegment.SelectedIndexChanged
-        m_Segment = CType(cmbSegment.SelectedItem, ExchSegment)
-        If txtFind.Text.Trim.Length > 0 Then FindScrips()
+        Try
+            m_Segment = CType(cmbSegment.SelectedItem, ExchSegment)
+            If txtFind.Text.Trim.Length > 0 Then FindScrips()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub btnFind_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFind.Click
-        FindScrips()
+        Try
+            FindScrips()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub FindScrips()
         Try
-            lvwScrips.BeginUpdate()
-            lvwScrips.Items.Clear()
+            cfgScrips.Rows.Count = cfgScrips.Rows.Fixed
             Dim dt As DataTable = g_objScripMaster.GetMasterDT(m_Segment)
             If Not dt Is Nothing Then
                 Dim sFind As String = txtFind.Text.Trim.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]")
                 Dim drs() As DataRow = dt.Select(If(sFind.Length = 0, "", "Name LIKE '" & sFind & "*'"), "Name, Expiry, StrikePrice")
                 For i As Integer = 0 To Math.Min(drs.Length, cMAXROWS) - 1
                     Dim iToken As UInt32 = CUInt(Val(drs(i)("ScripCode") & ""))
-                    Dim oItem As New ListViewItem(New String() {g_objScripMaster.GetSymbol(iToken), drs(i)("MktLot") & ""})
-                    oItem.Tag = iToken
-                    lvwScrips.Items.Add(oItem)
+                    With cfgScrips.Rows.Add()
+                        .Item("Symbol") = g_objScripMaster.GetSymbol(iToken)
+                        .Item("Lot") = drs(i)("MktLot") & ""
+                        .Item("Token") = iToken
+                    End With
                 Next
             End If
-            lvwScrips.EndUpdate()
         Catch ex As Exception
-            lvwScrips.EndUpdate()
             ErrorLog(ex)
         End Try
     End Sub
 
-    Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd.Click, lvwScrips.DoubleClick
+    Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd.Click, cfgScrips.DoubleClick
         Try
-            If lvwScrips.SelectedItems.Count = 0 Then Exit Sub
-            RaiseEvent AddScrip(Me, CType(lvwScrips.SelectedItems(0).Tag, UInt32), m_iRowID)
+            If cfgScrips.Row < cfgScrips.Rows.Fixed Then Exit Sub
+            RaiseEvent AddScrip(Me, Conv2UInt(cfgScrips.Rows(cfgScrips.Row)("Token")), m_iRowID)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClose.Click
-        Me.Close()
-    End Sub
-
-    Private Sub frmSelScrip_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then Me.Close()
+        Try
+            Me.Close()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class
