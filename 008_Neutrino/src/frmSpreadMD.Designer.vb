@@ -20,16 +20,11 @@ Partial Class frmSpreadMD
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.lblContract = New System.Windows.Forms.Label
-        Me.lvwDepth = New System.Windows.Forms.ListView
-        Me.colBidOrd = New System.Windows.Forms.ColumnHeader
-        Me.colBidQty = New System.Windows.Forms.ColumnHeader
-        Me.colBidRate = New System.Windows.Forms.ColumnHeader
-        Me.colOffRate = New System.Windows.Forms.ColumnHeader
-        Me.colOffQty = New System.Windows.Forms.ColumnHeader
-        Me.colOffOrd = New System.Windows.Forms.ColumnHeader
+        Me.cfgDepth = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.lblTotals = New System.Windows.Forms.Label
         Me.lblLast = New System.Windows.Forms.Label
         Me.lblOHLC = New System.Windows.Forms.Label
+        CType(Me.cfgDepth, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
         'lblContract
@@ -40,54 +35,17 @@ Partial Class frmSpreadMD
         Me.lblContract.Size = New System.Drawing.Size(414, 16)
         Me.lblContract.TabIndex = 0
         '
-        'lvwDepth
+        'cfgDepth
         '
-        Me.lvwDepth.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colBidOrd, Me.colBidQty, Me.colBidRate, Me.colOffRate, Me.colOffQty, Me.colOffOrd})
-        Me.lvwDepth.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.lvwDepth.FullRowSelect = True
-        Me.lvwDepth.GridLines = True
-        Me.lvwDepth.HideSelection = False
-        Me.lvwDepth.Location = New System.Drawing.Point(8, 26)
-        Me.lvwDepth.Name = "lvwDepth"
-        Me.lvwDepth.Size = New System.Drawing.Size(414, 130)
-        Me.lvwDepth.TabIndex = 1
-        Me.lvwDepth.View = System.Windows.Forms.View.Details
-        '
-        'colBidOrd
-        '
-        Me.colBidOrd.Name = "colBidOrd"
-        Me.colBidOrd.Text = "Orders"
-        Me.colBidOrd.Width = 55
-        '
-        'colBidQty
-        '
-        Me.colBidQty.Name = "colBidQty"
-        Me.colBidQty.Text = "Bid Qty"
-        Me.colBidQty.Width = 75
-        '
-        'colBidRate
-        '
-        Me.colBidRate.Name = "colBidRate"
-        Me.colBidRate.Text = "Bid"
-        Me.colBidRate.Width = 70
-        '
-        'colOffRate
-        '
-        Me.colOffRate.Name = "colOffRate"
-        Me.colOffRate.Text = "Offer"
-        Me.colOffRate.Width = 70
-        '
-        'colOffQty
-        '
-        Me.colOffQty.Name = "colOffQty"
-        Me.colOffQty.Text = "Offer Qty"
-        Me.colOffQty.Width = 75
-        '
-        'colOffOrd
-        '
-        Me.colOffOrd.Name = "colOffOrd"
-        Me.colOffOrd.Text = "Orders"
-        Me.colOffOrd.Width = 55
+        Me.cfgDepth.AllowEditing = False
+        Me.cfgDepth.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cfgDepth.Cols.Count = 6
+        Me.cfgDepth.Cols.Fixed = 0
+        Me.cfgDepth.Location = New System.Drawing.Point(8, 26)
+        Me.cfgDepth.Name = "cfgDepth"
+        Me.cfgDepth.Rows.Count = 6
+        Me.cfgDepth.Size = New System.Drawing.Size(414, 130)
+        Me.cfgDepth.TabIndex = 1
         '
         'lblTotals
         '
@@ -121,24 +79,19 @@ Partial Class frmSpreadMD
         Me.Controls.Add(Me.lblOHLC)
         Me.Controls.Add(Me.lblLast)
         Me.Controls.Add(Me.lblTotals)
-        Me.Controls.Add(Me.lvwDepth)
+        Me.Controls.Add(Me.cfgDepth)
         Me.Controls.Add(Me.lblContract)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.SizableToolWindow
         Me.KeyPreview = True
         Me.Name = "frmSpreadMD"
         Me.Text = "Spread Market Depth"
+        CType(Me.cfgDepth, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
     End Sub
     Friend WithEvents lblContract As System.Windows.Forms.Label
-    Friend WithEvents lvwDepth As System.Windows.Forms.ListView
-    Friend WithEvents colBidOrd As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colBidQty As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colBidRate As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colOffRate As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colOffQty As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colOffOrd As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgDepth As C1.Win.C1FlexGrid.C1FlexGrid
     Friend WithEvents lblTotals As System.Windows.Forms.Label
     Friend WithEvents lblLast As System.Windows.Forms.Label
     Friend WithEvents lblOHLC As System.Windows.Forms.Label

@@ -13,13 +13,28 @@ Public Class frmSpreadMD
     Private Delegate Function dgProcessMW(ByVal stMW As SpdMW) As Boolean
     Private Delegate Function dgProcessMD(ByVal stMD As SpdMD) As Boolean
 
+    Private m_objGS As GridSettings.clsGridSettings
+    Private ReadOnly m_asCols() As String = {"BidOrd", "BidQty", "BidRate", "OffRate", "OffQty", "OffOrd"}
+
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
-        For i As Integer = 1 To 5
-            lvwDepth.Items.Add(New ListViewItem(New String() {"", "", "", "", "", ""}))
-        Next
+        Me.StartPosition = FormStartPosition.Manual
+        Dim objFS As New FormSettings.clsFormSettings
+        With objFS
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            .CloseOnEscapeKey = True
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+        End With
+        m_objGS = New GridSettings.clsGridSettings
+        With m_objGS
+            .ParentForm = Me
+            .GridName = "SpreadMD"
+            .Grid = cfgDepth
+            .UserId = gblVar.UserID
+        End With
     End Sub
 
     Public Property ContDet() As SpdContDetails
@@ -66,7 +81,11 @@ Public Class frmSpreadMD
     ''' Shows the chosen pair in the caption line.
     ''' </summary>
     Public Sub PopSSTB()
-        lblContract.Text = m_stContDet.Name & "  (lot " & m_stContDet.MktLot & ")"
+        Try
+            lblContract.Text = m_stContDet.Name & "  (lot " & m_stContDet.MktLot & ")"
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Public Function ProcessMW_F(ByVal stMW As SpdMW) As Boolean
@@ -96,27 +115,27 @@ Public Class frmSpreadMD
             If Not IsMine(stMD.Token1, stMD.Token2) Then Return False
             If Me.InvokeRequired Then Return CBool(Me.Invoke(New dgProcessMD(AddressOf ProcessBidOffer), stMD))
             Dim iBid, iOff As Integer
-            For Each oItem As ListViewItem In lvwDepth.Items
-                For j As Integer = 0 To oItem.SubItems.Count - 1
-                    oItem.SubItems(j).Text = ""
+            For r As Integer = cfgDepth.Rows.Fixed To cfgDepth.Rows.Count - 1
+                For Each sCol As String In m_asCols
+                    cfgDepth(r, sCol) = ""
                 Next
             Next
             If Not stMD.Data Is Nothing Then
                 For Each stDet As MDDetails In stMD.Data
                     If stDet.Qty <= 0 Then Continue For
                     If stDet.OrdType = eOrderType.Buy AndAlso iBid < 5 Then
-                        With lvwDepth.Items(iBid)
-                            .SubItems(0).Text = stDet.NoOfOrders.ToString
-                            .SubItems(1).Text = stDet.Qty.ToString
-                            .SubItems(2).Text = stDet.Price.ToString("0.00")
+                        With cfgDepth.Rows(cfgDepth.Rows.Fixed + iBid)
+                            .Item("BidOrd") = stDet.NoOfOrders.ToString
+                            .Item("BidQty") = stDet.Qty.ToString
+                            .Item("BidRate") = stDet.Price.ToString("0.00")
                         End With
                         If iBid = 0 Then m_sngBidRate = stDet.Price : m_iBidQty = stDet.Qty
                         iBid += 1
                     ElseIf stDet.OrdType = eOrderType.Sell AndAlso iOff < 5 Then
-                        With lvwDepth.Items(iOff)
-                            .SubItems(3).Text = stDet.Price.ToString("0.00")
-                            .SubItems(4).Text = stDet.Qty.ToString
-                            .SubItems(5).Text = stDet.NoOfOrders.ToString
+                        With cfgDepth.Rows(cfgDepth.Rows.Fixed + iOff)
+                            .Item("OffRate") = stDet.Price.ToString("0.00")
+                            .Item("OffQty") = stDet.Qty.ToString
+                            .Item("OffOrd") = stDet.NoOfOrders.ToString
                         End With
                         If iOff = 0 Then m_sngOffRate = stDet.Price : m_iOffQty = stDet.Qty
                         iOff += 1
@@ -130,10 +149,6 @@ Public Class frmSpreadMD
             Return False
         End Try
     End Function
-
-    Private Sub frmSpreadMD_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then Me.Close()
-    End Sub
 
     Private Sub frmSpreadMD_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
         Try
