@@ -90,10 +90,16 @@ Partial Public Class frmContSpecUM
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If rect.Width > 0 AndAlso rect.Height > 0 Then
-            Me.StartPosition = FormStartPosition.Manual
-            Me.Bounds = rect
-        End If
+        Me.StartPosition = FormStartPosition.Manual
+        Dim objFS As New FormSettings.clsFormSettings
+        With objFS
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            .CloseOnEscapeKey = True
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+        End With
     End Sub
 
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
@@ -178,7 +184,11 @@ Partial Public Class frmContSpecUM
     End Function
 
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
-        Me.Close()
+        Try
+            Me.Close()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class
