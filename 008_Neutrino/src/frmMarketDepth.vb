@@ -649,6 +649,16 @@ Public Class frmMarketDepth
             ErrorLog(ex)
         End Try
     End Sub
+
+    ' Enter where no KeyDown comes for it (Mono's auto-complete boxes); a scrip already shown is
+    ' not asked for again.
+    Private Sub tsc_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tscBSEScrips.KeyPress, tscNSEScrips.KeyPress, tscSeries.KeyPress, tscUnderlying.KeyPress, tscInstType.KeyPress, tscNMInstType.KeyPress, tscExpiry.KeyPress, tscStrikePrice.KeyPress, tscICEXUnderlying.KeyPress
+        Try
+            If e.KeyChar = ChrW(Keys.Enter) Then SendReq2BCast(GetToken(sender)) : e.Handled = True
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+    End Sub
 #End Region
 
 
