@@ -12,8 +12,15 @@ Public Class frmAbacus
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            .CloseOnEscapeKey = True
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, ClientSize))
+        End With
         txtCommCode.Text = g_sTQCode & ""
         ShowState()
     End Sub
@@ -29,10 +36,14 @@ Public Class frmAbacus
     ''' The contract's lot and tick size come from the scrip master.
     ''' </summary>
     Private Sub txtToken_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles txtToken.Validated
-        Dim iToken As UInt32 = Conv2UInt(txtToken.Text)
-        If iToken = 0 Then Exit Sub
-        lblContract.Text = g_objScripMaster.GetSymbol(iToken, "L")
-        lblLot.Text = "Lot " & g_objScripMaster.GetMarketLot(iToken) & "   Tick " & g_objScripMaster.GetTickSize(iToken)
+        Try
+            Dim iToken As UInt32 = Conv2UInt(txtToken.Text)
+            If iToken = 0 Then Exit Sub
+            lblContract.Text = g_objScripMaster.GetSymbol(iToken, "L")
+            lblLot.Text = "Lot " & g_objScripMaster.GetMarketLot(iToken) & "   Tick " & g_objScripMaster.GetTickSize(iToken)
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub btnStart_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnStart.Click

@@ -21,7 +21,11 @@ Public Class frmBrowser
     End Property
 
     Private Sub wbBrowser_DocumentTitleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles wbBrowser.DocumentTitleChanged
-        If wbBrowser.DocumentTitle.Length > 0 Then Me.Text = wbBrowser.DocumentTitle
+        Try
+            If wbBrowser.DocumentTitle.Length > 0 Then Me.Text = wbBrowser.DocumentTitle
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class

@@ -12,8 +12,15 @@ Public Class frmGlobalReps
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            .CloseOnEscapeKey = True
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, ClientSize))
+        End With
     End Sub
 
     ''' <summary>
@@ -161,24 +168,40 @@ Public Class frmGlobalReps
     End Sub
 
     Private Sub frmGlobalReps_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
-        ReqDlrwiseExp()
+        Try
+            ReqDlrwiseExp()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub lvwClExp_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles lvwClExp.DoubleClick
-        If lvwClExp.SelectedItems.Count = 0 Then Exit Sub
-        ReqCSNetPosn(DirectCast(lvwClExp.SelectedItems(0).Tag, ClwiseExp_Data).ClientCode)
-        tabReps.SelectedTab = tpgCSNP
+        Try
+            If lvwClExp.SelectedItems.Count = 0 Then Exit Sub
+            ReqCSNetPosn(DirectCast(lvwClExp.SelectedItems(0).Tag, ClwiseExp_Data).ClientCode)
+            tabReps.SelectedTab = tpgCSNP
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub lvwScripNP_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles lvwScripNP.DoubleClick
-        If lvwScripNP.SelectedItems.Count = 0 Then Exit Sub
-        ReqSCNetPosn(DirectCast(lvwScripNP.SelectedItems(0).Tag, ScripwiseNetPosn_Data).ScripCode)
-        tabReps.SelectedTab = tpgSCNP
+        Try
+            If lvwScripNP.SelectedItems.Count = 0 Then Exit Sub
+            ReqSCNetPosn(DirectCast(lvwScripNP.SelectedItems(0).Tag, ScripwiseNetPosn_Data).ScripCode)
+            tabReps.SelectedTab = tpgSCNP
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub tabReps_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tabReps.SelectedIndexChanged
-        If tabReps.SelectedTab Is tpgClExp AndAlso lvwClExp.Items.Count = 0 Then ReqClwiseExp()
-        If tabReps.SelectedTab Is tpgScripNP AndAlso lvwScripNP.Items.Count = 0 Then ReqScripwiseNetPosn()
+        Try
+            If tabReps.SelectedTab Is tpgClExp AndAlso lvwClExp.Items.Count = 0 Then ReqClwiseExp()
+            If tabReps.SelectedTab Is tpgScripNP AndAlso lvwScripNP.Items.Count = 0 Then ReqScripwiseNetPosn()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class

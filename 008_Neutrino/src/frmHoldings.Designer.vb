@@ -25,20 +25,7 @@ Partial Class frmHoldings
         Me.btnRefresh = New System.Windows.Forms.Button
         Me.lblClient = New System.Windows.Forms.Label
         Me.lblTotal = New System.Windows.Forms.Label
-        Me.lvwHoldings = New System.Windows.Forms.ListView
-        Me.colScrip = New System.Windows.Forms.ColumnHeader
-        Me.colNSECode = New System.Windows.Forms.ColumnHeader
-        Me.colBSECode = New System.Windows.Forms.ColumnHeader
-        Me.colBoDQty = New System.Windows.Forms.ColumnHeader
-        Me.colSoldNSE = New System.Windows.Forms.ColumnHeader
-        Me.colSoldBSE = New System.Windows.Forms.ColumnHeader
-        Me.colFreeQty = New System.Windows.Forms.ColumnHeader
-        Me.colBuyMgn = New System.Windows.Forms.ColumnHeader
-        Me.colDP = New System.Windows.Forms.ColumnHeader
-        Me.colBEN = New System.Windows.Forms.ColumnHeader
-        Me.colSIT = New System.Windows.Forms.ColumnHeader
-        Me.colLTP = New System.Windows.Forms.ColumnHeader
-        Me.colValue = New System.Windows.Forms.ColumnHeader
+        Me.cfgHoldings = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.SuspendLayout()
         '
         'pnlTop
@@ -88,84 +75,19 @@ Partial Class frmHoldings
         Me.lblTotal.Name = "lblTotal"
         Me.lblTotal.TabIndex = 5
         '
-        'lvwHoldings
+        'cfgHoldings
         '
-        Me.lvwHoldings.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colScrip, Me.colNSECode, Me.colBSECode, Me.colBoDQty, Me.colSoldNSE, Me.colSoldBSE, Me.colFreeQty, Me.colBuyMgn, Me.colDP, Me.colBEN, Me.colSIT, Me.colLTP, Me.colValue})
-        Me.lvwHoldings.FullRowSelect = True
-        Me.lvwHoldings.GridLines = True
-        Me.lvwHoldings.HideSelection = False
-        Me.lvwHoldings.MultiSelect = False
-        Me.lvwHoldings.View = System.Windows.Forms.View.Details
-        Me.lvwHoldings.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lvwHoldings.Location = New System.Drawing.Point(0, 30)
-        Me.lvwHoldings.Size = New System.Drawing.Size(760, 250)
-        Me.lvwHoldings.Name = "lvwHoldings"
-        Me.lvwHoldings.TabIndex = 6
-        '
-        'colScrip
-        '
-        Me.colScrip.Text = "Scrip"
-        Me.colScrip.Width = 120
-        '
-        'colNSECode
-        '
-        Me.colNSECode.Text = "NSE Code"
-        Me.colNSECode.Width = 70
-        '
-        'colBSECode
-        '
-        Me.colBSECode.Text = "BSE Code"
-        Me.colBSECode.Width = 70
-        '
-        'colBoDQty
-        '
-        Me.colBoDQty.Text = "BoD Qty"
-        Me.colBoDQty.Width = 65
-        '
-        'colSoldNSE
-        '
-        Me.colSoldNSE.Text = "Sold NSE"
-        Me.colSoldNSE.Width = 65
-        '
-        'colSoldBSE
-        '
-        Me.colSoldBSE.Text = "Sold BSE"
-        Me.colSoldBSE.Width = 65
-        '
-        'colFreeQty
-        '
-        Me.colFreeQty.Text = "Free Qty"
-        Me.colFreeQty.Width = 65
-        '
-        'colBuyMgn
-        '
-        Me.colBuyMgn.Text = "Buy Margin"
-        Me.colBuyMgn.Width = 70
-        '
-        'colDP
-        '
-        Me.colDP.Text = "DP"
-        Me.colDP.Width = 50
-        '
-        'colBEN
-        '
-        Me.colBEN.Text = "BEN"
-        Me.colBEN.Width = 50
-        '
-        'colSIT
-        '
-        Me.colSIT.Text = "SIT"
-        Me.colSIT.Width = 50
-        '
-        'colLTP
-        '
-        Me.colLTP.Text = "Last Rate"
-        Me.colLTP.Width = 70
-        '
-        'colValue
-        '
-        Me.colValue.Text = "Value"
-        Me.colValue.Width = 90
+        Me.cfgHoldings.AllowEditing = False
+        Me.cfgHoldings.Cols.Count = 14
+        Me.cfgHoldings.Cols.Fixed = 1
+        Me.cfgHoldings.Rows.Count = 1
+        Me.cfgHoldings.Rows.Fixed = 1
+        Me.cfgHoldings.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
+        Me.cfgHoldings.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cfgHoldings.Location = New System.Drawing.Point(0, 30)
+        Me.cfgHoldings.Size = New System.Drawing.Size(760, 250)
+        Me.cfgHoldings.Name = "cfgHoldings"
+        Me.cfgHoldings.TabIndex = 6
         Me.pnlTop.Controls.Add(Me.lblClientCode)
         Me.pnlTop.Controls.Add(Me.cmbClientCode)
         Me.pnlTop.Controls.Add(Me.btnRefresh)
@@ -176,7 +98,7 @@ Partial Class frmHoldings
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(900, 300)
-        Me.Controls.Add(Me.lvwHoldings)
+        Me.Controls.Add(Me.cfgHoldings)
         Me.Controls.Add(Me.pnlTop)
         Me.Controls.Add(Me.lblTotal)
         Me.KeyPreview = True
@@ -192,18 +114,5 @@ Partial Class frmHoldings
     Friend WithEvents btnRefresh As System.Windows.Forms.Button
     Friend WithEvents lblClient As System.Windows.Forms.Label
     Friend WithEvents lblTotal As System.Windows.Forms.Label
-    Friend WithEvents lvwHoldings As System.Windows.Forms.ListView
-    Friend WithEvents colScrip As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colNSECode As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colBSECode As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colBoDQty As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colSoldNSE As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colSoldBSE As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colFreeQty As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colBuyMgn As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colDP As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colBEN As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colSIT As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colLTP As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colValue As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgHoldings As C1.Win.C1FlexGrid.C1FlexGrid
 End Class

@@ -8,9 +8,22 @@ Imports GalneVex.Custom
 ''' </summary>
 Public Class frmHoldings
 
-    Private Const cCOLLTP As Integer = 11
-    Private Const cCOLVALUE As Integer = 12
+    ' Columns, as Layouts/Holdings.grd names them.
+    Private Const cSCRIP As String = "Scrip"
+    Private Const cNSECODE As String = "NSECode"
+    Private Const cBSECODE As String = "BSECode"
+    Private Const cBODQTY As String = "BoDQty"
+    Private Const cSOLDNSE As String = "SoldNSE"
+    Private Const cSOLDBSE As String = "SoldBSE"
+    Private Const cFREEQTY As String = "FreeQty"
+    Private Const cBUYMGN As String = "BuyMgn"
+    Private Const cDP As String = "DP"
+    Private Const cBEN As String = "BEN"
+    Private Const cSIT As String = "SIT"
+    Private Const cCOLLTP As String = "LTP"
+    Private Const cCOLVALUE As String = "Value"
 
+    Private m_objGS As New GridSettings.clsGridSettings
     Private m_sClientCode As String = String.Empty
 
     Private Delegate Sub dgDisplayDet(ByVal aHldgData() As HoldingData, ByVal sClCd As String)
@@ -19,18 +32,33 @@ Public Class frmHoldings
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            .CloseOnEscapeKey = True
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, ClientSize))
+        End With
         If gBrokerRights.ColorScheme.ToArgb = Color.Black.ToArgb Then
             Me.BackColor = Color.FromArgb(90, 90, 90)
             Me.ForeColor = Color.LightSteelBlue
         End If
+        With m_objGS
+            .ParentForm = Me
+            .GridName = "Holdings"
+            .Grid = cfgHoldings
+            .UserId = gblVar.UserID
+            ' The holdings are asked for once the grid settings have named the columns.
+            AddHandler .AfterFormLoad, AddressOf AfterFormLoad
+        End With
     End Sub
 
     Private ReadOnly Property HotHolding() As HoldingData
         Get
-            If lvwHoldings.SelectedItems.Count = 0 Then Return New HoldingData
-            Return DirectCast(lvwHoldings.SelectedItems(0).Tag, HoldingData)
+            If cfgHoldings.Row < cfgHoldings.Rows.Fixed OrElse cfgHoldings.Rows(cfgHoldings.Row).UserData Is Nothing Then Return New HoldingData
+            Return DirectCast(cfgHoldings.Rows(cfgHoldings.Row).UserData, HoldingData)
         End Get
     End Property
 
@@ -58,8 +86,8 @@ Public Class frmHoldings
 
     Public ReadOnly Property HotLastRate() As Single
         Get
-            If lvwHoldings.SelectedItems.Count = 0 Then Return 0
-            Return Conv2Sng(lvwHoldings.SelectedItems(0).SubItems(cCOLLTP).Text)
+            If cfgHoldings.Row < cfgHoldings.Rows.Fixed Then Return 0
+            Return Conv2Sng(cfgHoldings(cfgHoldings.Row, cCOLLTP))
         End Get
     End Property
 
@@ -73,7 +101,7 @@ Public Class frmHoldings
         Return Math.Max(stH.BoDQty - stH.SoldInNSE - stH.SoldInBSE, 0)
     End Function
 
-    Private Sub frmHoldings_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+    Private Sub AfterFormLoad()
         Try
             UpdateClCdColl()
             RequestHoldings()
@@ -108,12 +136,16 @@ Public Class frmHoldings
         Dim sClCd As String = SelClientCode()
         If String.IsNullOrEmpty(sClCd) Then Exit Sub
         m_sClientCode = sClCd
-        lvwHoldings.Items.Clear()
+        cfgHoldings.Rows.Count = cfgHoldings.Rows.Fixed
         ReqHolding(sClCd)
     End Sub
 
     Private Sub btnRefresh_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRefresh.Click
-        RequestHoldings()
+        Try
+            RequestHoldings()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>
@@ -155,23 +187,32 @@ Public Class frmHoldings
             End If
             m_sClientCode = sClCd
             lblClient.Text = sClCd
-            lvwHoldings.BeginUpdate()
-            lvwHoldings.Items.Clear()
-            If aHldgData IsNot Nothing Then
-                For Each stH As HoldingData In aHldgData
-                    Dim iToken As UInt32 = If(stH.NSECode <> 0, stH.NSECode, stH.BSECode)
-                    If iToken = 0 Then Continue For
-                    Dim oItem As New ListViewItem(New String() {g_objScripMaster.GetSymbol(iToken, "L"), _
-                        stH.NSECode.ToString, stH.BSECode.ToString, stH.BoDQty.ToString, stH.SoldInNSE.ToString, _
-                        stH.SoldInBSE.ToString, FreeQty(stH).ToString, stH.BuyMargin.ToString, stH.DP.ToString, _
-                        stH.BEN.ToString, stH.SIT.ToString, "", ""})
-                    oItem.Tag = stH
-                    lvwHoldings.Items.Add(oItem)
-                    RequestBCastData(iToken)
-                Next
-            End If
-            lvwHoldings.EndUpdate()
-            If lvwHoldings.Items.Count > 0 Then lvwHoldings.Items(0).Selected = True
+            With cfgHoldings
+                .Redraw = False
+                .Rows.Count = .Rows.Fixed
+                If aHldgData IsNot Nothing Then
+                    For Each stH As HoldingData In aHldgData
+                        Dim iToken As UInt32 = If(stH.NSECode <> 0, stH.NSECode, stH.BSECode)
+                        If iToken = 0 Then Continue For
+                        Dim r As C1.Win.C1FlexGrid.Row = .Rows.Add
+                        r(cSCRIP) = g_objScripMaster.GetSymbol(iToken, "L")
+                        r(cNSECODE) = stH.NSECode
+                        r(cBSECODE) = stH.BSECode
+                        r(cBODQTY) = stH.BoDQty
+                        r(cSOLDNSE) = stH.SoldInNSE
+                        r(cSOLDBSE) = stH.SoldInBSE
+                        r(cFREEQTY) = FreeQty(stH)
+                        r(cBUYMGN) = stH.BuyMargin
+                        r(cDP) = stH.DP
+                        r(cBEN) = stH.BEN
+                        r(cSIT) = stH.SIT
+                        r.UserData = stH
+                        RequestBCastData(iToken)
+                    Next
+                End If
+                .Redraw = True
+                If .Rows.Count > .Rows.Fixed Then .Row = .Rows.Fixed
+            End With
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -184,11 +225,11 @@ Public Class frmHoldings
         Try
             If Me.InvokeRequired Then Return CBool(Me.Invoke(New dgProcessMW(AddressOf ProcessMW), stMW))
             Dim bFound As Boolean
-            For Each oItem As ListViewItem In lvwHoldings.Items
-                Dim stH As HoldingData = DirectCast(oItem.Tag, HoldingData)
+            For i As Integer = cfgHoldings.Rows.Fixed To cfgHoldings.Rows.Count - 1
+                Dim stH As HoldingData = DirectCast(cfgHoldings.Rows(i).UserData, HoldingData)
                 If stH.NSECode = stMW.Token OrElse stH.BSECode = stMW.Token Then
-                    oItem.SubItems(cCOLLTP).Text = stMW.LastRate.ToString("0.00")
-                    oItem.SubItems(cCOLVALUE).Text = (stH.BoDQty * stMW.LastRate).ToString("#,##0.00")
+                    cfgHoldings(i, cCOLLTP) = stMW.LastRate.ToString("0.00")
+                    cfgHoldings(i, cCOLVALUE) = (stH.BoDQty * stMW.LastRate).ToString("#,##0.00")
                     bFound = True
                 End If
             Next
@@ -202,8 +243,8 @@ Public Class frmHoldings
 
     Private Sub UpdateTotal()
         Dim dTot As Double
-        For Each oItem As ListViewItem In lvwHoldings.Items
-            dTot += Conv2Dbl(oItem.SubItems(cCOLVALUE).Text)
+        For i As Integer = cfgHoldings.Rows.Fixed To cfgHoldings.Rows.Count - 1
+            dTot += Conv2Dbl(cfgHoldings(i, cCOLVALUE))
         Next
         lblTotal.Text = "Value of Holdings: " & dTot.ToString("#,##0.00")
     End Sub
@@ -211,17 +252,13 @@ Public Class frmHoldings
     ''' <summary>
     ''' A double click sells the selected holding through the order form.
     ''' </summary>
-    Private Sub lvwHoldings_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles lvwHoldings.DoubleClick
+    Private Sub cfgHoldings_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles cfgHoldings.DoubleClick
         Try
             If HotToken = 0 Then Exit Sub
             OpenOrderForm(Me, eOrderType.Sell, New Rectangle(0, 0, 0, 0))
         Catch ex As Exception
             ErrorLog(ex)
         End Try
-    End Sub
-
-    Private Sub frmHoldings_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then Me.Close()
     End Sub
 
 End Class

@@ -7,13 +7,20 @@ Imports ClassLibrary
 Public Class frmTabsWL
 
     Public Sub New()
-        InitializeComponent()
+        Me.New(New Rectangle)
     End Sub
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            .CloseOnEscapeKey = True
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, ClientSize))
+        End With
     End Sub
 
     ''' <summary>
@@ -51,11 +58,15 @@ Public Class frmTabsWL
     End Sub
 
     Private Sub btnCloseTab_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCloseTab.Click
-        If tabForms.SelectedTab Is Nothing Then Exit Sub
-        Dim tp As TabPage = tabForms.SelectedTab
-        If tp.Controls.Count > 0 Then DirectCast(tp.Controls(0), Form).Close()
-        tabForms.TabPages.Remove(tp)
-        If tabForms.TabPages.Count = 0 Then Me.Close()
+        Try
+            If tabForms.SelectedTab Is Nothing Then Exit Sub
+            Dim tp As TabPage = tabForms.SelectedTab
+            If tp.Controls.Count > 0 Then DirectCast(tp.Controls(0), Form).Close()
+            tabForms.TabPages.Remove(tp)
+            If tabForms.TabPages.Count = 0 Then Me.Close()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class

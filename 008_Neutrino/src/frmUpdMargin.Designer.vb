@@ -23,9 +23,7 @@ Partial Class frmUpdMargin
         Me.txtClientCode = New System.Windows.Forms.TextBox
         Me.btnGet = New System.Windows.Forms.Button
         Me.lblClientName = New System.Windows.Forms.Label
-        Me.lvwMargin = New System.Windows.Forms.ListView
-        Me.colField = New System.Windows.Forms.ColumnHeader
-        Me.colValue = New System.Windows.Forms.ColumnHeader
+        Me.cfgMargin = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.lblAdhoc = New System.Windows.Forms.Label
         Me.txtAdhoc = New System.Windows.Forms.TextBox
         Me.lblAvlbMgn = New System.Windows.Forms.Label
@@ -75,28 +73,18 @@ Partial Class frmUpdMargin
         Me.lblClientName.Name = "lblClientName"
         Me.lblClientName.TabIndex = 3
         '
-        'lvwMargin
+        'cfgMargin
         '
-        Me.lvwMargin.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colField, Me.colValue})
-        Me.lvwMargin.FullRowSelect = True
-        Me.lvwMargin.GridLines = True
-        Me.lvwMargin.HideSelection = False
-        Me.lvwMargin.MultiSelect = False
-        Me.lvwMargin.View = System.Windows.Forms.View.Details
-        Me.lvwMargin.Location = New System.Drawing.Point(8, 36)
-        Me.lvwMargin.Size = New System.Drawing.Size(260, 300)
-        Me.lvwMargin.Name = "lvwMargin"
-        Me.lvwMargin.TabIndex = 4
-        '
-        'colField
-        '
-        Me.colField.Text = "Margin"
-        Me.colField.Width = 120
-        '
-        'colValue
-        '
-        Me.colValue.Text = "Value"
-        Me.colValue.Width = 120
+        Me.cfgMargin.AllowEditing = False
+        Me.cfgMargin.Cols.Count = 3
+        Me.cfgMargin.Cols.Fixed = 1
+        Me.cfgMargin.Rows.Count = 1
+        Me.cfgMargin.Rows.Fixed = 1
+        Me.cfgMargin.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
+        Me.cfgMargin.Location = New System.Drawing.Point(8, 36)
+        Me.cfgMargin.Size = New System.Drawing.Size(260, 300)
+        Me.cfgMargin.Name = "cfgMargin"
+        Me.cfgMargin.TabIndex = 4
         '
         'lblAdhoc
         '
@@ -226,7 +214,7 @@ Partial Class frmUpdMargin
         Me.Controls.Add(Me.txtClientCode)
         Me.Controls.Add(Me.btnGet)
         Me.Controls.Add(Me.lblClientName)
-        Me.Controls.Add(Me.lvwMargin)
+        Me.Controls.Add(Me.cfgMargin)
         Me.Controls.Add(Me.lblAdhoc)
         Me.Controls.Add(Me.txtAdhoc)
         Me.Controls.Add(Me.lblAvlbMgn)
@@ -253,9 +241,7 @@ Partial Class frmUpdMargin
     Friend WithEvents txtClientCode As System.Windows.Forms.TextBox
     Friend WithEvents btnGet As System.Windows.Forms.Button
     Friend WithEvents lblClientName As System.Windows.Forms.Label
-    Friend WithEvents lvwMargin As System.Windows.Forms.ListView
-    Friend WithEvents colField As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colValue As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgMargin As C1.Win.C1FlexGrid.C1FlexGrid
     Friend WithEvents lblAdhoc As System.Windows.Forms.Label
     Friend WithEvents txtAdhoc As System.Windows.Forms.TextBox
     Friend WithEvents lblAvlbMgn As System.Windows.Forms.Label

@@ -9,6 +9,7 @@ Imports GalneVex.mdlAdmin
 ''' </summary>
 Public Class frmUpdMargin
 
+    Private m_objGS As New GridSettings.clsGridSettings
     Private m_sClientCode As String = String.Empty
     Private m_stMgnDet As MarginDetails
     Private m_stClient As ClientDetails
@@ -25,6 +26,20 @@ Public Class frmUpdMargin
 
     Public Sub New()
         InitializeComponent()
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .CloseOnEscapeKey = True
+        End With
+        ' Layouts/UpdMargin.grd names the margin grid's columns.
+        With m_objGS
+            .ParentForm = Me
+            .GridName = "UpdMargin"
+            .Grid = cfgMargin
+            .UserId = gblVar.UserID
+        End With
     End Sub
 
     ''' <summary>
@@ -46,7 +61,7 @@ Public Class frmUpdMargin
         m_slLimits.Clear()
         cmbSegment.Items.Clear()
         pgLimit.SelectedObject = Nothing
-        lvwMargin.Items.Clear()
+        cfgMargin.Rows.Count = cfgMargin.Rows.Fixed
         m_bClientRecd = False
         txtPendOrdLimit.Text = ""
         lblStatus.Text = "Requesting details of " & m_sClientCode
@@ -56,7 +71,11 @@ Public Class frmUpdMargin
     End Sub
 
     Private Sub btnGet_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnGet.Click
-        RequestDetails()
+        Try
+            RequestDetails()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>
@@ -70,16 +89,20 @@ Public Class frmUpdMargin
                 Exit Sub
             End If
             m_stMgnDet = stMgn
-            lvwMargin.Items.Clear()
+            cfgMargin.Rows.Count = cfgMargin.Rows.Fixed
             Dim asDesc() As String = {"Ledger Balance", "Value of Holdings", "Receipts", "Payouts", "Adjustments by ADMIN", "Booked PL +/- MTMPL",
                 "Initial Margin Available for Trading", "Total Margin for Pending Orders", "Total Margin for Open Positions",
                 "Net Margin now Available for further Trading", "Manager Margin", "Margin Multiplier"}
             Dim adAmt() As Double = {stMgn.LedBal, stMgn.BoDValue, stMgn.Receipts, stMgn.Payouts, stMgn.Adhoc, stMgn.PL, stMgn.InitMgn, stMgn.MBPO,
                 stMgn.MBOP, stMgn.AvlbMgn, stMgn.MgrMgn, stMgn.ExpMult}
             For i As Integer = 0 To asDesc.Length - 1
-                lvwMargin.Items.Add(New ListViewItem(New String() {asDesc(i), adAmt(i).ToString("#,##0.00")}))
+                Dim r As C1.Win.C1FlexGrid.Row = cfgMargin.Rows.Add
+                r("Desc") = asDesc(i)
+                r("Amt") = adAmt(i).ToString("#,##0.00")
             Next
-            lvwMargin.Items.Add(New ListViewItem(New String() {"Suspended", If(stMgn.Suspended, "Yes", "No")}))
+            Dim rSusp As C1.Win.C1FlexGrid.Row = cfgMargin.Rows.Add
+            rSusp("Desc") = "Suspended"
+            rSusp("Amt") = If(stMgn.Suspended, "Yes", "No")
             txtAdhoc.Text = stMgn.Adhoc.ToString("0.00")
             txtAvlbMgn.Text = stMgn.AvlbMgn.ToString("0.00")
             txtMgrMgn.Text = stMgn.MgrMgn.ToString("0.00")
@@ -123,12 +146,20 @@ Public Class frmUpdMargin
     ''' The limits grid edits a boxed copy; it is put back under its segment on every change.
     ''' </summary>
     Private Sub cmbSegment_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmbSegment.SelectedIndexChanged
-        If cmbSegment.SelectedItem Is Nothing Then Exit Sub
-        pgLimit.SelectedObject = m_slLimits(cmbSegment.SelectedItem.ToString)
+        Try
+            If cmbSegment.SelectedItem Is Nothing Then Exit Sub
+            pgLimit.SelectedObject = m_slLimits(cmbSegment.SelectedItem.ToString)
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub pgLimit_PropertyValueChanged(ByVal s As Object, ByVal e As PropertyValueChangedEventArgs) Handles pgLimit.PropertyValueChanged
-        If cmbSegment.SelectedItem IsNot Nothing Then m_slLimits(cmbSegment.SelectedItem.ToString) = pgLimit.SelectedObject
+        Try
+            If cmbSegment.SelectedItem IsNot Nothing Then m_slLimits(cmbSegment.SelectedItem.ToString) = pgLimit.SelectedObject
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub btnUpdMargin_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnUpdMargin.Click
@@ -206,10 +237,6 @@ Public Class frmUpdMargin
         Catch ex As Exception
             ErrorLog(ex)
         End Try
-    End Sub
-
-    Private Sub frmUpdMargin_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then Me.Close()
     End Sub
 
 End Class
