@@ -79,6 +79,8 @@ Namespace C1.Win.C1FlexGrid
             m_Rows = New RowCollection(Me)
             m_Cols = New ColumnCollection(Me)
             m_Styles = New CellStyleCollection(Nothing)
+            m_Styles.Normal.Owner = Me
+            m_Styles.Fixed.Owner = Me
             m_Rows.Count = 50
             m_Cols.Count = 10
             BackColor = SystemColors.AppWorkspace
@@ -118,6 +120,8 @@ Namespace C1.Win.C1FlexGrid
             End Get
             Set(ByVal value As CellStyleCollection)
                 m_Styles = If(value, New CellStyleCollection(Nothing))
+                m_Styles.Normal.Owner = Me
+                m_Styles.Fixed.Owner = Me
                 GridChanged(False)
             End Set
         End Property
@@ -704,6 +708,14 @@ Namespace C1.Win.C1FlexGrid
             MyBase.OnResize(e)
             If m_bRedraw AndAlso Not m_bInInit Then UpdateScrollBars()
         End Sub
+
+        ' Mono leaves the scroll bars' old windows on screen when the grid's handle is made again
+        ' (a form taken into a tab page): they are hidden first; the next resize shows them again.
+        Protected Overrides Sub OnHandleDestroyed(ByVal e As EventArgs)
+            m_vsb.Visible = False
+            m_hsb.Visible = False
+            MyBase.OnHandleDestroyed(e)
+        End Sub
 #End Region
 
 #Region " Sizing rows "
@@ -1137,6 +1149,8 @@ Namespace C1.Win.C1FlexGrid
         ''' <summary>Opens a text box over the cell; Enter keeps the text and raises AfterEdit, Escape drops it.</summary>
         Private Sub StartEdit(ByVal iRow As Integer, ByVal iCol As Integer)
             If Not CanEdit(iRow, iCol) OrElse m_Cols(iCol).DataType Is GetType(Boolean) Then Exit Sub
+            ' ComboList "..." gives the cell an ellipsis button only, no text editor.
+            If m_Cols(iCol).ComboList = "..." Then Exit Sub
             ShowCell(iRow, iCol)
             If m_txtEdit Is Nothing Then
                 m_txtEdit = New TextBox

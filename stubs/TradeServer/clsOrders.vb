@@ -112,8 +112,8 @@ Partial Public Class clsOrders
         Return Nothing
     End Function
 
-    ''' <summary>The broker's checks: the client, the scrip, the quantity in whole lots and a limit
-    ''' price on the tick and inside the day's band (previous close ±20%).</summary>
+    ''' <summary>The broker's checks: the client, the scrip, the quantity (in lots, as the terminal's
+    ''' books read it) and a limit price on the tick and inside the day's band (previous close ±20%).</summary>
     Private Function CheckOrder(ByVal oConn As clsConn, ByVal stReq As OrderRequest, ByVal oOrder As clsOrder) As String
         If Not SameClient(stReq.ClientCode, oConn.UserID) Then Return "Client " & stReq.ClientCode & " is not mapped to " & oConn.UserID
         If stReq.ReqType <> eRequestType.Place AndAlso (oOrder Is Nothing OrElse Not oOrder.IsOpen) Then Return "Order not found or no longer open"
@@ -121,7 +121,6 @@ Partial Public Class clsOrders
         Dim oScrip As clsMarket.clsScrip = g_objMarket.GetScrip(stReq.Token)
         If oScrip Is Nothing Then Return "Scrip " & stReq.Token & " not found"
         If stReq.Qty <= 0 Then Return "Quantity should be greater than zero"
-        If stReq.Qty Mod oScrip.MktLot <> 0 Then Return "Quantity should be in multiples of market lot " & oScrip.MktLot
         If Not stReq.AtMarket Then
             Dim sngLow As Single = oScrip.RoundToTick(oScrip.PrevClose * 0.8F), sngHigh As Single = oScrip.RoundToTick(oScrip.PrevClose * 1.2F)
             If stReq.LimitPrice <= 0 Then Return "Price should be greater than zero"
@@ -136,6 +135,9 @@ Partial Public Class clsOrders
         SyncLock m_oLock
             For Each o As clsOrder In m_alOrders.ToArray
                 If o.IsOpen Then TryFill(o, GetRCConn(o.Req.ClientCode))
+            Next
+            For i As Integer = 0 To m_alSpdOrders.Count - 1
+                If m_alSpdOrders(i).PendQty > 0 Then TrySpdFill(i, GetRCConn(m_alSpdOrders(i).ClientCode))
             Next
         End SyncLock
     End Sub
@@ -188,7 +190,7 @@ Partial Public Class clsOrders
         st.ClientType = stOrd.ClientType
         st.Status = "Fully Executed"
         m_alTrades.Add(st)
-        Log("Trade " & m_iTradeID & ": " & stOrd.ClientCode & " " & stOrd.OrderType.ToString & " " & iTrdQty & " " & oScrip.Symbol & " @ " & sngPrice)
+        Log("Trade " & m_iTradeID & ": " & stOrd.ClientCode & " " & stOrd.OrderType.ToString & " " & iTrdQty * oScrip.MktLot & " " & oScrip.Symbol & " @ " & sngPrice)
         If oConn IsNot Nothing Then oConn.Send(MessageCodes.TrdConf, st)
     End Sub
 
@@ -247,8 +249,8 @@ Partial Public Class clsOrders
     End Function
 
 #Region "Spread orders"
-    ''' <summary>A spread order goes through the same steps and is confirmed by the exchange; the
-    ''' stand-in does not trade spreads.</summary>
+    ''' <summary>A spread order goes through the same steps and is confirmed by the exchange; it
+    ''' trades once the spread crosses (TrySpdFill).</summary>
     Public Sub OnSpdOrderRequest(ByVal oConn As clsConn, ByVal stReq As SPDOrderRequest)
         SyncLock m_oLock
             Dim aCodes() As MessageCodes
@@ -281,8 +283,8 @@ Partial Public Class clsOrders
                 sErr = "Spread order not found or no longer open"
             ElseIf oLeg1 Is Nothing OrElse oLeg2 Is Nothing OrElse oLeg1.Token = oLeg2.Token Then
                 sErr = "Spread legs not found"
-            ElseIf stReq.ReqType <> eRequestType.Cancel AndAlso (stReq.Qty <= 0 OrElse stReq.Qty Mod oLeg1.MktLot <> 0) Then
-                sErr = "Quantity should be in multiples of market lot " & oLeg1.MktLot
+            ElseIf stReq.ReqType <> eRequestType.Cancel AndAlso stReq.Qty <= 0 Then
+                sErr = "Quantity should be greater than zero"
             End If
             If sErr <> "" Then
                 oConn.Send(MessageCodes.SpdOrderError, ToSpdConf(stReq, 2, sErr))
@@ -332,7 +334,51 @@ Partial Public Class clsOrders
             stConf.ClientType = stReq.ClientType
             oConn.Send(MessageCodes.SpdExchConf, stConf)
             Log(oConn.Name & " spread " & stReq.ReqType.ToString & " " & stReq.BrokerOrderID & " " & stReq.Status)
+            If stReq.PendQty > 0 Then TrySpdFill(m_alSpdOrders.FindIndex(Function(o) o.BrokerOrderID = stReq.BrokerOrderID), oConn)
         End SyncLock
+    End Sub
+
+    ''' <summary>A spread order whose first leg buys trades once the spread's offer (far offer less
+    ''' near bid, as the spread watch shows it) is at or below its price, one whose first leg sells
+    ''' once the spread's bid is at or above it; a market spread at once. Each leg trades in full at
+    ''' its touch, one trade each under the spread's exchange order ID.</summary>
+    Private Sub TrySpdFill(ByVal iIndex As Integer, ByVal oConn As clsConn)
+        Dim stOrd As SPDOrderRequest = m_alSpdOrders(iIndex)
+        Dim oLeg1 As clsMarket.clsScrip = g_objMarket.GetScrip(stOrd.Leg1Inst.Token), oLeg2 As clsMarket.clsScrip = g_objMarket.GetScrip(stOrd.Leg2Inst.Token)
+        Dim stSpd As SpdMW = If(oLeg1.Expiry <= oLeg2.Expiry, g_objMarket.GetSpdMW(oLeg1, oLeg2), g_objMarket.GetSpdMW(oLeg2, oLeg1))
+        Dim bBuy As Boolean = stOrd.Leg1Inst.OrderType = eOrderType.Buy
+        If Not stOrd.AtMarket AndAlso If(bBuy, stSpd.OffRate > stOrd.LimitPrice, stSpd.BidRate < stOrd.LimitPrice) Then Return
+        Dim iTrdQty As Integer = stOrd.PendQty
+        stOrd.TrdQty += iTrdQty
+        stOrd.PendQty = 0
+        stOrd.Status = "Fully Executed"
+        stOrd.LastTradedTime = Now
+        m_alSpdOrders(iIndex) = stOrd
+        For Each stLeg As InstrumentInfo In New InstrumentInfo() {stOrd.Leg1Inst, stOrd.Leg2Inst}
+            Dim oScrip As clsMarket.clsScrip = g_objMarket.GetScrip(stLeg.Token)
+            m_iTradeID += 1
+            Dim st As New TradeConf
+            st.ReqType = eRequestType.Place
+            st.Segment = stOrd.Segment
+            st.OrderType = stLeg.OrderType
+            st.Token = stLeg.Token
+            st.OrderQty = stOrd.Qty
+            st.TrdQty = iTrdQty
+            st.TrdPrice = g_objMarket.GetFillPrice(oScrip, stLeg.OrderType = eOrderType.Buy, True, 0)
+            st.ClientCode = stOrd.ClientCode
+            st.OrderRequesterCode = stOrd.OrderRequesterCode
+            st.BrokerOrderID = stOrd.BrokerOrderID
+            st.ExchOrderID = stOrd.ExchOrderID
+            st.ExchTradeID = m_iTradeID
+            st.ExchTradeTime = Now
+            st.OrdUpdTime = Now
+            st.ProdType = stOrd.ProdType
+            st.ClientType = stOrd.ClientType
+            st.Status = "Fully Executed"
+            m_alTrades.Add(st)
+            Log("Trade " & m_iTradeID & " (spread " & stOrd.BrokerOrderID & "): " & stOrd.ClientCode & " " & stLeg.OrderType.ToString & " " & iTrdQty * oScrip.MktLot & " " & oScrip.Symbol & " @ " & st.TrdPrice)
+            If oConn IsNot Nothing Then oConn.Send(MessageCodes.TrdConf, st)
+        Next
     End Sub
 
     Private Function ToSpdConf(ByVal stReq As SPDOrderRequest, ByVal iStatus As Short, ByVal sMsg As String) As SpdOrderConf

@@ -42,12 +42,19 @@ Public Module mdlRC
                 g_objOrders.OnOrderRequest(oConn, CType(Bytes2Struct(byBody, GetType(OrderRequest)), OrderRequest))
             Case MessageCodes.REQ_PLCSPD_ORDER, MessageCodes.REQ_MODSPD_ORDER, MessageCodes.REQ_CNCLSPD_ORDER
                 g_objOrders.OnSpdOrderRequest(oConn, CType(Bytes2Struct(byBody, GetType(SPDOrderRequest)), SPDOrderRequest))
+            Case MessageCodes.CONT_DESCRIPTN : mdlMarketInfo.SendContractDesc(oConn, byBody)
+            Case MessageCodes.REQ_OT_EOI : g_objOrders.SendOrdTrdByEOI(oConn, byBody)
+            Case MessageCodes.HOLD_EX_ORDER_MODIFY : g_objOrders.ChangeProduct(oConn, byBody)
             Case MessageCodes.REQ_MARGIN, MessageCodes.REQ_MARGIN_DETAILS, MessageCodes.REQ_HOLDING, MessageCodes.ACTIVITY, MessageCodes.QRY_BOOKS, MessageCodes.ProcessComboReport, MessageCodes.BadOrders, MessageCodes.REQ_CLIENT_MARGIN_DETAILS, MessageCodes.REQ_LIMITS, MessageCodes.REQ_MAX_PEND_LIMIT, MessageCodes.REQ_MODIFY_MARGIN, MessageCodes.UPD_LIMITS, MessageCodes.UPD_PEND_ORD_LIMIT, MessageCodes.AdHocLimit : mdlReports.OnMessage(oConn, MsgCd, byBody)
+            Case MessageCodes.PwdChg, MessageCodes.TransPwdChg : mdlSession.ChangePassword(oConn, MsgCd, byBody)
+            Case MessageCodes.RegisterTM, MessageCodes.RemoveTM, MessageCodes.BindID, MessageCodes.RemoveBind : mdlSession.SetTrustedMachine(oConn, MsgCd)
+            Case MessageCodes.REQ_MASTER : SendMasters(oConn, mdlSession.FullMasterRequest(byBody))
             Case MessageCodes.REQ_LOGOUT
                 Dim stResp As New ClientLogOffResponse
                 stResp.ClientCode = oConn.UserID
                 stResp.Msg = "Logged off"
                 oConn.Send(MessageCodes.Logoff, stResp)
+            Case MessageCodes.REQ_GROUPS, MessageCodes.REQ_GROUP_TOKENS, MessageCodes.MKT_CLOSE_STATS, MessageCodes.SPAN_EXP_MGN : mdlMarketStats.OnRC(oConn, MsgCd, byBody)
         End Select
     End Sub
 
@@ -74,6 +81,7 @@ Public Module mdlRC
                 SendSpreadMaster(oConn, g_objMarket.GetScrips(Seg))
                 Continue For
             End If
+            If mdlMarketInfo.SendMaster(oConn, Seg, lScrips, bFull, iUpdated) Then Continue For
             Dim alRows As List(Of MasterDnldScripDetails) = lScrips.Select(Function(o) New MasterDnldScripDetails With {
                 .ScripCode = o.Token, .MktLot = CUInt(o.MktLot), .PreviousClose = o.PrevClose, .TickSize = o.TickSize, .Series = o.Series,
                 .Symbol = o.Symbol, .ISIN = o.ISIN, .CoName = o.Name, .FaceValue = 1, .Group = "A", .RecordUpdatedOn = iUpdated}).ToList
