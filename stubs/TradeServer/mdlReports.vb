@@ -392,25 +392,29 @@ Public Module mdlReports
     Public Sub OnLogin(ByVal oConn As clsConn)
         Threading.ThreadPool.QueueUserWorkItem(
             Sub()
-                Threading.Thread.Sleep(3000)
-                For Each Seg As ExchSegment In g_objMarket.Segments
-                    Dim st As New ExchMsgs
-                    st.Segment = Seg
-                    st.Msg = GetExch(Seg) & GetExchType(Seg) & ": the normal market has opened for trading"
-                    st.MsgDT = Now
-                    oConn.Send(MessageCodes.ExchMsgs, st)
-                Next
-                Do While oConn.IsOpen
-                    Dim dt As DataTable = MgnSummTable(oConn)
-                    SendDT(oConn, MessageCodes.MgnSumm1, dt)
-                    ' High alert: the clients that have used 60% or more of their deposit.
-                    Dim dtHA As DataTable = dt.Clone
-                    For Each dr As DataRow In dt.Rows
-                        If CDbl(dr("DepositUsed")) >= 0.6 * CDbl(dr("Deposit")) * CDbl(dr("ExpMult")) Then dtHA.ImportRow(dr)
+                Try
+                    Threading.Thread.Sleep(3000)
+                    For Each Seg As ExchSegment In g_objMarket.Segments
+                        Dim st As New ExchMsgs
+                        st.Segment = Seg
+                        st.Msg = GetExch(Seg) & GetExchType(Seg) & ": the normal market has opened for trading"
+                        st.MsgDT = Now
+                        oConn.Send(MessageCodes.ExchMsgs, st)
                     Next
-                    SendDT(oConn, MessageCodes.HAMgnSumm1, dtHA)
-                    Threading.Thread.Sleep(5000)
-                Loop
+                    Do While oConn.IsOpen
+                        Dim dt As DataTable = MgnSummTable(oConn)
+                        SendDT(oConn, MessageCodes.MgnSumm1, dt)
+                        ' High alert: the clients that have used 60% or more of their deposit.
+                        Dim dtHA As DataTable = dt.Clone
+                        For Each dr As DataRow In dt.Rows
+                            If CDbl(dr("DepositUsed")) >= 0.6 * CDbl(dr("Deposit")) * CDbl(dr("ExpMult")) Then dtHA.ImportRow(dr)
+                        Next
+                        SendDT(oConn, MessageCodes.HAMgnSumm1, dtHA)
+                        Threading.Thread.Sleep(5000)
+                    Loop
+                Catch ex As Exception
+                    Log(oConn.Name & " margin summaries: " & ex.Message)
+                End Try
             End Sub)
     End Sub
 
