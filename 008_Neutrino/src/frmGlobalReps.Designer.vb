@@ -23,15 +23,15 @@ Partial Class frmGlobalReps
         Me.btnRefresh = New System.Windows.Forms.Button
         Me.tabReps = New System.Windows.Forms.TabControl
         Me.tpgDlrExp = New System.Windows.Forms.TabPage
-        Me.lvwDlrExp = New System.Windows.Forms.ListView
+        Me.cfgDlrExp = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.tpgClExp = New System.Windows.Forms.TabPage
-        Me.lvwClExp = New System.Windows.Forms.ListView
+        Me.cfgClExp = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.tpgScripNP = New System.Windows.Forms.TabPage
-        Me.lvwScripNP = New System.Windows.Forms.ListView
+        Me.cfgScripNP = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.tpgCSNP = New System.Windows.Forms.TabPage
-        Me.lvwCSNP = New System.Windows.Forms.ListView
+        Me.cfgCSNP = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.tpgSCNP = New System.Windows.Forms.TabPage
-        Me.lvwSCNP = New System.Windows.Forms.ListView
+        Me.cfgSCNP = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.SuspendLayout()
         '
         'pnlTop
@@ -64,17 +64,17 @@ Partial Class frmGlobalReps
         Me.tpgDlrExp.UseVisualStyleBackColor = True
         Me.tpgDlrExp.Name = "tpgDlrExp"
         '
-        'lvwDlrExp
+        'cfgDlrExp
         '
-        Me.lvwDlrExp.Columns.Clear()
-        Me.lvwDlrExp.FullRowSelect = True
-        Me.lvwDlrExp.GridLines = True
-        Me.lvwDlrExp.HideSelection = False
-        Me.lvwDlrExp.MultiSelect = False
-        Me.lvwDlrExp.View = System.Windows.Forms.View.Details
-        Me.lvwDlrExp.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lvwDlrExp.Name = "lvwDlrExp"
-        Me.lvwDlrExp.TabIndex = 3
+        Me.cfgDlrExp.AllowEditing = False
+        Me.cfgDlrExp.Cols.Count = 15
+        Me.cfgDlrExp.Cols.Fixed = 1
+        Me.cfgDlrExp.Rows.Count = 1
+        Me.cfgDlrExp.Rows.Fixed = 1
+        Me.cfgDlrExp.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
+        Me.cfgDlrExp.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cfgDlrExp.Name = "cfgDlrExp"
+        Me.cfgDlrExp.TabIndex = 3
         '
         'tpgClExp
         '
@@ -82,17 +82,17 @@ Partial Class frmGlobalReps
         Me.tpgClExp.UseVisualStyleBackColor = True
         Me.tpgClExp.Name = "tpgClExp"
         '
-        'lvwClExp
+        'cfgClExp
         '
-        Me.lvwClExp.Columns.Clear()
-        Me.lvwClExp.FullRowSelect = True
-        Me.lvwClExp.GridLines = True
-        Me.lvwClExp.HideSelection = False
-        Me.lvwClExp.MultiSelect = False
-        Me.lvwClExp.View = System.Windows.Forms.View.Details
-        Me.lvwClExp.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lvwClExp.Name = "lvwClExp"
-        Me.lvwClExp.TabIndex = 4
+        Me.cfgClExp.AllowEditing = False
+        Me.cfgClExp.Cols.Count = 15
+        Me.cfgClExp.Cols.Fixed = 1
+        Me.cfgClExp.Rows.Count = 1
+        Me.cfgClExp.Rows.Fixed = 1
+        Me.cfgClExp.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
+        Me.cfgClExp.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cfgClExp.Name = "cfgClExp"
+        Me.cfgClExp.TabIndex = 4
         '
         'tpgScripNP
         '
@@ -100,17 +100,17 @@ Partial Class frmGlobalReps
         Me.tpgScripNP.UseVisualStyleBackColor = True
         Me.tpgScripNP.Name = "tpgScripNP"
         '
-        'lvwScripNP
+        'cfgScripNP
         '
-        Me.lvwScripNP.Columns.Clear()
-        Me.lvwScripNP.FullRowSelect = True
-        Me.lvwScripNP.GridLines = True
-        Me.lvwScripNP.HideSelection = False
-        Me.lvwScripNP.MultiSelect = False
-        Me.lvwScripNP.View = System.Windows.Forms.View.Details
-        Me.lvwScripNP.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lvwScripNP.Name = "lvwScripNP"
-        Me.lvwScripNP.TabIndex = 5
+        Me.cfgScripNP.AllowEditing = False
+        Me.cfgScripNP.Cols.Count = 5
+        Me.cfgScripNP.Cols.Fixed = 1
+        Me.cfgScripNP.Rows.Count = 1
+        Me.cfgScripNP.Rows.Fixed = 1
+        Me.cfgScripNP.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
+        Me.cfgScripNP.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cfgScripNP.Name = "cfgScripNP"
+        Me.cfgScripNP.TabIndex = 5
         '
         'tpgCSNP
         '
@@ -118,17 +118,17 @@ Partial Class frmGlobalReps
         Me.tpgCSNP.UseVisualStyleBackColor = True
         Me.tpgCSNP.Name = "tpgCSNP"
         '
-        'lvwCSNP
+        'cfgCSNP
         '
-        Me.lvwCSNP.Columns.Clear()
-        Me.lvwCSNP.FullRowSelect = True
-        Me.lvwCSNP.GridLines = True
-        Me.lvwCSNP.HideSelection = False
-        Me.lvwCSNP.MultiSelect = False
-        Me.lvwCSNP.View = System.Windows.Forms.View.Details
-        Me.lvwCSNP.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lvwCSNP.Name = "lvwCSNP"
-        Me.lvwCSNP.TabIndex = 6
+        Me.cfgCSNP.AllowEditing = False
+        Me.cfgCSNP.Cols.Count = 23
+        Me.cfgCSNP.Cols.Fixed = 1
+        Me.cfgCSNP.Rows.Count = 1
+        Me.cfgCSNP.Rows.Fixed = 1
+        Me.cfgCSNP.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
+        Me.cfgCSNP.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cfgCSNP.Name = "cfgCSNP"
+        Me.cfgCSNP.TabIndex = 6
         '
         'tpgSCNP
         '
@@ -136,28 +136,28 @@ Partial Class frmGlobalReps
         Me.tpgSCNP.UseVisualStyleBackColor = True
         Me.tpgSCNP.Name = "tpgSCNP"
         '
-        'lvwSCNP
+        'cfgSCNP
         '
-        Me.lvwSCNP.Columns.Clear()
-        Me.lvwSCNP.FullRowSelect = True
-        Me.lvwSCNP.GridLines = True
-        Me.lvwSCNP.HideSelection = False
-        Me.lvwSCNP.MultiSelect = False
-        Me.lvwSCNP.View = System.Windows.Forms.View.Details
-        Me.lvwSCNP.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lvwSCNP.Name = "lvwSCNP"
-        Me.lvwSCNP.TabIndex = 7
+        Me.cfgSCNP.AllowEditing = False
+        Me.cfgSCNP.Cols.Count = 23
+        Me.cfgSCNP.Cols.Fixed = 1
+        Me.cfgSCNP.Rows.Count = 1
+        Me.cfgSCNP.Rows.Fixed = 1
+        Me.cfgSCNP.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
+        Me.cfgSCNP.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cfgSCNP.Name = "cfgSCNP"
+        Me.cfgSCNP.TabIndex = 7
         Me.pnlTop.Controls.Add(Me.btnRefresh)
         Me.tabReps.Controls.Add(Me.tpgDlrExp)
-        Me.tpgDlrExp.Controls.Add(Me.lvwDlrExp)
+        Me.tpgDlrExp.Controls.Add(Me.cfgDlrExp)
         Me.tabReps.Controls.Add(Me.tpgClExp)
-        Me.tpgClExp.Controls.Add(Me.lvwClExp)
+        Me.tpgClExp.Controls.Add(Me.cfgClExp)
         Me.tabReps.Controls.Add(Me.tpgScripNP)
-        Me.tpgScripNP.Controls.Add(Me.lvwScripNP)
+        Me.tpgScripNP.Controls.Add(Me.cfgScripNP)
         Me.tabReps.Controls.Add(Me.tpgCSNP)
-        Me.tpgCSNP.Controls.Add(Me.lvwCSNP)
+        Me.tpgCSNP.Controls.Add(Me.cfgCSNP)
         Me.tabReps.Controls.Add(Me.tpgSCNP)
-        Me.tpgSCNP.Controls.Add(Me.lvwSCNP)
+        Me.tpgSCNP.Controls.Add(Me.cfgSCNP)
         '
         'frmGlobalReps
         '
@@ -177,13 +177,13 @@ Partial Class frmGlobalReps
     Friend WithEvents btnRefresh As System.Windows.Forms.Button
     Friend WithEvents tabReps As System.Windows.Forms.TabControl
     Friend WithEvents tpgDlrExp As System.Windows.Forms.TabPage
-    Friend WithEvents lvwDlrExp As System.Windows.Forms.ListView
+    Friend WithEvents cfgDlrExp As C1.Win.C1FlexGrid.C1FlexGrid
     Friend WithEvents tpgClExp As System.Windows.Forms.TabPage
-    Friend WithEvents lvwClExp As System.Windows.Forms.ListView
+    Friend WithEvents cfgClExp As C1.Win.C1FlexGrid.C1FlexGrid
     Friend WithEvents tpgScripNP As System.Windows.Forms.TabPage
-    Friend WithEvents lvwScripNP As System.Windows.Forms.ListView
+    Friend WithEvents cfgScripNP As C1.Win.C1FlexGrid.C1FlexGrid
     Friend WithEvents tpgCSNP As System.Windows.Forms.TabPage
-    Friend WithEvents lvwCSNP As System.Windows.Forms.ListView
+    Friend WithEvents cfgCSNP As C1.Win.C1FlexGrid.C1FlexGrid
     Friend WithEvents tpgSCNP As System.Windows.Forms.TabPage
-    Friend WithEvents lvwSCNP As System.Windows.Forms.ListView
+    Friend WithEvents cfgSCNP As C1.Win.C1FlexGrid.C1FlexGrid
 End Class

@@ -8,7 +8,7 @@ Imports GalneVex.Custom
 ''' </summary>
 Public Class frmGlobalReps
 
-    Private Delegate Sub dgFill(ByVal lvw As ListView, ByVal aData As IEnumerable, ByVal bClear As Boolean)
+    Private m_alGS As New List(Of GridSettings.clsGridSettings)
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
@@ -21,119 +21,80 @@ Public Class frmGlobalReps
             .CloseOnEscapeKey = True
             If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, ClientSize))
         End With
+        ' Each tab's grid is laid out by its file in Layouts (the column names below, with the
+        ' captions the margin summary and the net position use).
+        For Each oGrid As Object() In New Object()() {New Object() {cfgDlrExp, "DlrExp"}, New Object() {cfgClExp, "ClExp"},
+                New Object() {cfgScripNP, "ScripNP"}, New Object() {cfgCSNP, "CSNetPosn"}, New Object() {cfgSCNP, "SCNetPosn"}}
+            m_alGS.Add(New GridSettings.clsGridSettings With {.ParentForm = Me, .GridName = CStr(oGrid(1)), .Grid = CType(oGrid(0), C1.Win.C1FlexGrid.C1FlexGrid), .UserId = gblVar.UserID})
+        Next
     End Sub
 
     ''' <summary>
-    ''' Lists records in a ListView: one column per public field and readable property of the
-    ''' record type, in declaration order. Records whose first column is empty or zero (the unused
-    ''' tail of a packet) are skipped.
+    ''' Puts records in a grid, a row per record with the values fnRow gives for the columns
+    ''' asCols names. Records whose first value is empty or zero (the unused tail of a packet) are
+    ''' skipped.
     ''' </summary>
-    Friend Shared Sub FillList(ByVal lvw As ListView, ByVal aData As IEnumerable, ByVal bClear As Boolean)
-        If lvw.InvokeRequired Then
-            lvw.Invoke(New dgFill(AddressOf FillList), lvw, aData, bClear)
-            Exit Sub
-        End If
-        If bClear Then lvw.Items.Clear()
-        If aData Is Nothing Then Exit Sub
-        Dim lstMembers As List(Of Reflection.MemberInfo) = Nothing
-        lvw.BeginUpdate()
-        For Each oRec As Object In aData
-            If lstMembers Is Nothing Then
-                lstMembers = New List(Of Reflection.MemberInfo)
-                For Each mi As Reflection.MemberInfo In oRec.GetType.GetMembers(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance)
-                    If TypeOf mi Is Reflection.FieldInfo Then
-                        If Not DirectCast(mi, Reflection.FieldInfo).FieldType.IsArray Then lstMembers.Add(mi)
-                    ElseIf TypeOf mi Is Reflection.PropertyInfo Then
-                        With DirectCast(mi, Reflection.PropertyInfo)
-                            If .CanRead AndAlso .GetIndexParameters.Length = 0 Then lstMembers.Add(mi)
-                        End With
-                    End If
-                Next
-                If lvw.Columns.Count = 0 Then
-                    For Each mi As Reflection.MemberInfo In lstMembers
-                        lvw.Columns.Add(mi.Name, 90)
-                    Next
-                End If
+    Private Sub FillGrid(Of T)(ByVal cfg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal aData() As T, ByVal bClear As Boolean, ByVal asCols() As String, ByVal fnRow As Func(Of T, Object()))
+        Try
+            If cfg.InvokeRequired Then
+                cfg.Invoke(New MethodInvoker(Sub() FillGrid(cfg, aData, bClear, asCols, fnRow)))
+                Exit Sub
             End If
-            Dim aText(lstMembers.Count - 1) As String
-            For i As Integer = 0 To lstMembers.Count - 1
-                Dim oVal As Object
-                If TypeOf lstMembers(i) Is Reflection.FieldInfo Then
-                    oVal = DirectCast(lstMembers(i), Reflection.FieldInfo).GetValue(oRec)
-                Else
-                    oVal = DirectCast(lstMembers(i), Reflection.PropertyInfo).GetValue(oRec, Nothing)
-                End If
-                If TypeOf oVal Is Double OrElse TypeOf oVal Is Single Then
-                    aText(i) = CDbl(oVal).ToString("#,##0.00")
-                Else
-                    aText(i) = Convert.ToString(oVal)
-                End If
-            Next
-            If aText.Length = 0 OrElse aText(0) Is Nothing OrElse aText(0).Trim = "" OrElse aText(0) = "0" Then Continue For
-            Dim oItem As New ListViewItem(aText)
-            oItem.Tag = oRec
-            lvw.Items.Add(oItem)
-        Next
-        lvw.EndUpdate()
+            cfg.Redraw = False
+            If bClear Then cfg.Rows.Count = cfg.Rows.Fixed
+            If aData IsNot Nothing Then
+                For Each oRec As T In aData
+                    Dim aVal() As Object = fnRow(oRec)
+                    Dim sFirst As String = Convert.ToString(aVal(0))
+                    If sFirst.Trim = "" OrElse sFirst = "0" Then Continue For
+                    Dim r As C1.Win.C1FlexGrid.Row = cfg.Rows.Add
+                    For i As Integer = 0 To asCols.Length - 1
+                        r(asCols(i)) = aVal(i)
+                    Next
+                    r.UserData = oRec
+                Next
+            End If
+            cfg.Redraw = True
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>
-    ''' Lists records in a ListView under the given captions, one row per record as fnRow gives
-    ''' it. Records whose first value is empty or zero (the unused tail of a packet) are skipped.
+    ''' The record of the selected row, or Nothing.
     ''' </summary>
-    Private Sub FillList(Of T)(ByVal lvw As ListView, ByVal aData() As T, ByVal bClear As Boolean, ByVal asCaptions() As String, ByVal fnRow As Func(Of T, Object()))
-        If lvw.InvokeRequired Then
-            lvw.Invoke(New MethodInvoker(Sub() FillList(lvw, aData, bClear, asCaptions, fnRow)))
-            Exit Sub
-        End If
-        If bClear Then lvw.Items.Clear()
-        If lvw.Columns.Count = 0 Then
-            For Each sCaption As String In asCaptions
-                lvw.Columns.Add(sCaption, 90)
-            Next
-        End If
-        If aData Is Nothing Then Exit Sub
-        lvw.BeginUpdate()
-        For Each oRec As T In aData
-            Dim aText() As String = fnRow(oRec).Select(Function(o) If(TypeOf o Is Double OrElse TypeOf o Is Single, CDbl(o).ToString("#,##0.00"), Convert.ToString(o))).ToArray
-            If aText(0) Is Nothing OrElse aText(0).Trim = "" OrElse aText(0) = "0" Then Continue For
-            lvw.Items.Add(New ListViewItem(aText) With {.Tag = oRec})
-        Next
-        lvw.EndUpdate()
-    End Sub
+    Private Function SelRecord(ByVal cfg As C1.Win.C1FlexGrid.C1FlexGrid) As Object
+        If cfg.Row < cfg.Rows.Fixed Then Return Nothing
+        Return cfg.Rows(cfg.Row).UserData
+    End Function
 
-    ''' <summary>
-    ''' The exposure columns of the dealer-wise and client-wise tabs, named as the margin summary
-    ''' and the net position name theirs.
-    ''' </summary>
-    Private Shared ReadOnly m_asExpCols() As String = {"Buy Value", "Sell Value", "Gross Traded", "Exposure", "Booked P/L", "MTM P/L",
-        "Open Margin", "Addl Margin", "Margin on Open", "Margin on Pending", "Avlb Margin"}
+    Private Shared ReadOnly m_asExpCols() As String = {"BuyVal", "SellVal", "GrossTrd", "Exposure", "BkdPL", "MTMPL", "OpenMgn", "AddlMgn",
+        "MgnOnOpen", "MgnOnPend", "AvlbMgn"}
 
     Public Sub PopulateCfgDlrwiseExp(ByVal stDlrExp As DlrwiseExp, ByVal bNew As Boolean)
-        FillList(lvwDlrExp, stDlrExp.Data, bNew, New String() {"Dealer", "Dealer Name", "Clients"}.Concat(m_asExpCols).ToArray,
+        FillGrid(cfgDlrExp, stDlrExp.Data, bNew, New String() {"DealerCode", "DealerName", "Clients"}.Concat(m_asExpCols).ToArray,
                  Function(d As DlrwiseExp_Data) New Object() {d.DealerCode, d.DealerName, d.Clients, d.BuyVal, d.SellVal, d.GrossTrd, d.Exposure,
                                                               d.BkdPL, d.MTMPL, d.OpenMgn, d.AddlMgn, d.MgnOnOpen, d.MgnOnPend, d.AvlbMgn})
     End Sub
 
     Public Sub PopulateCfgClwiseExp(ByVal stClExp As ClwiseExp, ByVal bNew As Boolean)
-        FillList(lvwClExp, stClExp.Data, bNew, New String() {"Client", "Client Name", "Dealer"}.Concat(m_asExpCols).ToArray,
+        FillGrid(cfgClExp, stClExp.Data, bNew, New String() {"ClientCode", "ClientName", "DealerCode"}.Concat(m_asExpCols).ToArray,
                  Function(d As ClwiseExp_Data) New Object() {d.ClientCode, d.ClientName, d.DealerCode, d.BuyVal, d.SellVal, d.GrossTrd, d.Exposure,
                                                              d.BkdPL, d.MTMPL, d.OpenMgn, d.AddlMgn, d.MgnOnOpen, d.MgnOnPend, d.AvlbMgn})
     End Sub
 
     Public Sub PopulateCfgScripwiseNetPosn(ByVal stNetPosn As ScripwiseNetPosn, ByVal bNew As Boolean)
-        FillList(lvwScripNP, stNetPosn.Data, bNew, New String() {"Token", "Contract", "Our Qty", "Exch Qty"},
+        FillGrid(cfgScripNP, stNetPosn.Data, bNew, New String() {"Token", "Name", "OurQty", "ExchQty"},
                  Function(d As ScripwiseNetPosn_Data) New Object() {d.ScripCode, g_objScripMaster.GetSymbol(d.ScripCode, "L"), d.OurQty, d.ExchQty})
     End Sub
 
     ''' <summary>
-    ''' The positions of the client-scrip and scrip-client drill-downs, named as the net position
-    ''' names its columns.
+    ''' The positions of the client-scrip and scrip-client drill-downs.
     ''' </summary>
-    Private Sub FillNetPosn(ByVal lvw As ListView, ByVal stNetPosn As AllNetPosn, ByVal bNew As Boolean)
-        FillList(lvw, stNetPosn.Data, bNew, New String() {"Token", "Client", "Client Name", "Contract", "Exch", "Category", "Hold Qty", "Hold Rate",
-                 "Hold Value", "Buy Qty", "Avg Buy", "Buy Value", "Sell Qty", "Avg Sell", "Sell Value", "Net Qty", "LTP", "Liq Value", "Gross Traded",
-                 "Exposure", "Booked P/L", "MTM P/L"},
+    Private Sub FillNetPosn(ByVal cfg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal stNetPosn As AllNetPosn, ByVal bNew As Boolean)
+        FillGrid(cfg, stNetPosn.Data, bNew, New String() {"Token", "ClientCode", "ClientName", "Name", "Segment", "Category", "HoldQty", "HoldRate",
+                 "HoldVal", "BuyQty", "AvgBuyRate", "BuyValue", "SellQty", "AvgSellRate", "SellValue", "NetQty", "CurrentRate", "LiqVal", "GrossTrd",
+                 "Exposure", "BookedPL", "MTMPL"},
                  Function(d As AllNetPosn_Data) New Object() {d.ScripCode, d.ClientCode, d.ClientName, d.ScripName, d.Segment, d.Category, d.HoldQty,
                  d.HoldRate, d.HoldVal, d.BuyQty, d.BuyRate, d.BuyVal, d.SellQty, d.SellRate, d.SellVal, d.NetQty, d.LTP, d.LiqVal, d.GrossTrd,
                  d.Exposure, d.BkdPL, d.MTMPL})
@@ -143,14 +104,14 @@ Public Class frmGlobalReps
     ''' One client's positions (asked for from the client-wise tab).
     ''' </summary>
     Public Sub PopulateCfgCSNetPosn(ByVal stNetPosn As AllNetPosn, ByVal bNew As Boolean)
-        FillNetPosn(lvwCSNP, stNetPosn, bNew)
+        FillNetPosn(cfgCSNP, stNetPosn, bNew)
     End Sub
 
     ''' <summary>
     ''' One scrip's positions across clients (asked for from the scrip-wise tab).
     ''' </summary>
     Public Sub PopulateCfgSCNetPosn(ByVal stNetPosn As AllNetPosn, ByVal bNew As Boolean)
-        FillNetPosn(lvwSCNP, stNetPosn, bNew)
+        FillNetPosn(cfgSCNP, stNetPosn, bNew)
     End Sub
 
     Private Sub btnRefresh_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRefresh.Click
@@ -175,20 +136,20 @@ Public Class frmGlobalReps
         End Try
     End Sub
 
-    Private Sub lvwClExp_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles lvwClExp.DoubleClick
+    Private Sub cfgClExp_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles cfgClExp.DoubleClick
         Try
-            If lvwClExp.SelectedItems.Count = 0 Then Exit Sub
-            ReqCSNetPosn(DirectCast(lvwClExp.SelectedItems(0).Tag, ClwiseExp_Data).ClientCode)
+            If SelRecord(cfgClExp) Is Nothing Then Exit Sub
+            ReqCSNetPosn(DirectCast(SelRecord(cfgClExp), ClwiseExp_Data).ClientCode)
             tabReps.SelectedTab = tpgCSNP
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
 
-    Private Sub lvwScripNP_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles lvwScripNP.DoubleClick
+    Private Sub cfgScripNP_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles cfgScripNP.DoubleClick
         Try
-            If lvwScripNP.SelectedItems.Count = 0 Then Exit Sub
-            ReqSCNetPosn(DirectCast(lvwScripNP.SelectedItems(0).Tag, ScripwiseNetPosn_Data).ScripCode)
+            If SelRecord(cfgScripNP) Is Nothing Then Exit Sub
+            ReqSCNetPosn(DirectCast(SelRecord(cfgScripNP), ScripwiseNetPosn_Data).ScripCode)
             tabReps.SelectedTab = tpgSCNP
         Catch ex As Exception
             ErrorLog(ex)
@@ -197,8 +158,8 @@ Public Class frmGlobalReps
 
     Private Sub tabReps_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tabReps.SelectedIndexChanged
         Try
-            If tabReps.SelectedTab Is tpgClExp AndAlso lvwClExp.Items.Count = 0 Then ReqClwiseExp()
-            If tabReps.SelectedTab Is tpgScripNP AndAlso lvwScripNP.Items.Count = 0 Then ReqScripwiseNetPosn()
+            If tabReps.SelectedTab Is tpgClExp AndAlso cfgClExp.Rows.Count = cfgClExp.Rows.Fixed Then ReqClwiseExp()
+            If tabReps.SelectedTab Is tpgScripNP AndAlso cfgScripNP.Rows.Count = cfgScripNP.Rows.Fixed Then ReqScripwiseNetPosn()
         Catch ex As Exception
             ErrorLog(ex)
         End Try
