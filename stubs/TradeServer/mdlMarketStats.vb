@@ -85,9 +85,9 @@ Public Module mdlMarketStats
                     oConn.Send(MessageCodes.GroupTokenList, st)
                 Next
             Case MessageCodes.MKT_CLOSE_STATS
-                ' The session's statistics of every commodity scrip, as its quote stands.
+                ' The session's statistics of every commodity (MCXComm) scrip, as its quote stands.
                 Dim iSession As Short = CType(Bytes2Struct(byBody, GetType(ReqMktCloseStatsMM)), ReqMktCloseStatsMM).iSession
-                Dim lRows As List(Of MKTCLOSESTATISTICS) = Quotes(ExchSegment.eNSECOMD).Select(Function(q) New MKTCLOSESTATISTICS With {
+                Dim lRows As List(Of MKTCLOSESTATISTICS) = Quotes(ExchSegment.MCXComm).Select(Function(q) New MKTCLOSESTATISTICS With {
                     .ScripCode = q.Token, .OpenPrice = q.OpenRate, .HighPrice = q.High, .LowPrice = q.Low, .ClosePrice = q.LastRate,
                     .TotalQuantityTraded = CInt(q.TotalQty), .TotalValueTraded = q.TotalQty * CDbl(q.AvgRate), .PreviousDaysClosePrice = q.PClose,
                     .HighestPriceEver = q.High, .LowestPriceEver = q.Low, .LastUpdateTime = CInt(SecondsFrom1980(Now)), .AverageTradedPrice = q.AvgRate,
