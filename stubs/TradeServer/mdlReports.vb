@@ -20,7 +20,7 @@ Public Module mdlReports
         Public Limits As New Hashtable
     End Class
 
-    ''' <summary>What the books give for one client: per token the bought and sold quantity and
+    ''' <summary>What the books give for one client: per token the bought and sold quantity (shares) and
     ''' value, and the margins of open positions and pending orders by segment kind.</summary>
     Private Class clsPosn
         Public BuyQty, SellQty As Integer
@@ -77,9 +77,9 @@ Public Module mdlReports
         For Each st As TradeConf In g_objOrders.GetTrades(sClient)
             Dim o As clsPosn = fnPosn(st.Token)
             If st.OrderType = eOrderType.Buy Then
-                o.BuyQty += st.TrdQty : o.BuyVal += st.TrdQty * CDbl(st.TrdPrice)
+                o.BuyQty += st.TrdQty * o.Scrip.MktLot : o.BuyVal += st.TrdQty * o.Scrip.MktLot * CDbl(st.TrdPrice)
             Else
-                o.SellQty += st.TrdQty : o.SellVal += st.TrdQty * CDbl(st.TrdPrice)
+                o.SellQty += st.TrdQty * o.Scrip.MktLot : o.SellVal += st.TrdQty * o.Scrip.MktLot * CDbl(st.TrdPrice)
             End If
         Next
         For Each o As clsPosn In ht.Values
@@ -88,7 +88,7 @@ Public Module mdlReports
         For Each st As OrderRequest In g_objOrders.GetOrders(sClient)
             If st.PendQty <= 0 OrElse st.Status.StartsWith("Rejected") Then Continue For
             Dim o As clsPosn = fnPosn(st.Token)
-            o.MBPO += st.PendQty * If(st.AtMarket, o.Scrip.Last, st.LimitPrice) * MgnRate(o.Scrip.Segment)
+            o.MBPO += st.PendQty * o.Scrip.MktLot * If(st.AtMarket, o.Scrip.Last, st.LimitPrice) * MgnRate(o.Scrip.Segment)
         Next
         Return ht
     End Function
