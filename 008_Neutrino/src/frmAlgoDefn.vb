@@ -30,7 +30,7 @@ Public Class frmAlgoDefn
                 ' The store is created lazily in several places; every copy must use the same
                 ' per-user path under the startup folder.
                 If m_objSL Is Nothing Then m_objSL = New CollectionMgmt.clsSL(Application.StartupPath & "\" & gblVar.UserID & "\AlgoDefn.dat", "")
-                m_aAlgo = m_objSL.GetValue(m_sAlgoName)
+                m_aAlgo = CType(m_objSL.GetValue(m_sAlgoName), ArrayList()).Clone()
                 ' Only the visible tab is repainted; other tabs are painted from m_aAlgo when
                 ' selected.
                 PopTpg(m_aAlgo(tabAlgo.SelectedIndex))
