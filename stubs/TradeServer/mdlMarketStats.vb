@@ -42,7 +42,7 @@ Public Module mdlMarketStats
                 Next
                 oConn.Send(CType(5011, MessageCodes), st)
             Case MessageCodes.REQ_PIVOT_WATCH
-                ' Pivots from each scrip's high, low and close: the day's range so far and its close.
+                ' Pivots from each scrip's previous day: the high and low of its last daily bar and its close.
                 Dim stReq As PivotWatchReq = CType(Bytes2Struct(byBody, GetType(PivotWatchReq)), PivotWatchReq)
                 Dim st As New PivotWatch With {.SendComp = stReq.SendComp, .AppSocID = stReq.AppSocID}
                 ReDim st.Data(99)
@@ -50,7 +50,7 @@ Public Module mdlMarketStats
                     Dim o As clsMarket.clsScrip = g_objMarket.GetScrip(stReq.ScripCode(i))
                     If o Is Nothing Then Continue For
                     Dim q As MktWatch = g_objMarket.GetMktWatch(o)
-                    st.Data(st.NoOfRecs) = New PivotWatchDet With {.Segment = o.Segment, .Token = o.Token, .LastRate = q.LastRate, .PrevClose = q.PClose, .PrevHigh = q.High, .PrevLow = q.Low}
+                    st.Data(st.NoOfRecs) = New PivotWatchDet With {.Segment = o.Segment, .Token = o.Token, .LastRate = q.LastRate, .PrevClose = q.PClose, .PrevHigh = o.Bars(o.Bars.Count - 1).High, .PrevLow = o.Bars(o.Bars.Count - 1).Low}
                     st.NoOfRecs += 1S
                 Next
                 oConn.Send(CType(5028, MessageCodes), st)
@@ -90,7 +90,7 @@ Public Module mdlMarketStats
                 Dim lRows As List(Of MKTCLOSESTATISTICS) = Quotes(ExchSegment.MCXComm).Select(Function(q) New MKTCLOSESTATISTICS With {
                     .ScripCode = q.Token, .OpenPrice = q.OpenRate, .HighPrice = q.High, .LowPrice = q.Low, .ClosePrice = q.LastRate,
                     .TotalQuantityTraded = CInt(q.TotalQty), .TotalValueTraded = q.TotalQty * CDbl(q.AvgRate), .PreviousDaysClosePrice = q.PClose,
-                    .HighestPriceEver = q.High, .LowestPriceEver = q.Low, .LastUpdateTime = CInt(SecondsFrom1980(Now)), .AverageTradedPrice = q.AvgRate,
+                    .HighestPriceEver = g_objMarket.GetBars(g_objMarket.GetScrip(q.Token)).Max(Function(b) b.High), .LowestPriceEver = g_objMarket.GetBars(g_objMarket.GetScrip(q.Token)).Min(Function(b) b.Low), .LastUpdateTime = CInt(SecondsFrom1980(Now)), .AverageTradedPrice = q.AvgRate,
                     .DateofMarketStatistics = CInt(SecondsFrom1980(Today)), .SessionID = iSession}).ToList
                 oConn.SendPages(CType(7002, MessageCodes), lRows, MktCloseStatsMM.cNOOFRECS,
                     Function(a, b) New MktCloseStatsMM With {.Data = a, .DownloadComplete = b})
@@ -164,7 +164,7 @@ Public Module mdlMarketStats
             End SyncLock
             Dim st As New Index With {.IndexName = CStr(m_aIndices(i, 1)), .IndexCode = CType(m_aIndices(i, 0), eIndices), .IndexValue = sngValue,
                 .OpeningIndex = sngClose, .ClosingIndex = sngClose, .HighIndexValue = aRange(0), .LowIndexValue = aRange(1),
-                .PercentChange = (sngValue / sngClose - 1) * 100, .YearlyHigh = aRange(0), .YearlyLow = aRange(1),
+                .PercentChange = (sngValue / sngClose - 1) * 100, .YearlyHigh = Math.Max(aRange(0), IndexBars(CUInt(CInt(m_aIndices(i, 0)) + 199999)).Max(Function(b) b.High)), .YearlyLow = Math.Min(aRange(1), IndexBars(CUInt(CInt(m_aIndices(i, 0)) + 199999)).Min(Function(b) b.Low)),
                 .NoOfUpmoves = l.Where(Function(q) q.LastRate > q.PClose).Count, .NoOfDownmoves = l.Where(Function(q) q.LastRate < q.PClose).Count}
             oConn.Send(CType(383, MessageCodes), st)
         Next
