@@ -31,7 +31,7 @@ Public Module mdlMarketStats
                 For i As Integer = 0 To Math.Min(l.Count, st.TopGainerLoser.Length) - 1
                     st.TopGainerLoser(i) = New stTopGainerLoser With {.Token = l(i).Token, .PrevClose = l(i).PClose, .LastRate = l(i).LastRate}
                 Next
-                oConn.Send(CType(If(iSign = 1, 5012, 5013), MessageCodes), st)
+                oConn.Send(If(iSign = 1, MessageCodes.TopGnr, MessageCodes.TopLsr), st)
             Case MessageCodes.REQ_TOP_FIVE
                 Dim Seg As ExchSegment = CType(Bytes2Struct(byBody, GetType(TopTradedRequest)), TopTradedRequest).Segment
                 Dim l As List(Of MktWatch) = Quotes(Seg).Where(Function(q) q.TotalQty > 0).OrderByDescending(Function(q) q.TotalQty * CDbl(q.AvgRate)).ToList
@@ -40,7 +40,7 @@ Public Module mdlMarketStats
                 For i As Integer = 0 To Math.Min(l.Count, st.TopTraded.Length) - 1
                     st.TopTraded(i) = New stTopTraded With {.Token = l(i).Token, .TradedValue = l(i).TotalQty * CDbl(l(i).AvgRate)}
                 Next
-                oConn.Send(CType(5011, MessageCodes), st)
+                oConn.Send(MessageCodes.TopTrd, st)
             Case MessageCodes.REQ_PIVOT_WATCH
                 ' Pivots from each scrip's previous day: the high and low of its last daily bar and its close.
                 Dim stReq As PivotWatchReq = CType(Bytes2Struct(byBody, GetType(PivotWatchReq)), PivotWatchReq)
@@ -53,7 +53,7 @@ Public Module mdlMarketStats
                     st.Data(st.NoOfRecs) = New PivotWatchDet With {.Segment = o.Segment, .Token = o.Token, .LastRate = q.LastRate, .PrevClose = q.PClose, .PrevHigh = o.Bars(o.Bars.Count - 1).High, .PrevLow = o.Bars(o.Bars.Count - 1).Low}
                     st.NoOfRecs += 1S
                 Next
-                oConn.Send(CType(5028, MessageCodes), st)
+                oConn.Send(MessageCodes.PivotWatch, st)
             Case MessageCodes.REQ_MKT_WATCH_LIST
                 Dim stReq As MktWatchRequest = CType(Bytes2Struct(byBody, GetType(MktWatchRequest)), MktWatchRequest)
                 SyncLock m_htEventTokens
@@ -92,7 +92,7 @@ Public Module mdlMarketStats
                     .TotalQuantityTraded = CInt(q.TotalQty), .TotalValueTraded = q.TotalQty * CDbl(q.AvgRate), .PreviousDaysClosePrice = q.PClose,
                     .HighestPriceEver = g_objMarket.GetBars(g_objMarket.GetScrip(q.Token)).Max(Function(b) b.High), .LowestPriceEver = g_objMarket.GetBars(g_objMarket.GetScrip(q.Token)).Min(Function(b) b.Low), .LastUpdateTime = CInt(SecondsFrom1980(Now)), .AverageTradedPrice = q.AvgRate,
                     .DateofMarketStatistics = CInt(SecondsFrom1980(Today)), .SessionID = iSession}).ToList
-                oConn.SendPages(CType(7002, MessageCodes), lRows, MktCloseStatsMM.cNOOFRECS,
+                oConn.SendPages(MessageCodes.MktCloseStats, lRows, MktCloseStatsMM.cNOOFRECS,
                     Function(a, b) New MktCloseStatsMM With {.Data = a, .DownloadComplete = b})
             Case MessageCodes.SPAN_EXP_MGN
                 SendSPAN(oConn, CType(Bytes2Struct(byBody, GetType(SPANExpMgnReq)), SPANExpMgnReq))
@@ -114,7 +114,7 @@ Public Module mdlMarketStats
             lRows.Add(New SPANExpMgnData With {.Token = o.Token, .MktLot = o.MktLot, .SPANMgnPer = sngSPAN * 100, .TotalMgnPer = (sngSPAN + sngExp) * 100,
                 .SPANMgnLong = sngLong * sngSPAN, .ExpMgnLong = sngLong * sngExp, .SPANMgnShort = sngShort * sngSPAN, .ExpMgnShort = sngShort * sngExp})
         Next
-        oConn.SendPages(CType(6610, MessageCodes), lRows, SPANExpMgnResp.cNOOFRECS,
+        oConn.SendPages(MessageCodes.SPANExpMgn, lRows, SPANExpMgnResp.cNOOFRECS,
             Function(a, b) New SPANExpMgnResp With {.Data = a, .Symbol = stReq.Symbol, .DownloadComplete = b})
     End Sub
 
@@ -136,7 +136,7 @@ Public Module mdlMarketStats
             End SyncLock
             If hsTokens Is Nothing Then Continue For
             For Each stEvent As xDARTEvent In lEvents.Where(Function(ev) hsTokens.Contains(ev.Token))
-                oConn.Send(CType(5027, MessageCodes), stEvent)
+                oConn.Send(MessageCodes.xDARTEvent, stEvent)
             Next
         Next
     End Sub
@@ -166,7 +166,7 @@ Public Module mdlMarketStats
                 .OpeningIndex = sngClose, .ClosingIndex = sngClose, .HighIndexValue = aRange(0), .LowIndexValue = aRange(1),
                 .PercentChange = (sngValue / sngClose - 1) * 100, .YearlyHigh = Math.Max(aRange(0), IndexBars(CUInt(CInt(m_aIndices(i, 0)) + 199999)).Max(Function(b) b.High)), .YearlyLow = Math.Min(aRange(1), IndexBars(CUInt(CInt(m_aIndices(i, 0)) + 199999)).Min(Function(b) b.Low)),
                 .NoOfUpmoves = l.Where(Function(q) q.LastRate > q.PClose).Count, .NoOfDownmoves = l.Where(Function(q) q.LastRate < q.PClose).Count}
-            oConn.Send(CType(383, MessageCodes), st)
+            oConn.Send(MessageCodes.Index, st)
         Next
     End Sub
 
