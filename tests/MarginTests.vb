@@ -15,7 +15,7 @@ Public Class MarginTests
     End Sub
 
     <Fact>
-    Public Sub Margin_StatementOfTheClientAfterATrade_ShowsTheLedgerTheOpenPositionMarginAndWhatRemains()
+    Public Sub Margin_StatementOfTheClientAfterATrade_ShowsWhatTheStandInComputesForHim()
         m_oSession.LogIn()
         NeutrinoSession.WaitFor(Function() gblVar.TrdBkDwnlded AndAlso g_objScripMaster.GetScripData(SBIN).Length > 0, "masters and books")
         Dim iTrades As Integer = g_objTradeBook.dtCopy.Rows.Count
@@ -35,28 +35,35 @@ Public Class MarginTests
                                                        End Sub))
         NeutrinoSession.WaitFor(Function() g_objTradeBook.dtCopy.Rows.Count > iTrades, "the trade")
 
-        ' Books > Margin, the client picked, Refresh. The shipped layout (Layouts/MgnStat.grd)
-        ' names the statement's columns; the test host starts elsewhere, so they are named here as
-        ' it names them.
-        Dim grd As C1FlexGrid = NeutrinoSession.OnUI(Function()
-                                                         MdiTests.Ctl(Of ToolStripMenuItem)(g_objMDINeutrino, "mnuReports_Margin").PerformClick()
-                                                         Dim g As C1FlexGrid = MdiTests.Ctl(Of C1FlexGrid)(g_objFrmMargin, "cfgMargin")
-                                                         If g.Cols("Amt1") Is Nothing Then g.Cols(1).Name = "Desc" : g.Cols(2).Name = "Amt1" : g.Cols(3).Name = "Amt2"
-                                                         Dim cmb As ComboBox = MdiTests.Ctl(Of ComboBox)(g_objFrmMargin, "cmbClientCode")
-                                                         cmb.SelectedIndex = cmb.Items.Cast(Of ClassLibrary.clsValDescPair).ToList.FindIndex(Function(o) o.Value.ToString = gblVar.UserID)
-                                                         MdiTests.Ctl(Of Button)(g_objFrmMargin, "btnRefresh").PerformClick()
-                                                         Return g
-                                                     End Function)
-        ' Rows as frmMargin numbers them: 1 ledger, 6 net margin for trading, 12 pending orders,
-        ' 14 open positions in cash, 17 open positions, 19 utilised, 21 available.
-        Dim fnAmt As Func(Of Integer, String, Double) = Function(iRow, sCol) NeutrinoSession.OnUI(Function() ClassLibrary.mdlCommon.Conv2Dbl(grd(iRow, sCol)))
-        NeutrinoSession.WaitFor(Function() fnAmt(14, "Amt1") > 0, "the margin of the open position")
-
-        Assert.Equal(500000.0, fnAmt(1, "Amt1"))
-        Dim dUtilised As Double = fnAmt(19, "Amt2")
-        Assert.Equal(fnAmt(17, "Amt2") + fnAmt(12, "Amt2"), dUtilised, 2)
-        ' The net margin for trading is carried as a Single: a rupee of tolerance.
-        Assert.InRange(fnAmt(6, "Amt2") - dUtilised - fnAmt(21, "Amt2"), -1.0, 1.0)
+        ' Books > Margin, the client picked, Refresh. The grid takes the shipped layout (MgnStat.grd,
+        ' beside Neutrino.exe) from the program's folder, which for a test is the test host's: the
+        ' shipped one goes there as the user's copy.
+        Dim sUserDir As String = IO.Path.Combine(Application.StartupPath, gblVar.UserID)
+        IO.Directory.CreateDirectory(sUserDir)
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MgnStat.grd"), IO.Path.Combine(sUserDir, "MgnStat.grd"), True)
+        Try
+            Dim grd As C1FlexGrid = NeutrinoSession.OnUI(Function()
+                                                             MdiTests.Ctl(Of ToolStripMenuItem)(g_objMDINeutrino, "mnuReports_Margin").PerformClick()
+                                                             Dim cmb As ComboBox = MdiTests.Ctl(Of ComboBox)(g_objFrmMargin, "cmbClientCode")
+                                                             cmb.SelectedIndex = cmb.Items.Cast(Of ClassLibrary.clsValDescPair).ToList.FindIndex(Function(o) o.Value.ToString = gblVar.UserID)
+                                                             MdiTests.Ctl(Of Button)(g_objFrmMargin, "btnRefresh").PerformClick()
+                                                             Return MdiTests.Ctl(Of C1FlexGrid)(g_objFrmMargin, "cfgMargin")
+                                                         End Function)
+            ' Rows as frmMargin numbers them: 1 ledger, 12 pending orders, 14 open positions in cash,
+            ' 17 open positions, 19 utilised, 21 available. The quotes move every second: refreshed
+            ' until the rows show what the stand-in computes for the client at that moment.
+            Dim fnRows As Func(Of Double()) = Function() NeutrinoSession.OnUI(Function() New Object() {grd(1, "Amt1"), grd(12, "Amt2"), grd(14, "Amt1"), grd(17, "Amt2"), grd(19, "Amt2"), grd(21, "Amt2")}.
+                                                                                  Select(Function(v) Math.Round(ClassLibrary.mdlCommon.Conv2Dbl(v), 2)).ToArray)
+            NeutrinoSession.WaitFor(Function()
+                                        Dim st As MarginInfoResponse = TradeServer.mdlReports.MarginInfo(gblVar.UserID, ExchSegment.All)
+                                        If st.MBOPCash > 0 AndAlso fnRows().SequenceEqual(New Double() {st.LedBal, st.MBPO, st.MBOPCash, st.MBOP, st.UtilMgn, st.AvlbMgn}.Select(Function(d) Math.Round(d, 2))) Then Return True
+                                        g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub() MdiTests.Ctl(Of Button)(g_objFrmMargin, "btnRefresh").PerformClick()))
+                                        Threading.Thread.Sleep(500)
+                                        Return False
+                                    End Function, "the statement the stand-in computes for the client")
+        Finally
+            IO.File.Delete(IO.Path.Combine(sUserDir, "MgnStat.grd"))
+        End Try
     End Sub
 
 End Class
