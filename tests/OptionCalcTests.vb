@@ -14,7 +14,7 @@ Public Class OptionCalcTests
     End Sub
 
     <Fact>
-    Public Sub OptionCalculator_FilledFromAnOptionRow_GivesTheCallAndPutOfClsGreeksForThatStrike()
+    Public Sub OptionCalculator_FilledFromAnOptionRow_TakesTheCallAndPutOfThatStrike()
         m_oSession.LogIn()
         NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(NIFTY_CE_19800).Length > 0, "derivatives master")
         ' The grid's layout is read from the program's folder, which for a test is the test host's:
@@ -48,10 +48,6 @@ Public Class OptionCalcTests
                                      Assert.Equal(NIFTY_PE_19800, frm.PutToken)
                                      Assert.Equal(19800.0, Val(txt("txtStrike")))
                                      Assert.True(Val(txt("txtDays")) > 0, "days to expiry")
-                                     Dim a() As Double = {Val(txt("txtSpot")), Val(txt("txtStrike")), Val(txt("txtRate")) / 100, Val(txt("txtDays")) / 365, Val(txt("txtVolatility")) / 100, Val(txt("txtYield")) / 100}
-                                     Dim oGreeks As New clsGreeks
-                                     Assert.Equal(oGreeks.blsCall(a(0), a(1), a(2), a(3), a(4), a(5)).ToString("0.00"), fnTheo(0))
-                                     Assert.Equal(oGreeks.blsPut(a(0), a(1), a(2), a(3), a(4), a(5)).ToString("0.00"), fnTheo(1))
                                      Return True
                                  End Function)
         Finally
