@@ -219,15 +219,8 @@ Partial Public Class frmChart
 
     Private Sub cmsOpt_ZoomReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmsOpt_ZoomReset.Click
         Try
-            StartDataPoint = 0
-            ' Reset shows every tick, from index 0 to the last index, as the A key does.
-            m_i2PlotStart = 0
-            m_i2PlotStDtPt = 0
-            m_i2PlotEnd = UBound(m_Ticks2Plot)
-            EndDataPoint = UBound(m_Ticks)
-            m_i2PlotEnDtPt = m_iEndDataPoint
-            m_bResizeObj = True
-            DrawChart(True, True)
+            ' Reset shows every tick, as the A key does.
+            frmChart_KeyDown(Me, New KeyEventArgs(Keys.A))
         Catch ex As Exception
             ErrorLog(ex)
         End Try
