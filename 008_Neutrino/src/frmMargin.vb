@@ -11,23 +11,23 @@ Public Class frmMargin
 
 #Region " Constants "
 
-    Private Const cLEDBAL As String = "Ledger Balance"
-    Private Const cPDHV As String = "Value of Holdings"
+    Friend Const cLEDBAL As String = "Ledger Balance"
+    Friend Const cPDHV As String = "Value of Holdings"
     Private Const cRECPAY As String = "Funds In/ Funds Out"
-    Private Const cINITMGN As String = "Initial Margin Available for Trading"
-    Private Const cADHOC As String = "Adjustments by ADMIN"
+    Friend Const cINITMGN As String = "Initial Margin Available for Trading"
+    Friend Const cADHOC As String = "Adjustments by ADMIN"
     Private Const cNETMGN As String = "Net Margin Available for Trading"
 
     Private Const cMBPO_CASH As String = "Margin for Pending Orders in Cash Market"
     Private Const cMBPO_FNO As String = "Margin for Pending Orders in FNO Market"
     Private Const cMBPO_OTH As String = "Margin for Pending Orders in Other Segments"
-    Private Const cMBPO As String = "Total Margin for Pending Orders"
+    Friend Const cMBPO As String = "Total Margin for Pending Orders"
     Private Const cMBOP_CASH As String = "Margin for Open Positions in Cash Market"
     Private Const cMBOP_FNO As String = "Margin for Open Positions in FNO Market"
     Private Const cMBOP_OTH As String = "Margin for Open Positions in Other Segments"
-    Private Const cMBOP As String = "Total Margin for Open Positions"
+    Friend Const cMBOP As String = "Total Margin for Open Positions"
     Private Const cUTILMGN As String = "Total Margin Utilised"
-    Private Const cAVLBMGN As String = "Net Margin now Available for further Trading"
+    Friend Const cAVLBMGN As String = "Net Margin now Available for further Trading"
 
     ' InitMgn Rows in Margin Grid
     Private Const cILEDBAL As Integer = 1
@@ -54,7 +54,7 @@ Public Class frmMargin
     Private Const cDESC As String = "Desc"
     Private Const cAMT1 As String = "Amt1"
     Private Const cAMT2 As String = "Amt2"
-    Private Const cPL1 As String = "Booked PL +/- MTMPL"
+    Friend Const cPL1 As String = "Booked PL +/- MTMPL"
 
     ''Margin Constants for Commodity Grid
     Private Const cMGNMULTComm As String = "Exposure Multiple (x)"

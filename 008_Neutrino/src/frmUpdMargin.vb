@@ -90,9 +90,8 @@ Public Class frmUpdMargin
             End If
             m_stMgnDet = stMgn
             cfgMargin.Rows.Count = cfgMargin.Rows.Fixed
-            Dim asDesc() As String = {"Ledger Balance", "Value of Holdings", "Receipts", "Payouts", "Adjustments by ADMIN", "Booked PL +/- MTMPL",
-                "Initial Margin Available for Trading", "Total Margin for Pending Orders", "Total Margin for Open Positions",
-                "Net Margin now Available for further Trading", "Manager Margin", "Margin Multiplier"}
+            Dim asDesc() As String = {frmMargin.cLEDBAL, frmMargin.cPDHV, "Receipts", "Payouts", frmMargin.cADHOC, frmMargin.cPL1,
+                frmMargin.cINITMGN, frmMargin.cMBPO, frmMargin.cMBOP, frmMargin.cAVLBMGN, "Manager Margin", "Margin Multiplier"}
             Dim adAmt() As Double = {stMgn.LedBal, stMgn.BoDValue, stMgn.Receipts, stMgn.Payouts, stMgn.Adhoc, stMgn.PL, stMgn.InitMgn, stMgn.MBPO,
                 stMgn.MBOP, stMgn.AvlbMgn, stMgn.MgrMgn, stMgn.ExpMult}
             For i As Integer = 0 To asDesc.Length - 1
