@@ -93,6 +93,8 @@ Public Class NeutrinoSession
         Next
         asCfg.Add("SERVERPORT=" & aiPorts(0))
         File.WriteAllLines(Path.Combine(m_sStartDir, "config.cfg"), asCfg)
+        ' A new user: what an earlier run left in the program's folder (workspace, layouts) goes.
+        If Directory.Exists(Path.Combine(Application.StartupPath, "DEMO1")) Then Directory.Delete(Path.Combine(Application.StartupPath, "DEMO1"), True)
         m_sOldDir = Environment.CurrentDirectory
         Environment.CurrentDirectory = m_sStartDir
 
