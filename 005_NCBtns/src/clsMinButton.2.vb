@@ -72,9 +72,9 @@ Partial Public Class clsMinButton
             Try
                 hDC = GetWindowDC(m_Frm.Handle)
             Catch ex As Exception
-                ' DllNotFoundException or EntryPointNotFoundException where user32 is missing.
+                ' DllNotFoundException or EntryPointNotFoundException where user32 is missing (Mono):
+                ' the window works without the button, so nothing is logged.
                 s_bNoWindowDC = True
-                ErrorLog(ex)
                 Exit Sub
             End Try
             If hDC = IntPtr.Zero Then Exit Sub
