@@ -67,7 +67,7 @@ Public Class NeutrinoSession
         Return CType(GetType(frmLogin).GetProperty(sName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(g_objFrmLogin, Nothing), Control)
     End Function
 
-    Private Shared Sub TryLogin(ByVal sPassword As String)
+    Public Shared Sub TryLogin(ByVal sPassword As String)
         OnUI(Function()
                  LoginCtl("txtUserID").Text = "DEMO1"
                  LoginCtl("txtPassword").Text = sPassword

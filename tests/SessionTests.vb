@@ -1,0 +1,65 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Neutrino
+Imports Xunit
+
+<Collection("Neutrino start")>
+Public Class SessionTests
+
+    Private ReadOnly m_oSession As NeutrinoSession
+
+    Public Sub New(ByVal oSession As NeutrinoSession)
+        m_oSession = oSession
+    End Sub
+
+    ' A Friend menu item of the main window, clicked as the user would.
+    Private Shared Sub ClickMenu(ByVal sName As String)
+        NeutrinoSession.OnUI(Function()
+                                 CType(GetType(MDINeutrino).GetProperty(sName, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(g_objMDINeutrino, Nothing), ToolStripMenuItem).PerformClick()
+                                 Return True
+                             End Function)
+    End Sub
+
+    ' File > Change Password, old and new typed, OK: a success closes the window. The session is
+    ' known to the interactive server once its mapped clients (emptied at logout) have come.
+    Private Shared Sub ChangePassword(ByVal sOld As String, ByVal sNew As String)
+        NeutrinoSession.WaitFor(Function() g_acsClientCodes.Length > 0, "mapped clients")
+        ClickMenu("mnuFile_ChangePassword")
+        NeutrinoSession.OnUI(Function()
+                                 For Each s As String() In {New String() {"txtOldPwd", sOld}, New String() {"txtNewPwd", sNew}, New String() {"txtConfirmPwd", sNew}}
+                                     g_objFrmChgPwd.Controls.Find(s(0), True)(0).Text = s(1)
+                                 Next
+                                 CType(g_objFrmChgPwd.Controls.Find("btnOK", True)(0), Button).PerformClick()
+                                 Return True
+                             End Function)
+        NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objFrmChgPwd.IsDisposed), "password changed")
+    End Sub
+
+    <Fact>
+    Public Sub ChangePassword_InTheChangePasswordWindow_TheNewPasswordLogsIn()
+        m_oSession.LogIn()
+        ChangePassword("demo@123", "newpw@11")
+
+        ' File > Logout, answered Yes, then File > Login with the new password.
+        ClickMenu("mnuFile_LogOut")
+        Dim frmMsg As Form = Nothing
+        NeutrinoSession.WaitFor(Function()
+                                    frmMsg = NeutrinoSession.OnUI(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal))
+                                    Return frmMsg IsNot Nothing
+                                End Function, "logout question")
+        NeutrinoSession.OnUI(Function()
+                                 frmMsg.DialogResult = DialogResult.Yes
+                                 Return True
+                             End Function)
+        NeutrinoSession.WaitFor(Function() Not gblVar.AppLoginStatus AndAlso Not g_objRC.IsConnected, "logout")
+        ' The logoff reply's clean-up (it clears the user ID) ends on the interactive link's thread.
+        Threading.Thread.Sleep(2000)
+        ClickMenu("mnuFile_Login")
+        NeutrinoSession.TryLogin("newpw@11")
+        NeutrinoSession.WaitFor(Function() gblVar.AppLoginStatus AndAlso g_objRC.IsConnected, "login with the new password")
+
+        ' The other tests' session keeps its password.
+        ChangePassword("newpw@11", "demo@123")
+    End Sub
+
+End Class
