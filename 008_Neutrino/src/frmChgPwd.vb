@@ -18,8 +18,14 @@ Public Class frmChgPwd
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, ClientSize))
+        End With
     End Sub
 
     ''' <summary>
@@ -97,7 +103,11 @@ Public Class frmChgPwd
     End Sub
 
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
-        Me.Close()
+        Try
+            Me.Close()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>
@@ -151,11 +161,15 @@ Public Class frmChgPwd
     End Sub
 
     Private Sub frmChgPwd_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        ' A required change holds the form until it succeeds, unless the program is closing.
-        If m_bChangeRequired AndAlso Not m_bChanged AndAlso Not gblVar.AppClosing AndAlso e.CloseReason = CloseReason.UserClosing Then
-            lblMsg.Text = "The password must be changed to continue"
-            e.Cancel = True
-        End If
+        Try
+            ' A required change holds the form until it succeeds, unless the program is closing.
+            If m_bChangeRequired AndAlso Not m_bChanged AndAlso Not gblVar.AppClosing AndAlso e.CloseReason = CloseReason.UserClosing Then
+                lblMsg.Text = "The password must be changed to continue"
+                e.Cancel = True
+            End If
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class

@@ -11,8 +11,15 @@ Public Class frmMpdClients
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            .CloseOnEscapeKey = True
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, ClientSize))
+        End With
     End Sub
 
     ''' <summary>
@@ -37,11 +44,19 @@ Public Class frmMpdClients
     End Property
 
     Private Sub frmMpdClients_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        PopClients()
+        Try
+            PopClients()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub txtFind_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFind.TextChanged
-        PopClients()
+        Try
+            PopClients()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub PopClients()
@@ -75,23 +90,37 @@ Public Class frmMpdClients
     End Sub
 
     Private Sub btnSelect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSelect.Click
-        SelectClient()
+        Try
+            SelectClient()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub lvwClients_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwClients.DoubleClick
-        SelectClient()
+        Try
+            SelectClient()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClose.Click
-        Me.Close()
+        Try
+            Me.Close()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub frmMpdClients_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then
-            Me.Close()
-        ElseIf e.KeyCode = Keys.Down AndAlso txtFind.Focused Then
-            lvwClients.Focus()
-        End If
+        Try
+            If e.KeyCode = Keys.Down AndAlso txtFind.Focused Then
+                lvwClients.Focus()
+            End If
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class

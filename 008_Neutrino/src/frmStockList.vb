@@ -9,11 +9,14 @@ Public Class frmStockList
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then
-            Me.StartPosition = FormStartPosition.Manual
-            Me.Location = rect.Location
-        End If
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, ClientSize))
+        End With
     End Sub
 
     Public Property StkList() As String
@@ -43,10 +46,14 @@ Public Class frmStockList
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click, lstLists.DoubleClick
-        If lstLists.SelectedItem Is Nothing Then Exit Sub
-        m_sStkList = lstLists.SelectedItem.ToString
-        Me.DialogResult = DialogResult.OK
-        Me.Close()
+        Try
+            If lstLists.SelectedItem Is Nothing Then Exit Sub
+            m_sStkList = lstLists.SelectedItem.ToString
+            Me.DialogResult = DialogResult.OK
+            Me.Close()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class

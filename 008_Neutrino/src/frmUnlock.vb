@@ -9,8 +9,14 @@ Public Class frmUnlock
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, ClientSize))
+        End With
     End Sub
 
     Private Sub frmUnlock_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -45,7 +51,11 @@ Public Class frmUnlock
     End Sub
 
     Private Sub btnExit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnExit.Click
-        ExitApp()
+        Try
+            ExitApp()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub ExitApp()
@@ -56,8 +66,12 @@ Public Class frmUnlock
     End Sub
 
     Private Sub frmUnlock_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        ' Only the password (or leaving the program) removes the lock.
-        If Not m_bUnlocked AndAlso Not gblVar.AppClosing AndAlso e.CloseReason = CloseReason.UserClosing Then e.Cancel = True
+        Try
+            ' Only the password (or leaving the program) removes the lock.
+            If Not m_bUnlocked AndAlso Not gblVar.AppClosing AndAlso e.CloseReason = CloseReason.UserClosing Then e.Cancel = True
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class
