@@ -19,43 +19,25 @@ Partial Class frmLoadMasters
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.lvwSegments = New System.Windows.Forms.ListView
-        Me.colSegment = New System.Windows.Forms.ColumnHeader
-        Me.colSize = New System.Windows.Forms.ColumnHeader
-        Me.colStatus = New System.Windows.Forms.ColumnHeader
+        Me.cfgSegments = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.lblDownload = New System.Windows.Forms.Label
         Me.pbDownload = New System.Windows.Forms.ProgressBar
         Me.lblProcess = New System.Windows.Forms.Label
         Me.pbProcess = New System.Windows.Forms.ProgressBar
         Me.SuspendLayout()
         '
-        'lvwSegments
+        'cfgSegments
         '
-        Me.lvwSegments.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colSegment, Me.colSize, Me.colStatus})
-        Me.lvwSegments.FullRowSelect = True
-        Me.lvwSegments.Location = New System.Drawing.Point(10, 10)
-        Me.lvwSegments.Name = "lvwSegments"
-        Me.lvwSegments.Size = New System.Drawing.Size(340, 140)
-        Me.lvwSegments.TabIndex = 0
-        Me.lvwSegments.View = System.Windows.Forms.View.Details
-        '
-        'colSegment
-        '
-        Me.colSegment.Name = "colSegment"
-        Me.colSegment.Text = "Segment"
-        Me.colSegment.Width = 110
-        '
-        'colSize
-        '
-        Me.colSize.Name = "colSize"
-        Me.colSize.Text = "Size"
-        Me.colSize.Width = 90
-        '
-        'colStatus
-        '
-        Me.colStatus.Name = "colStatus"
-        Me.colStatus.Text = "Status"
-        Me.colStatus.Width = 120
+        Me.cfgSegments.AllowEditing = False
+        Me.cfgSegments.Cols.Count = 3
+        Me.cfgSegments.Cols.Fixed = 0
+        Me.cfgSegments.Rows.Count = 1
+        Me.cfgSegments.Rows.Fixed = 1
+        Me.cfgSegments.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
+        Me.cfgSegments.Location = New System.Drawing.Point(10, 10)
+        Me.cfgSegments.Name = "cfgSegments"
+        Me.cfgSegments.Size = New System.Drawing.Size(340, 140)
+        Me.cfgSegments.TabIndex = 0
         '
         'lblDownload
         '
@@ -96,7 +78,7 @@ Partial Class frmLoadMasters
         Me.Controls.Add(Me.lblProcess)
         Me.Controls.Add(Me.pbDownload)
         Me.Controls.Add(Me.lblDownload)
-        Me.Controls.Add(Me.lvwSegments)
+        Me.Controls.Add(Me.cfgSegments)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
         Me.MaximizeBox = False
         Me.MinimizeBox = False
@@ -106,10 +88,7 @@ Partial Class frmLoadMasters
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents lvwSegments As System.Windows.Forms.ListView
-    Friend WithEvents colSegment As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colSize As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colStatus As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgSegments As C1.Win.C1FlexGrid.C1FlexGrid
     Friend WithEvents lblDownload As System.Windows.Forms.Label
     Friend WithEvents pbDownload As System.Windows.Forms.ProgressBar
     Friend WithEvents lblProcess As System.Windows.Forms.Label

@@ -6,6 +6,11 @@ Imports GalneVex.Custom
 ''' bar fed by clsMastResp and a processing bar fed by MDINeutrino.ShowMstProcProg.
 ''' </summary>
 Public Class frmLoadMasters
+    ' Columns, as Layouts/LoadMasters.grd names them.
+    Private Const cSEGMENT As String = "Segment"
+    Private Const cSIZE As String = "Size"
+    Private Const cSTATUS As String = "Status"
+    Private m_objGS As New GridSettings.clsGridSettings
     Private m_htItems As New Hashtable
 
     Private Delegate Sub dgDownloadStarted(ByVal Segment As ExchSegment, ByVal iSize As Integer)
@@ -23,13 +28,19 @@ Public Class frmLoadMasters
             .Location = rect.Location
             If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, ClientSize))
         End With
+        With m_objGS
+            .ParentForm = Me
+            .GridName = "LoadMasters"
+            .Grid = cfgSegments
+            .UserId = gblVar.UserID
+        End With
     End Sub
 
-    Private Function SegItem(ByVal Segment As ExchSegment) As ListViewItem
-        Dim oItem As ListViewItem = CType(m_htItems(Segment), ListViewItem)
+    Private Function SegItem(ByVal Segment As ExchSegment) As C1.Win.C1FlexGrid.Row
+        Dim oItem As C1.Win.C1FlexGrid.Row = CType(m_htItems(Segment), C1.Win.C1FlexGrid.Row)
         If oItem Is Nothing Then
-            oItem = New ListViewItem(New String() {Segment.ToString, "", ""})
-            lvwSegments.Items.Add(oItem)
+            oItem = cfgSegments.Rows.Add
+            oItem(cSEGMENT) = Segment.ToString
             m_htItems(Segment) = oItem
         End If
         Return oItem
@@ -45,9 +56,9 @@ Public Class frmLoadMasters
                 Me.Invoke(New dgDownloadStarted(AddressOf DownloadStarted), Segment, iSize)
                 Exit Sub
             End If
-            Dim oItem As ListViewItem = SegItem(Segment)
-            oItem.SubItems(1).Text = iSize.ToString("#,##0")
-            oItem.SubItems(2).Text = "Downloading"
+            Dim oItem As C1.Win.C1FlexGrid.Row = SegItem(Segment)
+            oItem(cSIZE) = iSize.ToString("#,##0")
+            oItem(cSTATUS) = "Downloading"
             pbDownload.Maximum = Math.Max(iSize, 1)
             pbDownload.Value = 0
             lblDownload.Text = "Downloading " & Segment.ToString
@@ -63,7 +74,7 @@ Public Class frmLoadMasters
                 Me.Invoke(New dgSegment(AddressOf DownloadComplete), Segment)
                 Exit Sub
             End If
-            SegItem(Segment).SubItems(2).Text = "Completed"
+            SegItem(Segment)(cSTATUS) = "Completed"
             pbDownload.Value = 0
             lblDownload.Text = Segment.ToString & " downloaded"
         Catch ex As Exception

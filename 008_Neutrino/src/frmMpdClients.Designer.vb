@@ -22,9 +22,7 @@ Partial Class frmMpdClients
         Me.lblFind = New System.Windows.Forms.Label
         Me.txtFind = New System.Windows.Forms.TextBox
         Me.lblCount = New System.Windows.Forms.Label
-        Me.lvwClients = New System.Windows.Forms.ListView
-        Me.colCode = New System.Windows.Forms.ColumnHeader
-        Me.colName = New System.Windows.Forms.ColumnHeader
+        Me.cfgClients = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.btnSelect = New System.Windows.Forms.Button
         Me.btnClose = New System.Windows.Forms.Button
         Me.SuspendLayout()
@@ -52,30 +50,19 @@ Partial Class frmMpdClients
         Me.lblCount.Size = New System.Drawing.Size(95, 13)
         Me.lblCount.TabIndex = 2
         '
-        'lvwClients
+        'cfgClients
         '
-        Me.lvwClients.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colCode, Me.colName})
-        Me.lvwClients.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.lvwClients.FullRowSelect = True
-        Me.lvwClients.HideSelection = False
-        Me.lvwClients.Location = New System.Drawing.Point(8, 34)
-        Me.lvwClients.MultiSelect = False
-        Me.lvwClients.Name = "lvwClients"
-        Me.lvwClients.Size = New System.Drawing.Size(344, 260)
-        Me.lvwClients.TabIndex = 3
-        Me.lvwClients.View = System.Windows.Forms.View.Details
-        '
-        'colCode
-        '
-        Me.colCode.Name = "colCode"
-        Me.colCode.Text = "Client Code"
-        Me.colCode.Width = 100
-        '
-        'colName
-        '
-        Me.colName.Name = "colName"
-        Me.colName.Text = "Client Name"
-        Me.colName.Width = 220
+        Me.cfgClients.AllowEditing = False
+        Me.cfgClients.Cols.Count = 2
+        Me.cfgClients.Cols.Fixed = 0
+        Me.cfgClients.Rows.Count = 1
+        Me.cfgClients.Rows.Fixed = 1
+        Me.cfgClients.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
+        Me.cfgClients.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cfgClients.Location = New System.Drawing.Point(8, 34)
+        Me.cfgClients.Name = "cfgClients"
+        Me.cfgClients.Size = New System.Drawing.Size(344, 260)
+        Me.cfgClients.TabIndex = 3
         '
         'btnSelect
         '
@@ -105,7 +92,7 @@ Partial Class frmMpdClients
         Me.ClientSize = New System.Drawing.Size(360, 330)
         Me.Controls.Add(Me.btnClose)
         Me.Controls.Add(Me.btnSelect)
-        Me.Controls.Add(Me.lvwClients)
+        Me.Controls.Add(Me.cfgClients)
         Me.Controls.Add(Me.lblCount)
         Me.Controls.Add(Me.txtFind)
         Me.Controls.Add(Me.lblFind)
@@ -120,9 +107,7 @@ Partial Class frmMpdClients
     Friend WithEvents lblFind As System.Windows.Forms.Label
     Friend WithEvents txtFind As System.Windows.Forms.TextBox
     Friend WithEvents lblCount As System.Windows.Forms.Label
-    Friend WithEvents lvwClients As System.Windows.Forms.ListView
-    Friend WithEvents colCode As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colName As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgClients As C1.Win.C1FlexGrid.C1FlexGrid
     Friend WithEvents btnSelect As System.Windows.Forms.Button
     Friend WithEvents btnClose As System.Windows.Forms.Button
 End Class

@@ -5,6 +5,10 @@ Imports ClassLibrary
 ''' or Select raises ClientSelected; the order form uses it to pick a client code.
 ''' </summary>
 Public Class frmMpdClients
+    ' Columns, as Layouts/MpdClients.grd names them.
+    Private Const cCODE As String = "ClientCode"
+    Private Const cNAME As String = "ClientName"
+    Private m_objGS As New GridSettings.clsGridSettings
     Private m_bCloseAfterSel As Boolean
 
     Public Event ClientSelected(ByVal sClCd As String)
@@ -19,6 +23,13 @@ Public Class frmMpdClients
             .Location = rect.Location
             .CloseOnEscapeKey = True
             If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, ClientSize))
+        End With
+        With m_objGS
+            .ParentForm = Me
+            .GridName = "MpdClients"
+            .Grid = cfgClients
+            .UserId = gblVar.UserID
+            AddHandler .AfterFormLoad, AddressOf AfterFormLoad
         End With
     End Sub
 
@@ -43,7 +54,8 @@ Public Class frmMpdClients
         End Set
     End Property
 
-    Private Sub frmMpdClients_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    ' The clients go in once the grid settings have named the columns.
+    Private Sub AfterFormLoad()
         Try
             PopClients()
         Catch ex As Exception
@@ -62,8 +74,8 @@ Public Class frmMpdClients
     Private Sub PopClients()
         Try
             Dim sFind As String = txtFind.Text.Trim.ToUpper
-            lvwClients.BeginUpdate()
-            lvwClients.Items.Clear()
+            cfgClients.Redraw = False
+            cfgClients.Rows.Count = cfgClients.Rows.Fixed
             If Not g_htClients Is Nothing Then
                 Dim aCodes As New List(Of String)
                 For Each de As KeyValuePair(Of String, String) In g_htClients
@@ -72,20 +84,22 @@ Public Class frmMpdClients
                 Next
                 aCodes.Sort()
                 For Each sCode As String In aCodes
-                    lvwClients.Items.Add(New ListViewItem(New String() {sCode, g_htClients(sCode) & ""}))
+                    Dim r As C1.Win.C1FlexGrid.Row = cfgClients.Rows.Add
+                    r(cCODE) = sCode
+                    r(cNAME) = g_htClients(sCode) & ""
                 Next
             End If
-            lvwClients.EndUpdate()
-            If lvwClients.Items.Count > 0 Then lvwClients.Items(0).Selected = True
-            lblCount.Text = lvwClients.Items.Count & " clients"
+            cfgClients.Redraw = True
+            If cfgClients.Rows.Count > cfgClients.Rows.Fixed Then cfgClients.Row = cfgClients.Rows.Fixed
+            lblCount.Text = cfgClients.Rows.Count - cfgClients.Rows.Fixed & " clients"
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
 
     Private Sub SelectClient()
-        If lvwClients.SelectedItems.Count = 0 Then Exit Sub
-        RaiseEvent ClientSelected(lvwClients.SelectedItems(0).Text)
+        If cfgClients.Row < cfgClients.Rows.Fixed Then Exit Sub
+        RaiseEvent ClientSelected(cfgClients(cfgClients.Row, cCODE) & "")
         If m_bCloseAfterSel Then Me.Close()
     End Sub
 
@@ -97,7 +111,7 @@ Public Class frmMpdClients
         End Try
     End Sub
 
-    Private Sub lvwClients_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwClients.DoubleClick
+    Private Sub cfgClients_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cfgClients.DoubleClick
         Try
             SelectClient()
         Catch ex As Exception
@@ -116,7 +130,7 @@ Public Class frmMpdClients
     Private Sub frmMpdClients_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
         Try
             If e.KeyCode = Keys.Down AndAlso txtFind.Focused Then
-                lvwClients.Focus()
+                cfgClients.Focus()
             End If
         Catch ex As Exception
             ErrorLog(ex)

@@ -19,40 +19,29 @@ Partial Class frmVerDet
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.lvwVer = New System.Windows.Forms.ListView
-        Me.colItem = New System.Windows.Forms.ColumnHeader
-        Me.colValue = New System.Windows.Forms.ColumnHeader
+        Me.cfgVer = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.SuspendLayout()
         '
-        'lvwVer
+        'cfgVer
         '
-        Me.lvwVer.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colItem, Me.colValue})
-        Me.lvwVer.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.lvwVer.FullRowSelect = True
-        Me.lvwVer.Location = New System.Drawing.Point(0, 0)
-        Me.lvwVer.Name = "lvwVer"
-        Me.lvwVer.Size = New System.Drawing.Size(420, 260)
-        Me.lvwVer.TabIndex = 0
-        Me.lvwVer.View = System.Windows.Forms.View.Details
-        '
-        'colItem
-        '
-        Me.colItem.Name = "colItem"
-        Me.colItem.Text = "Item"
-        Me.colItem.Width = 170
-        '
-        'colValue
-        '
-        Me.colValue.Name = "colValue"
-        Me.colValue.Text = "Value"
-        Me.colValue.Width = 220
+        Me.cfgVer.AllowEditing = False
+        Me.cfgVer.Cols.Count = 2
+        Me.cfgVer.Cols.Fixed = 0
+        Me.cfgVer.Rows.Count = 1
+        Me.cfgVer.Rows.Fixed = 1
+        Me.cfgVer.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
+        Me.cfgVer.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.cfgVer.Location = New System.Drawing.Point(0, 0)
+        Me.cfgVer.Name = "cfgVer"
+        Me.cfgVer.Size = New System.Drawing.Size(420, 260)
+        Me.cfgVer.TabIndex = 0
         '
         'frmVerDet
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(420, 260)
-        Me.Controls.Add(Me.lvwVer)
+        Me.Controls.Add(Me.cfgVer)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
         Me.MaximizeBox = False
         Me.MinimizeBox = False
@@ -62,7 +51,5 @@ Partial Class frmVerDet
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents lvwVer As System.Windows.Forms.ListView
-    Friend WithEvents colItem As System.Windows.Forms.ColumnHeader
-    Friend WithEvents colValue As System.Windows.Forms.ColumnHeader
+    Friend WithEvents cfgVer As C1.Win.C1FlexGrid.C1FlexGrid
 End Class

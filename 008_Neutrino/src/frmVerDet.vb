@@ -5,6 +5,10 @@ Imports ClassLibrary
 ''' login and the versions of the loaded libraries.
 ''' </summary>
 Public Class frmVerDet
+    ' Columns, as Layouts/VerDet.grd names them.
+    Private Const cITEM As String = "Item"
+    Private Const cVALUE As String = "Value"
+    Private m_objGS As New GridSettings.clsGridSettings
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
@@ -17,11 +21,19 @@ Public Class frmVerDet
             .CloseOnEscapeKey = True
             If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, ClientSize))
         End With
+        With m_objGS
+            .ParentForm = Me
+            .GridName = "VerDet"
+            .Grid = cfgVer
+            .UserId = gblVar.UserID
+            AddHandler .AfterFormLoad, AddressOf AfterFormLoad
+        End With
     End Sub
 
-    Private Sub frmVerDet_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    ' The lines go in once the grid settings have named the columns.
+    Private Sub AfterFormLoad()
         Try
-            lvwVer.Items.Clear()
+            cfgVer.Rows.Count = cfgVer.Rows.Fixed
             AddLine("Application", g_sAppName)
             AddLine("Product version", Application.ProductVersion)
             AddLine("Version No.", gblVar.VersionNo & "")
@@ -42,7 +54,9 @@ Public Class frmVerDet
     End Sub
 
     Private Sub AddLine(ByVal sItem As String, ByVal sValue As String)
-        lvwVer.Items.Add(New ListViewItem(New String() {sItem, sValue}))
+        Dim r As C1.Win.C1FlexGrid.Row = cfgVer.Rows.Add
+        r(cITEM) = sItem
+        r(cVALUE) = sValue
     End Sub
 
 End Class
