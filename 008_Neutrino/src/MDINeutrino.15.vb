@@ -42,8 +42,11 @@ Partial Public Class MDINeutrino
     Private Sub mnuWindows_RestoreAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuWindows_RestoreAll.Click
         Try
             For Each frm As Form In MdiChildren
+                ' Mono leaves a minimized tool window unshown: shown again while its state and bounds change, it recurses without end.
+                frm.Hide()
                 frm.WindowState = FormWindowState.Normal
                 If m_dictNormalBounds.ContainsKey(frm) Then frm.Bounds = m_dictNormalBounds(frm)
+                frm.Show()
             Next
             m_dictNormalBounds.Clear()
             mnuWindows_RestoreAll.Enabled = False
