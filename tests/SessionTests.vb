@@ -51,7 +51,17 @@ Public Class SessionTests
                                  frmMsg.DialogResult = DialogResult.Yes
                                  Return True
                              End Function)
-        NeutrinoSession.WaitFor(Function() Not gblVar.AppLoginStatus AndAlso Not g_objRC.IsConnected, "logout")
+        ' Windows that other tests left may ask to save their lists as they close: No.
+        NeutrinoSession.WaitFor(Function()
+                                    Dim bAsked As Boolean = NeutrinoSession.OnUI(Function()
+                                                                                     Dim aModal As Form() = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray
+                                                                                     For Each f As Form In aModal
+                                                                                         f.DialogResult = DialogResult.No
+                                                                                     Next
+                                                                                     Return aModal.Length > 0
+                                                                                 End Function)
+                                    Return Not bAsked AndAlso Not gblVar.AppLoginStatus AndAlso Not g_objRC.IsConnected
+                                End Function, "logout")
         ' The logoff reply's clean-up (it clears the user ID) ends on the interactive link's thread.
         Threading.Thread.Sleep(2000)
         ClickMenu("mnuFile_Login")
