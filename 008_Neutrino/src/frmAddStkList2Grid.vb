@@ -11,6 +11,12 @@ Public Class frmAddStkList2Grid
 
     Public Sub New()
         InitializeComponent()
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+        End With
     End Sub
 
     Public Property ListName() As String
