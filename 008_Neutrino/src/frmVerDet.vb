@@ -5,16 +5,35 @@ Imports ClassLibrary
 ''' login and the versions of the loaded libraries.
 ''' </summary>
 Public Class frmVerDet
+    ' Columns, as Layouts/VerDet.grd names them.
+    Private Const cITEM As String = "Item"
+    Private Const cVALUE As String = "Value"
+    Private m_objGS As New GridSettings.clsGridSettings
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            .CloseOnEscapeKey = True
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, ClientSize))
+        End With
+        With m_objGS
+            .ParentForm = Me
+            .GridName = "VerDet"
+            .Grid = cfgVer
+            .UserId = gblVar.UserID
+            AddHandler .AfterFormLoad, AddressOf AfterFormLoad
+        End With
     End Sub
 
-    Private Sub frmVerDet_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    ' The lines go in once the grid settings have named the columns.
+    Private Sub AfterFormLoad()
         Try
-            lvwVer.Items.Clear()
+            cfgVer.Rows.Count = cfgVer.Rows.Fixed
             AddLine("Application", g_sAppName)
             AddLine("Product version", Application.ProductVersion)
             AddLine("Version No.", gblVar.VersionNo & "")
@@ -35,7 +54,9 @@ Public Class frmVerDet
     End Sub
 
     Private Sub AddLine(ByVal sItem As String, ByVal sValue As String)
-        lvwVer.Items.Add(New ListViewItem(New String() {sItem, sValue}))
+        Dim r As C1.Win.C1FlexGrid.Row = cfgVer.Rows.Add
+        r(cITEM) = sItem
+        r(cVALUE) = sValue
     End Sub
 
 End Class
