@@ -1,4 +1,5 @@
 Imports System.Windows.Forms
+Imports ClassLibrary.mdlCommon
 Imports GalneVex.Custom
 Imports Neutrino
 Imports Xunit
@@ -7,6 +8,7 @@ Imports Xunit
 Public Class OrderTests
 
     Private Const SBIN As UInteger = 3045UI
+    Private Const NIFTYFUT As UInteger = 35001UI
     Private ReadOnly m_oSession As NeutrinoSession
 
     Public Sub New(ByVal oSession As NeutrinoSession)
@@ -21,32 +23,69 @@ Public Class OrderTests
         Return g_objNetPosn.GetNetPosn(SBIN).Sum(Function(r) CInt(r("NetQty")))
     End Function
 
+    ' Places an order as OpenOrderForm opens the form from a market watch row, then Place (and
+    ' Confirm where the preferences ask for it); a refusal would show a message box, so the
+    ' clicks are posted.
+    Private Shared Function PlaceOrder(ByVal uToken As UInteger, ByVal OrdType As eOrderType, ByVal sQty As String, ByVal sPrice As String) As frmOrder
+        Dim frm As frmOrder = Nothing
+        NeutrinoSession.OnUI(Function()
+                                 frm = New frmOrder(New Drawing.Rectangle)
+                                 frm.Token = uToken
+                                 frm.RequestType = eRequestType.Place
+                                 frm.OrderType = OrdType
+                                 frm.MdiParent = g_objMDINeutrino
+                                 frm.Show()
+                                 frm.Controls.Find("xtbQty", True)(0).Text = sQty
+                                 frm.Controls.Find("xtbLimitPrice", True)(0).Text = sPrice
+                                 Return True
+                             End Function)
+        g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub()
+                                                           CType(frm.Controls.Find("btnPlace", True)(0), Button).PerformClick()
+                                                           Dim btnConfirm As Button = CType(frm.Controls.Find("btnConfirm", True)(0), Button)
+                                                           If btnConfirm.Visible Then btnConfirm.PerformClick()
+                                                       End Sub))
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub Order_FnOQuantityInTheOrderBook_IsWhatWasTyped()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded AndAlso g_objScripMaster.GetScripData(NIFTYFUT).Length > 0, "masters and books")
+        ' 100 NIFTY (two lots of 50), a buy far under the market that stays open. The Order Book
+        ' tells of it in the confirmation messages it makes from its row.
+        PlaceOrder(NIFTYFUT, eOrderType.Buy, "100", "16000")
+        NeutrinoSession.WaitFor(Function() g_objConfMsgs.ToArray.Any(Function(s) s.Contains("16000.00 is confirmed by Exchange")), "the order confirmed in the Order Book")
+        Assert.Contains(g_objConfMsgs.ToArray, Function(s) s.Contains("BUY 100 shares of NIFTY") AndAlso s.Contains("16000.00 is confirmed"))
+    End Sub
+
+    <Fact>
+    Public Sub SpreadOrder_PlacedInTheSpreadForm_ReachesTheSpreadBookAsConfirmed()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() gblVar.SpdOrdBkDwnlded AndAlso g_objScripMaster.GetScripData(NIFTYFUT + 1UI).Length > 0, "masters and books")
+        ' As OpenSPDOrderForm opens it from a spread watch row: buy the near month, sell the next,
+        ' one lot at a price difference the spread does not reach, so the order stays open.
+        NeutrinoSession.OnUI(Function()
+                                 Dim frm As New frmSpdOrd(New Drawing.Rectangle)
+                                 frm.Leg1Token = NIFTYFUT
+                                 frm.Leg2Token = NIFTYFUT + 1UI
+                                 frm.OrderType = eSpdOrdType.BSP
+                                 frm.MdiParent = g_objMDINeutrino
+                                 frm.Show()
+                                 frm.Controls.Find("txtPrice", True)(0).Text = "-5000"
+                                 CType(frm.Controls.Find("btnSubmit", True)(0), Button).PerformClick()
+                                 Return True
+                             End Function)
+        NeutrinoSession.WaitFor(Function() g_objSpdOrderBook.GetAllOrders.Any(Function(r) Conv2Sng(r("Rate")) = -5000 AndAlso Conv2Str(r("Status")) = "Placed" AndAlso Conv2Lng(r("ExchOrderID")) <> 0), "the spread order confirmed in the spread book")
+    End Sub
+
     <Fact>
     Public Sub Order_MarketBuyPlacedInTheOrderForm_EndsAsATradeAndANetPosition()
         m_oSession.LogIn()
         NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded AndAlso gblVar.TrdBkDwnlded AndAlso g_objScripMaster.GetScripData(SBIN).Length > 0, "masters and books")
         Dim iTraded As Integer = TradedQty(), iNet As Integer = NetQty()
 
-        ' As OpenOrderForm opens it from a market watch row: buy 5 SBIN at market (price 0).
-        Dim frm As frmOrder = Nothing
-        NeutrinoSession.OnUI(Function()
-                                 frm = New frmOrder(New Drawing.Rectangle)
-                                 frm.Token = SBIN
-                                 frm.RequestType = eRequestType.Place
-                                 frm.OrderType = eOrderType.Buy
-                                 frm.MdiParent = g_objMDINeutrino
-                                 frm.Show()
-                                 frm.Controls.Find("xtbQty", True)(0).Text = "5"
-                                 frm.Controls.Find("xtbLimitPrice", True)(0).Text = "0"
-                                 Return True
-                             End Function)
-        ' Place, then Confirm where the preferences ask for it; a refusal in the form would show a
-        ' message box, so the clicks are posted.
-        g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub()
-                                                           CType(frm.Controls.Find("btnPlace", True)(0), Button).PerformClick()
-                                                           Dim btnConfirm As Button = CType(frm.Controls.Find("btnConfirm", True)(0), Button)
-                                                           If btnConfirm.Visible Then btnConfirm.PerformClick()
-                                                       End Sub))
+        ' Buy 5 SBIN at market (price 0).
+        Dim frm As frmOrder = PlaceOrder(SBIN, eOrderType.Buy, "5", "0")
 
         NeutrinoSession.WaitFor(Function() TradedQty() = iTraded + 5, "trade in the trade book")
         NeutrinoSession.WaitFor(Function() NetQty() = iNet + 5, "position in the net position")
