@@ -360,8 +360,8 @@ Partial Public Class frmBulkOrder
     Private Sub AfterFormLoad()
         Try
             m_objFS.FillDefaultValues(Me)
-            EnableDisableControls()
             PopulateScripSelToolBar()
+            EnableDisableControls()
             PopulateControls()
             ' The orders table is created here. Handlers that use m_dtOrders before this runs find
             ' it Nothing.

@@ -23,9 +23,10 @@ Public Class clsValDescPair
         End Set
     End Property
 
-    ''' <summary>A pair also equals its own value, so a list selects it by value (SelectedItem = value).</summary>
+    ''' <summary>A pair also equals its own value or its text, so a list selects it by either
+    ''' (SelectedItem = value, SelectedItem = "Day").</summary>
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
-        Return MyBase.Equals(obj) OrElse Object.Equals(m_objValue, obj)
+        Return MyBase.Equals(obj) OrElse Object.Equals(m_objValue, obj) OrElse (TypeOf obj Is String AndAlso m_sDescription = CStr(obj))
     End Function
 
     Public Overrides Function ToString() As String
