@@ -189,13 +189,23 @@ Partial Public Class frmOrder
         If m_OrderPacket.ReqType = eRequestType.Modify Then g_objOrderBook.UpdateBeforeModifyCancel(m_OrderPacket.OldBrokerOrderID)
         Add2OrdBook(m_OrderPacket, m_OrdReq)
 
-        If RequestPlaceOrder(m_OrdReq) Then
+        ' A bracket order goes with its take-profit and stop-loss legs.
+        If If(m_bOCOOrder, RequestPlaceOCO(New OCOOrder With {.Entry = m_OrdReq, .TP = OCOLeg(optTPATP, optTPTicks, xtbTPPrAbs, xtbTPPrTicks),
+                .SL = OCOLeg(optSLATP, optSLTicks, xtbSLPrAbs, xtbSLPrTicks), .isTrailingSL = chkTSL.Checked, .TrlSL = Conv2Int(xtbTSLTicks.Text)}), RequestPlaceOrder(m_OrdReq)) Then
             LockOrder(False)
             Me.Close()
         Else
             MsgBox("Failed to send the order to the Interactive Server")
         End If
     End Sub
+
+    ''' <summary>
+    ''' A leg of the OCO panel: closed at LTP or ATP, at an absolute price or ticks from the entry.
+    ''' </summary>
+    Private Function OCOLeg(ByVal optATP As RadioButton, ByVal optTicks As RadioButton, ByVal xtbAbs As xtb.xtb, ByVal xtbTicks As xtb.xtb) As OCOCloseDet
+        Return New OCOCloseDet With {.CloseAt = If(optATP.Checked, eLTPATP.ATP, eLTPATP.LTP), .AbsTicks = If(optTicks.Checked, eAbsTicks.Ticks, eAbsTicks.Abs),
+                                     .AbsVal = Conv2Sng(xtbAbs.Text), .Ticks = Conv2Int(xtbTicks.Text)}
+    End Function
 
     ''' <summary>
     ''' Locked, the fields are read-only, Confirm blinks over Place and Cancel stands over Close;

@@ -139,6 +139,7 @@ Partial Public Class clsOrders
             For i As Integer = 0 To m_alSpdOrders.Count - 1
                 If m_alSpdOrders(i).PendQty > 0 Then TrySpdFill(i, GetRCConn(m_alSpdOrders(i).ClientCode))
             Next
+            CheckOCOs()
         End SyncLock
     End Sub
 

@@ -1,5 +1,6 @@
 ' Stand-in for the broker's further order replies, as a part of clsOrders: the orders and trades
-' of one exchange order ID; a product change of a position or of chosen trades.
+' of one exchange order ID; a product change of a position or of chosen trades; bracket (OCO)
+' orders.
 Imports ClassLibrary
 Imports ClientServer.mdlCommon
 Imports GalneVex.Custom
@@ -66,4 +67,67 @@ Partial Public Class clsOrders
         End SyncLock
         Log(oConn.Name & " product change " & stReq.Token & " to " & NewProd.ToString & ": " & lOrders.Count & " order(s)")
     End Sub
+
+#Region "Bracket (OCO) orders"
+    Private Class clsOCO
+        Public Req As OCOOrder
+        Public Entry, TP, SL As clsOrder
+        Public ClientCode As String
+    End Class
+    Private m_alOCOs As New List(Of clsOCO)
+
+    ''' <summary>The entry goes as a plain order; its legs follow once it trades (CheckOCOs).</summary>
+    Public Sub OnOCORequest(ByVal oConn As clsConn, ByVal byBody() As Byte)
+        Dim stOCO As OCOOrder = CType(Bytes2Struct(byBody, GetType(OCOOrder)), OCOOrder)
+        SyncLock m_oLock
+            Dim iCount As Integer = m_alOrders.Count
+            OnOrderRequest(oConn, stOCO.Entry)
+            If m_alOrders.Count = iCount OrElse m_alOrders(iCount).Req.Status = "Rejected by Broker" Then Return
+            m_alOCOs.Add(New clsOCO With {.Req = stOCO, .Entry = m_alOrders(iCount), .ClientCode = stOCO.Entry.ClientCode})
+            CheckOCOs()
+        End SyncLock
+    End Sub
+
+    ''' <summary>A traded entry gets its take-profit leg (a limit order) and its stop-loss leg (a stop
+    ''' loss at market), both on the other side, at the leg's absolute price or its ticks from the
+    ''' entry's trade price; when one leg trades the other is cancelled.</summary>
+    Private Sub CheckOCOs()
+        For Each o As clsOCO In m_alOCOs
+            Dim oConn As clsConn = GetRCConn(o.ClientCode)
+            If oConn Is Nothing Then Continue For
+            If o.TP Is Nothing AndAlso o.Entry.Req.Status = "Fully Executed" Then
+                Dim sngEntry As Single = m_alTrades.Last(Function(t) t.BrokerOrderID = o.Entry.Req.BrokerOrderID).TrdPrice
+                Dim sngTick As Single = g_objMarket.GetScrip(o.Entry.Req.Token).TickSize
+                Dim iSide As Integer = If(o.Entry.Req.OrderType = eOrderType.Buy, 1, -1)
+                o.TP = PlaceLeg(oConn, o.Entry.Req, If(o.Req.TP.AbsTicks = eAbsTicks.Ticks, sngEntry + iSide * o.Req.TP.Ticks * sngTick, o.Req.TP.AbsVal), False)
+                o.SL = PlaceLeg(oConn, o.Entry.Req, If(o.Req.SL.AbsTicks = eAbsTicks.Ticks, sngEntry - iSide * o.Req.SL.Ticks * sngTick, o.Req.SL.AbsVal), True)
+            End If
+            If o.TP Is Nothing OrElse o.SL Is Nothing Then Continue For
+            For Each aLegs As clsOrder() In New clsOrder()() {New clsOrder() {o.TP, o.SL}, New clsOrder() {o.SL, o.TP}}
+                If aLegs(0).Req.Status = "Fully Executed" AndAlso aLegs(1).IsOpen Then
+                    Dim stCancel As OrderRequest = aLegs(1).Req
+                    stCancel.ReqType = eRequestType.Cancel
+                    OnOrderRequest(oConn, stCancel)
+                End If
+            Next
+        Next
+    End Sub
+
+    Private Function PlaceLeg(ByVal oConn As clsConn, ByVal stEntry As OrderRequest, ByVal sngPrice As Single, ByVal bStopLoss As Boolean) As clsOrder
+        Dim st As OrderRequest = stEntry
+        st.ReqType = eRequestType.Place
+        st.OrderType = If(stEntry.OrderType = eOrderType.Buy, eOrderType.Sell, eOrderType.Buy)
+        st.LimitPrice = g_objMarket.GetScrip(st.Token).RoundToTick(sngPrice)
+        st.AtMarket = bStopLoss
+        st.StopLoss = bStopLoss
+        st.TriggerPrice = If(bStopLoss, st.LimitPrice, 0)
+        st.TrdQty = 0
+        st.LocalOrderID = 0
+        st.ExchOrderID = 0
+        Dim iCount As Integer = m_alOrders.Count
+        OnOrderRequest(oConn, st)
+        Log(oConn.Name & " OCO " & stEntry.BrokerOrderID & (If(bStopLoss, " stop loss", " take profit")) & " @ " & st.LimitPrice)
+        Return m_alOrders(iCount)
+    End Function
+#End Region
 End Class

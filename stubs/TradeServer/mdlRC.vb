@@ -43,6 +43,7 @@ Public Module mdlRC
                 g_objOrders.OnSpdOrderRequest(oConn, CType(Bytes2Struct(byBody, GetType(SPDOrderRequest)), SPDOrderRequest))
             Case MessageCodes.REQ_OT_EOI : g_objOrders.SendOrdTrdByEOI(oConn, byBody)
             Case MessageCodes.HOLD_EX_ORDER_MODIFY : g_objOrders.ChangeProduct(oConn, byBody)
+            Case MessageCodes.REQ_PLACE_OCO : g_objOrders.OnOCORequest(oConn, byBody)
             Case MessageCodes.REQ_LOGOUT
                 Dim stResp As New ClientLogOffResponse
                 stResp.ClientCode = oConn.UserID
