@@ -356,7 +356,7 @@ Partial Public Module mdlResponsesRC
                 Dim MCs((gNs.Count - 1) * 20 + BoundedCount(tmpMCs.NoOfRecs, tmpMCs.Data, 20) - 1) As MktCall
                 For Each tmpPkt As MktCalls In gNs
                     Dim tmpMC As MktCall
-                    For Each tmpMC In tmpPkt.Data
+                    For Each tmpMC In tmpPkt.Data.Take(BoundedCount(tmpPkt.NoOfRecs, tmpPkt.Data, 20))
                         g_oNotifs.Add(tmpMC)
                     Next
                 Next

@@ -140,6 +140,7 @@ Partial Public Class clsOrders
                 If m_alSpdOrders(i).PendQty > 0 Then TrySpdFill(i, GetRCConn(m_alSpdOrders(i).ClientCode))
             Next
             CheckOCOs()
+            SendMktCalls()
         End SyncLock
     End Sub
 

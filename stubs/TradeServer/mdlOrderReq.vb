@@ -1,6 +1,6 @@
 ' Stand-in for the broker's further order replies, as a part of clsOrders: the orders and trades
 ' of one exchange order ID; a product change of a position or of chosen trades; bracket (OCO)
-' orders.
+' orders; market calls (notifications) made from the stand-in's cash scrips.
 Imports ClassLibrary
 Imports ClientServer.mdlCommon
 Imports GalneVex.Custom
@@ -129,5 +129,40 @@ Partial Public Class clsOrders
         Log(oConn.Name & " OCO " & stEntry.BrokerOrderID & (If(bStopLoss, " stop loss", " take profit")) & " @ " & st.LimitPrice)
         Return m_alOrders(iCount)
     End Function
+#End Region
+
+#Region "Market calls"
+    Private m_alCalls As New List(Of MktCall)
+    Private m_alCalledConns As New List(Of clsConn)
+    Private m_iCallTicks As Integer
+
+    ''' <summary>Every 90 ticks (and at the first) a call on the next cash scrip, buy and sell in
+    ''' turn, at its last price with a target 2% and a stop loss 1% away; a user logged in gets
+    ''' the day's calls as a list, later calls one by one.</summary>
+    Private Sub SendMktCalls()
+        Dim lNew As New List(Of MktCall)
+        If m_iCallTicks Mod 90 = 0 Then
+            Dim lScrips As List(Of clsMarket.clsScrip) = g_objMarket.GetScrips(ExchSegment.NSECash)
+            Dim oScrip As clsMarket.clsScrip = lScrips(m_alCalls.Count Mod lScrips.Count)
+            Dim bBuy As Boolean = m_alCalls.Count Mod 2 = 0, iSide As Integer = If(bBuy, 1, -1)
+            Dim st As New MktCall With {.CallID = m_alCalls.Count + 1, .CallDtTm = Now, .CallType = eCallType.Create, .BuySell = If(bBuy, eOrderType.Buy, eOrderType.Sell), .Token = oScrip.Token}
+            st.Msg = String.Format("{0} {1} at {2:0.00}, target {3:0.00}, stop loss {4:0.00}", If(bBuy, "BUY", "SELL"), oScrip.Symbol, oScrip.Last,
+                                   oScrip.RoundToTick(oScrip.Last * (1 + 0.02F * iSide)), oScrip.RoundToTick(oScrip.Last * (1 - 0.01F * iSide)))
+            m_alCalls.Add(st)
+            lNew.Add(st)
+        End If
+        m_iCallTicks += 1
+        For Each oConn As clsConn In GetConns("RC")
+            If oConn.UserID = "" Then Continue For
+            If m_alCalledConns.Contains(oConn) Then
+                For Each st As MktCall In lNew
+                    oConn.Send(MessageCodes.MktCall, st)
+                Next
+            Else
+                m_alCalledConns.Add(oConn)
+                oConn.SendPages(MessageCodes.MktCalls, m_alCalls, 20, Function(a, b) New MktCalls With {.Data = a, .NoOfRecs = CByte(a.Count(Function(c) c.CallID <> 0)), .TotRecs = CShort(m_alCalls.Count), .SendComp = b})
+            End If
+        Next
+    End Sub
 #End Region
 End Class
