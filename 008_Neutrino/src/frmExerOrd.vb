@@ -29,7 +29,7 @@ Public Class frmExerOrd
         Set(ByVal value As OrderPacket)
             m_stOrdPkt = value
             m_bPktSet = True
-            txtLots.Text = Math.Max(value.OrderQty \ Math.Max(value.MarketLot, 1), 1).ToString
+            txtLots.Text = Math.Max(value.OrderQty, 1).ToString
         End Set
     End Property
 
@@ -82,12 +82,13 @@ Public Class frmExerOrd
             If ReqType = eRequestType.Place OrElse Not m_bPktSet Then
                 stPkt = PopOrdPkt(m_iToken, g_objScripMaster.GetSegment(m_iToken), eOrderType.Sell, 0)
                 stPkt.SquareOff = False
+                stPkt.Symbol = g_objScripMaster.GetSymbol(m_iToken)
             Else
                 stPkt = m_stOrdPkt
             End If
             stPkt.ReqType = ReqType
             stPkt.Exercise = True
-            stPkt.OrderQty = iLots * Math.Max(stPkt.MarketLot, 1)
+            stPkt.OrderQty = iLots
             stPkt.OrderPlacedBy = gblVar.UserID
             gblVar.LocalOrderID = IncrLOI()
             stPkt.LocalOrderID = gblVar.LocalOrderID

@@ -190,7 +190,7 @@ Partial Public Class frmReport
                     MsgBox("Only Option positions can be exercised!", g_mbsOKExcl, "Exercise Option")
                 ElseIf CLng(objCurRow(cNetQty)) < CLng(objCurRow(cExerQty)) Then
                     MsgBox("There are no long options to Exercise!", g_mbsOKExcl, "Exercise Option")
-                ElseIf CInt(g_objScripMaster.GetValue(objCurRow(cToken), cEXPIRY)) <> SecondsFrom1980(GetDate.Date) Then
+                ElseIf CInt(g_objScripMaster.GetValue(objCurRow(cToken), cEXPIRY)) \ 86400 <> SecondsFrom1980(GetDate.Date) \ 86400 Then
                     MsgBox("Only Option expiring today can be exercised!", g_mbsOKExcl, "Exercise Option")
                 Else
 

@@ -81,9 +81,10 @@ Partial Public Module mdlCommon1
             Return String.Empty
         End Function
 
-        ''' <summary>How the exercise book shows the instruction: exercise or do not exercise.</summary>
+        ''' <summary>The exercise instruction as one Y or N character, as SPDOrderPacket's and the
+        ''' exercise book's column hold it.</summary>
         Public Function strExercise() As String
-            Return If(Exercise, "Exercise", "Do Not Exercise")
+            Return If(Exercise, "Y", "N")
         End Function
 
     End Structure

@@ -63,10 +63,11 @@ Public Class clsMarket
         Next
     End Sub
 
-    ''' <summary>A date, or M1/M2/M3: the last Thursday of this month and the next two, counted from
+    ''' <summary>A date, D0 (today), or M1/M2/M3: the last Thursday of this month and the next two, counted from
     ''' the first month whose expiry has not passed.</summary>
     Private Function GetExpiry(ByVal sExpiry As String) As Date
         If sExpiry = "" Then Return Nothing
+        If sExpiry.ToUpper = "D0" Then Return Today
         If Not sExpiry.ToUpper.StartsWith("M") Then Return Date.Parse(sExpiry)
         Dim dtMonth As New Date(Today.Year, Today.Month, 1)
         If LastThursday(dtMonth) < Today Then dtMonth = dtMonth.AddMonths(1)

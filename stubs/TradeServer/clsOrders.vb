@@ -30,6 +30,10 @@ Partial Public Class clsOrders
 
     Public Sub OnOrderRequest(ByVal oConn As clsConn, ByVal stReq As OrderRequest)
         SyncLock m_oLock
+            If stReq.ExerciseOrd Then
+                OnExercise(oConn, stReq)
+                Return
+            End If
             Dim sReqType As String = stReq.ReqType.ToString
             Dim oOrder As clsOrder = Nothing
             If stReq.ReqType <> eRequestType.Place Then oOrder = FindOrder(stReq.OldBrokerOrderID, stReq.BrokerOrderID, stReq.ExchOrderID)

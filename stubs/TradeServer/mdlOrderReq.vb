@@ -1,6 +1,7 @@
 ' Stand-in for the broker's further order replies, as a part of clsOrders: the orders and trades
 ' of one exchange order ID; a product change of a position or of chosen trades; bracket (OCO)
-' orders; market calls (notifications) made from the stand-in's cash scrips.
+' orders; market calls (notifications) made from the stand-in's cash scrips; exercise of options
+' expiring today.
 Imports ClassLibrary
 Imports ClientServer.mdlCommon
 Imports GalneVex.Custom
@@ -163,6 +164,66 @@ Partial Public Class clsOrders
                 oConn.SendPages(MessageCodes.MktCalls, m_alCalls, 20, Function(a, b) New MktCalls With {.Data = a, .NoOfRecs = CByte(a.Count(Function(c) c.CallID <> 0)), .TotRecs = CShort(m_alCalls.Count), .SendComp = b})
             End If
         Next
+    End Sub
+#End Region
+
+#Region "Exercise"
+    ''' <summary>An exercise request of a long option expiring today goes through broker, RMS and
+    ''' exchange as an order of the exercise book (ExPL); it is exercised at once against the
+    ''' underlying's price (its nearest future's last): the lots are sold at their intrinsic value,
+    ''' which closes the position.</summary>
+    Private Sub OnExercise(ByVal oConn As clsConn, ByVal stReq As OrderRequest)
+        stReq.BrokerOrderID = NextBrokerOrderID()
+        stReq.BrokerOrderTime = Now
+        Dim oScrip As clsMarket.clsScrip = g_objMarket.GetScrip(stReq.Token)
+        Dim iLong As Integer = m_alTrades.Where(Function(t) t.Token = stReq.Token AndAlso SameClient(t.ClientCode, oConn.UserID)).Sum(Function(t) If(t.OrderType = eOrderType.Buy, t.TrdQty, -t.TrdQty))
+        Dim sErr As String = ""
+        If oScrip Is Nothing OrElse oScrip.CPType = "XX" OrElse oScrip.Expiry <> Today Then
+            sErr = "Only options expiring today can be exercised"
+        ElseIf stReq.Qty <= 0 OrElse stReq.Qty > iLong Then
+            sErr = "Exercise quantity is more than the long position (" & iLong & " lots)"
+        End If
+        For Each MsgCd As MessageCodes In If(sErr = "", New MessageCodes() {MessageCodes.NewOrderConf, MessageCodes.SendNewOrder, MessageCodes.SentToExch}, New MessageCodes() {MessageCodes.NewOrderConf, MessageCodes.ErrorMessage})
+            Dim stConf As OrderConf = ToOrderConf(stReq, If(MsgCd = MessageCodes.ErrorMessage, 2S, 0S), If(MsgCd = MessageCodes.ErrorMessage, sErr, ""))
+            stConf.ExPL = True
+            stConf.ExerciseOrd = True
+            oConn.Send(MsgCd, stConf)
+        Next
+        If sErr <> "" Then
+            Log(oConn.Name & " exercise rejected: " & sErr)
+            Return
+        End If
+        stReq.ExchOrderID = NextExchOrderID()
+        stReq.ExchOrderTime = Now
+        stReq.Status = "Placed"
+        Dim stExch As ExchConf = ToExchConf(stReq)
+        stExch.ExPL = True
+        oConn.Send(MessageCodes.RMSRCON_ORDER_PLACED, stExch)
+
+        Dim oUnder As clsMarket.clsScrip = g_objMarket.GetScrips(oScrip.Segment).Where(Function(o) o.Symbol = oScrip.Symbol AndAlso o.CPType = "XX").OrderBy(Function(o) o.Expiry).First
+        Dim sngValue As Single = Math.Max(0, If(oScrip.CPType = "CE", oUnder.Last - oScrip.Strike, oScrip.Strike - oUnder.Last))
+        m_iTradeID += 1
+        Dim st As New TradeConf
+        st.ReqType = eRequestType.Place
+        st.Segment = stReq.Segment
+        st.OrderType = eOrderType.Sell
+        st.Token = stReq.Token
+        st.OrderQty = stReq.Qty
+        st.TrdQty = stReq.Qty
+        st.TrdPrice = oScrip.RoundToTick(sngValue)
+        st.ClientCode = stReq.ClientCode
+        st.OrderRequesterCode = stReq.OrderRequesterCode
+        st.BrokerOrderID = stReq.BrokerOrderID
+        st.ExchOrderID = stReq.ExchOrderID
+        st.ExchTradeID = m_iTradeID
+        st.ExchTradeTime = Now
+        st.OrdUpdTime = Now
+        st.ProdType = stReq.ProdType
+        st.ClientType = stReq.ClientType
+        st.Status = "Exercised"
+        m_alTrades.Add(st)
+        Log("Exercise " & stReq.BrokerOrderID & ": " & stReq.ClientCode & " " & stReq.Qty * oScrip.MktLot & " " & oScrip.Symbol & " " & oScrip.Strike & oScrip.CPType & " against " & oUnder.Last & " @ " & st.TrdPrice)
+        oConn.Send(MessageCodes.TrdConf, st)
     End Sub
 #End Region
 End Class
