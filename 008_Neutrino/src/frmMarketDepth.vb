@@ -327,7 +327,7 @@ Public Class frmMarketDepth
     Private Sub AfterFormLoad()
         Try
             If Not m_rect.Location.IsEmpty Then Me.Location = m_rect.Location
-            If m_rect.Size.IsEmpty Then Me.Size = m_rect.Size
+            If Not m_rect.Size.IsEmpty Then Me.Size = m_rect.Size
             PopulateScripSelToolBar()
             SetUpGrids()
             Me.FormBorderStyle = Windows.Forms.FormBorderStyle.SizableToolWindow
@@ -645,6 +645,16 @@ Public Class frmMarketDepth
             ElseIf e.KeyCode = Keys.Escape Then
                 Close()
             End If
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+    End Sub
+
+    ' Enter where no KeyDown comes for it (Mono's auto-complete boxes); a scrip already shown is
+    ' not asked for again.
+    Private Sub tsc_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tscBSEScrips.KeyPress, tscNSEScrips.KeyPress, tscSeries.KeyPress, tscUnderlying.KeyPress, tscInstType.KeyPress, tscNMInstType.KeyPress, tscExpiry.KeyPress, tscStrikePrice.KeyPress, tscICEXUnderlying.KeyPress
+        Try
+            If e.KeyChar = ChrW(Keys.Enter) Then SendReq2BCast(GetToken(sender)) : e.Handled = True
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -173,6 +173,8 @@ Public Class frmRunAlgo
                 objAlgo.AlgoID = g_iAlgoID
                 ' A new algo is added inactive. It does not run until activated elsewhere.
                 objAlgo.Active = False
+                ' Its tokens start in the phase that takes entries (as Stop/Start does).
+                objAlgo.StartStrat()
 
                 g_objRngAlgos.Add(g_iAlgoID, objAlgo)
             End If
@@ -180,6 +182,7 @@ Public Class frmRunAlgo
             If g_ofrmRAlgos Is Nothing OrElse g_ofrmRAlgos.IsDisposed = True Then
                 Dim rectBounds As Rectangle = New Rectangle(0, 0, 0, 0)
                 g_ofrmRAlgos = New frmRunningAlgos(rectBounds)
+                g_objMDINeutrino.ShowForm(g_ofrmRAlgos)
             End If
 
             g_ofrmRAlgos.DispData(g_objRngAlgos.item(g_iAlgoID))
