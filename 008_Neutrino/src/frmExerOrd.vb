@@ -15,8 +15,16 @@ Public Class frmExerOrd
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Me.StartPosition = FormStartPosition.Manual
+        Dim objFS As New FormSettings.clsFormSettings
+        With objFS
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            .CloseOnEscapeKey = True
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+        End With
     End Sub
 
     ''' <summary>
@@ -60,11 +68,19 @@ Public Class frmExerOrd
     End Property
 
     Private Sub btnSubmit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSubmit.Click
-        Send(m_ReqType)
+        Try
+            Send(m_ReqType)
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub btnCancelReq_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancelReq.Click
-        If MsgBox("Cancel this exercise request?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then Send(eRequestType.Cancel)
+        Try
+            If MsgBox("Cancel this exercise request?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then Send(eRequestType.Cancel)
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub Send(ByVal ReqType As eRequestType)
@@ -104,11 +120,11 @@ Public Class frmExerOrd
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnClose.Click
-        Me.Close()
-    End Sub
-
-    Private Sub frmExerOrd_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then Me.Close()
+        Try
+            Me.Close()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class

@@ -23,8 +23,16 @@ Public Class frmSpdOrd
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Me.StartPosition = FormStartPosition.Manual
+        Dim objFS As New FormSettings.clsFormSettings
+        With objFS
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            .CloseOnEscapeKey = True
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+        End With
         cmbProCli.SelectedIndex = 0
     End Sub
 
@@ -97,7 +105,11 @@ Public Class frmSpdOrd
     End Property
 
     Private Sub frmSpdOrd_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
-        If Me.Visible Then SetDisplay()
+        Try
+            If Me.Visible Then SetDisplay()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub SetDisplay()
@@ -123,7 +135,11 @@ Public Class frmSpdOrd
     End Sub
 
     Private Sub chkAtMkt_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkAtMkt.CheckedChanged
-        txtPrice.Enabled = Not chkAtMkt.Checked
+        Try
+            txtPrice.Enabled = Not chkAtMkt.Checked
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub btnSubmit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSubmit.Click
@@ -182,15 +198,19 @@ Public Class frmSpdOrd
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClose.Click
-        Me.Close()
-    End Sub
-
-    Private Sub frmSpdOrd_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then Me.Close()
+        Try
+            Me.Close()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub frmSpdOrd_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
-        If Not m_ReqForm Is Nothing AndAlso Not m_ReqForm.IsDisposed Then m_ReqForm.Activate()
+        Try
+            If Not m_ReqForm Is Nothing AndAlso Not m_ReqForm.IsDisposed Then m_ReqForm.Activate()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class
