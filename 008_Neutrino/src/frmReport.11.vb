@@ -105,6 +105,7 @@ Partial Public Class frmReport
 
     Public Sub ShowOrders()
         ' Nothing to fill before the grid settings name the columns (Shown, AfterFormLoad).
+        If m_RepType = eRepType.SPDOrderBook Then ShowSpdOrders() : Exit Sub
         If Not cfgOrders.Cols.Contains(cExchTime) Then Exit Sub
         If m_sQryClCd = String.Empty Then DisplayOrdBook(g_objOrderBook.GetAllOrders) Else DisplayOrdBook(g_QryOrdBk.GetAllOrders)
     End Sub
@@ -245,6 +246,7 @@ Partial Public Class frmReport
                 If TypeOf dr(j)("UserData") Is SPDOrderRequest Then AddSpdOrder(CType(dr(j)("UserData"), SPDOrderRequest)) : UpdConfSpd(dr(j))
             Next
             EnableModifyCancelButtonSpd()
+            ShowOrdSumm()
         Catch ex As Exception
             ErrorLog(ex)
         End Try

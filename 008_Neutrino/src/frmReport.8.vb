@@ -107,6 +107,13 @@ Partial Public Class frmReport
 
 #Region "Summary Methods"
 
+    Private Function Leg1Order(ByVal st As Custom.SPDOrderRequest) As Custom.OrderRequest
+        Dim stOrd As New Custom.OrderRequest With {.Segment = st.Segment, .Token = st.Leg1Inst.Token, .OrderType = st.Leg1Inst.OrderType, .LimitPrice = st.LimitPrice}
+        stOrd.Qty = st.Qty
+        stOrd.PendQty = st.PendQty
+        Return stOrd
+    End Function
+
     Private Sub ShowOrdSumm()
         Dim iMktLot As Integer
         Dim grRow As C1.Win.C1FlexGrid.Row
@@ -125,11 +132,13 @@ Partial Public Class frmReport
             m_iPSQ = 0
             m_dblBVal = 0
             m_dblSVal = 0
-            For i As Integer = cfgOrders.Rows.Fixed To cfgOrders.Rows.Count - 1
-                grRow = cfgOrders.Rows(i)
+            ' The spread order book totals its own grid, each spread order as its first leg.
+            Dim cfg As C1.Win.C1FlexGrid.C1FlexGrid = If(m_RepType = eRepType.SPDOrderBook, cfgSpdOrders, cfgOrders)
+            For i As Integer = cfg.Rows.Fixed To cfg.Rows.Count - 1
+                grRow = cfg.Rows(i)
 
                 If CBool(grRow.Visible) = True Then
-                    oAddOrd = nz(grRow.UserData, CType(Nothing, Custom.OrderRequest))
+                    oAddOrd = If(TypeOf grRow.UserData Is Custom.SPDOrderRequest, Leg1Order(grRow.UserData), nz(grRow.UserData, CType(Nothing, Custom.OrderRequest)))
                     dDtEnt = Now
                     dr = g_objScripMaster.GetScripData(oAddOrd.Token)
                     If dr.Length > 0 Then
