@@ -15,8 +15,16 @@ Public Class frmExerOrd
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        If Not rect.Location.IsEmpty Then Me.Location = rect.Location
-        If Not rect.Size.IsEmpty Then Me.Size = rect.Size
+        Me.StartPosition = FormStartPosition.Manual
+        Dim objFS As New FormSettings.clsFormSettings
+        With objFS
+            .ParentForm = Me
+            .FormName = Me.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            .CloseOnEscapeKey = True
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
+        End With
     End Sub
 
     ''' <summary>
@@ -29,7 +37,7 @@ Public Class frmExerOrd
         Set(ByVal value As OrderPacket)
             m_stOrdPkt = value
             m_bPktSet = True
-            txtLots.Text = Math.Max(value.OrderQty \ Math.Max(value.MarketLot, 1), 1).ToString
+            txtLots.Text = Math.Max(value.OrderQty, 1).ToString
         End Set
     End Property
 
@@ -60,11 +68,19 @@ Public Class frmExerOrd
     End Property
 
     Private Sub btnSubmit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSubmit.Click
-        Send(m_ReqType)
+        Try
+            Send(m_ReqType)
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub btnCancelReq_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnCancelReq.Click
-        If MsgBox("Cancel this exercise request?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then Send(eRequestType.Cancel)
+        Try
+            If MsgBox("Cancel this exercise request?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.Yes Then Send(eRequestType.Cancel)
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub Send(ByVal ReqType As eRequestType)
@@ -82,12 +98,13 @@ Public Class frmExerOrd
             If ReqType = eRequestType.Place OrElse Not m_bPktSet Then
                 stPkt = PopOrdPkt(m_iToken, g_objScripMaster.GetSegment(m_iToken), eOrderType.Sell, 0)
                 stPkt.SquareOff = False
+                stPkt.Symbol = g_objScripMaster.GetSymbol(m_iToken)
             Else
                 stPkt = m_stOrdPkt
             End If
             stPkt.ReqType = ReqType
             stPkt.Exercise = True
-            stPkt.OrderQty = iLots * Math.Max(stPkt.MarketLot, 1)
+            stPkt.OrderQty = iLots
             stPkt.OrderPlacedBy = gblVar.UserID
             gblVar.LocalOrderID = IncrLOI()
             stPkt.LocalOrderID = gblVar.LocalOrderID
@@ -103,11 +120,11 @@ Public Class frmExerOrd
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnClose.Click
-        Me.Close()
-    End Sub
-
-    Private Sub frmExerOrd_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
-        If e.KeyCode = Keys.Escape Then Me.Close()
+        Try
+            Me.Close()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
 End Class

@@ -30,6 +30,10 @@ Partial Public Class clsOrders
 
     Public Sub OnOrderRequest(ByVal oConn As clsConn, ByVal stReq As OrderRequest)
         SyncLock m_oLock
+            If stReq.ExerciseOrd Then
+                OnExercise(oConn, stReq)
+                Return
+            End If
             Dim sReqType As String = stReq.ReqType.ToString
             Dim oOrder As clsOrder = Nothing
             If stReq.ReqType <> eRequestType.Place Then oOrder = FindOrder(stReq.OldBrokerOrderID, stReq.BrokerOrderID, stReq.ExchOrderID)
@@ -139,6 +143,8 @@ Partial Public Class clsOrders
             For i As Integer = 0 To m_alSpdOrders.Count - 1
                 If m_alSpdOrders(i).PendQty > 0 Then TrySpdFill(i, GetRCConn(m_alSpdOrders(i).ClientCode))
             Next
+            CheckOCOs()
+            SendMktCalls()
         End SyncLock
     End Sub
 

@@ -45,6 +45,7 @@ Public Module mdlRC
             Case MessageCodes.CONT_DESCRIPTN : mdlMarketInfo.SendContractDesc(oConn, byBody)
             Case MessageCodes.REQ_OT_EOI : g_objOrders.SendOrdTrdByEOI(oConn, byBody)
             Case MessageCodes.HOLD_EX_ORDER_MODIFY : g_objOrders.ChangeProduct(oConn, byBody)
+            Case MessageCodes.REQ_PLACE_OCO : g_objOrders.OnOCORequest(oConn, byBody)
             Case MessageCodes.REQ_MARGIN, MessageCodes.REQ_MARGIN_DETAILS, MessageCodes.REQ_HOLDING, MessageCodes.ACTIVITY, MessageCodes.QRY_BOOKS, MessageCodes.ProcessComboReport, MessageCodes.BadOrders, MessageCodes.REQ_CLIENT_MARGIN_DETAILS, MessageCodes.REQ_LIMITS, MessageCodes.REQ_MAX_PEND_LIMIT, MessageCodes.REQ_MODIFY_MARGIN, MessageCodes.UPD_LIMITS, MessageCodes.UPD_PEND_ORD_LIMIT, MessageCodes.AdHocLimit : mdlReports.OnMessage(oConn, MsgCd, byBody)
             Case MessageCodes.PwdChg, MessageCodes.TransPwdChg : mdlSession.ChangePassword(oConn, MsgCd, byBody)
             Case MessageCodes.RegisterTM, MessageCodes.RemoveTM, MessageCodes.BindID, MessageCodes.RemoveBind : mdlSession.SetTrustedMachine(oConn, MsgCd)
