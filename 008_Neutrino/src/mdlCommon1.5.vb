@@ -217,9 +217,12 @@ Partial Public Module mdlCommon1
             ' The table is copied and cleared before sending, so the loop walks a copy. A send
             ' that queues a request again cannot change the collection being enumerated. Keys are
             ' message codes, so at most one request per code waits here.
-            If g_htReqAfterScripMastDwnld.Count > 0 Then
-                Dim ht As Hashtable = g_htReqAfterScripMastDwnld.Clone
+            Dim ht As Hashtable
+            SyncLock g_htReqAfterScripMastDwnld
+                ht = g_htReqAfterScripMastDwnld.Clone
                 g_htReqAfterScripMastDwnld.Clear()
+            End SyncLock
+            If ht.Count > 0 Then
                 For Each Msg As DictionaryEntry In ht
                     Dim Code As MessageCodes
                     Code = Msg.Key

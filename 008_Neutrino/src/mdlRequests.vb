@@ -166,6 +166,9 @@ Public Module mdlRequests
             g_objOrderBook.Purge = bFullDnld
             stOTRR.EndExchTime = 0
             stOTRR.DealerCode = gblVar.UserID
+            ' The master download's end (on its own thread) sends the queue: each check and queuing is
+            ' made under the queue's lock, so no request is queued after the queue was sent.
+            SyncLock g_htReqAfterScripMastDwnld
             If g_objScripMaster.DwnldComp = True Then
                 UpdateLogFile(eServer.BroadCastServer, "Request sent to Interactive Server for " & _
                 MessageCodes.REQ_ORDERBOOK.ToString & "for clientcode " & stOTRR.ClientCode & ".")
@@ -228,6 +231,7 @@ Public Module mdlRequests
                     g_htReqAfterScripMastDwnld.Add(MessageCodes.REQ_SPREADORDERBOOK, Struct2Bytes(stOTRR))
                 End If
             End If
+            End SyncLock
 
         Catch ex As Exception
             ErrorLog(ex)
