@@ -24,13 +24,15 @@ Partial Public Module mdlResponsesRC
 
             ' A successful reply to 6652 closes the forgot-password form; the server text is shown
             ' whatever the code or outcome.
+            ' The reply comes on the link's thread: the form is closed and the text shown on the
+            ' window's own thread.
             If stRespMsg.MsgCd = 6652 Then 'Forget Password
                 If stRespMsg.Success = True Then
-                    g_objFrmFgtPwd.Close()
+                    g_objFrmFgtPwd.Invoke(New MethodInvoker(AddressOf g_objFrmFgtPwd.Close))
                 End If
-                MsgBox(stRespMsg.Msg)
+                g_objMDINeutrino.PopUpMsg(stRespMsg.Msg)
             Else
-                MsgBox(stRespMsg.Msg)
+                g_objMDINeutrino.PopUpMsg(stRespMsg.Msg)
             End If
         Catch ex As Exception
             ErrorLog(ex)

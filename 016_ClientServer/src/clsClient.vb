@@ -114,7 +114,8 @@ Public Class clsClient
             RaiseEvent OnSendError(ex, Bytes)
             Return False
         End Try
-        RaiseEvent DataSent(Bytes)
+        ' Raised off the sender's thread as the other events, so a handler's message box leaves the sender's windows free.
+        ThreadPool.QueueUserWorkItem(Sub(o) RaiseEvent DataSent(Bytes))
         Return True
     End Function
 

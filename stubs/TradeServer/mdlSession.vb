@@ -28,7 +28,7 @@ Public Module mdlSession
     End Sub
 
     ''' <summary>ForgotPwdRequest on the authentication server: with the user's PAN the chosen
-    ''' password(s) get a new value, told in the ForgotPwdResponse (a RespMsg).</summary>
+    ''' password(s) get a new value, told in the reply (a RespMsg naming the request).</summary>
     Public Sub ForgotPassword(ByVal oConn As clsConn, ByVal byBody() As Byte)
         Dim stReq As ForgotPwd = CType(Bytes2Struct(byBody, GetType(ForgotPwd)), ForgotPwd)
         Dim oUser As clsUser = GetUser(stReq.ClientCode)
@@ -46,7 +46,7 @@ Public Module mdlSession
             stResp.Msg = "New password for " & oUser.UserID & ": " & sNew
         End If
         Log(oConn.Name & " ForgotPwd of " & stReq.ClientCode & ": " & stResp.Msg)
-        oConn.Send(MessageCodes.ForgotPwdResponse, stResp)
+        oConn.Send(MessageCodes.RespMsg, stResp)
     End Sub
 
     ''' <summary>RegisterTM / RemoveTM / BindID / RemoveBind: the machine is the one the user last
