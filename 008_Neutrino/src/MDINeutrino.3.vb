@@ -265,10 +265,11 @@ Partial Public Class MDINeutrino
         End Try
     End Sub
 
-    ' Mono leaves the keyboard focus with a closed child (the login, a progress window): with none left the frame takes it.
-    Private Sub MdiClient_ControlRemoved(ByVal sender As Object, ByVal e As ControlEventArgs)
+    ' Mono leaves the keyboard focus with a closed child (the login, a progress window) or a closed message box (the frame
+    ' is enabled again): with no child left the frame takes it.
+    Private Sub MdiClient_ControlRemoved(ByVal sender As Object, ByVal e As EventArgs) Handles Me.EnabledChanged
         Try
-            If Me.MdiChildren.Length = 0 Then BeginInvoke(New MethodInvoker(Sub() GetMDIClient().Focus()))
+            If Me.Enabled AndAlso Me.MdiChildren.Length = 0 Then BeginInvoke(New MethodInvoker(Sub() GetMDIClient().Focus()))
         Catch ex As Exception
             ErrorLog(ex)
         End Try
