@@ -501,12 +501,12 @@ Public Class clsExerciseBook : Inherits clsReports
         Try
             With dr
                 .Item("Status") = .Item("OldOrderStatus")
-                .Item("Qty") = .Item("OldOrderQty")
-                .Item("DisclosedQty") = .Item("OldDisclosedQty")
+                .Item("OrderQty") = .Item("OldOrderQty")
+                .Item("DiscQty") = .Item("OldDiscQty")
                 .Item("Rate") = .Item("OldRate")
-                .Item("PendingQty") = .Item("OldPendingQty")
+                .Item("PendQty") = .Item("OldPendQty")
                 .Item("WithSL") = .Item("OldWithSL")
-                .Item("SLTriggerRate") = .Item("OldSLTriggerRate")
+                .Item("TriggerRate") = .Item("OldTriggerRate")
                 ' Pass False when the broker id now in the row must be kept.
                 If bChgBOI Then
                     .Item("BrokerOrderId") = .Item("OldBrokerOrderId")

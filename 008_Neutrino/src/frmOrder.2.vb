@@ -142,8 +142,8 @@ Partial Public Class frmOrder
                         xtb.Text = (Conv2Int(xtb.Text) + 1).ToString
                     Else
                         ' Integer division rounds up to the next whole lot. Example with lot 50:
-                        ' 120 becomes 150, and 100 also becomes 150.
-                        xtb.Text = ((Conv2Int(xtb.Text) + m_OrderPacket.MarketLot) \ m_OrderPacket.MarketLot * m_OrderPacket.MarketLot).ToString
+                        ' ((120 + 50) \ 50) * 50 = 150, and 100 also becomes 150.
+                        xtb.Text = (((Conv2Int(xtb.Text) + m_OrderPacket.MarketLot) \ m_OrderPacket.MarketLot) * m_OrderPacket.MarketLot).ToString
                     End If
                 ElseIf e.KeyCode = Keys.Down Then
                     If gblPref.QtyType(m_OrderPacket.Segment) Then

@@ -262,6 +262,9 @@ Partial Public Class frmReport
                 For Each dc As DataColumn In dr(j).Table.Columns
                     If cfgExerBook.Cols.Contains(dc.ColumnName) Then gr(dc.ColumnName) = dr(j)(dc)
                 Next
+                Dim Seg As ExchSegment = g_objScripMaster.GetSegment(Conv2UInt(dr(j)("ScripCode")))
+                gr(cSegment) = GetSegmentName(GetExch(Seg), GetExchType(Seg), g_sSegmentFormat)
+                gr(cQty) = GetQty(Conv2Int(dr(j)("OrderQty")), gblPref.QtyType(Seg), g_objScripMaster.GetMarketLot(Conv2UInt(dr(j)("ScripCode"))))
             Next
         Catch ex As Exception
             ErrorLog(ex)
