@@ -102,8 +102,8 @@ Public Class clsExerciseBook : Inherits clsReports
 
                 drows(0).BeginEdit()
                 ' For open-order requests the earlier values are restored instead of marking the
-                ' row rejected.
-                If stRecd.ReqType = eRequestType.Place Or stRecd.ReqType = eRequestType.OpenAON Then
+                ' row rejected; a new request has none (as in UpdateChkdByRMS).
+                If stRecd.ReqType = eRequestType.Modify Or stRecd.ReqType = eRequestType.OpenAON Then
                     GetBackEarlierOrderValues(drows(0), stOrdReq)
                 Else
                     drows(0)("Status") = "Rejected by Broker"
