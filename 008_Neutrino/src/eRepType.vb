@@ -74,5 +74,6 @@ Public Enum eRepType As Integer
     eNONE = All
 
     None = -2
-    Unknown = None
+    ''' <summary>The combined window's type as the trade, order and position updates reopen it.</summary>
+    Unknown = All
 End Enum
