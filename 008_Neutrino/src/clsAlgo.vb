@@ -721,7 +721,7 @@ Public Class clsAlgo
                 sngLmtDtla = m_AlgoToRun.TPLmtDelta
 
             ElseIf sTPSL = "SL" Then
-                bAtMkt = m_AlgoToRun.TPatMkt
+                bAtMkt = m_AlgoToRun.SLatMkt
                 eLPType = m_AlgoToRun.SLLmtPriceType
                 sngLmtDtla = m_AlgoToRun.SLLmtDelta
             End If
@@ -1134,20 +1134,24 @@ Public Class clsAlgo
                 stLeg2Ord = Leg2(iToken)
                 If stLeg2Ord.ExchOrdID = sExchOrdID Then
                     ' A fill on one exit cancels the other if it is still Placed, even when the
-                    ' fill is partial.
-                    CloseOut(2, iToken, iTrdQty, sngTrdPrice)
+                    ' fill is partial. The other leg is read before CloseOut, which clears both
+                    ' legs once the exit is full; one not yet confirmed (the take-profit traded at
+                    ' once) is kept to be cancelled on its confirmation.
                     stLeg2Ord = Leg3(iToken)
                     If stLeg2Ord.Status = eOrdState.Placed Then
                         RaiseEvent CancelOrder(Leg3(iToken))
                     End If
+                    CloseOut(2, iToken, iTrdQty, sngTrdPrice)
+                    If stLeg2Ord.Status <> eOrdState.Placed AndAlso stLeg2Ord.Status <> eOrdState.Closed Then stLeg2Ord.CancelOnConf = True : Leg3(iToken) = stLeg2Ord
                 Else
                     stLeg2Ord = Leg3(iToken)
                     If stLeg2Ord.ExchOrdID = sExchOrdID Then
-                        CloseOut(3, iToken, iTrdQty, sngTrdPrice)
                         stLeg2Ord = Leg2(iToken)
                         If stLeg2Ord.Status = eOrdState.Placed Then
                             RaiseEvent CancelOrder(Leg2(iToken))
                         End If
+                        CloseOut(3, iToken, iTrdQty, sngTrdPrice)
+                        If stLeg2Ord.Status <> eOrdState.Placed AndAlso stLeg2Ord.Status <> eOrdState.Closed Then stLeg2Ord.CancelOnConf = True : Leg2(iToken) = stLeg2Ord
                     End If
                 End If
 
