@@ -455,6 +455,9 @@ Partial Public Class MDINeutrino
                 Else
                     wbPgNews.Navigate(gBrokerRights.NewsURL)
                 End If
+                ' Mono keeps the selected index when the selected page goes, and leaves the page now
+                ' at that index hidden.
+                If Not tabResearch.SelectedTab Is Nothing Then tabResearch.SelectedTab.Show()
                 .mnsNeutrino.Renderer = New clsMenuRenderer(gBrokerRights.ColorScheme)
                 If gBrokerRights.ICONTabVisible Then
                     .tlsNeutrino.Renderer = New clsMenuRenderer(gBrokerRights.ColorScheme)
