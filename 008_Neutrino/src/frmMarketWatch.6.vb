@@ -264,7 +264,7 @@ Partial Public Class frmMarketWatch
                 Case ExchSegment.NSECash, ExchSegment.BSECash, ExchSegment.NSECurr
                     mdlCommon1.OpenSecurityInfo(stMW.Token, stMW)
                 Case Else
-                    If sender Is mnuScripInfo Then mdlCommon1.OpenSecurityInfo(stMW.Token, stMW) Else mdlCommon1.OpenContractSpec(stMW.Token, stMW)
+                    mdlCommon1.OpenContractSpec(stMW.Token, stMW)
             End Select
         Catch ex As Exception
             ErrorLog(ex)
