@@ -180,13 +180,17 @@ Partial Public Class MDINeutrino
     Private m_objStatusClicked As Object
     Private m_dtStatusClick As DateTime
     Private Sub mnuStatus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRCStatus.Click, mnuBCStatus.Click
-        If sender Is m_objStatusClicked AndAlso (Now - m_dtStatusClick).TotalMilliseconds <= SystemInformation.DoubleClickTime Then
-            m_objStatusClicked = Nothing
-            mnuStatus_DoubleClick(sender, e)
-        Else
-            m_objStatusClicked = sender
-            m_dtStatusClick = Now
-        End If
+        Try
+            If sender Is m_objStatusClicked AndAlso (Now - m_dtStatusClick).TotalMilliseconds <= SystemInformation.DoubleClickTime Then
+                m_objStatusClicked = Nothing
+                mnuStatus_DoubleClick(sender, e)
+            Else
+                m_objStatusClicked = sender
+                m_dtStatusClick = Now
+            End If
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ' Mono raises an item's MouseHover only where the strip shows item tool tips; MouseEnter serves there.

@@ -187,8 +187,12 @@ Partial Public Class MDINeutrino
 
     ''' <summary>Market breadth: the advances, declines and unchanged of the indices window.</summary>
     Public Sub OpenMktBreadthWindow(ByVal sender As Object, ByVal rect As Rectangle)
-        OpenIndicesViewWnd(sender, rect)
-        g_objFrmMktBreadth = g_oFrmIndView
+        Try
+            OpenIndicesViewWnd(sender, rect)
+            g_objFrmMktBreadth = g_oFrmIndView
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>File > Reload Masters: asks the server for the whole scrip master again.</summary>

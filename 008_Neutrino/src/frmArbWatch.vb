@@ -171,8 +171,12 @@ Public Class frmArbWatch
     End Function
 
     Private Sub OnAddScrip(ByVal sender As Object, ByVal iToken As UInt32, ByVal iRowID As Integer)
-        m_iPicked = iToken
-        DirectCast(sender, Form).Close()
+        Try
+            m_iPicked = iToken
+            DirectCast(sender, Form).Close()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub btnParams_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnParams.Click, cfgStrat.DoubleClick
@@ -476,13 +480,17 @@ Public Class frmArbWatch
 
 #Region " Strategy events "
     Private Sub UpdatePL(ByVal iStratID As Integer, ByVal sngPL As Single)
-        If Me.InvokeRequired Then
-            Me.BeginInvoke(New dgIDSng(AddressOf UpdatePL), iStratID, sngPL)
-            Exit Sub
-        End If
-        For Each oItem As C1.Win.C1FlexGrid.Row In DataRows()
-            If DirectCast(oItem.UserData, clsArb).StratID = iStratID Then oItem(cCOLPL) = sngPL.ToString("#,##0.00")
-        Next
+        Try
+            If Me.InvokeRequired Then
+                Me.BeginInvoke(New dgIDSng(AddressOf UpdatePL), iStratID, sngPL)
+                Exit Sub
+            End If
+            For Each oItem As C1.Win.C1FlexGrid.Row In DataRows()
+                If DirectCast(oItem.UserData, clsArb).StratID = iStratID Then oItem(cCOLPL) = sngPL.ToString("#,##0.00")
+            Next
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub PlaceOrd(ByVal OrdPkt As TinyOrdPkt)

@@ -61,13 +61,17 @@ Public Class frmBkTestRep
     End Property
 
     Private Sub ShowProgress()
-        If Me.InvokeRequired Then
-            Me.BeginInvoke(New dgShowProgress(AddressOf ShowProgress))
-            Exit Sub
-        End If
-        prgDownload.Maximum = Math.Max(m_iTotDataPkts, 1)
-        prgDownload.Value = Math.Min(m_iDataPktRecd, prgDownload.Maximum)
-        lblStatus.Text = "Downloading ticks: " & m_iDataPktRecd & " of " & m_iTotDataPkts & " packets"
+        Try
+            If Me.InvokeRequired Then
+                Me.BeginInvoke(New dgShowProgress(AddressOf ShowProgress))
+                Exit Sub
+            End If
+            prgDownload.Maximum = Math.Max(m_iTotDataPkts, 1)
+            prgDownload.Value = Math.Min(m_iDataPktRecd, prgDownload.Maximum)
+            lblStatus.Text = "Downloading ticks: " & m_iDataPktRecd & " of " & m_iTotDataPkts & " packets"
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>

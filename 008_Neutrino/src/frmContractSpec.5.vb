@@ -85,9 +85,13 @@ Partial Public Class frmContractSpec
     End Function
 
     Private Sub ShowLastRate()
-        Dim iPos As Integer = Me.Text.IndexOf("  LTP ")
-        Dim sCaption As String = If(iPos >= 0, Me.Text.Substring(0, iPos), Me.Text)
-        Me.Text = sCaption & "  LTP " & Price2Str(m_LastRate)
+        Try
+            Dim iPos As Integer = Me.Text.IndexOf("  LTP ")
+            Dim sCaption As String = If(iPos >= 0, Me.Text.Substring(0, iPos), Me.Text)
+            Me.Text = sCaption & "  LTP " & Price2Str(m_LastRate)
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Function Price2Str(ByVal sngPrice As Single) As String

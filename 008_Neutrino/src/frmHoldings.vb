@@ -168,12 +168,16 @@ Public Class frmHoldings
     ''' Another window changed the global client: show that client's holdings.
     ''' </summary>
     Public Sub OnClientCodeChanged()
-        If Me.InvokeRequired Then
-            Me.Invoke(New dgNoArgs(AddressOf OnClientCodeChanged))
-            Exit Sub
-        End If
-        SelectClient(gblVar.ClientCode)
-        If SelClientCode() <> m_sClientCode Then RequestHoldings()
+        Try
+            If Me.InvokeRequired Then
+                Me.Invoke(New dgNoArgs(AddressOf OnClientCodeChanged))
+                Exit Sub
+            End If
+            SelectClient(gblVar.ClientCode)
+            If SelClientCode() <> m_sClientCode Then RequestHoldings()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>

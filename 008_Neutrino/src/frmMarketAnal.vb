@@ -88,40 +88,52 @@ Public Class frmMarketAnal
     End Sub
 
     Public Sub DispTopGainer(ByVal Seg As ExchSegment, ByVal aGL() As stTopGainerLoser)
-        If Me.InvokeRequired Then
-            Me.Invoke(New dgDispGL(AddressOf DispTopGainer), Seg, aGL)
-            Exit Sub
-        End If
-        FillGL(cfgGainers, Seg, aGL)
+        Try
+            If Me.InvokeRequired Then
+                Me.Invoke(New dgDispGL(AddressOf DispTopGainer), Seg, aGL)
+                Exit Sub
+            End If
+            FillGL(cfgGainers, Seg, aGL)
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Public Sub DispTopLoser(ByVal Seg As ExchSegment, ByVal aGL() As stTopGainerLoser)
-        If Me.InvokeRequired Then
-            Me.Invoke(New dgDispGL(AddressOf DispTopLoser), Seg, aGL)
-            Exit Sub
-        End If
-        FillGL(cfgLosers, Seg, aGL)
+        Try
+            If Me.InvokeRequired Then
+                Me.Invoke(New dgDispGL(AddressOf DispTopLoser), Seg, aGL)
+                Exit Sub
+            End If
+            FillGL(cfgLosers, Seg, aGL)
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>
     ''' Traded value is shown divided by the user's preferred divisor.
     ''' </summary>
     Public Sub DispTopTrd(ByVal Seg As ExchSegment, ByVal aTrd() As stTopTraded)
-        If Me.InvokeRequired Then
-            Me.Invoke(New dgDispTrd(AddressOf DispTopTrd), Seg, aTrd)
-            Exit Sub
-        End If
-        If Seg <> Segment OrElse aTrd Is Nothing Then Exit Sub
-        cfgTraded.Rows.Count = cfgTraded.Rows.Fixed
-        For Each stT As stTopTraded In aTrd
-            If stT.Token = 0 Then Continue For
-            With cfgTraded.Rows.Add
-                .Item("Token") = stT.Token
-                .Item("Scrip") = g_objScripMaster.GetSymbol(stT.Token, "L")
-                .Item("Value") = Divide(stT.TradedValue, gblPref.TrdValDivisor)
-            End With
-            RequestBCastData(stT.Token)
-        Next
+        Try
+            If Me.InvokeRequired Then
+                Me.Invoke(New dgDispTrd(AddressOf DispTopTrd), Seg, aTrd)
+                Exit Sub
+            End If
+            If Seg <> Segment OrElse aTrd Is Nothing Then Exit Sub
+            cfgTraded.Rows.Count = cfgTraded.Rows.Fixed
+            For Each stT As stTopTraded In aTrd
+                If stT.Token = 0 Then Continue For
+                With cfgTraded.Rows.Add
+                    .Item("Token") = stT.Token
+                    .Item("Scrip") = g_objScripMaster.GetSymbol(stT.Token, "L")
+                    .Item("Value") = Divide(stT.TradedValue, gblPref.TrdValDivisor)
+                End With
+                RequestBCastData(stT.Token)
+            Next
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>

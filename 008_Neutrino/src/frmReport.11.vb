@@ -384,15 +384,19 @@ Partial Public Class frmReport
 
     ''' <summary>Download progress of a book: iProgress rows received so far.</summary>
     Public Sub UpdProgress(ByVal RepType As eRepType, ByVal iProgress As Integer)
-        If Me.InvokeRequired Then
-            Me.BeginInvoke(New dgUpdProgress(AddressOf UpdProgress), New Object() {RepType, iProgress})
-            Exit Sub
-        End If
-        Select Case RepType
-            Case eRepType.OrderBook, eRepType.SPDOrderBook : ShowMsgOB("Downloading Order Book..... " & iProgress.ToString)
-            Case eRepType.TradeBook : ShowMsgTB("Downloading Trade Book..... " & iProgress.ToString)
-            Case eRepType.NetPosn : ShowMsgNP("Downloading Net Position..... " & iProgress.ToString)
-        End Select
+        Try
+            If Me.InvokeRequired Then
+                Me.BeginInvoke(New dgUpdProgress(AddressOf UpdProgress), New Object() {RepType, iProgress})
+                Exit Sub
+            End If
+            Select Case RepType
+                Case eRepType.OrderBook, eRepType.SPDOrderBook : ShowMsgOB("Downloading Order Book..... " & iProgress.ToString)
+                Case eRepType.TradeBook : ShowMsgTB("Downloading Trade Book..... " & iProgress.ToString)
+                Case eRepType.NetPosn : ShowMsgNP("Downloading Net Position..... " & iProgress.ToString)
+            End Select
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>Tokens of the scrips the window shows, for the broadcast requests.</summary>

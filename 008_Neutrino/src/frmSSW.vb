@@ -152,12 +152,16 @@ Public Class frmSSW
     End Sub
 
     Private Sub RefreshRow(ByVal iToken As UInt32)
-        If Me.InvokeRequired Then
-            Me.BeginInvoke(New dgToken(AddressOf RefreshRow), iToken)
-            Exit Sub
-        End If
-        Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(iToken)
-        If oItem IsNot Nothing Then ShowRow(oItem)
+        Try
+            If Me.InvokeRequired Then
+                Me.BeginInvoke(New dgToken(AddressOf RefreshRow), iToken)
+                Exit Sub
+            End If
+            Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(iToken)
+            If oItem IsNot Nothing Then ShowRow(oItem)
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAdd.Click
@@ -440,12 +444,16 @@ Public Class frmSSW
 
 #Region " Strategy events "
     Private Sub UpdatePL(ByVal iToken As UInt32, ByVal sngPL As Single)
-        If Me.InvokeRequired Then
-            Me.BeginInvoke(New dgTokenSng(AddressOf UpdatePL), iToken, sngPL)
-            Exit Sub
-        End If
-        Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(iToken)
-        If oItem IsNot Nothing Then oItem(cCOLPL) = sngPL.ToString("#,##0.00")
+        Try
+            If Me.InvokeRequired Then
+                Me.BeginInvoke(New dgTokenSng(AddressOf UpdatePL), iToken, sngPL)
+                Exit Sub
+            End If
+            Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(iToken)
+            If oItem IsNot Nothing Then oItem(cCOLPL) = sngPL.ToString("#,##0.00")
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub UpdPosn(ByVal iToken As UInt32, ByVal iPosn As Integer)
@@ -456,9 +464,13 @@ Public Class frmSSW
     ''' The loss limit was hit: the strategy squared off, so its remaining entries are cancelled.
     ''' </summary>
     Private Sub OnTrigStopStrat(ByVal iToken As UInt32)
-        Dim objSS As clsStepStrat = StratOf(iToken)
-        If objSS IsNot Nothing Then objSS.StopStrat()
-        RefreshRow(iToken)
+        Try
+            Dim objSS As clsStepStrat = StratOf(iToken)
+            If objSS IsNot Nothing Then objSS.StopStrat()
+            RefreshRow(iToken)
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub PlaceOrd(ByVal OrdPkt As TinyOrdPkt)

@@ -457,22 +457,30 @@ Public Class frmSW2
 
 #Region " Strategy events "
     Private Sub UpdatePL(ByVal iToken As UInt32, ByVal sngPL As Single)
-        If Me.InvokeRequired Then
-            Me.BeginInvoke(New dgTokenSng(AddressOf UpdatePL), iToken, sngPL)
-            Exit Sub
-        End If
-        Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(iToken)
-        If oItem IsNot Nothing Then oItem(cCOLPL) = sngPL.ToString("#,##0.00")
+        Try
+            If Me.InvokeRequired Then
+                Me.BeginInvoke(New dgTokenSng(AddressOf UpdatePL), iToken, sngPL)
+                Exit Sub
+            End If
+            Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(iToken)
+            If oItem IsNot Nothing Then oItem(cCOLPL) = sngPL.ToString("#,##0.00")
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub EnableStopStartBtn(ByVal iToken As UInt32)
-        If Me.InvokeRequired Then
-            Me.BeginInvoke(New dgToken(AddressOf EnableStopStartBtn), iToken)
-            Exit Sub
-        End If
-        btnStop.Enabled = True
-        Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(iToken)
-        If oItem IsNot Nothing Then ShowRow(oItem)
+        Try
+            If Me.InvokeRequired Then
+                Me.BeginInvoke(New dgToken(AddressOf EnableStopStartBtn), iToken)
+                Exit Sub
+            End If
+            btnStop.Enabled = True
+            Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(iToken)
+            If oItem IsNot Nothing Then ShowRow(oItem)
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub PlaceBuyOrd(ByVal OrdPkt As TinyOrdPkt)

@@ -123,12 +123,16 @@ Public Class frmTrdModf
     ''' Another window changed the global client: preselect it as the new code.
     ''' </summary>
     Public Sub OnClientCodeChanged()
-        If Me.InvokeRequired Then
-            Me.Invoke(New dgNoArgs(AddressOf OnClientCodeChanged))
-            Exit Sub
-        End If
-        Dim iPos As Integer = cmbNewClCd.FindString(gblVar.ClientCode.Trim, 0)
-        If iPos <> -1 Then cmbNewClCd.SelectedIndex = iPos
+        Try
+            If Me.InvokeRequired Then
+                Me.Invoke(New dgNoArgs(AddressOf OnClientCodeChanged))
+                Exit Sub
+            End If
+            Dim iPos As Integer = cmbNewClCd.FindString(gblVar.ClientCode.Trim, 0)
+            If iPos <> -1 Then cmbNewClCd.SelectedIndex = iPos
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Function NewClientCode() As String
@@ -173,13 +177,17 @@ Public Class frmTrdModf
     ''' The server's answer: green on success, red on rejection (which allows another try).
     ''' </summary>
     Public Sub DispMsg(ByVal sMsg As String, ByVal bSuccess As Boolean)
-        If Me.InvokeRequired Then
-            Me.Invoke(New dgDispMsg(AddressOf DispMsg), sMsg, bSuccess)
-            Exit Sub
-        End If
-        lblMsg.ForeColor = If(bSuccess, Color.DarkGreen, Color.Red)
-        lblMsg.Text = sMsg
-        btnModify.Enabled = Not bSuccess
+        Try
+            If Me.InvokeRequired Then
+                Me.Invoke(New dgDispMsg(AddressOf DispMsg), sMsg, bSuccess)
+                Exit Sub
+            End If
+            lblMsg.ForeColor = If(bSuccess, Color.DarkGreen, Color.Red)
+            lblMsg.Text = sMsg
+            btnModify.Enabled = Not bSuccess
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnClose.Click
