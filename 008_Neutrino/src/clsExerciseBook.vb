@@ -102,8 +102,8 @@ Public Class clsExerciseBook : Inherits clsReports
 
                 drows(0).BeginEdit()
                 ' For open-order requests the earlier values are restored instead of marking the
-                ' row rejected.
-                If stRecd.ReqType = eRequestType.Place Or stRecd.ReqType = eRequestType.OpenAON Then
+                ' row rejected; a new request has none (as in UpdateChkdByRMS).
+                If stRecd.ReqType = eRequestType.Modify Or stRecd.ReqType = eRequestType.OpenAON Then
                     GetBackEarlierOrderValues(drows(0), stOrdReq)
                 Else
                     drows(0)("Status") = "Rejected by Broker"
@@ -501,12 +501,12 @@ Public Class clsExerciseBook : Inherits clsReports
         Try
             With dr
                 .Item("Status") = .Item("OldOrderStatus")
-                .Item("Qty") = .Item("OldOrderQty")
-                .Item("DisclosedQty") = .Item("OldDisclosedQty")
+                .Item("OrderQty") = .Item("OldOrderQty")
+                .Item("DiscQty") = .Item("OldDiscQty")
                 .Item("Rate") = .Item("OldRate")
-                .Item("PendingQty") = .Item("OldPendingQty")
+                .Item("PendQty") = .Item("OldPendQty")
                 .Item("WithSL") = .Item("OldWithSL")
-                .Item("SLTriggerRate") = .Item("OldSLTriggerRate")
+                .Item("TriggerRate") = .Item("OldTriggerRate")
                 ' Pass False when the broker id now in the row must be kept.
                 If bChgBOI Then
                     .Item("BrokerOrderId") = .Item("OldBrokerOrderId")

@@ -262,6 +262,9 @@ Partial Public Class frmReport
                 For Each dc As DataColumn In dr(j).Table.Columns
                     If cfgExerBook.Cols.Contains(dc.ColumnName) Then gr(dc.ColumnName) = dr(j)(dc)
                 Next
+                Dim Seg As ExchSegment = g_objScripMaster.GetSegment(Conv2UInt(dr(j)("ScripCode")))
+                gr(cSegment) = GetSegmentName(GetExch(Seg), GetExchType(Seg), g_sSegmentFormat)
+                gr(cQty) = GetQty(Conv2Int(dr(j)("OrderQty")), gblPref.QtyType(Seg), g_objScripMaster.GetMarketLot(Conv2UInt(dr(j)("ScripCode"))))
             Next
         Catch ex As Exception
             ErrorLog(ex)
@@ -384,15 +387,19 @@ Partial Public Class frmReport
 
     ''' <summary>Download progress of a book: iProgress rows received so far.</summary>
     Public Sub UpdProgress(ByVal RepType As eRepType, ByVal iProgress As Integer)
-        If Me.InvokeRequired Then
-            Me.BeginInvoke(New dgUpdProgress(AddressOf UpdProgress), New Object() {RepType, iProgress})
-            Exit Sub
-        End If
-        Select Case RepType
-            Case eRepType.OrderBook, eRepType.SPDOrderBook : ShowMsgOB("Downloading Order Book..... " & iProgress.ToString)
-            Case eRepType.TradeBook : ShowMsgTB("Downloading Trade Book..... " & iProgress.ToString)
-            Case eRepType.NetPosn : ShowMsgNP("Downloading Net Position..... " & iProgress.ToString)
-        End Select
+        Try
+            If Me.InvokeRequired Then
+                Me.BeginInvoke(New dgUpdProgress(AddressOf UpdProgress), New Object() {RepType, iProgress})
+                Exit Sub
+            End If
+            Select Case RepType
+                Case eRepType.OrderBook, eRepType.SPDOrderBook : ShowMsgOB("Downloading Order Book..... " & iProgress.ToString)
+                Case eRepType.TradeBook : ShowMsgTB("Downloading Trade Book..... " & iProgress.ToString)
+                Case eRepType.NetPosn : ShowMsgNP("Downloading Net Position..... " & iProgress.ToString)
+            End Select
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     ''' <summary>Tokens of the scrips the window shows, for the broadcast requests.</summary>
