@@ -3,6 +3,7 @@ Imports System.Net
 Imports System.Net.Sockets
 Imports System.Reflection
 Imports System.Threading
+Imports System.Threading.Tasks
 Imports System.Windows.Forms
 Imports Neutrino
 Imports Xunit
@@ -50,16 +51,27 @@ Public Class NeutrinoSession
         Return aiPorts
     End Function
 
+    ' Each check runs on a pool thread: one that never returns (a book the program keeps busy)
+    ' times the wait out as a false one does.
     Public Shared Sub WaitFor(ByVal fnDone As Func(Of Boolean), ByVal sWhat As String, Optional ByVal iSecs As Integer = 30)
         Dim dtEnd As Date = Now.AddSeconds(iSecs)
-        While Not fnDone()
+        Do
+            Dim tDone As Task(Of Boolean) = Task.Run(fnDone)
+            If Not tDone.Wait(dtEnd.AddSeconds(30) - Now) Then Throw New TimeoutException(sWhat & ": the check never returned")
+            If tDone.Result Then Exit Sub
             If Now > dtEnd Then Throw New TimeoutException(sWhat)
             Thread.Sleep(100)
-        End While
+        Loop
     End Sub
 
+    ' A call on the window thread, given up after a minute (a window thread that never answers
+    ' fails the test instead of holding the run): the message names the windows open then.
     Public Shared Function OnUI(Of T)(ByVal fn As Func(Of T)) As T
-        Return CType(g_objMDINeutrino.Invoke(fn), T)
+        Dim ar As IAsyncResult = g_objMDINeutrino.BeginInvoke(fn)
+        If Not ar.AsyncWaitHandle.WaitOne(60000) Then
+            Throw New TimeoutException("window thread busy; open: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType.Name)))
+        End If
+        Return CType(g_objMDINeutrino.EndInvoke(ar), T)
     End Function
 
     ' A Friend control of the login window, read by reflection from this other assembly.
@@ -95,6 +107,7 @@ Public Class NeutrinoSession
         File.WriteAllLines(Path.Combine(m_sStartDir, "config.cfg"), asCfg)
         ' A new user: what an earlier run left in the program's folder (workspace, layouts) goes.
         If Directory.Exists(Path.Combine(Application.StartupPath, "DEMO1")) Then Directory.Delete(Path.Combine(Application.StartupPath, "DEMO1"), True)
+        File.Delete(Path.Combine(Application.StartupPath, "WorkSpace.dat"))
         m_sOldDir = Environment.CurrentDirectory
         Environment.CurrentDirectory = m_sStartDir
 
@@ -140,7 +153,7 @@ Public Class NeutrinoSession
         If g_objRC IsNot Nothing AndAlso g_objRC.IsConnected Then g_objRC.Disconnect("Test over")
         If g_objBC IsNot Nothing AndAlso g_objBC.IsConnected Then g_objBC.Disconnect("Test over")
         If g_objMDINeutrino IsNot Nothing AndAlso g_objMDINeutrino.IsHandleCreated Then
-            g_objMDINeutrino.Invoke(New MethodInvoker(AddressOf Application.ExitThread))
+            g_objMDINeutrino.BeginInvoke(New MethodInvoker(AddressOf Application.ExitThread)).AsyncWaitHandle.WaitOne(60000)
         End If
         g_objMDINeutrino = Nothing
         Environment.CurrentDirectory = m_sOldDir

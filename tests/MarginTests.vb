@@ -18,7 +18,7 @@ Public Class MarginTests
     Public Sub Margin_StatementOfTheClientAfterATrade_ShowsWhatTheStandInComputesForHim()
         m_oSession.LogIn()
         NeutrinoSession.WaitFor(Function() gblVar.TrdBkDwnlded AndAlso g_objScripMaster.GetScripData(SBIN).Length > 0, "masters and books")
-        Dim iTrades As Integer = g_objTradeBook.dtCopy.Rows.Count
+        Dim iTrades As Integer = NeutrinoSession.OnUI(Function() g_objTradeBook.dtCopy.Rows.Count)
 
         ' A trade: buy 5 SBIN at market in the order form.
         Dim frm As frmOrder = NeutrinoSession.OnUI(Function()
@@ -33,7 +33,7 @@ Public Class MarginTests
                                                            Dim btnConfirm As Button = CType(frm.Controls.Find("btnConfirm", True)(0), Button)
                                                            If btnConfirm.Visible Then btnConfirm.PerformClick()
                                                        End Sub))
-        NeutrinoSession.WaitFor(Function() g_objTradeBook.dtCopy.Rows.Count > iTrades, "the trade")
+        NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objTradeBook.dtCopy.Rows.Count) > iTrades, "the trade")
 
         ' Books > Margin, the client picked, Refresh. The grid takes the shipped layout (MgnStat.grd,
         ' beside Neutrino.exe) from the program's folder, which for a test is the test host's: the

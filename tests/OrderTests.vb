@@ -15,12 +15,13 @@ Public Class OrderTests
         m_oSession = oSession
     End Sub
 
+    ' The books are read on the window thread, as the program's windows read them.
     Private Shared Function TradedQty() As Integer
-        Return g_objTradeBook.dtCopy.Select("ScripCode=" & SBIN).Sum(Function(r) CInt(r("TradedQty")))
+        Return NeutrinoSession.OnUI(Function() g_objTradeBook.dtCopy.Select("ScripCode=" & SBIN).Sum(Function(r) CInt(r("TradedQty"))))
     End Function
 
     Private Shared Function NetQty() As Integer
-        Return g_objNetPosn.GetNetPosn(SBIN).Sum(Function(r) CInt(r("NetQty")))
+        Return NeutrinoSession.OnUI(Function() g_objNetPosn.GetNetPosn(SBIN).Sum(Function(r) CInt(r("NetQty"))))
     End Function
 
     ' Places an order as OpenOrderForm opens the form from a market watch row, then Place (and
@@ -75,7 +76,7 @@ Public Class OrderTests
                                  CType(frm.Controls.Find("btnSubmit", True)(0), Button).PerformClick()
                                  Return True
                              End Function)
-        NeutrinoSession.WaitFor(Function() g_objSpdOrderBook.GetAllOrders.Any(Function(r) Conv2Sng(r("Rate")) = -5000 AndAlso Conv2Str(r("Status")) = "Placed" AndAlso Conv2Lng(r("ExchOrderID")) <> 0), "the spread order confirmed in the spread book")
+        NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objSpdOrderBook.GetAllOrders.Any(Function(r) Conv2Sng(r("Rate")) = -5000 AndAlso Conv2Str(r("Status")) = "Placed" AndAlso Conv2Lng(r("ExchOrderID")) <> 0)), "the spread order confirmed in the spread book")
     End Sub
 
     <Fact>
