@@ -46,8 +46,20 @@ Public Class AlgoTests
         Return aTicks
     End Function
 
+    Private ReadOnly m_oSession As NeutrinoSession
+
+    Public Sub New(ByVal oSession As NeutrinoSession)
+        m_oSession = oSession
+    End Sub
+
+    ' The windows are made on the program's window thread, as ATS > Definitions makes them.
     <Fact>
     Public Sub AlgoDefinedWithSMACrossAndRSILevel_MatchesOnlyWhenBothHold()
+        m_oSession.LogIn()
+        NeutrinoSession.OnUI(Function() DefineAndRun())
+    End Sub
+
+    Private Shared Function DefineAndRun() As Boolean
         Dim frm As New Neutrino.frmAlgoDefn
         Try
             frm.Show()
@@ -77,6 +89,7 @@ Public Class AlgoTests
             frm.Close()
             frm.Dispose()
         End Try
-    End Sub
+        Return True
+    End Function
 
 End Class
