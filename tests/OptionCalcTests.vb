@@ -47,7 +47,7 @@ Public Class OptionCalcTests
                                      Assert.Equal(NIFTY_CE_19800, frm.CallToken)
                                      Assert.Equal(NIFTY_PE_19800, frm.PutToken)
                                      Assert.Equal(19800.0, Val(txt("txtStrike")))
-                                     Assert.True(Val(txt("txtDays")) > 0, "days to expiry")
+                                     Assert.Equal((TradeServer.mdlMain.g_objMarket.GetScrip(NIFTY_CE_19800).Expiry - Date.Today).TotalDays, Val(txt("txtDays")))
                                      Return True
                                  End Function)
         Finally
