@@ -8,9 +8,9 @@ Imports System.Windows.Forms
 Imports Neutrino
 Imports Xunit
 
-' WinForms under Mono is not safe to drive from several test threads at once: the test classes
-' run one after another.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+' WinForms under Mono is not safe to drive from several test threads: the test classes run one
+' after another, on one thread (the windows a test makes are on the thread the next test runs on).
+<Assembly: CollectionBehavior(DisableTestParallelization:=True, MaxParallelThreads:=1)>
 <Assembly: TestCollectionOrderer("Tests.NeutrinoStartFirst", "Tests")>
 
 ' One Neutrino session a test run, shared by the tests of this collection: a second session in
