@@ -105,9 +105,12 @@ Public Class NeutrinoSession
         Next
         asCfg.Add("SERVERPORT=" & aiPorts(0))
         File.WriteAllLines(Path.Combine(m_sStartDir, "config.cfg"), asCfg)
-        ' A new user: what an earlier run left in the program's folder (workspace, layouts) goes.
-        If Directory.Exists(Path.Combine(Application.StartupPath, "DEMO1")) Then Directory.Delete(Path.Combine(Application.StartupPath, "DEMO1"), True)
-        File.Delete(Path.Combine(Application.StartupPath, "WorkSpace.dat"))
+        ' A new user on a new install: what an earlier run left in the program's folder (the user's
+        ' folder, workspace, watches, lists, layouts, masters) goes.
+        For Each sLeft As String In {"DEMO1", "WorkSpace.dat", "frmTabsMW.dat", "DefaultStockList.dat", "ChartSettings.dat", "MarketWatch.grd", ".gst", "ScripMaster.bin", "SpreadMaster.bin"}
+            Dim sPath As String = Path.Combine(Application.StartupPath, sLeft)
+            If Directory.Exists(sPath) Then Directory.Delete(sPath, True) Else File.Delete(sPath)
+        Next
         m_sOldDir = Environment.CurrentDirectory
         Environment.CurrentDirectory = m_sStartDir
 
