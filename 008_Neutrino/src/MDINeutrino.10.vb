@@ -401,9 +401,6 @@ Partial Public Class MDINeutrino
             Else
                 Dim iHeight As Integer = 0, iWidth As Integer = 0
                 Dim objData As New Hashtable
-                ' The user is read before the children close: a dialog they raise lets the logoff
-                ' reply clear gblVar.UserID meanwhile.
-                Dim sUserID As String = gblVar.UserID
                 For Each frmChild As Form In Me.MdiChildren
 
                     ' Settings are read before Close, while the child's controls still hold their
@@ -442,7 +439,7 @@ Partial Public Class MDINeutrino
 
                 ' The workspace is stored per user under the start-up folder. The Hashtable is the
                 ' single element of the list.
-                Dim sFIO As String = Application.StartupPath & "\" & sUserID & "\WorkSpace.dat"
+                Dim sFIO As String = Application.StartupPath & "\" & gblVar.UserID & "\WorkSpace.dat"
                 Dim objF As New ClassLibrary.clsFileIO
                 objF.Serialize2File(objFinalWrite, sFIO)
             End If
