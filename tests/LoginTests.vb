@@ -35,6 +35,7 @@ Public Class NeutrinoSession
     Implements IDisposable
 
     Private m_sStartDir As String, m_sOldDir As String
+    Private m_oUI As Thread
     Private m_bLoggedIn As Boolean
     Public WrongPasswordRefused As Boolean
 
@@ -115,13 +116,13 @@ Public Class NeutrinoSession
         Environment.CurrentDirectory = m_sStartDir
 
         Neutrino.Program.CreateGlobals()
-        Dim oUI As New Thread(Sub()
-                                  g_objMDINeutrino = New MDINeutrino
-                                  Application.Run(g_objMDINeutrino)
-                              End Sub)
-        oUI.SetApartmentState(ApartmentState.STA)
-        oUI.IsBackground = True
-        oUI.Start()
+        m_oUI = New Thread(Sub()
+                               g_objMDINeutrino = New MDINeutrino
+                               Application.Run(g_objMDINeutrino)
+                           End Sub)
+        m_oUI.SetApartmentState(ApartmentState.STA)
+        m_oUI.IsBackground = True
+        m_oUI.Start()
         WaitFor(Function() g_objMDINeutrino IsNot Nothing AndAlso g_objMDINeutrino.IsHandleCreated AndAlso g_objFrmLogin IsNot Nothing, "login window")
         WaitFor(Function() OnUI(Function() g_objFrmLogin.Visible), "login window shown")
     End Sub
@@ -158,6 +159,11 @@ Public Class NeutrinoSession
         If g_objMDINeutrino IsNot Nothing AndAlso g_objMDINeutrino.IsHandleCreated Then
             g_objMDINeutrino.BeginInvoke(New MethodInvoker(AddressOf Application.ExitThread)).AsyncWaitHandle.WaitOne(60000)
         End If
+        ' The window thread ends and its fonts and brushes are finalized before the next tests draw
+        ' on theirs: GDI+ under Mono corrupts its heap when two threads free fonts at once.
+        m_oUI.Join(60000)
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         g_objMDINeutrino = Nothing
         Environment.CurrentDirectory = m_sOldDir
         Try
