@@ -1149,7 +1149,7 @@ Namespace C1.Win.C1FlexGrid
         ''' <summary>Opens a text box over the cell; Enter keeps the text and raises AfterEdit, Escape drops it.</summary>
         Private Sub StartEdit(ByVal iRow As Integer, ByVal iCol As Integer)
             If Not CanEdit(iRow, iCol) OrElse m_Cols(iCol).DataType Is GetType(Boolean) Then Exit Sub
-            ' ComboList "..." gives the cell an ellipsis button only, no text editor.
+            ' ComboList "..." opens no text editor: the forms act on the cell's DoubleClick.
             If m_Cols(iCol).ComboList = "..." Then Exit Sub
             ShowCell(iRow, iCol)
             If m_txtEdit Is Nothing Then

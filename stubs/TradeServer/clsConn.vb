@@ -120,6 +120,13 @@ Public Class clsConn
         Loop While i < al.Count
     End Sub
 
+    ''' <summary>Sends a table in the chunks the terminal's clsSendRecvDT puts back together.</summary>
+    Public Sub SendTable(ByVal MsgCd As MessageCodes, ByVal dt As Data.DataTable)
+        For Each stChunk As ClassLibrary.mdlCommon.ByteData In New ClassLibrary.clsSendRecvDT().dt2byteData(dt, True)
+            Send(MsgCd, stChunk)
+        Next
+    End Sub
+
     Public Sub Close()
         If Not IsOpen Then Return
         IsOpen = False

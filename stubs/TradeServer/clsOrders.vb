@@ -270,7 +270,7 @@ Partial Public Class clsOrders
             End Select
             Dim iIndex As Integer = -1
             For i As Integer = 0 To m_alSpdOrders.Count - 1
-                If stReq.ReqType <> eRequestType.Place AndAlso m_alSpdOrders(i).Status <> "Cancelled" AndAlso
+                If stReq.ReqType <> eRequestType.Place AndAlso m_alSpdOrders(i).Status <> "Cancelled" AndAlso m_alSpdOrders(i).PendQty > 0 AndAlso
                     (m_alSpdOrders(i).BrokerOrderID = stReq.OldBrokerOrderID OrElse m_alSpdOrders(i).BrokerOrderID = stReq.BrokerOrderID) Then iIndex = i
             Next
             If iIndex >= 0 Then
@@ -340,7 +340,7 @@ Partial Public Class clsOrders
             stConf.ClientType = stReq.ClientType
             oConn.Send(MessageCodes.SpdExchConf, stConf)
             Log(oConn.Name & " spread " & stReq.ReqType.ToString & " " & stReq.BrokerOrderID & " " & stReq.Status)
-            If stReq.PendQty > 0 Then TrySpdFill(m_alSpdOrders.FindIndex(Function(o) o.BrokerOrderID = stReq.BrokerOrderID), oConn)
+            If stReq.PendQty > 0 Then TrySpdFill(If(iIndex >= 0, iIndex, m_alSpdOrders.Count - 1), oConn)
         End SyncLock
     End Sub
 
@@ -415,19 +415,11 @@ Partial Public Class clsOrders
 
 #Region "Books"
     Public Sub SendOrderBook(ByVal oConn As clsConn, ByVal sClientCode As String)
-        Dim al As List(Of OrderRequest)
-        SyncLock m_oLock
-            al = m_alOrders.Select(Function(o) o.Req).Where(Function(st) SameClient(st.ClientCode, sClientCode)).ToList
-        End SyncLock
-        oConn.SendPages(MessageCodes.OrderReport, al, OrdersReportRes.cNOOFRECS, Function(a, b) New OrdersReportRes With {.Data = a, .DownloadComplete = b})
+        oConn.SendPages(MessageCodes.OrderReport, GetOrders(sClientCode), OrdersReportRes.cNOOFRECS, Function(a, b) New OrdersReportRes With {.Data = a, .DownloadComplete = b})
     End Sub
 
     Public Sub SendTradeBook(ByVal oConn As clsConn, ByVal sClientCode As String)
-        Dim al As List(Of TradeConf)
-        SyncLock m_oLock
-            al = m_alTrades.Where(Function(st) SameClient(st.ClientCode, sClientCode)).ToList
-        End SyncLock
-        oConn.SendPages(MessageCodes.TradeReport, al, TradesReportRes.cNOOFRECS, Function(a, b) New TradesReportRes With {.Data = a, .DownloadComplete = b})
+        oConn.SendPages(MessageCodes.TradeReport, GetTrades(sClientCode), TradesReportRes.cNOOFRECS, Function(a, b) New TradesReportRes With {.Data = a, .DownloadComplete = b})
     End Sub
 
     Public Sub SendSpdOrderBook(ByVal oConn As clsConn, ByVal sClientCode As String)

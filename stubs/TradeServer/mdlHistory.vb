@@ -49,30 +49,3 @@ Public Module mdlHistory
     End Sub
 End Module
 
-Partial Module mdlMarketStats
-    ''' <summary>The daily bars of an index (token: its code + 199999, as the terminal numbers
-    ''' them), each price worked out from its constituents' as SendIndices works out the value;
-    ''' none for another token.</summary>
-    Public Function IndexBars(ByVal uToken As UInteger) As List(Of EOD_Data)
-        Dim l As New List(Of EOD_Data)
-        For i As Integer = 0 To m_aIndices.GetLength(0) - 1
-            If CInt(m_aIndices(i, 0)) + 199999 <> uToken Then Continue For
-            Dim lScrips As List(Of clsMarket.clsScrip) = Constituents(i)
-            If lScrips.Count = 0 Then Exit For
-            Dim dblBase As Double = CSng(m_aIndices(i, 2)) / lScrips.Sum(Function(o) CDbl(o.PrevClose))
-            Dim lBars As List(Of List(Of EOD_Data)) = lScrips.Select(Function(o) g_objMarket.GetBars(o)).ToList
-            Dim fnSum As Func(Of Integer, Func(Of EOD_Data, Single), Single) = Function(d, fn) CSng(Math.Round(dblBase * lBars.Sum(Function(b) CDbl(fn(b(d)))), 2))
-            For d As Integer = 0 To lBars(0).Count - 1
-                Dim st As New EOD_Data
-                st.TradeDt = lBars(0)(d).TradeDt
-                st.Open = fnSum(d, Function(b) b.Open)
-                st.High = fnSum(d, Function(b) b.High)
-                st.Low = fnSum(d, Function(b) b.Low)
-                st.Close = fnSum(d, Function(b) b.Close)
-                st.Qty = CUInt(lBars.Sum(Function(b) CDbl(b(d).Qty)))
-                l.Add(st)
-            Next
-        Next
-        Return l
-    End Function
-End Module

@@ -9,7 +9,7 @@ Imports GalneVex.Custom
 Public Module mdlMarketInfo
     ''' <summary>Sends the master of a commodity or currency segment; False for the other segments.
     ''' Commodities go as CommMasterDnldResp pages of 100, the last one marked complete; currency
-    ''' futures as the derivatives' summary, details and completion under the currency codes.</summary>
+    ''' futures as mdlRC.SendFNOMaster sends them.</summary>
     Public Function SendMaster(ByVal oConn As clsConn, ByVal Seg As ExchSegment, ByVal lScrips As List(Of clsMarket.clsScrip), ByVal bFull As Boolean, ByVal iUpdated As UInteger) As Boolean
         Select Case Seg
             Case ExchSegment.MCXComm
@@ -20,25 +20,7 @@ Public Module mdlMarketInfo
                 oConn.SendPages(MessageCodes.MCXCommMasterDwnldResp, alRows, CommMasterDnldResp.cNOOFRECS,
                           Function(a, b) New CommMasterDnldResp With {.Segment = Seg, .Details = a, .Full = bFull, .DownloadComplete = b})
             Case ExchSegment.NSECurr
-                Dim stSumm As New FNOMasterSumm With {.Segment = Seg}
-                ReDim stSumm.Details(499)
-                Dim stDet As New FNOMasterDet
-                ReDim stDet.Details(499)
-                For i As Integer = 0 To Math.Min(lScrips.Count, 500) - 1
-                    Dim o As clsMarket.clsScrip = lScrips(i)
-                    stSumm.Details(i) = New FNOMasterSummArray With {.ContractID = CUShort(i + 1), .Symbol = o.Symbol, .MktLot = CUInt(o.MktLot), .Expiry = ExpirySecs(o)}
-                    Dim stD As New FNOMasterDetArray With {.ContractID = CUShort(i + 1), .ScripCode = o.Token, .StrikeRate = o.Strike, .PreviousClose = o.PrevClose,
-                        .CPType = o.CPType, .UnderlyingType = If(o.UnderlyingType = "", "C", o.UnderlyingType), .RecordUpdatedOn = iUpdated, .Multiplier = 1, .PriceMultiplier = 1}
-                    stD.TickSize(Seg) = o.TickSize
-                    stDet.Details(i) = stD
-                Next
-                If lScrips.Count > 0 Then
-                    oConn.Send(MessageCodes.CurrMasterDwnldRespSumm, stSumm)
-                    Threading.Thread.Sleep(300)
-                    oConn.Send(MessageCodes.CurrMasterDwnldRespDet, stDet)
-                    Threading.Thread.Sleep(300)
-                End If
-                oConn.Send(MessageCodes.CurrMasterDwnldComplete, New FNOMasterComplete With {.Segment = Seg, .Full = bFull})
+                mdlRC.SendFNOMaster(oConn, Seg, lScrips, bFull, iUpdated)
             Case Else
                 Return False
         End Select
@@ -69,9 +51,7 @@ Public Module mdlMarketInfo
             Next
             dt.Rows.Add(aRow.ToArray)
         Next
-        For Each stChunk As ByteData In New clsSendRecvDT().dt2byteData(dt, True)
-            oConn.Send(MessageCodes.SpdComp, stChunk)
-        Next
+        oConn.SendTable(MessageCodes.SpdComp, dt)
     End Sub
 
     ''' <summary>The contract description of the scrip asked for, from its line in scrips.csv: lot, tick,

@@ -156,6 +156,7 @@ Public Module mdlMarketStats
             If l.Count = 0 Then Continue For
             Dim sngClose As Single = CSng(m_aIndices(i, 2))
             Dim sngValue As Single = CSng(Math.Round(sngClose * l.Sum(Function(q) CDbl(q.LastRate)) / l.Sum(Function(q) CDbl(q.PClose)), 2))
+            Dim lBars As List(Of EOD_Data) = IndexBars(CUInt(CInt(m_aIndices(i, 0)) + 199999))
             Dim aRange() As Single
             SyncLock m_htIdxRange
                 aRange = If(CType(m_htIdxRange(i), Single()), New Single() {sngClose, sngClose})
@@ -163,12 +164,38 @@ Public Module mdlMarketStats
                 m_htIdxRange(i) = aRange
             End SyncLock
             Dim st As New Index With {.IndexName = CStr(m_aIndices(i, 1)), .IndexCode = CType(m_aIndices(i, 0), eIndices), .IndexValue = sngValue,
-                .OpeningIndex = sngClose, .ClosingIndex = sngClose, .HighIndexValue = aRange(0), .LowIndexValue = aRange(1),
-                .PercentChange = (sngValue / sngClose - 1) * 100, .YearlyHigh = Math.Max(aRange(0), IndexBars(CUInt(CInt(m_aIndices(i, 0)) + 199999)).Max(Function(b) b.High)), .YearlyLow = Math.Min(aRange(1), IndexBars(CUInt(CInt(m_aIndices(i, 0)) + 199999)).Min(Function(b) b.Low)),
+                .OpeningIndex = CSng(Math.Round(sngClose * l.Sum(Function(q) CDbl(q.OpenRate)) / l.Sum(Function(q) CDbl(q.PClose)), 2)), .ClosingIndex = sngClose, .HighIndexValue = aRange(0), .LowIndexValue = aRange(1),
+                .PercentChange = (sngValue / sngClose - 1) * 100, .YearlyHigh = Math.Max(aRange(0), lBars.Max(Function(b) b.High)), .YearlyLow = Math.Min(aRange(1), lBars.Min(Function(b) b.Low)),
                 .NoOfUpmoves = l.Where(Function(q) q.LastRate > q.PClose).Count, .NoOfDownmoves = l.Where(Function(q) q.LastRate < q.PClose).Count}
             oConn.Send(MessageCodes.Index, st)
         Next
     End Sub
+
+    ''' <summary>The daily bars of an index (token: its code + 199999, as the terminal numbers
+    ''' them), each price worked out from its constituents' as SendIndices works out the value;
+    ''' none for another token.</summary>
+    Public Function IndexBars(ByVal uToken As UInteger) As List(Of EOD_Data)
+        Dim l As New List(Of EOD_Data)
+        For i As Integer = 0 To m_aIndices.GetLength(0) - 1
+            If CInt(m_aIndices(i, 0)) + 199999 <> uToken Then Continue For
+            Dim lScrips As List(Of clsMarket.clsScrip) = Constituents(i)
+            If lScrips.Count = 0 Then Exit For
+            Dim dblBase As Double = CSng(m_aIndices(i, 2)) / lScrips.Sum(Function(o) CDbl(o.PrevClose))
+            Dim lBars As List(Of List(Of EOD_Data)) = lScrips.Select(Function(o) g_objMarket.GetBars(o)).ToList
+            Dim fnSum As Func(Of Integer, Func(Of EOD_Data, Single), Single) = Function(d, fn) CSng(Math.Round(dblBase * lBars.Sum(Function(b) CDbl(fn(b(d)))), 2))
+            For d As Integer = 0 To lBars(0).Count - 1
+                Dim st As New EOD_Data
+                st.TradeDt = lBars(0)(d).TradeDt
+                st.Open = fnSum(d, Function(b) b.Open)
+                st.High = fnSum(d, Function(b) b.High)
+                st.Low = fnSum(d, Function(b) b.Low)
+                st.Close = fnSum(d, Function(b) b.Close)
+                st.Qty = CUInt(lBars.Sum(Function(b) CDbl(b(d).Qty)))
+                l.Add(st)
+            Next
+        Next
+        Return l
+    End Function
 
     Private Function Breadth(ByVal Seg As ExchSegment) As ADST
         Dim l As List(Of MktWatch) = Quotes(Seg)

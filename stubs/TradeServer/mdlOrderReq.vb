@@ -31,9 +31,7 @@ Partial Public Class clsOrders
                 Next
             Next
         End SyncLock
-        For Each stChunk As ByteData In New clsSendRecvDT().dt2byteData(dt, True)
-            oConn.Send(MessageCodes.REQ_OT_EOI, stChunk)
-        Next
+        oConn.SendTable(MessageCodes.REQ_OT_EOI, dt)
     End Sub
 
     ''' <summary>Moves the client's trades in the token (the ones named, else all of the position not
@@ -169,7 +167,7 @@ Partial Public Class clsOrders
 
 #Region "Exercise"
     ''' <summary>An exercise request of a long option expiring today goes through broker, RMS and
-    ''' exchange as an order of the exercise book (ExPL); it is exercised at once against the
+    ''' exchange as an order of the terminal's exercise book (ExPL; the stand-in keeps only its trade); it is exercised at once against the
     ''' underlying's price (its nearest future's last): the lots are sold at their intrinsic value,
     ''' which closes the position.</summary>
     Private Sub OnExercise(ByVal oConn As clsConn, ByVal stReq As OrderRequest)

@@ -91,7 +91,10 @@ Public Module mdlRC
         Next
     End Sub
 
-    Private Sub SendFNOMaster(ByVal oConn As clsConn, ByVal Seg As ExchSegment, ByVal lScrips As List(Of clsMarket.clsScrip), ByVal bFull As Boolean, ByVal iUpdated As UInteger)
+    ''' <summary>A derivatives master as summary, details and completion; the currency segment's
+    ''' under the currency codes, its underlyings currencies.</summary>
+    Friend Sub SendFNOMaster(ByVal oConn As clsConn, ByVal Seg As ExchSegment, ByVal lScrips As List(Of clsMarket.clsScrip), ByVal bFull As Boolean, ByVal iUpdated As UInteger)
+        Dim bCurr As Boolean = Seg = ExchSegment.NSECurr
         Dim lContracts As New List(Of String)
         Dim stSumm As New FNOMasterSumm
         stSumm.Segment = Seg
@@ -118,22 +121,22 @@ Public Module mdlRC
             stD.PreviousClose = o.PrevClose
             stD.TickSize(Seg) = o.TickSize
             stD.CPType = o.CPType
-            stD.UnderlyingType = If(o.UnderlyingType = "", "S", o.UnderlyingType)
+            stD.UnderlyingType = If(o.UnderlyingType = "", If(bCurr, "C", "S"), o.UnderlyingType)
             stD.RecordUpdatedOn = iUpdated
             stD.Multiplier = 1
             stD.PriceMultiplier = 1
             stDet.Details(i) = stD
         Next
         If lScrips.Count > 0 Then
-            oConn.Send(MessageCodes.FNOmasterdwnldrespsumm, stSumm)
+            oConn.Send(If(bCurr, MessageCodes.CurrMasterDwnldRespSumm, MessageCodes.FNOmasterdwnldrespsumm), stSumm)
             Threading.Thread.Sleep(300)
-            oConn.Send(MessageCodes.FNOmasterdwnldrespDET, stDet)
+            oConn.Send(If(bCurr, MessageCodes.CurrMasterDwnldRespDet, MessageCodes.FNOmasterdwnldrespDET), stDet)
             Threading.Thread.Sleep(300)
         End If
         Dim stComp As New FNOMasterComplete
         stComp.Segment = Seg
         stComp.Full = bFull
-        oConn.Send(MessageCodes.FNOMasterDwnldComplete, stComp)
+        oConn.Send(If(bCurr, MessageCodes.CurrMasterDwnldComplete, MessageCodes.FNOMasterDwnldComplete), stComp)
     End Sub
 
     ''' <summary>The F&O spread master, whole at every login (the client keeps no copy it reads
@@ -157,20 +160,16 @@ Public Module mdlRC
                 End If
             Next
         Next
-        For Each stChunk As ByteData In New clsSendRecvDT().dt2byteData(dt, True)
-            oConn.Send(MessageCodes.NSEFOSpreadMaster, stChunk)
-        Next
+        oConn.SendTable(MessageCodes.NSEFOSpreadMaster, dt)
     End Sub
 
-    ''' <summary>A client sees only itself as its mapped client; a proprietary or super user every client.</summary>
+    ''' <summary>A client sees only itself as its mapped client; any other user (proprietary, super, branch) every client.</summary>
     Private Sub SendMappedClients(ByVal oConn As clsConn)
         Dim dt As New DataTable("Clients")
         dt.Columns.Add("ClientCode", GetType(String))
         dt.Columns.Add("ClientName", GetType(String))
         dt.Columns.Add("Status", GetType(String))
         mdlReports.Clients(oConn.UserID).ForEach(Sub(s) dt.Rows.Add(s, GetUser(s).Name, "Active"))
-        For Each stChunk As ByteData In New clsSendRecvDT().dt2byteData(dt, True)
-            oConn.Send(MessageCodes.UserGroupsResponse, stChunk)
-        Next
+        oConn.SendTable(MessageCodes.UserGroupsResponse, dt)
     End Sub
 End Module

@@ -54,7 +54,7 @@ Public Module mdlReports
         Return If(Seg = ExchSegment.NSECash, 0.2, If(Seg = ExchSegment.NSEFO, 0.15, 0.1))
     End Function
 
-    ''' <summary>A client sees himself; a proprietary or super user every client of users.txt.</summary>
+    ''' <summary>A client sees himself; any other user (proprietary, super, branch) every client of users.txt.</summary>
     Public Function Clients(ByVal sUserID As String) As List(Of String)
         Dim al As New List(Of String) From {GetUser(sUserID).UserID}
         If GetUser(sUserID).ClientType = 1 Then Return al
@@ -130,13 +130,13 @@ Public Module mdlReports
                 SendHoldings(oConn, CType(Bytes2Struct(byBody, GetType(HoldingRequest)), HoldingRequest).ClientCode)
             Case MessageCodes.ACTIVITY
                 Dim sClient As String = CType(Bytes2Struct(byBody, GetType(OrdersTradesReportRequest)), OrdersTradesReportRequest).ClientCode
-                If Allowed(oConn, sClient) Then SendDT(oConn, MessageCodes.ActivityReport, ActivityTable(sClient))
+                If Allowed(oConn, sClient) Then oConn.SendTable(MessageCodes.ActivityReport, ActivityTable(sClient))
             Case MessageCodes.QRY_BOOKS
                 SendQryBook(oConn, CType(Bytes2Struct(byBody, GetType(QryBooks)), QryBooks))
             Case MessageCodes.ProcessComboReport
                 SendCombRep(oConn)
             Case MessageCodes.BadOrders
-                SendDT(oConn, MessageCodes.BadOrders, BadOrdersTable(oConn))
+                oConn.SendTable(MessageCodes.BadOrders, BadOrdersTable(oConn))
             Case MessageCodes.REQ_CLIENT_MARGIN_DETAILS
                 SendMarginDetails(oConn, ClientOf(byBody))
             Case MessageCodes.REQ_LIMITS
@@ -181,12 +181,6 @@ Public Module mdlReports
     Private Function ClientOf(ByVal byBody() As Byte) As String
         Return CType(Bytes2Struct(byBody, GetType(ClientCode)), ClientCode).ClientCode
     End Function
-
-    Private Sub SendDT(ByVal oConn As clsConn, ByVal MsgCd As MessageCodes, ByVal dt As DataTable)
-        For Each stChunk As ByteData In New clsSendRecvDT().dt2byteData(dt, True)
-            oConn.Send(MsgCd, stChunk)
-        Next
-    End Sub
 
     Private Sub SendMgnDet(ByVal oConn As clsConn, ByVal sClient As String)
         If Not Allowed(oConn, sClient) Then Return
@@ -403,13 +397,13 @@ Public Module mdlReports
                     Next
                     Do While oConn.IsOpen
                         Dim dt As DataTable = MgnSummTable(oConn)
-                        SendDT(oConn, MessageCodes.MgnSumm1, dt)
+                        oConn.SendTable(MessageCodes.MgnSumm1, dt)
                         ' High alert: the clients that have used 60% or more of their deposit.
                         Dim dtHA As DataTable = dt.Clone
                         For Each dr As DataRow In dt.Rows
                             If CDbl(dr("DepositUsed")) >= 0.6 * CDbl(dr("Deposit")) * CDbl(dr("ExpMult")) Then dtHA.ImportRow(dr)
                         Next
-                        SendDT(oConn, MessageCodes.HAMgnSumm1, dtHA)
+                        oConn.SendTable(MessageCodes.HAMgnSumm1, dtHA)
                         Threading.Thread.Sleep(5000)
                     Loop
                 Catch ex As Exception
@@ -426,7 +420,7 @@ Public Module mdlReports
             If Not m_htHOMsgs.ContainsKey(oConn.UserID) Then m_htHOMsgs(oConn.UserID) = New List(Of HOMsgsStruct)
             CType(m_htHOMsgs(oConn.UserID), List(Of HOMsgsStruct)).Add(st)
         End SyncLock
-        oConn.Send(MessageCodes.TradingHalted, st)
+        oConn.Send(MessageCodes.NewHOMsg, st)
     End Sub
 
     ''' <summary>The HO messages of the day (broadcast server): the user's margin now, then those kept.</summary>

@@ -81,7 +81,7 @@ Public Module mdlSession
     Public Function FullMasterRequest(ByVal byBody() As Byte) As IncrMasterDownloadRequest
         Dim Seg As ExchSegment = CType(Bytes2Struct(byBody, GetType(MasterDownloadRequest)), MasterDownloadRequest).Segment
         Dim stReq As New IncrMasterDownloadRequest
-        stReq._SegPermitted = If(Seg = ExchSegment.All, UInteger.MaxValue, CUInt(2 ^ CInt(Seg)))
+        If Seg = ExchSegment.All Then stReq._SegPermitted = UInteger.MaxValue Else stReq(Seg) = True
         Return stReq
     End Function
 End Module
