@@ -30,6 +30,8 @@ Partial Public Class MDINeutrino
         Try
             m_dictNormalBounds.Clear()
             For Each frm As Form In MdiChildren
+                ' A watch closed by hiding stays hidden.
+                If Not frm.Visible Then Continue For
                 If frm.WindowState = FormWindowState.Normal Then m_dictNormalBounds(frm) = frm.Bounds
                 frm.WindowState = FormWindowState.Minimized
             Next
@@ -42,6 +44,7 @@ Partial Public Class MDINeutrino
     Private Sub mnuWindows_RestoreAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuWindows_RestoreAll.Click
         Try
             For Each frm As Form In MdiChildren
+                If frm.WindowState <> FormWindowState.Minimized Then Continue For
                 ' Mono leaves a minimized tool window unshown: shown again while its state and bounds change, it recurses without end.
                 frm.Hide()
                 frm.WindowState = FormWindowState.Normal

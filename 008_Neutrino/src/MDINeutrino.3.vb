@@ -204,7 +204,7 @@ Partial Public Class MDINeutrino
             UpdateChartMktDepthHotKeys()
             Dim objMDIClient As MdiClient = GetMDIClient()
             If objMDIClient IsNot Nothing Then objMDIClient.BackColor = Color.Black
-            AddHandler objMDIClient.ControlRemoved, AddressOf MdiClient_ControlRemoved
+            If objMDIClient IsNot Nothing Then AddHandler objMDIClient.ControlRemoved, AddressOf MdiClient_ControlRemoved
 
             Me.Show()
             txtDisclaimer.Visible = False

@@ -1142,7 +1142,7 @@ Public Class clsAlgo
                         RaiseEvent CancelOrder(Leg3(iToken))
                     End If
                     CloseOut(2, iToken, iTrdQty, sngTrdPrice)
-                    If stLeg2Ord.Status <> eOrdState.Placed AndAlso stLeg2Ord.Status <> eOrdState.Closed Then stLeg2Ord.CancelOnConf = True : Leg3(iToken) = stLeg2Ord
+                    If stLeg2Ord.Status <> eOrdState.Placed AndAlso stLeg2Ord.Status <> eOrdState.Closed AndAlso stLeg2Ord.Status <> eOrdState.Rejected Then stLeg2Ord.CancelOnConf = True : Leg3(iToken) = stLeg2Ord
                 Else
                     stLeg2Ord = Leg3(iToken)
                     If stLeg2Ord.ExchOrdID = sExchOrdID Then
@@ -1151,7 +1151,7 @@ Public Class clsAlgo
                             RaiseEvent CancelOrder(Leg2(iToken))
                         End If
                         CloseOut(3, iToken, iTrdQty, sngTrdPrice)
-                        If stLeg2Ord.Status <> eOrdState.Placed AndAlso stLeg2Ord.Status <> eOrdState.Closed Then stLeg2Ord.CancelOnConf = True : Leg2(iToken) = stLeg2Ord
+                        If stLeg2Ord.Status <> eOrdState.Placed AndAlso stLeg2Ord.Status <> eOrdState.Closed AndAlso stLeg2Ord.Status <> eOrdState.Rejected Then stLeg2Ord.CancelOnConf = True : Leg2(iToken) = stLeg2Ord
                     End If
                 End If
 

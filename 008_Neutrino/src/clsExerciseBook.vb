@@ -102,7 +102,7 @@ Public Class clsExerciseBook : Inherits clsReports
 
                 drows(0).BeginEdit()
                 ' For open-order requests the earlier values are restored instead of marking the
-                ' row rejected; a new request has none (as in UpdateChkdByRMS).
+                ' row rejected.
                 If stRecd.ReqType = eRequestType.Modify Or stRecd.ReqType = eRequestType.OpenAON Then
                     GetBackEarlierOrderValues(drows(0), stOrdReq)
                 Else

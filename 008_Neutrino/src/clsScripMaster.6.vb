@@ -428,7 +428,7 @@ Partial Public Class clsScripMaster
             If oDRs.Length > 0 Then
                 sName = oDRs(0).Item("name").ToString().Trim()
                 sUnderlyingType = oDRs(0).Item("underlyingtype").ToString().Trim
-                ' Any underlying; a call is of type CE or CA, as GetPutToken looks up its put.
+                ' Any underlying, as GetPutToken takes any; a call is of type CE or CA.
                 sKiteFilter = "name='" & sName & "' and exch='N' and exchtype='D' and cptype IN ('CE','CA') and expiry=" & oDRs(0).Item("expiry").ToString & " and strikeprice=" & oDRs(0).Item("strikeprice").ToString
                 oDRs = m_dtMerged.Select(sKiteFilter)
                 If oDRs.Length > 0 Then Return Conv2UInt(oDRs(0).Item("scripcode"))

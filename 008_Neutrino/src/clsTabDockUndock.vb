@@ -138,6 +138,7 @@ Partial Public Class clsTabDockUndock
 
     Private Sub DockBack(ByVal sender As Object, ByVal e As FormClosingEventArgs)
         Try
+            If e.Cancel Then Exit Sub
             Dim frm As Form
             frm = sender
 

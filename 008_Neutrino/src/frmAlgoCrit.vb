@@ -36,7 +36,7 @@ Public Class frmAlgoCrit
             txtParams.Text = value.Ind.ParamDefn & ""
             cmbStudy1.SelectedItem = If(value.Ind1.ParamDefn Is Nothing, Nothing, CObj(value.Ind1.Study.ToString))
             txtParams1.Text = value.Ind1.ParamDefn & ""
-            If value.al IsNot Nothing AndAlso value.al.Count > 0 Then txtN.Text = String.Join(",", Array.ConvertAll(CType(value.al(0), AlgoDefn).n, Function(x) x.ToString))
+            txtN.Text = If(value.al IsNot Nothing AndAlso value.al.Count > 0, String.Join(",", Array.ConvertAll(CType(value.al(0), AlgoDefn).n, Function(x) x.ToString)), "")
             m_bLoading = False
             m_bDirty = False
             m_dlgRes = DialogResult.None
@@ -52,6 +52,7 @@ Public Class frmAlgoCrit
         End Get
         Set(ByVal value As eIndChkType)
             m_IndChkType = value
+            m_bLoading = True
             Me.Text = "Algo Criteria - " & value.ToString
             Dim bTwo As Boolean = (value = eIndChkType.MovingAverageCrossover)
             cmbStudy1.Enabled = bTwo
@@ -69,6 +70,7 @@ Public Class frmAlgoCrit
                     If CInt(p.Value) = CType(m_stAlgo.al(0), AlgoDefn).AlgoID Then cmbSignal.SelectedItem = p
                 Next
             End If
+            m_bLoading = False
         End Set
     End Property
 

@@ -68,9 +68,10 @@ Public Class frmArbWatch
 
     Public ReadOnly Property ArbDetails() As ArbDetails()
         Get
-            Dim aDet(DataRows().Count - 1) As ArbDetails
-            For i As Integer = 0 To DataRows().Count - 1
-                Dim objArb As clsArb = DirectCast(DataRows()(i).UserData, clsArb)
+            Dim lRows As List(Of C1.Win.C1FlexGrid.Row) = DataRows()
+            Dim aDet(lRows.Count - 1) As ArbDetails
+            For i As Integer = 0 To lRows.Count - 1
+                Dim objArb As clsArb = DirectCast(lRows(i).UserData, clsArb)
                 aDet(i).NSEToken = objArb.NSEToken
                 aDet(i).BSEToken = objArb.BSEToken
                 aDet(i).ArbToRun = objArb.ArbStratToRun
@@ -116,7 +117,7 @@ Public Class frmArbWatch
                 If sName = String.Empty Then sName = g_objScripMaster.GetSymbol(stDet.BSEToken, "L")
                 Dim oItem As C1.Win.C1FlexGrid.Row = cfgStrat.Rows.Add()
                 oItem.UserData = objArb
-                oItem(1) = sName
+                oItem("Scrip") = sName
                 ShowRow(oItem)
                 If stDet.NSEToken <> 0 Then RequestBCastData(stDet.NSEToken)
                 If stDet.BSEToken <> 0 Then RequestBCastData(stDet.BSEToken)

@@ -92,6 +92,7 @@ Public Class frmBkTestRep
             End If
             m_alBars.Clear()
             cfgBars.Rows.Count = cfgBars.Rows.Fixed
+            cfgBars.Cols.Count = cfgBars.Cols("Chg").Index + 1
             Dim dtSlot As Date = Date.MinValue
             Dim sngO, sngH, sngL, sngC As Single, lVol As Long
             For Each o As Object In alTicks
