@@ -8,7 +8,6 @@ Imports GalneVex.Custom
 ''' </summary>
 Public Class frmGlobalReps
 
-    Private m_alGS As New List(Of GridSettings.clsGridSettings)
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
@@ -25,7 +24,7 @@ Public Class frmGlobalReps
         ' captions the margin summary and the net position use).
         For Each oGrid As Object() In New Object()() {New Object() {cfgDlrExp, "DlrExp"}, New Object() {cfgClExp, "ClExp"},
                 New Object() {cfgScripNP, "ScripNP"}, New Object() {cfgCSNP, "CSNetPosn"}, New Object() {cfgSCNP, "SCNetPosn"}}
-            m_alGS.Add(New GridSettings.clsGridSettings With {.ParentForm = Me, .GridName = CStr(oGrid(1)), .Grid = CType(oGrid(0), C1.Win.C1FlexGrid.C1FlexGrid), .UserId = gblVar.UserID})
+            Dim objGrid As New GridSettings.clsGridSettings With {.ParentForm = Me, .GridName = CStr(oGrid(1)), .Grid = CType(oGrid(0), C1.Win.C1FlexGrid.C1FlexGrid), .UserId = gblVar.UserID}
         Next
     End Sub
 
@@ -56,6 +55,7 @@ Public Class frmGlobalReps
             End If
             cfg.Redraw = True
         Catch ex As Exception
+            cfg.Redraw = True
             ErrorLog(ex)
         End Try
     End Sub

@@ -218,6 +218,7 @@ Public Class frmHoldings
                 If .Rows.Count > .Rows.Fixed Then .Row = .Rows.Fixed
             End With
         Catch ex As Exception
+            cfgHoldings.Redraw = True
             ErrorLog(ex)
         End Try
     End Sub

@@ -93,6 +93,7 @@ Public Class frmMpdClients
             If cfgClients.Rows.Count > cfgClients.Rows.Fixed Then cfgClients.Row = cfgClients.Rows.Fixed
             lblCount.Text = cfgClients.Rows.Count - cfgClients.Rows.Fixed & " clients"
         Catch ex As Exception
+            cfgClients.Redraw = True
             ErrorLog(ex)
         End Try
     End Sub

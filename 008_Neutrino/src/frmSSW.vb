@@ -67,9 +67,10 @@ Public Class frmSSW
 
     Public ReadOnly Property SSDetails() As SSDetails()
         Get
-            Dim aDet(DataRows().Count - 1) As SSDetails
-            For i As Integer = 0 To DataRows().Count - 1
-                Dim objSS As clsStepStrat = DirectCast(DataRows()(i).UserData, clsStepStrat)
+            Dim lRows As List(Of C1.Win.C1FlexGrid.Row) = DataRows()
+            Dim aDet(lRows.Count - 1) As SSDetails
+            For i As Integer = 0 To lRows.Count - 1
+                Dim objSS As clsStepStrat = DirectCast(lRows(i).UserData, clsStepStrat)
                 aDet(i).Token = objSS.Token
                 aDet(i).SStoRun = objSS.StepStratToRun
             Next
@@ -124,7 +125,7 @@ Public Class frmSSW
                 objSS.Pause = True
                 Dim oItem As C1.Win.C1FlexGrid.Row = cfgStrat.Rows.Add()
                 oItem.UserData = objSS
-                oItem(1) = g_objScripMaster.GetSymbol(stDet.Token, "L")
+                oItem(cCOLSYMBOL) = g_objScripMaster.GetSymbol(stDet.Token, "L")
                 ShowRow(oItem)
                 RequestBCastData(stDet.Token)
             Next
@@ -205,7 +206,7 @@ Public Class frmSSW
             Dim objSS As clsStepStrat = SelStrat()
             If objSS Is Nothing Then Exit Sub
             Dim oParams As Object = objSS.StepStratToRun
-            If frmSW2.EditFields(oParams, "Stepping Parameters - " & CStr(SelRow()(1))) Then
+            If frmSW2.EditFields(oParams, "Stepping Parameters - " & CStr(SelRow()(cCOLSYMBOL))) Then
                 If objSS.Pause Then
                     objSS.StepStratToRun = DirectCast(oParams, SSToRun)
                 Else

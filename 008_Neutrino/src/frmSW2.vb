@@ -65,9 +65,10 @@ Public Class frmSW2
     ''' </summary>
     Public ReadOnly Property SWDetails() As SWDetails()
         Get
-            Dim aDet(DataRows().Count - 1) As SWDetails
-            For i As Integer = 0 To DataRows().Count - 1
-                Dim objJS As clsJobStrat = DirectCast(DataRows()(i).UserData, clsJobStrat)
+            Dim lRows As List(Of C1.Win.C1FlexGrid.Row) = DataRows()
+            Dim aDet(lRows.Count - 1) As SWDetails
+            For i As Integer = 0 To lRows.Count - 1
+                Dim objJS As clsJobStrat = DirectCast(lRows(i).UserData, clsJobStrat)
                 aDet(i).Token = objJS.Token
                 aDet(i).JStoRun = objJS.JobStratToRun
             Next
@@ -115,7 +116,7 @@ Public Class frmSW2
                 objJS.Pause = True
                 Dim oItem As C1.Win.C1FlexGrid.Row = If(bAppend OrElse SelRow() Is Nothing, cfgStrat.Rows.Add(), cfgStrat.Rows.Insert(cfgStrat.Row + 1))
                 oItem.UserData = objJS
-                oItem(1) = g_objScripMaster.GetSymbol(stDet.Token, "L")
+                oItem(cCOLSYMBOL) = g_objScripMaster.GetSymbol(stDet.Token, "L")
                 ShowRow(oItem)
                 RequestBCastData(stDet.Token)
             Next
@@ -185,7 +186,7 @@ Public Class frmSW2
             Dim objJS As clsJobStrat = SelStrat()
             If objJS Is Nothing Then Exit Sub
             Dim oParams As Object = objJS.JobStratToRun
-            If EditFields(oParams, "Jobbing Parameters - " & CStr(SelRow()(1))) Then
+            If EditFields(oParams, "Jobbing Parameters - " & CStr(SelRow()(cCOLSYMBOL))) Then
                 objJS.JobStratToRun = DirectCast(oParams, JSToRun)
                 ShowRow(SelRow())
             End If

@@ -79,8 +79,8 @@ Public Class frmUpdMargin
     End Sub
 
     ''' <summary>
-    ''' Lists the margin record under the names the margin statement uses and fills the editable
-    ''' fields.
+    ''' Lists the margin record under the margin statement's names where it has one and fills
+    ''' the editable fields.
     ''' </summary>
     Public Sub PopulateMarginDetails(ByVal stMgn As MarginDetails)
         Try
