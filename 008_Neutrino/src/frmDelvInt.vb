@@ -76,16 +76,9 @@ Public Class frmDelvInt
         End Set
     End Property
 
-    ''' <summary>
-    ''' The quantity may not exceed the open position.
-    ''' </summary>
     Private Sub btnSubmit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSubmit.Click
         Try
             Dim iQty As Integer = Conv2Int(txtQty.Text)
-            If iQty <= 0 OrElse iQty > m_iQty Then
-                MsgBox("Quantity must be between 1 and " & m_iQty, MsgBoxStyle.Exclamation, "Delivery Intention")
-                Exit Sub
-            End If
             Dim stDI As New DelvIntention
             With stDI
                 .Seg = g_objScripMaster.GetSegment(m_iToken)

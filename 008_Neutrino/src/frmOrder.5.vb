@@ -89,11 +89,6 @@ Partial Public Class frmOrder
         Dim sngTrigger As Single = Conv2Sng(xtbTriggerPrice.Text)
         Dim iLot As Integer = Math.Max(1, m_OrderPacket.MarketLot)
 
-        If iQty <= 0 Then
-            MsgBox("Quantity should be greater than zero")
-            xtbQty.Focus()
-            Return False
-        End If
         If Not gblPref.QtyType(m_OrderPacket.Segment) AndAlso (iQty Mod iLot <> 0 OrElse iDiscQty Mod iLot <> 0) Then
             MsgBox("Quantity should be in multiple of regular lot size")
             xtbQty.Focus()
@@ -104,7 +99,7 @@ Partial Public Class frmOrder
             xtbQty.Focus()
             Return False
         End If
-        If sngLimit < 0 OrElse Not OnTickGrid(sngLimit) Then
+        If Not OnTickGrid(sngLimit) Then
             MsgBox("Limit Price should be in multiple of tick size")
             xtbLimitPrice.Focus()
             Return False
@@ -114,7 +109,7 @@ Partial Public Class frmOrder
             xtbLimitPrice.Focus()
             Return False
         End If
-        If sngTrigger < 0 OrElse Not OnTickGrid(sngTrigger) Then
+        If Not OnTickGrid(sngTrigger) Then
             MsgBox("Trigger Price should be in multiple of tick size")
             xtbTriggerPrice.Focus()
             Return False

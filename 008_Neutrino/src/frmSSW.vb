@@ -183,10 +183,6 @@ Public Class frmSSW
     Private Sub OnAddScrip(ByVal sender As Object, ByVal iToken As UInt32, ByVal iRowID As Integer)
         Try
             DirectCast(sender, Form).Close()
-            If RowOf(iToken) IsNot Nothing Then
-                MsgBox("This scrip/contract is already in the watch")
-                Exit Sub
-            End If
             Dim stDet(0) As SSDetails
             stDet(0).Token = iToken
             stDet(0).SStoRun.ClientCode = gblVar.ClCdForOrder

@@ -168,10 +168,6 @@ Public Class frmSW2
     Private Sub OnAddScrip(ByVal sender As Object, ByVal iToken As UInt32, ByVal iRowID As Integer)
         Try
             DirectCast(sender, Form).Close()
-            If RowOf(iToken) IsNot Nothing Then
-                MsgBox("This scrip/contract is already in the watch")
-                Exit Sub
-            End If
             Dim stDet(0) As SWDetails
             stDet(0).Token = iToken
             stDet(0).Dirty = True

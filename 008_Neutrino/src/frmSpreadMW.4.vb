@@ -600,16 +600,12 @@ Partial Public Class frmSpreadMW
         End Try
     End Sub
 
-    ' Adds the spread of the chosen underlying between the near and far expiries. Both legs in
-    ' one month is no spread and is refused; a pair the spread master lacks adds nothing.
+    ' Adds the spread of the chosen underlying between the near and far expiries; a pair the
+    ' spread master lacks adds nothing.
     Private Sub AddSelSpread()
         Dim eSeg As ExchSegment = SelSegment()
         Dim sNear As String = tscNrMonExpiry.Text.Trim, sFar As String = tscFrMonExpiry.Text.Trim
         If eSeg = ExchSegment.None OrElse tscUnderlying.Text.Trim = "" OrElse sNear = "" OrElse sFar = "" Then Exit Sub
-        If String.Compare(sNear, sFar, True) = 0 Then
-            MsgBox("Near month and far month expiry cannot be the same", MsgBoxStyle.Information, "Spread")
-            Exit Sub
-        End If
         If g_objSpreadMaster(eSeg) Is Nothing Then Exit Sub
         For Each dr As DataRow In g_objSpreadMaster(eSeg).Select("name='" & tscUnderlying.Text.Trim.Replace("'", "''") & "'")
             If SecondsFrom1980ToDt(Conv2Int(dr("NrMonExpiry"))).ToString("ddMMMyy").ToUpper = sNear.ToUpper AndAlso _

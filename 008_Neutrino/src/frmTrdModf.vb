@@ -148,10 +148,6 @@ Public Class frmTrdModf
                 MsgBox("Select the client code to move the trade to", MsgBoxStyle.Exclamation)
                 Exit Sub
             End If
-            If sNew = m_sOldClientCode Then
-                MsgBox("The trade already belongs to " & sNew, MsgBoxStyle.Exclamation)
-                Exit Sub
-            End If
             Dim stReq As TrdModf = m_stTrdModf
             stReq.ReqType = eRequestType.Modify
             stReq.OldClientType = m_OldProCli
