@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Imports ClassLibrary.mdlCommon
-Imports System.Runtime.InteropServices
 Partial Public Module Custom
 
     Partial Public Structure SpdOrderConf
