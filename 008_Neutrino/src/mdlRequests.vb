@@ -396,7 +396,7 @@ Public Module mdlRequests
     Public Sub RequestIncrScripMaster()
         Try
             g_objScripMaster.DwnldComp = False
-            ' Only segments enabled for viewing, from BSECM to MCXSX, are marked Requested.
+            ' Only segments enabled for viewing, from BSECash to MCXSXCASH, are marked Requested.
             For iCntr As ExchSegment = ExchSegment.BSECash To ExchSegment.MCXSXCASH
                 If gblVar.Seg4Viewing(iCntr) Then g_objScripMaster.DwnldStatus(iCntr) = eDwnldStatus.Requested
             Next
