@@ -11,8 +11,9 @@ Imports GalneVex.Custom
 Public Module mdlAuth
     Public Class clsUser
         Public UserID, Password, PAN, Name, TrustedMachine As String
-        ' The passwords as the terminal sends them (MD5), changed by mdlSession; the machine of the last login.
+        ' The passwords as the terminal sends them (MD5), changed by mdlSession; the machine and time of the last login.
         Public PwdHash, TransPwdHash, MachineID As String
+        Public LastLogin As Date
         Public ClientType As UShort
         Public Rights As Byte
         Public IDBound As Boolean
@@ -132,7 +133,9 @@ Public Module mdlAuth
         stResp.ClientCode = oUser.UserID
         stResp.ClientName = oUser.Name
         stResp.ServerDt = Now
-        stResp.LastLogin = Now
+        ' The previous login while the stand-in runs; before the first, none (the field's zero, 1980).
+        If oUser.LastLogin <> Nothing Then stResp.LastLogin = oUser.LastLogin
+        oUser.LastLogin = Now
         stResp.Seg4Trading = SegBits()
         stResp.Seg4Viewing = SegBits()
         stResp.MaxScripsInMW = 250
