@@ -21,18 +21,7 @@ Public Class MarginTests
         Dim iTrades As Integer = NeutrinoSession.OnUI(Function() g_objTradeBook.dtCopy.Rows.Count)
 
         ' A trade: buy 5 SBIN at market in the order form.
-        Dim frm As frmOrder = NeutrinoSession.OnUI(Function()
-                                                       Dim f As New frmOrder(New Drawing.Rectangle) With {.Token = SBIN, .RequestType = eRequestType.Place, .OrderType = eOrderType.Buy, .MdiParent = g_objMDINeutrino}
-                                                       f.Show()
-                                                       f.Controls.Find("xtbQty", True)(0).Text = "5"
-                                                       f.Controls.Find("xtbLimitPrice", True)(0).Text = "0"
-                                                       Return f
-                                                   End Function)
-        g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub()
-                                                           CType(frm.Controls.Find("btnPlace", True)(0), Button).PerformClick()
-                                                           Dim btnConfirm As Button = CType(frm.Controls.Find("btnConfirm", True)(0), Button)
-                                                           If btnConfirm.Visible Then btnConfirm.PerformClick()
-                                                       End Sub))
+        OrderTests.PlaceOrder(SBIN, eOrderType.Buy, "5", "0")
         NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objTradeBook.dtCopy.Rows.Count) > iTrades, "the trade")
 
         ' Books > Margin, the client picked, Refresh. The grid takes the shipped layout (MgnStat.grd,

@@ -27,7 +27,7 @@ Public Class OrderTests
     ' Places an order as OpenOrderForm opens the form from a market watch row, then Place (and
     ' Confirm where the preferences ask for it); a refusal would show a message box, so the
     ' clicks are posted.
-    Private Shared Function PlaceOrder(ByVal uToken As UInteger, ByVal OrdType As eOrderType, ByVal sQty As String, ByVal sPrice As String) As frmOrder
+    Friend Shared Function PlaceOrder(ByVal uToken As UInteger, ByVal OrdType As eOrderType, ByVal sQty As String, ByVal sPrice As String) As frmOrder
         Dim frm As frmOrder = Nothing
         NeutrinoSession.OnUI(Function()
                                  frm = New frmOrder(New Drawing.Rectangle)

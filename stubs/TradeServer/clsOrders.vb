@@ -316,28 +316,12 @@ Partial Public Class clsOrders
                 m_alSpdOrders.Add(stReq)
             End If
 
-            Dim stConf As New SPDExchConf
-            stConf.ReqType = stReq.ReqType
-            stConf.Segment = stReq.Segment
-            stConf.Leg1OrderType = stReq.Leg1Inst.OrderType
-            stConf.Leg2OrderType = stReq.Leg2Inst.OrderType
-            stConf.Leg1Token = stReq.Leg1Inst.Token
-            stConf.Leg2Token = stReq.Leg2Inst.Token
-            stConf.QtyType = stReq.QtyType
-            stConf.Qty = stReq.Qty
+            Dim stConf As SPDExchConf = SpdConfFields(New SPDExchConf, stReq, stReq.Status)
             stConf.DiscQty = stReq.DiscQty
-            stConf.MarketLot = stReq.MarketLot
-            stConf.Price = stReq.LimitPrice
-            stConf.ClientCode = stReq.ClientCode
-            stConf.OrderRequesterCode = stReq.OrderRequesterCode
-            stConf.StratID = stReq.StratID
-            stConf.BrokerOrderID = stReq.BrokerOrderID
             stConf.ExchOrderID = stReq.ExchOrderID
             stConf.ExchOrderTime = Now
-            stConf.Msg = stReq.Status
             stConf.TimeInForce = stReq.TimeInForce
             stConf.ValidityDate = stReq.ValidityDate
-            stConf.ClientType = stReq.ClientType
             oConn.Send(MessageCodes.SpdExchConf, stConf)
             Log(oConn.Name & " spread " & stReq.ReqType.ToString & " " & stReq.BrokerOrderID & " " & stReq.Status)
             If stReq.PendQty > 0 Then TrySpdFill(If(iIndex >= 0, iIndex, m_alSpdOrders.Count - 1), oConn)
@@ -388,7 +372,18 @@ Partial Public Class clsOrders
     End Sub
 
     Private Function ToSpdConf(ByVal stReq As SPDOrderRequest, ByVal iStatus As Short, ByVal sMsg As String) As SpdOrderConf
-        Dim st As New SpdOrderConf
+        Dim st As SpdOrderConf = SpdConfFields(New SpdOrderConf, stReq, sMsg)
+        st.LocalOrderID = stReq.LocalOrderID
+        st.BrokerOrderTime = stReq.BrokerOrderTime
+        st.LocalStratID = stReq.LocalStratID
+        st.Status = iStatus
+        Return st
+    End Function
+
+    ''' <summary>The fields a spread's order confirmation and its exchange confirmation take alike
+    ''' from the request, set late-bound on st (a boxed SpdOrderConf or SPDExchConf); the segment
+    ''' before the price it scales.</summary>
+    Private Function SpdConfFields(ByVal st As Object, ByVal stReq As SPDOrderRequest, ByVal sMsg As String) As Object
         st.ReqType = stReq.ReqType
         st.Segment = stReq.Segment
         st.Leg1OrderType = stReq.Leg1Inst.OrderType
@@ -397,12 +392,8 @@ Partial Public Class clsOrders
         st.Leg2Token = stReq.Leg2Inst.Token
         st.ClientCode = stReq.ClientCode
         st.OrderRequesterCode = stReq.OrderRequesterCode
-        st.LocalOrderID = stReq.LocalOrderID
         st.BrokerOrderID = stReq.BrokerOrderID
-        st.BrokerOrderTime = stReq.BrokerOrderTime
-        st.LocalStratID = stReq.LocalStratID
         st.StratID = stReq.StratID
-        st.Status = iStatus
         st.QtyType = stReq.QtyType
         st.Qty = stReq.Qty
         st.MarketLot = stReq.MarketLot
