@@ -15,23 +15,7 @@ Public Class frmCashLookup
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        Me.StartPosition = FormStartPosition.Manual
-        Dim objFS As New FormSettings.clsFormSettings
-        With objFS
-            .ParentForm = Me
-            .FormName = Me.Name
-            .UserId = gblVar.UserID
-            .Location = rect.Location
-            .CloseOnEscapeKey = True
-            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
-        End With
-        m_objGS = New GridSettings.clsGridSettings
-        With m_objGS
-            .ParentForm = Me
-            .GridName = "CashLookup"
-            .Grid = cfgScrips
-            .UserId = gblVar.UserID
-        End With
+        m_objGS = frmSelScrip.LookupSettings(Me, rect, cfgScrips, "CashLookup")
     End Sub
 
     Public Property Segment() As ExchSegment
@@ -65,22 +49,11 @@ Public Class frmCashLookup
         End Try
     End Sub
 
-    Private Sub btnFind_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFind.Click
-        Try
-            FindScrips()
-        Catch ex As Exception
-            ErrorLog(ex)
-        End Try
-    End Sub
-
-    Private Sub FindScrips()
+    Private Sub FindScrips() Handles btnFind.Click
         Try
             cfgScrips.Rows.Count = cfgScrips.Rows.Fixed
-            Dim dt As DataTable = g_objScripMaster.GetMasterDT(m_Segment)
-            If Not dt Is Nothing Then
-                Dim sFind As String = txtFind.Text.Trim.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]")
-                Dim sFilter As String = If(sFind.Length = 0, "", "Name LIKE '" & sFind & "*' OR CoName LIKE '*" & sFind & "*'")
-                Dim drs() As DataRow = dt.Select(sFilter, "Name, Series")
+            Dim drs() As DataRow = frmSelScrip.FindRows(m_Segment, txtFind.Text, "Name LIKE '{0}*' OR CoName LIKE '*{0}*'", "Name, Series")
+            If Not drs Is Nothing Then
                 cfgScrips.Rows.Count = cfgScrips.Rows.Fixed + Math.Min(drs.Length, cMAXROWS)
                 For i As Integer = 0 To Math.Min(drs.Length, cMAXROWS) - 1
                     With cfgScrips.Rows(cfgScrips.Rows.Fixed + i)

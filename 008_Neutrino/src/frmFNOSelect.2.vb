@@ -19,7 +19,7 @@ Partial Public Class frmFNOSelect
                 If stResp.Tokens Is Nothing Then Continue For
                 For Each stToken As GalneVex.Custom.Token In stResp.Tokens
                     If stToken.ScripCode <> 0 Then
-                        AddContract(stToken.ScripCode, g_objScripMaster.GetMarketLot(stToken.ScripCode).ToString)
+                        frmSelScrip.AddContract(cfgContracts, "Contract", stToken.ScripCode, g_objScripMaster.GetMarketLot(stToken.ScripCode).ToString)
                     End If
                 Next
             Next

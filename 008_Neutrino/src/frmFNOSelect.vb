@@ -16,23 +16,7 @@ Public Class frmFNOSelect
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        Me.StartPosition = FormStartPosition.Manual
-        Dim objFS As New FormSettings.clsFormSettings
-        With objFS
-            .ParentForm = Me
-            .FormName = Me.Name
-            .UserId = gblVar.UserID
-            .Location = rect.Location
-            .CloseOnEscapeKey = True
-            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
-        End With
-        m_objGS = New GridSettings.clsGridSettings
-        With m_objGS
-            .ParentForm = Me
-            .GridName = "FNOSelect"
-            .Grid = cfgContracts
-            .UserId = gblVar.UserID
-        End With
+        m_objGS = frmSelScrip.LookupSettings(Me, rect, cfgContracts, "FNOSelect")
     End Sub
 
     Public Property Segment() As ExchSegment
@@ -107,22 +91,13 @@ Public Class frmFNOSelect
             Dim sExp As String = cmbExpiry.Text
             For Each dr As DataRow In UnderlyingRows("")
                 If sExp = cALLEXP OrElse ExpiryText(dr("Expiry")) = sExp Then
-                    AddContract(CUInt(Val(dr("ScripCode") & "")), dr("MktLot") & "")
+                    frmSelScrip.AddContract(cfgContracts, "Contract", CUInt(Val(dr("ScripCode") & "")), dr("MktLot") & "")
                 End If
             Next
             lblCount.Text = cfgContracts.Rows.Count - cfgContracts.Rows.Fixed & " contracts"
         Catch ex As Exception
             ErrorLog(ex)
         End Try
-    End Sub
-
-    ''' <summary>A row for the contract at the foot of the list.</summary>
-    Private Sub AddContract(ByVal iToken As UInt32, ByVal sLot As String)
-        With cfgContracts.Rows.Add()
-            .Item("Contract") = g_objScripMaster.GetSymbol(iToken)
-            .Item("Lot") = sLot
-            .Item("Token") = iToken
-        End With
     End Sub
 
     Private Function ExpiryText(ByVal oExpiry As Object) As String

@@ -18,23 +18,7 @@ Public Class frmSelScrip
 
     Public Sub New(ByVal rect As Rectangle, ByVal iRowID As Integer)
         InitializeComponent()
-        Me.StartPosition = FormStartPosition.Manual
-        Dim objFS As New FormSettings.clsFormSettings
-        With objFS
-            .ParentForm = Me
-            .FormName = Me.Name
-            .UserId = gblVar.UserID
-            .Location = rect.Location
-            .CloseOnEscapeKey = True
-            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
-        End With
-        m_objGS = New GridSettings.clsGridSettings
-        With m_objGS
-            .ParentForm = Me
-            .GridName = "SelScrip"
-            .Grid = cfgScrips
-            .UserId = gblVar.UserID
-        End With
+        m_objGS = LookupSettings(Me, rect, cfgScrips, "SelScrip")
         m_iRowID = iRowID
         For i As Integer = 0 To m_abPermit.Length - 1
             m_abPermit(i) = True
@@ -130,33 +114,63 @@ Public Class frmSelScrip
         End Try
     End Sub
 
-    Private Sub btnFind_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFind.Click
-        Try
-            FindScrips()
-        Catch ex As Exception
-            ErrorLog(ex)
-        End Try
-    End Sub
-
-    Private Sub FindScrips()
+    Private Sub FindScrips() Handles btnFind.Click
         Try
             cfgScrips.Rows.Count = cfgScrips.Rows.Fixed
-            Dim dt As DataTable = g_objScripMaster.GetMasterDT(m_Segment)
-            If Not dt Is Nothing Then
-                Dim sFind As String = txtFind.Text.Trim.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]")
-                Dim drs() As DataRow = dt.Select(If(sFind.Length = 0, "", "Name LIKE '" & sFind & "*'"), "Name, Expiry, StrikePrice")
+            Dim drs() As DataRow = FindRows(m_Segment, txtFind.Text, "Name LIKE '{0}*'", "Name, Expiry, StrikePrice")
+            If Not drs Is Nothing Then
                 For i As Integer = 0 To Math.Min(drs.Length, cMAXROWS) - 1
-                    Dim iToken As UInt32 = CUInt(Val(drs(i)("ScripCode") & ""))
-                    With cfgScrips.Rows.Add()
-                        .Item("Symbol") = g_objScripMaster.GetSymbol(iToken)
-                        .Item("Lot") = drs(i)("MktLot") & ""
-                        .Item("Token") = iToken
-                    End With
+                    AddContract(cfgScrips, "Symbol", CUInt(Val(drs(i)("ScripCode") & "")), drs(i)("MktLot") & "")
                 Next
             End If
         Catch ex As Exception
             ErrorLog(ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' The form and grid settings of a lookup window (this one, frmCashLookup, frmFNOSelect) shown
+    ''' at rect; an empty size keeps the designed one.
+    ''' </summary>
+    Friend Shared Function LookupSettings(ByVal frm As Form, ByVal rect As Rectangle, ByVal cfg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal sGridName As String) As GridSettings.clsGridSettings
+        frm.StartPosition = FormStartPosition.Manual
+        Dim objFS As New FormSettings.clsFormSettings
+        With objFS
+            .ParentForm = frm
+            .FormName = frm.Name
+            .UserId = gblVar.UserID
+            .Location = rect.Location
+            .CloseOnEscapeKey = True
+            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(frm.Size, frm.ClientSize))
+        End With
+        Dim objGS As New GridSettings.clsGridSettings
+        With objGS
+            .ParentForm = frm
+            .GridName = sGridName
+            .Grid = cfg
+            .UserId = gblVar.UserID
+        End With
+        Return objGS
+    End Function
+
+    ''' <summary>
+    ''' The segment's master rows that fit sFilter, {0} standing for the text sought (escaped for
+    ''' LIKE); all rows for no text, Nothing where the segment has no master.
+    ''' </summary>
+    Friend Shared Function FindRows(ByVal eSeg As ExchSegment, ByVal sText As String, ByVal sFilter As String, ByVal sSort As String) As DataRow()
+        Dim dt As DataTable = g_objScripMaster.GetMasterDT(eSeg)
+        If dt Is Nothing Then Return Nothing
+        Dim sFind As String = sText.Trim.Replace("'", "''").Replace("[", "[[]").Replace("*", "[*]").Replace("%", "[%]")
+        Return dt.Select(If(sFind.Length = 0, "", String.Format(sFilter, sFind)), sSort)
+    End Function
+
+    ''' <summary>A row for the contract at the foot of the grid: its symbol (in column sSymCol), lot and token.</summary>
+    Friend Shared Sub AddContract(ByVal cfg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal sSymCol As String, ByVal iToken As UInt32, ByVal sLot As String)
+        With cfg.Rows.Add()
+            .Item(sSymCol) = g_objScripMaster.GetSymbol(iToken)
+            .Item("Lot") = sLot
+            .Item("Token") = iToken
+        End With
     End Sub
 
     Private Sub btnAdd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnAdd.Click, cfgScrips.DoubleClick
