@@ -199,6 +199,7 @@ Public Class frmLogin
                 .isTMDefined = IsSet(resp.IsTMDefined)
                 .isTM = IsSet(resp.IsTM)
                 .isIDBound = IsSet(resp.IsIDBound)
+                g_sLoginRestriction = resp.Msg
                 .AdvCharting = resp.AdvCharting
                 .AdvTerminal = resp.AdvTerminal
                 .RunAlgo = resp.RunAlgo

@@ -148,6 +148,8 @@ Public Module mdlAuth
         stResp.Rights = oUser.Rights
         stResp.BrokerID = "STANDIN"
         stResp.Msg = "Login successful"
+        ' A bound ID on another machine: the terminal shows this text and closes.
+        If oUser.IDBound AndAlso oUser.TrustedMachine <> "*" AndAlso String.Compare(oUser.TrustedMachine, stReq.MachineID, True) <> 0 Then stResp.Msg = oUser.UserID & " is bound to another machine"
         stResp.IsTMDefined = If(oUser.TrustedMachine = "", "N", "Y")
         stResp.IsTM = If(oUser.TrustedMachine = "*" OrElse String.Compare(oUser.TrustedMachine, stReq.MachineID, True) = 0, "Y", "N")
         stResp.IsIDBound = If(oUser.IDBound, "Y", "N")
