@@ -23,20 +23,20 @@ Public Class ChartTests
             New Type() {GetType(Boolean), GetType(UInteger), GetType(String), GetType(ChartInfo), GetType(Drawing.Rectangle), GetType(eChartPeriod), GetType(Boolean)})
         NeutrinoSession.OnUI(Function() miOpen.Invoke(Nothing, New Object() {True, RELIANCE, "RELIANCE", New ChartInfo, New Drawing.Rectangle, eChartPeriod.EndOfDay, False}))
 
-        Dim frm As xCharts.frmChart = Nothing
+        ' The bars the chart draws (its own field).
+        Dim frm As xCharts.frmChart = Nothing, aTicks() As TickData = {}
         NeutrinoSession.WaitFor(Function()
                                     frm = g_objChartForms.GetCharts(RELIANCE).FirstOrDefault
-                                    Return frm IsNot Nothing AndAlso frm.DataDownloaded AndAlso frm.Ticks.Length > 0
+                                    If frm IsNot Nothing Then aTicks = CType(GetType(xCharts.frmChart).GetField("m_Ticks2Plot", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm), TickData())
+                                    Return frm IsNot Nothing AndAlso frm.DataDownloaded AndAlso aTicks.Length > 0
                                 End Function, "the chart's bars")
 
         Dim oScrip As TradeServer.clsMarket.clsScrip = TradeServer.mdlMain.g_objMarket.GetScrip(RELIANCE)
         Dim lBars As List(Of GalneVex.Custom.EOD_Data) = TradeServer.mdlMain.g_objMarket.GetBars(oScrip)
-        Dim aTicks() As TickData = frm.Ticks
         Assert.Equal(lBars.Count, aTicks.Length)
         For i As Integer = 0 To lBars.Count - 2
             Assert.Equal(lBars(i).TradeDt, aTicks(i).dt)
-            Assert.Equal(lBars(i).Close, aTicks(i).Close)
-            Assert.Equal(lBars(i).High, aTicks(i).High)
+            Assert.Equal({lBars(i).Open, lBars(i).High, lBars(i).Low, lBars(i).Close}, {aTicks(i).Open, aTicks(i).High, aTicks(i).Low, aTicks(i).Close})
         Next
         ' Today's bar ends at the last price.
         Assert.Equal(Date.Today, aTicks(aTicks.Length - 1).dt)

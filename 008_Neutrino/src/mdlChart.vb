@@ -252,7 +252,13 @@ Module mdlChart
                         .Focus()
                         If bDoNotDownLoadData Then
                             .Ticks = stTickData
-                            .DataDownloaded = True
+                            If ChartPeriod = eChartPeriod.EndOfDay Then
+                                ' Daily bars go in as in RequestEoDData's reply (ProcessEoD).
+                                .TotDataPkts = 1
+                                .DataPktRecd = 1
+                            Else
+                                .DataDownloaded = True
+                            End If
                             .StartDataPoint = 0
                             ' If every record had Close 0, Ticks is empty and this sets
                             ' EndDataPoint to -1.

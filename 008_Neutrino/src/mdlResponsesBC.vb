@@ -1329,7 +1329,10 @@ NextMW:
                         ' to show the full range.
                         If objChart.Token = EoD.Token AndAlso objChart.ChartPeriod = TechStudies.mdlStruct.eChartPeriod.EndOfDay Then
                             objChart.Ticks = CData
-                            objChart.DataDownloaded = True
+                            ' Handed over as xCharts' own start hands its daily bars (all in one
+                            ' packet), so that the chart takes each one as a whole day's bar.
+                            objChart.TotDataPkts = 1
+                            objChart.DataPktRecd = 1
                             objChart.StartDataPoint = 0
                             objChart.EndDataPoint = objChart.Ticks.Length - 1
                             objChart.DrawChart(False, True)

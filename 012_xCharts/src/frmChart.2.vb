@@ -214,6 +214,10 @@ Partial Public Class frmChart
                 Next
             Else
                 Me.m_Ticks = Value
+                ' New data: ChkIDDataPts finds its intraday and today's start points afresh (a
+                ' reused chart may have held daily bars before).
+                Me.m_iTDDataPt = 0
+                Me.m_iIDDataPt = 0
             End If
         End Set
     End Property
