@@ -281,9 +281,15 @@ Module mdlChart
     Public Sub OpenChart(ByVal iToken As UInteger, ByVal rect As Rectangle)
         Try
             ' This overload always opens a new chart form, because bCtrlPressed is passed as
-            ' True, and it uses BTICK.
-            OpenChart(True, iToken, g_objScripMaster.GetSymbol(iToken, "L"), New ChartInfo, rect, _
-                      eChartPeriod.BTICK)
+            ' True, and it uses BTICK for a scrip. A token no scrip has is an index's (its code +
+            ' 199999): it opens as the index strip opens its chart, daily, under the index's name.
+            Dim sSymbol As String = g_objScripMaster.GetSymbol(iToken, "L")
+            If sSymbol = "" Then
+                OpenChart(True, iToken, CType(CInt(iToken) - 199999, eIndices).ToString, New ChartInfo, rect, eChartPeriod.dy, True)
+            Else
+                OpenChart(True, iToken, sSymbol, New ChartInfo, rect, _
+                          eChartPeriod.BTICK)
+            End If
         Catch ex As Exception
             ErrorLog(ex)
         End Try
