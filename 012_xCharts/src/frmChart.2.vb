@@ -214,10 +214,16 @@ Partial Public Class frmChart
                 Next
             Else
                 Me.m_Ticks = Value
-                ' New data: ChkIDDataPts finds its intraday and today's start points afresh (a
-                ' reused chart may have held daily bars before).
+                ' New data: ChkIDDataPts finds its intraday and today's start points afresh and
+                ' the bars are grouped and placed afresh, as for a new token (a chart replaced
+                ' under the same token may have held intraday ticks or daily bars before).
                 Me.m_iTDDataPt = 0
                 Me.m_iIDDataPt = 0
+                ReDim Me.m_Ticks2Plot(-1)
+                Me.m_i2PlotStart = 0
+                Me.m_i2PlotStDtPt = 0
+                Me.m_i2PlotEnd = 0
+                Me.m_i2PlotEnDtPt = 0
             End If
         End Set
     End Property
