@@ -62,6 +62,14 @@ Public Class frmFgtPwd
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A refused request (ProcessRespMsg): Submit again, for a corrected entry.
+    ''' </summary>
+    Public Sub Refused()
+        lblStatus.Text = String.Empty
+        btnSubmit.Enabled = True
+    End Sub
+
     Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Try
             Me.Close()

@@ -22,13 +22,15 @@ Partial Public Module mdlResponsesRC
             Dim stRespMsg As New RespMsg
             stRespMsg = Bytes2Struct(BytesRecd, stRespMsg.GetType)
 
-            ' A successful reply to 6652 closes the forgot-password form; the server text is shown
-            ' whatever the code or outcome.
+            ' A successful reply to 6652 closes the forgot-password form, a refusal lets it send
+            ' again; the server text is shown whatever the code or outcome.
             ' The reply comes on the link's thread: the form is closed and the text shown on the
             ' window's own thread.
             If stRespMsg.MsgCd = 6652 Then 'Forget Password
                 If stRespMsg.Success = True Then
                     g_objFrmFgtPwd.Invoke(New MethodInvoker(AddressOf g_objFrmFgtPwd.Close))
+                Else
+                    g_objFrmFgtPwd.Invoke(New MethodInvoker(AddressOf g_objFrmFgtPwd.Refused))
                 End If
                 g_objMDINeutrino.PopUpMsg(stRespMsg.Msg)
             Else
