@@ -32,6 +32,8 @@ Partial Public Class clsTabDockUndock
     ''' </summary>
     Public Sub Undock(ByVal tpg As TabPage)
         Try
+            ' A double-click on a tab strip with no page left passes none.
+            If tpg Is Nothing Then Exit Sub
             ' Only direct children are checked: a page that directly holds a TabControl stays
             ' docked.
             For Each ctrl As Control In tpg.Controls
@@ -77,6 +79,7 @@ Partial Public Class clsTabDockUndock
             frm.ShowInTaskbar = False
 
             frm.Show()
+            ReqQuotes(frm)
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
@@ -154,6 +157,7 @@ Partial Public Class clsTabDockUndock
                     TransferControls(frm, tpg)
                     m_tab.TabPages.Insert(iTg, tpg)
                     m_tab.SelectedTab = tpg
+                    ReqQuotes(tpg)
                     Exit Sub
                 End If
                 iTg += 1
@@ -164,11 +168,22 @@ Partial Public Class clsTabDockUndock
             TransferControls(frm, tpg)
             m_tab.TabPages.Insert(iTg, tpg)
             m_tab.SelectedTab = tpg
+            ReqQuotes(tpg)
 
 
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Asks again for the quotes of a market watch that has moved: a quote that came while the
+    ''' watch was in neither window stopped its feed.
+    ''' </summary>
+    Private Sub ReqQuotes(ByVal ctlParent As Control)
+        For Each ctl As Control In ctlParent.Controls
+            If TypeOf ctl Is frmMarketWatch Then RequestBCastData(CType(ctl, frmMarketWatch).GetTokens())
+        Next
     End Sub
 
 End Class

@@ -212,6 +212,16 @@ Partial Module mdlResponsesBC
                         End If
                     Next
 
+                ElseIf TypeOf frm Is clsTabDockUndock.frmTP Then
+                    ' A watch page undocked from its tab window floats in a frmTP of its own.
+                    For Each ctl As Control In frm.Controls
+                        If TypeOf ctl Is frmMarketWatch Then
+                            If CType(ctl, frmMarketWatch).ProcessMW_F(MW) = True OrElse MwDataSent = True Then MwDataSent = True
+                        ElseIf TypeOf ctl Is frmSpreadMW Then
+                            If CType(ctl, frmSpreadMW).ProcessMW_F(MW) = True OrElse MwDataSent = True Then MwDataSent = True
+                        End If
+                    Next
+
                 ElseIf frm.Name.ToUpper = "frmTabsCH".ToUpper Then
                     Dim objFrmTabs As frmTabsCH
                     objFrmTabs = CType(frm, frmTabsCH)
