@@ -329,11 +329,9 @@ NextMW:
                 al.Add(stT)
                 g_htTickData(stMW.Token) = al
             End If
-            If g_htLastTick.Contains(stMW.Token) = True Then
-                g_htLastTick(stMW.Token) = stT
-            Else
-                g_htLastTick.Add(stMW.Token, stT)
-            End If
+            ' The indexer adds or replaces under the table's own lock: two pool threads with the
+            ' first quotes of one token can both get here.
+            g_htLastTick(stMW.Token) = stT
         Catch ex As Exception
             ErrorLog(ex)
         End Try
