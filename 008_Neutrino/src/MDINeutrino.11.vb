@@ -180,7 +180,8 @@ Partial Public Class MDINeutrino
                     For Each tpTab As TabPage In foTab.tabForms.TabPages
                         Dim frm As Form = tpTab.Controls(0)
                         Dim arrList As ArrayList = GetDet2Save(iChart, iMD, frm.Name.ToUpper, frm, bSaveCoord)
-                        arrTemp.Add(arrList(0))
+                        ' A browser page has no Case here, so it gives an empty list.
+                        If arrList.Count > 0 Then arrTemp.Add(arrList(0))
                     Next
 
                 Case "frmTabs".ToUpper
