@@ -260,6 +260,16 @@ Public Class frmHeatMap
         End Try
 
     End Sub
+    ''' <summary>
+    ''' The sort timer stops with the window: its Sort would Invoke on the closed form.
+    ''' </summary>
+    Private Sub frmHeatMap_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        Try
+            If Not m_timer Is Nothing Then m_timer.Dispose()
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
+    End Sub
     Private Sub frmHeatMap_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
         Try
             If e.Button = Windows.Forms.MouseButtons.Right Then
