@@ -253,6 +253,9 @@ Public Class frmMargin
 
     Private Sub cmbClientCode_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles cmbClientCode.Validated
         Try
+            ' Nothing is picked when the combo is empty (opened from the margin summary) or left
+            ' blank: the global code stays.
+            If cmbClientCode.SelectedItem Is Nothing Then Exit Sub
             Dim strClCd As String = DirectCast(cmbClientCode.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString.ToUpper
             If gblVar.ClientCode <> strClCd Then
                 Dim strCel As String = strClCd
