@@ -35,12 +35,8 @@ Public Class SessionTests
         NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objFrmChgPwd.IsDisposed), "password changed")
     End Sub
 
-    <Fact>
-    Public Sub ChangePassword_InTheChangePasswordWindow_TheNewPasswordLogsIn()
-        m_oSession.LogIn()
-        ChangePassword("demo@123", "newpw@11")
-
-        ' File > Logout, answered Yes, then File > Login with the new password.
+    ' File > Logout, answered Yes, then File > Login with sPassword.
+    Private Shared Sub LogOutAndIn(ByVal sPassword As String)
         ClickMenu("mnuFile_LogOut")
         Dim frmMsg As Form = Nothing
         NeutrinoSession.WaitFor(Function()
@@ -65,11 +61,46 @@ Public Class SessionTests
         ' The logoff reply's clean-up (it clears the user ID) ends on the interactive link's thread.
         Threading.Thread.Sleep(2000)
         ClickMenu("mnuFile_Login")
-        NeutrinoSession.TryLogin("newpw@11")
-        NeutrinoSession.WaitFor(Function() gblVar.AppLoginStatus AndAlso g_objRC.IsConnected, "login with the new password")
+        NeutrinoSession.TryLogin(sPassword)
+        NeutrinoSession.WaitFor(Function() gblVar.AppLoginStatus AndAlso g_objRC.IsConnected, "login again")
+    End Sub
+
+    <Fact>
+    Public Sub ChangePassword_InTheChangePasswordWindow_TheNewPasswordLogsIn()
+        m_oSession.LogIn()
+        ChangePassword("demo@123", "newpw@11")
+        LogOutAndIn("newpw@11")
 
         ' The other tests' session keeps its password.
         ChangePassword("newpw@11", "demo@123")
+    End Sub
+
+    <Fact>
+    Public Sub MarketAlert_ListedAtLogout_ComesBackWithTheWorkspaceAtTheNextLogin()
+        m_oSession.LogIn()
+        ' Market > Market Alerts; RELIANCE (2885), Price > 3000, Add.
+        ClickMenu("mnuMarket_MarketAlerts")
+        Dim cmbCond As ComboBox = Nothing
+        NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function()
+                                                                     cmbCond = CType(g_objfrmMktAlert.Controls.Find("cmbPriceCond", True)(0), ComboBox)
+                                                                     Return cmbCond.Items.Count > 3 AndAlso TypeOf cmbCond.Items(3) Is ClassLibrary.clsValDescPair
+                                                                 End Function), "alert window")
+        NeutrinoSession.OnUI(Function()
+                                 g_objfrmMktAlert.ScripCode = 2885UI
+                                 cmbCond.SelectedIndex = 3
+                                 g_objfrmMktAlert.Controls.Find("xtbPrice", True)(0).Text = "3000"
+                                 CType(g_objfrmMktAlert.Controls.Find("btnAddAlert", True)(0), Button).PerformClick()
+                                 Return True
+                             End Function)
+        Dim frmOld As frmMarketAlert = g_objfrmMktAlert
+        Assert.Equal(1, frmOld.Alerts.Count)
+
+        LogOutAndIn("demo@123")
+        NeutrinoSession.WaitFor(Function() g_objfrmMktAlert IsNot frmOld AndAlso g_objfrmMktAlert.Alerts.Count = 1, "alert restored")
+        Dim stMA As mdlCommon1.MktAlert = CType(g_objfrmMktAlert.Alerts.Values.Cast(Of Object).First, mdlCommon1.MktAlert)
+        Assert.Equal(2885UI, stMA.ScripCode)
+        Assert.Equal(eComparisonOper.gt, stMA.PriceCond)
+        Assert.Equal(3000.0F, stMA.Price)
     End Sub
 
 End Class

@@ -113,6 +113,8 @@ Partial Public Class MDINeutrino
                     End If
                     g_objfrmMktAlert.Alerts = CType(MktAlertData(0), Hashtable)
                     g_objfrmMktAlert.Tokens = CType(MktAlertData(1), Hashtable)
+                    ' Shown as from the menu: its alerts are checked and saved again at the next logout.
+                    OpenMarketAlert(Me.mnuMarket_MarketAlerts, FrmRect)
                 ElseIf Key = "frmReport".ToUpper OrElse Key = "g_objFrmReport".ToUpper _
                     OrElse Key = "g_objFrmOrdBook".ToUpper OrElse Key = "g_objFrmTrdBook".ToUpper _
                     OrElse Key = "g_objFrmNetPosn".ToUpper OrElse Key = "g_objFrmExerBook".ToUpper OrElse Key = "g_objFrmDealerRep".ToUpper Then

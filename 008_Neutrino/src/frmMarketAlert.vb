@@ -58,6 +58,10 @@ Public Class frmMarketAlert
         End Get
         Set(ByVal value As Hashtable)
             m_htAlerts = value
+            ' New alerts are numbered after the restored ones.
+            For Each iAlertNo As Integer In value.Keys
+                m_iAlertNo = Math.Max(m_iAlertNo, iAlertNo)
+            Next
         End Set
     End Property
 

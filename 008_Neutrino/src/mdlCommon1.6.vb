@@ -791,6 +791,7 @@ Partial Public Module mdlCommon1
     Dim SliceIn As Integer
   End Structure
 
+  <Serializable()> _
   Partial Public Structure MktAlert
     Dim ScripCode As UInt32
     Dim Price As Single
