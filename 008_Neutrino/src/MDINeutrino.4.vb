@@ -300,6 +300,9 @@ Partial Public Class MDINeutrino
                 gblVar.ClientCode = String.Empty
 
                 CloseAlllinks()
+                ' The closed windows held the keyboard: the main window takes it, so that its
+                ' shortcuts (Ctrl+L) work again.
+                Me.Focus()
                 '---Inorder To Make The Login Window Appear in Foucs---
 
                 System.Windows.Forms.Application.DoEvents()
