@@ -240,6 +240,10 @@ Partial Public Class MDINeutrino
                 ' Any exception here is logged and not rethrown, so callers are never told whether
                 ' the close happened.
                 g_ofrmRepDnldProg.Close()
+                ' Mono keeps a window open that is closed while another is modal (the login's
+                ' trusted-machine question): it is hidden (which takes it off the Windows list) and
+                ' goes all the same.
+                If Not g_ofrmRepDnldProg.IsDisposed Then g_ofrmRepDnldProg.Hide() : g_ofrmRepDnldProg.Dispose()
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -279,6 +283,10 @@ Partial Public Class MDINeutrino
             Else
                 ' Any exception here is logged, not rethrown.
                 g_objFrmLoadMasters.Close()
+                ' Mono keeps a window open that is closed while another is modal (the login's
+                ' trusted-machine question): it is hidden (which takes it off the Windows list) and
+                ' goes all the same.
+                If Not g_objFrmLoadMasters.IsDisposed Then g_objFrmLoadMasters.Hide() : g_objFrmLoadMasters.Dispose()
             End If
         Catch ex As Exception
             ErrorLog(ex)
