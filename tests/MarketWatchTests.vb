@@ -41,3 +41,60 @@ Public Class MarketWatchTests
     End Sub
 
 End Class
+
+<Collection("Neutrino start")>
+Public Class MarketWatchStockListTests
+
+    Private ReadOnly m_oSession As NeutrinoSession
+
+    Public Sub New(ByVal oSession As NeutrinoSession)
+        m_oSession = oSession
+    End Sub
+
+    ' The modal form of the type open now, or Nothing.
+    Private Shared Function OpenDialog(Of T As Form)() As T
+        Return NeutrinoSession.OnUI(Function() Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible))
+    End Function
+
+    <Fact>
+    Public Sub MarketWatch_LoadStockListIntoAWatchWithRows_AppendsTheList()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objSL IsNot Nothing AndAlso g_objSL.GetValue("<<NIFTY IT>>") IsNot Nothing, "index groups as stock lists")
+        Dim frm As frmMarketWatch = NeutrinoSession.OnUI(Function()
+                                                             Dim frmMW As New frmMarketWatch(0)
+                                                             frmMW.RestoreTokens = False
+                                                             frmMW.MdiParent = g_objMDINeutrino
+                                                             frmMW.Show()
+                                                             frmMW.AddScrip2MW(2885UI)
+                                                             Return frmMW
+                                                         End Function)
+        Try
+            ' Load StockList (Ctrl+L): the list <<NIFTY IT>>, then Append and OK.
+            g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub() MdiTests.Ctl(Of ToolStripMenuItem)(frm, "mnuLoadStockList").PerformClick()))
+            NeutrinoSession.WaitFor(Function() OpenDialog(Of CollectionMgmt.frmDialog)() IsNot Nothing, "stock list dialog")
+            Dim frmSL As CollectionMgmt.frmDialog = OpenDialog(Of CollectionMgmt.frmDialog)()
+            g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub()
+                                                               MdiTests.Ctl(Of Control)(frmSL, "xtbKey").Text = "<<NIFTY IT>>"
+                                                               MdiTests.Ctl(Of Button)(frmSL, "btnSave").PerformClick()
+                                                           End Sub))
+            NeutrinoSession.WaitFor(Function() OpenDialog(Of frmAddStkList2Grid)() IsNot Nothing, "replace or append question")
+            Dim frmQ As frmAddStkList2Grid = OpenDialog(Of frmAddStkList2Grid)()
+            g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub()
+                                                               MdiTests.Ctl(Of RadioButton)(frmQ, "optAppend").Checked = True
+                                                               MdiTests.Ctl(Of Button)(frmQ, "btnOK").PerformClick()
+                                                           End Sub))
+            NeutrinoSession.WaitFor(Function() OpenDialog(Of frmAddStkList2Grid)() Is Nothing, "question answered")
+
+            ' RELIANCE stays, INFY and TCS (the stand-in's NIFTY IT) follow it.
+            Assert.Equal(New UInteger() {2885UI, 1594UI, 11536UI}, NeutrinoSession.OnUI(Function() frm.Tokens))
+        Finally
+            ' Emptied first, so that closing asks nothing about the changed list.
+            NeutrinoSession.OnUI(Function()
+                                     MdiTests.Ctl(Of ToolStripMenuItem)(frm, "mnuScrip_RemoveAllScrips").PerformClick()
+                                     frm.Close()
+                                     Return True
+                                 End Function)
+        End Try
+    End Sub
+
+End Class

@@ -140,7 +140,6 @@ Partial Public Class frmMarketWatch
     Private Sub m_ofrmAdd2Grid_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles m_ofrmAdd2Grid.FormClosed
         Try
             cfgMarketWatch.Enabled = True : tlsAddScrip.Enabled = True
-            m_ofrmAdd2Grid = Nothing
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -180,7 +179,10 @@ Partial Public Class frmMarketWatch
                 cfgMarketWatch.Enabled = False : tlsAddScrip.Enabled = False
                 m_ofrmAdd2Grid = New frmAddStkList2Grid
                 m_ofrmAdd2Grid.ListName = g_objSL.SelectedKey
+                ' Under Mono the dialog closes before OK's Click raises AddList, so the question is
+                ' dropped only once the dialog has returned.
                 m_ofrmAdd2Grid.ShowDialog()
+                m_ofrmAdd2Grid = Nothing
             End If
         Catch ex As Exception
             ErrorLog(ex)
