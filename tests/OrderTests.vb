@@ -93,4 +93,18 @@ Public Class OrderTests
         Assert.True(NeutrinoSession.OnUI(Function() frm.IsDisposed), "the order form closes once the order is sent")
     End Sub
 
+    <Fact>
+    Public Sub Order_AfterReLogin_AvgTrdRateInTheOrderBookIsItsTradeRate()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded AndAlso gblVar.TrdBkDwnlded AndAlso g_objScripMaster.GetScripData(SBIN).Length > 0, "masters and books")
+        Dim iTraded As Integer = TradedQty()
+        PlaceOrder(SBIN, eOrderType.Buy, "5", "0")
+        NeutrinoSession.WaitFor(Function() TradedQty() = iTraded + 5, "trade in the trade book")
+        Dim drTrd As DataRow = NeutrinoSession.OnUI(Function() g_objTradeBook.dtCopy.Select("ScripCode=" & SBIN).Last)
+
+        SessionTests.Relogin("demo@123")
+        NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded AndAlso gblVar.TrdBkDwnlded, "books downloaded again")
+        NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objOrderBook.GetAllOrders.Any(Function(r) Conv2Str(r("ExchOrderID")) = Conv2Str(drTrd("ExchOrderID")) AndAlso Conv2Sng(r("AvgTrdRate")) = Conv2Sng(drTrd("Rate")))), "the trade's rate as the order's Avg Trd Rate")
+    End Sub
+
 End Class

@@ -35,12 +35,8 @@ Public Class SessionTests
         NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objFrmChgPwd.IsDisposed), "password changed")
     End Sub
 
-    <Fact>
-    Public Sub ChangePassword_InTheChangePasswordWindow_TheNewPasswordLogsIn()
-        m_oSession.LogIn()
-        ChangePassword("demo@123", "newpw@11")
-
-        ' File > Logout, answered Yes, then File > Login with the new password.
+    ' File > Logout, answered Yes, then File > Login with the password given.
+    Friend Shared Sub Relogin(ByVal sPassword As String)
         ClickMenu("mnuFile_LogOut")
         Dim frmMsg As Form = Nothing
         NeutrinoSession.WaitFor(Function()
@@ -65,8 +61,16 @@ Public Class SessionTests
         ' The logoff reply's clean-up (it clears the user ID) ends on the interactive link's thread.
         Threading.Thread.Sleep(2000)
         ClickMenu("mnuFile_Login")
-        NeutrinoSession.TryLogin("newpw@11")
-        NeutrinoSession.WaitFor(Function() gblVar.AppLoginStatus AndAlso g_objRC.IsConnected, "login with the new password")
+        NeutrinoSession.TryLogin(sPassword)
+        NeutrinoSession.WaitFor(Function() gblVar.AppLoginStatus AndAlso g_objRC.IsConnected, "login again")
+    End Sub
+
+    <Fact>
+    Public Sub ChangePassword_InTheChangePasswordWindow_TheNewPasswordLogsIn()
+        m_oSession.LogIn()
+        ChangePassword("demo@123", "newpw@11")
+
+        Relogin("newpw@11")
 
         ' The other tests' session keeps its password.
         ChangePassword("newpw@11", "demo@123")

@@ -1177,6 +1177,32 @@ Edn:
         Return String.Empty
     End Function
     ''' <summary>
+    ''' The order report carries no average: once the trades are downloaded each traded order takes
+    ''' the average rate of its trades, as UpdateTradeConf builds it trade by trade.
+    ''' </summary>
+    Public Sub SetAvgTrdRates(ByVal drTrades() As DataRow)
+        Try
+            While m_bInProcess
+                Thread.Sleep(1)
+            End While
+            m_bInProcess = True
+            For Each dr As DataRow In dt.Select("TradedQty>0")
+                Dim iQty As Integer = 0, dblVal As Double = 0
+                For Each drTrd As DataRow In drTrades
+                    If Conv2Str(drTrd("ExchOrderID")) = Conv2Str(dr("ExchOrderID")) Then
+                        iQty += Conv2Int(drTrd("TradedQty"))
+                        dblVal += Conv2Int(drTrd("TradedQty")) * Conv2Dbl(drTrd("Rate"))
+                    End If
+                Next
+                If iQty > 0 Then dr("AvgTrdRate") = dblVal / iQty
+            Next
+            m_bInProcess = False
+        Catch ex As Exception
+            m_bInProcess = False
+            ErrorLog(ex)
+        End Try
+    End Sub
+    ''' <summary>
     ''' Saves the current values into the Old* columns before a modify or cancel is sent.
     ''' GetBackEarlierOrderValues restores from these columns when the request is rejected, so this
     ''' call has to come first. Nothing happens if no row has this BrokerOrderID.

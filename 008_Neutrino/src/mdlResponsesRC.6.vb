@@ -132,6 +132,7 @@ Partial Public Module mdlResponsesRC
 		Try
 
 			If gblVar.TrdBkDwnlded Then
+				SetAvgTrdRates()
 				g_objConfs.ProcessConfs()
 				If Not g_objOrdTrdDB Is Nothing Then
 					g_objOrdTrdDB.StartTimer()
@@ -167,11 +168,21 @@ Partial Public Module mdlResponsesRC
 		g_objOrderBook.Populating = False
 	End Sub
 	''' <summary>
+	''' Once both books are in, the traded orders take their average rates from the trades and the
+	''' open order books show them.
+	''' </summary>
+	Private Sub SetAvgTrdRates()
+		g_objOrderBook.SetAvgTrdRates(g_objTradeBook.GetAllTrades)
+		If Not g_objFrmReport Is Nothing AndAlso Not g_objFrmReport.IsDisposed Then g_objFrmReport.DisplayOrdBook(g_objOrderBook.GetAllOrders)
+		If Not g_objFrmOrdBook Is Nothing AndAlso Not g_objFrmOrdBook.IsDisposed Then g_objFrmOrdBook.DisplayOrdBook(g_objOrderBook.GetAllOrders)
+	End Sub
+	''' <summary>
 	''' This is the counterpart of OrdBkDwnlded; the same order applies.
 	''' </summary>
 	Private Sub TrdBkDwnlded()
 		Try
 			If gblVar.OrdBkDwnlded Then
+				SetAvgTrdRates()
 				g_objConfs.ProcessConfs()
 				If Not g_objOrdTrdDB Is Nothing Then
 					g_objOrdTrdDB.StartTimer()
