@@ -87,10 +87,6 @@ Partial Public Class frmReport
                 ' Without an exchange order ID there is nothing to look up.
                 If sEOI = String.Empty Then Exit Sub
 
-                ' The request for this order's orders and trades goes out before the window that
-                ' shows them is created.
-                ReqOrdTrdByEOI(sEOI)
-
                 '--Child window
                 If Not g_ofrmOTByEOI Is Nothing AndAlso Not g_ofrmOTByEOI.IsDisposed() Then g_ofrmOTByEOI.Close()
                 g_ofrmOTByEOI = New frmOrdTrdByEOI(New System.Drawing.Rectangle(0, 0, 0, 0))
@@ -102,6 +98,8 @@ Partial Public Class frmReport
                 g_ofrmOTByEOI.EOI = sEOI
                 g_ofrmOTByEOI.BringToFront()
                 g_ofrmOTByEOI.Show()
+                ' The request goes out once the window that shows the reply exists.
+                ReqOrdTrdByEOI(sEOI)
             End If
         Catch objException As Exception
             ErrorLog(objException)
