@@ -268,8 +268,8 @@ Public Class clsNetPosn : Inherits clsReports
     End Function
 
     ''' <summary>
-    ''' Applies a trade to the dt row, then copies the row into m_htPosn. This path always keeps
-    ''' average-cost values; FIFO stacks are fed only by AddUpdate.
+    ''' Applies a trade to the dt row, then copies the row into m_htPosn. In FIFO mode it feeds the
+    ''' FIFO stack and values the net as AddUpdate does, so a live trade books as the download does.
     ''' </summary>
     Public Function AddUpdateOnTrdConf(ByVal stTrdConf As GalneVex.Custom.TradeConf) As DataRow
         Dim dr As DataRow = Nothing
@@ -315,6 +315,7 @@ Public Class clsNetPosn : Inherits clsReports
 
             ' Exposed through LastUpdatedRow so callers can find the row this trade changed.
             m_LastUpdatedRow = dr
+            sKey = GetKey(stTrdConf)
 
             sngMult = g_objScripMaster.GetMultFactor(stTrdConf.Token)
             If sngMult = 0 Then sngMult = 1
@@ -356,8 +357,14 @@ Public Class clsNetPosn : Inherits clsReports
 
                 dr("NetQty") = ClassLibrary.mdlCommon.Conv2Int(dr("NetQty")) + stTrdConf.TrdQty
                 dr("IDNetQty") = ClassLibrary.mdlCommon.Conv2Int(dr("IDNetQty")) + stTrdConf.TrdQty
-                dr("NetValue") = ClassLibrary.mdlCommon.Conv2Dbl(dr("NetValue")) + (stTrdConf.TrdQty * iMarketLot) * stTrdConf.TrdPrice * sngMult
-                dr("IDNetValue") = ClassLibrary.mdlCommon.Conv2Dbl(dr("IDNetValue")) + (stTrdConf.TrdQty * iMarketLot) * stTrdConf.TrdPrice * sngMult
+                If gblPref.PLInNP = ePLInNP.FIFO Then
+                    Add2FIFOStack(sKey, "B", stTrdConf.TrdQty, stTrdConf.TrdQty * iMarketLot * stTrdConf.TrdPrice * sngMult)
+                    dr("NetValue") = CalcNetValue(sKey, ClassLibrary.mdlCommon.Conv2Int(dr("NetQty")), False)
+                    dr("IDNetValue") = CalcNetValue(sKey, ClassLibrary.mdlCommon.Conv2Int(dr("IDNetQty")), True)
+                Else
+                    dr("NetValue") = ClassLibrary.mdlCommon.Conv2Dbl(dr("NetValue")) + (stTrdConf.TrdQty * iMarketLot) * stTrdConf.TrdPrice * sngMult
+                    dr("IDNetValue") = ClassLibrary.mdlCommon.Conv2Dbl(dr("IDNetValue")) + (stTrdConf.TrdQty * iMarketLot) * stTrdConf.TrdPrice * sngMult
+                End If
 
                 dr("NetAvgRate") = Divide(ClassLibrary.mdlCommon.Conv2Dbl(dr("Netvalue")), (ClassLibrary.mdlCommon.Conv2Int(dr("NetQty")) * iMarketLot)) / sngMult
                 dr("IDNetAvgRate") = Divide(ClassLibrary.mdlCommon.Conv2Dbl(dr("IDNetvalue")), (ClassLibrary.mdlCommon.Conv2Int(dr("IDNetQty")) * iMarketLot)) / sngMult
@@ -370,8 +377,14 @@ Public Class clsNetPosn : Inherits clsReports
 
                 dr("NetQty") = ClassLibrary.mdlCommon.Conv2Int(dr("NetQty")) - stTrdConf.TrdQty
                 dr("IDNetQty") = ClassLibrary.mdlCommon.Conv2Int(dr("IDNetQty")) - stTrdConf.TrdQty
-                dr("NetValue") = ClassLibrary.mdlCommon.Conv2Dbl(dr("NetValue")) - (stTrdConf.TrdQty * iMarketLot) * stTrdConf.TrdPrice * sngMult
-                dr("IDNetValue") = ClassLibrary.mdlCommon.Conv2Dbl(dr("IDNetValue")) - (stTrdConf.TrdQty * iMarketLot) * stTrdConf.TrdPrice * sngMult
+                If gblPref.PLInNP = ePLInNP.FIFO Then
+                    Add2FIFOStack(sKey, "S", stTrdConf.TrdQty, stTrdConf.TrdQty * iMarketLot * stTrdConf.TrdPrice * sngMult)
+                    dr("NetValue") = CalcNetValue(sKey, ClassLibrary.mdlCommon.Conv2Int(dr("NetQty")), False)
+                    dr("IDNetValue") = CalcNetValue(sKey, ClassLibrary.mdlCommon.Conv2Int(dr("IDNetQty")), True)
+                Else
+                    dr("NetValue") = ClassLibrary.mdlCommon.Conv2Dbl(dr("NetValue")) - (stTrdConf.TrdQty * iMarketLot) * stTrdConf.TrdPrice * sngMult
+                    dr("IDNetValue") = ClassLibrary.mdlCommon.Conv2Dbl(dr("IDNetValue")) - (stTrdConf.TrdQty * iMarketLot) * stTrdConf.TrdPrice * sngMult
+                End If
 
                 dr("NetAvgRate") = Divide(ClassLibrary.mdlCommon.Conv2Dbl(dr("Netvalue")), (ClassLibrary.mdlCommon.Conv2Int(dr("NetQty")) * iMarketLot)) / sngMult
                 dr("IDNetAvgRate") = Divide(ClassLibrary.mdlCommon.Conv2Dbl(dr("IDNetvalue")), (ClassLibrary.mdlCommon.Conv2Int(dr("IDNetQty")) * iMarketLot)) / sngMult
@@ -404,7 +417,6 @@ Public Class clsNetPosn : Inherits clsReports
 
             sngBkdPL = Math.Min(iBuyQty, iSellQty) * (Divide(dSellVal, iSellQty) - Divide(dBuyVal, iBuyQty))
 
-            sKey = GetKey(stTrdConf)
             dBKNMTM = CalcBkdPL(sKey, ClassLibrary.mdlCommon.Conv2Int(dr("NetQty")), ClassLibrary.mdlCommon.Conv2Dbl(dr("NetValue")), _
                                 ClassLibrary.mdlCommon.Conv2Sng(dr("CurrRate")), _
                                 ClassLibrary.mdlCommon.Conv2Dbl(dr("PurchValue")), ClassLibrary.mdlCommon.Conv2Dbl(dr("BuyValue")), _
