@@ -220,7 +220,7 @@ Partial Public Class frmMarketWatch
             SetCell(gr, cPERC, 0) : SetCell(gr, cNETCHANGE, 0)
         Else
             SetCell(gr, cPERC, Math.Round((sngLastRate - sngPClose) / sngPClose * 100, 2))
-            SetCell(gr, cNETCHANGE, Math.Round(sngLastRate - sngPClose, 4))
+            SetCell(gr, cNETCHANGE, Math.Round(CDec(sngLastRate) - CDec(sngPClose), 4))
         End If
         ' With the preference on, the symbol is coloured by the last rate against the previous close.
         Dim iCol As Integer = cfgMarketWatch.Cols.IndexOf(cSYMBOL)
