@@ -116,10 +116,11 @@ Partial Public Class clsOrders
         Return Nothing
     End Function
 
-    ''' <summary>The broker's checks: the client, the scrip, the quantity (in lots, as the terminal's
+    ''' <summary>The broker's checks: the client (the user's own, or for a user who is no client
+    ''' any client his reports cover), the scrip, the quantity (in lots, as the terminal's
     ''' books read it) and a limit price on the tick and inside the day's band (previous close ±20%).</summary>
     Private Function CheckOrder(ByVal oConn As clsConn, ByVal stReq As OrderRequest, ByVal oOrder As clsOrder) As String
-        If Not SameClient(stReq.ClientCode, oConn.UserID) Then Return "Client " & stReq.ClientCode & " is not mapped to " & oConn.UserID
+        If Not Clients(oConn.UserID).Exists(Function(s) SameClient(s, stReq.ClientCode)) Then Return "Client " & stReq.ClientCode & " is not mapped to " & oConn.UserID
         If stReq.ReqType <> eRequestType.Place AndAlso (oOrder Is Nothing OrElse Not oOrder.IsOpen) Then Return "Order not found or no longer open"
         If stReq.ReqType = eRequestType.Cancel Then Return ""
         Dim oScrip As clsMarket.clsScrip = g_objMarket.GetScrip(stReq.Token)
@@ -283,7 +284,7 @@ Partial Public Class clsOrders
 
             Dim sErr As String = ""
             Dim oLeg1 As clsMarket.clsScrip = g_objMarket.GetScrip(stReq.Leg1Inst.Token), oLeg2 As clsMarket.clsScrip = g_objMarket.GetScrip(stReq.Leg2Inst.Token)
-            If Not SameClient(stReq.ClientCode, oConn.UserID) Then
+            If Not Clients(oConn.UserID).Exists(Function(s) SameClient(s, stReq.ClientCode)) Then
                 sErr = "Client " & stReq.ClientCode & " is not mapped to " & oConn.UserID
             ElseIf stReq.ReqType <> eRequestType.Place AndAlso iIndex < 0 Then
                 sErr = "Spread order not found or no longer open"
