@@ -212,6 +212,7 @@ Partial Public Class frmOrder
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub xtbQty_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles xtbQty.Validating, xtbDiscQty.Validating
+        Static sRefused As String = ""
         Try
             ' Checks run only when this form is the active MDI child. Otherwise Cancel is cleared
             ' so focus can leave to another window.
@@ -228,7 +229,12 @@ Partial Public Class frmOrder
                 ' Both quantities are checked whichever field is being left. Only the message
                 ' prefix comes from the field being validated.
                 If Not gblPref.QtyType(m_OrderPacket.Segment) AndAlso (iQty Mod m_OrderPacket.MarketLot <> 0 OrElse iDiscQty Mod m_OrderPacket.MarketLot <> 0) Then
-                    MsgBox(sMsgE & "Quantity should be in multiple of regular lot size")
+                    ' The box takes the focus and the check comes again (under Mono after every OK):
+                    ' the refusal of these quantities is shown once, the focus stays to correct them.
+                    If sRefused <> xtbQty.Text & "|" & xtbDiscQty.Text Then
+                        sRefused = xtbQty.Text & "|" & xtbDiscQty.Text
+                        MsgBox(sMsgE & "Quantity should be in multiple of regular lot size")
+                    End If
                     e.Cancel = True
                 End If
 
