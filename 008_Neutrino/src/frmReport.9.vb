@@ -163,9 +163,9 @@ Partial Public Class frmReport
             If iCol <> -1 Then
                 cfgGrid(iRow, iCol) = sngNewValue
             End If
-            ' Futures and options values get the currency style unless the column name is listed
-            ' in aCurrFmtNot2Apply.
-            If (Seg = Custom.ExchSegment.NSEFO OrElse Seg = Custom.ExchSegment.NSEFO) AndAlso _
+            ' Currency values get the four-decimal currency style unless the column name is listed
+            ' in aCurrFmtNot2Apply; the others keep their column's two decimals.
+            If (Seg = Custom.ExchSegment.NSECurr OrElse Seg = Custom.ExchSegment.BSECurr) AndAlso _
                         (Array.IndexOf(Me.aCurrFmtNot2Apply, cfgGrid.Cols.Item(iCol).Name) = -1) Then
                 cfgGrid.SetCellStyle(iRow, iCol, m_EqStyleCurr)
             End If
