@@ -167,15 +167,11 @@ Partial Public Class MDINeutrino
                             End If
                         End If
 
-                        If sMsg.ToUpper.Contains(" BUY ") Then
-                            .Item(cBS) = "B"
-                        End If
-                        ' " SELL " is tested after " BUY ", so a message containing both words is
-                        ' marked "S". Both tests need spaces on either side, so a word at the very
-                        ' start or end of the message never matches.
-                        If sMsg.ToUpper.Contains(" SELL ") Then
-                            .Item(cBS) = "S"
-                        End If
+                        ' The side the message names first (a spread order's first leg). Both words
+                        ' need spaces on either side, so a word at the very start or end never matches.
+                        Dim iBuy As Integer = sMsg.ToUpper.IndexOf(" BUY "), iSell As Integer = sMsg.ToUpper.IndexOf(" SELL ")
+                        If iBuy >= 0 AndAlso (iSell < 0 OrElse iBuy < iSell) Then .Item(cBS) = "B"
+                        If iSell >= 0 AndAlso (iBuy < 0 OrElse iSell < iBuy) Then .Item(cBS) = "S"
                         .Item(cMSG) = sMsg.Trim
 
                     End With

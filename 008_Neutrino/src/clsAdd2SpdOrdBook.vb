@@ -20,6 +20,8 @@ Public Class clsAdd2SpdOrdBook
 
         Try
             g_objSpdOrderBook.Add(m_OrdPkt, m_OER)
+            ' The request is Sent to Broker, as its new book row; the message tells so.
+            m_OER.Status = "Sent to Broker"
 
             strMsg = g_objSpdOrderBook.CreateMsgStr(m_OER)
             If gblPref.SentToBroker = True Then

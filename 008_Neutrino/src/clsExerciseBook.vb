@@ -390,6 +390,21 @@ Public Class clsExerciseBook : Inherits clsReports
     End Function
 
     ''' <summary>
+    ''' A trade of an exercise request: its traded quantity and status, as the order book keeps them.
+    ''' </summary>
+    Public Sub UpdateTradeConf(ByVal stRecd As TradeConf)
+        Try
+            For Each dr As DataRow In dt.Select("ExchOrderID='" & stRecd.ExchOrderID.ToString & "'")
+                dr("TradedQty") = ClassLibrary.mdlCommon.Conv2Int(dr("TradedQty")) + stRecd.TrdQty
+                dr("Status") = If(ClassLibrary.mdlCommon.Conv2Int(dr("TradedQty")) < ClassLibrary.mdlCommon.Conv2Int(dr("OrderQty")), "Partly Executed", "Fully Executed")
+            Next
+            dt.AcceptChanges()
+        Catch ex As Exception
+            ClassLibrary.mdlCommon.ErrorLog(ex)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Returns an empty array on failure, never Nothing.
     ''' </summary>
     Public Function GetAllRecs() As DataRow()

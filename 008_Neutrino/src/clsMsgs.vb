@@ -507,7 +507,7 @@ Public Class clsMsgs
         Try
             Dim sTemp As String = cSPDORDERREQ
             sTemp = getOrdReqCode(sTemp, stOER.OrderRequesterCode, stOER.ClientCode)
-            sTemp = sTemp.Replace("<<PMC>>", GetReqType(stOER.SpdOrdType))
+            sTemp = sTemp.Replace("<<PMC>>", GetReqType(stOER.ReqType, stOER.TimeInForce))
             sTemp = sTemp.Replace("<<Leg1BS>>", stOER.Leg1Inst.OrderType.ToString.ToUpper)
             sTemp = sTemp.Replace("<<Leg2BS>>", stOER.Leg2Inst.OrderType.ToString.ToUpper)
             Dim sQuoteUnit, sPrice_Quotation As String
@@ -864,7 +864,7 @@ Public Class clsMsgs
     ''' Builds the product-type change text from the order row. The row needs Exch, Exchtype,
     ''' OrderReqCode, ClientCode, ProdType (castable to eProdType), BS, OrderQty, scripcode, name,
     ''' AtMkt and Rate. The old type comes from the row and the new type from the confirmation. The
-    ''' quantity is the raw OrderQty.
+    ''' quantity is OrderQty in shares or lots, as the other messages show it.
     ''' </summary>
     Public Function MsgStr4ProdType(ByVal dr As DataRow, ByVal st As ChgProdTypeConf) As String
         Dim sMsgStr As String = String.Empty
@@ -875,9 +875,9 @@ Public Class clsMsgs
             sTemp = sTemp.Replace("<<OldProdTyp>>", CType(dr("ProdType"), eProdType).ToString)
             sTemp = sTemp.Replace("<<NewProdTyp>>", st.ProdType.ToString)
             sTemp = sTemp.Replace("<<BS>>", GetBuySell(dr("BS").ToString))
-            sTemp = sTemp.Replace("<<Qty>>", dr("OrderQty").ToString)
+            sTemp = sTemp.Replace("<<Qty>>", GetQty(Conv2Int(dr("OrderQty")), Seg, mdlCommon1.g_objScripMaster.GetMarketLot(Conv2UInt(dr("scripcode")))))
             sTemp = sTemp.Replace("<<MktTyp>>", Conv2Str(mdlCommon1.g_objScripMaster.GetValue(Conv2UInt(dr("scripcode")), "CmdtyGrp")))
-            sTemp = sTemp.Replace("<<Scrip>>", dr("name").ToString)
+            sTemp = sTemp.Replace("<<Scrip>>", mdlCommon1.g_objScripMaster.GetSymbol(Conv2UInt(dr("scripcode")), "L"))
 
             sTemp = sTemp.Replace("<<Seg>>", Seg.ToString)
             sTemp = sTemp.Replace("<<Rate>>", GetRate(dr("AtMkt").ToString, Conv2Sng(dr("Rate")), Seg))
@@ -1205,11 +1205,13 @@ Public Class clsMsgs
                 Case MessageCodes.eAxPlace, MessageCodes.eAxModify, MessageCodes.eAxCancel, _
                         MessageCodes.eExePlace, MessageCodes.eExeModify, MessageCodes.eExeCancel, _
                         MessageCodes.eAxeOrderReq, MessageCodes.eAxeOrderCancelled, _
-                        MessageCodes.eExeOrderReq, MessageCodes.eExeOrderCancelled, MessageCodes.eExeOrderExpired
+                        MessageCodes.eExeOrderReq, MessageCodes.eExeOrderCancelled, MessageCodes.eExeOrderExpired, _
+                        MessageCodes.SPDOrderPlaceRecdByBroker, MessageCodes.SPDOrderModifyRecdByBroker, MessageCodes.SPDOrderCancelRecdByBroker
                     sAction = "received by " & gBrokerRights.ShortBrokerName
                 Case MessageCodes.eAxePlaced, MessageCodes.eAxeModified, MessageCodes.eAxeCancelled, _
                         MessageCodes.eAxeOrderReqCleared, MessageCodes.eAxeOrderCancelCleared, _
-                        MessageCodes.eExePlaced, MessageCodes.eExeModified, MessageCodes.eExeCancelled
+                        MessageCodes.eExePlaced, MessageCodes.eExeModified, MessageCodes.eExeCancelled, _
+                        MessageCodes.SpdOrderPlaceRMS, MessageCodes.SpdOrderModifyRMS, MessageCodes.SPDOrderCancelRMS
                     ' Status 0 reads as cleared by RMS. Any other status shows the message text
                     ' itself as the action.
                     If iStatus = 0 Then
@@ -1220,7 +1222,7 @@ Public Class clsMsgs
                 Case MessageCodes.eExPlace, MessageCodes.eExModify, MessageCodes.eExCancel, _
                     MessageCodes.ePrmOrderSent, _
                     MessageCodes.eExeExPlace, MessageCodes.eExeExModify, MessageCodes.eExeExCancel, _
-                    MessageCodes.eAxOrderIFSent
+                    MessageCodes.eAxOrderIFSent, MessageCodes.SPDSentToExch
                     sAction = "Sent to Exchange"
                 Case MessageCodes.eConfirmed, MessageCodes.eModifed, MessageCodes.eCancelled, _
                     MessageCodes.eSpdConfirmed, MessageCodes.eSpdModified, MessageCodes.eSpdCancelled, _

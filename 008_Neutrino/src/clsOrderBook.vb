@@ -712,7 +712,7 @@ Edn:
             End If
             ' Second case: the broker id did not match, so the row is looked up by local order id.
             ' It is updated only if it has not yet reached an exchange-acknowledged or final
-            ' status. Otherwise only a message is returned.
+            ' status. Otherwise only a message, made from the confirmation, is returned.
             sFilter = "LocalOrderID=" & CUInt(stRecd.LocalOrderID)
             dr = dt.Select(sFilter)
             If dr.GetUpperBound(0) >= 0 Then
@@ -747,8 +747,11 @@ Edn:
                     m_bInProcess = False
                     Return CreateMsgStr(stRecd, MsgCd, stECReq.TimeInForce, dr(0))
                 Else
+                    ' The row is left as it is; the message tells of the order the confirmation
+                    ' carries (a cancel the broker sent, as for a bracket leg, may share the row's
+                    ' local order id of 0).
                     m_bInProcess = False
-                    Return CreateMsgStr(stRecd, MsgCd, Nothing, dr(0))
+                    Return CreateMsgStr(stRecd, MsgCd)
                 End If
             End If
 

@@ -169,7 +169,7 @@ Public Class frmProdChg
                 If m_isTrade Then
                     lblTrdPosn.Text = CStr(m_NoOfTrds) + " Trades totalling " + CStr(m_Qty) + " shares"
                 Else
-                    lblTrdPosn.Text = "Net Position of " + CStr(m_Qty) + " shares"
+                    lblTrdPosn.Text = "Net Position of " + CStr(m_Qty * Math.Max(1, g_objScripMaster.GetMarketLot(m_Token))) + " shares"
                 End If
 
                 ' Only INTRADAY and DELIVERY relabel the button. Any other product type keeps the

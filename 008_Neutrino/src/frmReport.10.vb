@@ -72,6 +72,7 @@ Partial Public Class frmReport
                     rw.Item(cQty) = GetQty(ClassLibrary.mdlCommon.Conv2Int(dr("OrderQty")), gblPref.QtyType(ExchSegment), iQty)
                     rw.Item(cPendingQty) = GetQty(ClassLibrary.mdlCommon.Conv2Int(dr("PendQty")), gblPref.QtyType(ExchSegment), iQty)
                     rw.Item(cDisclosedQty) = GetQty(ClassLibrary.mdlCommon.Conv2Int(dr(cDisclosedQty)), gblPref.QtyType(ExchSegment), iQty)
+                    rw.Item(cTradedQty) = GetQty(ClassLibrary.mdlCommon.Conv2Int(dr("TradedQty")), gblPref.QtyType(ExchSegment), iQty)
                     Display(cfgSpdOrders, iRow, cfgSpdOrders.Cols.IndexOf(cRate), ClassLibrary.mdlCommon.Conv2Dbl(dr(cRate)), ExchSegment, False)
                     ' Once the stop loss has triggered, the trigger rate is shown as zero.
                     If dr(cSLTriggered).ToString = "Y" Then

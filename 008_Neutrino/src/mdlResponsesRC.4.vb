@@ -87,6 +87,7 @@ Partial Public Module mdlResponsesRC
                         lineNo += 1
                     Else
                         sMsg = g_objOrderBook.UpdateTradeConf(stTradeConf, MsgCd)
+                        g_objExerciseBook.UpdateTradeConf(stTradeConf)
                         lineNo += 1
                         g_OrdLog.Add(Now.ToString("dd-MMM-yy HH:mm:ss.fff") & "," & stTradeConf.ExchOrderID & "," & stTradeConf.ExchTradeID & ",Updated OrderBook class")
                         lineNo += 1

@@ -217,7 +217,8 @@ Public Module mdlReports
         oConn.SendPages(MessageCodes.HoldingReport, htHold.Values.ToList, HoldingResponse.cNOOFRECS, Function(a, b) New HoldingResponse With {.ClientCode = sClient, .Data = a, .DownloadComplete = b})
     End Sub
 
-    ''' <summary>One row per order in its latest state and one per trade.</summary>
+    ''' <summary>One row per order in its latest state and one per trade, quantities in shares (lots
+    ''' times the lot size) as the terminal's books show them.</summary>
     Private Function ActivityTable(ByVal sClient As String) As DataTable
         Dim dt As New DataTable("Activity")
         For Each sCol As String In New String() {"ClientCode", "Segment", "Symbol", "Series", "Expiry", "Strike", "OptType", "BS", "Qty", "DiscQty", "PendQty", "TrdQty",
@@ -228,14 +229,14 @@ Public Module mdlReports
         For Each st As OrderRequest In g_objOrders.GetOrders(sClient)
             Dim o As clsMarket.clsScrip = g_objMarket.GetScrip(st.Token)
             dt.Rows.Add(st.ClientCode, st.Segment.ToString, o.Symbol, o.Series, If(o.Expiry = Date.MinValue, "", o.Expiry.ToString("ddMMMyy")), o.Strike, o.CPType, If(st.OrderType = eOrderType.Buy, "B", "S"),
-                        st.Qty, st.DiscQty, st.PendQty, st.TrdQty, st.LimitPrice, st.TriggerPrice, If(st.AtMarket, "Y", "N"), If(st.StopLoss, "Y", "N"), st.ProdType.ToString, st.Status, st.Msg,
+                        st.Qty * o.MktLot, st.DiscQty * o.MktLot, st.PendQty * o.MktLot, st.TrdQty * o.MktLot, st.LimitPrice, st.TriggerPrice, If(st.AtMarket, "Y", "N"), If(st.StopLoss, "Y", "N"), st.ProdType.ToString, st.Status, st.Msg,
                         st.BrokerOrderID, st.ExchOrderID, "", 0, st.BrokerOrderTime, If(st.ExchOrderID = 0, CObj(DBNull.Value), st.ExchOrderTime), If(st._ValidityDate = 0, CObj(DBNull.Value), st.ValidityDate),
                         st.TimeInForce.ToString, st.OrderRequesterCode, st.Token, o.MktLot, st.AppID.ToString, st.LocalOrderID, If(st.LastModifiedTime.Year < 2000, CObj(DBNull.Value), st.LastModifiedTime))
         Next
         For Each st As TradeConf In g_objOrders.GetTrades(sClient)
             Dim o As clsMarket.clsScrip = g_objMarket.GetScrip(st.Token)
             dt.Rows.Add(st.ClientCode, st.Segment.ToString, o.Symbol, o.Series, If(o.Expiry = Date.MinValue, "", o.Expiry.ToString("ddMMMyy")), o.Strike, o.CPType, If(st.OrderType = eOrderType.Buy, "B", "S"),
-                        st.OrderQty, 0, st.PendQty, st.TrdQty, st.TrdPrice, 0, If(st.AtMarket, "Y", "N"), If(st.WithSL, "Y", "N"), st.ProdType.ToString, "Traded", "",
+                        st.OrderQty * o.MktLot, 0, st.PendQty * o.MktLot, st.TrdQty * o.MktLot, st.TrdPrice, 0, If(st.AtMarket, "Y", "N"), If(st.WithSL, "Y", "N"), st.ProdType.ToString, "Traded", "",
                         st.BrokerOrderID, st.ExchOrderID, st.ExchTradeID, st.TrdPrice, DBNull.Value, st.ExchTradeTime, DBNull.Value,
                         "", st.OrderRequesterCode, st.Token, o.MktLot, "", "", st.OrdUpdTime)
         Next
