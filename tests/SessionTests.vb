@@ -35,8 +35,8 @@ Public Class SessionTests
         NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objFrmChgPwd.IsDisposed), "password changed")
     End Sub
 
-    ' File > Logout, answered Yes, then File > Login with sPassword.
-    Private Shared Sub LogOutAndIn(ByVal sPassword As String)
+    ' File > Logout, answered Yes, then File > Login with the password given.
+    Friend Shared Sub Relogin(ByVal sPassword As String)
         ClickMenu("mnuFile_LogOut")
         Dim frmMsg As Form = Nothing
         NeutrinoSession.WaitFor(Function()
@@ -69,7 +69,7 @@ Public Class SessionTests
     Public Sub ChangePassword_InTheChangePasswordWindow_TheNewPasswordLogsIn()
         m_oSession.LogIn()
         ChangePassword("demo@123", "newpw@11")
-        LogOutAndIn("newpw@11")
+        Relogin("newpw@11")
 
         ' The other tests' session keeps its password.
         ChangePassword("newpw@11", "demo@123")
@@ -95,7 +95,7 @@ Public Class SessionTests
         Dim frmOld As frmMarketAlert = g_objfrmMktAlert
         Assert.Equal(1, frmOld.Alerts.Count)
 
-        LogOutAndIn("demo@123")
+        Relogin("demo@123")
         NeutrinoSession.WaitFor(Function() g_objfrmMktAlert IsNot frmOld AndAlso g_objfrmMktAlert.Alerts.Count = 1, "alert restored")
         Dim stMA As mdlCommon1.MktAlert = CType(g_objfrmMktAlert.Alerts.Values.Cast(Of Object).First, mdlCommon1.MktAlert)
         Assert.Equal(2885UI, stMA.ScripCode)

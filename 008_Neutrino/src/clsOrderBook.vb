@@ -712,7 +712,7 @@ Edn:
             End If
             ' Second case: the broker id did not match, so the row is looked up by local order id.
             ' It is updated only if it has not yet reached an exchange-acknowledged or final
-            ' status. Otherwise only a message is returned.
+            ' status. Otherwise only a message, made from the confirmation, is returned.
             sFilter = "LocalOrderID=" & CUInt(stRecd.LocalOrderID)
             dr = dt.Select(sFilter)
             If dr.GetUpperBound(0) >= 0 Then
@@ -747,8 +747,11 @@ Edn:
                     m_bInProcess = False
                     Return CreateMsgStr(stRecd, MsgCd, stECReq.TimeInForce, dr(0))
                 Else
+                    ' The row is left as it is; the message tells of the order the confirmation
+                    ' carries (a cancel the broker sent, as for a bracket leg, may share the row's
+                    ' local order id of 0).
                     m_bInProcess = False
-                    Return CreateMsgStr(stRecd, MsgCd, Nothing, dr(0))
+                    Return CreateMsgStr(stRecd, MsgCd)
                 End If
             End If
 
@@ -1176,6 +1179,32 @@ Edn:
         m_bInProcess = False
         Return String.Empty
     End Function
+    ''' <summary>
+    ''' The order report carries no average: once the trades are downloaded each traded order takes
+    ''' the average rate of its trades, as UpdateTradeConf builds it trade by trade.
+    ''' </summary>
+    Public Sub SetAvgTrdRates(ByVal drTrades() As DataRow)
+        Try
+            While m_bInProcess
+                Thread.Sleep(1)
+            End While
+            m_bInProcess = True
+            For Each dr As DataRow In dt.Select("TradedQty>0")
+                Dim iQty As Integer = 0, dblVal As Double = 0
+                For Each drTrd As DataRow In drTrades
+                    If Conv2Str(drTrd("ExchOrderID")) = Conv2Str(dr("ExchOrderID")) Then
+                        iQty += Conv2Int(drTrd("TradedQty"))
+                        dblVal += Conv2Int(drTrd("TradedQty")) * Conv2Dbl(drTrd("Rate"))
+                    End If
+                Next
+                If iQty > 0 Then dr("AvgTrdRate") = dblVal / iQty
+            Next
+            m_bInProcess = False
+        Catch ex As Exception
+            m_bInProcess = False
+            ErrorLog(ex)
+        End Try
+    End Sub
     ''' <summary>
     ''' Saves the current values into the Old* columns before a modify or cancel is sent.
     ''' GetBackEarlierOrderValues restores from these columns when the request is rejected, so this
