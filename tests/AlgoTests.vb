@@ -1,6 +1,7 @@
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports GalneVex.Custom
+Imports Neutrino.mdlCommon1
 Imports TechStudies.mdlStruct
 Imports Xunit
 
@@ -91,5 +92,42 @@ Public Class AlgoTests
         End Try
         Return True
     End Function
+
+    ' ATS > Stepping Strategy: a short ladder under the market rests; Stop cancels its live orders.
+    <Fact>
+    Public Sub SteppingLadder_StopPressed_CancelsItsLiveOrders()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded, "books")
+        ' The shipped layout (beside Neutrino.exe) goes to the test host's program folder as the user's copy.
+        IO.Directory.CreateDirectory(IO.Path.Combine(Application.StartupPath, gblVar.UserID))
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "StepStratWatch.grd"), IO.Path.Combine(Application.StartupPath, gblVar.UserID, "StepStratWatch.grd"), True)
+        Dim frm As Neutrino.frmSSW = NeutrinoSession.OnUI(Function()
+                                                               MdiTests.Ctl(Of ToolStripMenuItem)(g_objMDINeutrino, "mnuAlgo_SS").PerformClick()
+                                                               Return g_ofrmSSW
+                                                           End Function)
+        Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "cfgStrat")
+        NeutrinoSession.OnUI(Function()
+                                 frm.PopulateGrid(New SSDetails() {New SSDetails With {.Token = 3045}})
+                                 Return True
+                             End Function)
+        Dim iRow As Integer = NeutrinoSession.OnUI(Function() grid.Rows.Count - 1)
+        NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() grid(iRow, "LTP") IsNot Nothing), "the scrip's price")
+        Dim iStratID As Integer = NeutrinoSession.OnUI(Function()
+                                                           ' Three sell stops 10% under the price, as the Parameters window would set them.
+                                                           Dim sngLevel As Single = CSng(Math.Round(CSng(grid(iRow, "LTP")) * 0.9))
+                                                           CType(grid.Rows(iRow).UserData, Neutrino.clsStepStrat).StepStratToRun = New SSToRun With {
+                                                               .Direction = eDirection.Short, .StartLevel = sngLevel, .StepValue = 0.5, .StepTill = sngLevel + 1, .Qty = 1, .QtyChk = 3}
+                                                           grid.Row = iRow
+                                                           MdiTests.Ctl(Of Button)(frm, "btnStart").PerformClick()
+                                                           Return g_iStratID
+                                                       End Function)
+        Dim fnOrders As Func(Of DataRow()) = Function() NeutrinoSession.OnUI(Function() g_objOrderBook.GetAllOrders.Where(Function(r) CInt(r("StratID")) = iStratID).ToArray)
+        NeutrinoSession.WaitFor(Function() fnOrders().Count(Function(r) CStr(r("Status")) = "Placed") = 3, "the ladder confirmed")
+        NeutrinoSession.OnUI(Function()
+                                 MdiTests.Ctl(Of Button)(frm, "btnStop").PerformClick()
+                                 Return True
+                             End Function)
+        NeutrinoSession.WaitFor(Function() fnOrders().All(Function(r) CStr(r("Status")) = "Cancelled"), "the ladder cancelled")
+    End Sub
 
 End Class

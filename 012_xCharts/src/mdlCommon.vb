@@ -520,7 +520,7 @@ Public Module mdlCommon
         Unrecognised = Idle
         osNew = Idle
         eNew = Idle
-        Placed = InProcess
+        Placed = Success
         Pending = InProcess
         PlaceOrderRequested = InProcess
         osQueued = InProcess
