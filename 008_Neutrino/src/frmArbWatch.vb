@@ -108,6 +108,8 @@ Public Class frmArbWatch
                 stRun.NSEToken = stDet.NSEToken
                 stRun.BSEToken = stDet.BSEToken
                 Dim objArb As New clsArb(stRun)
+                ' Its legs carry this ID (0 would keep their confirmations from the strategy windows).
+                g_iStratID += 1 : objArb.StratID = g_iStratID
                 AddHandler objArb.PlaceBuyOrd, AddressOf PlaceOrd
                 AddHandler objArb.PlaceSellOrd, AddressOf PlaceOrd
                 AddHandler objArb.ModifyOrder, AddressOf ModifyOrd
@@ -367,13 +369,14 @@ Public Class frmArbWatch
 
 #Region " Order events from the server "
     ''' <summary>
-    ''' Order events are matched to a pair by strategy ID, since both legs' tokens may be shared.
+    ''' Order events are matched to a pair by strategy ID, since both legs' tokens may be shared. A
+    ''' pair's counter moves on by one once it has stamped its legs.
     ''' </summary>
     Private Function ArbOf(ByVal iStratID As Integer, ByVal iToken As UInt32) As clsArb
         For Each oItem As C1.Win.C1FlexGrid.Row In DataRows()
             Dim objArb As clsArb = DirectCast(oItem.UserData, clsArb)
             If objArb.NSEToken = iToken OrElse objArb.BSEToken = iToken Then
-                If iStratID = 0 OrElse objArb.StratID = 0 OrElse objArb.StratID = iStratID Then Return objArb
+                If objArb.StratID = iStratID + 1 Then Return objArb
             End If
         Next
         Return Nothing
