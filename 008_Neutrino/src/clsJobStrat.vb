@@ -308,7 +308,7 @@ Public Class clsJobStrat
                         m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg2 Modf SELL Ord to " & m_Leg2.LimitPrice & _
                                   " [Trigger " & m_Leg2.TrigPrice & "]")
                     End If
-                    sngCurrPL = m_Leg1.TrdQty * (Tick.Close - m_Leg2.ATP)
+                    sngCurrPL = m_Leg1.TrdQty * (Tick.Close - m_Leg1.ATP)
                 ElseIf m_Leg2.TrdQty > 0 Then
                     ' Mirror for a short position: the buy stop trails down once price falls more
                     ' than TSL below its last anchor, while price stays above the take-profit
@@ -637,6 +637,8 @@ Public Class clsJobStrat
     Public Sub OnTrade(ByVal OrdTyp As eOrderType, ByVal sExchOrdID As String, ByVal iTrdQty As Int32, ByVal sngTrdPrice As Single)
         Try
             Dim sngCurrPL As Single
+            ' Buys add to the position, sells take from it.
+            If OrdTyp = eOrderType.Buy Then m_iPosn += iTrdQty Else m_iPosn -= iTrdQty
             If (m_iPhase = 2 OrElse m_iPhase = 1) AndAlso OrdTyp = eOrderType.Buy Then 'For trend based orders on trade
                 If iTrdQty > 0 Then
                     ' Running average fill price weighted by quantity. For example, 10 at 100 then
