@@ -66,6 +66,14 @@ Public Class clsOrderBook : Inherits clsReports
     ''' rewrites the row found under OldBrokerOrderID and returns Nothing if there is none.
     ''' </summary>
     Public Function Add(ByVal stOrderPacket As OrderPacket, ByVal OrdReq As Custom.OrderRequest) As DataRow
+        ' Orders are added from pool threads (strategies place at once): one at a time, and not
+        ' while GetAllOrders or GetOrdReq read the table.
+        SyncLock dt
+            Return AddOrder(stOrderPacket, OrdReq)
+        End SyncLock
+    End Function
+
+    Private Function AddOrder(ByVal stOrderPacket As OrderPacket, ByVal OrdReq As Custom.OrderRequest) As DataRow
         Try
             ' Every public updater waits on m_bInProcess and sets it while touching dt. Each exit
             ' path, including Catch, has to clear it, or every later caller spins here without
@@ -1271,7 +1279,9 @@ Edn:
     Public Function GetAllOrders() As DataRow()
         Try
             Dim dr() As DataRow
-            dr = dt.Select()
+            SyncLock dt
+                dr = dt.Select()
+            End SyncLock
             Return dr
         Catch ex As Exception
             ErrorLog(ex)
@@ -1372,7 +1382,9 @@ Edn:
             Dim dr() As DataRow
             Dim sFilter As String
             sFilter = "BrokerOrderID=" & lBOI
-            dr = dt.Select(sFilter)
+            SyncLock dt
+                dr = dt.Select(sFilter)
+            End SyncLock
             If dr.Length > 0 Then
                 Return CType(IIf(dr(0).Item("userdata") Is Nothing, Nothing, dr(0).Item("userdata")), Custom.OrderRequest)
             Else

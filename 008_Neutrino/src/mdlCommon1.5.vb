@@ -431,20 +431,24 @@ Partial Public Module mdlCommon1
 
     Public Function IncrLOI() As UInt16
         Try
-            ' Past 65535 the assignment overflows. The exception is logged and 0 is returned. Only
-            ' the file is written here; gblVar.LocalOrderID is not changed.
-            Dim iNewLOI As UInt16 = gblVar.LocalOrderID + 1
-            Dim sFileName As String = Application.StartupPath & "\" & gblVar.UserID & "\LOI.dat"
-            Dim arrLOI As New ArrayList
-            Dim oLOI As New LOI
-            ' The date is stored with the number so FetchLOI can reject a previous day's value.
-            ' The file holds a single entry and is overwritten on each call.
-            oLOI.LOIDt = GetDate.Date
-            oLOI.LOI = iNewLOI
-            arrLOI.Add(oLOI)
-            Dim oFileIO As New clsFileIO
-            oFileIO.Serialize2File(arrLOI, sFileName)
-            Return iNewLOI
+            ' Past 65535 the assignment overflows. The exception is logged and 0 is returned.
+            ' Strategies place orders from pool threads: one caller at a time takes the next number
+            ' (gblVar.LocalOrderID is set here too) and writes the file.
+            SyncLock gblVar
+                Dim iNewLOI As UInt16 = gblVar.LocalOrderID + 1
+                Dim sFileName As String = Application.StartupPath & "\" & gblVar.UserID & "\LOI.dat"
+                Dim arrLOI As New ArrayList
+                Dim oLOI As New LOI
+                ' The date is stored with the number so FetchLOI can reject a previous day's value.
+                ' The file holds a single entry and is overwritten on each call.
+                oLOI.LOIDt = GetDate.Date
+                oLOI.LOI = iNewLOI
+                arrLOI.Add(oLOI)
+                Dim oFileIO As New clsFileIO
+                oFileIO.Serialize2File(arrLOI, sFileName)
+                gblVar.LocalOrderID = iNewLOI
+                Return iNewLOI
+            End SyncLock
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -1383,10 +1383,12 @@ Public Module mdlRequests
             stOrdPkt = OER2OrdPkt(stOERPkt)
             ' A new LocalOrderID is taken for every call, including modify and cancel. It is
             ' written to both the packet and the request so the order-book row and the sent
-            ' message share it.
-            gblVar.LocalOrderID = IncrLOI()
-            stOrdPkt.LocalOrderID = gblVar.LocalOrderID
-            stOERPkt.LocalOrderID = gblVar.LocalOrderID
+            ' message share it (taken under IncrLOI's lock, as another thread may place at once).
+            SyncLock gblVar
+                gblVar.LocalOrderID = IncrLOI()
+                stOrdPkt.LocalOrderID = gblVar.LocalOrderID
+                stOERPkt.LocalOrderID = gblVar.LocalOrderID
+            End SyncLock
             stOrdPkt.LocalOrderTime = GetDate()
             stOrdPkt.ReqType = stOERPkt.ReqType
 
