@@ -29,6 +29,12 @@ Partial Public Class frmReport
 #Region " Filters "
 
     ''' <summary>
+    ''' A running algo's window (View Running Algos) shows only the orders and trades that carry its
+    ''' AlgoID as StratID, and the position they make; 0 shows every one.
+    ''' </summary>
+    Public StratID As Integer
+
+    ''' <summary>
     ''' True when the row passes the filters of the window: checked segments, the chosen
     ''' instrument, buy/sell, status (orders), product type (orders) and client code.
     ''' sKind is ORDER, SPDORDER, TRADE or NETPOSN.
@@ -41,6 +47,8 @@ Partial Public Class frmReport
                 Case "TRADE" : cfg = cfgTrades
                 Case "NETPOSN" : cfg = cfgNetPosn
             End Select
+            If StratID <> 0 AndAlso TypeOf gr.UserData Is OrderRequest AndAlso CType(gr.UserData, OrderRequest).StratID <> StratID Then Return False
+            If StratID <> 0 AndAlso TypeOf gr.UserData Is TradeConf AndAlso CType(gr.UserData, TradeConf).StratID <> StratID Then Return False
             If cfg.Cols.Contains(cSegment) AndAlso ccbSegment.Properties.GetItems.Count > 0 Then
                 Dim bAllSeg As Boolean = ccbSegment.Properties.GetItems.Count = ccbSegment.Properties.GetItems.GetCheckedValues.Count
                 If Not bAllSeg AndAlso Not ccbSegment.Properties.GetItems.GetCheckedValues.Contains(Conv2Str(gr(cSegment))) Then Return False
@@ -193,6 +201,14 @@ Partial Public Class frmReport
         If Me.InvokeRequired Then
             Me.Invoke(New dgDisplayRows(AddressOf DisplayNetPosn), New Object() {dr})
             Exit Sub
+        End If
+        If StratID <> 0 Then
+            ' The algo's own position: its trades taken into a net position as the book takes them.
+            Dim objNP As New clsNetPosn
+            For Each drTrd As DataRow In g_objTradeBook.GetAllTrades
+                If TypeOf drTrd("UserData") Is TradeConf AndAlso CType(drTrd("UserData"), TradeConf).StratID = StratID Then objNP.AddUpdateOnTrdConf(CType(drTrd("UserData"), TradeConf))
+            Next
+            dr = objNP.GetAllNetPosn
         End If
         m_bNetPosnWIP = True
         Try

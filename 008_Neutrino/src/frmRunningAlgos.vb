@@ -97,31 +97,42 @@ Public Class frmRunningAlgos
     End Sub
     Private Sub btnOrdBkClick(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            Dim Btn As Button = CType(sender, Button)
-            Dim objBtn As HostedButton = CType(Btn.Tag, HostedButton)
-            Dim objRow As Row = objBtn.Row
+            ShowAlgoBook(sender, eRepType.OrderBook, "Order Book")
         Catch ex As Exception : ClassLibrary.mdlCommon.ErrorLog(ex) : End Try
     End Sub
     Private Sub btnTrdBkClick(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            Dim Btn As Button = CType(sender, Button)
-            Dim objBtn As HostedButton = CType(Btn.Tag, HostedButton)
-            Dim objRow As Row = objBtn.Row
+            ShowAlgoBook(sender, eRepType.TradeBook, "Trade Book")
         Catch ex As Exception : ClassLibrary.mdlCommon.ErrorLog(ex) : End Try
     End Sub
     Private Sub btnNetPosnClick(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            Dim Btn As Button = CType(sender, Button)
-            Dim objBtn As HostedButton = CType(Btn.Tag, HostedButton)
-            Dim objRow As Row = objBtn.Row
+            ShowAlgoBook(sender, eRepType.NetPosn, "Net Position")
         Catch ex As Exception : ClassLibrary.mdlCommon.ErrorLog(ex) : End Try
     End Sub
+    ''' <summary>
+    ''' The algo's log as g_objRngAlgos_WriteLog writes it (ATSLogs\ATSLog[yyMMdd]_[algo]_[list].txt).
+    ''' </summary>
     Private Sub btnMsgLogClick(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            Dim Btn As Button = CType(sender, Button)
-            Dim objBtn As HostedButton = CType(Btn.Tag, HostedButton)
-            Dim objRow As Row = objBtn.Row
+            Dim objAlgo As clsAlgo = g_objRngAlgos(CType(CType(CType(sender, Button).Tag, HostedButton).Key, UInt16))
+            Dim sFile As String = Application.StartupPath & "\ATSLogs\ATSLog" & Now.ToString("yyMMdd") & "_" & objAlgo.AlgoName & "_" & objAlgo.GrpName & ".txt"
+            If Not IO.File.Exists(sFile) Then MsgBox("No message logged for " & objAlgo.AlgoName & " today") : Exit Sub
+            Dim frm As New frmMessages With {.FileName = sFile, .Text = "Msg Log - " & objAlgo.AlgoName}
+            g_objMDINeutrino.ShowForm(frm)
         Catch ex As Exception : ClassLibrary.mdlCommon.ErrorLog(ex) : End Try
+    End Sub
+    ''' <summary>
+    ''' The Order Book, Trade Book or Net Position window of the algo on the button's row: a window of
+    ''' its own that keeps the orders carrying the algo's ID as StratID (clsAlgo stamps it).
+    ''' </summary>
+    Private Sub ShowAlgoBook(ByVal sender As Object, ByVal RepType As eRepType, ByVal sTitle As String)
+        Dim objAlgo As clsAlgo = g_objRngAlgos(CType(CType(CType(sender, Button).Tag, HostedButton).Key, UInt16))
+        Dim frm As New frmReport(New Rectangle(0, 0, 0, 0))
+        frm.StratID = objAlgo.AlgoID
+        frm.RepType = RepType
+        frm.Text = sTitle & " - " & objAlgo.AlgoName
+        g_objMDINeutrino.ShowForm(frm)
     End Sub
     Private Sub btnStopClick(ByVal sender As Object, ByVal e As EventArgs)
         Try
