@@ -32,38 +32,18 @@ Public Class frmArbWatch
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        Dim objForm As New FormSettings.clsFormSettings
-        With objForm
-            .ParentForm = Me
-            .FormName = Me.Name
-            .Location = rect.Location
-            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
-            .UserId = gblVar.UserID
-        End With
-        Dim objGrid As New GridSettings.clsGridSettings
-        With objGrid
-            .ParentForm = Me
-            .GridName = "ArbWatch"
-            .Grid = Me.cfgStrat
-            .UserId = gblVar.UserID
-            .CloseOnEscapeKey = True
-        End With
+        frmSW2.SetUpWatch(Me, rect, cfgStrat, "ArbWatch")
     End Sub
 
     ''' <summary>
     ''' The data rows of the grid, below its header row; the strategy is each row's UserData.
     ''' </summary>
     Private Function DataRows() As List(Of C1.Win.C1FlexGrid.Row)
-        Dim lst As New List(Of C1.Win.C1FlexGrid.Row)
-        For i As Integer = cfgStrat.Rows.Fixed To cfgStrat.Rows.Count - 1
-            lst.Add(cfgStrat.Rows(i))
-        Next
-        Return lst
+        Return frmSW2.GridRows(cfgStrat)
     End Function
 
     Private Function SelRow() As C1.Win.C1FlexGrid.Row
-        If cfgStrat.Row < cfgStrat.Rows.Fixed Then Return Nothing
-        Return cfgStrat.Rows(cfgStrat.Row)
+        Return frmSW2.GridSelRow(cfgStrat)
     End Function
 
     Public ReadOnly Property ArbDetails() As ArbDetails()

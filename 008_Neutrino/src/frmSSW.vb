@@ -31,38 +31,18 @@ Public Class frmSSW
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        Dim objForm As New FormSettings.clsFormSettings
-        With objForm
-            .ParentForm = Me
-            .FormName = Me.Name
-            .Location = rect.Location
-            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
-            .UserId = gblVar.UserID
-        End With
-        Dim objGrid As New GridSettings.clsGridSettings
-        With objGrid
-            .ParentForm = Me
-            .GridName = "StepStratWatch"
-            .Grid = Me.cfgStrat
-            .UserId = gblVar.UserID
-            .CloseOnEscapeKey = True
-        End With
+        frmSW2.SetUpWatch(Me, rect, cfgStrat, "StepStratWatch")
     End Sub
 
     ''' <summary>
     ''' The data rows of the grid, below its header row; the strategy is each row's UserData.
     ''' </summary>
     Private Function DataRows() As List(Of C1.Win.C1FlexGrid.Row)
-        Dim lst As New List(Of C1.Win.C1FlexGrid.Row)
-        For i As Integer = cfgStrat.Rows.Fixed To cfgStrat.Rows.Count - 1
-            lst.Add(cfgStrat.Rows(i))
-        Next
-        Return lst
+        Return frmSW2.GridRows(cfgStrat)
     End Function
 
     Private Function SelRow() As C1.Win.C1FlexGrid.Row
-        If cfgStrat.Row < cfgStrat.Rows.Fixed Then Return Nothing
-        Return cfgStrat.Rows(cfgStrat.Row)
+        Return frmSW2.GridSelRow(cfgStrat)
     End Function
 
     Public ReadOnly Property SSDetails() As SSDetails()
@@ -353,27 +333,12 @@ Public Class frmSSW
             End If
             Dim objSS As clsStepStrat = StratOf(stOrdConf.Token)
             If objSS Is Nothing Then Exit Sub
-            If stOrdConf.Status = 0 Then
-                If stOrdConf.ReqType = eRequestType.Place Then
-                    objSS.OnPlaceSuccess(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID, "", 0)
-                ElseIf stOrdConf.ReqType = eRequestType.Modify Then
-                    objSS.OnModifySuccess(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID, "", 0)
-                End If
-            Else
-                Select Case stOrdConf.ReqType
-                    Case eRequestType.Place : objSS.OnPlaceReject(stOrdConf.OrderType, stOrdConf.LocalOrderID, 0UL)
-                    Case eRequestType.Modify : objSS.OnModifyReject(stOrdConf.BrokerOrderID)
-                    Case eRequestType.Cancel : objSS.OnCancelReject(stOrdConf.OrderType, "")
-                End Select
-            End If
+            frmSW2.RouteChkdByRMS(objSS, stOrdConf)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
 
-    ''' <summary>
-    ''' MsgCd 1105 confirms a place or modify, 1106 is the exchange's rejection.
-    ''' </summary>
     Public Sub OnExchConf(ByVal stExchConf As ExchConf, ByVal MsgCd As MessageCodes)
         Try
             If Me.InvokeRequired Then
@@ -382,23 +347,7 @@ Public Class frmSSW
             End If
             Dim objSS As clsStepStrat = StratOf(stExchConf.Token)
             If objSS Is Nothing Then Exit Sub
-            Dim iTime As Int32 = stExchConf._ExchOrderTime
-            Dim sEOI As String = stExchConf.ExchOrderID.ToString
-            If stExchConf.ReqType = eRequestType.Place Then
-                If MsgCd = 1105 Then
-                    objSS.OnPlaceSuccess(stExchConf.OrderType, -1, stExchConf.BrokerOrderID, sEOI, iTime)
-                ElseIf MsgCd = 1106 Then
-                    objSS.OnPlaceRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, sEOI, iTime)
-                End If
-            ElseIf stExchConf.ReqType = eRequestType.Modify Then
-                If MsgCd = 1105 Then
-                    objSS.OnModifySuccess(stExchConf.OrderType, -1, stExchConf.BrokerOrderID, sEOI, iTime)
-                ElseIf MsgCd = 1106 Then
-                    objSS.OnModifyRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, sEOI, iTime)
-                End If
-            ElseIf stExchConf.ReqType = eRequestType.Cancel Then
-                objSS.OnCancelSuccess(stExchConf.OrderType, stExchConf.BrokerOrderID, sEOI, iTime)
-            End If
+            frmSW2.RouteExchConf(objSS, stExchConf, MsgCd)
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -26,38 +26,18 @@ Public Class frmSW2
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        Dim objForm As New FormSettings.clsFormSettings
-        With objForm
-            .ParentForm = Me
-            .FormName = Me.Name
-            .Location = rect.Location
-            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
-            .UserId = gblVar.UserID
-        End With
-        Dim objGrid As New GridSettings.clsGridSettings
-        With objGrid
-            .ParentForm = Me
-            .GridName = "JobStratWatch"
-            .Grid = Me.cfgStrat
-            .UserId = gblVar.UserID
-            .CloseOnEscapeKey = True
-        End With
+        SetUpWatch(Me, rect, cfgStrat, "JobStratWatch")
     End Sub
 
     ''' <summary>
     ''' The data rows of the grid, below its header row; the strategy is each row's UserData.
     ''' </summary>
     Private Function DataRows() As List(Of C1.Win.C1FlexGrid.Row)
-        Dim lst As New List(Of C1.Win.C1FlexGrid.Row)
-        For i As Integer = cfgStrat.Rows.Fixed To cfgStrat.Rows.Count - 1
-            lst.Add(cfgStrat.Rows(i))
-        Next
-        Return lst
+        Return GridRows(cfgStrat)
     End Function
 
     Private Function SelRow() As C1.Win.C1FlexGrid.Row
-        If cfgStrat.Row < cfgStrat.Rows.Fixed Then Return Nothing
-        Return cfgStrat.Rows(cfgStrat.Row)
+        Return GridSelRow(cfgStrat)
     End Function
 
     ''' <summary>
@@ -352,9 +332,6 @@ Public Class frmSW2
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Status 0 passed the risk check; anything else is a rejection.
-    ''' </summary>
     Public Sub OnChkdByRMS(ByVal stOrdConf As OrderConf)
         Try
             If Me.InvokeRequired Then
@@ -363,27 +340,12 @@ Public Class frmSW2
             End If
             Dim objJS As clsJobStrat = StratOf(stOrdConf.Token)
             If objJS Is Nothing Then Exit Sub
-            If stOrdConf.Status = 0 Then
-                If stOrdConf.ReqType = eRequestType.Place Then
-                    objJS.OnPlaceSuccess(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID, "", 0)
-                ElseIf stOrdConf.ReqType = eRequestType.Modify Then
-                    objJS.OnModifySuccess(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID, "", 0)
-                End If
-            Else
-                Select Case stOrdConf.ReqType
-                    Case eRequestType.Place : objJS.OnPlaceReject(stOrdConf.OrderType, stOrdConf.LocalOrderID, 0UL)
-                    Case eRequestType.Modify : objJS.OnModifyReject(stOrdConf.OrderType)
-                    Case eRequestType.Cancel : objJS.OnCancelReject(stOrdConf.OrderType, "")
-                End Select
-            End If
+            RouteChkdByRMS(objJS, stOrdConf)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
 
-    ''' <summary>
-    ''' MsgCd 1105 confirms a place or modify, 1106 is the exchange's rejection.
-    ''' </summary>
     Public Sub OnExchConf(ByVal stExchConf As ExchConf, ByVal MsgCd As MessageCodes)
         Try
             If Me.InvokeRequired Then
@@ -392,23 +354,7 @@ Public Class frmSW2
             End If
             Dim objJS As clsJobStrat = StratOf(stExchConf.Token)
             If objJS Is Nothing Then Exit Sub
-            Dim iTime As Int32 = stExchConf._ExchOrderTime
-            Dim sEOI As String = stExchConf.ExchOrderID.ToString
-            If stExchConf.ReqType = eRequestType.Place Then
-                If MsgCd = 1105 Then
-                    objJS.OnPlaceSuccess(stExchConf.OrderType, -1, stExchConf.BrokerOrderID, sEOI, iTime)
-                ElseIf MsgCd = 1106 Then
-                    objJS.OnPlaceRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, sEOI, iTime)
-                End If
-            ElseIf stExchConf.ReqType = eRequestType.Modify Then
-                If MsgCd = 1105 Then
-                    objJS.OnModifySuccess(stExchConf.OrderType, -1, stExchConf.BrokerOrderID, sEOI, iTime)
-                ElseIf MsgCd = 1106 Then
-                    objJS.OnModifyRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, sEOI, iTime)
-                End If
-            ElseIf stExchConf.ReqType = eRequestType.Cancel Then
-                objJS.OnCancelSuccess(stExchConf.OrderType, stExchConf.BrokerOrderID, sEOI, iTime)
-            End If
+            RouteExchConf(objJS, stExchConf, MsgCd)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -508,6 +454,88 @@ Public Class frmSW2
 #End Region
 
 #Region " Shared by the strategy watches "
+    ''' <summary>
+    ''' A watch's window and grid settings, its grid's layout saved under sGridName.
+    ''' </summary>
+    Friend Shared Sub SetUpWatch(ByVal frm As Form, ByVal rect As Rectangle, ByVal cfg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal sGridName As String)
+        Dim objForm As New FormSettings.clsFormSettings
+        With objForm
+            .ParentForm = frm
+            .FormName = frm.Name
+            .Location = rect.Location
+            If Not rect.Size.IsEmpty Then .ClientSize = Drawing.Size.Subtract(rect.Size, Drawing.Size.Subtract(frm.Size, frm.ClientSize))
+            .UserId = gblVar.UserID
+        End With
+        Dim objGrid As New GridSettings.clsGridSettings
+        With objGrid
+            .ParentForm = frm
+            .GridName = sGridName
+            .Grid = cfg
+            .UserId = gblVar.UserID
+            .CloseOnEscapeKey = True
+        End With
+    End Sub
+
+    Friend Shared Function GridRows(ByVal cfg As C1.Win.C1FlexGrid.C1FlexGrid) As List(Of C1.Win.C1FlexGrid.Row)
+        Dim lst As New List(Of C1.Win.C1FlexGrid.Row)
+        For i As Integer = cfg.Rows.Fixed To cfg.Rows.Count - 1
+            lst.Add(cfg.Rows(i))
+        Next
+        Return lst
+    End Function
+
+    Friend Shared Function GridSelRow(ByVal cfg As C1.Win.C1FlexGrid.C1FlexGrid) As C1.Win.C1FlexGrid.Row
+        If cfg.Row < cfg.Rows.Fixed Then Return Nothing
+        Return cfg.Rows(cfg.Row)
+    End Function
+
+    ''' <summary>
+    ''' The risk check's answer to a strategy's order, given to its strategy (clsJobStrat or
+    ''' clsStepStrat, whose handlers share their names): Status 0 passed, anything else is a
+    ''' rejection. A stepping strategy finds a rejected modify by its broker ID, a jobbing one by its
+    ''' side.
+    ''' </summary>
+    Friend Shared Sub RouteChkdByRMS(ByVal objStrat As Object, ByVal stOrdConf As OrderConf)
+        If stOrdConf.Status = 0 Then
+            If stOrdConf.ReqType = eRequestType.Place Then
+                objStrat.OnPlaceSuccess(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID, "", 0)
+            ElseIf stOrdConf.ReqType = eRequestType.Modify Then
+                objStrat.OnModifySuccess(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID, "", 0)
+            End If
+        Else
+            Select Case stOrdConf.ReqType
+                Case eRequestType.Place : objStrat.OnPlaceReject(stOrdConf.OrderType, stOrdConf.LocalOrderID, 0UL)
+                Case eRequestType.Modify
+                    If TypeOf objStrat Is clsStepStrat Then objStrat.OnModifyReject(stOrdConf.BrokerOrderID) Else objStrat.OnModifyReject(stOrdConf.OrderType)
+                Case eRequestType.Cancel : objStrat.OnCancelReject(stOrdConf.OrderType, "")
+            End Select
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The exchange's answer, given to the strategy as RouteChkdByRMS does: MsgCd 1105 confirms a
+    ''' place or modify, 1106 is the exchange's rejection.
+    ''' </summary>
+    Friend Shared Sub RouteExchConf(ByVal objStrat As Object, ByVal stExchConf As ExchConf, ByVal MsgCd As MessageCodes)
+        Dim iTime As Int32 = stExchConf._ExchOrderTime
+        Dim sEOI As String = stExchConf.ExchOrderID.ToString
+        If stExchConf.ReqType = eRequestType.Place Then
+            If MsgCd = 1105 Then
+                objStrat.OnPlaceSuccess(stExchConf.OrderType, -1, stExchConf.BrokerOrderID, sEOI, iTime)
+            ElseIf MsgCd = 1106 Then
+                objStrat.OnPlaceRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, sEOI, iTime)
+            End If
+        ElseIf stExchConf.ReqType = eRequestType.Modify Then
+            If MsgCd = 1105 Then
+                objStrat.OnModifySuccess(stExchConf.OrderType, -1, stExchConf.BrokerOrderID, sEOI, iTime)
+            ElseIf MsgCd = 1106 Then
+                objStrat.OnModifyRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, sEOI, iTime)
+            End If
+        ElseIf stExchConf.ReqType = eRequestType.Cancel Then
+            objStrat.OnCancelSuccess(stExchConf.OrderType, stExchConf.BrokerOrderID, sEOI, iTime)
+        End If
+    End Sub
+
     ''' <summary>
     ''' Turns a strategy's order packet into an order request and sends it; returns the local
     ''' order ID (0 when nothing was sent). Modify and cancel name the order by its broker ID,
