@@ -674,20 +674,8 @@ Public Class clsArb
                         End If
 
                         ' Per-exchange positions hold signed share counts, and StopStrat squares
-                        ' these off.
-                        If m_Leg1.Exch = ExchSegment.NSECash Then
-                            If m_Leg1.OrdTyp = eOrderType.Buy Then
-                                m_iNSEPosn += m_Leg1.TrdQty
-                            Else
-                                m_iNSEPosn -= m_Leg1.TrdQty
-                            End If
-                        Else
-                            If m_Leg1.OrdTyp = eOrderType.Buy Then
-                                m_iBSEPosn += m_Leg1.TrdQty
-                            Else
-                                m_iBSEPosn -= m_Leg1.TrdQty
-                            End If
-                        End If
+                        ' these off: the pair is complete, so both legs' fills count.
+                        AddExchPosn(m_Leg1) : AddExchPosn(m_Leg2)
                         ReverseOrd()
                         m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|" & "Reversing order on Leg1 fully traded")
                     End If
@@ -717,19 +705,7 @@ Public Class clsArb
                             m_iPosn -= Math.Min(m_Leg1.TrdQty, m_Leg2.TrdQty)
                         End If
 
-                        If m_Leg2.Exch = ExchSegment.NSECash Then
-                            If m_Leg2.OrdTyp = eOrderType.Buy Then
-                                m_iNSEPosn += m_Leg2.TrdQty
-                            Else
-                                m_iNSEPosn -= m_Leg2.TrdQty
-                            End If
-                        Else
-                            If m_Leg2.OrdTyp = eOrderType.Buy Then
-                                m_iBSEPosn += m_Leg2.TrdQty
-                            Else
-                                m_iBSEPosn -= m_Leg2.TrdQty
-                            End If
-                        End If
+                        AddExchPosn(m_Leg1) : AddExchPosn(m_Leg2)
                         ReverseOrd()
                         m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|" & "Reversing order on Leg2 fully traded")
                     End If
@@ -944,6 +920,25 @@ Public Class clsArb
         Catch ex As Exception
             ErrorLog(ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Adds a completed leg's fill to the signed share count of its exchange.
+    ''' </summary>
+    Private Sub AddExchPosn(ByVal stLeg As TinyOrdPkt)
+        If stLeg.Exch = ExchSegment.NSECash Then
+            If stLeg.OrdTyp = eOrderType.Buy Then
+                m_iNSEPosn += stLeg.TrdQty
+            Else
+                m_iNSEPosn -= stLeg.TrdQty
+            End If
+        Else
+            If stLeg.OrdTyp = eOrderType.Buy Then
+                m_iBSEPosn += stLeg.TrdQty
+            Else
+                m_iBSEPosn -= stLeg.TrdQty
+            End If
+        End If
     End Sub
 
     Private Sub ReverseOrd()
