@@ -32,38 +32,18 @@ Public Class frmArbWatch
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        Dim objForm As New FormSettings.clsFormSettings
-        With objForm
-            .ParentForm = Me
-            .FormName = Me.Name
-            .Location = rect.Location
-            If Not rect.Size.IsEmpty Then .ClientSize = Size.Subtract(rect.Size, Size.Subtract(Me.Size, Me.ClientSize))
-            .UserId = gblVar.UserID
-        End With
-        Dim objGrid As New GridSettings.clsGridSettings
-        With objGrid
-            .ParentForm = Me
-            .GridName = "ArbWatch"
-            .Grid = Me.cfgStrat
-            .UserId = gblVar.UserID
-            .CloseOnEscapeKey = True
-        End With
+        frmSW2.SetUpWatch(Me, rect, cfgStrat, "ArbWatch")
     End Sub
 
     ''' <summary>
     ''' The data rows of the grid, below its header row; the strategy is each row's UserData.
     ''' </summary>
     Private Function DataRows() As List(Of C1.Win.C1FlexGrid.Row)
-        Dim lst As New List(Of C1.Win.C1FlexGrid.Row)
-        For i As Integer = cfgStrat.Rows.Fixed To cfgStrat.Rows.Count - 1
-            lst.Add(cfgStrat.Rows(i))
-        Next
-        Return lst
+        Return frmSW2.GridRows(cfgStrat)
     End Function
 
     Private Function SelRow() As C1.Win.C1FlexGrid.Row
-        If cfgStrat.Row < cfgStrat.Rows.Fixed Then Return Nothing
-        Return cfgStrat.Rows(cfgStrat.Row)
+        Return frmSW2.GridSelRow(cfgStrat)
     End Function
 
     Public ReadOnly Property ArbDetails() As ArbDetails()
@@ -108,6 +88,8 @@ Public Class frmArbWatch
                 stRun.NSEToken = stDet.NSEToken
                 stRun.BSEToken = stDet.BSEToken
                 Dim objArb As New clsArb(stRun)
+                ' Its legs carry this ID (0 would keep their confirmations from the strategy windows).
+                g_iStratID += 1 : objArb.StratID = g_iStratID
                 AddHandler objArb.PlaceBuyOrd, AddressOf PlaceOrd
                 AddHandler objArb.PlaceSellOrd, AddressOf PlaceOrd
                 AddHandler objArb.ModifyOrder, AddressOf ModifyOrd
@@ -367,13 +349,14 @@ Public Class frmArbWatch
 
 #Region " Order events from the server "
     ''' <summary>
-    ''' Order events are matched to a pair by strategy ID, since both legs' tokens may be shared.
+    ''' Order events are matched to a pair by strategy ID, since both legs' tokens may be shared. A
+    ''' pair's counter moves on by one once it has stamped its legs.
     ''' </summary>
     Private Function ArbOf(ByVal iStratID As Integer, ByVal iToken As UInt32) As clsArb
         For Each oItem As C1.Win.C1FlexGrid.Row In DataRows()
             Dim objArb As clsArb = DirectCast(oItem.UserData, clsArb)
             If objArb.NSEToken = iToken OrElse objArb.BSEToken = iToken Then
-                If iStratID = 0 OrElse objArb.StratID = 0 OrElse objArb.StratID = iStratID Then Return objArb
+                If objArb.StratID = iStratID + 1 Then Return objArb
             End If
         Next
         Return Nothing
