@@ -40,8 +40,7 @@ Public Class ChartTests
         Next
         ' Today's bar ends at the last price.
         Assert.Equal(Date.Today, aTicks(aTicks.Length - 1).dt)
-        ' Closed, as the depth test closes its window: a chart left open redraws on every tick
-        ' with fonts that GDI+ under Mono frees on the finalizer's thread, which can corrupt its heap.
+        ' Closed, as the depth test closes its window.
         NeutrinoSession.OnUI(Function()
                                  frm.Close()
                                  Return True

@@ -98,6 +98,7 @@ Imports ClassLibrary
                 g.DrawLine(pc, oldPoint, newPoint)
                 DrawMeasure(g, oldPoint, newPoint)
             End If
+            pc.Dispose()
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -146,15 +147,17 @@ Imports ClassLibrary
             End If
 
             b = New SolidBrush(mdlCommon.GetContrastColor(ForeColor))
+            Dim brFore As New SolidBrush(ForeColor)
 
-            g.FillRectangle(New SolidBrush(ForeColor), r1)
+            g.FillRectangle(brFore, r1)
             g.DrawString(YAxisValue, f, b, r1, st)
 
-            g.FillRectangle(New SolidBrush(ForeColor), r2)
+            g.FillRectangle(brFore, r2)
             g.DrawString(YAxisValue, f, b, r2, st)
 
-            g.FillRectangle(New SolidBrush(ForeColor), r3)
+            g.FillRectangle(brFore, r3)
             g.DrawString(XAxisValue, f, b, r3, st)
+            b.Dispose() : brFore.Dispose() : f.Dispose() : st.Dispose()
 
         Catch ex As Exception
             ErrorLog(ex)
@@ -189,8 +192,9 @@ Imports ClassLibrary
             Dim r As New RectangleF(pt1.X + 2, pt1.Y - 13, rectSize.Width + 3, rectSize.Height)
 
             Dim b As New SolidBrush(mdlCommon.GetContrastColor(ForeColor))
+            Dim brFore As New SolidBrush(ForeColor)
 
-            g.FillRectangle(New SolidBrush(ForeColor), r)
+            g.FillRectangle(brFore, r)
             g.DrawString(str, f, b, r, st)
 
             rectSize = g.MeasureString(m_sStartPr, f)
@@ -198,9 +202,10 @@ Imports ClassLibrary
             ' The label at the drag start shows the start value.
             r = New RectangleF(pt2.X + 2, pt2.Y - 13, rectSize.Width + 3, rectSize.Height)
 
-            g.FillRectangle(New SolidBrush(ForeColor), r)
+            g.FillRectangle(brFore, r)
             g.DrawString(m_sStartPr, f, b, r, st)
             b.Dispose()
+            brFore.Dispose() : f.Dispose() : st.Dispose()
 
 
         Catch ex As Exception

@@ -34,6 +34,7 @@ Public Class clsEllipse
     pen.DashStyle = Stroke
     g.DrawEllipse(pen, rect)
     br.Dispose()
+    pen.Dispose()
 
     If Selected Or Highlight Then
       ' Draw the ellipse in a dotted pen.
@@ -45,6 +46,7 @@ Public Class clsEllipse
       ' If selected, draw grab handles.
       If Selected Then
         ' Draw the bounding rectangle in a dotted pen.
+        pen.Dispose()
         pen = New Pen(GetContrastColor(Color.Black))
         pen.DashStyle = Drawing2D.DashStyle.Dot
         g.DrawRectangle(pen, rect.Left, rect.Top, rect.Width, rect.Height)

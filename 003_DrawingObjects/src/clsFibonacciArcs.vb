@@ -109,6 +109,7 @@ Imports System.Drawing.Drawing2D
 
             ' release resources
             aBrush.Dispose()
+            aPen.Dispose() : fibPen.Dispose()
 
             ' draw grab handles if selected
             If (Selected Or Highlight) Then

@@ -76,6 +76,7 @@ Imports System.Drawing.Drawing2D
             ' draw the object's base line
             g.DrawLine(aPen, bounds.Left, bounds.Top, _
                 bounds.Right, bounds.Bottom)
+            aPen.Dispose()
 
             ' create a pen object
             aPen = New Pen(ForeColor, LineWidth)
@@ -90,6 +91,7 @@ Imports System.Drawing.Drawing2D
 
             ' release resources
             aBrush.Dispose()
+            aPen.Dispose()
 
             ' draw grab handles if selected
             If (Selected Or Highlight) Then

@@ -43,6 +43,7 @@ Public Class clsFibonacciLines
 			DrawFib2(g, p1, clRect)
 			DrawFib3(g, p1, clRect)
 			brush.Dispose()
+			p1.Dispose()
 			If Selected Or Highlight Then
 				Dim p2 As New Pen(GetContrastColor(ForeColor), 1)
 				p2.DashStyle = Drawing2D.DashStyle.Dot
@@ -92,7 +93,10 @@ Public Class clsFibonacciLines
 			Dim sf As New StringFormat
 			sf.Alignment = StringAlignment.Far
 			sf.LineAlignment = StringAlignment.Near
-			g.DrawString(sStr, New Font("Arial", 9, FontStyle.Regular, GraphicsUnit.Pixel), New SolidBrush(Me.ForeColor), rect, sf)
+			Using f As New Font("Arial", 9, FontStyle.Regular, GraphicsUnit.Pixel), br As New SolidBrush(Me.ForeColor)
+				g.DrawString(sStr, f, br, rect, sf)
+			End Using
+			sf.Dispose()
 		Catch ex As Exception
 			ErrorLog(ex)
 		End Try

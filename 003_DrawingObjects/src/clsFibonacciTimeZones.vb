@@ -38,6 +38,7 @@ Imports ClassLibrary
             ' The base line at X1 uses the contrast colour, the object's line width and its
             ' dash style, so it stands apart from the zone lines drawn after it.
             g.DrawLine(pen, bounds.Left, bounds.Top, bounds.Left, bounds.Bottom)
+            pen.Dispose()
 
             ' Zone lines use a default-width solid pen in ForeColor, whatever LineWidth and
             ' Stroke are set to.
@@ -60,6 +61,7 @@ Imports ClassLibrary
             End While
 
             br.Dispose()
+            pen.Dispose()
 
             If Selected Or Highlight Then
                 pen = New Pen(GetContrastColor(Me.ForeColor), 1)

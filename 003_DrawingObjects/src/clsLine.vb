@@ -49,6 +49,7 @@ Imports ClassLibrary
                 g.DrawLine(pen, r.Left, r.Top, r.Right, r.Bottom)
             End If
             br.Dispose()
+            pen.Dispose()
 
             If Selected Or Highlight Then
                 pen = New Pen(GetContrastColor(Me.ForeColor), Me.LineWidth)

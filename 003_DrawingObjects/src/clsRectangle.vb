@@ -54,6 +54,7 @@ Public Class clsRectangle
             g.DrawRectangle(pn, rect.Left, rect.Top, rect.Width, rect.Height)
 
             fill_br.Dispose()
+            pn.Dispose()
             ' A highlighted shape gets the dotted outline but no handles; only a selected one gets
             ' both.
             If Selected Or Highlight Then

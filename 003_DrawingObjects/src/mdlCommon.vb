@@ -15,8 +15,11 @@ Public Module mdlCommon
         ' colour.
         Dim pnn As New Pen(ColorGB)
         If bSelected Then ColorGB = ControlPaint.Light(ColorGB, 1.0F)
-        gr.FillRectangle(New SolidBrush(ColorGB), rect)
+        Using br As New SolidBrush(ColorGB)
+            gr.FillRectangle(br, rect)
+        End Using
         gr.DrawRectangle(pnn, rect.Left, rect.Top, rect.Width, rect.Height)
+        pnn.Dispose()
     End Sub
     Public Function GetGrabRect(ByVal x As Single, ByVal y As Single) As RectangleF
 

@@ -107,7 +107,9 @@ Public Class HeatMap
 
         Bmp4Sym = GetBMP4Symbol(m_Data.Symbol, ClrMinus, Color.Black)
         rSym = New RectangleF(1, 1, pic.Width + 1, 15)
-        m_gr.FillRectangle(New SolidBrush(ClrMinus), rSym)
+        Using br As New SolidBrush(ClrMinus)
+            m_gr.FillRectangle(br, rSym)
+        End Using
 
         ' A symbol wider than 98 px is scaled from its own bitmap into the strip; a narrower one
         ' is drawn as plain text.
@@ -123,11 +125,14 @@ Public Class HeatMap
         m_gr.DrawString(m_Data.ChgPerc.ToString("#0.0") & "%", m_fChg, b, 40, 34)
         ' No arrow when the change is exactly zero.
         If m_Data.Change <> 0 Then
-            m_gr.DrawImage(DrawTriangle(m_Data.Change > 0, iBkClrElem), 78, 35)
+            Using bmpTri As Bitmap = DrawTriangle(m_Data.Change > 0, iBkClrElem)
+                m_gr.DrawImage(bmpTri, 78, 35)
+            End Using
         End If
 
         pic.Image = m_bmp
         pic.Invalidate()
+        b.Dispose() : Bmp4Sym.Dispose()
     End Sub
 
     ''' <summary>
@@ -155,7 +160,9 @@ Public Class HeatMap
         Dim sf As StringFormat
         Dim Rect As Rectangle
 
-        SymSize = Me.CreateGraphics.MeasureString(sContract, m_fSymbol)
+        Using g As Graphics = Me.CreateGraphics
+            SymSize = g.MeasureString(sContract, m_fSymbol)
+        End Using
         ' Height 15 matches the symbol strip in DrawHeatMap.
         Rect = New Rectangle(0, -1, SymSize.Width + 1, 15)
 
@@ -170,7 +177,7 @@ Public Class HeatMap
         Gr.TextRenderingHint = Drawing.Text.TextRenderingHint.SingleBitPerPixelGridFit
         Gr.DrawString(sContract, m_fSymbol, bkBrush, Rect, sf)
         Gr.Dispose()
-        bkBrush.Dispose()
+        bkBrush.Dispose() : sf.Dispose()
         Return Bmp
     End Function
 
@@ -216,7 +223,7 @@ Public Class HeatMap
         Gr.FillPath(lb, gp)
         Gr.DrawPath(p, gp)
         Gr.Dispose()
-        p.Dispose()
+        p.Dispose() : lb.Dispose() : gp.Dispose()
         Return Bmp
     End Function
     ''' <summary>

@@ -244,7 +244,10 @@ Public Class HostedButton
         format.FormatFlags = StringFormatFlags.NoWrap
 
         Dim rect As New Rectangle(0, 0, Btn.Width, Btn.Height)
-        gr.DrawString(sCaption, New Font(_flex.Font, FontStyle.Regular), New SolidBrush(m_ForeColor), rect, format)
+        Using fnt As New Font(_flex.Font, FontStyle.Regular), br As New SolidBrush(m_ForeColor)
+            gr.DrawString(sCaption, fnt, br, rect, format)
+        End Using
+        gr.Dispose() : format.Dispose()
         Btn.Image = bmp
     End Sub
 End Class

@@ -496,13 +496,14 @@ Partial Public Class MDINeutrino
             ElseIf oTab Is tabDisclaimer Then
                 nClr = Color.Maroon
             End If
+            Dim brBack As New SolidBrush(nClr)
             ' A tab tagged "Blink" alternates on the parity of m_iBlinkCnt. The highlighted
             ' phase sets the blink timer to 750 ms and the plain phase to 250 ms, so drawing
             ' controls the blink rhythm.
             If oTab.Tag IsNot Nothing AndAlso oTab.Tag.ToString = "Blink" Then
                 If (m_iBlinkCnt Mod 2 = 0) Then
-                    textBrush = New SolidBrush(Color.Wheat)
-                    e.Graphics.FillRectangle(New SolidBrush(nClr), e.Bounds)
+                    textBrush = Brushes.Wheat
+                    e.Graphics.FillRectangle(brBack, e.Bounds)
                     m_BlinkTimer.Interval = 750
                 Else
                     textBrush = New SolidBrush(e.ForeColor)
@@ -511,11 +512,13 @@ Partial Public Class MDINeutrino
                 End If
             Else
                 textBrush = Brushes.White
-                e.Graphics.FillRectangle(New SolidBrush(nClr), e.Bounds)
+                e.Graphics.FillRectangle(brBack, e.Bounds)
             End If
 
             ' Draw string. Center the text
-            e.Graphics.DrawString(tabMessages.TabPages(e.Index).Text, New Drawing.Font(e.Font, FontStyle.Regular), textBrush, tabMessages.GetTabRect(e.Index), strfmt)
+            e.Graphics.DrawString(tabMessages.TabPages(e.Index).Text, e.Font, textBrush, tabMessages.GetTabRect(e.Index), strfmt)
+            brBack.Dispose() : strfmt.Dispose()
+            If textBrush IsNot Brushes.Wheat AndAlso textBrush IsNot Brushes.White Then textBrush.Dispose()
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -43,7 +43,9 @@ Partial Public Class MDINeutrino
                 ' The text colour is computed from the same fill colour used on the next lines.
                 TextBrush = New System.Drawing.SolidBrush(GetContrastColor(System.Drawing.Color.FromArgb(CType(0, Byte), CType(51, Byte), CType(51, Byte))))
                 g = e.Graphics
-                g.FillRectangle(New SolidBrush(System.Drawing.Color.FromArgb(CType(0, Byte), CType(51, Byte), CType(51, Byte))), e.Bounds)
+                Using br As New SolidBrush(System.Drawing.Color.FromArgb(CType(0, Byte), CType(51, Byte), CType(51, Byte)))
+                    g.FillRectangle(br, e.Bounds)
+                End Using
             Else
                 TextBrush = New SolidBrush(e.ForeColor)
                 e.DrawBackground()
@@ -55,7 +57,8 @@ Partial Public Class MDINeutrino
             StrFormat.Alignment = StringAlignment.Center
             StrFormat.LineAlignment = StringAlignment.Center
 
-            e.Graphics.DrawString(CurrentTab.Text, TextFont, TextBrush, tpgTabExchMsgs.GetTabRect(e.Index), New StringFormat(StrFormat))
+            e.Graphics.DrawString(CurrentTab.Text, TextFont, TextBrush, tpgTabExchMsgs.GetTabRect(e.Index), StrFormat)
+            TextBrush.Dispose() : TextFont.Dispose() : StrFormat.Dispose()
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -113,7 +116,9 @@ Partial Public Class MDINeutrino
                 If m_iBlinkCnt Mod 2 = 0 Then
                     TextBrush = New SolidBrush(Color.Wheat)
                     g = e.Graphics
-                    g.FillRectangle(New SolidBrush(Color.FromArgb(CType(255, Byte), CType(227, Byte), CType(122, Byte), CType(8, Byte))), e.Bounds)
+                    Using br As New SolidBrush(Color.FromArgb(CType(255, Byte), CType(227, Byte), CType(122, Byte), CType(8, Byte)))
+                        g.FillRectangle(br, e.Bounds)
+                    End Using
                     m_BlinkTimer.Interval = 750
                 Else
                     TextBrush = New SolidBrush(e.ForeColor)
@@ -122,13 +127,15 @@ Partial Public Class MDINeutrino
                 End If
             Else
                 g = e.Graphics
-                g.FillRectangle(New SolidBrush(BackColor), e.Bounds)
+                Using br As New SolidBrush(BackColor)
+                    g.FillRectangle(br, e.Bounds)
+                End Using
                 TextBrush = New SolidBrush(Color.White)
             End If
 
             Dim TextFont As Font
 
-            TextFont = New Font(Me.Font, FontStyle.Regular)
+            TextFont = Me.Font
             StrFormat = New StringFormat()
 
             StrFormat.Alignment = StringAlignment.Center
@@ -139,7 +146,8 @@ Partial Public Class MDINeutrino
             If tabResearch.Alignment = TabAlignment.Left OrElse tabResearch.Alignment = TabAlignment.Right Then
                 StrFormat.FormatFlags = StringFormatFlags.DirectionRightToLeft Or StringFormatFlags.DirectionVertical
             End If
-            e.Graphics.DrawString(CurrentTab.Text, TextFont, TextBrush, tabResearch.GetTabRect(e.Index), New StringFormat(StrFormat))
+            e.Graphics.DrawString(CurrentTab.Text, TextFont, TextBrush, tabResearch.GetTabRect(e.Index), StrFormat)
+            TextBrush.Dispose() : StrFormat.Dispose()
 
         Catch ex As Exception
             ErrorLog(ex)

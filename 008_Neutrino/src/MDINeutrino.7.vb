@@ -431,7 +431,9 @@ Partial Public Class MDINeutrino
             Dim mdi As MdiClient = CType(sender, MdiClient)
 
             Dim aRect As Rectangle = mdi.ClientRectangle
-            G.FillRectangle(New SolidBrush(Color.FromName(g_sAppBackColor)), aRect)
+            Using br As New SolidBrush(Color.FromName(g_sAppBackColor))
+                G.FillRectangle(br, aRect)
+            End Using
 
             ' Centres a 350-pixel box. A client width of 1000 gives (1000 - 350) \ 2 = 325. Below
             ' 350 pixels xL goes negative and the box is clipped on the left.
@@ -448,6 +450,7 @@ Partial Public Class MDINeutrino
                 format.LineAlignment = StringAlignment.Center
                 ' The text is centred on both axes within the box.
                 G.DrawString(gBrokerRights.SEBIRegnNo, Me.Font, Brushes.White, rect, format)
+                format.Dispose()
             End If
         Catch ex As Exception
             ErrorLog(ex)

@@ -104,12 +104,14 @@ Public Class clsMenuRenderer
 
         g.DrawArc(pen, arc, 90, 90)
         g.DrawLine(pen, X, Y + CInt(Dia / 2), X, Y + Height - CInt(Dia / 2))
+        pen.Dispose()
     End Sub
     Protected Overrides Sub OnRenderToolStripBackground(ByVal e As System.Windows.Forms.ToolStripRenderEventArgs)
         MyBase.OnRenderToolStripBackground(e)
 
         Dim br As New LinearGradientBrush(e.AffectedBounds, m_BkClrStart, m_BkClrEnd, LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(br, e.AffectedBounds)
+        br.Dispose()
     End Sub
     Protected Overrides Sub OnRenderImageMargin(ByVal e As System.Windows.Forms.ToolStripRenderEventArgs)
         MyBase.OnRenderImageMargin(e)
@@ -134,6 +136,7 @@ Public Class clsMenuRenderer
         e.Graphics.FillRectangle(Pen, r1)
         e.Graphics.FillRectangle(br2, r2)
         e.Graphics.DrawRectangle(SubMenuBorder, rSubMenuBorder)
+        br.Dispose() : Pen.Dispose() : brSubMenuBG.Dispose() : SubMenuBorder.Dispose() : br2.Dispose()
 
 
     End Sub
@@ -156,6 +159,7 @@ Public Class clsMenuRenderer
             e.Graphics.FillRectangle(br, ImageBG)
             e.Graphics.FillRectangle(brCheckBg, ImagePointC)
             e.Graphics.DrawImage(e.Image, New Point(5, 3))
+            br.Dispose() : brCheckBg.Dispose()
         Else
             'drawing non-selected
             Dim ImageBG2 As Rectangle = New Rectangle(3, 1, 20, 20)
@@ -165,6 +169,7 @@ Public Class clsMenuRenderer
             e.Graphics.FillRectangle(br2, ImageBG2)
             e.Graphics.FillRectangle(br3, ImagePointC2)
             e.Graphics.DrawImage(e.Image, New Point(5, 3))
+            br2.Dispose() : br3.Dispose()
         End If
     End Sub
     Protected Overrides Sub OnRenderSeparator(ByVal e As System.Windows.Forms.ToolStripSeparatorRenderEventArgs)
@@ -177,7 +182,7 @@ Public Class clsMenuRenderer
         Dim br2 As New SolidBrush(Color.FromArgb(128, 255, 255, 255))
         e.Graphics.FillRectangle(br, r1)
         e.Graphics.FillRectangle(br2, r2)
-
+        br.Dispose() : br2.Dispose()
 
     End Sub
     Protected Overrides Sub OnRenderArrow(ByVal e As System.Windows.Forms.ToolStripArrowRenderEventArgs)
@@ -197,9 +202,9 @@ Public Class clsMenuRenderer
                     ''If clicked and selected from a Submenu
                     Dim rHover As Rectangle = New Rectangle(4, 2, e.Item.Width - 6, e.Item.Height - 4)
                     Dim brHover = New LinearGradientBrush(rHover, m_HoverStart, m_SubMenuHover, LinearGradientMode.Vertical)
-                    Dim brHoverBorder = New SolidBrush(m_SubMenuHoverBorder)
 
                     e.Graphics.FillRectangle(brHover, rHover)
+                    brHover.Dispose()
                     DrawRoundedRectangle(e.Graphics, rHover.Left - 1, rHover.Top - 1, rHover.Width, rHover.Height + 1, 6, m_SubMenuHoverBorder)
                     e.Item.ForeColor = clrForeColor
                 End If
@@ -207,9 +212,9 @@ Public Class clsMenuRenderer
                 'handles hover toolstrip menu item
                 Dim rHover As Rectangle = New Rectangle(3, 2, e.Item.Width - 6, e.Item.Height - 4)
                 Dim brHover = New LinearGradientBrush(rHover, m_HoverStart, m_HoverEnd, LinearGradientMode.Vertical)
-                Dim brHoverBorder = New SolidBrush(m_HoverBorder)
 
                 e.Graphics.FillRectangle(brHover, rHover)
+                brHover.Dispose()
                 DrawRoundedRectangle(e.Graphics, rHover.Left - 1, rHover.Top - 1, rHover.Width, rHover.Height + 1, 4, m_HoverBorder)
                 DrawRoundedRectangle(e.Graphics, rHover.Left - 2, rHover.Top - 2, rHover.Width + 2, rHover.Height + 3, 4, Color.White)
                 e.Item.ForeColor = clrForeColor
@@ -219,9 +224,9 @@ Public Class clsMenuRenderer
             If CType(e.Item, ToolStripMenuItem).DropDown.Visible AndAlso e.Item.IsOnDropDown = False Then
                 Dim r As Rectangle = New Rectangle(3, 2, e.Item.Width - 6, e.Item.Height - 4)
                 Dim br As New LinearGradientBrush(r, Color.White, m_SelectedBkClr, LinearGradientMode.Vertical)
-                Dim Pen As New SolidBrush(m_SelectedBorder)
 
                 e.Graphics.FillRectangle(br, r)
+                br.Dispose()
                 DrawRoundedRectangle(e.Graphics, r.Left - 1, r.Top - 1, r.Width, r.Height + 1, 4, m_SelectedBorder)
                 DrawRoundedRectangle(e.Graphics, r.Left - 2, r.Top - 2, r.Width + 2, r.Height + 3, 4, Color.White)
                 e.Item.ForeColor = clrForeColor

@@ -184,9 +184,11 @@ Public Class frmHeatMap
                 Dim chgPerc As Single = Divide(chg, HtMapData.MW.PClose) * 100.0
                 Dim iElem As Integer = GetBackColorElem(chgPerc)
                 Dim cBackColor As Color = m_BackColor(iElem)
-                Dim br As SolidBrush = New SolidBrush(Color.Black)
+                Dim br As Brush = Brushes.Black
                 Dim rect = e.Bounds
-                e.Graphics.FillRectangle(New SolidBrush(cBackColor), rect)
+                Using brBack As New SolidBrush(cBackColor)
+                    e.Graphics.FillRectangle(brBack, rect)
+                End Using
                 e.Graphics.DrawString(HtMapData.Symbol, m_fSymbol, br, rect.X - 1, rect.Y - 1)
                 e.Graphics.DrawString(HtMapData.MW.LastRate.ToString("#,##0.00"), m_fLastRate, br, rect.X - 1, rect.Y + 14)
                 e.Graphics.DrawString(chg.ToString("#,##0.00"), m_fChg, br, rect.X + 1, rect.Y + 34)

@@ -235,15 +235,17 @@ Partial Public Class frmMarketWatch
             Dim IconRectangle As Rectangle
             IconRectangle = cfgMarketWatch.GetCellRect(2, cfgMarketWatch.Cols(cINDICATOR).Index)
 
+            Dim br As New SolidBrush(If(NewValue > OldValue, m_objGS.UpColor.BackColor, If(NewValue < OldValue, m_objGS.DnColor.BackColor, m_objGS.Content.ForeColor)))
             If NewValue > OldValue Then
-                gr.FillPolygon(New SolidBrush(m_objGS.UpColor.BackColor), New Point() {New Point(0, 8), New Point(7, 0), New Point(14, 8)}) ' up
+                gr.FillPolygon(br, New Point() {New Point(0, 8), New Point(7, 0), New Point(14, 8)}) ' up
             ElseIf NewValue < OldValue Then
-                gr.FillPolygon(New SolidBrush(m_objGS.DnColor.BackColor), New Point() {New Point(0, 0), New Point(7, 7), New Point(14, 0)}) ' down
+                gr.FillPolygon(br, New Point() {New Point(0, 0), New Point(7, 7), New Point(14, 0)}) ' down
             Else
-                gr.FillRectangle(New SolidBrush(m_objGS.Content.ForeColor), New Rectangle(4, 1, 8, 2))
-                gr.FillRectangle(New SolidBrush(m_objGS.Content.ForeColor), New Rectangle(4, 5, 8, 2))
+                gr.FillRectangle(br, New Rectangle(4, 1, 8, 2))
+                gr.FillRectangle(br, New Rectangle(4, 5, 8, 2))
 
             End If
+            br.Dispose() : gr.Dispose()
             Return bm
         Catch ex As Exception
             ' On failure no icon is returned, so callers must accept Nothing.

@@ -207,7 +207,12 @@ Partial Public Class frmMarketWatch
         ' A trade has happened when the volume moves.
         If iTotalQty <> 0 AndAlso Conv2Dbl(gr(cVOLUME)) <> iTotalQty Then SetCell(gr, cLTT, sTime)
         iCol = cfgMarketWatch.Cols.IndexOf(cINDICATOR)
-        If iCol <> -1 AndAlso Conv2Sng(gr(cLASTRATE)) <> 0 Then cfgMarketWatch.SetCellImage(gr.Index, iCol, getIconMW(Conv2Sng(gr(cLASTRATE)), sngLastRate))
+        If iCol <> -1 AndAlso Conv2Sng(gr(cLASTRATE)) <> 0 Then
+            ' The arrow it replaces is freed here, on the window's thread.
+            Dim imgOld As Image = cfgMarketWatch.GetCellImage(gr.Index, iCol)
+            cfgMarketWatch.SetCellImage(gr.Index, iCol, getIconMW(Conv2Sng(gr(cLASTRATE)), sngLastRate))
+            If imgOld IsNot Nothing Then imgOld.Dispose()
+        End If
         UpdateNDisplay(gr, cLASTRATE, sngLastRate, Seg)
         SetCell(gr, cLASTQTY, iLastQty)
         SetCell(gr, cVOLUME, iTotalQty)

@@ -513,7 +513,9 @@ Partial Public Class frmSpreadMW
                         ' Check for Buy / Sell Indicator
                         iInd = cfgMarketWatch.Cols.IndexOf(cINDICATOR)
                         If iInd <> -1 Then
+                            Dim imgOld As Image = cfgMarketWatch.GetCellImage(iRow, iInd)
                             cfgMarketWatch.SetCellImage(iRow, iInd, getIconMW(sngLastRate, CType(stMW.LastRate, Single)))
+                            If imgOld IsNot Nothing Then imgOld.Dispose()
                         End If
 
                         ' Update the Last Rate Column and Apply Formatting...

@@ -159,11 +159,11 @@ Partial Public Class frmSpreadMW
     ''' <summary>The arrow of the indicator cell: up, down, or two bars when unchanged.</summary>
     Private Function getIconMW(ByVal OldValue As Double, ByVal NewValue As Double) As Image
         Dim bm As New Bitmap(16, 8)
-        Using gr As Graphics = Graphics.FromImage(bm)
+        Using gr As Graphics = Graphics.FromImage(bm), br As New SolidBrush(If(NewValue > OldValue, m_objGS.UpColor.BackColor, m_objGS.DnColor.BackColor))
             If NewValue > OldValue Then
-                gr.FillPolygon(New SolidBrush(m_objGS.UpColor.BackColor), New Point() {New Point(0, 8), New Point(7, 0), New Point(14, 8)})
+                gr.FillPolygon(br, New Point() {New Point(0, 8), New Point(7, 0), New Point(14, 8)})
             ElseIf NewValue < OldValue Then
-                gr.FillPolygon(New SolidBrush(m_objGS.DnColor.BackColor), New Point() {New Point(0, 0), New Point(7, 8), New Point(14, 0)})
+                gr.FillPolygon(br, New Point() {New Point(0, 0), New Point(7, 8), New Point(14, 0)})
             Else
                 gr.FillRectangle(Brushes.Gray, 0, 1, 14, 2)
                 gr.FillRectangle(Brushes.Gray, 0, 5, 14, 2)

@@ -320,13 +320,18 @@ Partial Module mdlCommon1
                 objBrushColor = Color.Red
             End If
 
-            objGraph.FillEllipse(New System.Drawing.SolidBrush(objBrushColor), New Rectangle(0, 0, 15, 15))
+            Using br As New System.Drawing.SolidBrush(objBrushColor)
+                objGraph.FillEllipse(br, New Rectangle(0, 0, 15, 15))
+            End Using
             If bOutline = True Then
-                objGraph.DrawEllipse(New Pen(Color.Black), New Rectangle(0, 0, 15, 15))
+                objGraph.DrawEllipse(Pens.Black, New Rectangle(0, 0, 15, 15))
             End If
             If sChar <> "" Then
-                objGraph.DrawString(sChar, New Font("tahoma", 10, FontStyle.Bold), Brushes.WhiteSmoke, 3, 0)
+                Using fnt As New Font("tahoma", 10, FontStyle.Bold)
+                    objGraph.DrawString(sChar, fnt, Brushes.WhiteSmoke, 3, 0)
+                End Using
             End If
+            objGraph.Dispose()
             Return objBmp
         Catch ex As Exception
             ' Callers get Nothing instead of an image if drawing fails.

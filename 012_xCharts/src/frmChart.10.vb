@@ -25,6 +25,7 @@ Partial Public Class frmChart
             penGL.DashStyle = DashStyle.Dot
 
             Dim chFont As New System.Drawing.Font("Arial Narrow", 8, FontStyle.Regular)
+            Dim brText As New SolidBrush(m_ChartColor.ChartText)
             Dim XPos As Single = picChart.DisplayRectangle.Width - RightAxis.Width
 
             Dim sngMaxPos, sngMinPos As Single
@@ -41,7 +42,7 @@ Partial Public Class frmChart
                     ' Clamping keeps both the line and its label inside this pane even for levels
                     ' outside the visible range.
                     Dim YPos As Single = Math.Min(Math.Max((Indx - sngHighATR) * sngProp + (iPosn - 1) * sngStudyHeight, sngMinPos), sngMaxPos)
-                    DrawGuideLine(GR, FormatVol(Indx), chFont, New SolidBrush(m_ChartColor.ChartText), XPos, YPos - 8, penGL, YPos, sngMinPos, sngMaxPos)
+                    DrawGuideLine(GR, FormatVol(Indx), chFont, brText, XPos, YPos - 8, penGL, YPos, sngMinPos, sngMaxPos)
                 Next
             Else
                 Dim sGLs() As String
@@ -49,9 +50,10 @@ Partial Public Class frmChart
                 For Indx As Integer = 0 To sGLs.Length - 1
                     Dim sngGL As Single = Conv2Sng(sGLs(Indx))
                     Dim YPos As Single = Math.Min(Math.Max((sngGL - sngHighATR) * sngProp + (iPosn - 1) * sngStudyHeight, sngMinPos), sngMaxPos)
-                    DrawGuideLine(GR, FormatVol(sngGL), chFont, New SolidBrush(m_ChartColor.ChartText), XPos, YPos - 8, penGL, YPos, sngMinPos, sngMaxPos)
+                    DrawGuideLine(GR, FormatVol(sngGL), chFont, brText, XPos, YPos - 8, penGL, YPos, sngMinPos, sngMaxPos)
                 Next
             End If
+            penGL.Dispose() : chFont.Dispose() : brText.Dispose()
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -65,8 +65,10 @@ Partial Public Class frmChart
                     Dim sText As String = objInd.ParamDefn & ";"
                     Dim szText As SizeF = m_grChart.MeasureString(sText, Me.Font)
                     objInd.TextRect = New RectangleF(sngX, m_Padding.Top, szText.Width, szText.Height)
-                    m_grChart.FillRectangle(New SolidBrush(m_ChartColor.ChartBack), objInd.TextRect)
-                    m_grChart.DrawString(sText, Me.Font, New SolidBrush(clr), objInd.TextRect)
+                    Using brBack As New SolidBrush(m_ChartColor.ChartBack), brText As New SolidBrush(clr)
+                        m_grChart.FillRectangle(brBack, objInd.TextRect)
+                        m_grChart.DrawString(sText, Me.Font, brText, objInd.TextRect)
+                    End Using
                     m_htInds(objEnt.Key) = objInd
                     sngX += szText.Width
                 End If

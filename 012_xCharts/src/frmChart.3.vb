@@ -312,6 +312,7 @@ Partial Public Class frmChart
             ' visible one.
             gr.DrawRectangle(oPen, New _
                         Rectangle(rc.X, rc.Y, rc.Width - 1, rc.Height - 1))
+            oPen.Dispose()
 
         Catch ex As Exception
             ErrorLog(ex)
@@ -374,15 +375,19 @@ Partial Public Class frmChart
                         m_iSelInd = CInt(objEnt.Key)
                         ' The label background is erased before the bold or regular text is drawn,
                         ' so the two styles do not overlap.
-                        m_grChart.FillRectangle(New SolidBrush(m_ChartColor.ChartBack), objInd.TextRect)
-                        m_grChart.DrawString(objInd.ParamDefn & ";", _
-                        New Font(Me.Font.Name, Me.Font.Size, FontStyle.Bold), New SolidBrush(clr), objInd.TextRect)
+                        Using brBack As New SolidBrush(m_ChartColor.ChartBack), fnt As New Font(Me.Font.Name, Me.Font.Size, FontStyle.Bold), brText As New SolidBrush(clr)
+                            m_grChart.FillRectangle(brBack, objInd.TextRect)
+                            m_grChart.DrawString(objInd.ParamDefn & ";", _
+                            fnt, brText, objInd.TextRect)
+                        End Using
 
 
                     Else
-                        m_grChart.FillRectangle(New SolidBrush(m_ChartColor.ChartBack), objInd.TextRect)
-                        m_grChart.DrawString(objInd.ParamDefn & ";", _
-                        Me.Font, New SolidBrush(clr), objInd.TextRect)
+                        Using brBack As New SolidBrush(m_ChartColor.ChartBack), brText As New SolidBrush(clr)
+                            m_grChart.FillRectangle(brBack, objInd.TextRect)
+                            m_grChart.DrawString(objInd.ParamDefn & ";", _
+                            Me.Font, brText, objInd.TextRect)
+                        End Using
                     End If
                 End If
             Next

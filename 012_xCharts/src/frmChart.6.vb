@@ -517,6 +517,7 @@ Partial Public Class frmChart
             dtTmrStart = Now
             Dim pGrid As New Pen(m_ChartColor.AxisLine)
             m_grChart.DrawLine(pGrid, 0, 0, picStatus.Width, 0)
+            pGrid.Dispose()
             ' m_PrevData2Plot keeps the data as it was before this plot.
             m_PrevData2Plot = m_Data2Plot
 

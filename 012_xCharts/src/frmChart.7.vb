@@ -81,6 +81,7 @@ Partial Public Class frmChart
                 PP.maxY = GetYPos(m_Ticks2Plot(i).Close)
                 m_PlotPoints(i) = PP
                 m_grChart.DrawLine(pn, PP.X - m_Data2Plot.XAxisGap, sngPrevY, PP.X, PP.maxY)
+                pn.Dispose()
                 sngPrevY = PP.maxY
                 Call PlotVolInPriceChart(m_Ticks2Plot(i).Vol, m_Ticks2Plot(i - 1).Vol, PP.X)
             Next
@@ -136,6 +137,7 @@ Partial Public Class frmChart
                 ' neighbouring bars never touch.
                 m_grChart.DrawLine(pn, PP.X, sngY1, PP.X - (m_Data2Plot.XAxisGap * 0.45F), sngY1)
                 m_grChart.DrawLine(pn, PP.X, sngY3, PP.X + (m_Data2Plot.XAxisGap * 0.45F), sngY3)
+                pn.Dispose()
                 sngPrevY = m_Ticks2Plot(i).Close
 
                 ' Volume needs the previous tick, so index 0 gets no in-price volume bar.
@@ -157,7 +159,6 @@ Partial Public Class frmChart
         Dim br1 As SolidBrush
         Dim br2 As SolidBrush
         Dim br3 As SolidBrush
-        Dim br4 As SolidBrush
 
         Dim ex As Exception
         Try
@@ -194,6 +195,7 @@ Partial Public Class frmChart
 
                 m_PlotPoints(i) = PP
                 If m_bDispJapCandleSticks Then
+                    pn.Dispose()
                     pn = New Pen(Color.Silver)
                     m_grChart.DrawLine(pn, PP.X, PP.maxY, PP.X, PP.minY)
                     ' In this style the wick is silver. Rising candles are hollow: filled with the
@@ -202,17 +204,20 @@ Partial Public Class frmChart
                     If (m_Ticks2Plot(i).Close > m_Ticks2Plot(i).Open) Then
                         br1 = New SolidBrush(m_ChartColor.ChartBack)
                         FillRect(m_grChart, br1, PP.X, m_Data2Plot.XAxisGap, sngY1, sngY3)
+                        br1.Dispose()
                         DrawRect(m_grChart, pn, PP.X, m_Data2Plot.XAxisGap, sngY1, sngY3)
                     Else
                         br2 = New SolidBrush(pn.Color)
                         FillRect(m_grChart, br2, PP.X, m_Data2Plot.XAxisGap, sngY1, sngY3)
+                        br2.Dispose()
                     End If
                 Else
                     m_grChart.DrawLine(pn, PP.X, PP.maxY, PP.X, PP.minY)
                     br3 = New SolidBrush(pn.Color)
-                    br4 = New SolidBrush(m_ChartColor.ChartBack)
                     FillRect(m_grChart, br3, PP.X, m_Data2Plot.XAxisGap, sngY1, sngY3)
+                    br3.Dispose()
                 End If
+                pn.Dispose()
 
             Next
         Catch ex
@@ -232,7 +237,9 @@ Partial Public Class frmChart
             ElseIf sngTop > sngBottom Then
                 GR.FillRectangle(br, sngMidPoint - (sngTotWidth * 0.35!), sngBottom, sngTotWidth * 0.7!, sngTop - sngBottom)
             Else
-                GR.DrawLine(New Pen(br.Color), sngMidPoint - (sngTotWidth * 0.35!), sngTop, sngMidPoint + (sngTotWidth * 0.35!), sngTop)
+                Using pn As New Pen(br.Color)
+                    GR.DrawLine(pn, sngMidPoint - (sngTotWidth * 0.35!), sngTop, sngMidPoint + (sngTotWidth * 0.35!), sngTop)
+                End Using
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -268,6 +275,7 @@ Partial Public Class frmChart
             sngY1 = CSng(lVol * m_Data2Plot.PropVol) - m_Padding.Top
             pn = New Pen(CType(IIf(lVol > lPrevVol, m_ChartColor.VolUp, m_ChartColor.VolDn), Color))
             m_grChart.DrawLine(pn, xPos, m_ChArea.Height - sngY1, xPos, sngY2)
+            pn.Dispose()
         Catch ex
             ErrorLog(ex)
         End Try
@@ -298,11 +306,9 @@ Partial Public Class frmChart
                 yLen = m_Ticks2Plot(i).Vol * m_Data2Plot.PropVol
                 ' The first tick has nothing to compare with, so index 0 is always drawn in the
                 ' down colour.
-                If i > 0 AndAlso m_Ticks2Plot(i).Vol > m_Ticks2Plot(i - 1).Vol Then
-                    m_grVol.DrawLine(New Pen(m_ChartColor.VolUp), xPos, yPos - yLen, xPos, yPos)
-                Else
-                    m_grVol.DrawLine(New Pen(m_ChartColor.VolDn), xPos, yPos - yLen, xPos, yPos)
-                End If
+                Using pn As New Pen(If(i > 0 AndAlso m_Ticks2Plot(i).Vol > m_Ticks2Plot(i - 1).Vol, m_ChartColor.VolUp, m_ChartColor.VolDn))
+                    m_grVol.DrawLine(pn, xPos, yPos - yLen, xPos, yPos)
+                End Using
                 xPos += m_Data2Plot.XAxisGap
             Next
         Catch ex
@@ -347,6 +353,7 @@ Partial Public Class frmChart
                         sng1 = m_ChArea.Width - (m_stBest5.Ask(i).Qty * sng4)
                         m_grChart.DrawLine(pn2, sng1, sng3, sng2, sng3)
                     Next
+                    pn1.Dispose() : pn2.Dispose()
                     picChart.Image = m_bmpChart
                 End If
             End If
@@ -384,7 +391,7 @@ Partial Public Class frmChart
                 sngY1 = GetYPos(m_ChartInfo.PrevClose)
 
                 m_grChart.DrawLine(pn, sngX1, sngY1, m_ChArea.Width + m_Padding.Right + sngX1, sngY1)
-
+                pn.Dispose()
             End If
             ' The image is reassigned even when the lines are off, so the box always shows the
             ' current bitmap.
@@ -456,6 +463,7 @@ Partial Public Class frmChart
                 sngY1 = GetYPos(m_PivotPts.Support3)
                 m_grChart.DrawLine(pn, m_sngIDStartPosn, sngY1, m_ChArea.Width, sngY1)
                 m_grChart.DrawLine(pnPivot, m_sngIDStartPosn + 2, sngY1, m_ChArea.Width, sngY1)
+                pn.Dispose() : pnPivot.Dispose()
             End If
             picChart.Image = m_bmpChart
         Catch ex
@@ -553,6 +561,7 @@ Partial Public Class frmChart
                     End If
                 Next
             End If
+            fntMarkers.Dispose() : brMarkers.Dispose()
             ' The last-traded-price marker is drawn only when the visible window ends at the
             ' newest tick.
             If m_i2PlotEnd = m_Ticks2Plot.Length - 1 Then
@@ -573,7 +582,7 @@ Partial Public Class frmChart
 
                     R = New Rectangle(sngX, sngY, 30, 10)
                     m_grChart.FillRectangle(brLTP, R)
-                    m_grChart.DrawString(Format(m_ChartInfo.LTP, "#0.00"), fntLTP, New SolidBrush(Color.White), R, New StringFormat(strFormat))
+                    m_grChart.DrawString(Format(m_ChartInfo.LTP, "#0.00"), fntLTP, Brushes.White, R, strFormat)
                     m_grChart.DrawLine(pn, fct - 2, sngTop, fct + 2, sngTop)
                 End If
                 If LeftAxis.Visible Then
@@ -582,12 +591,12 @@ Partial Public Class frmChart
 
                     R = New Rectangle(sngX, sngY, 30, 10)
                     m_grChart.FillRectangle(brLTP, R)
-                    m_grChart.DrawString(Format(m_ChartInfo.LTP, "#0.00"), fntLTP, New SolidBrush(Color.White), R, New StringFormat(strFormat))
+                    m_grChart.DrawString(Format(m_ChartInfo.LTP, "#0.00"), fntLTP, Brushes.White, R, strFormat)
                     m_grChart.DrawLine(pn, LeftAxis.Width - 2, sngTop, LeftAxis.Width + 2, sngTop)
                 End If
-
-
+                brLTP.Dispose() : fntLTP.Dispose() : strFormat.Dispose()
             End If
+            pn.Dispose()
         Catch ex
             ErrorLog(ex)
         End Try

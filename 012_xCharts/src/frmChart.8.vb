@@ -132,6 +132,7 @@ Partial Public Class frmChart
                         m_grVol.DrawLine(volPen, LeftAxis.Width - 2, sngYPosLine, LeftAxis.Width + 2, sngYPosLine)
                     End If
                 End If
+                blackBrush.Dispose() : volPen.Dispose() : volFont.Dispose()
             End If
         Catch exc As Exception
             ErrorLog(exc)
@@ -173,7 +174,9 @@ Partial Public Class frmChart
                         If Not m_Ticks2Plot(lStartDataPt).dt.Day = m_Ticks2Plot(lStartDataPt - 1).dt.Day Then
                             iPrevPos = GetXPos(lStartDataPt)
                             ' New Day
-                            m_grTime.DrawString(Format(m_Ticks2Plot(lStartDataPt).dt, "dd"), timeFont, New SolidBrush(Color.FromArgb(255, 153, 0)), iPrevPos, -1)
+                            Using br As New SolidBrush(Color.FromArgb(255, 153, 0))
+                                m_grTime.DrawString(Format(m_Ticks2Plot(lStartDataPt).dt, "dd"), timeFont, br, iPrevPos, -1)
+                            End Using
                             ' Right after a day label, the next hour label may sit 10 pixels away
                             ' instead of 17.
                             iTempStep = 10
@@ -232,6 +235,7 @@ Partial Public Class frmChart
                 End If
 
                 picTime.Image = m_bmpTime
+                pTimePen.Dispose() : pTextBrush.Dispose() : timeFont.Dispose()
             End If
 
         Catch exc As Exception
@@ -283,6 +287,7 @@ Partial Public Class frmChart
                 For sngYpos = sngYStep + m_Padding.Top To picVol.Height - m_Padding.Bottom Step sngYStep
                     m_grVol.DrawLine(gridpen, dblLeftMargin, sngYpos, dblRightMargin, sngYpos)
                 Next
+                gridpen.Dispose()
             End If
         Catch exc As Exception
             ErrorLog(exc)
@@ -317,6 +322,7 @@ Partial Public Class frmChart
                 For sngXPos = sngXStep + dblLeftMargin To dblRightMargin Step sngXStep
                     GR.DrawLine(gridpen, sngXPos, 0, sngXPos, picStudies.DisplayRectangle.Height)
                 Next
+                gridpen.Dispose()
             End If
         Catch exc As Exception
             ErrorLog(exc)
@@ -401,9 +407,11 @@ Partial Public Class frmChart
             For iCnt = 1 To 5
                 ' Plot the Grid Line
                 iGridPos = iLocn + iDist * iCnt - 3
+                pGridPen.Dispose()
                 pGridPen = New Pen(WithOpacity(120, m_ChartColor.AxisLine))
                 m_grStat.DrawLine(pGridPen, iGridPos, 0, iGridPos, picStatus.Height)
             Next
+            pGridPen.Dispose()
 
             ' An interval of 0 shows the tick's time to the second, with open, high and low taken
             ' from m_ChartInfo rather than from the tick.
@@ -445,6 +453,7 @@ Partial Public Class frmChart
             End If
 
             picStatus.Image = m_bmpStat
+            chartFont.Dispose() : brTxtCol.Dispose()
         Catch exc As Exception
             ErrorLog(exc)
         End Try
@@ -458,10 +467,13 @@ Partial Public Class frmChart
             SF.LineAlignment = StringAlignment.Center
 
             Dim myRect As New Rectangle(iLocn - 1, 1, iDist - 3, picStatus.ClientRectangle.Height - 2)
-            m_grStat.DrawString(sStr, chartFont, brTxtCol, myRect, New StringFormat(SF))
+            m_grStat.DrawString(sStr, chartFont, brTxtCol, myRect, SF)
             ' The translucent fill is painted after the text, so it lies over the label. Swapping
             ' the two calls changes how the text looks.
-            m_grStat.FillRectangle(New SolidBrush(BkColor), myRect)
+            Using br As New SolidBrush(BkColor)
+                m_grStat.FillRectangle(br, myRect)
+            End Using
+            SF.Dispose()
         Catch exc As Exception
             ErrorLog(exc)
         End Try
@@ -478,6 +490,7 @@ Partial Public Class frmChart
             m_grChart.DrawLine(pen, xPos, 0, xPos, m_ChArea.Height + m_Padding.Top + m_Padding.Bottom)
             m_grVol.DrawLine(pen, xPos, 0, xPos, picVol.Height)
             m_grStudies.DrawLine(pen, xPos, 0, xPos, picStudies.Height)
+            pen.Dispose()
 
         Catch exc As Exception
             ErrorLog(exc)

@@ -70,6 +70,7 @@ Partial Public Class frmChart
                 sngXPos = sngXPos + m_Data2Plot.XAxisGap
                 sngYPos = sngNextY
             Next i
+            pen.Dispose()
 
         Catch ex As Exception
             ErrorLog(ex)
@@ -112,6 +113,7 @@ Partial Public Class frmChart
                 ' Each dot is a 2 by 2 pixel outline with its top-left corner on the point.
                 m_grChart.DrawRectangle(pen, sngXPos, sngYPos, 2, 2)
             Next i
+            pen.Dispose()
 
         Catch ex As Exception
             ErrorLog(ex)
@@ -172,6 +174,7 @@ Partial Public Class frmChart
                         sngXPos = sngXPos + m_Data2Plot.XAxisGap
                         sngYPos = sngNextY
                     Next i
+                    pen.Dispose()
                 Next
 
             End If
@@ -249,7 +252,7 @@ Partial Public Class frmChart
                         TmpY = GetYPos(buffData(1, i - 1))
                     End If
                 Next
-
+                pen.Dispose()
             End If
 
         Catch ex As Exception
@@ -331,6 +334,7 @@ Partial Public Class frmChart
                     m_grStudies.DrawLine(penD2, m_Padding.Left, sngYPos, m_ChArea.Width + m_Padding.Left, sngYPos)
                     penD2.DashStyle = Drawing2D.DashStyle.Dot
                     m_grStudies.DrawLine(penD2, m_ChArea.Width + m_Padding.Left, sngYPos, picStudies.Width, sngYPos)
+                    penD2.Dispose()
                 End If
                 sngYPos = sngYPos + iBetween
 
@@ -384,6 +388,7 @@ Partial Public Class frmChart
                 ' span the gap above the band.
                 PlotStudyAxis(m_grStudies, sngYPos - iBetween, sngStudyH + iBetween, sTxt, stDrawInd.LineProp.UpClr)
                 PlotGuideLines(m_grStudies, sngLowY, sngHighY, sngWR, iTop, sngStudyH, sngYPos, sGuideline)
+                penK.Dispose() : penMA.Dispose()
             End If
 
             ' Assigning the bitmap and expanding Panel2 makes the lower panel show what was drawn.
@@ -437,6 +442,7 @@ Partial Public Class frmChart
                     m_grStudies.DrawLine(penD3, m_Padding.Left, sngYPos, m_ChArea.Width + m_Padding.Left, sngYPos)
                     penD3.DashStyle = Drawing2D.DashStyle.Dot
                     m_grStudies.DrawLine(penD3, m_ChArea.Width + m_Padding.Left, sngYPos, picStudies.Width, sngYPos)
+                    penD3.Dispose()
                 End If
                 sngYPos = sngYPos + iBetween
 
@@ -463,6 +469,7 @@ Partial Public Class frmChart
                     sngXPos = sngNextX
                     SngYZero = sngNextY
                 Next i
+                penD.Dispose()
 
                 PlotStudyAxis(m_grStudies, sngYPos - iBetween, sngStudyH + iBetween, sTxt, stDrawInd.LineProp.UpClr)
                 PlotGuideLines(m_grStudies, sngLowY, sngHighY, sngWR, iTop, sngStudyH, sngYPos, sGuideline)
@@ -519,6 +526,7 @@ Partial Public Class frmChart
                 m_grStudies.DrawLine(penD, m_Padding.Left, sngYPos, m_ChArea.Width + m_Padding.Left, sngYPos)
                 penD.DashStyle = Drawing2D.DashStyle.Dot
                 m_grStudies.DrawLine(penD, m_ChArea.Width + m_Padding.Left, sngYPos, picStudies.Width, sngYPos)
+                penD.Dispose()
             End If
             sngYPos = sngYPos + iBetween
 
@@ -542,6 +550,7 @@ Partial Public Class frmChart
                 sngXPos = sngNextX
             Next i
             ' With no LineProp entries the label falls back to Honeydew.
+            For j = 0 To pen.Length - 1 : pen(j).Dispose() : Next
             If stDrawInds.LineProp.Length = 0 Then
                 PlotStudyAxis(m_grStudies, sngYPos - iBetween, sngStudyH + iBetween, sTxt, Color.Honeydew)
             Else
@@ -601,6 +610,7 @@ Partial Public Class frmChart
                 m_grStudies.DrawLine(penD, m_Padding.Left, sngYPos, m_ChArea.Width + m_Padding.Left, sngYPos)
                 penD.DashStyle = Drawing2D.DashStyle.Dot
                 m_grStudies.DrawLine(penD, m_ChArea.Width + m_Padding.Left, sngYPos, picStudies.Width, sngYPos)
+                penD.Dispose()
             End If
             sngYPos = sngYPos + iBetween
 
@@ -625,6 +635,7 @@ Partial Public Class frmChart
 
                 sngXPos = sngNextX
             Next i
+            For j = 0 To pen.Length - 1 : pen(j).Dispose() : Next
             PlotStudyAxis(m_grStudies, sngYPos - iBetween, sngStudyH + iBetween, sTxt, Color.Honeydew)
 
             PlotGuideLines(m_grStudies, sngLowY, sngHighY, sngWR, iTop, sngStudyH, sngYPos, sGuideline)
@@ -667,6 +678,7 @@ Partial Public Class frmChart
             sngXPos = m_Padding.Left
             If LeftAxis.Visible = True Then sngXPos = sngXPos + LeftAxis.Width
             GR.DrawString(sTxt, dFont, sl, sngXPos, iTop)
+            pen.Dispose() : dFont.Dispose() : sl.Dispose()
 
         Catch ex As Exception
             ErrorLog(ex)

@@ -196,6 +196,10 @@ Namespace C1.Win.C1FlexGrid
             SetCellTable(iRow, iCol, "I", img)
         End Sub
 
+        Public Function GetCellImage(ByVal iRow As Integer, ByVal iCol As Integer) As Image
+            Return CType(GetCellTable(iRow, iCol, "I"), Image)
+        End Function
+
         ''' <summary>Empties every cell: data, styles, user data and images.</summary>
         Public Sub Clear()
             For Each r As Row In m_Rows
