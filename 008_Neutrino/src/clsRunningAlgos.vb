@@ -326,14 +326,14 @@ Imports PKInfrastructure
             ' UserInfo is indexed by the segment's integer value.
             objReq.NNFField = Conv2Lng(gblVar.UserInfo(CInt(objReq.Segment)).UserInfo)
 
-            ' Runs before ReqPlaceOrd, so the strategy already holds gblVar.LocalOrderID + 1
-            ' when the request goes out. It is skipped if the strategy has left the
-            ' collection.
-            If Me.Contains(CUShort(OrdPkt.StratID)) = True Then
-                Item(CUShort(OrdPkt.StratID)).UpdLocalOrderID(OrdPkt.Token, OrdPkt.Leg, gblVar.LocalOrderID + 1)
-            End If
-
-            ReqPlaceOrd(objReq)
+            ' The strategy learns the LocalOrderID ReqPlaceOrd takes before the request goes
+            ' out (another strategy may place at the same moment). It is skipped if the
+            ' strategy has left the collection.
+            ReqPlaceOrd(objReq, Sub(iLOI As Integer)
+                                    If Me.Contains(CUShort(OrdPkt.StratID)) = True Then
+                                        Item(CUShort(OrdPkt.StratID)).UpdLocalOrderID(OrdPkt.Token, OrdPkt.Leg, iLOI)
+                                    End If
+                                End Sub)
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -1375,9 +1375,10 @@ Public Module mdlRequests
 #Region "*** Place/Modify/Cancel Orders ***"
     ''' <summary>
     ''' Places, modifies or cancels a regular order. It records the order locally, sends it, and
-    ''' refreshes the open order-book window for the token.
+    ''' refreshes the open order-book window for the token. fnOnLOI, where given, learns the
+    ''' LocalOrderID before the request goes out.
     ''' </summary>
-    Public Function ReqPlaceOrd(ByVal stOERPkt As OrderRequest) As Integer
+    Public Function ReqPlaceOrd(ByVal stOERPkt As OrderRequest, Optional ByVal fnOnLOI As Action(Of Integer) = Nothing) As Integer
         Dim stOrdPkt As OrderPacket, oData As DataRow
         Try
             stOrdPkt = OER2OrdPkt(stOERPkt)
@@ -1388,6 +1389,7 @@ Public Module mdlRequests
                 gblVar.LocalOrderID = IncrLOI()
                 stOrdPkt.LocalOrderID = gblVar.LocalOrderID
                 stOERPkt.LocalOrderID = gblVar.LocalOrderID
+                If fnOnLOI IsNot Nothing Then fnOnLOI(gblVar.LocalOrderID)
             End SyncLock
             stOrdPkt.LocalOrderTime = GetDate()
             stOrdPkt.ReqType = stOERPkt.ReqType

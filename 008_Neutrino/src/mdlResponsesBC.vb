@@ -284,7 +284,11 @@ NextMW:
                     Dim al As ArrayList = CType(g_htTickData(MW.Token), ArrayList)
                     ' The full tick history is converted again for each algo on every quote. Cost
                     ' grows with history length times algo count.
-                    Dim stChartData() As TechStudies.mdlStruct.TickData = TickData2ChartData(al)
+                    Dim stChartData() As TechStudies.mdlStruct.TickData
+                    ' Quotes of the token come in on pool threads too: no tick is added mid-copy.
+                    SyncLock al
+                        stChartData = TickData2ChartData(al)
+                    End SyncLock
                     g_objRngAlgos.Item(iAlgoIDs(i)).CheckStrat(MW.Token, stChartData, g_htPP(MW.Token))
                 End If
             Next
@@ -316,7 +320,9 @@ NextMW:
             ' starts one, so history is collected only for tokens registered elsewhere.
             If g_htTickData.Contains(stMW.Token) = True Then
                 al = CType(g_htTickData(stMW.Token), ArrayList)
-                al.Add(stT)
+                SyncLock al
+                    al.Add(stT)
+                End SyncLock
                 g_htTickData(stMW.Token) = al
             End If
             If g_htLastTick.Contains(stMW.Token) = True Then

@@ -122,7 +122,11 @@ Partial Public Module mdlResponsesRC
                     g_htTickData.Add(stTickDataResponse.Token, dt)
                 End If
 
-                Dim ChartData() As TechStudies.mdlStruct.TickData = TickData2ChartData(dt)
+                Dim ChartData() As TechStudies.mdlStruct.TickData
+                ' Quotes now add to dt on pool threads (AddMW2TickData): none mid-copy.
+                SyncLock dt
+                    ChartData = TickData2ChartData(dt)
+                End SyncLock
                 For Each frm As Form In g_objMDINeutrino.MdiChildren
 
                     If frm.Name.ToUpper = "frmChart".ToUpper Then
