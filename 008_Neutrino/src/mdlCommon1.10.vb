@@ -73,7 +73,11 @@ Partial Public Module mdlCommon1
     Public g_bDateRangeInBkTest As Boolean
 
     Public g_iAlgoID As Integer
-    Public g_iStratID As Integer
+    ''' <summary>
+    ''' The strategy windows' IDs count up from half the UShort range, the running algos' (AlgoID)
+    ''' from 1: an order's StratID names one strategy only.
+    ''' </summary>
+    Public g_iStratID As Integer = 32767
     ''' <summary>SecondsFrom1980 of the last full book request, and the least seconds between two.</summary>
     Public g_iLastReqTime As Integer
     Public g_iTimeDiffForReq As Integer = 30
