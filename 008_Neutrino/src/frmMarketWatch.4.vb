@@ -265,8 +265,8 @@ Partial Public Class frmMarketWatch
                 If Frm.Name.ToUpper = "FRMTABS" AndAlso TypeOf Frm Is frmTabsMW Then
                     objFrmTabs = CType(Frm, frmTabsMW)
                     For Each oTab As TabPage In objFrmTabs.tabForms.TabPages
-                        ' Each tab's first control must be a frmMarketWatch. Otherwise the cast
-                        ' throws and the function returns 0.
+                        ' A tab of another kind (a spread watch) holds no market watch ID.
+                        If Not TypeOf oTab.Controls(0) Is frmMarketWatch Then Continue For
                         objFrmMW = CType(oTab.Controls(0), frmMarketWatch)
                         If objFrmMW.SettingsID <> 0 Then
                             ' The array grows by one element per ID found.
@@ -278,6 +278,7 @@ Partial Public Class frmMarketWatch
                 ElseIf Frm.Name.ToUpper = "FRMTABSMW" AndAlso TypeOf Frm Is frmTabsMW Then
                     objFrmTabs = CType(Frm, frmTabsMW)
                     For Each otab As TabPage In objFrmTabs.tabForms.TabPages
+                        If Not TypeOf otab.Controls(0) Is frmMarketWatch Then Continue For
                         objFrmMW = CType(otab.Controls(0), frmMarketWatch)
                         If objFrmMW.SettingsID <> 0 Then
                             ReDim Preserve i(i.Length)

@@ -579,7 +579,8 @@ Partial Public Class frmMarketWatch
             sInstType = String.Empty
             If tscInstType.Visible Then sInstType = tscInstType.Text.Trim.ToUpper
             If tscNMInstType.Visible AndAlso Not tscNMInstType.SelectedItem Is Nothing Then sInstType = CType(tscNMInstType.SelectedItem, clsValDescPair).Value.ToString.ToUpper
-            If IsOptionType(sInstType) Then
+            ' With no expiry (a segment without this instrument) there are no strikes to list.
+            If IsOptionType(sInstType) AndAlso tscExpiry.Text.Trim <> "" Then
                 If tscUnderlying.Text.Trim = "" Then Exit Sub
                 sStrikePrices = g_objScripMaster.GetStrikePrices(SelSegment(), tscUnderlying.Text.Trim, sInstType, tscExpiry.Text.Trim)
                 If sStrikePrices.Length > 0 Then
