@@ -713,6 +713,11 @@ Public Structure MasterDownloadResponseSize
         Segments = 22
         Last = BSEMF
         ''' <summary>
+        ''' Another name of MCXComm: the commodity segment whose flags show the market close statistics,
+        ''' the MCX web link and margin file.
+        ''' </summary>
+        eNSECOMD = MCXComm
+        ''' <summary>
         ''' These group values sit below None so they never collide with a segment index.
         ''' </summary>
         All = -2
@@ -730,7 +735,7 @@ Public Structure MasterDownloadResponseSize
         MCX_Opions = 144
         NSE_IRD = 145
         ADANI = 100 : BCX = 101 : CAP = 102 : CBOT = 103 : CDSL = 104 : CME = 105 : CMFSO2 = 106
-        COMEX = 107 : CurrentPrice = 108 : eCBT = 109 : eCME = 110 : eLIFFC = 111 : eLIFFE = 112 : eNSECOMD = 113
+        COMEX = 107 : CurrentPrice = 108 : eCBT = 109 : eCME = 110 : eLIFFC = 111 : eLIFFE = 112
         eNSEIX = 114 : eNYBT = 115 : ePM = 116 : eSAFEX = 117 : eSGX = 118 : FCX = 119 : ICE = 120 : ISE = 121
         LC = 122 : MCXSXCUR = 123 : MCXSXCurrency = 124 : NCCD = 125 : NCDExCDS = 126 : NetPosition = 127
         NMCDS = 128 : NONMAG = 129 : NSEComm = 130 : NSEICEX = 131 : NSX = 132 : NSXFO = 133 : NYMEX = 134
