@@ -81,8 +81,9 @@ Public Module mdlMarketInfo
         oConn.Send(MessageCodes.ContractDesc, st)
     End Sub
 
-    ''' <summary>Expiries are stored as seconds from 1980 at 14:30 of the expiry day.</summary>
+    ''' <summary>Commodity expiries are stored as seconds from 1980 at the start of the expiry day (the
+    ''' terminal matches them with no 14:30 offset).</summary>
     Private Function ExpirySecs(ByVal o As clsMarket.clsScrip) As UInteger
-        Return CUInt(SecondsFrom1980(o.Expiry) + 52200)
+        Return CUInt(SecondsFrom1980(o.Expiry))
     End Function
 End Module

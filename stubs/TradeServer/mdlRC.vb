@@ -110,8 +110,9 @@ Public Module mdlRC
                 stS.ContractID = CUShort(lContracts.Count)
                 stS.Symbol = o.Symbol
                 stS.MktLot = CUInt(o.MktLot)
-                ' Expiries are stored as seconds from 1980 at 14:30 of the expiry day.
-                stS.Expiry = CUInt(SecondsFrom1980(o.Expiry) + 52200)
+                ' Expiries are stored as seconds from 1980 at 14:30 of the expiry day; a currency
+                ' expiry at the start of the day (the terminal matches those with no offset).
+                stS.Expiry = CUInt(SecondsFrom1980(o.Expiry) + If(bCurr, 0, 52200))
                 stSumm.Details(lContracts.Count - 1) = stS
             End If
             Dim stD As New FNOMasterDetArray
