@@ -543,12 +543,20 @@ SK_01:
                     ' change does not regroup the old ticks.
                     ResetTimeInt()
                 End If
+                e.SuppressKeyPress = True
             ElseIf e.Control AndAlso e.KeyCode = Keys.G Then
                 grdMktMvmt.Focus()
             End If
         Catch ex As Exception
             ErrorLog(ex)
         End Try
+    End Sub
+
+    ' Enter where no KeyDown comes for it (Mono's auto-complete boxes); after the KeyDown above the
+    ' key press is suppressed, so the ticks are not asked for twice.
+    Private Sub tsc_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tscBSEScrips.KeyPress, tscExpiry.KeyPress, _
+        tscInstType.KeyPress, tscNMInstType.KeyPress, tscNSEScrips.KeyPress, tscSeries.KeyPress, tscStrikePrice.KeyPress, tscUnderlying.KeyPress, tscICEXUnderlying.KeyPress
+        If e.KeyChar = ChrW(Keys.Enter) Then tsc_KeyDown(sender, New KeyEventArgs(Keys.Enter)) : e.Handled = True
     End Sub
 
     Private Sub tscTimeInt_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tscTimeInt.SelectedIndexChanged
