@@ -1,5 +1,6 @@
 ' Stand-in for the exchange feed behind the broker's broadcast server: the scrips of scrips.csv,
-' each quoted by a random walk that starts from its previous close (a fixed seed repeats it).
+' each quoted by a random walk that starts from its previous close (a fixed seed repeats it); an
+' option is priced from its underlying future's quote (Black-Scholes, never below its intrinsic value).
 ' It keeps every tick it makes and a year of earlier daily bars, walked back from the previous close.
 Imports System.IO
 Imports ClassLibrary.mdlCommon
@@ -16,6 +17,9 @@ Public Class clsMarket
         ' The quote: last trade, best bid and offer, day's range and volume.
         Public Last, Bid, Ask, Open, High, Low As Single
         Public LastQty, TotalQty, BidQty, AskQty As UInteger
+        ' The day's traded value (the average price is this over TotalQty) and an option's underlying future.
+        Public Turnover As Double
+        Public Underlying As clsScrip
         Public TickNo As Integer
         Public Updated As Date
         ' The day's ticks (as the quote stood after each) and the earlier days' bars, oldest first.
@@ -28,6 +32,10 @@ Public Class clsMarket
     End Class
 
     Private m_htScrips As New Hashtable
+    ' The options' rate and volatility, as the option calculator's defaults.
+    Private Const cRATE As Double = 0.1, cVOL As Double = 0.2
+    ''' <summary>Index token (its code + 199999) -> previous close: the rows of segment Index.</summary>
+    Public ReadOnly IndexCloses As New Hashtable
     Private m_oRnd As Random
     Private m_oLock As New Object
     Public ReadOnly FileDate As Date
@@ -45,6 +53,10 @@ Public Class clsMarket
                 Continue For
             End If
             Dim f As Func(Of String, String) = Function(sCol) s(Array.IndexOf(aCols, sCol)).Trim
+            If f("Segment") = "Index" Then
+                IndexCloses(CUInt(f("Token"))) = CSng(Val(f("PrevClose")))
+                Continue For
+            End If
             Dim o As New clsScrip
             o.Segment = CType([Enum].Parse(GetType(ExchSegment), f("Segment")), ExchSegment)
             o.Token = CUInt(f("Token"))
@@ -66,6 +78,9 @@ Public Class clsMarket
             SetTouchline(o)
             MakeBars(o, oHistRnd)
             m_htScrips(o.Token) = o
+        Next
+        For Each o As clsScrip In m_htScrips.Values
+            If o.CPType = "CE" OrElse o.CPType = "PE" Then o.Underlying = m_htScrips.Values.Cast(Of clsScrip).FirstOrDefault(Function(u) u.Segment = o.Segment AndAlso u.Symbol = o.Symbol AndAlso u.CPType = "XX" AndAlso u.Expiry = o.Expiry)
         Next
     End Sub
 
@@ -140,18 +155,45 @@ Public Class clsMarket
     ''' lots at the new price, and a spread of one to three ticks around it.</summary>
     Public Sub Tick()
         SyncLock m_oLock
-            For Each o As clsScrip In m_htScrips.Values
+            ' Options after their underlyings, so that they follow this tick's price.
+            For Each o As clsScrip In m_htScrips.Values.Cast(Of clsScrip).OrderBy(Function(x) x.Underlying IsNot Nothing)
                 Dim sngStep As Single = CSng((m_oRnd.NextDouble * 2 - 1) * 0.002 * o.Last)
-                o.Last = Math.Max(o.TickSize, o.RoundToTick(o.Last + sngStep))
+                o.Last = If(o.Underlying Is Nothing, Math.Max(o.TickSize, o.RoundToTick(o.Last + sngStep)), OptionPrice(o))
                 o.High = Math.Max(o.High, o.Last)
                 o.Low = Math.Min(o.Low, o.Last)
                 o.LastQty = CUInt(o.MktLot * m_oRnd.Next(1, 10))
                 o.TotalQty += o.LastQty
+                o.Turnover += CDbl(o.Last) * o.LastQty
                 SetTouchline(o)
                 o.Ticks.Add(GetTick(o))
             Next
         End SyncLock
     End Sub
+
+    ''' <summary>Black-Scholes on the underlying's last price to the expiry day, as the option calculator
+    ''' counts days; not below the intrinsic value (so on its expiry day an option is worth that).</summary>
+    Private Function OptionPrice(ByVal o As clsScrip) As Single
+        Dim S As Double = o.Underlying.Last, K As Double = o.Strike, T As Double = (o.Expiry - Today).TotalDays / 365
+        Dim iSign As Integer = If(o.CPType = "CE", 1, -1)
+        Dim dblValue As Double = Math.Max(0, iSign * (S - K))
+        If T > 0 Then
+            Dim d1 As Double = (Math.Log(S / K) + (cRATE + cVOL * cVOL / 2) * T) / (cVOL * Math.Sqrt(T))
+            dblValue = Math.Max(dblValue, iSign * (S * CND(iSign * d1) - K * Math.Exp(-cRATE * T) * CND(iSign * (d1 - cVOL * Math.Sqrt(T)))))
+        End If
+        Return Math.Max(o.TickSize, o.RoundToTick(CSng(dblValue)))
+    End Function
+
+    ''' <summary>The standard normal distribution (Abramowitz and Stegun 26.2.17).</summary>
+    Private Function CND(ByVal x As Double) As Double
+        Dim k As Double = 1 / (1 + 0.2316419 * Math.Abs(x))
+        Dim dbl As Double = 1 - Math.Exp(-x * x / 2) / Math.Sqrt(2 * Math.PI) * k * (0.31938153 + k * (-0.356563782 + k * (1.781477937 + k * (-1.821255978 + k * 1.330274429))))
+        Return If(x < 0, 1 - dbl, dbl)
+    End Function
+
+    ''' <summary>The day's volume-weighted average price: the traded value over the volume.</summary>
+    Private Function ATP(ByVal o As clsScrip) As Single
+        Return If(o.TotalQty = 0, o.Last, o.RoundToTick(CSng(o.Turnover / o.TotalQty)))
+    End Function
 
     ''' <summary>A tick as the terminal keeps one from a quote: the trade's price and quantity,
     ''' the day's range, volume and average at that time.</summary>
@@ -164,7 +206,7 @@ Public Class clsMarket
         st.Close = o.Last
         st.High = o.High
         st.Low = o.Low
-        st.ATP = o.RoundToTick((o.High + o.Low + o.Last) / 3)
+        st.ATP = ATP(o)
         st.LastQty = o.LastQty
         st.TotalQty = o.TotalQty
         st.Interval = "0"
@@ -215,13 +257,15 @@ Public Class clsMarket
             st.Low = o.Low
             st.OpenRate = o.Open
             st.PClose = o.PrevClose
-            st.AvgRate = o.RoundToTick((o.High + o.Low + o.Last) / 3)
+            st.AvgRate = ATP(o)
             st.BidQty = o.BidQty
             st.BidRate = o.Bid
             st.OffQty = o.AskQty
             st.OffRate = o.Ask
-            st.TBidQ = o.BidQty * 5UI
-            st.TOffQ = o.AskQty * 5UI
+            ' The totals of the five levels the depth sends.
+            Dim stDepth As MktDepth = GetMktDepth(o)
+            st.TBidQ = stDepth.TBidQ
+            st.TOffQ = stDepth.TOffQ
             st.Time = o.Updated
             st.UpperCircuit = o.RoundToTick(o.PrevClose * 1.2F)
             st.LowerCircuit = o.RoundToTick(o.PrevClose * 0.8F)

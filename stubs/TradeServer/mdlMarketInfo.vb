@@ -68,7 +68,7 @@ Public Module mdlMarketInfo
             .DeliveryUnit = "1", .DeliverableQty = o.MktLot, .TradingCurrency = "INR", .SettingCurrency = "INR", .BasePrice = o.PrevClose,
             .QuotationUnit = "1", .TradingLot = o.MktLot.ToString, .TradingUnit = "1", .PriceTick = o.TickSize, .DPR = sBand, .LifeTimePriceRange = "20%",
             .MktLot = o.MktLot.ToString, .PriceNumerator = 1, .PriceDenominator = 1, .GeneralNumerator = 1, .GeneralDenominator = 1, .PriceQuotation = "1",
-            .InitMargin = 10, .InitBuyMargin = sngMargin, .InitSellMargin = sngMargin, .Multiplier = 1, .MaxOrderSize = o.MktLot * 100,
+            .InitMargin = 10, .InitBuyMargin = sngMargin, .InitSellMargin = sngMargin, .Multiplier = 1, .MaxOrderSize = 100,
             .MaxOrderValue = CInt(Math.Min(Integer.MaxValue, o.PrevClose * o.MktLot * 100)), .Specification = o.Name, .LifeTimePR = sBand, .Location = "",
             .BoardLotQty = o.MktLot, .MinLotQty = o.MktLot, .FreezeQty = o.MktLot * 100}
         If o.Expiry <> Nothing Then

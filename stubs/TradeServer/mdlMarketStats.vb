@@ -7,14 +7,16 @@ Imports ClientServer.mdlCommon
 Imports GalneVex.Custom
 
 Public Module mdlMarketStats
-    ' Index code, name, previous close and its NSE cash constituents (empty: every cash scrip).
-    Private ReadOnly m_aIndices As Object(,) = {{eIndices.NIFTY50, "NIFTY 50", 19750.0F, ""},
-        {eIndices.NIFTYBANK, "NIFTY BANK", 44500.0F, "HDFCBANK,SBIN"}, {eIndices.NIFTYIT, "NIFTY IT", 31200.0F, "TCS,INFY"}}
+    ' Index code, name and its NSE cash constituents (empty: every cash scrip); the previous closes are
+    ' scrips.csv's (IdxClose).
+    Private ReadOnly m_aIndices As Object(,) = {{eIndices.NIFTY50, "NIFTY 50", ""},
+        {eIndices.NIFTYBANK, "NIFTY BANK", "HDFCBANK,SBIN"}, {eIndices.NIFTYIT, "NIFTY IT", "TCS,INFY"}}
     ' SPAN and exposure rates of the contract value, index and stock underlyings.
     Private Const cSPAN_IDX As Single = 0.12F, cSPAN_STK As Single = 0.18F, cEXP_IDX As Single = 0.03F, cEXP_STK As Single = 0.05F
     Private m_htIdxRange As New Hashtable    ' index code -> {high, low}
     Private m_htPrev As New Hashtable        ' token -> the MktWatch of the previous tick
     Private m_htEventTokens As New Hashtable ' connection -> tokens whose events it asked for
+    Private m_hsFullBatch As New HashSet(Of clsConn) ' connections whose last request batch was full (100)
 
     ''' <summary>Broadcast requests (one-line Case entries in mdlBC.OnMessage).</summary>
     Public Sub OnBC(ByVal oConn As clsConn, ByVal MsgCd As MessageCodes, ByVal byBody() As Byte)
@@ -56,9 +58,12 @@ Public Module mdlMarketStats
                 oConn.Send(MessageCodes.PivotWatch, st)
             Case MessageCodes.REQ_MKT_WATCH_LIST
                 Dim stReq As MktWatchRequest = CType(Bytes2Struct(byBody, GetType(MktWatchRequest)), MktWatchRequest)
+                ' A request (another group) replaces the tokens; it comes in batches of 100, so a batch
+                ' after a full one adds to them.
                 SyncLock m_htEventTokens
-                    If m_htEventTokens(oConn) Is Nothing Then m_htEventTokens(oConn) = New HashSet(Of UInteger)
+                    If m_htEventTokens(oConn) Is Nothing OrElse Not m_hsFullBatch.Contains(oConn) Then m_htEventTokens(oConn) = New HashSet(Of UInteger)
                     CType(m_htEventTokens(oConn), HashSet(Of UInteger)).UnionWith(stReq.ScripCode.Take(stReq.NoOfScrips))
+                    If stReq.NoOfScrips = 100 Then m_hsFullBatch.Add(oConn) Else m_hsFullBatch.Remove(oConn)
                 End SyncLock
         End Select
     End Sub
@@ -145,8 +150,12 @@ Public Module mdlMarketStats
         Return g_objMarket.GetScrips(Seg).Select(Function(o) g_objMarket.GetMktWatch(o)).ToList
     End Function
 
+    Private Function IdxClose(ByVal i As Integer) As Single
+        Return CSng(g_objMarket.IndexCloses(CUInt(CInt(m_aIndices(i, 0)) + 199999)))
+    End Function
+
     Private Function Constituents(ByVal i As Integer) As List(Of clsMarket.clsScrip)
-        Dim sSymbols As String = "," & CStr(m_aIndices(i, 3)) & ","
+        Dim sSymbols As String = "," & CStr(m_aIndices(i, 2)) & ","
         Return g_objMarket.GetScrips(ExchSegment.NSECash).Where(Function(o) sSymbols = ",," OrElse sSymbols.Contains("," & o.Symbol & ",")).ToList
     End Function
 
@@ -154,7 +163,7 @@ Public Module mdlMarketStats
         For i As Integer = 0 To m_aIndices.GetLength(0) - 1
             Dim l As List(Of MktWatch) = Constituents(i).Select(Function(o) g_objMarket.GetMktWatch(o)).ToList
             If l.Count = 0 Then Continue For
-            Dim sngClose As Single = CSng(m_aIndices(i, 2))
+            Dim sngClose As Single = IdxClose(i)
             Dim sngValue As Single = CSng(Math.Round(sngClose * l.Sum(Function(q) CDbl(q.LastRate)) / l.Sum(Function(q) CDbl(q.PClose)), 2))
             Dim lBars As List(Of EOD_Data) = IndexBars(CUInt(CInt(m_aIndices(i, 0)) + 199999))
             Dim aRange() As Single
@@ -180,7 +189,7 @@ Public Module mdlMarketStats
             If CInt(m_aIndices(i, 0)) + 199999 <> uToken Then Continue For
             Dim lScrips As List(Of clsMarket.clsScrip) = Constituents(i)
             If lScrips.Count = 0 Then Exit For
-            Dim dblBase As Double = CSng(m_aIndices(i, 2)) / lScrips.Sum(Function(o) CDbl(o.PrevClose))
+            Dim dblBase As Double = IdxClose(i) / lScrips.Sum(Function(o) CDbl(o.PrevClose))
             Dim lBars As List(Of List(Of EOD_Data)) = lScrips.Select(Function(o) g_objMarket.GetBars(o)).ToList
             Dim fnSum As Func(Of Integer, Func(Of EOD_Data, Single), Single) = Function(d, fn) CSng(Math.Round(dblBase * lBars.Sum(Function(b) CDbl(fn(b(d)))), 2))
             For d As Integer = 0 To lBars(0).Count - 1
