@@ -754,9 +754,12 @@ Public Class frmHeatMap
                 ' gainer in cell (0, 0).
                 Array.Reverse(aToken)
                 m_HMLog.Add("aToken()=" & String.Join(",", Array.ConvertAll(Of UInteger, String)(aToken, AddressOf Int2str)))
-                ' This must match the column count used in Display, or tiles land outside the
-                ' grid's columns.
+                ' The tiles follow the window's width: the grid takes the columns and rows of that
+                ' width, as Display made them, so that no tile lands outside it.
                 Dim cols As Integer = Me.ClientRectangle.Width \ 100
+                cfgScrips.Clear()
+                cfgScrips.Cols.Count = cols
+                cfgScrips.Rows.Count = Math.Ceiling(aToken.Length / cols)
                 For jLoop As Integer = 0 To aToken.Length - 1
                     Dim ud As HtMapData = m_HtMapElem(aToken(jLoop))
                     Dim rowSorted, colSorted As Integer
