@@ -68,7 +68,7 @@ Public Module mdlMarketInfo
             .DeliveryUnit = "1", .DeliverableQty = o.MktLot, .TradingCurrency = "INR", .SettingCurrency = "INR", .BasePrice = o.PrevClose,
             .QuotationUnit = "1", .TradingLot = o.MktLot.ToString, .TradingUnit = "1", .PriceTick = o.TickSize, .DPR = sBand, .LifeTimePriceRange = "20%",
             .MktLot = o.MktLot.ToString, .PriceNumerator = 1, .PriceDenominator = 1, .GeneralNumerator = 1, .GeneralDenominator = 1, .PriceQuotation = "1",
-            .InitMargin = 10, .InitBuyMargin = sngMargin, .InitSellMargin = sngMargin, .Multiplier = 1, .MaxOrderSize = o.MktLot * 100,
+            .InitMargin = 10, .InitBuyMargin = sngMargin, .InitSellMargin = sngMargin, .Multiplier = 1, .MaxOrderSize = 100,
             .MaxOrderValue = CInt(Math.Min(Integer.MaxValue, o.PrevClose * o.MktLot * 100)), .Specification = o.Name, .LifeTimePR = sBand, .Location = "",
             .BoardLotQty = o.MktLot, .MinLotQty = o.MktLot, .FreezeQty = o.MktLot * 100}
         If o.Expiry <> Nothing Then
@@ -81,8 +81,9 @@ Public Module mdlMarketInfo
         oConn.Send(MessageCodes.ContractDesc, st)
     End Sub
 
-    ''' <summary>Expiries are stored as seconds from 1980 at 14:30 of the expiry day.</summary>
+    ''' <summary>Commodity expiries are stored as seconds from 1980 at the start of the expiry day (the
+    ''' terminal matches them with no 14:30 offset).</summary>
     Private Function ExpirySecs(ByVal o As clsMarket.clsScrip) As UInteger
-        Return CUInt(SecondsFrom1980(o.Expiry) + 52200)
+        Return CUInt(SecondsFrom1980(o.Expiry))
     End Function
 End Module
