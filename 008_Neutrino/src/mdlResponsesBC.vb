@@ -1218,7 +1218,8 @@ NextMW:
         Dim stPWd() As PivotWatchDet, lNoOfRecs As Integer, i As Int32
         Dim PW1 As PivotWatch
         Try
-
+            ' The pivot window is made and filled on the window's thread, as ProcessTickDataResp draws.
+            If g_objMDINeutrino.InvokeRequired Then g_objMDINeutrino.Invoke(New dgProcessPivotWatch(AddressOf ProcessPivotWatch), New Object() {BytesRecd}) : Exit Sub
             PW = CType(Bytes2Struct(BytesRecd, PW.GetType), PivotWatch)
             Static al As New ArrayList
             al.Add(PW)
@@ -1282,6 +1283,8 @@ NextMW:
         Dim i As Integer
         Dim CData() As TechStudies.mdlStruct.TickData
         Try
+            ' Drawn on the window's thread, as ProcessTickDataResp draws.
+            If g_objMDINeutrino.InvokeRequired Then g_objMDINeutrino.Invoke(New dgProcessEoD(AddressOf ProcessEoD), New Object() {BytesRecd}) : Exit Sub
             EoD = CType(Bytes2Struct(BytesRecd, EoD.GetType), EODResponse)
             If m_htEoD.Contains(EoD.Token) = True Then
                 Dim al As ArrayList = CType(m_htEoD(EoD.Token), ArrayList)
@@ -1361,6 +1364,8 @@ NextMW:
             ErrorLog(ex)
         End Try
     End Sub
+    Private Delegate Sub dgProcessEoD(ByVal BytesRecd() As Byte)
+    Private Delegate Sub dgProcessPivotWatch(ByVal BytesRecd() As Byte)
 
     Function ProcessMktCloseStats(ByVal BytesRecd() As Byte) As Boolean
         Static AL As ArrayList

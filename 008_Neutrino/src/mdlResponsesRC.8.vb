@@ -84,6 +84,9 @@ Partial Public Module mdlResponsesRC
     ''''Tick Data - 29/11/07
     Public Sub ProcessTickDataResp(ByVal BytesRecd() As Byte, ByVal MsgCd As MessageCodes)
         Try
+            ' The charts are drawn on the window's thread, as their live ticks are: GDI+ under Mono
+            ' corrupts its heap when two threads draw on one chart.
+            If g_objMDINeutrino.InvokeRequired Then g_objMDINeutrino.Invoke(New dgProcessTickDataResp(AddressOf ProcessTickDataResp), New Object() {BytesRecd, MsgCd}) : Exit Sub
 
             Dim stTickDataResponse As New TickDataResponse
             stTickDataResponse = CType(Bytes2Struct(BytesRecd, _
@@ -214,7 +217,7 @@ Partial Public Module mdlResponsesRC
             ErrorLog(ex)
         End Try
     End Sub
-
+    Private Delegate Sub dgProcessTickDataResp(ByVal BytesRecd() As Byte, ByVal MsgCd As MessageCodes)
 
     Private Sub AddTD2HT(ByVal stTickData As TickDataResponse)
         Try
