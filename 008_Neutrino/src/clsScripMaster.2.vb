@@ -115,10 +115,12 @@ Partial Public Class clsScripMaster
 
     Public Sub QueueAL2DT(ByVal Segment As ExchSegment, ByVal bFull As Boolean)
         Try
-            ' The queue is created on first use. Each entry is a two-element array that
-            ' ConvertAL2DT unpacks by position, so the order Segment then bFull must stay.
-            If m_QueueAL2DT Is Nothing Then m_QueueAL2DT = New Queue
-            m_QueueAL2DT.Enqueue(New Object() {Segment, bFull})
+            ' Each entry is a two-element array that ConvertAL2DT unpacks by position, so the
+            ' order Segment then bFull must stay. Completions come on pool threads, so the queue
+            ' is used under its lock.
+            SyncLock m_QueueAL2DT
+                m_QueueAL2DT.Enqueue(New Object() {Segment, bFull})
+            End SyncLock
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -191,51 +193,54 @@ Partial Public Class clsScripMaster
             Dim Segment As ExchSegment
             Dim obj() As Object
             ' Entries for segments not listed in the cases below are dequeued and dropped without
-            ' conversion.
-            While m_QueueAL2DT.Count > 0
-                obj = m_QueueAL2DT.Dequeue
-                Segment = obj(0)
-                bFull = obj(1)
-                Select Case Segment
-                    Case ExchSegment.BSECash, ExchSegment.NSECash
-                        If m_bSQLite Then
-                            ConvertAL2DTCash(Segment, bFull)
-                        Else
-                            ConvertAL2DTCash_Old(Segment, bFull)
-                        End If
-                    Case ExchSegment.NSEFO
-                        If m_bSQLite Then
-                            ConvertAL2DTFNO(bFull)
-                        Else
-                            ConvertAL2DTFNO_old(bFull)
-                        End If
-                    Case ExchSegment.NSECurr
-                        If m_bSQLite Then
-                            ConvertAL2DTCurr(bFull)
-                        Else
-                            ConvertAL2DTCurr_old(bFull)
-                        End If
-                    Case ExchSegment.BSEFO
-                        If m_bSQLite Then
-                            ConvertAL2DTBSEFNO(bFull)
-                        Else
-                            ConvertAL2DTBSEFNO_old(bFull)
-                        End If
-                    Case ExchSegment.NSEICEX, ExchSegment.NCDEXComm
-                        If m_bSQLite Then
-                            ConvertAL2DTICEX(Segment, bFull)
-                        Else
-                            ConvertAL2DTICEX_old(Segment, bFull)
-                        End If
-                    Case ExchSegment.MCXComm, ExchSegment.NSX, ExchSegment.CME, _
-                     ExchSegment.NCME, ExchSegment.ACEComm
-                        If m_bSQLite Then
-                            ConvertAL2DTGeneric(bFull, Segment)
-                        Else
-                            ConvertAL2DTGeneric_old(bFull, Segment)
-                        End If
-                End Select
-            End While
+            ' conversion. Under the queue's lock one thread converts at a time: a conversion's
+            ' writes no longer meet another's reads (CreateHashTables) on the database file.
+            SyncLock m_QueueAL2DT
+                While m_QueueAL2DT.Count > 0
+                    obj = m_QueueAL2DT.Dequeue
+                    Segment = obj(0)
+                    bFull = obj(1)
+                    Select Case Segment
+                        Case ExchSegment.BSECash, ExchSegment.NSECash
+                            If m_bSQLite Then
+                                ConvertAL2DTCash(Segment, bFull)
+                            Else
+                                ConvertAL2DTCash_Old(Segment, bFull)
+                            End If
+                        Case ExchSegment.NSEFO
+                            If m_bSQLite Then
+                                ConvertAL2DTFNO(bFull)
+                            Else
+                                ConvertAL2DTFNO_old(bFull)
+                            End If
+                        Case ExchSegment.NSECurr
+                            If m_bSQLite Then
+                                ConvertAL2DTCurr(bFull)
+                            Else
+                                ConvertAL2DTCurr_old(bFull)
+                            End If
+                        Case ExchSegment.BSEFO
+                            If m_bSQLite Then
+                                ConvertAL2DTBSEFNO(bFull)
+                            Else
+                                ConvertAL2DTBSEFNO_old(bFull)
+                            End If
+                        Case ExchSegment.NSEICEX, ExchSegment.NCDEXComm
+                            If m_bSQLite Then
+                                ConvertAL2DTICEX(Segment, bFull)
+                            Else
+                                ConvertAL2DTICEX_old(Segment, bFull)
+                            End If
+                        Case ExchSegment.MCXComm, ExchSegment.NSX, ExchSegment.CME, _
+                         ExchSegment.NCME, ExchSegment.ACEComm
+                            If m_bSQLite Then
+                                ConvertAL2DTGeneric(bFull, Segment)
+                            Else
+                                ConvertAL2DTGeneric_old(bFull, Segment)
+                            End If
+                    End Select
+                End While
+            End SyncLock
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -33,7 +33,7 @@ Partial Public Class clsScripMaster
     Private m_aNSECurrScripsDX(-1) As DevExpress.XtraEditors.Controls.ImageComboBoxItem
     Private m_aBSEScripsDX(-1) As DevExpress.XtraEditors.Controls.ImageComboBoxItem
 
-    Private m_QueueAL2DT As Queue
+    Private m_QueueAL2DT As New Queue
 
     ''' <summary>
     ''' One status slot per segment index 0 to 17. An ExchSegment value outside that range throws in
