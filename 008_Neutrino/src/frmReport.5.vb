@@ -410,14 +410,14 @@ Partial Public Class frmReport
                 End If
             End If
 
-            PopCcbSegment() : PopStatus() : cmbStatus.SelectedIndex = 0
-            PopBuySell(cALLOPT) : cmbBuySell.SelectedIndex = 0
-            PopProductType(cALLOPT) : cmbProdType.SelectedIndex = 0
+            ' Every list takes its --ALL-- first: a selection fills the grid, and its rows add their values.
+            PopCcbSegment() : PopStatus() : PopBuySell(cALLOPT) : PopProductType(cALLOPT)
+            cmbInstSymbol.Sorted = True
+            PopInstrument("0", cALLOPT, ExchSegment.None)
+            cmbStatus.SelectedIndex = 0 : cmbBuySell.SelectedIndex = 0 : cmbProdType.SelectedIndex = 0
             ' The default time range is the whole current day, 00:00 to 23:59.
             tmeFrom.Time = New Date(Now.Year, Now.Month, Now.Day, 0, 0, 0)
             tmeTo.Time = New Date(Now.Year, Now.Month, Now.Day, 23, 59, 0)
-            cmbInstSymbol.Sorted = True
-            PopInstrument("0", cALLOPT, ExchSegment.None)
 
             If m_iToken = 0 Then cmbInstSymbol.SelectedIndex = 0
 

@@ -133,6 +133,7 @@ Public Class frmRunningAlgos
         frm.RepType = RepType
         frm.Text = sTitle & " - " & objAlgo.AlgoName
         g_objMDINeutrino.ShowForm(frm)
+        frm.cmbStatus.SelectedIndex = 0 ' all its orders, not the book's Pending that the window opens at
     End Sub
     Private Sub btnStopClick(ByVal sender As Object, ByVal e As EventArgs)
         Try
