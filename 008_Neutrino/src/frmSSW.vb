@@ -310,7 +310,7 @@ Public Class frmSSW
                 Exit Sub
             End If
             Dim objSS As clsStepStrat = StratOf(stOrdConf.Token)
-            If objSS Is Nothing Then Exit Sub
+            If objSS Is Nothing OrElse objSS.StratID <> stOrdConf.StratID Then Exit Sub
             Select Case stOrdConf.ReqType
                 Case eRequestType.Place : objSS.OnPlaceReject(stOrdConf.OrderType, stOrdConf.LocalOrderID, stOrdConf.BrokerOrderID)
                 Case eRequestType.Modify : objSS.OnModifyReject(stOrdConf.BrokerOrderID)
@@ -328,7 +328,7 @@ Public Class frmSSW
                 Exit Sub
             End If
             Dim objSS As clsStepStrat = StratOf(stOrdConf.Token)
-            If objSS Is Nothing Then Exit Sub
+            If objSS Is Nothing OrElse objSS.StratID <> stOrdConf.StratID Then Exit Sub
             frmSW2.RouteChkdByRMS(objSS, stOrdConf)
         Catch ex As Exception
             ErrorLog(ex)
@@ -342,7 +342,7 @@ Public Class frmSSW
                 Exit Sub
             End If
             Dim objSS As clsStepStrat = StratOf(stExchConf.Token)
-            If objSS Is Nothing Then Exit Sub
+            If objSS Is Nothing OrElse objSS.StratID <> stExchConf.StratID Then Exit Sub
             frmSW2.RouteExchConf(objSS, stExchConf, MsgCd)
         Catch ex As Exception
             ErrorLog(ex)
@@ -356,7 +356,7 @@ Public Class frmSSW
                 Exit Sub
             End If
             Dim objSS As clsStepStrat = StratOf(stConf.Token)
-            If objSS IsNot Nothing Then objSS.OnSLTrigger(stConf.OrderType, stConf.BrokerOrderID, stConf.ExchOrderID.ToString)
+            If objSS IsNot Nothing AndAlso objSS.StratID = stConf.StratID Then objSS.OnSLTrigger(stConf.OrderType, stConf.BrokerOrderID, stConf.ExchOrderID.ToString)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -369,7 +369,7 @@ Public Class frmSSW
                 Exit Sub
             End If
             Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(stTrdConf.Token)
-            If oItem Is Nothing Then Exit Sub
+            If oItem Is Nothing OrElse DirectCast(oItem.UserData, clsStepStrat).StratID <> stTrdConf.StratID Then Exit Sub
             DirectCast(oItem.UserData, clsStepStrat).OnTrade(stTrdConf.OrderType, stTrdConf.ExchOrderID.ToString, stTrdConf.TrdQty, stTrdConf.TrdPrice)
             ShowRow(oItem)
         Catch ex As Exception
