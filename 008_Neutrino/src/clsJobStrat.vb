@@ -225,7 +225,7 @@ Public Class clsJobStrat
                     m_Leg1.Status = eOrdState.osQueued
                     m_Leg2.Status = eOrdState.osQueued
                     ' Both entry legs share one new global strategy ID.
-                    g_iStratID += 1
+                    g_iStratID += 1 : m_iStratID = g_iStratID
                     m_Leg1.StratID = g_iStratID
                     m_Leg2.StratID = g_iStratID
                     m_Leg1.Token = m_iToken
