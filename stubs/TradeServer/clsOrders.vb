@@ -103,6 +103,12 @@ Partial Public Class clsOrders
             oConn.Send(MessageCodes.RMSRCON_ORDER_PLACED, ToExchConf(oOrder.Req))
             Log(oConn.Name & " " & sReqType & " " & oOrder.Req.BrokerOrderID & " " & oOrder.Req.Status)
             If oOrder.IsOpen Then TryFill(oOrder, oConn)
+            ' An IOC order that did not trade at once is cancelled by the exchange, told as a cancel.
+            If oOrder.IsOpen AndAlso oOrder.Req.IOC Then
+                Dim stCancel As OrderRequest = oOrder.Req
+                stCancel.ReqType = eRequestType.Cancel
+                OnOrderRequest(oConn, stCancel)
+            End If
         End SyncLock
     End Sub
 
