@@ -126,21 +126,24 @@ Partial Public Module mdlResponsesRC
 	''' <summary>
 	''' Whichever of the order book and trade book downloads finishes second processes confirmations
 	''' and starts the file write. The flag is set after the check so the first to finish does not
-	''' trigger it.
+	''' trigger it; check and flag are taken under one lock, so of two downloads finishing at once
+	''' the second always sees the first's flag.
 	''' </summary>
+	Private m_oBkDwnldLock As New Object
 	Private Sub OrdBkDwnlded()
 		Try
-
-			If gblVar.TrdBkDwnlded Then
-				SetAvgTrdRates()
-				g_objConfs.ProcessConfs()
-				If Not g_objOrdTrdDB Is Nothing Then
-					g_objOrdTrdDB.StartTimer()
-					g_objOrdTrdDB.Write2File()
+			SyncLock m_oBkDwnldLock
+				If gblVar.TrdBkDwnlded Then
+					SetAvgTrdRates()
+					g_objConfs.ProcessConfs()
+					If Not g_objOrdTrdDB Is Nothing Then
+						g_objOrdTrdDB.StartTimer()
+						g_objOrdTrdDB.Write2File()
+					End If
 				End If
-			End If
 
-			gblVar.OrdBkDwnlded = True
+				gblVar.OrdBkDwnlded = True
+			End SyncLock
 		Catch ex As Exception
 			ErrorLog(ex)
 		End Try
@@ -181,16 +184,18 @@ Partial Public Module mdlResponsesRC
 	''' </summary>
 	Private Sub TrdBkDwnlded()
 		Try
-			If gblVar.OrdBkDwnlded Then
-				SetAvgTrdRates()
-				g_objConfs.ProcessConfs()
-				If Not g_objOrdTrdDB Is Nothing Then
-					g_objOrdTrdDB.StartTimer()
-					g_objOrdTrdDB.Write2File()
+			SyncLock m_oBkDwnldLock
+				If gblVar.OrdBkDwnlded Then
+					SetAvgTrdRates()
+					g_objConfs.ProcessConfs()
+					If Not g_objOrdTrdDB Is Nothing Then
+						g_objOrdTrdDB.StartTimer()
+						g_objOrdTrdDB.Write2File()
+					End If
 				End If
-			End If
 
-			gblVar.TrdBkDwnlded = True
+				gblVar.TrdBkDwnlded = True
+			End SyncLock
 		Catch ex As Exception
 			ErrorLog(ex)
 		End Try
