@@ -329,7 +329,8 @@ Partial Public Class frmSpreadMW
     End Sub
 
     ' Shows a leg's last rate in every row it belongs to, and the spread far minus near once both
-    ' legs are known. True when a row took it.
+    ' legs are known, at two decimals (four for currency) as the watch's other rates. True when a
+    ' row took it.
     Private Function UpdLegRates(ByVal stMW As MktWatch) As Boolean
         Dim bFound As Boolean
         With cfgMarketWatch
@@ -339,7 +340,7 @@ Partial Public Class frmSpreadMW
                 If gr.Caption = Chr(160) Then Continue For
                 If Conv2UInt(gr(cNRMONTOKEN)) = stMW.Token Then gr(cNRMONLTP) = stMW.LastRate : bFound = True
                 If Conv2UInt(gr(cFRMONTOKEN)) = stMW.Token Then gr(cFRMONLTP) = stMW.LastRate : bFound = True
-                If Conv2Sng(gr(cNRMONLTP)) <> 0 AndAlso Conv2Sng(gr(cFRMONLTP)) <> 0 Then gr(cLEGSPREAD) = Conv2Sng(gr(cFRMONLTP)) - Conv2Sng(gr(cNRMONLTP))
+                If Conv2Sng(gr(cNRMONLTP)) <> 0 AndAlso Conv2Sng(gr(cFRMONLTP)) <> 0 Then gr(cLEGSPREAD) = Format(Conv2Sng(gr(cFRMONLTP)) - Conv2Sng(gr(cNRMONLTP)), If(stMW.Segment = ExchSegment.NONMAG OrElse stMW.Segment = ExchSegment.NSECurr, "#0.0000", "#0.00"))
             Next
         End With
         Return bFound
