@@ -198,7 +198,15 @@ Partial Public Class clsOrders
         st.Status = "Fully Executed"
         m_alTrades.Add(st)
         Log("Trade " & m_iTradeID & ": " & stOrd.ClientCode & " " & stOrd.OrderType.ToString & " " & iTrdQty * oScrip.MktLot & " " & oScrip.Symbol & " @ " & sngPrice)
-        If oConn IsNot Nothing Then oConn.Send(MessageCodes.TrdConf, st)
+        SendTrade(oConn, st)
+    End Sub
+
+    ''' <summary>A trade goes to the connection given and, when another user (a super user acting for
+    ''' a client) placed the order, to that user's connection too.</summary>
+    Private Sub SendTrade(ByVal oConn As clsConn, ByVal st As TradeConf)
+        For Each oTo As clsConn In New clsConn() {oConn, GetRCConn(st.OrderRequesterCode)}.Distinct
+            If oTo IsNot Nothing Then oTo.Send(MessageCodes.TrdConf, st)
+        Next
     End Sub
 
     Private Function ToOrderConf(ByVal stReq As OrderRequest, ByVal iStatus As Short, ByVal sMsg As String) As OrderConf
@@ -368,7 +376,7 @@ Partial Public Class clsOrders
             st.Status = "Fully Executed"
             m_alTrades.Add(st)
             Log("Trade " & m_iTradeID & " (spread " & stOrd.BrokerOrderID & "): " & stOrd.ClientCode & " " & stLeg.OrderType.ToString & " " & iTrdQty * oScrip.MktLot & " " & oScrip.Symbol & " @ " & st.TrdPrice)
-            If oConn IsNot Nothing Then oConn.Send(MessageCodes.TrdConf, st)
+            SendTrade(oConn, st)
         Next
     End Sub
 
