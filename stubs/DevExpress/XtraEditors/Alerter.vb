@@ -70,6 +70,8 @@ Namespace DevExpress.XtraBars.Alerter
                                        End Sub
             m_lstOpen.Add(frm)
             frm.Show(owner)
+            ' The owner keeps the keyboard: under Mono the pop-up took it, and keys went nowhere.
+            If owner IsNot Nothing Then owner.Activate()
             tmrClose.Start()
         End Sub
     End Class
