@@ -29,11 +29,12 @@ Partial Public Class frmReport
 
     ''' <summary>
     ''' Button state follows only the first visible order row, which is also made the current row.
-    ''' If no row is visible, both buttons keep their previous state.
+    ''' If no row is visible, both buttons are off (Shift+F2 and Delete then find no order).
     ''' </summary>
     Private Sub EnableModifyCancelButton()
         Try
             Dim sExchOrdID As String
+            btnModify.Enabled = False : btnCancel.Enabled = False
 
             With cfgOrders
                 For i As Integer = cfgOrders.Rows.Fixed To cfgOrders.Rows.Count - 1
@@ -64,6 +65,7 @@ Partial Public Class frmReport
     Private Sub EnableModifyCancelButtonSpd()
         Try
             Dim sExchOrdID As String
+            btnModify.Enabled = False : btnCancel.Enabled = False
 
             With cfgSpdOrders
                 For i As Integer = cfgSpdOrders.Rows.Fixed To cfgSpdOrders.Rows.Count - 1
