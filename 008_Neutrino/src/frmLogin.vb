@@ -216,7 +216,9 @@ Public Class frmLogin
             stDisc.ClientCode = gblVar.UserID
             SendData2AS(Struct2Bytes(stDisc), MessageCodes.ClientDisconnectRequest)
 
-            ' The user's saved preferences replace the defaults before the servers and windows use them.
+            ' The user's saved preferences replace the defaults before the servers and windows use them
+            ' (the last login's preferences window is disposed here, not left to the finalizer).
+            If g_objFrmPref IsNot Nothing Then g_objFrmPref.Dispose()
             g_objFrmPref = New frmPreferences
             g_objFrmPref.ReadNAssignGblPref()
 
