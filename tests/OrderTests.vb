@@ -8,6 +8,7 @@ Imports Xunit
 Public Class OrderTests
 
     Private Const SBIN As UInteger = 3045UI
+    Private Const ITC As UInteger = 1660UI
     Private Const NIFTYFUT As UInteger = 35001UI
     Private ReadOnly m_oSession As NeutrinoSession
 
@@ -105,6 +106,49 @@ Public Class OrderTests
         SessionTests.Relogin("demo@123")
         NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded AndAlso gblVar.TrdBkDwnlded, "books downloaded again")
         NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objOrderBook.GetAllOrders.Any(Function(r) Conv2Str(r("ExchOrderID")) = Conv2Str(drTrd("ExchOrderID")) AndAlso Conv2Sng(r("AvgTrdRate")) = Conv2Sng(drTrd("Rate")))), "the trade's rate as the order's Avg Trd Rate")
+    End Sub
+
+    <Fact>
+    Public Sub Order_PlacedFromAnOpenFormAfterAnotherScripIsPicked_IsForTheScripTheFormShows()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded AndAlso g_objScripMaster.GetScripData(ITC).Length > 0, "masters and books")
+        Dim frmMW As frmMarketWatch = NeutrinoSession.OnUI(Function()
+                                                               Dim frm As New frmMarketWatch(0)
+                                                               frm.RestoreTokens = False
+                                                               frm.MdiParent = g_objMDINeutrino
+                                                               frm.Show()
+                                                               frm.AddScrip2MW(SBIN)
+                                                               frm.AddScrip2MW(ITC)
+                                                               Return frm
+                                                           End Function)
+        Try
+            ' F1 on the SBIN row; with that form open, F2 on the ITC row; a sell of 1 at 520 (over
+            ' the market, so it stays open).
+            Dim sShown As String = NeutrinoSession.OnUI(Function()
+                                                            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frmMW, "cfgMarketWatch")
+                                                            grid.Row = grid.Rows.Fixed
+                                                            OpenOrderForm(frmMW, eOrderType.Buy)
+                                                            grid.Row = grid.Rows.Fixed + 1
+                                                            OpenOrderForm(frmMW, eOrderType.Sell)
+                                                            g_objFrmOrder.Controls.Find("xtbQty", True)(0).Text = "1"
+                                                            g_objFrmOrder.Controls.Find("xtbLimitPrice", True)(0).Text = "520"
+                                                            Return g_objFrmOrder.Controls.Find("txtScrip", True)(0).Text
+                                                        End Function)
+            g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub()
+                                                               CType(g_objFrmOrder.Controls.Find("btnPlace", True)(0), Button).PerformClick()
+                                                               Dim btnConfirm As Button = CType(g_objFrmOrder.Controls.Find("btnConfirm", True)(0), Button)
+                                                               If btnConfirm.Visible Then btnConfirm.PerformClick()
+                                                           End Sub))
+            NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objOrderBook.GetAllOrders.Any(Function(r) Conv2Sng(r("Rate")) = 520 AndAlso Conv2Lng(r("ExchOrderID")) <> 0)), "the order confirmed in the Order Book")
+            Assert.Equal("ITC", sShown)
+            Assert.All(NeutrinoSession.OnUI(Function() g_objOrderBook.GetAllOrders.Where(Function(r) Conv2Sng(r("Rate")) = 520).ToArray), Sub(r) Assert.Equal(ITC, Conv2UInt(r("scripcode"))))
+        Finally
+            NeutrinoSession.OnUI(Function()
+                                     MdiTests.Ctl(Of ToolStripMenuItem)(frmMW, "mnuScrip_RemoveAllScrips").PerformClick()
+                                     frmMW.Close()
+                                     Return True
+                                 End Function)
+        End Try
     End Sub
 
 End Class

@@ -43,6 +43,7 @@ Partial Public Class frmOrder
 
     ''' <summary>
     ''' A new scrip starts a new packet; the packet set just before for the same token stays.
+    ''' A form already shown fills its fields from the packet again and comes to the front.
     ''' </summary>
     Public Property Token() As UInt32
         Get
@@ -55,6 +56,10 @@ Partial Public Class frmOrder
                 m_OrderPacket.SquareOff = False
             End If
             m_Token = value
+            If Me.Visible Then
+                ShowOrder()
+                Me.Activate()
+            End If
         End Set
     End Property
 
