@@ -51,15 +51,25 @@ Public Class frmSpdOrd
         End Get
         Set(ByVal value As UInt32)
             m_iLeg2Token = value
+            If Me.Visible Then SetDisplay()
         End Set
     End Property
 
+    ''' <summary>
+    ''' Set last when a new order is opened: a form already shown takes the new spread's price
+    ''' and labels and comes to the front.
+    ''' </summary>
     Public Property OrderType() As eSpdOrdType
         Get
             Return m_OrderType
         End Get
         Set(ByVal value As eSpdOrdType)
             m_OrderType = value
+            If Me.Visible Then
+                txtPrice.Text = ""
+                SetDisplay()
+                Me.Activate()
+            End If
         End Set
     End Property
 
