@@ -35,13 +35,13 @@ Partial Public Class clsOrders
     End Sub
 
     ''' <summary>Moves the client's trades in the token (the ones named, else all of the position not
-    ''' yet in the new product) and their orders to the other product, intraday or delivery, and confirms each
-    ''' order; the terminal then fetches its books again.</summary>
+    ''' yet in the new product) and their orders to the other product, intraday or delivery, and confirms the
+    ''' change once, naming its last order; the terminal then fetches its books again.</summary>
     Public Sub ChangeProduct(ByVal oConn As clsConn, ByVal byBody() As Byte)
         Dim stReq As ChgProdType = CType(Bytes2Struct(byBody, GetType(ChgProdType)), ChgProdType)
         Dim NewProd As eProdType = If(stReq.ProdType = eProdType.Delivery, eProdType.IntraDay, eProdType.Delivery)
         Dim aTrdIDs() As Integer = If(stReq.ExchTrdIDs, New Integer() {}).Take(Math.Max(0, CInt(stReq.NoOfTrdIDs))).Where(Function(i) i <> 0).ToArray
-        Dim lOrders As New List(Of ULong)
+        Dim lOrders As New List(Of ULong), stConf As New ChgProdTypeConf
         SyncLock m_oLock
             For i As Integer = 0 To m_alTrades.Count - 1
                 Dim st As TradeConf = m_alTrades(i)
@@ -56,13 +56,12 @@ Partial Public Class clsOrders
                 Dim stOrd As OrderRequest = o.Req
                 stOrd.ProdType = NewProd
                 o.Req = stOrd
-                Dim stConf As New ChgProdTypeConf
                 stConf.BrokerOrderID = stOrd.BrokerOrderID
                 stConf.ExchOrderID = stOrd.ExchOrderID
                 stConf.ProdType = NewProd
                 stConf.Msg = "Product changed to " & NewProd.ToString
-                oConn.Send(MessageCodes.ChgProdTypeConf, stConf)
             Next
+            If lOrders.Count > 0 Then oConn.Send(MessageCodes.ChgProdTypeConf, stConf)
         End SyncLock
         Log(oConn.Name & " product change " & stReq.Token & " to " & NewProd.ToString & ": " & lOrders.Count & " order(s)")
     End Sub
