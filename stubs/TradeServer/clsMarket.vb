@@ -1,6 +1,7 @@
 ' Stand-in for the exchange feed behind the broker's broadcast server: the scrips of scrips.csv,
 ' each quoted by a random walk that starts from its previous close (a fixed seed repeats it); an
 ' option is priced from its underlying future's quote (Black-Scholes, never below its intrinsic value).
+' A quote stays inside the day's band: previous close ±20%, for an option its price across its future's band.
 ' It keeps every tick it makes and a year of earlier daily bars, walked back from the previous close.
 Imports System.IO
 Imports ClassLibrary.mdlCommon
@@ -158,7 +159,7 @@ Public Class clsMarket
             ' Options after their underlyings, so that they follow this tick's price.
             For Each o As clsScrip In m_htScrips.Values.Cast(Of clsScrip).OrderBy(Function(x) x.Underlying IsNot Nothing)
                 Dim sngStep As Single = CSng((m_oRnd.NextDouble * 2 - 1) * 0.002 * o.Last)
-                o.Last = If(o.Underlying Is Nothing, Math.Max(o.TickSize, o.RoundToTick(o.Last + sngStep)), OptionPrice(o))
+                o.Last = If(o.Underlying Is Nothing, Math.Min(Band(o)(1), Math.Max(Band(o)(0), o.RoundToTick(o.Last + sngStep))), OptionPrice(o, o.Underlying.Last))
                 o.High = Math.Max(o.High, o.Last)
                 o.Low = Math.Min(o.Low, o.Last)
                 o.LastQty = CUInt(o.MktLot * m_oRnd.Next(1, 10))
@@ -170,10 +171,18 @@ Public Class clsMarket
         End SyncLock
     End Sub
 
-    ''' <summary>Black-Scholes on the underlying's last price to the expiry day, as the option calculator
+    ''' <summary>The day's band, low and high: previous close ±20%; for an option, its prices at the
+    ''' ends of its underlying's band.</summary>
+    Public Function Band(ByVal o As clsScrip) As Single()
+        If o.Underlying Is Nothing Then Return New Single() {o.RoundToTick(o.PrevClose * 0.8F), o.RoundToTick(o.PrevClose * 1.2F)}
+        Dim aBand() As Single = Band(o.Underlying), sngLow As Single = OptionPrice(o, aBand(0)), sngHigh As Single = OptionPrice(o, aBand(1))
+        Return New Single() {Math.Min(sngLow, sngHigh), Math.Max(sngLow, sngHigh)}
+    End Function
+
+    ''' <summary>Black-Scholes on the underlying's price S to the expiry day, as the option calculator
     ''' counts days; not below the intrinsic value (so on its expiry day an option is worth that).</summary>
-    Private Function OptionPrice(ByVal o As clsScrip) As Single
-        Dim S As Double = o.Underlying.Last, K As Double = o.Strike, T As Double = (o.Expiry - Today).TotalDays / 365
+    Private Function OptionPrice(ByVal o As clsScrip, ByVal S As Double) As Single
+        Dim K As Double = o.Strike, T As Double = (o.Expiry - Today).TotalDays / 365
         Dim iSign As Integer = If(o.CPType = "CE", 1, -1)
         Dim dblValue As Double = Math.Max(0, iSign * (S - K))
         If T > 0 Then
@@ -267,8 +276,8 @@ Public Class clsMarket
             st.TBidQ = stDepth.TBidQ
             st.TOffQ = stDepth.TOffQ
             st.Time = o.Updated
-            st.UpperCircuit = o.RoundToTick(o.PrevClose * 1.2F)
-            st.LowerCircuit = o.RoundToTick(o.PrevClose * 0.8F)
+            st.UpperCircuit = Band(o)(1)
+            st.LowerCircuit = Band(o)(0)
             st.TickNo = o.TickNo
         End SyncLock
         Return st

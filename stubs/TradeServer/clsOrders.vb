@@ -124,7 +124,7 @@ Partial Public Class clsOrders
 
     ''' <summary>The broker's checks: the client (the user's own, or for a user who is no client
     ''' any client his reports cover), the scrip, the quantity (in lots, as the terminal's
-    ''' books read it) and a limit price on the tick and inside the day's band (previous close ±20%).</summary>
+    ''' books read it) and a limit price on the tick and inside the day's band (clsMarket.Band).</summary>
     Private Function CheckOrder(ByVal oConn As clsConn, ByVal stReq As OrderRequest, ByVal oOrder As clsOrder) As String
         If Not Clients(oConn.UserID).Exists(Function(s) SameClient(s, stReq.ClientCode)) Then Return "Client " & stReq.ClientCode & " is not mapped to " & oConn.UserID
         If stReq.ReqType <> eRequestType.Place AndAlso (oOrder Is Nothing OrElse Not oOrder.IsOpen) Then Return "Order not found or no longer open"
@@ -133,7 +133,7 @@ Partial Public Class clsOrders
         If oScrip Is Nothing Then Return "Scrip " & stReq.Token & " not found"
         If stReq.Qty <= 0 Then Return "Quantity should be greater than zero"
         If Not stReq.AtMarket Then
-            Dim sngLow As Single = oScrip.RoundToTick(oScrip.PrevClose * 0.8F), sngHigh As Single = oScrip.RoundToTick(oScrip.PrevClose * 1.2F)
+            Dim sngLow As Single = g_objMarket.Band(oScrip)(0), sngHigh As Single = g_objMarket.Band(oScrip)(1)
             If stReq.LimitPrice <= 0 Then Return "Price should be greater than zero"
             If Math.Abs(oScrip.RoundToTick(stReq.LimitPrice) - stReq.LimitPrice) > 0.001 Then Return "Price should be in multiples of tick size " & oScrip.TickSize
             If stReq.LimitPrice < sngLow OrElse stReq.LimitPrice > sngHigh Then Return "Price outside the day's band " & sngLow & " - " & sngHigh
