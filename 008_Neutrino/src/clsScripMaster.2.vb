@@ -193,8 +193,8 @@ Partial Public Class clsScripMaster
             Dim Segment As ExchSegment
             Dim obj() As Object
             ' Entries for segments not listed in the cases below are dequeued and dropped without
-            ' conversion. Under the queue's lock one thread converts at a time: a conversion's
-            ' writes no longer meet another's reads (CreateHashTables) on the database file.
+            ' conversion. Under the queue's lock one thread converts at a time, so a conversion's
+            ' writes and another's reads (CreateHashTables) on the database file do not meet.
             SyncLock m_QueueAL2DT
                 While m_QueueAL2DT.Count > 0
                     obj = m_QueueAL2DT.Dequeue

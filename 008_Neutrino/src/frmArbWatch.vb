@@ -32,7 +32,7 @@ Public Class frmArbWatch
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        frmSW2.SetUpWatch(Me, rect, cfgStrat, "ArbWatch")
+        frmSelScrip.LookupSettings(Me, rect, cfgStrat, "ArbWatch", False)
     End Sub
 
     ''' <summary>

@@ -15,7 +15,7 @@ Public Class frmCashLookup
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        m_objGS = frmSelScrip.LookupSettings(Me, rect, cfgScrips, "CashLookup")
+        m_objGS = frmSelScrip.LookupSettings(Me, rect, cfgScrips, "CashLookup", True)
     End Sub
 
     Public Property Segment() As ExchSegment
@@ -43,13 +43,13 @@ Public Class frmCashLookup
     Private Sub cmbSegment_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSegment.SelectedIndexChanged
         Try
             m_Segment = CType(cmbSegment.SelectedItem, ExchSegment)
-            If txtFind.Text.Trim.Length > 0 Then FindScrips()
+            If txtFind.Text.Trim.Length > 0 Then FindScrips(sender, e)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
 
-    Private Sub FindScrips() Handles btnFind.Click
+    Private Sub FindScrips(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFind.Click
         Try
             cfgScrips.Rows.Count = cfgScrips.Rows.Fixed
             Dim drs() As DataRow = frmSelScrip.FindRows(m_Segment, txtFind.Text, "Name LIKE '{0}*' OR CoName LIKE '*{0}*'", "Name, Series")

@@ -16,7 +16,7 @@ Public Class frmFNOSelect
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        m_objGS = frmSelScrip.LookupSettings(Me, rect, cfgContracts, "FNOSelect")
+        m_objGS = frmSelScrip.LookupSettings(Me, rect, cfgContracts, "FNOSelect", True)
     End Sub
 
     Public Property Segment() As ExchSegment

@@ -556,7 +556,11 @@ SK_01:
     ' key press is suppressed, so the ticks are not asked for twice.
     Private Sub tsc_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tscBSEScrips.KeyPress, tscExpiry.KeyPress, _
         tscInstType.KeyPress, tscNMInstType.KeyPress, tscNSEScrips.KeyPress, tscSeries.KeyPress, tscStrikePrice.KeyPress, tscUnderlying.KeyPress, tscICEXUnderlying.KeyPress
-        If e.KeyChar = ChrW(Keys.Enter) Then tsc_KeyDown(sender, New KeyEventArgs(Keys.Enter)) : e.Handled = True
+        Try
+            If e.KeyChar = ChrW(Keys.Enter) Then tsc_KeyDown(sender, New KeyEventArgs(Keys.Enter)) : e.Handled = True
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
 
     Private Sub tscTimeInt_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tscTimeInt.SelectedIndexChanged

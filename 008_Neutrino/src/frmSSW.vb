@@ -31,7 +31,7 @@ Public Class frmSSW
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        frmSW2.SetUpWatch(Me, rect, cfgStrat, "StepStratWatch")
+        frmSelScrip.LookupSettings(Me, rect, cfgStrat, "StepStratWatch", False)
     End Sub
 
     ''' <summary>

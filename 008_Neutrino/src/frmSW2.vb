@@ -26,7 +26,7 @@ Public Class frmSW2
 
     Public Sub New(ByVal rect As Rectangle)
         InitializeComponent()
-        SetUpWatch(Me, rect, cfgStrat, "JobStratWatch")
+        frmSelScrip.LookupSettings(Me, rect, cfgStrat, "JobStratWatch", False)
     End Sub
 
     ''' <summary>
@@ -450,28 +450,6 @@ Public Class frmSW2
 #End Region
 
 #Region " Shared by the strategy watches "
-    ''' <summary>
-    ''' A watch's window and grid settings, its grid's layout saved under sGridName.
-    ''' </summary>
-    Friend Shared Sub SetUpWatch(ByVal frm As Form, ByVal rect As Rectangle, ByVal cfg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal sGridName As String)
-        Dim objForm As New FormSettings.clsFormSettings
-        With objForm
-            .ParentForm = frm
-            .FormName = frm.Name
-            .Location = rect.Location
-            If Not rect.Size.IsEmpty Then .ClientSize = Drawing.Size.Subtract(rect.Size, Drawing.Size.Subtract(frm.Size, frm.ClientSize))
-            .UserId = gblVar.UserID
-        End With
-        Dim objGrid As New GridSettings.clsGridSettings
-        With objGrid
-            .ParentForm = frm
-            .GridName = sGridName
-            .Grid = cfg
-            .UserId = gblVar.UserID
-            .CloseOnEscapeKey = True
-        End With
-    End Sub
-
     Friend Shared Function GridRows(ByVal cfg As C1.Win.C1FlexGrid.C1FlexGrid) As List(Of C1.Win.C1FlexGrid.Row)
         Dim lst As New List(Of C1.Win.C1FlexGrid.Row)
         For i As Integer = cfg.Rows.Fixed To cfg.Rows.Count - 1

@@ -18,7 +18,7 @@ Public Class frmSelScrip
 
     Public Sub New(ByVal rect As Rectangle, ByVal iRowID As Integer)
         InitializeComponent()
-        m_objGS = LookupSettings(Me, rect, cfgScrips, "SelScrip")
+        m_objGS = LookupSettings(Me, rect, cfgScrips, "SelScrip", True)
         m_iRowID = iRowID
         For i As Integer = 0 To m_abPermit.Length - 1
             m_abPermit(i) = True
@@ -108,13 +108,13 @@ Public Class frmSelScrip
     Private Sub cmbSegment_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSegment.SelectedIndexChanged
         Try
             m_Segment = CType(cmbSegment.SelectedItem, ExchSegment)
-            If txtFind.Text.Trim.Length > 0 Then FindScrips()
+            If txtFind.Text.Trim.Length > 0 Then FindScrips(sender, e)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Sub
 
-    Private Sub FindScrips() Handles btnFind.Click
+    Private Sub FindScrips(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFind.Click
         Try
             cfgScrips.Rows.Count = cfgScrips.Rows.Fixed
             Dim drs() As DataRow = FindRows(m_Segment, txtFind.Text, "Name LIKE '{0}*'", "Name, Expiry, StrikePrice")
@@ -129,11 +129,13 @@ Public Class frmSelScrip
     End Sub
 
     ''' <summary>
-    ''' The form and grid settings of a lookup window (this one, frmCashLookup, frmFNOSelect) shown
-    ''' at rect; an empty size keeps the designed one.
+    ''' The form and grid settings of a lookup window (this one, frmCashLookup, frmFNOSelect) or a
+    ''' strategy watch (frmSW2, frmSSW, frmArbWatch) shown at rect, its grid's layout saved under
+    ''' sGridName; an empty size keeps the designed one. bManual places the form at rect from its
+    ''' first showing. Escape closes the form.
     ''' </summary>
-    Friend Shared Function LookupSettings(ByVal frm As Form, ByVal rect As Rectangle, ByVal cfg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal sGridName As String) As GridSettings.clsGridSettings
-        frm.StartPosition = FormStartPosition.Manual
+    Friend Shared Function LookupSettings(ByVal frm As Form, ByVal rect As Rectangle, ByVal cfg As C1.Win.C1FlexGrid.C1FlexGrid, ByVal sGridName As String, ByVal bManual As Boolean) As GridSettings.clsGridSettings
+        If bManual Then frm.StartPosition = FormStartPosition.Manual
         Dim objFS As New FormSettings.clsFormSettings
         With objFS
             .ParentForm = frm

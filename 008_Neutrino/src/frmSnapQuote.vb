@@ -147,7 +147,11 @@ Public Class frmSnapQuote
     ' Enter where no KeyDown comes for it (Mono's auto-complete boxes); after the KeyDown above the
     ' key press is suppressed, so the quote is not asked for twice.
     Private Sub cmbCash_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cmbScrip.KeyPress, cmbSeries.KeyPress, cmbExch.KeyPress
-        If e.KeyChar = ChrW(Keys.Enter) Then cmbCash_KeyDown(sender, New KeyEventArgs(Keys.Enter)) : e.Handled = True
+        Try
+            If e.KeyChar = ChrW(Keys.Enter) Then cmbCash_KeyDown(sender, New KeyEventArgs(Keys.Enter)) : e.Handled = True
+        Catch ex As Exception
+            ErrorLog(ex)
+        End Try
     End Sub
     Private Sub cmbExch_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbExch.SelectedIndexChanged
         '

@@ -132,18 +132,7 @@ Partial Public Module mdlResponsesRC
 	Private m_oBkDwnldLock As New Object
 	Private Sub OrdBkDwnlded()
 		Try
-			SyncLock m_oBkDwnldLock
-				If gblVar.TrdBkDwnlded Then
-					SetAvgTrdRates()
-					g_objConfs.ProcessConfs()
-					If Not g_objOrdTrdDB Is Nothing Then
-						g_objOrdTrdDB.StartTimer()
-						g_objOrdTrdDB.Write2File()
-					End If
-				End If
-
-				gblVar.OrdBkDwnlded = True
-			End SyncLock
+			BkDwnlded(gblVar.TrdBkDwnlded, gblVar.OrdBkDwnlded)
 		Catch ex As Exception
 			ErrorLog(ex)
 		End Try
@@ -184,21 +173,28 @@ Partial Public Module mdlResponsesRC
 	''' </summary>
 	Private Sub TrdBkDwnlded()
 		Try
-			SyncLock m_oBkDwnldLock
-				If gblVar.OrdBkDwnlded Then
-					SetAvgTrdRates()
-					g_objConfs.ProcessConfs()
-					If Not g_objOrdTrdDB Is Nothing Then
-						g_objOrdTrdDB.StartTimer()
-						g_objOrdTrdDB.Write2File()
-					End If
-				End If
-
-				gblVar.TrdBkDwnlded = True
-			End SyncLock
+			BkDwnlded(gblVar.OrdBkDwnlded, gblVar.TrdBkDwnlded)
 		Catch ex As Exception
 			ErrorLog(ex)
 		End Try
+	End Sub
+	''' <summary>
+	''' The downloaded book's part of OrdBkDwnlded and TrdBkDwnlded: bOtherDwnlded is the other
+	''' book's flag, bDwnlded this book's (both gblVar fields, taken by reference under the lock).
+	''' </summary>
+	Private Sub BkDwnlded(ByRef bOtherDwnlded As Boolean, ByRef bDwnlded As Boolean)
+		SyncLock m_oBkDwnldLock
+			If bOtherDwnlded Then
+				SetAvgTrdRates()
+				g_objConfs.ProcessConfs()
+				If Not g_objOrdTrdDB Is Nothing Then
+					g_objOrdTrdDB.StartTimer()
+					g_objOrdTrdDB.Write2File()
+				End If
+			End If
+
+			bDwnlded = True
+		End SyncLock
 	End Sub
 
 	Public Sub ProcessCFDPosnReport(ByVal BytesRecd() As Byte)

@@ -126,7 +126,7 @@ Partial Public Module mdlResponsesRC
                 End If
 
                 Dim ChartData() As TechStudies.mdlStruct.TickData
-                ' Quotes now add to dt on pool threads (AddMW2TickData): none mid-copy.
+                ' AddMW2TickData adds quotes to dt on pool threads under the same lock: none mid-copy.
                 SyncLock dt
                     ChartData = TickData2ChartData(dt)
                 End SyncLock

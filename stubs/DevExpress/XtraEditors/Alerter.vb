@@ -70,7 +70,7 @@ Namespace DevExpress.XtraBars.Alerter
                                        End Sub
             m_lstOpen.Add(frm)
             frm.Show(owner)
-            ' The owner keeps the keyboard: under Mono the pop-up took it, and keys went nowhere.
+            ' The owner is activated again, so it keeps the keyboard: under Mono a shown pop-up takes it.
             If owner IsNot Nothing Then owner.Activate()
             tmrClose.Start()
         End Sub
