@@ -208,7 +208,7 @@ Public Module mdlMarketStats
 
     Private Function Breadth(ByVal Seg As ExchSegment) As ADST
         Dim l As List(Of MktWatch) = Quotes(Seg)
-        Return New ADST With {.Segment = Seg, .CPType = "", .ADSName = Seg.ToString, .Adv = l.Where(Function(q) q.LastRate > q.PClose).Count,
+        Return New ADST With {.Segment = Seg, .CPType = "", .ADSName = GetSegmentName(Seg), .Adv = l.Where(Function(q) q.LastRate > q.PClose).Count,
             .Dec = l.Where(Function(q) q.LastRate < q.PClose).Count, .Same = l.Where(Function(q) q.LastRate = q.PClose).Count,
             .Turnover = l.Sum(Function(q) q.TotalQty * CDbl(q.AvgRate)), .TurnoverWithStPr = l.Sum(Function(q) q.TotalQty * CDbl(q.AvgRate))}
     End Function
