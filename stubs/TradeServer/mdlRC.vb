@@ -51,10 +51,8 @@ Public Module mdlRC
             Case MessageCodes.RegisterTM, MessageCodes.RemoveTM, MessageCodes.BindID, MessageCodes.RemoveBind : mdlSession.SetTrustedMachine(oConn, MsgCd)
             Case MessageCodes.REQ_MASTER : SendMasters(oConn, mdlSession.FullMasterRequest(byBody))
             Case MessageCodes.REQ_LOGOUT
-                Dim stResp As New ClientLogOffResponse
-                stResp.ClientCode = oConn.UserID
-                stResp.Msg = "Logged off"
-                oConn.Send(MessageCodes.Logoff, stResp)
+                ' The terminal closes its link right after the request and waits for no reply (a
+                ' Logoff message is the server's own logoff of a session): nothing is sent.
             Case MessageCodes.REQ_GROUPS, MessageCodes.REQ_GROUP_TOKENS, MessageCodes.MKT_CLOSE_STATS, MessageCodes.SPAN_EXP_MGN : mdlMarketStats.OnRC(oConn, MsgCd, byBody)
         End Select
     End Sub
