@@ -498,7 +498,6 @@ Partial Public Class MDINeutrino
                     .StartPosition = FormStartPosition.Manual
                     .Name = "g_objFrmMargin"
                     .FromMgnSumm = True
-                    .ClientCode = sClCd
                     ' The form is shown at zero opacity, then made visible and brought in front of
                     ' the other child windows.
                     .Opacity = 0
@@ -507,6 +506,8 @@ Partial Public Class MDINeutrino
                     .Visible = True
                     .Opacity = 1
                     .BringToFront()
+                    ' Asked once the form's load has made the grids' named columns the reply fills.
+                    .ClientCode = sClCd
                 End With
 
             End If
