@@ -89,6 +89,8 @@ Public Class frmActivityRep
 
     Private Sub cmbClientCode_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbClientCode.Validated
         Try
+            ' Nothing is picked when the combo is left blank: there is no code to take.
+            If cmbClientCode.SelectedItem Is Nothing Then Exit Sub
             Dim sClientCode As String = CType(cmbClientCode.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString.ToUpper
             If gblVar.ClientCode <> sClientCode Then
                 Dim sCLCode As String
