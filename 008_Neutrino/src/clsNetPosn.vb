@@ -19,7 +19,9 @@ Public Class clsNetPosn : Inherits clsReports
     Private m_LastUpdatedRow As DataRow
     ''' <summary>
     ''' Hand-rolled busy flag shared by the methods that touch dt. Each method spins until it is
-    ''' False, then sets it. Every exit path must clear it or later callers spin forever.
+    ''' False, then sets it. Every exit path must clear it or later callers spin forever. Ticks,
+    ''' trades, downloads and the windows reach dt from different threads: each reads or changes it
+    ''' under SyncLock dt, taken before this flag.
     ''' </summary>
     Private m_bInProcess As Boolean
     Private m_htPosn As Hashtable
@@ -38,14 +40,17 @@ Public Class clsNetPosn : Inherits clsReports
             Try
                 ' DoEvents keeps the UI thread pumping messages while another thread holds the
                 ' busy flag. The getter returns Nothing if the copy fails.
-                While m_bInProcess
-                    System.Windows.Forms.Application.DoEvents()
-                    System.Threading.Thread.Sleep(1)
-                End While
+                Dim ddt As DataTable
+                SyncLock dt
+                    While m_bInProcess
+                        System.Windows.Forms.Application.DoEvents()
+                        System.Threading.Thread.Sleep(1)
+                    End While
 
-                m_bInProcess = True
-                Dim ddt As DataTable = dt.Copy
-                m_bInProcess = False
+                    m_bInProcess = True
+                    ddt = dt.Copy
+                    m_bInProcess = False
+                End SyncLock
 
                 Return ddt
             Catch ex As Exception
@@ -272,6 +277,12 @@ Public Class clsNetPosn : Inherits clsReports
     ''' FIFO stack and values the net as AddUpdate does, so a live trade books as the download does.
     ''' </summary>
     Public Function AddUpdateOnTrdConf(ByVal stTrdConf As GalneVex.Custom.TradeConf) As DataRow
+        SyncLock dt
+            Return AddTrdConf(stTrdConf)
+        End SyncLock
+    End Function
+
+    Private Function AddTrdConf(ByVal stTrdConf As GalneVex.Custom.TradeConf) As DataRow
         Dim dr As DataRow = Nothing
 
         Dim dBuyVal As Double
@@ -487,6 +498,16 @@ Public Class clsNetPosn : Inherits clsReports
     ''' next tick.
     ''' </summary>
     Public Sub Struct2Dt()
+        ' No tick, trade or window reads the table while it is refilled, and no trade changes the
+        ' positions it is filled from.
+        SyncLock dt
+            SyncLock m_htPosn
+                Posn2Dt()
+            End SyncLock
+        End SyncLock
+    End Sub
+
+    Private Sub Posn2Dt()
         Try
             dt.Clear()
 
@@ -779,20 +800,22 @@ Public Class clsNetPosn : Inherits clsReports
                 System.Threading.ThreadPool.QueueUserWorkItem(AddressOf ProcessQueue, Nothing)
             End If
 
-            Do While m_bInProcess
-                System.Threading.Thread.Sleep(1)
-            Loop
+            SyncLock dt
+                Do While m_bInProcess
+                    System.Threading.Thread.Sleep(1)
+                Loop
 
-            m_bInProcess = True
+                m_bInProcess = True
 
-            ' The return value only says whether any row exists for the token. The repricing
-            ' itself happens later on the worker thread.
-            Dim bExists As Boolean = _
-                (dt.Select("scripcode=" & stLR.Token).Length > 0)
+                ' The return value only says whether any row exists for the token. The repricing
+                ' itself happens later on the worker thread.
+                Dim bExists As Boolean = _
+                    (dt.Select("scripcode=" & stLR.Token).Length > 0)
 
-            m_bInProcess = False
+                m_bInProcess = False
 
-            Return bExists
+                Return bExists
+            End SyncLock
         Catch ex As Exception
             m_bInProcess = False
             ClassLibrary.mdlCommon.ErrorLog(ex)
@@ -810,112 +833,114 @@ Public Class clsNetPosn : Inherits clsReports
                     stLR = m_QMW.Dequeue
                 End SyncLock
 
-                ' The busy flag is taken per tick and released before the event is raised. This
-                ' lets handlers call back into methods that wait on it.
-                While m_bInProcess
-                    System.Threading.Thread.Sleep(1)
-                End While
+                ' The table's lock and the busy flag are taken per tick and released before the
+                ' event is raised. This lets handlers call back into methods that wait on them.
+                SyncLock dt
+                    While m_bInProcess
+                        System.Threading.Thread.Sleep(1)
+                    End While
 
-                m_bInProcess = True
+                    m_bInProcess = True
 
-                'Try Get from dt
-                Dim drs() As DataRow = dt.Select("scripcode=" & stLR.Token)
-                ' One slot per matching row. Slots for rows whose key is not in m_htPosn keep
-                ' their default. With no rows the array is empty and the event is still raised.
-                ReDim aNP(drs.Length - 1)
-                If drs.Length > 0 AndAlso drs(0) IsNot Nothing Then
-                    For Iterdr As Integer = 0 To drs.Length - 1
-                        Dim seg As GalneVex.Custom.ExchSegment = GalneVex.Custom.GetSegment(ClassLibrary.mdlCommon.Conv2Str(drs(Iterdr)("Exch")), ClassLibrary.mdlCommon.Conv2Str(drs(Iterdr)("ExchType")))
-                        ' Rebuilds the same key as GetKey from the row's own columns. ProdType is
-                        ' stored as an integer, so the text matches CInt(ProdType) from the trade.
-                        Dim sKey As String = stLR.Token & "|" & ClassLibrary.mdlCommon.Conv2Str(drs(Iterdr)("clientCode"))
-                        Select Case seg
-                            Case GalneVex.Custom.ExchSegment.NSEFO, GalneVex.Custom.ExchSegment.BSEFO
-                                sKey = sKey & "|" & ClassLibrary.mdlCommon.Conv2Str(drs(Iterdr)("ProdType"))
-                        End Select
-
-                        'Get NP from HT
-                        Dim np As New mdlCommon1.NetPosn
-
-                        SyncLock m_htPosn
-                            If m_htPosn.Contains(sKey) Then
-                                np = CType(m_htPosn(sKey), mdlCommon1.NetPosn)
-                            End If
-                        End SyncLock
-
-                        ' A Token of 0 means no stored posn exists for this row's key, so the row
-                        ' is left unpriced.
-                        If np.Token <> 0 Then
-                            drs(Iterdr)("CurrRate") = stLR.LastRate
-                            'Calc BkdPL, MTMPL
-                            Dim sngMult As Single = g_objScripMaster.GetMultFactor(stLR.Token)
-
-                            If sngMult = 0 Then sngMult = 1
-                            Dim iMarketLot As Integer = 1
-
+                    'Try Get from dt
+                    Dim drs() As DataRow = dt.Select("scripcode=" & stLR.Token)
+                    ' One slot per matching row. Slots for rows whose key is not in m_htPosn keep
+                    ' their default. With no rows the array is empty and the event is still raised.
+                    ReDim aNP(drs.Length - 1)
+                    If drs.Length > 0 AndAlso drs(0) IsNot Nothing Then
+                        For Iterdr As Integer = 0 To drs.Length - 1
+                            Dim seg As GalneVex.Custom.ExchSegment = GalneVex.Custom.GetSegment(ClassLibrary.mdlCommon.Conv2Str(drs(Iterdr)("Exch")), ClassLibrary.mdlCommon.Conv2Str(drs(Iterdr)("ExchType")))
+                            ' Rebuilds the same key as GetKey from the row's own columns. ProdType is
+                            ' stored as an integer, so the text matches CInt(ProdType) from the trade.
+                            Dim sKey As String = stLR.Token & "|" & ClassLibrary.mdlCommon.Conv2Str(drs(Iterdr)("clientCode"))
                             Select Case seg
-                                Case GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.NCDEXComm, _
-                                GalneVex.Custom.ExchSegment.NSECurr, GalneVex.Custom.ExchSegment.BSEFO, _
-                                GalneVex.Custom.ExchSegment.NSEFO
-                                    iMarketLot = g_objScripMaster.GetMarketLot(stLR.Token)
+                                Case GalneVex.Custom.ExchSegment.NSEFO, GalneVex.Custom.ExchSegment.BSEFO
+                                    sKey = sKey & "|" & ClassLibrary.mdlCommon.Conv2Str(drs(Iterdr)("ProdType"))
                             End Select
-                            Dim dOldAvgRate As Double = np.Net.Rate
-                            Dim iOldNetPosn As Integer = np.Net.Qty
-                            Dim dOldNetVal As Double = np.Net.Value
-                            ' This branch is taken when the average rate is more than 5% below the
-                            ' tick. Example: average 90 and tick 100 give 1 - 0.9 = 0.1. The row's
-                            ' net value and rate are then rewritten from the stored posn. A zero
-                            ' average rate skips it.
-                            If (1.0 - (dOldAvgRate / stLR.LastRate)) > 0.05 AndAlso dOldAvgRate <> 0 Then
-                                drs(Iterdr)("NetValue") = dOldNetVal
-                                drs(Iterdr)("NetAvgRate") = Divide(dOldNetVal, (iOldNetPosn * iMarketLot)) / sngMult
-                            End If
 
-                            Dim dOldAvgRateIDNet As Double = np.IDNet.Rate
-                            Dim iOldIDNetPosn As Integer = np.IDNet.Qty
-                            Dim dOldIDNetVal As Double = np.IDNet.Value
-                            If (1.0 - (dOldAvgRateIDNet / stLR.LastRate)) > 0.05 AndAlso dOldAvgRateIDNet <> 0 Then
-                                drs(Iterdr)("IDNetValue") = dOldIDNetVal
-                                drs(Iterdr)("IDNetAvgRate") = Divide(dOldIDNetVal, (iOldIDNetPosn * iMarketLot)) / sngMult
-                            End If
-                            Dim iBODQty As Integer = np.BoD.Qty
-                            Dim iBuyQty As Integer = np.Buy.Qty
-                            Dim iSellQty As Integer = np.Sell.Qty
-                            Dim dBODVal As Double = np.BoD.Value
-                            Dim dBuyVal As Double = np.Buy.Value
-                            Dim dSellVal As Double = np.Sell.Value
-                            Dim iAvgBuy As Integer = iBuyQty
-                            Dim iAvgSell As Integer = iSellQty
-                            Dim dAvgBuy As Double = dBuyVal
-                            Dim dAvgSell As Double = dSellVal
-                            If iBODQty > 0 Then
-                                iAvgBuy += iBODQty
-                                dAvgBuy += dBODVal
-                            Else
-                                iAvgSell -= iBODQty
-                                dAvgSell -= dBODVal
-                            End If
-                            Dim sngGrpBkd As Single = Math.Min(iAvgBuy, iAvgSell) * (Divide(dAvgSell, iAvgSell) - Divide(dAvgBuy, iAvgBuy))
-                            Dim dBkMTMNet() As Double = CalcBkdPL(sKey, iOldNetPosn, dOldNetVal, stLR.LastRate, dBODVal, dBuyVal, dSellVal, iMarketLot, sngMult, sngGrpBkd)
-                            Dim dBkMTMIDNet() As Double = CalcBkdPL(sKey, iOldIDNetPosn, dOldIDNetVal, stLR.LastRate, 0, dBuyVal, dSellVal, iMarketLot, sngMult, sngGrpBkd)
-                            drs(Iterdr)("BookedPL") = dBkMTMNet(0)
-                            drs(Iterdr)("MTMPL") = dBkMTMNet(1)
-                            drs(Iterdr)("IDBookedPL") = dBkMTMIDNet(0)
-                            drs(Iterdr)("IDMTMPL") = dBkMTMIDNet(1)
-                            np.BkdPL = dBkMTMNet(0)
-                            np.MTMPL = dBkMTMNet(1)
-                            np.IDBkdPL = dBkMTMIDNet(0)
-                            np.IDMTMPL = dBkMTMIDNet(1)
-                            np.CurrRate = stLR.LastRate
+                            'Get NP from HT
+                            Dim np As New mdlCommon1.NetPosn
 
                             SyncLock m_htPosn
-                                m_htPosn(sKey) = np
+                                If m_htPosn.Contains(sKey) Then
+                                    np = CType(m_htPosn(sKey), mdlCommon1.NetPosn)
+                                End If
                             End SyncLock
-                            aNP(Iterdr) = np
-                        End If 'If np.Token <> 0 Then
-                    Next
-                End If
-                m_bInProcess = False
+
+                            ' A Token of 0 means no stored posn exists for this row's key, so the row
+                            ' is left unpriced.
+                            If np.Token <> 0 Then
+                                drs(Iterdr)("CurrRate") = stLR.LastRate
+                                'Calc BkdPL, MTMPL
+                                Dim sngMult As Single = g_objScripMaster.GetMultFactor(stLR.Token)
+
+                                If sngMult = 0 Then sngMult = 1
+                                Dim iMarketLot As Integer = 1
+
+                                Select Case seg
+                                    Case GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.NCDEXComm, _
+                                    GalneVex.Custom.ExchSegment.NSECurr, GalneVex.Custom.ExchSegment.BSEFO, _
+                                    GalneVex.Custom.ExchSegment.NSEFO
+                                        iMarketLot = g_objScripMaster.GetMarketLot(stLR.Token)
+                                End Select
+                                Dim dOldAvgRate As Double = np.Net.Rate
+                                Dim iOldNetPosn As Integer = np.Net.Qty
+                                Dim dOldNetVal As Double = np.Net.Value
+                                ' This branch is taken when the average rate is more than 5% below the
+                                ' tick. Example: average 90 and tick 100 give 1 - 0.9 = 0.1. The row's
+                                ' net value and rate are then rewritten from the stored posn. A zero
+                                ' average rate skips it.
+                                If (1.0 - (dOldAvgRate / stLR.LastRate)) > 0.05 AndAlso dOldAvgRate <> 0 Then
+                                    drs(Iterdr)("NetValue") = dOldNetVal
+                                    drs(Iterdr)("NetAvgRate") = Divide(dOldNetVal, (iOldNetPosn * iMarketLot)) / sngMult
+                                End If
+
+                                Dim dOldAvgRateIDNet As Double = np.IDNet.Rate
+                                Dim iOldIDNetPosn As Integer = np.IDNet.Qty
+                                Dim dOldIDNetVal As Double = np.IDNet.Value
+                                If (1.0 - (dOldAvgRateIDNet / stLR.LastRate)) > 0.05 AndAlso dOldAvgRateIDNet <> 0 Then
+                                    drs(Iterdr)("IDNetValue") = dOldIDNetVal
+                                    drs(Iterdr)("IDNetAvgRate") = Divide(dOldIDNetVal, (iOldIDNetPosn * iMarketLot)) / sngMult
+                                End If
+                                Dim iBODQty As Integer = np.BoD.Qty
+                                Dim iBuyQty As Integer = np.Buy.Qty
+                                Dim iSellQty As Integer = np.Sell.Qty
+                                Dim dBODVal As Double = np.BoD.Value
+                                Dim dBuyVal As Double = np.Buy.Value
+                                Dim dSellVal As Double = np.Sell.Value
+                                Dim iAvgBuy As Integer = iBuyQty
+                                Dim iAvgSell As Integer = iSellQty
+                                Dim dAvgBuy As Double = dBuyVal
+                                Dim dAvgSell As Double = dSellVal
+                                If iBODQty > 0 Then
+                                    iAvgBuy += iBODQty
+                                    dAvgBuy += dBODVal
+                                Else
+                                    iAvgSell -= iBODQty
+                                    dAvgSell -= dBODVal
+                                End If
+                                Dim sngGrpBkd As Single = Math.Min(iAvgBuy, iAvgSell) * (Divide(dAvgSell, iAvgSell) - Divide(dAvgBuy, iAvgBuy))
+                                Dim dBkMTMNet() As Double = CalcBkdPL(sKey, iOldNetPosn, dOldNetVal, stLR.LastRate, dBODVal, dBuyVal, dSellVal, iMarketLot, sngMult, sngGrpBkd)
+                                Dim dBkMTMIDNet() As Double = CalcBkdPL(sKey, iOldIDNetPosn, dOldIDNetVal, stLR.LastRate, 0, dBuyVal, dSellVal, iMarketLot, sngMult, sngGrpBkd)
+                                drs(Iterdr)("BookedPL") = dBkMTMNet(0)
+                                drs(Iterdr)("MTMPL") = dBkMTMNet(1)
+                                drs(Iterdr)("IDBookedPL") = dBkMTMIDNet(0)
+                                drs(Iterdr)("IDMTMPL") = dBkMTMIDNet(1)
+                                np.BkdPL = dBkMTMNet(0)
+                                np.MTMPL = dBkMTMNet(1)
+                                np.IDBkdPL = dBkMTMIDNet(0)
+                                np.IDMTMPL = dBkMTMIDNet(1)
+                                np.CurrRate = stLR.LastRate
+
+                                SyncLock m_htPosn
+                                    m_htPosn(sKey) = np
+                                End SyncLock
+                                aNP(Iterdr) = np
+                            End If 'If np.Token <> 0 Then
+                        Next
+                    End If
+                    m_bInProcess = False
+                End SyncLock
                 RaiseEvent LastRateUpdated(aNP)
                 ' Re-reads the count after each tick, so ticks queued while this worker runs are
                 ' drained by the same worker.
@@ -933,22 +958,24 @@ Public Class clsNetPosn : Inherits clsReports
 
     Public Sub UpdateScripName()
         Try
-            While m_bInProcess
-                System.Threading.Thread.Sleep(1)
-            End While
+            SyncLock dt
+                While m_bInProcess
+                    System.Threading.Thread.Sleep(1)
+                End While
 
-            m_bInProcess = True
+                m_bInProcess = True
 
-            For Each dr As DataRow In dt.Rows
-                ' Only blank names are looked up again; existing names are kept.
-                If dr("name").ToString.Trim = "" Then
-                    dr("Name") = g_objScripMaster.GetSymbol(ClassLibrary.mdlCommon.Conv2UInt(dr("scripcode")), "L")
-                End If
-            Next
+                For Each dr As DataRow In dt.Rows
+                    ' Only blank names are looked up again; existing names are kept.
+                    If dr("name").ToString.Trim = "" Then
+                        dr("Name") = g_objScripMaster.GetSymbol(ClassLibrary.mdlCommon.Conv2UInt(dr("scripcode")), "L")
+                    End If
+                Next
 
-            dt.AcceptChanges()
+                dt.AcceptChanges()
 
-            m_bInProcess = False
+                m_bInProcess = False
+            End SyncLock
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
             m_bInProcess = False
@@ -965,7 +992,10 @@ Public Class clsNetPosn : Inherits clsReports
         Dim aDrs(1) As DataRow
         Try
             Dim sFilter As String = "ClientCode='" & stTM.OldClientCode & "' and scripcode=" & stTM.Token
-            Dim drs() As DataRow = dt.Select(sFilter)
+            Dim drs() As DataRow
+            SyncLock dt
+                drs = dt.Select(sFilter)
+            End SyncLock
             'Update net posn
             If drs.Length > 0 Then
                 Dim iTrdQty As Integer = ClassLibrary.mdlCommon.Conv2Int(trdDr("TradedQty"))
@@ -980,7 +1010,9 @@ Public Class clsNetPosn : Inherits clsReports
                 aDrs(1) = AddUpdate(stTC)
             End If
 
-            dt.AcceptChanges()
+            SyncLock dt
+                dt.AcceptChanges()
+            End SyncLock
 
             m_bInProcess = False
         Catch ex As Exception
@@ -1018,7 +1050,9 @@ Public Class clsNetPosn : Inherits clsReports
     Public Function GetAllNetPosn() As DataRow()
         Dim drs() As DataRow
         Try
-            drs = dt.Select()
+            SyncLock dt
+                drs = dt.Select()
+            End SyncLock
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
             drs = New DataRow(-1) {}
@@ -1038,7 +1072,10 @@ Public Class clsNetPosn : Inherits clsReports
                                 "' and ScripCode=" & iToken & _
                                 " and ProdType=" & ClassLibrary.mdlCommon.Conv2Int(ProdType)
             iLnNo += 1
-            Dim drs() As DataRow = dt.Select(sFilter)
+            Dim drs() As DataRow
+            SyncLock dt
+                drs = dt.Select(sFilter)
+            End SyncLock
             iLnNo += 1
             If drs IsNot Nothing AndAlso drs.Length > 0 Then
                 Return drs(0)
@@ -1061,7 +1098,9 @@ Public Class clsNetPosn : Inherits clsReports
             Dim sFilter As String = "ClientCode='" & sClCd & _
                                     "' and ScripCode=" & iToken
             iLnNo += 1
-            drs = dt.Select(sFilter)
+            SyncLock dt
+                drs = dt.Select(sFilter)
+            End SyncLock
             iLnNo += 1
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLogNew(ex, "LnNo=" & iLnNo)
@@ -1080,7 +1119,9 @@ Public Class clsNetPosn : Inherits clsReports
         Try
             Dim sFilter As String = "ScripCode=" & iToken
             iLnNo += 1
-            drs = dt.Select(sFilter)
+            SyncLock dt
+                drs = dt.Select(sFilter)
+            End SyncLock
             iLnNo += 1
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLogNew(ex, "LnNo=" & iLnNo)
@@ -1094,6 +1135,13 @@ Public Class clsNetPosn : Inherits clsReports
     ''' so it is shown in units.
     ''' </summary>
     Public Function GetPosnAndPL(ByVal iToken As UInteger) As mdlCommon1.MWToolTip
+        ' The rows are summed while no tick, trade or download changes them.
+        SyncLock dt
+            Return PosnAndPL(iToken)
+        End SyncLock
+    End Function
+
+    Private Function PosnAndPL(ByVal iToken As UInteger) As mdlCommon1.MWToolTip
         Dim MWTT As New mdlCommon1.MWToolTip
         Dim iLNNo As Integer = 0
         iLNNo += 1
@@ -1193,11 +1241,15 @@ Public Class clsNetPosn : Inherits clsReports
 
     Public Sub ClearDT()
         Try
-            dt.Clear()
-            ' A new table is created rather than cleared, so tables already handed out by
-            ' FIFOStack keep their contents.
-            m_htFIFOStack = New Hashtable
-            m_htPosn.Clear()
+            SyncLock dt
+                dt.Clear()
+                ' A new table is created rather than cleared, so tables already handed out by
+                ' FIFOStack keep their contents.
+                m_htFIFOStack = New Hashtable
+                SyncLock m_htPosn
+                    m_htPosn.Clear()
+                End SyncLock
+            End SyncLock
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
