@@ -44,6 +44,8 @@ Partial Public Module mdlCommon1
     Public g_objConfs As clsConfs
     Public g_QryOrdBk As clsOrderBook
     Public g_QryTrdBk As clsTradeBook
+    ''' <summary>The next query trade book is an order book's trades, for its average rates.</summary>
+    Public g_bQryTrdsForOrdBk As Boolean
     Public g_QryNetPosn As clsNetPosn
     Public g_oOrdLog As ClassLibrary.clsWriteLog
     Public g_oTest As ClassLibrary.clsWriteLog

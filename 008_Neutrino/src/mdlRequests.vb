@@ -309,6 +309,16 @@ Public Module mdlRequests
             stQB.IntraDayOnly = bIntraDayOnly
             stQB.ProdType = ProdType
 
+            ' The order report carries no average rate: for an order book the client's trades are
+            ' asked first (they open no trade book window), and ProcessQryOrdBk gives each traded
+            ' order the average of its trades.
+            If Rep = eRepType.OrderBook Then
+                g_bQryTrdsForOrdBk = True
+                stQB.Rep = eRepType.TradeBook
+                SendMsg2RC(Struct2Bytes(stQB), MessageCodes.QRY_BOOKS)
+                stQB.Rep = Rep
+            End If
+
             SendMsg2RC(Struct2Bytes(stQB), MessageCodes.QRY_BOOKS)
         Catch ex As Exception
             ErrorLog(ex)

@@ -86,6 +86,7 @@ Partial Public Module mdlResponsesRC
                     Next
                 Next
                 objResList.Clear()
+                If g_QryTrdBk IsNot Nothing Then g_QryOrdBk.SetAvgTrdRates(g_QryTrdBk.GetAllTrades)
                 g_objMDINeutrino.ShowQryOrdBk(g_QryOrdBk.GetAllOrders(), objRes.Data(0).ClientCode)
             Else
                 g_objMDINeutrino.ShowMsg("Received Order Book for " & objRes.Data(0).ClientCode & " ..Packet No " & objResList.Count, _
@@ -125,7 +126,12 @@ Partial Public Module mdlResponsesRC
                     Next
                 Next
                 objResList.Clear()
-                g_objMDINeutrino.ShowQryTrdBk(g_QryTrdBk.GetAllTrades(), objRes.Data(0).ClientCode)
+                ' An order book's trades only give its orders their average rates.
+                If g_bQryTrdsForOrdBk Then
+                    g_bQryTrdsForOrdBk = False
+                Else
+                    g_objMDINeutrino.ShowQryTrdBk(g_QryTrdBk.GetAllTrades(), objRes.Data(0).ClientCode)
+                End If
             Else
                 g_objMDINeutrino.ShowMsg("Received Trade Book for " & objRes.Data(0).ClientCode & " ..Packet No " & objResList.Count, _
                                           eMsgType.SysMsg, True, False, 0, -2)
