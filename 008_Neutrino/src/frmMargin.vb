@@ -276,8 +276,10 @@ Public Class frmMargin
             Dim strClCd As String = Me.cmbClientCode.Text
             If Not IsNothing(cmbClientCode.SelectedItem) Then strClCd = DirectCast(cmbClientCode.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString
             ' Focus stays in the combo until the entry is a known client code, OWN or --ALL--.
-            ' Client logins are never held. Typed text is checked when nothing is selected.
-            e.Cancel = Not (g_acsAllClientCodes.IndexOf(strClCd) <> -1 OrElse strClCd = "OWN" OrElse strClCd = "--ALL--") AndAlso Not gblVar.ClientType = ClientTypes.Client
+            ' Client logins are never held, nor a hidden combo (the statement opened from the
+            ' margin summary) or a window closed at logout. Typed text is checked when nothing is
+            ' selected.
+            e.Cancel = Not (g_acsAllClientCodes.IndexOf(strClCd) <> -1 OrElse strClCd = "OWN" OrElse strClCd = "--ALL--") AndAlso Not gblVar.ClientType = ClientTypes.Client AndAlso cmbClientCode.Visible AndAlso gblVar.AppLoginStatus
         Catch ex As Exception
             ErrorLog(ex)
         End Try
