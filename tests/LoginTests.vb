@@ -80,11 +80,11 @@ Public Class NeutrinoSession
         Return CType(GetType(frmLogin).GetProperty(sName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(g_objFrmLogin, Nothing), Control)
     End Function
 
-    Public Shared Sub TryLogin(ByVal sPassword As String)
+    Public Shared Sub TryLogin(ByVal sPassword As String, Optional ByVal sUserID As String = "DEMO1", Optional ByVal sPAN As String = "ABCDE1234F")
         OnUI(Function()
-                 LoginCtl("txtUserID").Text = "DEMO1"
+                 LoginCtl("txtUserID").Text = sUserID
                  LoginCtl("txtPassword").Text = sPassword
-                 LoginCtl("txtPAN").Text = "ABCDE1234F"
+                 LoginCtl("txtPAN").Text = sPAN
                  CType(LoginCtl("btnLogin"), Button).PerformClick()
                  Return True
              End Function)
@@ -108,7 +108,7 @@ Public Class NeutrinoSession
         File.WriteAllLines(Path.Combine(m_sStartDir, "config.cfg"), asCfg)
         ' A new user on a new install: what an earlier run left in the program's folder (the user's
         ' folder, workspace, watches, lists, layouts, masters) goes.
-        For Each sLeft As String In {"DEMO1", "WorkSpace.dat", "frmTabsMW.dat", "DefaultStockList.dat", "ChartSettings.dat", "MarketWatch.grd", ".gst", "ScripMaster.bin", "SpreadMaster.bin"}
+        For Each sLeft As String In {"DEMO1", "DEMO2", "WorkSpace.dat", "frmTabsMW.dat", "DefaultStockList.dat", "ChartSettings.dat", "MarketWatch.grd", ".gst", "ScripMaster.bin", "SpreadMaster.bin"}
             Dim sPath As String = Path.Combine(Application.StartupPath, sLeft)
             If Directory.Exists(sPath) Then Directory.Delete(sPath, True) Else File.Delete(sPath)
         Next

@@ -35,8 +35,8 @@ Public Class SessionTests
         NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objFrmChgPwd.IsDisposed), "password changed")
     End Sub
 
-    ' File > Logout, answered Yes, then File > Login with the password given.
-    Friend Shared Sub Relogin(ByVal sPassword As String)
+    ' File > Logout, answered Yes, then File > Login with the password given (DEMO1's or another's).
+    Friend Shared Sub Relogin(ByVal sPassword As String, Optional ByVal sUserID As String = "DEMO1", Optional ByVal sPAN As String = "ABCDE1234F")
         ClickMenu("mnuFile_LogOut")
         Dim frmMsg As Form = Nothing
         NeutrinoSession.WaitFor(Function()
@@ -58,10 +58,8 @@ Public Class SessionTests
                                                                                  End Function)
                                     Return Not bAsked AndAlso Not gblVar.AppLoginStatus AndAlso Not g_objRC.IsConnected
                                 End Function, "logout")
-        ' The logoff reply's clean-up (it clears the user ID) ends on the interactive link's thread.
-        Threading.Thread.Sleep(2000)
         ClickMenu("mnuFile_Login")
-        NeutrinoSession.TryLogin(sPassword)
+        NeutrinoSession.TryLogin(sPassword, sUserID, sPAN)
         NeutrinoSession.WaitFor(Function() gblVar.AppLoginStatus AndAlso g_objRC.IsConnected, "login again")
     End Sub
 
@@ -101,6 +99,33 @@ Public Class SessionTests
         Assert.Equal(2885UI, stMA.ScripCode)
         Assert.Equal(eComparisonOper.gt, stMA.PriceCond)
         Assert.Equal(3000.0F, stMA.Price)
+    End Sub
+
+    <Fact>
+    Public Sub Workspace_LeftByDEMO1AtLogout_ComesBackAtHisNextLoginNotAtDEMO2s()
+        m_oSession.LogIn()
+        ' The restore of a login is done when its mapped clients come.
+        NeutrinoSession.WaitFor(Function() g_acsClientCodes.Length > 0, "DEMO1's mapped clients")
+        ' Books > Margin, and a watch with RELIANCE whose close at logout asks about its list.
+        ClickMenu("mnuReports_Margin")
+        NeutrinoSession.OnUI(Function()
+                                 Dim frmMW As New frmMarketWatch(0)
+                                 frmMW.RestoreTokens = False
+                                 frmMW.MdiParent = g_objMDINeutrino
+                                 frmMW.Show()
+                                 frmMW.AddScrip2MW(2885UI)
+                                 Return True
+                             End Function)
+        ' No workspace in the program's folder but one DEMO1's logout may leave.
+        IO.File.Delete(IO.Path.Combine(Application.StartupPath, "WorkSpace.dat"))
+
+        Relogin("demo@456", "DEMO2", "BCDEF2345G")
+        NeutrinoSession.WaitFor(Function() g_acsClientCodes.Length > 0, "DEMO2's mapped clients")
+        Assert.True(NeutrinoSession.OnUI(Function() g_objFrmMargin.IsDisposed), "DEMO2 gets no margin window of DEMO1's")
+
+        Relogin("demo@123")
+        NeutrinoSession.WaitFor(Function() g_acsClientCodes.Length > 0, "DEMO1's mapped clients")
+        Assert.True(NeutrinoSession.OnUI(Function() Not g_objFrmMargin.IsDisposed AndAlso g_objFrmMargin.Visible), "DEMO1's margin window comes back")
     End Sub
 
 End Class
