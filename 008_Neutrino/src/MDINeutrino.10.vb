@@ -412,6 +412,9 @@ Partial Public Class MDINeutrino
                         ' writing the file.
                         objData.Add(obj.Key, obj.Value)
                     Next
+                    ' A book window only hides when closed in a session; at logout it closes, so
+                    ' that no book of this user's (with his client code) stays for the next login.
+                    If TypeOf frmChild Is frmReport Then CType(frmChild, frmReport).CloseOnExit = True
                     frmChild.Close()
                 Next
                 ' The key is the form's own name, so no child form may share it.
