@@ -220,7 +220,7 @@ Public Class frmMargin
             ' Opened from the margin summary, refresh keeps this form's own client and ignores the
             ' picker and global code.
             If m_bFromMgnSumm Then
-                RequestMargin(Me.m_sClientCode, Custom.ExchSegment.All, False)
+                RequestMargin(Me.m_sClientCode, Custom.ExchSegment.All, True)
             Else
                 If cmbClientCode.Visible Then
                     Dim sClientCode As String = String.Empty
