@@ -109,9 +109,9 @@ Public Class frmActivityRep
             Dim sClCd As String = cmbClientCode.Text
             If Not IsNothing(cmbClientCode.SelectedItem) Then sClCd = CType(cmbClientCode.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString()
             ' Cancelling keeps focus in the combo until a listed code, OWN or --ALL-- is chosen,
-            ' except in retail sessions.
+            ' except in retail sessions and for a window closed at logout.
             e.Cancel = g_acsAllClientCodes.IndexOf(sClCd) = -1 AndAlso sClCd <> "OWN" AndAlso sClCd <> "--ALL--" AndAlso _
-                        gblVar.ClientType <> enumClientTypes.emuRetail
+                        gblVar.ClientType <> enumClientTypes.emuRetail AndAlso gblVar.AppLoginStatus
         Catch ex As Exception
 
             ClassLibrary.ErrorLog(ex)
