@@ -89,6 +89,8 @@ Public Class frmActivityRep
 
     Private Sub cmbClientCode_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbClientCode.Validated
         Try
+            ' Nothing is picked when the combo is left blank: there is no code to take.
+            If cmbClientCode.SelectedItem Is Nothing Then Exit Sub
             Dim sClientCode As String = CType(cmbClientCode.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString.ToUpper
             If gblVar.ClientCode <> sClientCode Then
                 Dim sCLCode As String
@@ -107,9 +109,9 @@ Public Class frmActivityRep
             Dim sClCd As String = cmbClientCode.Text
             If Not IsNothing(cmbClientCode.SelectedItem) Then sClCd = CType(cmbClientCode.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString()
             ' Cancelling keeps focus in the combo until a listed code, OWN or --ALL-- is chosen,
-            ' except in retail sessions.
+            ' except in retail sessions and for a window closed at logout.
             e.Cancel = g_acsAllClientCodes.IndexOf(sClCd) = -1 AndAlso sClCd <> "OWN" AndAlso sClCd <> "--ALL--" AndAlso _
-                        gblVar.ClientType <> enumClientTypes.emuRetail
+                        gblVar.ClientType <> enumClientTypes.emuRetail AndAlso gblVar.AppLoginStatus
         Catch ex As Exception
 
             ClassLibrary.ErrorLog(ex)
