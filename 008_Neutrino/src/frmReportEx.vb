@@ -354,8 +354,9 @@ Partial Public Class frmReport
         Try
             Dim strCode As String = xtbClientCode.Text.Trim
             ' The trimmed text is compared before upper-casing, so a change of case alone still
-            ' counts as a change and fires ClientCodeChanged.
-            If gblVar.ClientCode <> strCode Then
+            ' counts as a change and fires ClientCodeChanged. An empty box (hidden unless a client
+            ' code is given to it) leaves the global client code unchanged.
+            If strCode <> String.Empty AndAlso gblVar.ClientCode <> strCode Then
                 gblVar.ClientCode = strCode.ToUpper
                 gblVar.ClCdInOrdBk = strCode.ToUpper
                 ClientCodeChanged(Me)
