@@ -93,9 +93,11 @@ Public Class AlgoTests
         Return True
     End Function
 
-    ' ATS > Stepping Strategy: a short ladder under the market rests; Stop cancels its live orders.
-    <Fact>
-    Public Sub SteppingLadder_StopPressed_CancelsItsLiveOrders()
+    ''' <summary>
+    ''' ATS > Stepping Strategy with the scrip added and started on the parameters made from its price,
+    ''' as the Parameters window would set them; gives the ladder's StratID.
+    ''' </summary>
+    Private Function StartLadder(ByVal iToken As UInteger, ByVal fnParams As Func(Of Single, SSToRun)) As Integer
         m_oSession.LogIn()
         NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded, "books")
         ' The shipped layout (beside Neutrino.exe) goes to the test host's program folder as the user's copy.
@@ -107,27 +109,47 @@ Public Class AlgoTests
                                                            End Function)
         Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "cfgStrat")
         NeutrinoSession.OnUI(Function()
-                                 frm.PopulateGrid(New SSDetails() {New SSDetails With {.Token = 3045}})
+                                 frm.PopulateGrid(New SSDetails() {New SSDetails With {.Token = iToken}})
                                  Return True
                              End Function)
         Dim iRow As Integer = NeutrinoSession.OnUI(Function() grid.Rows.Count - 1)
         NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() grid(iRow, "LTP") IsNot Nothing), "the scrip's price")
-        Dim iStratID As Integer = NeutrinoSession.OnUI(Function()
-                                                           ' Three sell stops 10% under the price, as the Parameters window would set them.
-                                                           Dim sngLevel As Single = CSng(Math.Round(CSng(grid(iRow, "LTP")) * 0.9))
-                                                           CType(grid.Rows(iRow).UserData, Neutrino.clsStepStrat).StepStratToRun = New SSToRun With {
-                                                               .Direction = eDirection.Short, .StartLevel = sngLevel, .StepValue = 0.5, .StepTill = sngLevel + 1, .Qty = 1, .QtyChk = 3}
-                                                           grid.Row = iRow
-                                                           MdiTests.Ctl(Of Button)(frm, "btnStart").PerformClick()
-                                                           Return g_iStratID
-                                                       End Function)
-        Dim fnOrders As Func(Of DataRow()) = Function() NeutrinoSession.OnUI(Function() g_objOrderBook.GetAllOrders.Where(Function(r) CInt(r("StratID")) = iStratID).ToArray)
-        NeutrinoSession.WaitFor(Function() fnOrders().Count(Function(r) CStr(r("Status")) = "Placed") = 3, "the ladder confirmed")
+        Return NeutrinoSession.OnUI(Function()
+                                        CType(grid.Rows(iRow).UserData, Neutrino.clsStepStrat).StepStratToRun = fnParams(CSng(grid(iRow, "LTP")))
+                                        grid.Row = iRow
+                                        MdiTests.Ctl(Of Button)(frm, "btnStart").PerformClick()
+                                        Return g_iStratID
+                                    End Function)
+    End Function
+
+    Private Shared Function StratOrders(ByVal iStratID As Integer) As DataRow()
+        Return NeutrinoSession.OnUI(Function() g_objOrderBook.GetAllOrders.Where(Function(r) CInt(r("StratID")) = iStratID).ToArray)
+    End Function
+
+    ' ATS > Stepping Strategy: a short ladder under the market rests; Stop cancels its live orders.
+    <Fact>
+    Public Sub SteppingLadder_StopPressed_CancelsItsLiveOrders()
+        ' Three sell stops 10% under the price.
+        Dim iStratID As Integer = StartLadder(3045, Function(sngLTP) New SSToRun With {
+                                                  .Direction = eDirection.Short, .StartLevel = CSng(Math.Round(sngLTP * 0.9)), .StepValue = 0.5, .StepTill = CSng(Math.Round(sngLTP * 0.9)) + 1, .Qty = 1, .QtyChk = 3})
+        NeutrinoSession.WaitFor(Function() StratOrders(iStratID).Count(Function(r) CStr(r("Status")) = "Placed") = 3, "the ladder confirmed")
         NeutrinoSession.OnUI(Function()
-                                 MdiTests.Ctl(Of Button)(frm, "btnStop").PerformClick()
+                                 MdiTests.Ctl(Of Button)(g_ofrmSSW, "btnStop").PerformClick()
                                  Return True
                              End Function)
-        NeutrinoSession.WaitFor(Function() fnOrders().All(Function(r) CStr(r("Status")) = "Cancelled"), "the ladder cancelled")
+        NeutrinoSession.WaitFor(Function() StratOrders(iStratID).All(Function(r) CStr(r("Status")) = "Cancelled"), "the ladder cancelled")
+    End Sub
+
+    ' ATS > Stepping Strategy: a long ladder about the price, its levels further apart than a tick
+    ' moves the price. Once an entry trades, its take-profit (a sell limit 10% under the price, which
+    ' trades at the bid) trades in full, and its stop-loss (a sell stop 20% under) is cancelled.
+    <Fact>
+    Public Sub SteppingExitLeg_TradedInFull_CancelsTheOtherLeg()
+        Dim iStratID As Integer = StartLadder(1594, Function(sngLTP) New SSToRun With {
+                                                  .Direction = eDirection.Long, .StartLevel = CSng(Math.Round(sngLTP)) - 3, .StepValue = 3, .StepTill = CSng(Math.Round(sngLTP)) + 3, .Qty = 1, .QtyChk = 1,
+                                                  .SLAtMkt = True, .SLTrigger = CSng(Math.Round(sngLTP * 0.8)), .TakeProfit1 = CSng(Math.Round(sngLTP * 0.9)), .LossLimit = -100000})
+        NeutrinoSession.WaitFor(Function() StratOrders(iStratID).Any(Function(r) CStr(r("BS")) = "S" AndAlso CStr(r("WithSL")) = "N" AndAlso CStr(r("Status")) = "Fully Executed"), "the take-profit traded", 120)
+        NeutrinoSession.WaitFor(Function() StratOrders(iStratID).Where(Function(r) CStr(r("BS")) = "S" AndAlso CStr(r("WithSL")) = "Y").All(Function(r) CStr(r("Status")) = "Cancelled"), "the stop-loss cancelled")
     End Sub
 
 End Class

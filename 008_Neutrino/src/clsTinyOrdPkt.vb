@@ -145,9 +145,8 @@ Public Class clsTinyOrdPkt
             If iTrdQty > 0 Then m_OrdPkt.ATP = (m_OrdPkt.ATP * m_OrdPkt.TrdQty + iTrdQty * sngTrdPrice) / (m_OrdPkt.TrdQty + iTrdQty)
             m_OrdPkt.TrdQty += iTrdQty
             m_OrdPkt.PendQty -= iTrdQty
-            ' Every confirmation sets Partial_Trade, even when PendQty reaches zero. This method
-            ' never sets Completed.
-            m_OrdPkt.Status = eOrdState.Partial_Trade
+            ' A fill that leaves nothing pending sets Completed, any other fill Partial_Trade.
+            If m_OrdPkt.PendQty <= 0 Then m_OrdPkt.Status = eOrdState.Completed Else m_OrdPkt.Status = eOrdState.Partial_Trade
         Catch e As Exception
             ErrorLog(e)
         End Try
