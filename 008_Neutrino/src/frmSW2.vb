@@ -335,7 +335,7 @@ Public Class frmSW2
                 Exit Sub
             End If
             Dim objJS As clsJobStrat = StratOf(stOrdConf.Token)
-            If objJS Is Nothing Then Exit Sub
+            If objJS Is Nothing OrElse objJS.StratID <> stOrdConf.StratID Then Exit Sub
             RouteChkdByRMS(objJS, stOrdConf)
         Catch ex As Exception
             ErrorLog(ex)
@@ -349,7 +349,7 @@ Public Class frmSW2
                 Exit Sub
             End If
             Dim objJS As clsJobStrat = StratOf(stExchConf.Token)
-            If objJS Is Nothing Then Exit Sub
+            If objJS Is Nothing OrElse objJS.StratID <> stExchConf.StratID Then Exit Sub
             RouteExchConf(objJS, stExchConf, MsgCd)
         Catch ex As Exception
             ErrorLog(ex)
@@ -363,7 +363,7 @@ Public Class frmSW2
                 Exit Sub
             End If
             Dim objJS As clsJobStrat = StratOf(stConf.Token)
-            If objJS IsNot Nothing Then objJS.OnSLTrigger(stConf.OrderType, stConf.BrokerOrderID, stConf.ExchOrderID.ToString)
+            If objJS IsNot Nothing AndAlso objJS.StratID = stConf.StratID Then objJS.OnSLTrigger(stConf.OrderType, stConf.BrokerOrderID, stConf.ExchOrderID.ToString)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -376,7 +376,7 @@ Public Class frmSW2
                 Exit Sub
             End If
             Dim oItem As C1.Win.C1FlexGrid.Row = RowOf(stTrdConf.Token)
-            If oItem Is Nothing Then Exit Sub
+            If oItem Is Nothing OrElse DirectCast(oItem.UserData, clsJobStrat).StratID <> stTrdConf.StratID Then Exit Sub
             DirectCast(oItem.UserData, clsJobStrat).OnTrade(stTrdConf.OrderType, stTrdConf.ExchOrderID.ToString, stTrdConf.TrdQty, stTrdConf.TrdPrice)
             ShowRow(oItem)
         Catch ex As Exception
