@@ -94,6 +94,20 @@ Public Class clsArb
         End Set
     End Property
 
+    Public ReadOnly Property StratStopped() As Boolean
+        Get
+            Return m_bStopStrat
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' True when one of the pair's legs (entry, reverse or square-off) carries this StratID.
+    ''' </summary>
+    Public Function HasStratID(ByVal iStratID As Integer) As Boolean
+        Return iStratID <> 0 AndAlso (m_Leg1.StratID = iStratID OrElse m_Leg2.StratID = iStratID OrElse m_Leg3.StratID = iStratID OrElse _
+                                      m_SqOffLeg1.StratID = iStratID OrElse m_SqOffLeg2.StratID = iStratID)
+    End Function
+
     Public Property Posn() As Integer
         Get
             Return m_iPosn
@@ -288,9 +302,9 @@ Public Class clsArb
                     m_Leg2.Leg = 2
                     m_Leg1.StratID = m_iStratID
                     m_Leg2.StratID = m_iStratID
-                    ' Both legs share one StratID, and the counter moves on for the next pair or
-                    ' square-off.
-                    m_iStratID += 1
+                    ' Both legs share one StratID, and the counter moves on to the next free ID of
+                    ' all strategies for the next pair or square-off.
+                    g_iStratID += 1 : m_iStratID = g_iStratID
 
                     PlaceOrd(m_Leg1)
                     PlaceOrd(m_Leg2)
@@ -355,7 +369,7 @@ Public Class clsArb
                     m_SqOffLeg2.Leg = 5
                     m_SqOffLeg1.StratID = m_iStratID
                     m_SqOffLeg2.StratID = m_iStratID
-                    m_iStratID += 1
+                    g_iStratID += 1 : m_iStratID = g_iStratID
 
                     PlaceOrd(m_SqOffLeg1)
                     PlaceOrd(m_SqOffLeg2)
@@ -645,6 +659,8 @@ Public Class clsArb
     Public Sub OnTrade(ByVal OrdTyp As eOrderType, ByVal sExchOrdID As String, ByVal iTrdQty As Integer, _
                        ByVal sngTrdPrice As Single)
         Try
+            ' Each fill of the pair's orders books what a sell brings in or a buy costs.
+            m_BkdPL += If(OrdTyp = eOrderType.Sell, 1, -1) * iTrdQty * sngTrdPrice
             If m_Leg1.ExchOrdID = sExchOrdID Then
                 ' Running volume-weighted average price. Example: 200 at 100.00 then 100 at 101.00
                 ' gives (20000 + 10100) / 300 = 100.33. The guard skips a zero-quantity fill,
@@ -748,7 +764,7 @@ Public Class clsArb
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|" & "SqOffLeg1 Traded Qty " & m_SqOffLeg1.TrdQty & " out of " & m_SqOffLeg1.OrdQty)
 
                 ' Both square-off legs must be fully traded before the square-off phase is
-                ' released and positions are adjusted.
+                ' released and the net and both exchanges' positions are adjusted.
                 If m_SqOffLeg1.OrdQty = m_SqOffLeg1.TrdQty Then
                     m_SqOffLeg1.Status = eOrdState.Traded
 
@@ -784,6 +800,7 @@ Public Class clsArb
                                 m_iBSEPosn -= m_SqOffLeg1.TrdQty
                             End If
                         End If
+                        AddExchPosn(m_SqOffLeg2)
                     End If
                 End If
 
@@ -825,10 +842,14 @@ Public Class clsArb
                                 m_iBSEPosn -= m_SqOffLeg2.TrdQty
                             End If
                         End If
+                        AddExchPosn(m_SqOffLeg1)
                     End If
                 End If
 
             End If
+            ' With both exchanges flat and no pair or square-off working, the booked amount is the
+            ' pair's P&L.
+            If m_iNSEPosn = 0 AndAlso m_iBSEPosn = 0 AndAlso m_iPhase = 0 AndAlso m_iSqOffPhase = 0 Then RaiseEvent UpdatedPL(m_iStratID, m_BkdPL)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -836,7 +857,7 @@ Public Class clsArb
 
     ''' <summary>
     ''' Stops both entries and square-offs in CheckStrat, then sends one order per exchange to
-    ''' flatten the signed share position there, with LimitPrice left at 0.
+    ''' flatten the signed share position there, with LimitPrice left at 0, as the square-off legs.
     ''' </summary>
     Public Sub StopStrat()
         Try
@@ -857,6 +878,9 @@ Public Class clsArb
                     SqOffOrd.OrdTyp = eOrderType.Buy
                 End If
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|" & SqOffOrd.OrdTyp.ToString & " Order Placed in NSE to Square off Posn of " & SqOffOrd.OrdQty & " shares")
+                ' Sent as the square-off legs (4 NSE, 5 BSE) under the pair's StratID, so OnTrade
+                ' counts their fills.
+                SqOffOrd.Leg = 4 : SqOffOrd.StratID = m_iStratID : m_SqOffLeg1 = SqOffOrd
                 PlaceOrd(SqOffOrd)
             End If
 
@@ -872,8 +896,10 @@ Public Class clsArb
                     SqOffOrd.OrdTyp = eOrderType.Buy
                 End If
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|" & SqOffOrd.OrdTyp.ToString & " Order Placed in BSE to Square off Posn of " & SqOffOrd.OrdQty & " shares")
+                SqOffOrd.Leg = 5 : SqOffOrd.StratID = m_iStratID : m_SqOffLeg2 = SqOffOrd
                 PlaceOrd(SqOffOrd)
             End If
+            g_iStratID += 1 : m_iStratID = g_iStratID
 
         Catch ex As Exception
             ErrorLog(ex)

@@ -114,9 +114,9 @@ Public Class frmArbWatch
         Dim objArb As clsArb = DirectCast(oItem.UserData, clsArb)
         oItem(cCOLPOSN) = objArb.Posn.ToString
         oItem(cCOLPARAMS) = objArb.ArbStratToRun.Text.Replace(vbCrLf, "; ")
-        oItem(cCOLSTATE) = If(objArb.Pause, "Paused", "Running")
-        oItem.StyleNew.BackColor = If(objArb.Pause, Color.Yellow, Color.DarkGreen)
-        oItem.StyleNew.ForeColor = If(objArb.Pause, Color.Black, Color.White)
+        oItem(cCOLSTATE) = If(objArb.Pause, "Paused", If(objArb.StratStopped, "Stopped", "Running"))
+        oItem.StyleNew.BackColor = If(objArb.Pause, Color.Yellow, If(objArb.StratStopped, Color.Orange, Color.DarkGreen))
+        oItem.StyleNew.ForeColor = If(oItem.StyleNew.BackColor = Color.DarkGreen, Color.White, Color.Black)
         btnPause.Text = If(objArb.Pause, "Continue", "Pause")
     End Sub
 
@@ -206,6 +206,7 @@ Public Class frmArbWatch
                 objArb.StopStrat()
                 btnStop.Text = "Restart"
             End If
+            ShowRow(SelRow())
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -349,14 +350,14 @@ Public Class frmArbWatch
 
 #Region " Order events from the server "
     ''' <summary>
-    ''' Order events are matched to a pair by strategy ID, since both legs' tokens may be shared. A
-    ''' pair's counter moves on by one once it has stamped its legs.
+    ''' Order events are matched to a pair by strategy ID, since both legs' tokens may be shared: the
+    ''' pair whose legs carry it.
     ''' </summary>
     Private Function ArbOf(ByVal iStratID As Integer, ByVal iToken As UInt32) As clsArb
         For Each oItem As C1.Win.C1FlexGrid.Row In DataRows()
             Dim objArb As clsArb = DirectCast(oItem.UserData, clsArb)
             If objArb.NSEToken = iToken OrElse objArb.BSEToken = iToken Then
-                If objArb.StratID = iStratID + 1 Then Return objArb
+                If objArb.HasStratID(iStratID) Then Return objArb
             End If
         Next
         Return Nothing
@@ -443,6 +444,7 @@ Public Class frmArbWatch
                 Exit Sub
             End If
             For Each oItem As C1.Win.C1FlexGrid.Row In RowsOf(stTrdConf.Token)
+                If Not DirectCast(oItem.UserData, clsArb).HasStratID(stTrdConf.StratID) Then Continue For
                 DirectCast(oItem.UserData, clsArb).OnTrade(stTrdConf.OrderType, stTrdConf.ExchOrderID.ToString, stTrdConf.TrdQty, stTrdConf.TrdPrice)
                 ShowRow(oItem)
             Next
