@@ -118,6 +118,7 @@ Public Class frmArbWatch
         oItem.StyleNew.BackColor = If(objArb.Pause, Color.Yellow, If(objArb.StratStopped, Color.Orange, Color.DarkGreen))
         oItem.StyleNew.ForeColor = If(oItem.StyleNew.BackColor = Color.DarkGreen, Color.White, Color.Black)
         btnPause.Text = If(objArb.Pause, "Continue", "Pause")
+        btnStop.Text = If(objArb.StratStopped, "Restart", "Stop Algo")
     End Sub
 
     ''' <summary>
