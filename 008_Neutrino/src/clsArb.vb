@@ -598,6 +598,9 @@ Public Class clsArb
                         'ordertype is IOC so this event has been triggered on the left over qty of a 
                         'partially filled IOC order that cannot be subsequently filled as the exch does
                         'not maintain a book for IOC orders. Immediately reverse the order
+                        ' The pair's fills count in the positions, as in OnTrade, before Leg3 unwinds the excess.
+                        If (m_Leg1.Exch = ExchSegment.NSECash) = (m_Leg1.OrdTyp = eOrderType.Buy) Then m_iPosn += Math.Min(m_Leg1.TrdQty, m_Leg2.TrdQty) Else m_iPosn -= Math.Min(m_Leg1.TrdQty, m_Leg2.TrdQty)
+                        AddExchPosn(m_Leg1) : AddExchPosn(m_Leg2)
                         ReverseOrd()
                         m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|" & "Reversing order on cancel order Leg1")
 
@@ -618,6 +621,9 @@ Public Class clsArb
                         'ordertype is IOC so this event has been triggered on the left over qty of a 
                         'partially filled IOC order that cannot be subsequently filled as the exch does
                         'not maintain a book for IOC orders. Immediately reverse the order
+                        ' The pair's fills count in the positions, as in OnTrade, before Leg3 unwinds the excess.
+                        If (m_Leg1.Exch = ExchSegment.NSECash) = (m_Leg1.OrdTyp = eOrderType.Buy) Then m_iPosn += Math.Min(m_Leg1.TrdQty, m_Leg2.TrdQty) Else m_iPosn -= Math.Min(m_Leg1.TrdQty, m_Leg2.TrdQty)
+                        AddExchPosn(m_Leg1) : AddExchPosn(m_Leg2)
                         ReverseOrd()
                         m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|" & "Reversing order on cancel order Leg2")
 
