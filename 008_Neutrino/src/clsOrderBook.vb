@@ -211,6 +211,14 @@ Public Class clsOrderBook : Inherits clsReports
     ''' non-zero, and appends a new row only if neither matches. AcceptChanges is not called here.
     ''' </summary>
     Public Function Add(ByVal sClCd As String, ByVal stOrdPktDet As OrderRequest) As DataRow
+        ' Downloads and confirmations come from pool threads: not while GetAllOrders or GetOrdReq
+        ' read the table.
+        SyncLock dt
+            Return AddOrderReq(sClCd, stOrdPktDet)
+        End SyncLock
+    End Function
+
+    Private Function AddOrderReq(ByVal sClCd As String, ByVal stOrdPktDet As OrderRequest) As DataRow
         Try
             While m_bInProcess
                 Thread.Sleep(1)
@@ -1656,7 +1664,9 @@ Edn:
     Public Sub ClearDT()
         ''--NEUT-2016
         Try
-            dt.Clear()
+            SyncLock dt
+                dt.Clear()
+            End SyncLock
         Catch ex As Exception
             ErrorLog(ex)
         End Try
