@@ -28,7 +28,7 @@ Public Class OrderTests
     ' Places an order as OpenOrderForm opens the form from a market watch row, then Place (and
     ' Confirm where the preferences ask for it); a refusal would show a message box, so the
     ' clicks are posted.
-    Friend Shared Function PlaceOrder(ByVal uToken As UInteger, ByVal OrdType As eOrderType, ByVal sQty As String, ByVal sPrice As String) As frmOrder
+    Friend Shared Function PlaceOrder(ByVal uToken As UInteger, ByVal OrdType As eOrderType, ByVal sQty As String, ByVal sPrice As String, Optional ByVal sTrigger As String = "") As frmOrder
         Dim frm As frmOrder = Nothing
         NeutrinoSession.OnUI(Function()
                                  frm = New frmOrder(New Drawing.Rectangle)
@@ -39,6 +39,7 @@ Public Class OrderTests
                                  frm.Show()
                                  frm.Controls.Find("xtbQty", True)(0).Text = sQty
                                  frm.Controls.Find("xtbLimitPrice", True)(0).Text = sPrice
+                                 frm.Controls.Find("xtbTriggerPrice", True)(0).Text = sTrigger
                                  Return True
                              End Function)
         g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub()
@@ -106,6 +107,26 @@ Public Class OrderTests
         SessionTests.Relogin("demo@123")
         NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded AndAlso gblVar.TrdBkDwnlded, "books downloaded again")
         NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objOrderBook.GetAllOrders.Any(Function(r) Conv2Str(r("ExchOrderID")) = Conv2Str(drTrd("ExchOrderID")) AndAlso Conv2Sng(r("AvgTrdRate")) = Conv2Sng(drTrd("Rate")))), "the trade's rate as the order's Avg Trd Rate")
+    End Sub
+
+    <Fact>
+    Public Sub StopLossOrders_AfterReLogin_ShowTheTriggerAndSLTrgrdAsBefore()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded AndAlso g_objScripMaster.GetScripData(SBIN).Length > 0, "masters and books")
+        ' SBIN is near 600: a stop-loss buy triggering at 655.5 stays pending; a stop-loss sell
+        ' triggering at 620 triggers at once and rests at its limit 650.
+        PlaceOrder(SBIN, eOrderType.Buy, "1", "657", "655.5")
+        PlaceOrder(SBIN, eOrderType.Sell, "1", "650", "620")
+        Dim fnBook As Func(Of Boolean) = Function() NeutrinoSession.OnUI(Function()
+                                                                             Dim ar() As DataRow = g_objOrderBook.GetAllOrders
+                                                                             Return ar.Any(Function(r) Conv2Sng(r("TriggerRate")) = 655.5F AndAlso Conv2Str(r("SLTrgrd")) = "N" AndAlso Conv2Str(r("WithSL")) = "Y") AndAlso
+                                                                                 ar.Any(Function(r) Conv2Sng(r("Rate")) = 650 AndAlso Conv2Sng(r("TriggerRate")) = 0 AndAlso Conv2Str(r("SLTrgrd")) = "Y" AndAlso Conv2Str(r("Status")) = "StopLoss Triggered")
+                                                                         End Function)
+        NeutrinoSession.WaitFor(fnBook, "the pending and the triggered stop-loss orders in the order book")
+
+        SessionTests.Relogin("demo@123")
+        NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded, "book downloaded again")
+        NeutrinoSession.WaitFor(fnBook, "the same trigger rates and SL Trgrd after re-login")
     End Sub
 
     <Fact>

@@ -156,7 +156,9 @@ Partial Public Class clsOrders
     End Sub
 
     ''' <summary>A market order trades at once at the touch; a limit buy at or above the offer, a
-    ''' limit sell at or below the bid; a stop loss only after the last price reaches its trigger.</summary>
+    ''' limit sell at or below the bid; a stop loss only after the last price reaches its trigger.
+    ''' The trigger is told to the terminal (SLTrigger) and the order goes on as the terminal's book
+    ''' records it: StopLoss Triggered, without stop loss, trigger 0.</summary>
     Private Sub TryFill(ByVal oOrder As clsOrder, ByVal oConn As clsConn)
         Dim stOrd As OrderRequest = oOrder.Req
         Dim oScrip As clsMarket.clsScrip = g_objMarket.GetScrip(stOrd.Token)
@@ -164,6 +166,14 @@ Partial Public Class clsOrders
         If stOrd.StopLoss AndAlso Not stOrd.SLTriggered Then
             If (bBuy AndAlso oScrip.Last < stOrd.TriggerPrice) OrElse (Not bBuy AndAlso oScrip.Last > stOrd.TriggerPrice) Then Return
             stOrd.SLTriggered = True
+            stOrd.StopLoss = False
+            stOrd.TriggerPrice = 0
+            stOrd.Status = "StopLoss Triggered"
+            oOrder.Req = stOrd
+            Log("StopLoss triggered " & stOrd.BrokerOrderID & " at " & oScrip.Last)
+            SendTrade(oConn, New TradeConf With {.Segment = stOrd.Segment, .OrderType = stOrd.OrderType, .Token = stOrd.Token, .OrderQty = stOrd.Qty, .PendQty = stOrd.Qty - stOrd.TrdQty,
+                      .ClientCode = stOrd.ClientCode, .OrderRequesterCode = stOrd.OrderRequesterCode, .Owner = stOrd.Owner, .StratID = stOrd.StratID, .BrokerOrderID = stOrd.BrokerOrderID,
+                      .ExchOrderID = stOrd.ExchOrderID, .ExchTradeTime = Now, .OrdUpdTime = Now, .ProdType = stOrd.ProdType, .ClientType = stOrd.ClientType, .Status = stOrd.Status}, MessageCodes.SLTrigger)
         End If
         Dim sngPrice As Single = g_objMarket.GetFillPrice(oScrip, bBuy, stOrd.AtMarket, stOrd.LimitPrice)
         If sngPrice = 0 Then
@@ -207,11 +217,12 @@ Partial Public Class clsOrders
         SendTrade(oConn, st)
     End Sub
 
-    ''' <summary>A trade goes to the connection given and, when another user (a super user acting for
-    ''' a client) placed the order, to that user's connection too.</summary>
-    Private Sub SendTrade(ByVal oConn As clsConn, ByVal st As TradeConf)
+    ''' <summary>A trade (or, under SLTrigger, a stop loss's trigger) goes to the connection given
+    ''' and, when another user (a super user acting for a client) placed the order, to that user's
+    ''' connection too.</summary>
+    Private Sub SendTrade(ByVal oConn As clsConn, ByVal st As TradeConf, Optional ByVal MsgCd As MessageCodes = MessageCodes.TrdConf)
         For Each oTo As clsConn In New clsConn() {oConn, GetRCConn(st.OrderRequesterCode)}.Distinct
-            If oTo IsNot Nothing Then oTo.Send(MessageCodes.TrdConf, st)
+            If oTo IsNot Nothing Then oTo.Send(MsgCd, st)
         Next
     End Sub
 
