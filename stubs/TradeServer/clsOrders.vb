@@ -171,9 +171,10 @@ Partial Public Class clsOrders
             stOrd.Status = "StopLoss Triggered"
             oOrder.Req = stOrd
             Log("StopLoss triggered " & stOrd.BrokerOrderID & " at " & oScrip.Last)
-            SendTrade(oConn, New TradeConf With {.Segment = stOrd.Segment, .OrderType = stOrd.OrderType, .Token = stOrd.Token, .OrderQty = stOrd.Qty, .PendQty = stOrd.Qty - stOrd.TrdQty,
-                      .ClientCode = stOrd.ClientCode, .OrderRequesterCode = stOrd.OrderRequesterCode, .Owner = stOrd.Owner, .StratID = stOrd.StratID, .BrokerOrderID = stOrd.BrokerOrderID,
-                      .ExchOrderID = stOrd.ExchOrderID, .ExchTradeTime = Now, .OrdUpdTime = Now, .ProdType = stOrd.ProdType, .ClientType = stOrd.ClientType, .Status = stOrd.Status}, MessageCodes.SLTrigger)
+            SendTrade(oConn, New TradeConf With {.Segment = stOrd.Segment, .OrderType = stOrd.OrderType, .Token = stOrd.Token, .OrderQty = stOrd.Qty,
+                      .PendQty = stOrd.Qty - stOrd.TrdQty, .TrdPrice = stOrd.LimitPrice, .ClientCode = stOrd.ClientCode, .OrderRequesterCode = stOrd.OrderRequesterCode,
+                      .Owner = stOrd.Owner, .StratID = stOrd.StratID, .BrokerOrderID = stOrd.BrokerOrderID, .ExchOrderID = stOrd.ExchOrderID, .ExchTradeTime = Now,
+                      .OrdUpdTime = Now, .AtMarket = stOrd.AtMarket, .ProdType = stOrd.ProdType, .ClientType = stOrd.ClientType, .Status = stOrd.Status}, MessageCodes.SLTrigger)
         End If
         Dim sngPrice As Single = g_objMarket.GetFillPrice(oScrip, bBuy, stOrd.AtMarket, stOrd.LimitPrice)
         If sngPrice = 0 Then
