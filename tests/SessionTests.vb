@@ -102,6 +102,29 @@ Public Class SessionTests
     End Sub
 
     <Fact>
+    Public Sub Algo_RunningAtLogout_IsListedAgainAfterTheNextLogin()
+        m_oSession.LogIn()
+        ' An algo added as ATS > Run Algo adds it (no criteria, so it places nothing), then started.
+        Dim objOld As clsRunningAlgos = g_objRngAlgos
+        g_iAlgoID += 1US
+        Dim iAlgoID As UShort = g_iAlgoID
+        Dim objAlgo As New clsAlgo(New xCharts.mdlCommon.AlgoToRun With {.MaxQty = 1}, New ArrayList(5) {}, iAlgoID)
+        objAlgo.AlgoName = "ALGO1"
+        objAlgo.GrpName = "<<NIFTY IT>>"
+        objAlgo.Tokens = New UInteger() {11536UI}
+        objAlgo.AlgoID = iAlgoID
+        objAlgo.StartStrat()
+        g_objRngAlgos.Add(iAlgoID, objAlgo)
+        g_objRngAlgos(iAlgoID).Active = True
+
+        Relogin("demo@123")
+        NeutrinoSession.WaitFor(Function() g_objRngAlgos IsNot objOld AndAlso g_objRngAlgos.Contains(iAlgoID), "algos restored")
+        Assert.Equal("ALGO1", g_objRngAlgos(iAlgoID).AlgoName)
+        Assert.False(g_objRngAlgos(iAlgoID).Paused)
+        g_objRngAlgos.Remove(iAlgoID)
+    End Sub
+
+    <Fact>
     Public Sub Workspace_LeftByDEMO1AtLogout_ComesBackAtHisNextLoginNotAtDEMO2s()
         m_oSession.LogIn()
         ' The restore of a login is done when its mapped clients come.

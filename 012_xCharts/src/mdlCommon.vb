@@ -469,6 +469,7 @@ Public Module mdlCommon
         Public ARRules() As Single
     End Structure
 
+    <Serializable()> _
     Public Structure TinyOrdPkt
         Public Exch As ExchSegment
         Public ClientCode As String
