@@ -15,7 +15,9 @@ Imports PKInfrastructure
 <Serializable()> Public Class clsRunningAlgos
     Inherits DictionaryBase
 
-    Public Event WriteLog(ByVal iAlgoID As UShort, ByVal sLog As String)
+    ' The handler is joined by the WithEvents variable that holds the collection, also when a
+    ' saved workspace is read back, so it is not saved with it.
+    <NonSerialized()> Public Event WriteLog(ByVal iAlgoID As UShort, ByVal sLog As String)
 
     ''' <summary>
     ''' Token index: UInteger token to ArrayList of UShort algo IDs. It is locked on its own

@@ -430,7 +430,7 @@ Public Class frmRunningAlgos
                         ' All six collections use AlgoID.ToString as the key, so one key finds
                         ' every button of a row. The delete handler depends on every collection
                         ' holding that key.
-                        Btn = New Button() : AddHandler Btn.Click, AddressOf Me.btnPauseClick : m_PauseBtns.Add(New HostedButton(Me.cfgAlgos, Btn, .Index, cfgAlgos.Cols(cBTNPAUSE).Index, "Start", True, objAlgo.AlgoID), objAlgo.AlgoID.ToString, Nothing, Nothing)
+                        Btn = New Button() : AddHandler Btn.Click, AddressOf Me.btnPauseClick : m_PauseBtns.Add(New HostedButton(Me.cfgAlgos, Btn, .Index, cfgAlgos.Cols(cBTNPAUSE).Index, If(objAlgo.Paused, "Start", "Pause"), True, objAlgo.AlgoID), objAlgo.AlgoID.ToString, Nothing, Nothing)
                         Btn = New Button() : AddHandler Btn.Click, AddressOf Me.btnOrdBkClick : m_OrdBkBtns.Add(New HostedButton(Me.cfgAlgos, Btn, .Index, cfgAlgos.Cols(cBTNORDBK).Index, "OrderBook", True, objAlgo.AlgoID), objAlgo.AlgoID.ToString, Nothing, Nothing)
                         Btn = New Button() : AddHandler Btn.Click, AddressOf Me.btnTrdBkClick : m_TrdBkBtns.Add(New HostedButton(Me.cfgAlgos, Btn, .Index, cfgAlgos.Cols(cBTNTRDBK).Index, "TradeBook", True, objAlgo.AlgoID), objAlgo.AlgoID.ToString, Nothing, Nothing)
                         Btn = New Button() : AddHandler Btn.Click, AddressOf Me.btnNetPosnClick : m_NetPosnBtns.Add(New HostedButton(Me.cfgAlgos, Btn, .Index, cfgAlgos.Cols(cBTNNP).Index, "NetPosn", True, objAlgo.AlgoID), objAlgo.AlgoID.ToString, Nothing, Nothing)
