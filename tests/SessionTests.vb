@@ -117,6 +117,9 @@ Public Class SessionTests
         g_objRngAlgos.Add(iAlgoID, objAlgo)
         g_objRngAlgos(iAlgoID).Active = True
 
+        Relogin("demo@456", "DEMO2", "BCDEF2345G")
+        NeutrinoSession.WaitFor(Function() g_acsClientCodes.Length > 0, "DEMO2's mapped clients")
+        Assert.False(g_objRngAlgos.Contains(iAlgoID), "DEMO2 gets no algo of DEMO1's")
         Relogin("demo@123")
         NeutrinoSession.WaitFor(Function() g_objRngAlgos IsNot objOld AndAlso g_objRngAlgos.Contains(iAlgoID), "algos restored")
         Assert.Equal("ALGO1", g_objRngAlgos(iAlgoID).AlgoName)

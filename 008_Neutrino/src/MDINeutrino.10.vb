@@ -441,6 +441,8 @@ Partial Public Class MDINeutrino
                 Dim sFIO As String = Application.StartupPath & "\" & gblVar.UserID & "\WorkSpace.dat"
                 Dim objF As New ClassLibrary.clsFileIO
                 objF.Serialize2File(objFinalWrite, sFIO)
+                ' The running algos are this user's: saved with his workspace, not left to the next.
+                g_objRngAlgos = New clsRunningAlgos
             End If
         Catch ex As Exception
             ErrorLog(ex)
