@@ -598,9 +598,7 @@ Public Class clsArb
                         'ordertype is IOC so this event has been triggered on the left over qty of a 
                         'partially filled IOC order that cannot be subsequently filled as the exch does
                         'not maintain a book for IOC orders. Immediately reverse the order
-                        ' The pair's fills count in the positions, as in OnTrade, before Leg3 unwinds the excess.
-                        If (m_Leg1.Exch = ExchSegment.NSECash) = (m_Leg1.OrdTyp = eOrderType.Buy) Then m_iPosn += Math.Min(m_Leg1.TrdQty, m_Leg2.TrdQty) Else m_iPosn -= Math.Min(m_Leg1.TrdQty, m_Leg2.TrdQty)
-                        AddExchPosn(m_Leg1) : AddExchPosn(m_Leg2)
+                        CountPairFills()
                         ReverseOrd()
                         m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|" & "Reversing order on cancel order Leg1")
 
@@ -621,9 +619,7 @@ Public Class clsArb
                         'ordertype is IOC so this event has been triggered on the left over qty of a 
                         'partially filled IOC order that cannot be subsequently filled as the exch does
                         'not maintain a book for IOC orders. Immediately reverse the order
-                        ' The pair's fills count in the positions, as in OnTrade, before Leg3 unwinds the excess.
-                        If (m_Leg1.Exch = ExchSegment.NSECash) = (m_Leg1.OrdTyp = eOrderType.Buy) Then m_iPosn += Math.Min(m_Leg1.TrdQty, m_Leg2.TrdQty) Else m_iPosn -= Math.Min(m_Leg1.TrdQty, m_Leg2.TrdQty)
-                        AddExchPosn(m_Leg1) : AddExchPosn(m_Leg2)
+                        CountPairFills()
                         ReverseOrd()
                         m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|" & "Reversing order on cancel order Leg2")
 
@@ -957,6 +953,14 @@ Public Class clsArb
     ''' <summary>
     ''' Adds a completed leg's fill to the signed share count of its exchange.
     ''' </summary>
+    ''' <summary>
+    ''' The pair's fills count in the positions, as in OnTrade, before Leg3 unwinds the excess.
+    ''' </summary>
+    Private Sub CountPairFills()
+        If (m_Leg1.Exch = ExchSegment.NSECash) = (m_Leg1.OrdTyp = eOrderType.Buy) Then m_iPosn += Math.Min(m_Leg1.TrdQty, m_Leg2.TrdQty) Else m_iPosn -= Math.Min(m_Leg1.TrdQty, m_Leg2.TrdQty)
+        AddExchPosn(m_Leg1) : AddExchPosn(m_Leg2)
+    End Sub
+
     Private Sub AddExchPosn(ByVal stLeg As TinyOrdPkt)
         If stLeg.Exch = ExchSegment.NSECash Then
             If stLeg.OrdTyp = eOrderType.Buy Then
