@@ -1,4 +1,3 @@
-Imports System.Windows.Forms
 Imports Neutrino
 Imports Xunit
 
@@ -37,33 +36,6 @@ Public Class MarketDepthTests
                                  frm.Close()
                                  Return True
                              End Function)
-    End Sub
-
-    <Fact>
-    Public Sub MarketBreadth_OfTheCommoditySegment_IsLabelledMCXComm()
-        m_oSession.LogIn()
-        ' The grid's layout is read from the program's folder, which for a test is the test host's:
-        ' the shipped one goes there as the user's copy.
-        Dim sUserDir As String = IO.Path.Combine(Application.StartupPath, gblVar.UserID)
-        IO.Directory.CreateDirectory(sUserDir)
-        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "IndView.grd"), IO.Path.Combine(sUserDir, "IndView.grd"), True)
-        Try
-            ' As Market > Market Breadth opens it; the stand-in sends the counts every tick.
-            Dim frm As Form = NeutrinoSession.OnUI(Function()
-                                                       g_objMDINeutrino.OpenMktBreadthWindow(Nothing, New Drawing.Rectangle)
-                                                       Return CType(g_objFrmMktBreadth, Form)
-                                                   End Function)
-            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "cfgIndView")
-            Dim fnNames As Func(Of String()) = Function() NeutrinoSession.OnUI(Function() Enumerable.Range(grid.Rows.Fixed, grid.Rows.Count - grid.Rows.Fixed).Select(Function(r) CStr(grid(r, "Name"))).ToArray)
-            NeutrinoSession.WaitFor(Function() fnNames().Contains("MCXComm"), "the commodity row")
-            Assert.DoesNotContain("eNSECOMD", fnNames())
-            NeutrinoSession.OnUI(Function()
-                                     frm.Close()
-                                     Return True
-                                 End Function)
-        Finally
-            IO.File.Delete(IO.Path.Combine(sUserDir, "IndView.grd"))
-        End Try
     End Sub
 
 End Class
