@@ -96,27 +96,17 @@ Public Class OrderTests
     End Sub
 
     <Fact>
-    Public Sub Order_AfterReLogin_AvgTrdRateInTheOrderBookIsItsTradeRate()
+    Public Sub Orders_AfterReLogin_ShowTheAvgTrdRateTriggerAndSLTrgrdAsBefore()
         m_oSession.LogIn()
         NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded AndAlso gblVar.TrdBkDwnlded AndAlso g_objScripMaster.GetScripData(SBIN).Length > 0, "masters and books")
         Dim iTraded As Integer = TradedQty()
         PlaceOrder(SBIN, eOrderType.Buy, "5", "0")
-        NeutrinoSession.WaitFor(Function() TradedQty() = iTraded + 5, "trade in the trade book")
-        Dim drTrd As DataRow = NeutrinoSession.OnUI(Function() g_objTradeBook.dtCopy.Select("ScripCode=" & SBIN).Last)
-
-        SessionTests.Relogin("demo@123")
-        NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded AndAlso gblVar.TrdBkDwnlded, "books downloaded again")
-        NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objOrderBook.GetAllOrders.Any(Function(r) Conv2Str(r("ExchOrderID")) = Conv2Str(drTrd("ExchOrderID")) AndAlso Conv2Sng(r("AvgTrdRate")) = Conv2Sng(drTrd("Rate")))), "the trade's rate as the order's Avg Trd Rate")
-    End Sub
-
-    <Fact>
-    Public Sub StopLossOrders_AfterReLogin_ShowTheTriggerAndSLTrgrdAsBefore()
-        m_oSession.LogIn()
-        NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded AndAlso g_objScripMaster.GetScripData(SBIN).Length > 0, "masters and books")
         ' SBIN is near 600: a stop-loss buy triggering at 655.5 stays pending; a stop-loss sell
         ' triggering at 620 triggers at once and rests at its limit 650.
         PlaceOrder(SBIN, eOrderType.Buy, "1", "657", "655.5")
         PlaceOrder(SBIN, eOrderType.Sell, "1", "650", "620")
+        NeutrinoSession.WaitFor(Function() TradedQty() = iTraded + 5, "trade in the trade book")
+        Dim drTrd As DataRow = NeutrinoSession.OnUI(Function() g_objTradeBook.dtCopy.Select("ScripCode=" & SBIN).Last)
         Dim fnBook As Func(Of Boolean) = Function() NeutrinoSession.OnUI(Function()
                                                                              Dim ar() As DataRow = g_objOrderBook.GetAllOrders
                                                                              Return ar.Any(Function(r) Conv2Sng(r("TriggerRate")) = 655.5F AndAlso Conv2Str(r("SLTrgrd")) = "N" AndAlso Conv2Str(r("WithSL")) = "Y") AndAlso
@@ -125,7 +115,8 @@ Public Class OrderTests
         NeutrinoSession.WaitFor(fnBook, "the pending and the triggered stop-loss orders in the order book")
 
         SessionTests.Relogin("demo@123")
-        NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded, "book downloaded again")
+        NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded AndAlso gblVar.TrdBkDwnlded, "books downloaded again")
+        NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objOrderBook.GetAllOrders.Any(Function(r) Conv2Str(r("ExchOrderID")) = Conv2Str(drTrd("ExchOrderID")) AndAlso Conv2Sng(r("AvgTrdRate")) = Conv2Sng(drTrd("Rate")))), "the trade's rate as the order's Avg Trd Rate")
         NeutrinoSession.WaitFor(fnBook, "the same trigger rates and SL Trgrd after re-login")
     End Sub
 
