@@ -74,8 +74,20 @@ Public Class SessionTests
     End Sub
 
     <Fact>
-    Public Sub MarketAlert_ListedAtLogout_ComesBackWithTheWorkspaceAtTheNextLogin()
+    Public Sub Workspace_AlertAndAlgo_LeftByDEMO1AtLogout_ComeBackAtHisNextLoginNotAtDEMO2s()
         m_oSession.LogIn()
+        ' The restore of a login is done when its mapped clients come.
+        NeutrinoSession.WaitFor(Function() g_acsClientCodes.Length > 0, "DEMO1's mapped clients")
+        ' Books > Margin, and a watch with RELIANCE whose close at logout asks about its list.
+        ClickMenu("mnuReports_Margin")
+        NeutrinoSession.OnUI(Function()
+                                 Dim frmMW As New frmMarketWatch(0)
+                                 frmMW.RestoreTokens = False
+                                 frmMW.MdiParent = g_objMDINeutrino
+                                 frmMW.Show()
+                                 frmMW.AddScrip2MW(2885UI)
+                                 Return True
+                             End Function)
         ' Market > Market Alerts; RELIANCE (2885), Price > 3000, Add.
         ClickMenu("mnuMarket_MarketAlerts")
         Dim cmbCond As ComboBox = Nothing
@@ -92,18 +104,6 @@ Public Class SessionTests
                              End Function)
         Dim frmOld As frmMarketAlert = g_objfrmMktAlert
         Assert.Equal(1, frmOld.Alerts.Count)
-
-        Relogin("demo@123")
-        NeutrinoSession.WaitFor(Function() g_objfrmMktAlert IsNot frmOld AndAlso g_objfrmMktAlert.Alerts.Count = 1, "alert restored")
-        Dim stMA As mdlCommon1.MktAlert = CType(g_objfrmMktAlert.Alerts.Values.Cast(Of Object).First, mdlCommon1.MktAlert)
-        Assert.Equal(2885UI, stMA.ScripCode)
-        Assert.Equal(eComparisonOper.gt, stMA.PriceCond)
-        Assert.Equal(3000.0F, stMA.Price)
-    End Sub
-
-    <Fact>
-    Public Sub Algo_RunningAtLogout_IsListedAgainAfterTheNextLogin()
-        m_oSession.LogIn()
         ' An algo added as ATS > Run Algo adds it (no criteria, so it places nothing), then started.
         Dim objOld As clsRunningAlgos = g_objRngAlgos
         g_iAlgoID += 1US
@@ -116,42 +116,27 @@ Public Class SessionTests
         objAlgo.StartStrat()
         g_objRngAlgos.Add(iAlgoID, objAlgo)
         g_objRngAlgos(iAlgoID).Active = True
-
-        Relogin("demo@456", "DEMO2", "BCDEF2345G")
-        NeutrinoSession.WaitFor(Function() g_acsClientCodes.Length > 0, "DEMO2's mapped clients")
-        Assert.False(g_objRngAlgos.Contains(iAlgoID), "DEMO2 gets no algo of DEMO1's")
-        Relogin("demo@123")
-        NeutrinoSession.WaitFor(Function() g_objRngAlgos IsNot objOld AndAlso g_objRngAlgos.Contains(iAlgoID), "algos restored")
-        Assert.Equal("ALGO1", g_objRngAlgos(iAlgoID).AlgoName)
-        Assert.False(g_objRngAlgos(iAlgoID).Paused)
-        g_objRngAlgos.Remove(iAlgoID)
-    End Sub
-
-    <Fact>
-    Public Sub Workspace_LeftByDEMO1AtLogout_ComesBackAtHisNextLoginNotAtDEMO2s()
-        m_oSession.LogIn()
-        ' The restore of a login is done when its mapped clients come.
-        NeutrinoSession.WaitFor(Function() g_acsClientCodes.Length > 0, "DEMO1's mapped clients")
-        ' Books > Margin, and a watch with RELIANCE whose close at logout asks about its list.
-        ClickMenu("mnuReports_Margin")
-        NeutrinoSession.OnUI(Function()
-                                 Dim frmMW As New frmMarketWatch(0)
-                                 frmMW.RestoreTokens = False
-                                 frmMW.MdiParent = g_objMDINeutrino
-                                 frmMW.Show()
-                                 frmMW.AddScrip2MW(2885UI)
-                                 Return True
-                             End Function)
         ' No workspace in the program's folder but one DEMO1's logout may leave.
         IO.File.Delete(IO.Path.Combine(Application.StartupPath, "WorkSpace.dat"))
 
         Relogin("demo@456", "DEMO2", "BCDEF2345G")
         NeutrinoSession.WaitFor(Function() g_acsClientCodes.Length > 0, "DEMO2's mapped clients")
         Assert.True(NeutrinoSession.OnUI(Function() g_objFrmMargin.IsDisposed), "DEMO2 gets no margin window of DEMO1's")
+        Assert.True(NeutrinoSession.OnUI(Function() g_objfrmMktAlert.IsDisposed), "DEMO2 gets no alert window of DEMO1's")
+        Assert.False(g_objRngAlgos.Contains(iAlgoID), "DEMO2 gets no algo of DEMO1's")
 
         Relogin("demo@123")
         NeutrinoSession.WaitFor(Function() g_acsClientCodes.Length > 0, "DEMO1's mapped clients")
         Assert.True(NeutrinoSession.OnUI(Function() Not g_objFrmMargin.IsDisposed AndAlso g_objFrmMargin.Visible), "DEMO1's margin window comes back")
+        NeutrinoSession.WaitFor(Function() g_objfrmMktAlert IsNot frmOld AndAlso g_objfrmMktAlert.Alerts.Count = 1, "alert restored")
+        Dim stMA As mdlCommon1.MktAlert = CType(g_objfrmMktAlert.Alerts.Values.Cast(Of Object).First, mdlCommon1.MktAlert)
+        Assert.Equal(2885UI, stMA.ScripCode)
+        Assert.Equal(eComparisonOper.gt, stMA.PriceCond)
+        Assert.Equal(3000.0F, stMA.Price)
+        NeutrinoSession.WaitFor(Function() g_objRngAlgos IsNot objOld AndAlso g_objRngAlgos.Contains(iAlgoID), "algos restored")
+        Assert.Equal("ALGO1", g_objRngAlgos(iAlgoID).AlgoName)
+        Assert.False(g_objRngAlgos(iAlgoID).Paused)
+        g_objRngAlgos.Remove(iAlgoID)
     End Sub
 
 End Class
