@@ -171,10 +171,7 @@ Partial Public Class clsOrders
             stOrd.Status = "StopLoss Triggered"
             oOrder.Req = stOrd
             Log("StopLoss triggered " & stOrd.BrokerOrderID & " at " & oScrip.Last)
-            SendTrade(oConn, New TradeConf With {.Segment = stOrd.Segment, .OrderType = stOrd.OrderType, .Token = stOrd.Token, .OrderQty = stOrd.Qty,
-                      .PendQty = stOrd.Qty - stOrd.TrdQty, .TrdPrice = stOrd.LimitPrice, .ClientCode = stOrd.ClientCode, .OrderRequesterCode = stOrd.OrderRequesterCode,
-                      .Owner = stOrd.Owner, .StratID = stOrd.StratID, .BrokerOrderID = stOrd.BrokerOrderID, .ExchOrderID = stOrd.ExchOrderID, .ExchTradeTime = Now,
-                      .OrdUpdTime = Now, .AtMarket = stOrd.AtMarket, .ProdType = stOrd.ProdType, .ClientType = stOrd.ClientType, .Status = stOrd.Status}, MessageCodes.SLTrigger)
+            SendTrade(oConn, ToTradeConf(stOrd, stOrd.LimitPrice, 0), MessageCodes.SLTrigger)
         End If
         Dim sngPrice As Single = g_objMarket.GetFillPrice(oScrip, bBuy, stOrd.AtMarket, stOrd.LimitPrice)
         If sngPrice = 0 Then
@@ -190,29 +187,8 @@ Partial Public Class clsOrders
         oOrder.Req = stOrd
         oOrder.IsOpen = False
 
-        Dim st As New TradeConf
-        st.ReqType = stOrd.ReqType
-        st.Segment = stOrd.Segment
-        st.OrderType = stOrd.OrderType
-        st.Token = stOrd.Token
-        st.OrderQty = stOrd.Qty
-        st.TrdQty = iTrdQty
-        st.PendQty = 0
-        st.TrdPrice = sngPrice
-        st.ClientCode = stOrd.ClientCode
-        st.OrderRequesterCode = stOrd.OrderRequesterCode
-        st.Owner = stOrd.Owner
-        st.StratID = stOrd.StratID
-        st.BrokerOrderID = stOrd.BrokerOrderID
-        st.ExchOrderID = stOrd.ExchOrderID
+        Dim st As TradeConf = ToTradeConf(stOrd, sngPrice, iTrdQty)
         st.ExchTradeID = m_iTradeID
-        st.ExchTradeTime = Now
-        st.OrdUpdTime = Now
-        st.AtMarket = stOrd.AtMarket
-        st.WithSL = stOrd.StopLoss
-        st.ProdType = stOrd.ProdType
-        st.ClientType = stOrd.ClientType
-        st.Status = "Fully Executed"
         m_alTrades.Add(st)
         Log("Trade " & m_iTradeID & ": " & stOrd.ClientCode & " " & stOrd.OrderType.ToString & " " & iTrdQty * oScrip.MktLot & " " & oScrip.Symbol & " @ " & sngPrice)
         SendTrade(oConn, st)
@@ -226,6 +202,34 @@ Partial Public Class clsOrders
             If oTo IsNot Nothing Then oTo.Send(MsgCd, st)
         Next
     End Sub
+
+    ''' <summary>The order's trade (or trigger) as the terminal is told of it, at the price and traded
+    ''' quantity given.</summary>
+    Private Function ToTradeConf(ByVal stOrd As OrderRequest, ByVal sngPrice As Single, ByVal iTrdQty As Integer) As TradeConf
+        Dim st As New TradeConf
+        st.ReqType = stOrd.ReqType
+        st.Segment = stOrd.Segment
+        st.OrderType = stOrd.OrderType
+        st.Token = stOrd.Token
+        st.OrderQty = stOrd.Qty
+        st.TrdQty = iTrdQty
+        st.PendQty = stOrd.Qty - stOrd.TrdQty
+        st.TrdPrice = sngPrice
+        st.ClientCode = stOrd.ClientCode
+        st.OrderRequesterCode = stOrd.OrderRequesterCode
+        st.Owner = stOrd.Owner
+        st.StratID = stOrd.StratID
+        st.BrokerOrderID = stOrd.BrokerOrderID
+        st.ExchOrderID = stOrd.ExchOrderID
+        st.ExchTradeTime = Now
+        st.OrdUpdTime = Now
+        st.AtMarket = stOrd.AtMarket
+        st.WithSL = stOrd.StopLoss
+        st.ProdType = stOrd.ProdType
+        st.ClientType = stOrd.ClientType
+        st.Status = stOrd.Status
+        Return st
+    End Function
 
     Private Function ToOrderConf(ByVal stReq As OrderRequest, ByVal iStatus As Short, ByVal sMsg As String) As OrderConf
         Dim st As New OrderConf
