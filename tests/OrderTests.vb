@@ -172,4 +172,32 @@ Public Class OrderTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub BracketOrder_OnceTraded_BothExitLegsAreInTheOrderBook()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded AndAlso g_objScripMaster.GetScripData(SBIN).Length > 0, "masters and books")
+        Dim fnSells As Func(Of DataRow()) = Function() NeutrinoSession.OnUI(Function() g_objOrderBook.GetAllOrders.Where(Function(r) Conv2UInt(r("ScripCode")) = SBIN AndAlso Conv2Str(r("BS")) = "S").ToArray)
+        Dim iSells As Integer = fnSells().Length
+        ' As Alt+F1 opens the form: buy 1 SBIN at market; once it trades the stand-in places the
+        ' take-profit and the stop-loss sell, 200 ticks either side of the trade.
+        Dim frm As frmOrder = NeutrinoSession.OnUI(Function()
+                                                       Dim f As New frmOrder(New Drawing.Rectangle) With {.Token = SBIN, .RequestType = eRequestType.Place, .OrderType = eOrderType.Buy, .IsOCOOrder = True, .MdiParent = g_objMDINeutrino}
+                                                       f.Show()
+                                                       f.Controls.Find("xtbQty", True)(0).Text = "1"
+                                                       f.Controls.Find("xtbLimitPrice", True)(0).Text = "0"
+                                                       For Each sLeg As String In New String() {"TP", "SL"}
+                                                           CType(f.Controls.Find("opt" & sLeg & "Ticks", True)(0), RadioButton).Checked = True
+                                                           f.Controls.Find("xtb" & sLeg & "PrTicks", True)(0).Text = "200"
+                                                       Next
+                                                       Return f
+                                                   End Function)
+        g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub()
+                                                           CType(frm.Controls.Find("btnPlace", True)(0), Button).PerformClick()
+                                                           Dim btnConfirm As Button = CType(frm.Controls.Find("btnConfirm", True)(0), Button)
+                                                           If btnConfirm.Visible Then btnConfirm.PerformClick()
+                                                       End Sub))
+        NeutrinoSession.WaitFor(Function() fnSells().Length = iSells + 2, "both exit legs in the order book")
+        Assert.Single(fnSells().Skip(iSells), Function(r) Conv2Str(r("WithSL")) = "Y" OrElse Conv2Str(r("SLTrgrd")) = "Y")
+    End Sub
+
 End Class

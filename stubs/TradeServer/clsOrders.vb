@@ -28,7 +28,7 @@ Partial Public Class clsOrders
         Return m_uExchOrderID
     End Function
 
-    Public Sub OnOrderRequest(ByVal oConn As clsConn, ByVal stReq As OrderRequest)
+    Public Sub OnOrderRequest(ByVal oConn As clsConn, ByVal stReq As OrderRequest, Optional ByVal bByBroker As Boolean = False)
         SyncLock m_oLock
             If stReq.ExerciseOrd Then
                 OnExercise(oConn, stReq)
@@ -51,6 +51,8 @@ Partial Public Class clsOrders
             If oOrder IsNot Nothing Then stReq.OldBrokerOrderID = oOrder.Req.BrokerOrderID
             stReq.BrokerOrderID = NextBrokerOrderID()
             stReq.BrokerOrderTime = Now
+            ' An order the broker places itself (a bracket leg) is told first, as another's order is.
+            If bByBroker Then oConn.Send(MessageCodes.NewOrder, stReq)
             oConn.Send(aCodes(0), ToOrderConf(stReq, 0, ""))
 
             ' RMS

@@ -120,10 +120,12 @@ Partial Public Class clsOrders
         st.StopLoss = bStopLoss
         st.TriggerPrice = If(bStopLoss, st.LimitPrice, 0)
         st.TrdQty = 0
+        st.PendQty = st.Qty
+        st.Status = "Sent to Broker"
         st.LocalOrderID = 0
         st.ExchOrderID = 0
         Dim iCount As Integer = m_alOrders.Count
-        OnOrderRequest(oConn, st)
+        OnOrderRequest(oConn, st, True)
         Log(oConn.Name & " OCO " & stEntry.BrokerOrderID & (If(bStopLoss, " stop loss", " take profit")) & " @ " & st.LimitPrice)
         Return m_alOrders(iCount)
     End Function
