@@ -311,9 +311,10 @@ Public Module mdlRequests
 
             ' The order report carries no average rate: for an order book the client's trades are
             ' asked first (they open no trade book window), and ProcessQryOrdBk gives each traded
-            ' order the average of its trades.
+            ' order the average of its trades. Any other query clears the flag, which a query left
+            ' unanswered (a client the user may not see) would leave set.
+            g_bQryTrdsForOrdBk = (Rep = eRepType.OrderBook)
             If Rep = eRepType.OrderBook Then
-                g_bQryTrdsForOrdBk = True
                 stQB.Rep = eRepType.TradeBook
                 SendMsg2RC(Struct2Bytes(stQB), MessageCodes.QRY_BOOKS)
                 stQB.Rep = Rep
