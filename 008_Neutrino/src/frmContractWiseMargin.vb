@@ -66,10 +66,10 @@ Public Class frmContractWiseMargin
                     .Item("Contract") = g_objScripMaster.GetSymbol(stD.Token, "L")
                     .Item("SPANLong") = stD.SPANMgnLong
                     .Item("ExpLong") = stD.ExpMgnLong
-                    .Item("TotLong") = stD.SPANMgnLong + stD.ExpMgnLong
+                    .Item("TotLong") = CDec(stD.SPANMgnLong) + CDec(stD.ExpMgnLong)
                     .Item("SPANShort") = stD.SPANMgnShort
                     .Item("ExpShort") = stD.ExpMgnShort
-                    .Item("TotShort") = stD.SPANMgnShort + stD.ExpMgnShort
+                    .Item("TotShort") = CDec(stD.SPANMgnShort) + CDec(stD.ExpMgnShort)
                 End With
             Next
             Me.Text = "SPAN / Exposure Margin - " & sSymbol
