@@ -55,4 +55,57 @@ Public Class MarginTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SPANMargin_NiftyFutures_EachTotalIsSPANPlusExposureAsShown()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(35000UI).Length > 0, "derivatives master")
+        ' The shipped layout, as the user's copy (see above), names the grid's columns.
+        Dim sUserDir As String = IO.Path.Combine(Application.StartupPath, gblVar.UserID)
+        IO.Directory.CreateDirectory(sUserDir)
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ContractWiseMargin.grd"), IO.Path.Combine(sUserDir, "ContractWiseMargin.grd"), True)
+        Try
+            ' Market > SPAN Exposure Margin, NIFTY futures from today, Get.
+            Dim grd As C1FlexGrid = NeutrinoSession.OnUI(Function()
+                                                             MdiTests.Ctl(Of ToolStripMenuItem)(g_objMDINeutrino, "mnuSPANExpMgn").PerformClick()
+                                                             MdiTests.Ctl(Of TextBox)(g_objfrmContWiseMgn, "txtSymbol").Text = "NIFTY"
+                                                             MdiTests.Ctl(Of ComboBox)(g_objfrmContWiseMgn, "cmbInstType").SelectedItem = "Futures"
+                                                             MdiTests.Ctl(Of Button)(g_objfrmContWiseMgn, "btnGet").PerformClick()
+                                                             Return MdiTests.Ctl(Of C1FlexGrid)(g_objfrmContWiseMgn, "cfgMargin")
+                                                         End Function)
+            NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() grd.Rows.Count) > grd.Rows.Fixed, "the contracts' margins")
+            ' Each total, as the grid shows it, adds up the SPAN and exposure margins it shows.
+            NeutrinoSession.OnUI(Function()
+                                     Dim fnShown As Func(Of Integer, String, Decimal) = Function(r, sCol) CDec(Format(grd(r, sCol), grd.Cols(sCol).Format))
+                                     For r As Integer = grd.Rows.Fixed To grd.Rows.Count - 1
+                                         Assert.Equal(fnShown(r, "SPANLong") + fnShown(r, "ExpLong"), fnShown(r, "TotLong"))
+                                         Assert.Equal(fnShown(r, "SPANShort") + fnShown(r, "ExpShort"), fnShown(r, "TotShort"))
+                                     Next
+                                     Return True
+                                 End Function)
+        Finally
+            IO.File.Delete(IO.Path.Combine(sUserDir, "ContractWiseMargin.grd"))
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub QueryBooks_OrderBookOfAClientNotSeenThenATradeBook_OpensTheTradeBook()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_acsClientCodes.Length > 0, "the user's clients")
+        ' RMS > Query Books: the order book of a client the user may not see (typed; the server
+        ' answers none), then a trade book of his own.
+        NeutrinoSession.OnUI(Function()
+                                 MdiTests.Ctl(Of ToolStripMenuItem)(g_objMDINeutrino, "mnuQryBooks").PerformClick()
+                                 Dim cmbBooks As ComboBox = MdiTests.Ctl(Of ComboBox)(g_ofrmQryBooks, "cmbBooks"), cmbClient As ComboBox = MdiTests.Ctl(Of ComboBox)(g_ofrmQryBooks, "cmbClient")
+                                 cmbBooks.SelectedIndex = 0
+                                 cmbClient.SelectedIndex = -1
+                                 cmbClient.Text = "DEMO9"
+                                 MdiTests.Ctl(Of Button)(g_ofrmQryBooks, "btnFetch").PerformClick()
+                                 cmbBooks.SelectedIndex = 1
+                                 cmbClient.SelectedIndex = 0
+                                 MdiTests.Ctl(Of Button)(g_ofrmQryBooks, "btnFetch").PerformClick()
+                                 Return True
+                             End Function)
+        NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_ofrmQryTrdBk IsNot Nothing AndAlso g_ofrmQryTrdBk.Visible), "the trade book window")
+    End Sub
+
 End Class
