@@ -60,15 +60,19 @@ Public Class AlgoTests
         NeutrinoSession.OnUI(Function() DefineAndRun())
     End Sub
 
+    ''' <summary>SMA(2) crosses SMA(4) from below AND RSI(3) is above 50, on the Initiate Long tab.</summary>
+    Private Shared Function DefineLong(ByVal frm As Neutrino.frmAlgoDefn) As ArrayList
+        AddCrit(frm, "btnMAAlgoC", "SMA", "SMA(2)", "SMA", "SMA(4)", xCharts.mdlCommon.cMA1COBlw, "")
+        CType(Member(frm, "btnAND"), Button).PerformClick()
+        AddCrit(frm, "btnIndAlgoC", "RSI", "RSI(3)", Nothing, Nothing, xCharts.mdlCommon.cIndAbv, "50")
+        Return CType(frm.GetType.GetMethod("Tpg2al", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, Nothing), ArrayList)
+    End Function
+
     Private Shared Function DefineAndRun() As Boolean
         Dim frm As New Neutrino.frmAlgoDefn
         Try
             frm.Show()
-            ' SMA(2) crosses SMA(4) from below AND RSI(3) is above 50, on the Initiate Long tab.
-            AddCrit(frm, "btnMAAlgoC", "SMA", "SMA(2)", "SMA", "SMA(4)", xCharts.mdlCommon.cMA1COBlw, "")
-            CType(Member(frm, "btnAND"), Button).PerformClick()
-            AddCrit(frm, "btnIndAlgoC", "RSI", "RSI(3)", Nothing, Nothing, xCharts.mdlCommon.cIndAbv, "50")
-            Dim alLong As ArrayList = CType(frm.GetType.GetMethod("Tpg2al", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, Nothing), ArrayList)
+            Dim alLong As ArrayList = DefineLong(frm)
             Assert.Equal(3, alLong.Count)
 
             Dim aAlgo(5) As ArrayList
@@ -150,6 +154,45 @@ Public Class AlgoTests
                                                   .SLAtMkt = True, .SLTrigger = CSng(Math.Round(sngLTP * 0.8)), .TakeProfit1 = CSng(Math.Round(sngLTP * 0.9)), .LossLimit = -100000})
         NeutrinoSession.WaitFor(Function() StratOrders(iStratID).Any(Function(r) CStr(r("BS")) = "S" AndAlso CStr(r("WithSL")) = "N" AndAlso CStr(r("Status")) = "Fully Executed"), "the take-profit traded", 120)
         NeutrinoSession.WaitFor(Function() StratOrders(iStratID).Where(Function(r) CStr(r("BS")) = "S" AndAlso CStr(r("WithSL")) = "Y").All(Function(r) CStr(r("Status")) = "Cancelled"), "the stop-loss cancelled")
+    End Sub
+
+    ' ATS > Run Algo: the entry (at market) traded, its take-profit and stop-loss rest 200 away;
+    ' Stop cancels both.
+    <Fact>
+    Public Sub AlgoStoppedWithBothExitLegsPlaced_CancelsBoth()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded, "books")
+        Const iToken As UInteger = 11536
+        Dim objAlgo As Neutrino.clsAlgo = NeutrinoSession.OnUI(Function()
+                                                                  Dim frm As New Neutrino.frmAlgoDefn, aAlgo(5) As ArrayList
+                                                                  frm.Show()
+                                                                  aAlgo(0) = DefineLong(frm)
+                                                                  frm.Close()
+                                                                  ' As Run Algo adds it; the last bar's jump is the entry signal.
+                                                                  g_iAlgoID += 1
+                                                                  Dim o As New Neutrino.clsAlgo(New xCharts.mdlCommon.AlgoToRun With {.MaxQty = 1, .atMkt = True, .TkProf = 200, .StopLoss = 200}, aAlgo, CUShort(g_iAlgoID))
+                                                                  o.Tokens = New UInteger() {iToken}
+                                                                  o.AlgoID = CUShort(g_iAlgoID)
+                                                                  o.StartStrat()
+                                                                  g_objRngAlgos.Add(o.AlgoID, o)
+                                                                  o.Active = True
+                                                                  o.CheckStrat(iToken, Ticks(86), New PivotWatchDet)
+                                                                  Return o
+                                                              End Function)
+        Try
+            NeutrinoSession.WaitFor(Function() objAlgo.Leg2(iToken).Status = xCharts.mdlCommon.eOrdState.Placed AndAlso objAlgo.Leg3(iToken).Status = xCharts.mdlCommon.eOrdState.Placed, "both exit legs placed")
+            ' The Stop button of Running Algos.
+            NeutrinoSession.OnUI(Function()
+                                     objAlgo.StopStrat()
+                                     Return True
+                                 End Function)
+            NeutrinoSession.WaitFor(Function() StratOrders(objAlgo.AlgoID).Count(Function(r) CStr(r("BS")) = "S" AndAlso CDbl(r("ScripCode")) = iToken AndAlso CStr(r("Status")) = "Cancelled") = 2, "both exit legs cancelled")
+        Finally
+            NeutrinoSession.OnUI(Function()
+                                     g_objRngAlgos.Remove(objAlgo.AlgoID)
+                                     Return True
+                                 End Function)
+        End Try
     End Sub
 
 End Class

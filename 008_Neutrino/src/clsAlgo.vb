@@ -1416,7 +1416,8 @@ Public Class clsAlgo
             If Leg2(iToken).Status = eOrdState.Placed Then
                 RaiseEvent CancelOrder(Leg2(iToken))
                 RaiseEvent WriteLog(m_iAlgoID, Now.ToString("HH:mm:ss.ffff") & "|Leg2 Cancel Order Placed in " & iToken & "-" & g_objScripMaster.GetSymbol(iToken, "L") & ". BOI is " & Leg2(iToken).BrokerOrdID & ", EOI is " & Leg2(iToken).ExchOrdID)
-            ElseIf Leg3(iToken).Status = eOrdState.Placed Then
+            End If
+            If Leg3(iToken).Status = eOrdState.Placed Then
                 RaiseEvent CancelOrder(Leg3(iToken))
                 RaiseEvent WriteLog(m_iAlgoID, Now.ToString("HH:mm:ss.ffff") & "|Leg3 Cancel Order Placed in " & iToken & "-" & g_objScripMaster.GetSymbol(iToken, "L") & ". BOI is " & Leg3(iToken).BrokerOrdID & ", EOI is " & Leg3(iToken).ExchOrdID)
             End If
