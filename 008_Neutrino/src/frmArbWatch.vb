@@ -117,6 +117,7 @@ Public Class frmArbWatch
         oItem(cCOLSTATE) = If(objArb.Pause, "Paused", If(objArb.StratStopped, "Stopped", "Running"))
         oItem.StyleNew.BackColor = If(objArb.Pause, Color.Yellow, If(objArb.StratStopped, Color.Orange, Color.DarkGreen))
         oItem.StyleNew.ForeColor = If(oItem.StyleNew.BackColor = Color.DarkGreen, Color.White, Color.Black)
+        If oItem IsNot SelRow() Then Exit Sub
         btnPause.Text = If(objArb.Pause, "Continue", "Pause")
         btnStop.Text = If(objArb.StratStopped, "Restart", "Stop Algo")
     End Sub
@@ -200,12 +201,10 @@ Public Class frmArbWatch
         Try
             Dim objArb As clsArb = SelArb()
             If objArb Is Nothing Then Exit Sub
-            If btnStop.Text = "Restart" Then
+            If objArb.StratStopped Then
                 objArb.ReStartStrat()
-                btnStop.Text = "Stop Algo"
             Else
                 objArb.StopStrat()
-                btnStop.Text = "Restart"
             End If
             ShowRow(SelRow())
         Catch ex As Exception
