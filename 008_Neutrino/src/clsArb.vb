@@ -951,9 +951,6 @@ Public Class clsArb
     End Sub
 
     ''' <summary>
-    ''' Adds a completed leg's fill to the signed share count of its exchange.
-    ''' </summary>
-    ''' <summary>
     ''' The pair's fills count in the positions, as in OnTrade, before Leg3 unwinds the excess.
     ''' </summary>
     Private Sub CountPairFills()
@@ -961,6 +958,9 @@ Public Class clsArb
         AddExchPosn(m_Leg1) : AddExchPosn(m_Leg2)
     End Sub
 
+    ''' <summary>
+    ''' Adds a completed leg's fill to the signed share count of its exchange.
+    ''' </summary>
     Private Sub AddExchPosn(ByVal stLeg As TinyOrdPkt)
         If stLeg.Exch = ExchSegment.NSECash Then
             If stLeg.OrdTyp = eOrderType.Buy Then
