@@ -4,6 +4,19 @@ Imports Xunit
 
 Public Class MarketWatchTests
 
+    ' A market watch in the main window with the scrips given, as File > New Market Watch and
+    ' Add Scrip make it; called on the window thread.
+    Friend Shared Function NewWatch(ByVal ParamArray auTokens() As UInteger) As frmMarketWatch
+        Dim frmMW As New frmMarketWatch(0)
+        frmMW.RestoreTokens = False
+        frmMW.MdiParent = g_objMDINeutrino
+        frmMW.Show()
+        For Each uToken As UInteger In auTokens
+            frmMW.AddScrip2MW(uToken)
+        Next
+        Return frmMW
+    End Function
+
     <Fact>
     Public Sub MarketWatch_AddTwoTokensRemoveOne_LeavesOneRowWithTheOther()
         Program.CreateGlobals()
@@ -60,14 +73,7 @@ Public Class MarketWatchStockListTests
     Public Sub MarketWatch_LoadStockListIntoAWatchWithRows_AppendsTheList()
         m_oSession.LogIn()
         NeutrinoSession.WaitFor(Function() g_objSL IsNot Nothing AndAlso g_objSL.GetValue("<<NIFTY IT>>") IsNot Nothing, "index groups as stock lists")
-        Dim frm As frmMarketWatch = NeutrinoSession.OnUI(Function()
-                                                             Dim frmMW As New frmMarketWatch(0)
-                                                             frmMW.RestoreTokens = False
-                                                             frmMW.MdiParent = g_objMDINeutrino
-                                                             frmMW.Show()
-                                                             frmMW.AddScrip2MW(2885UI)
-                                                             Return frmMW
-                                                         End Function)
+        Dim frm As frmMarketWatch = NeutrinoSession.OnUI(Function() MarketWatchTests.NewWatch(2885UI))
         Try
             ' Load StockList (Ctrl+L): the list <<NIFTY IT>>, then Append and OK.
             g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub() MdiTests.Ctl(Of ToolStripMenuItem)(frm, "mnuLoadStockList").PerformClick()))

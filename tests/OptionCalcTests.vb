@@ -26,11 +26,7 @@ Public Class OptionCalcTests
         Try
             ' A market watch with the call's row selected, then Market > Option Calculator (Ctrl+PgUp).
             NeutrinoSession.OnUI(Function()
-                                     Dim frmMW As New frmMarketWatch(0)
-                                     frmMW.RestoreTokens = False
-                                     frmMW.MdiParent = g_objMDINeutrino
-                                     frmMW.Show()
-                                     frmMW.AddScrip2MW(NIFTY_CE_19800)
+                                     Dim frmMW As frmMarketWatch = MarketWatchTests.NewWatch(NIFTY_CE_19800)
                                      Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frmMW, "cfgMarketWatch")
                                      grid.Row = grid.Rows.Fixed
                                      frmMW.Activate()

@@ -28,18 +28,24 @@ Public Class OrderTests
     ' Places an order as OpenOrderForm opens the form from a market watch row, then Place (and
     ' Confirm where the preferences ask for it); a refusal would show a message box, so the
     ' clicks are posted.
-    Friend Shared Function PlaceOrder(ByVal uToken As UInteger, ByVal OrdType As eOrderType, ByVal sQty As String, ByVal sPrice As String, Optional ByVal sTrigger As String = "") As frmOrder
+    Friend Shared Function PlaceOrder(ByVal uToken As UInteger, ByVal OrdType As eOrderType, ByVal sQty As String, ByVal sPrice As String, Optional ByVal sTrigger As String = "", Optional ByVal sBracketTicks As String = "") As frmOrder
         Dim frm As frmOrder = Nothing
         NeutrinoSession.OnUI(Function()
                                  frm = New frmOrder(New Drawing.Rectangle)
                                  frm.Token = uToken
                                  frm.RequestType = eRequestType.Place
                                  frm.OrderType = OrdType
+                                 frm.IsOCOOrder = sBracketTicks <> ""
                                  frm.MdiParent = g_objMDINeutrino
                                  frm.Show()
                                  frm.Controls.Find("xtbQty", True)(0).Text = sQty
                                  frm.Controls.Find("xtbLimitPrice", True)(0).Text = sPrice
                                  frm.Controls.Find("xtbTriggerPrice", True)(0).Text = sTrigger
+                                 ' Alt+F1's bracket order: take-profit and stop-loss that many ticks from the trade.
+                                 For Each sLeg As String In If(frm.IsOCOOrder, New String() {"TP", "SL"}, New String() {})
+                                     CType(frm.Controls.Find("opt" & sLeg & "Ticks", True)(0), RadioButton).Checked = True
+                                     frm.Controls.Find("xtb" & sLeg & "PrTicks", True)(0).Text = sBracketTicks
+                                 Next
                                  Return True
                              End Function)
         g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub()
@@ -124,15 +130,7 @@ Public Class OrderTests
     Public Sub Order_PlacedFromAnOpenFormAfterAnotherScripIsPicked_IsForTheScripTheFormShows()
         m_oSession.LogIn()
         NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded AndAlso g_objScripMaster.GetScripData(ITC).Length > 0, "masters and books")
-        Dim frmMW As frmMarketWatch = NeutrinoSession.OnUI(Function()
-                                                               Dim frm As New frmMarketWatch(0)
-                                                               frm.RestoreTokens = False
-                                                               frm.MdiParent = g_objMDINeutrino
-                                                               frm.Show()
-                                                               frm.AddScrip2MW(SBIN)
-                                                               frm.AddScrip2MW(ITC)
-                                                               Return frm
-                                                           End Function)
+        Dim frmMW As frmMarketWatch = NeutrinoSession.OnUI(Function() MarketWatchTests.NewWatch(SBIN, ITC))
         Try
             ' F1 on the SBIN row; with that form open, F2 on the ITC row; a sell of 1 at 520 (over
             ' the market, so it stays open).
@@ -169,24 +167,9 @@ Public Class OrderTests
         NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded AndAlso g_objScripMaster.GetScripData(SBIN).Length > 0, "masters and books")
         Dim fnSells As Func(Of DataRow()) = Function() NeutrinoSession.OnUI(Function() g_objOrderBook.GetAllOrders.Where(Function(r) Conv2UInt(r("ScripCode")) = SBIN AndAlso Conv2Str(r("BS")) = "S").ToArray)
         Dim iSells As Integer = fnSells().Length
-        ' As Alt+F1 opens the form: buy 1 SBIN at market; once it trades the stand-in places the
-        ' take-profit and the stop-loss sell, 200 ticks either side of the trade.
-        Dim frm As frmOrder = NeutrinoSession.OnUI(Function()
-                                                       Dim f As New frmOrder(New Drawing.Rectangle) With {.Token = SBIN, .RequestType = eRequestType.Place, .OrderType = eOrderType.Buy, .IsOCOOrder = True, .MdiParent = g_objMDINeutrino}
-                                                       f.Show()
-                                                       f.Controls.Find("xtbQty", True)(0).Text = "1"
-                                                       f.Controls.Find("xtbLimitPrice", True)(0).Text = "0"
-                                                       For Each sLeg As String In New String() {"TP", "SL"}
-                                                           CType(f.Controls.Find("opt" & sLeg & "Ticks", True)(0), RadioButton).Checked = True
-                                                           f.Controls.Find("xtb" & sLeg & "PrTicks", True)(0).Text = "200"
-                                                       Next
-                                                       Return f
-                                                   End Function)
-        g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub()
-                                                           CType(frm.Controls.Find("btnPlace", True)(0), Button).PerformClick()
-                                                           Dim btnConfirm As Button = CType(frm.Controls.Find("btnConfirm", True)(0), Button)
-                                                           If btnConfirm.Visible Then btnConfirm.PerformClick()
-                                                       End Sub))
+        ' Alt+F1: buy 1 SBIN at market; once it trades the stand-in places the take-profit and the
+        ' stop-loss sell, 200 ticks either side of the trade.
+        PlaceOrder(SBIN, eOrderType.Buy, "1", "0", "", "200")
         NeutrinoSession.WaitFor(Function() fnSells().Length = iSells + 2, "both exit legs in the order book")
         Assert.Single(fnSells().Skip(iSells), Function(r) Conv2Str(r("WithSL")) = "Y" OrElse Conv2Str(r("SLTrgrd")) = "Y")
     End Sub

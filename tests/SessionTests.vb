@@ -80,14 +80,7 @@ Public Class SessionTests
         NeutrinoSession.WaitFor(Function() g_acsClientCodes.Length > 0, "DEMO1's mapped clients")
         ' Books > Margin, and a watch with RELIANCE whose close at logout asks about its list.
         ClickMenu("mnuReports_Margin")
-        NeutrinoSession.OnUI(Function()
-                                 Dim frmMW As New frmMarketWatch(0)
-                                 frmMW.RestoreTokens = False
-                                 frmMW.MdiParent = g_objMDINeutrino
-                                 frmMW.Show()
-                                 frmMW.AddScrip2MW(2885UI)
-                                 Return True
-                             End Function)
+        NeutrinoSession.OnUI(Function() MarketWatchTests.NewWatch(2885UI))
         ' Market > Market Alerts; RELIANCE (2885), Price > 3000, Add.
         ClickMenu("mnuMarket_MarketAlerts")
         Dim cmbCond As ComboBox = Nothing
