@@ -25,9 +25,7 @@ Public Class OrderTests
         Return NeutrinoSession.OnUI(Function() g_objNetPosn.GetNetPosn(SBIN).Sum(Function(r) CInt(r("NetQty"))))
     End Function
 
-    ' Places an order as OpenOrderForm opens the form from a market watch row, then Place (and
-    ' Confirm where the preferences ask for it); a refusal would show a message box, so the
-    ' clicks are posted.
+    ' Places an order as OpenOrderForm opens the form from a market watch row, then ClickPlace.
     Friend Shared Function PlaceOrder(ByVal uToken As UInteger, ByVal OrdType As eOrderType, ByVal sQty As String, ByVal sPrice As String, Optional ByVal sTrigger As String = "", Optional ByVal sBracketTicks As String = "") As frmOrder
         Dim frm As frmOrder = Nothing
         NeutrinoSession.OnUI(Function()
@@ -48,13 +46,18 @@ Public Class OrderTests
                                  Next
                                  Return True
                              End Function)
+        ClickPlace(frm)
+        Return frm
+    End Function
+
+    ' Place, and Confirm where the preferences ask for it; posted, as a refusal shows a message box.
+    Private Shared Sub ClickPlace(ByVal frm As frmOrder)
         g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub()
                                                            CType(frm.Controls.Find("btnPlace", True)(0), Button).PerformClick()
                                                            Dim btnConfirm As Button = CType(frm.Controls.Find("btnConfirm", True)(0), Button)
                                                            If btnConfirm.Visible Then btnConfirm.PerformClick()
                                                        End Sub))
-        Return frm
-    End Function
+    End Sub
 
     <Fact>
     Public Sub Order_FnOQuantityInTheOrderBook_IsWhatWasTyped()
@@ -144,11 +147,7 @@ Public Class OrderTests
                                                             g_objFrmOrder.Controls.Find("xtbLimitPrice", True)(0).Text = "520"
                                                             Return g_objFrmOrder.Controls.Find("txtScrip", True)(0).Text
                                                         End Function)
-            g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub()
-                                                               CType(g_objFrmOrder.Controls.Find("btnPlace", True)(0), Button).PerformClick()
-                                                               Dim btnConfirm As Button = CType(g_objFrmOrder.Controls.Find("btnConfirm", True)(0), Button)
-                                                               If btnConfirm.Visible Then btnConfirm.PerformClick()
-                                                           End Sub))
+            ClickPlace(g_objFrmOrder)
             NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objOrderBook.GetAllOrders.Any(Function(r) Conv2Sng(r("Rate")) = 520 AndAlso Conv2Lng(r("ExchOrderID")) <> 0)), "the order confirmed in the Order Book")
             Assert.Equal("ITC", sShown)
             Assert.All(NeutrinoSession.OnUI(Function() g_objOrderBook.GetAllOrders.Where(Function(r) Conv2Sng(r("Rate")) = 520).ToArray), Sub(r) Assert.Equal(ITC, Conv2UInt(r("scripcode"))))
