@@ -24,7 +24,7 @@ namespace xNeutrinoAdminStructures
                 }
                 else
                 {
-                    Convert2ByteRet = Convert.ToByte(byt ^ BitPosn ^ BitPosn); // Stay
+                    Convert2ByteRet = Convert.ToByte(byt & ~BitPosn); // Stay
                 }
             }
             catch (Exception ex)
@@ -47,7 +47,7 @@ namespace xNeutrinoAdminStructures
                 }
                 else
                 {
-                    Convert2UInt16Ret = Convert.ToUInt16(var1 ^ BitPosn ^ BitPosn); // Stay
+                    Convert2UInt16Ret = Convert.ToUInt16(var1 & ~BitPosn); // Stay
                 }
             }
             catch (Exception ex)
