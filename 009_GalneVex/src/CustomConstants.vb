@@ -3,10 +3,11 @@ Imports System.Runtime.InteropServices
 Partial Public Module Custom
 
     ''' <summary>
-    ''' Widths of the text fields that Custom.9.vb sizes by name. Each equals the literal width the
-    ''' same field has in the structures that spell it out (TradeRequest's properties in
-    ''' Custom.10.vb pad ClientCode to 10, Symbol to 10, Status to 20 and Msg to 100; DelvLoc is 30
-    ''' wide in Custom.14.vb and mdlPMStructures.vb). Changing one changes every record that uses it.
+    ''' Widths of the text fields that Custom.TrdModfDelvMargin.vb sizes by name. Each equals the
+    ''' literal width the same field has in the structures that spell it out (TradeRequest's
+    ''' properties in Custom.RMSTransfer.vb pad ClientCode to 10, Symbol to 10, Status to 20 and Msg
+    ''' to 100; DelvLoc is 30 wide in Custom.ContractsExposure.vb and mdlPMStructures.vb). Changing
+    ''' one changes every record that uses it.
     ''' </summary>
     Public Const cMaxClientCodeLen As Integer = 10
     Public Const cMaxSymLen As Integer = 10
