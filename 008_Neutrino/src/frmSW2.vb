@@ -494,15 +494,15 @@ Public Class frmSW2
         Dim iTime As Int32 = stExchConf._ExchOrderTime
         Dim sEOI As String = stExchConf.ExchOrderID.ToString
         If stExchConf.ReqType = eRequestType.Place Then
-            If MsgCd = 1105 Then
+            If MsgCd = MessageCodes.ExchConf Then
                 objStrat.OnPlaceSuccess(stExchConf.OrderType, -1, stExchConf.BrokerOrderID, sEOI, iTime)
-            ElseIf MsgCd = 1106 Then
+            ElseIf MsgCd = MessageCodes.ExchRej Then
                 objStrat.OnPlaceRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, sEOI, iTime)
             End If
         ElseIf stExchConf.ReqType = eRequestType.Modify Then
-            If MsgCd = 1105 Then
+            If MsgCd = MessageCodes.ExchConf Then
                 objStrat.OnModifySuccess(stExchConf.OrderType, -1, stExchConf.BrokerOrderID, sEOI, iTime)
-            ElseIf MsgCd = 1106 Then
+            ElseIf MsgCd = MessageCodes.ExchRej Then
                 objStrat.OnModifyRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, sEOI, iTime)
             End If
         ElseIf stExchConf.ReqType = eRequestType.Cancel Then

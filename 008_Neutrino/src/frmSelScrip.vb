@@ -9,7 +9,7 @@ Public Class frmSelScrip
     Private Const cMAXROWS As Integer = 500
     Private m_iRowID As Integer
     Private m_abPermit(17) As Boolean
-    Private m_Segment As ExchSegment = CType(-1, ExchSegment)
+    Private m_Segment As ExchSegment = ExchSegment.None
     Private m_hChartWnd As IntPtr
 
     Public Event AddScrip(ByVal sender As Object, ByVal iToken As UInt32, ByVal iRowID As Integer)
@@ -70,10 +70,10 @@ Public Class frmSelScrip
     ''' </summary>
     Public Property MCX() As Boolean
         Get
-            Return SegPermit(CType(4, ExchSegment))
+            Return SegPermit(ExchSegment.MCXComm)
         End Get
         Set(ByVal value As Boolean)
-            SegPermit(CType(4, ExchSegment)) = value
+            SegPermit(ExchSegment.MCXComm) = value
         End Set
     End Property
 

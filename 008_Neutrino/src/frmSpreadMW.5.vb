@@ -145,7 +145,7 @@ Partial Public Class frmSpreadMW
     End Sub
 
     ''' <summary>Up, down or unchanged style for a cell whose value went from OldValue to NewValue.</summary>
-    Private Function GetCellStyle(ByVal OldValue As Double, ByVal NewValue As Double, Optional ByVal Seg As ExchSegment = -1) As CellStyle
+    Private Function GetCellStyle(ByVal OldValue As Double, ByVal NewValue As Double, Optional ByVal Seg As ExchSegment = ExchSegment.None) As CellStyle
         Dim bCurr As Boolean = Seg = ExchSegment.NONMAG Or Seg = ExchSegment.NSECurr
         If NewValue > OldValue Then
             If bCurr Then Return m_UpStyleCurr Else Return m_objGS.UpStyle
