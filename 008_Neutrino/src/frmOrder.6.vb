@@ -51,8 +51,7 @@ Partial Public Class frmOrder
         End Get
         Set(ByVal value As UInt32)
             If m_OrderPacket.Token <> value Then
-                Dim OrdType As eOrderType = m_OrderPacket.OrderType
-                m_OrderPacket = PopOrdPkt(value, g_objScripMaster.GetSegment(value), OrdType, 0)
+                m_OrderPacket = PopOrdPkt(value, g_objScripMaster.GetSegment(value), m_OrderPacket.OrderType, 0)
                 m_OrderPacket.SquareOff = False
             End If
             m_Token = value
