@@ -47,7 +47,7 @@ Public Module mdlMarketStats
                 ' Pivots from each scrip's previous day: the high and low of its last daily bar and its close.
                 Dim stReq As PivotWatchReq = CType(Bytes2Struct(byBody, GetType(PivotWatchReq)), PivotWatchReq)
                 Dim st As New PivotWatch With {.SendComp = stReq.SendComp, .AppSocID = stReq.AppSocID}
-                ReDim st.Data(99)
+                ReDim st.Data(PivotWatch.cNOOFRECS - 1)
                 For i As Integer = 0 To Math.Min(stReq.NoOfScrips, stReq.ScripCode.Length) - 1
                     Dim o As clsMarket.clsScrip = g_objMarket.GetScrip(stReq.ScripCode(i))
                     If o Is Nothing Then Continue For

@@ -160,7 +160,7 @@ Partial Public Class clsOrders
                 Next
             Else
                 m_alCalledConns.Add(oConn)
-                oConn.SendPages(MessageCodes.MktCalls, m_alCalls, 20, Function(a, b) New MktCalls With {.Data = a, .NoOfRecs = CByte(a.Count(Function(c) c.CallID <> 0)), .TotRecs = CShort(m_alCalls.Count), .SendComp = b})
+                oConn.SendPages(MessageCodes.MktCalls, m_alCalls, MktCalls.cNOOFRECS, Function(a, b) New MktCalls With {.Data = a, .NoOfRecs = CByte(a.Count(Function(c) c.CallID <> 0)), .TotRecs = CShort(m_alCalls.Count), .SendComp = b})
             End If
         Next
     End Sub

@@ -96,10 +96,10 @@ Public Module mdlRC
         Dim lContracts As New List(Of String)
         Dim stSumm As New FNOMasterSumm
         stSumm.Segment = Seg
-        ReDim stSumm.Details(499)
+        ReDim stSumm.Details(FNOMasterSumm.cNOOFRECS - 1)
         Dim stDet As New FNOMasterDet
-        ReDim stDet.Details(499)
-        For i As Integer = 0 To Math.Min(lScrips.Count, 500) - 1
+        ReDim stDet.Details(FNOMasterDet.cNOOFRECS - 1)
+        For i As Integer = 0 To Math.Min(lScrips.Count, FNOMasterDet.cNOOFRECS) - 1
             Dim o As clsMarket.clsScrip = lScrips(i)
             Dim sContract As String = o.Symbol & "|" & o.Expiry.ToString("yyyyMMdd")
             If Not lContracts.Contains(sContract) Then
