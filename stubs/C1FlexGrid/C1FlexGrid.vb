@@ -228,7 +228,7 @@ Namespace C1.Win.C1FlexGrid
                 m_Cols.Count = CInt(Val(asHdr(0)))
                 m_Cols.Fixed = CInt(Val(asHdr(1)))
                 If asHdr.Length > 5 AndAlso Val(asHdr(5)) > 0 Then m_Cols.DefaultSize = CInt(Val(asHdr(5)))
-                For Each sCol As String In value.Substring(iPos + 8).Split(ChrW(9))
+                For Each sCol As String In value.Substring(iPos + 8).Split(ControlChars.Tab)
                     Dim iBrace As Integer = sCol.IndexOf("{"c)
                     If iBrace < 0 Then Continue For
                     Dim iCol As Integer = CInt(Val(sCol.Substring(0, iBrace)))
