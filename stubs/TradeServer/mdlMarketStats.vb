@@ -95,8 +95,8 @@ Public Module mdlMarketStats
                 Dim lRows As List(Of MKTCLOSESTATISTICS) = Quotes(ExchSegment.MCXComm).Select(Function(q) New MKTCLOSESTATISTICS With {
                     .ScripCode = q.Token, .OpenPrice = q.OpenRate, .HighPrice = q.High, .LowPrice = q.Low, .ClosePrice = q.LastRate,
                     .TotalQuantityTraded = CInt(q.TotalQty), .TotalValueTraded = q.TotalQty * CDbl(q.AvgRate), .PreviousDaysClosePrice = q.PClose,
-                    .HighestPriceEver = g_objMarket.GetBars(g_objMarket.GetScrip(q.Token)).Max(Function(b) b.High), .LowestPriceEver = g_objMarket.GetBars(g_objMarket.GetScrip(q.Token)).Min(Function(b) b.Low), .LastUpdateTime = CInt(SecondsFrom1980(Now)), .AverageTradedPrice = q.AvgRate,
-                    .DateofMarketStatistics = CInt(SecondsFrom1980(Today)), .SessionID = iSession}).ToList
+                    .HighestPriceEver = g_objMarket.GetBars(g_objMarket.GetScrip(q.Token)).Max(Function(b) b.High), .LowestPriceEver = g_objMarket.GetBars(g_objMarket.GetScrip(q.Token)).Min(Function(b) b.Low), .LastUpdateTime = SecondsFrom1980(Now), .AverageTradedPrice = q.AvgRate,
+                    .DateofMarketStatistics = SecondsFrom1980(Today), .SessionID = iSession}).ToList
                 oConn.SendPages(MessageCodes.MktCloseStats, lRows, MktCloseStatsMM.cNOOFRECS,
                     Function(a, b) New MktCloseStatsMM With {.Data = a, .DownloadComplete = b})
             Case MessageCodes.SPAN_EXP_MGN

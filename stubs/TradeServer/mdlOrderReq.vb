@@ -46,7 +46,7 @@ Partial Public Class clsOrders
             For i As Integer = 0 To m_alTrades.Count - 1
                 Dim st As TradeConf = m_alTrades(i)
                 If st.Token <> stReq.Token OrElse Not SameClient(st.ClientCode, oConn.UserID) Then Continue For
-                If If(aTrdIDs.Length > 0, Not aTrdIDs.Contains(CInt(st.ExchTradeID)), st.ProdType = NewProd) Then Continue For
+                If If(aTrdIDs.Length > 0, Not aTrdIDs.Contains(st.ExchTradeID), st.ProdType = NewProd) Then Continue For
                 st.ProdType = NewProd
                 m_alTrades(i) = st
                 If Not lOrders.Contains(st.ExchOrderID) Then lOrders.Add(st.ExchOrderID)
