@@ -223,12 +223,12 @@ Public Module mdlMarketStats
                 m_htPrev(q.Token) = q
                 If oPrev Is Nothing Then Continue For
                 Dim p As MktWatch = CType(oPrev, MktWatch)
-                Dim f As Action(Of eEvents, Double, eEventType) = Sub(ev, dblVal, evType) lEvents.Add(New xDARTEvent With {.Event = ev, .Segment = q.Segment,
+                Dim fnAddEvent As Action(Of eEvents, Double, eEventType) = Sub(ev, dblVal, evType) lEvents.Add(New xDARTEvent With {.Event = ev, .Segment = q.Segment,
                     .Token = q.Token, .EventVal1 = dblVal, .LastRate = q.LastRate, .DateTime = Now, .EventType = evType, .PChg = (q.LastRate / q.PClose - 1) * 100})
-                If q.High > p.High Then f(eEvents.DayHigh, q.High, eEventType.Bull)
-                If q.Low < p.Low Then f(eEvents.DayLow, q.Low, eEventType.Bear)
-                If p.LastRate <= p.AvgRate AndAlso q.LastRate > q.AvgRate Then f(eEvents.CrossAboveVWAP, q.AvgRate, eEventType.Bull)
-                If p.LastRate >= p.AvgRate AndAlso q.LastRate < q.AvgRate Then f(eEvents.CrossBelowVWAP, q.AvgRate, eEventType.Bear)
+                If q.High > p.High Then fnAddEvent(eEvents.DayHigh, q.High, eEventType.Bull)
+                If q.Low < p.Low Then fnAddEvent(eEvents.DayLow, q.Low, eEventType.Bear)
+                If p.LastRate <= p.AvgRate AndAlso q.LastRate > q.AvgRate Then fnAddEvent(eEvents.CrossAboveVWAP, q.AvgRate, eEventType.Bull)
+                If p.LastRate >= p.AvgRate AndAlso q.LastRate < q.AvgRate Then fnAddEvent(eEvents.CrossBelowVWAP, q.AvgRate, eEventType.Bear)
             Next
         Next
         Return lEvents
