@@ -34,16 +34,16 @@ Public Class OptionCalcTests
                                      Return True
                                  End Function)
             Dim frm As frmBlackScholes = g_ofrmOptCalc
-            Dim txt As Func(Of String, String) = Function(sName) MdiTests.Ctl(Of TextBox)(frm, sName).Text
+            Dim fnText As Func(Of String, String) = Function(sName) MdiTests.Ctl(Of TextBox)(frm, sName).Text
             Dim cfg As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "cfgResult")
             Dim fnTheo As Func(Of Integer, String) = Function(i) If(cfg(cfg.Rows.Fixed + i, "Theo") Is Nothing, "", CDbl(cfg(cfg.Rows.Fixed + i, "Theo")).ToString("0.00"))
-            NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() Val(txt("txtSpot")) > 0 AndAlso fnTheo(0) <> ""), "underlying's rate and a result")
+            NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() Val(fnText("txtSpot")) > 0 AndAlso fnTheo(0) <> ""), "underlying's rate and a result")
 
             NeutrinoSession.OnUI(Function()
                                      Assert.Equal(NIFTY_CE_19800, frm.CallToken)
                                      Assert.Equal(NIFTY_PE_19800, frm.PutToken)
-                                     Assert.Equal(19800.0, Val(txt("txtStrike")))
-                                     Assert.Equal((TradeServer.mdlMain.g_objMarket.GetScrip(NIFTY_CE_19800).Expiry - Date.Today).TotalDays, Val(txt("txtDays")))
+                                     Assert.Equal(19800.0, Val(fnText("txtStrike")))
+                                     Assert.Equal((TradeServer.mdlMain.g_objMarket.GetScrip(NIFTY_CE_19800).Expiry - Date.Today).TotalDays, Val(fnText("txtDays")))
                                      Return True
                                  End Function)
         Finally

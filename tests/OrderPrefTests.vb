@@ -13,10 +13,10 @@ Public Class OrderPrefTests
         GetType(frmPreferences).GetField("m_sPrefFile", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(frm, sFile)
     End Sub
 
-    ' Lets the queued work and the Invokes back onto this thread run until bDone says so.
-    Private Shared Sub PumpUntil(ByVal bDone As Func(Of Boolean))
+    ' Lets the queued work and the Invokes back onto this thread run until fnDone says so.
+    Private Shared Sub PumpUntil(ByVal fnDone As Func(Of Boolean))
         Dim dtEnd As DateTime = Now.AddSeconds(10)
-        While Not bDone() AndAlso Now < dtEnd
+        While Not fnDone() AndAlso Now < dtEnd
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         End While
