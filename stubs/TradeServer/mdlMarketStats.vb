@@ -47,7 +47,7 @@ Public Module mdlMarketStats
                 ' Pivots from each scrip's previous day: the high and low of its last daily bar and its close.
                 Dim stReq As PivotWatchReq = CType(Bytes2Struct(byBody, GetType(PivotWatchReq)), PivotWatchReq)
                 Dim st As New PivotWatch With {.SendComp = stReq.SendComp, .AppSocID = stReq.AppSocID}
-                ReDim st.Data(99)
+                ReDim st.Data(PivotWatch.cNOOFRECS - 1)
                 For i As Integer = 0 To Math.Min(stReq.NoOfScrips, stReq.ScripCode.Length) - 1
                     Dim o As clsMarket.clsScrip = g_objMarket.GetScrip(stReq.ScripCode(i))
                     If o Is Nothing Then Continue For
@@ -95,8 +95,8 @@ Public Module mdlMarketStats
                 Dim lRows As List(Of MKTCLOSESTATISTICS) = Quotes(ExchSegment.MCXComm).Select(Function(q) New MKTCLOSESTATISTICS With {
                     .ScripCode = q.Token, .OpenPrice = q.OpenRate, .HighPrice = q.High, .LowPrice = q.Low, .ClosePrice = q.LastRate,
                     .TotalQuantityTraded = CInt(q.TotalQty), .TotalValueTraded = q.TotalQty * CDbl(q.AvgRate), .PreviousDaysClosePrice = q.PClose,
-                    .HighestPriceEver = g_objMarket.GetBars(g_objMarket.GetScrip(q.Token)).Max(Function(b) b.High), .LowestPriceEver = g_objMarket.GetBars(g_objMarket.GetScrip(q.Token)).Min(Function(b) b.Low), .LastUpdateTime = CInt(SecondsFrom1980(Now)), .AverageTradedPrice = q.AvgRate,
-                    .DateofMarketStatistics = CInt(SecondsFrom1980(Today)), .SessionID = iSession}).ToList
+                    .HighestPriceEver = g_objMarket.GetBars(g_objMarket.GetScrip(q.Token)).Max(Function(b) b.High), .LowestPriceEver = g_objMarket.GetBars(g_objMarket.GetScrip(q.Token)).Min(Function(b) b.Low), .LastUpdateTime = SecondsFrom1980(Now), .AverageTradedPrice = q.AvgRate,
+                    .DateofMarketStatistics = SecondsFrom1980(Today), .SessionID = iSession}).ToList
                 oConn.SendPages(MessageCodes.MktCloseStats, lRows, MktCloseStatsMM.cNOOFRECS,
                     Function(a, b) New MktCloseStatsMM With {.Data = a, .DownloadComplete = b})
             Case MessageCodes.SPAN_EXP_MGN
@@ -223,12 +223,12 @@ Public Module mdlMarketStats
                 m_htPrev(q.Token) = q
                 If oPrev Is Nothing Then Continue For
                 Dim p As MktWatch = CType(oPrev, MktWatch)
-                Dim f As Action(Of eEvents, Double, eEventType) = Sub(ev, dblVal, evType) lEvents.Add(New xDARTEvent With {.Event = ev, .Segment = q.Segment,
+                Dim fnAddEvent As Action(Of eEvents, Double, eEventType) = Sub(ev, dblVal, evType) lEvents.Add(New xDARTEvent With {.Event = ev, .Segment = q.Segment,
                     .Token = q.Token, .EventVal1 = dblVal, .LastRate = q.LastRate, .DateTime = Now, .EventType = evType, .PChg = (q.LastRate / q.PClose - 1) * 100})
-                If q.High > p.High Then f(eEvents.DayHigh, q.High, eEventType.Bull)
-                If q.Low < p.Low Then f(eEvents.DayLow, q.Low, eEventType.Bear)
-                If p.LastRate <= p.AvgRate AndAlso q.LastRate > q.AvgRate Then f(eEvents.CrossAboveVWAP, q.AvgRate, eEventType.Bull)
-                If p.LastRate >= p.AvgRate AndAlso q.LastRate < q.AvgRate Then f(eEvents.CrossBelowVWAP, q.AvgRate, eEventType.Bear)
+                If q.High > p.High Then fnAddEvent(eEvents.DayHigh, q.High, eEventType.Bull)
+                If q.Low < p.Low Then fnAddEvent(eEvents.DayLow, q.Low, eEventType.Bear)
+                If p.LastRate <= p.AvgRate AndAlso q.LastRate > q.AvgRate Then fnAddEvent(eEvents.CrossAboveVWAP, q.AvgRate, eEventType.Bull)
+                If p.LastRate >= p.AvgRate AndAlso q.LastRate < q.AvgRate Then fnAddEvent(eEvents.CrossBelowVWAP, q.AvgRate, eEventType.Bear)
             Next
         Next
         Return lEvents
