@@ -34,13 +34,11 @@ Public Class clsOrderBook : Inherits clsReports
     End Property
 
     Dim m_iCnt As Integer
-    ''--NEUT-1925
     Public ReadOnly Property OrdersPendingConf() As Integer
         Get
             Return GetAllOrdersPendingConf.Length
         End Get
     End Property
-    ''--NEUT-1925
     Public ReadOnly Property dtCopy() As DataTable
         Get
             Try
@@ -162,7 +160,6 @@ Public Class clsOrderBook : Inherits clsReports
                     dr.Item("OrderQty") = stOrderPacket.OrderQty + stOrderPacket.OldTradedQty
                     dr.Item("PendQty") = stOrderPacket.OrderQty
                     dr.Item("Rate") = stOrderPacket.OrderPrice
-                    'NEUT-2118
                     If stOrderPacket.AtMarket Then
                         dr.Item("AtMkt") = "Y"
                     Else
@@ -271,7 +268,6 @@ Public Class clsOrderBook : Inherits clsReports
             dr.Item("TriggerRate") = stOrdPktDet.TriggerPrice
             dr.Item("SLTrgrd") = IIf(stOrdPktDet.SLTriggered, "Y", "N")
             dr.Item("TradedQty") = stOrdPktDet.TrdQty
-            'NEUT-2118
             If stOrdPktDet.Status = "Placed" Then
                 stOrdPktDet.Status = "Pending"
             End If
@@ -461,7 +457,7 @@ Public Class clsOrderBook : Inherits clsReports
             m_bInProcess = True
             Dim sFilter As String
             sFilter = "LocalOrderID='" & stOER.LocalOrderID.ToString & "' AND ClientCode='" & _
-                stOER.ClientCode & "' AND Status='Sent to Broker'"  ''NEUT-2014
+                stOER.ClientCode & "' AND Status='Sent to Broker'"
 
             Dim dr() As DataRow
             dr = dt.Select(sFilter)
@@ -496,7 +492,7 @@ Public Class clsOrderBook : Inherits clsReports
             m_bInProcess = True
             Dim sFilter As String
             sFilter = "LocalOrderID='" & stOER.LocalOrderID.ToString & "' AND ClientCode='" & _
-                stOER.ClientCode & "' AND Status='Sent to Broker'"  ''NEUT-2014
+                stOER.ClientCode & "' AND Status='Sent to Broker'"
 
             Dim dr() As DataRow
             dr = dt.Select(sFilter)
@@ -530,14 +526,14 @@ Public Class clsOrderBook : Inherits clsReports
             m_bInProcess = True
             Dim sFilter As String
             sFilter = "BrokerOrderId='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & _
-                stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Sent to ExchConn' OR Status='Received by Broker' OR Status='Sent to Exchange' OR Status='Unconfirmed' OR Status='Cancelled')"  ''NEUT-2014
+                stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Sent to ExchConn' OR Status='Received by Broker' OR Status='Sent to Exchange' OR Status='Unconfirmed' OR Status='Cancelled')"
             Dim dr() As DataRow
             dr = dt.Select(sFilter)
             ' If no row matches on the broker order id, the search is repeated on the local order
             ' id with the same status list.
             If IsNothing(dr) OrElse dr.Length = 0 Then
                 sFilter = "LocalOrderID='" & stRecd.LocalOrderID.ToString & "' AND ClientCode='" &
-                    stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Sent to ExchConn' OR Status='Received by Broker' OR Status='Sent to Exchange' OR Status='Unconfirmed' OR Status='Cancelled')"  ''NEUT-2014
+                    stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Sent to ExchConn' OR Status='Received by Broker' OR Status='Sent to Exchange' OR Status='Unconfirmed' OR Status='Cancelled')"
                 dr = dt.Select(sFilter)
             End If
             If dr.GetUpperBound(0) >= 0 Then
@@ -586,7 +582,7 @@ Public Class clsOrderBook : Inherits clsReports
             m_bInProcess = True
             Dim sFilter As String
             sFilter = "LocalOrderID='" & stRecd.LocalOrderID.ToString & "' AND ClientCode='" & _
-                stRecd.ClientCode & "' AND Status='Sent to Broker'"  ''NEUT-2014
+                stRecd.ClientCode & "' AND Status='Sent to Broker'"
             Dim dr() As DataRow
             dr = dt.Select(sFilter)
             If dr.GetUpperBound(0) >= 0 Then
@@ -628,7 +624,7 @@ Public Class clsOrderBook : Inherits clsReports
             m_bInProcess = True
             Dim sFilter As String
             sFilter = "LocalOrderID='" & stRecd.LocalOrderID.ToString & "' AND ClientCode='" &
-                stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Received by Broker')" ''NEUT-2014
+                stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Received by Broker')"
             Dim dr() As DataRow
             dr = dt.Select(sFilter)
             If dr.GetUpperBound(0) >= 0 Then
@@ -644,7 +640,6 @@ Public Class clsOrderBook : Inherits clsReports
                 stECReq.BrokerOrderTime = stRecd.BrokerOrderTime
                 stECReq.StratID = stRecd.StratID
                 stECReq.PreMarket = stRecd.PreMarket
-                'NEUT-2118
                 If stRecd.Status = 0 Then
                     If stECReq.PreMarket Then
                         If stECReq.ReqType = eRequestType.Cancel Then
@@ -668,7 +663,6 @@ Public Class clsOrderBook : Inherits clsReports
                     ' back, but Status is left as it was.
                     If stRecd.Status = 1 Then
 
-                        ''--NEUT-1549
                         GoTo Edn
                     Else
                         dr(0).Item("Status") = "Rejected by Broker"
@@ -705,7 +699,7 @@ Edn:
             m_bInProcess = True
             Dim sFilter As String
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & _
-                stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Broker' OR Status='Unconfirmed')" ''NEUT-2014
+                stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Broker' OR Status='Unconfirmed')"
             Dim dr() As DataRow
             dr = dt.Select(sFilter)
             If dr.GetUpperBound(0) >= 0 Then
@@ -738,7 +732,6 @@ Edn:
                 If (sStatus = "Placed" OrElse sStatus = "Frozen" OrElse sStatus = "Rejected By Exchange" OrElse _
                     sStatus = "Modified" OrElse sStatus = "Partly Executed" OrElse sStatus = "Fully Executed" OrElse _
                     sStatus = "Cancelled" OrElse sStatus = "StopLoss Triggered") = False Then
-                    ''--NEUT-2014
                     m_LastUpdatedRow = dr(0)
                     dr1 = dr(0)
                     Dim stECReq As OrderRequest = CType(IIf(dr(0).Item("userdata") Is Nothing, Nothing, dr(0).Item("userdata")), OrderRequest)
@@ -810,15 +803,14 @@ Edn:
                 sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND "
             End If
 
-            sFilter = sFilter & " ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Exchange' OR Status='Frozen' OR Status='Sent to Broker' OR Status='Placed' OR Status='Modified' OR Status='StopLoss Triggered' OR Status='Unconfirmed' OR Status='Xmitted'"  ''NEUT-2014
+            sFilter = sFilter & " ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Exchange' OR Status='Frozen' OR Status='Sent to Broker' OR Status='Placed' OR Status='Modified' OR Status='StopLoss Triggered' OR Status='Unconfirmed' OR Status='Xmitted'"
 
-            'NEUT-1503
             If stRecd.ReqType = eRequestType.Modify Then
                 sFilter = sFilter & " OR Status='Fully Executed' OR Status='Partly Executed'"
             ElseIf stRecd.ReqType = eRequestType.Cancel Then
                 sFilter = sFilter & " OR Status='Fully Executed' OR Status='Partly Executed'"
             End If
-            sFilter = sFilter & ")"  ''NEUT-2014
+            sFilter = sFilter & ")"
             dr = dt.Select(sFilter)
             g_oTest.Add(sFilter)
             If dr.Length = 0 Then
@@ -833,15 +825,12 @@ Edn:
                            "' AND ClientCode='" & stRecd.ClientCode & "'"
                     dr = dt.Select(sFilter)
                 Else
-                    'NEUT-1503
-                    If stRecd.ReqType = eRequestType.Cancel Then 'NEUT-1503 here exchOrderid was CType(stRecd.IMOrderID... corrected 20Sep2012
-                        'NEUT-1503
+                    If stRecd.ReqType = eRequestType.Cancel Then 'here exchOrderid was CType(stRecd.IMOrderID... corrected 20Sep2012
                         sFilter = "ClientCode='" & stRecd.ClientCode & "' AND ExchOrderId ='" & stRecd.ExchOrderID & "'"
                         ' Sorted by BrokerOrderid descending, so dr(0) is the row with the highest
                         ' broker id for this exchange order.
                         dr = dt.Select(sFilter, "BrokerOrderid desc")
-                    ElseIf stRecd.ReqType = eRequestType.Modify Then 'NEUT-1125 here exchOrderid was CType(stRecd.IMOrderID... corrected 20Sep2012
-                        ''--NEUT-1526
+                    ElseIf stRecd.ReqType = eRequestType.Modify Then 'here exchOrderid was CType(stRecd.IMOrderID... corrected 20Sep2012
                         sFilter = "ClientCode='" & stRecd.ClientCode & "' AND ExchOrderId ='" & stRecd.ExchOrderID & "'"
                         dr = dt.Select(sFilter)
                         ' A rejected modify found through this fallback sets bFrozen, so the
@@ -919,7 +908,6 @@ Edn:
                         ElseIf stRecd.ReqType = eRequestType.Modify Then
                             dr(0).Item("Status") = "Modified"
                         ElseIf stRecd.ReqType = eRequestType.Cancel Then
-                            ''--NEUT-1526
                             dr(0).Item("Status") = "Cancelled"
                             dr(0).Item("PendQty") = 0
                             stECReq.PendQty = 0
@@ -1021,7 +1009,7 @@ Edn:
             Dim dr As DataRow()
             Dim sFilter As String
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & _
-                stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Exchange' OR Status='Frozen' OR Status='Sent to Broker' OR Status='Placed' OR Status = 'Modified' OR Status='Unconfirmed')" ''NEUT-2014
+                stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Exchange' OR Status='Frozen' OR Status='Sent to Broker' OR Status='Placed' OR Status = 'Modified' OR Status='Unconfirmed')"
             dr = dt.Select(sFilter)
             If dr.GetUpperBound(0) >= 0 Then
                 Dim stECReq As OrderRequest = CType(IIf(dr(0).Item("userdata") Is Nothing, Nothing, dr(0).Item("userdata")), OrderRequest)
@@ -1066,7 +1054,7 @@ Edn:
             Dim dr As DataRow()
             Dim sFilter As String
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & _
-                stRecd.ClientCode & "' AND (Status='Placed' OR Status='Modified' OR Status='Sent to Exchange')" ''NEUT-2014
+                stRecd.ClientCode & "' AND (Status='Placed' OR Status='Modified' OR Status='Sent to Exchange')"
 
             dr = dt.Select(sFilter)
             If dr.GetUpperBound(0) >= 0 Then
@@ -1144,7 +1132,6 @@ Edn:
                 End If
 
                 dr(0).Item("LastExchTime") = stRecd.ExchTradeTime
-                ''--NEUT-2119
                 dr(0).Item("AvgTrdRate") = frmReport.GetAvgTrdRate(Conv2Int(dr(0).Item("TradedQty")), Conv2Sng(dr(0).Item("AvgTrdRate")), stRecd.TrdQty, stRecd.TrdPrice)
                 dr(0).Item("TradedQty") = Conv2Int(dr(0).Item("TradedQty")) + stRecd.TrdQty
                 ' An at-market order takes the latest trade price as its rate.
@@ -1152,7 +1139,6 @@ Edn:
                     stECReq.LimitPrice = stRecd.TrdPrice
                     dr(0).Item("Rate") = stRecd.TrdPrice
                 End If
-                ''--NEUT-2119
                 dr(0).Item("PendQty") = Conv2Int(dr(0).Item("PendQty")) - stRecd.TrdQty
                 If MsgCd <> MessageCodes.RMSRCON_TRADE_STOPLOSS_TRIGGERED Then
                     ' A trade on a Cancelled or Killed row updates its quantities but keeps that
@@ -1350,7 +1336,7 @@ Edn:
         Try
             Dim dr() As DataRow
             Dim sFilter As String
-            sFilter = "Status='Placed' OR Status='Partly Executed' OR Status='Modified' OR Status='Placed' OR Status='StopLoss Triggered' OR Status='Sent to Exchange'"  ''NEUT-2014
+            sFilter = "Status='Placed' OR Status='Partly Executed' OR Status='Modified' OR Status='Placed' OR Status='StopLoss Triggered' OR Status='Sent to Exchange'"
             dr = dt.Select(sFilter)
             Return dr
         Catch ex As Exception
@@ -1358,11 +1344,9 @@ Edn:
             Return {}
         End Try
     End Function
-    ''--NEUT-1925
     Public Function GetAllOrdersPendingConf() As DataRow()
         Try
             Dim dr() As DataRow
-            ''--NEUT-1561
             Dim sFilter As String = "Status='Sent to Broker' OR Status='Received by Broker' OR Status='Sent to ExchConn' OR Status='Sent to Exchange'"
             dr = dt.Select(sFilter)
             Return dr
@@ -1406,7 +1390,7 @@ Edn:
         Try
             Dim dr() As DataRow
             Dim sFilter As String
-            sFilter = "(Status='Placed' OR Status='Partly Executed' OR Status='Modified' OR Status='Placed' OR Status='StopLoss Triggered') and Rate=" & sngRate  ''NEUT-2014
+            sFilter = "(Status='Placed' OR Status='Partly Executed' OR Status='Modified' OR Status='Placed' OR Status='StopLoss Triggered') and Rate=" & sngRate
             dr = dt.Select(sFilter)
             Return dr
         Catch ex As Exception
@@ -1440,7 +1424,7 @@ Edn:
             Dim dr() As DataRow
             Dim sFilter, sBS As String
             sBS = GetOrderType(OrdTyp).Substring(0, 1)
-            sFilter = "BS='" & sBS & "' AND Rate=" & sngOrdPrice & " AND (Status='Placed' or Status='Modified' or Status='Partly Executed') " ''NEUT-2014
+            sFilter = "BS='" & sBS & "' AND Rate=" & sngOrdPrice & " AND (Status='Placed' or Status='Modified' or Status='Partly Executed') "
             dr = dt.Select(sFilter)
             If (dr.Length > 0 AndAlso Not dr(0) Is Nothing) Then
                 Return CType(IIf(dr(0).Item("userdata") Is Nothing, Nothing, dr(0).Item("userdata")), Custom.OrderRequest)
@@ -1547,7 +1531,6 @@ Edn:
     ''' read by CreateLocalDT and the Select filters throughout the class.
     ''' </summary>
     Public Sub CreateDt()
-        ''--NEUT-2016
         Try
             If dt Is Nothing Then dt = New DataTable("OrderBook")
             Dim arrFlds(,) As Object = {{"ClientCode", GetType(String), 10}, {"ClientName", GetType(String), 50}, {"Exch", GetType(String), 1}, {"ExchType", GetType(String), 1}, {"ScripCode", GetType(Double), 10}, {"Name", GetType(String), 50}, {"BS", GetType(String), 1}, {"OrderQty", GetType(Integer), 4}, {"Rate", GetType(Single), 4}, {"AtMkt", GetType(String), 1}, {"WithSL", GetType(String), 1}, {"TriggerRate", GetType(Single), 4}, {"SLTrgrd", GetType(String), 1}, {"TradedQty", GetType(Integer), 4}, {"AvgTrdRate", GetType(Single), 4}, {"Status", GetType(String), 35}, {"PendQty", GetType(Integer), 4}, {"DiscQty", GetType(Integer), 4}, {"BrokerOrderID", GetType(ULong), 4}, {"BrokerOrderTime", GetType(Date), 8}, {"ExchOrderID", GetType(String), 20}, {"LastExchTime", GetType(Date), 8}, {"OrderReqCode", GetType(String), 10}, {"Owner", GetType(String), 10}, {"LocalOrderID", GetType(Integer), 4}, {"LocalOrderTime", GetType(Date), 8}, {"RequestType", GetType(Integer), 4}, {"Reason", GetType(String), 100}, {"ExchReplyCode", GetType(Integer), 4}, {"ExchErrorCode", GetType(Integer), 4}, {"ExchReasonCode", GetType(Integer), 4}, {"AfterHours", GetType(String), 1}, {"AHProcess", GetType(String), 1}, {"OldOrderStatus", GetType(String), 35}, {"OldOrderQty", GetType(Integer), 4}, {"OldDiscQty", GetType(Integer), 4}, {"OldRate", GetType(Single), 4}, {"OldPendQty", GetType(Integer), 4}, {"OldWithSL", GetType(String), 1}, {"OldTriggerRate", GetType(Single), 4}, {"OldBrokerOrderID", GetType(ULong), 8}, {"LocalStratID", GetType(Integer), 4}, {"StratID", GetType(Integer), 4}, {"ProdType", GetType(Integer), 4}, {"PreOpen", GetType(String), 1}, {"UserData", GetType(Object), 0}, {"TerminalID", GetType(String), 10}, {"TimeinForce", GetType(Int16), 2}, {"ValidityDate", GetType(Date), 8}, {"OldTIF", GetType(Int16), 2}, {"OldVD", GetType(Date), 8}, {"NNFField", GetType(Long), 8}, {"ECIP", GetType(String), 8}, {"OldOrder", GetType(Object), 0}, {"OldAtMKT", GetType(String), 2}, {"AppID", GetType(Integer), 4}}
@@ -1570,7 +1553,6 @@ Edn:
     ''' and LastModifiedTime exist only in this table, not in dt.
     ''' </summary>
     Public Sub CreateOrdersTable()
-        ''--NEUT-2016
         Try
             If Not SQLite.TableExists("Orders") Then
                 Dim arrFlds(,) As Object = {{"ClientCode", "Text"}, {"ClientName", "Text"}, {"Exch", "Text"}, {"ExchType", "Text"}, {"ScripCode", "Real"}, {"Name", "Text"}, {"BS", "Text"}, {"OrderQty", "Integer"}, {"Rate", "Real"}, {"AtMkt", "Text"}, {"WithSL", "Text"}, {"TriggerRate", "Real"}, {"SLTrgrd", "Text"}, {"TradedQty", "Integer"}, {"AvgTrdRate", "Real"}, {"Status", "Text"}, {"PendQty", "Integer"}, {"DiscQty", "Integer"}, {"BrokerOrderID", "Text"}, {"BrokerOrderTime", "Integer"}, {"ExchOrderID", "Text"}, {"LastExchTime", "Integer"}, {"LastModifiedTime", "Integer"}, {"OrderReqCode", "Text"}, {"Owner", "Text"}, {"IOC", "Text"}, {"LocalOrderID", "Integer"}, {"LocalOrderTime", "Integer"}, {"RequestType", "Integer"}, {"Reason", "Text"}, {"ExchReplyCode", "Integer"}, {"ExchErrorCode", "Integer"}, {"ExchReasonCode", "Integer"}, {"AfterHours", "Text"}, {"AHProcess", "Text"}, {"OldOrderStatus", "Text"}, {"OldOrderQty", "Integer"}, {"OldDiscQty", "Integer"}, {"OldRate", "Real"}, {"OldPendQty", "Integer"}, {"OldWithSL", "Text"}, {"OldTriggerRate", "Real"}, {"OldBrokerOrderID", "Text"}, {"LocalStratID", "Integer"}, {"StratID", "Integer"}, {"ProdType", "Integer"}, {"PreOpen", "Text"}, {"TerminalID", "Text"}, {"TimeinForce", "Integer"}, {"ValidityDate", "Integer"}, {"OldTIF", "Integer"}, {"OldVD", "Integer"}, {"NNFField", "Text"}, {"ECIP", "Text"}, {"OldOrder", "Blob"}, {"OldAtMKT", "Text"}, {"AppID", "Integer"}, {"UserData", "Blob"}}
@@ -1642,7 +1624,7 @@ Edn:
                     dr2("TimeInForce") = dr("TimeInForce")
                     dr2("ValidityDate") = secs2dt(Conv2Int(dr("ValidityDate")))
                     dr2("NNFField") = Conv2Int64(dr("NNFField"))
-                    dr2("ECIP") = dr("ECIP")  ''--NEUT-2004
+                    dr2("ECIP") = dr("ECIP")
                     dr2("AppID") = dr("AppID")
 
                     Dim stECReq As New OrderRequest
@@ -1662,7 +1644,6 @@ Edn:
 
     End Sub
     Public Sub ClearDT()
-        ''--NEUT-2016
         Try
             SyncLock dt
                 dt.Clear()
@@ -1711,7 +1692,6 @@ Edn:
         End Try
     End Sub
     Private Function OrdConf2OrdReq(ByVal OrdConf As OrderConf) As Custom.OrderRequest
-        ''--NEUT-2016
         Dim stOrdReq As New Custom.OrderRequest
         Try
             stOrdReq.ReqType = OrdConf.ReqType
@@ -1738,7 +1718,7 @@ Edn:
             stOrdReq.ExerciseOrd = OrdConf.ExerciseOrd
             stOrdReq.SecID = OrdConf.SecID
             stOrdReq.MarketLot = OrdConf.MarketLot
-            stOrdReq.ECIP = OrdConf.ECIP  ''--NEUT-2004
+            stOrdReq.ECIP = OrdConf.ECIP
             stOrdReq.TerminalID = OrdConf.TerminalID
             stOrdReq.ClientType = OrdConf.ClientType
             stOrdReq.PreMarket = OrdConf.PreMarket
