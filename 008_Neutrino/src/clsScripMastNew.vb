@@ -1239,8 +1239,8 @@ NEXTELEMENT:
     ''' </summary>
     Public Function GetToken(ByVal sExch As String, ByVal sScrip As String, ByVal sSeries As String) As UInt32
         Try
-            Dim Seg As Custom.ExchSegment = CType(Custom.ExchSegment.NSECash, Custom.ExchSegment)
-            If sExch = "B" Then Seg = CType(Custom.ExchSegment.BSECash, Custom.ExchSegment)
+            Dim Seg As Custom.ExchSegment = Custom.ExchSegment.NSECash
+            If sExch = "B" Then Seg = Custom.ExchSegment.BSECash
             Dim Str As String = "SELECT ScripCode FROM ScripMaster WHERE segment=" & Conv2Int(Seg) & " and name='" & SqlEsc(sScrip) & "'"
             ' Series narrows only NSE; BSE matches by name alone.
             If sExch = "N" Then Str &= " and series='" & SqlEsc(sSeries) & "'"
@@ -1515,8 +1515,8 @@ NEXTELEMENT:
     ''' </summary>
     Public Function GetSeries(ByVal sExch As String, ByVal sScrip As String) As String()
         Try
-            Dim Seg As Custom.ExchSegment = CType(Custom.ExchSegment.NSECash, Custom.ExchSegment)
-            If sExch = "B" Then Seg = CType(Custom.ExchSegment.BSECash, Custom.ExchSegment)
+            Dim Seg As Custom.ExchSegment = Custom.ExchSegment.NSECash
+            If sExch = "B" Then Seg = Custom.ExchSegment.BSECash
             Dim Str As String = "SELECT Series FROM ScripMaster WHERE name='" & SqlEsc(sScrip) & "' and Segment=" & Conv2Int(Seg)
             Dim dt As DataTable = oSQLiteDB.GetDataTable(Str)
             If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
@@ -1550,8 +1550,8 @@ NEXTELEMENT:
 
     Public Function GetCoName(ByVal sExch As String, ByVal sSymbol As String, Optional ByVal sSeries As String = "") As String
         Try
-            Dim Seg As Custom.ExchSegment = CType(Custom.ExchSegment.NSECash, Custom.ExchSegment)
-            If sExch = "B" Then Seg = CType(Custom.ExchSegment.BSECash, Custom.ExchSegment)
+            Dim Seg As Custom.ExchSegment = Custom.ExchSegment.NSECash
+            If sExch = "B" Then Seg = Custom.ExchSegment.BSECash
             Dim Str As String = "SELECT CoName FROM ScripMaster WHERE "
             If IsNumeric(sSymbol) Then
                 Str &= "scripcode=" & sSymbol
