@@ -95,11 +95,11 @@ Partial Public Class MDINeutrino
     End Sub
 
     Public Sub OpenSnapQuoteCash(ByVal sender As Object, ByVal rect As Rectangle)
-        OpenSnapQuote(sender, rect, CType(0, ExchSegment), "g_objFrmSnapQuoteC")
+        OpenSnapQuote(sender, rect, ExchSegment.NSECash, "g_objFrmSnapQuoteC")
     End Sub
 
     Public Sub OpenSnapQuoteDeriv(ByVal sender As Object, ByVal rect As Rectangle)
-        OpenSnapQuote(sender, rect, CType(2, ExchSegment), "g_objFrmSnapQuoteD")
+        OpenSnapQuote(sender, rect, ExchSegment.NSEFO, "g_objFrmSnapQuoteD")
     End Sub
 
     ' One snap quote window per kind: equity (NSE cash, 0) or derivatives (NSE F&O, 2).
