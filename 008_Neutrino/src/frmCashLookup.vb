@@ -7,7 +7,7 @@ Imports GalneVex.Custom
 ''' </summary>
 Public Class frmCashLookup
     Private Const cMAXROWS As Integer = 500
-    Private m_Segment As ExchSegment = CType(-1, ExchSegment)
+    Private m_Segment As ExchSegment = ExchSegment.None
 
     Private m_objGS As GridSettings.clsGridSettings
 
