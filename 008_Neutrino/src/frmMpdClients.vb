@@ -79,8 +79,8 @@ Public Class frmMpdClients
             If Not g_htClients Is Nothing Then
                 Dim aCodes As New List(Of String)
                 For Each de As KeyValuePair(Of String, String) In g_htClients
-                    Dim sCode As String = de.Key.ToString
-                    If sFind.Length = 0 OrElse sCode.ToUpper.StartsWith(sFind) OrElse (de.Value & "").ToString.ToUpper.Contains(sFind) Then aCodes.Add(sCode)
+                    Dim sCode As String = de.Key
+                    If sFind.Length = 0 OrElse sCode.ToUpper.StartsWith(sFind) OrElse (de.Value & "").ToUpper.Contains(sFind) Then aCodes.Add(sCode)
                 Next
                 aCodes.Sort()
                 For Each sCode As String In aCodes
