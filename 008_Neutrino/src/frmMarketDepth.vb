@@ -917,7 +917,7 @@ Public Class frmMarketDepth
             .Cols(3).StyleNew.ForeColor = Color.Red
             .Cols(4).StyleNew.ForeColor = Color.Red
             .Cols(5).StyleNew.ForeColor = Color.Red
-            ' Font Size changed from 8.25f to 9f to fix issue 3310
+            ' The grid's font is 9 points, up from the default 8.25.
             .Font = New System.Drawing.Font(.Font.FontFamily, 9, FontStyle.Regular)
             ' Overrides the format chosen in SetPref, using the tick size of the token held when
             ' the grids are set up. A tick of 1 or more shows no decimals, and a tick of 0.05
