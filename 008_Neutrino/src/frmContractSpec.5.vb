@@ -87,8 +87,7 @@ Partial Public Class frmContractSpec
     Private Sub ShowLastRate()
         Try
             Dim iPos As Integer = Me.Text.IndexOf("  LTP ")
-            Dim sCaption As String = If(iPos >= 0, Me.Text.Substring(0, iPos), Me.Text)
-            Me.Text = sCaption & "  LTP " & Price2Str(m_LastRate)
+            Me.Text = If(iPos >= 0, Me.Text.Substring(0, iPos), Me.Text) & "  LTP " & Price2Str(m_LastRate)
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -67,8 +67,7 @@ Public Class frmFNOSelect
     Private Function UnderlyingRows(ByVal sExpiryFilter As String) As DataRow()
         Dim dt As DataTable = g_objScripMaster.GetMasterDT(m_Segment)
         If dt Is Nothing OrElse cmbUnderlying.Text.Trim.Length = 0 Then Return New DataRow() {}
-        Dim sFilter As String = "Name='" & cmbUnderlying.Text.Trim.Replace("'", "''") & "'" & sExpiryFilter
-        Return dt.Select(sFilter, "Expiry, CPType, StrikePrice")
+        Return dt.Select("Name='" & cmbUnderlying.Text.Trim.Replace("'", "''") & "'" & sExpiryFilter, "Expiry, CPType, StrikePrice")
     End Function
 
     Private Sub cmbUnderlying_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbUnderlying.SelectedIndexChanged, cmbUnderlying.Validated
