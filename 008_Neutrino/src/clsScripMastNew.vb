@@ -476,7 +476,7 @@ NEXTELEMENT:
                         ConvertAL2DTBSEFNO(bFull)
                     Case Custom.ExchSegment.ICEXComm, Custom.ExchSegment.BSECurr
                         ConvertAL2DTICEX(Segment, bFull)
-                    Case Custom.ExchSegment.MCXComm, Custom.ExchSegment.NCDEXComm, Custom.ExchSegment.NCDEXComm, Custom.ExchSegment.BSESME, Custom.ExchSegment.CMFSO2
+                    Case Custom.ExchSegment.MCXComm, Custom.ExchSegment.NCDEXComm, Custom.ExchSegment.BSESME, Custom.ExchSegment.CMFSO2
                         ConvertAL2DTGeneric(bFull, Segment)
                 End Select
             End While

@@ -316,7 +316,7 @@ Partial Public Class clsScripMaster
             Dim iExpiry As Integer = dt2secs(CDate(sExpiry))
             ' These segments match on name and expiry only, with no CPType and no offset. NSE F&O takes
             ' the last branch (the long-dated derivative segments once named here share its value).
-            If Segment = ExchSegment.MCXComm OrElse Segment = ExchSegment.MCXComm OrElse Segment = ExchSegment.NCDEXComm OrElse Segment = ExchSegment.NSEL Then
+            If Segment = ExchSegment.MCXComm OrElse Segment = ExchSegment.NCDEXComm OrElse Segment = ExchSegment.NSEL Then
                 sKiteFilter &= "and Expiry=" & CStr(iExpiry)
             ElseIf Segment = ExchSegment.MCXSXCASH Then
                 ' MCXSX accepts an expiry stored either with or without the 52200 offset.

@@ -27,7 +27,7 @@ Partial Public Class clsScripMaster
             ' except NSEOPT, NSEFUT and MCXFUT. Those three list expiries for every instrument
             ' type of the name.
             Select Case Segment
-                Case ExchSegment.NSEFO, ExchSegment.NCDEXComm, ExchSegment.NSEFO, ExchSegment.NSECurr, ExchSegment.MCXComm, ExchSegment.MCXComm, ExchSegment.MCXSXCUR
+                Case ExchSegment.NSEFO, ExchSegment.NCDEXComm, ExchSegment.NSECurr, ExchSegment.MCXComm, ExchSegment.MCXSXCUR
                     'ignore
                 Case Else
                     sFilter &= " and (cptype='" & InstType2CPType(sInstType) & "')"
@@ -134,7 +134,7 @@ Partial Public Class clsScripMaster
                     sFilter &= " and (cptype='" & sInstType & "')"
             End Select
             Select Case Segment
-                Case ExchSegment.NSEFO, ExchSegment.NCDEXComm, ExchSegment.NSEFO, ExchSegment.NSECurr, ExchSegment.MCXComm, ExchSegment.MCXComm, ExchSegment.MCXSXCUR
+                Case ExchSegment.NSEFO, ExchSegment.NCDEXComm, ExchSegment.NSECurr, ExchSegment.MCXComm, ExchSegment.MCXSXCUR
                     'ignore
                 Case Else
                     sFilter &= " and (cptype='" & InstType2CPType(sInstType) & "')"
@@ -276,7 +276,7 @@ Partial Public Class clsScripMaster
             ' are returned.
             If sExpiry.ToUpper() <> "--ALL--" Then
                 Select Case Segment
-                    Case ExchSegment.NCDEXComm, ExchSegment.NCDEXComm
+                    Case ExchSegment.NCDEXComm
                         sFilter &= " and expiry=" & SecondsFrom1980(sExpiry)
                     Case Else
                         ' For every segment except NCDFUT and NCDOPT, the stored expiry is matched

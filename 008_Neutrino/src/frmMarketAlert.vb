@@ -495,7 +495,7 @@ Public Class frmMarketAlert
                 End If
                 Select Case eSegExch
                     ' Currency derivatives take prices to 4 decimals. Everything else takes 2.
-                    Case ExchSegment.NSECurr, ExchSegment.NSECurr
+                    Case ExchSegment.NSECurr
                         xtbPrice.DecimalPlaces = 4
                     Case Else
                         xtbPrice.DecimalPlaces = 2

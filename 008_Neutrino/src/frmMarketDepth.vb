@@ -409,12 +409,12 @@ Public Class frmMarketDepth
             tscNSEScrips.Visible = bNSeg
             tscBSEScrips.Visible = bBSeg
             tscSeries.Visible = bNSeg
-            tscNMInstType.Visible = (iSegment = ExchSegment.NSECurr OrElse iSegment = ExchSegment.BSEFO OrElse iSegment = ExchSegment.NSEFO OrElse iSegment = ExchSegment.BSEFO)
+            tscNMInstType.Visible = (iSegment = ExchSegment.NSECurr OrElse iSegment = ExchSegment.BSEFO OrElse iSegment = ExchSegment.NSEFO)
 
             ' For these four segments, underlyings depend on the NM inst type and are reloaded
             ' through its handler. When nothing is selected yet, the index set a few lines below
             ' triggers that handler instead.
-            If iSegment = ExchSegment.NSECurr OrElse iSegment = ExchSegment.BSEFO OrElse iSegment = ExchSegment.NSEFO OrElse iSegment = ExchSegment.BSEFO Then
+            If iSegment = ExchSegment.NSECurr OrElse iSegment = ExchSegment.BSEFO OrElse iSegment = ExchSegment.NSEFO Then
                 tscUnderlying.Items.Clear()
                 tscUnderlying.Text = ""
                 If Not (tscNMInstType.SelectedItem Is Nothing) Then tscNMInstType_SelectedIndexChanged(sender, e)
@@ -535,7 +535,7 @@ Public Class frmMarketDepth
             Dim iSegment As ExchSegment = CInt(CType(tscSegment.SelectedItem, clsValDescPair).Value)
             If sUnderlying <> "" AndAlso iSegment <> ExchSegment.NSECash AndAlso iSegment <> ExchSegment.BSECash Then
                 ' These four segments take the inst type from tscNMInstType, not from tscInstType.
-                If iSegment = ExchSegment.NSECurr OrElse iSegment = ExchSegment.BSEFO OrElse iSegment = ExchSegment.NSEFO OrElse iSegment = ExchSegment.BSEFO Then
+                If iSegment = ExchSegment.NSECurr OrElse iSegment = ExchSegment.BSEFO OrElse iSegment = ExchSegment.NSEFO Then
                     sInstType = CType(tscNMInstType.SelectedItem, clsValDescPair).Value.ToString
                 End If
                 ' An empty inst type on the currency or commodity segments is looked up as

@@ -164,7 +164,7 @@ Partial Public Class frmOrder
 
             'DiscQty
             xtbDiscQty.ReadOnly = bModifyOrder OrElse m_OrderPacket.Segment = ExchSegment.NSEFO OrElse _
-                            m_OrderPacket.Segment = ExchSegment.NSECurr OrElse m_OrderPacket.Segment = ExchSegment.NSECurr OrElse bConvertOrder
+                            m_OrderPacket.Segment = ExchSegment.NSECurr OrElse bConvertOrder
             xtbDiscQty.TabStop = Not xtbDiscQty.ReadOnly
             xtbDiscQty.Enabled = m_OrderPacket.Segment <> ExchSegment.NSEFO AndAlso m_OrderPacket.Segment <> ExchSegment.NSECurr AndAlso m_OrderPacket.Segment <> ExchSegment.NSECurr
 

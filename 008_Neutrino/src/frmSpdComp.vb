@@ -270,7 +270,7 @@ Public Class frmSpdComp : Inherits Form
 
         Dim b As Boolean
         Select Case Seg
-            Case ExchSegment.NSECurr, ExchSegment.NSECurr : b = True
+            Case ExchSegment.NSECurr : b = True
         End Select
 
         If NewValue > OldValue Then
@@ -444,7 +444,7 @@ Public Class frmSpdComp : Inherits Form
             cfgSpdComp(iRow, iCol) = sngNewValue
             Dim b As Boolean
             Select Case Seg
-                Case ExchSegment.NSECurr, ExchSegment.NSECurr : b = True
+                Case ExchSegment.NSECurr : b = True
             End Select
             ' Currency cells still get the equal style on their first value so that they show four
             ' decimals like later updates.

@@ -461,7 +461,7 @@ Partial Public Module mdlCommon1
             Select Case CType(Seg, ExchSegment)
                 ' Only the segments listed here count as futures. Any other value, or an
                 ' exception, falls out without a Return, so the function yields False.
-                Case ExchSegment.NSEFO, ExchSegment.BSEFO, ExchSegment.NSECurr, ExchSegment.NSECurr, ExchSegment.NSECurr, ExchSegment.BSECurr, ExchSegment.BSECurr, ExchSegment.BSECurr, ExchSegment.MCXCOMM, ExchSegment.NYMEX, ExchSegment.NYMEX_D, ExchSegment.COMEX, ExchSegment.TOCOM
+                Case ExchSegment.NSEFO, ExchSegment.BSEFO, ExchSegment.NSECurr, ExchSegment.BSECurr, ExchSegment.MCXCOMM, ExchSegment.NYMEX, ExchSegment.NYMEX_D, ExchSegment.COMEX, ExchSegment.TOCOM
                     Return True
             End Select
         Catch ex As Exception
