@@ -191,6 +191,7 @@ Public Class clsSL
             ' saved through SaveDef2File.
             aryList.Add(m_UserDefSL)
             oFileIO.SaveArrList2File(aryList, m_sFileName)
+            m_ModfDtTm = (New System.IO.FileInfo(m_sFileName)).LastWriteTime
         Catch ex As Exception
             ErrorLog(ex)
         End Try
