@@ -192,6 +192,9 @@ Public Class frmDialog
                         ' Raise RemoveKey before removing the item, because both lines read
                         ' SelectedItems(0) and the selection is gone once the item is removed.
                         RaiseEvent RemoveKey(lvwKeys.SelectedItems(0).Text)
+                        Dim iKey As Integer = Array.IndexOf(aKeys, lvwKeys.SelectedItems(0).Text)
+                        If iKey <> -1 Then aKeys(iKey) = Nothing
+                        Keys.Remove(lvwKeys.SelectedItems(0).Text)
                         lvwKeys.Items.Remove(lvwKeys.SelectedItems(0))
                         xtbKey.Text = ""
                     End If
