@@ -453,11 +453,11 @@ Imports System.Drawing.Drawing2D
             Y1 = newY1
             X2 = newX2
             Y2 = newY2
-            ' recalculate points location
-            CalcFibPts()
             ' The extension uses the zoom rectangle as the canvas. It runs after the zoomed
             ' points are stored because it clips the line through them.
             If Extended Then NewPointExtended(rect)
+            ' recalculate points location
+            CalcFibPts()
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
