@@ -9,8 +9,8 @@ Imports System.Drawing.Drawing2D
 ''' <summary>
 ''' Draws three straight fan lines from the left-hand end point, each through one level on the
 ''' right edge of the bounds and extended to the canvas edge, plus the base line. The
-''' constructors never call CalcFibPts, so the fan points stay (0,0) and no fan lines show until
-''' a point is set, moved or resized.
+''' canvas-only constructor never calls CalcFibPts, so the fan points stay (0,0) and no fan lines
+''' show until a point is set, moved or resized.
 ''' </summary>
 <Serializable()> Public Class clsFibonacciFans
     Inherits clsDrawObject
@@ -51,6 +51,7 @@ Imports System.Drawing.Drawing2D
             Y1 = new_y1
             X2 = new_x2
             Y2 = new_y2
+            CalcFibPts()
 
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
@@ -101,7 +102,8 @@ Imports System.Drawing.Drawing2D
                 dashPen.DashStyle = DashStyle.Dot
                 ' Selection is shown here as a dotted outline of the bounds rather than over
                 ' the base line.
-                g.DrawRectangle(dashPen, bounds.X, bounds.Y, bounds.Width, bounds.Height)
+                g.DrawRectangle(dashPen, bounds.X, Math.Min(bounds.Top, bounds.Bottom), _
+                                bounds.Width, Math.Abs(bounds.Height))
                 If Selected Then
                     Call DrawGrabHandle(g, bounds.Left, bounds.Top, _
                                         CanvasBackColor, TLGbhSel)
@@ -168,9 +170,11 @@ Imports System.Drawing.Drawing2D
             ' Widening by two pixels lets a click just beside a thin line still count.
             Dim aPen As New Pen(Color.Red, LineWidth + 2)
             Dim r As RectangleF = GetBounds()
-            aPath.AddLine(r.Left, r.Top, m_ptFib1.X, m_ptFib1.Y)
-            aPath.AddLine(r.Left, r.Top, m_ptFib2.X, m_ptFib2.Y)
-            aPath.AddLine(r.Left, r.Top, m_ptFib3.X, m_ptFib3.Y)
+            If Not (m_ptFib1.X = 0 And m_ptFib1.Y = 0) Then
+                aPath.AddLine(r.Left, r.Top, m_ptFib1.X, m_ptFib1.Y)
+                aPath.AddLine(r.Left, r.Top, m_ptFib2.X, m_ptFib2.Y)
+                aPath.AddLine(r.Left, r.Top, m_ptFib3.X, m_ptFib3.Y)
+            End If
             result = aPath.IsOutlineVisible(pt, aPen)
 
             aPath.Dispose()
