@@ -196,6 +196,7 @@ Imports ClassLibrary
 
             ' Example: points (0,0) and (10,5) on a 100 x 100 canvas give slope 0.5 and b = 0.
             ' The result runs from (0,0) to (100,50).
+            If Me.X2 = Me.X1 Then Return New RectangleF(Me.X1, r.Y, 0, r.Height - r.Y)
             Dim slope As Single = (Me.Y2 - Me.Y1) / (Me.X2 - Me.X1)
 
             Dim px1, py1, px2, py2 As Single
@@ -237,6 +238,11 @@ Imports ClassLibrary
     ''' </summary>
     Public Overrides Function NewPointExtended(ByVal b As RectangleF) As Boolean
         Try
+            If Me.X2 = Me.X1 Then
+                Me.X1 = CInt(Me.X1) : Me.Y1 = CInt(b.Y)
+                Me.X2 = CInt(Me.X2) : Me.Y2 = CInt(b.Height)
+                Exit Function
+            End If
             Dim slope As Single = (Me.Y2 - Me.Y1) / (Me.X2 - Me.X1)
 
             Dim px1, py1, px2, py2 As Single
