@@ -213,7 +213,9 @@ Public Module mdlIcons
             Dim oPen As New Pen(m_ForeColor)
             oGr.DrawLine(oPen, 0, 0, 15, 0)
             oGr.DrawLine(oPen, 0, 15, 11, 15)
-            oGr.DrawString("F", New Font("Arial", 6, FontStyle.Regular), New SolidBrush(m_ForeColor), 11, 9)
+            Dim oFont As New Font("Arial", 6, FontStyle.Regular)
+            Dim oBrush As New SolidBrush(m_ForeColor)
+            oGr.DrawString("F", oFont, oBrush, 11, 9)
 
             ' From here on the same pen draws dotted lines. The levels sit at y = 3, 7 and 11,
             ' between the solid lines at 0 and 15.
@@ -223,6 +225,9 @@ Public Module mdlIcons
             oGr.DrawLine(oPen, 0, 11, 11, 11)
 
             oGr.Dispose()
+            oPen.Dispose()
+            oFont.Dispose()
+            oBrush.Dispose()
 
             Return oBitmap
         Catch ex As Exception
@@ -643,18 +648,22 @@ Public Module mdlIcons
                 'high
                 oGr.DrawRectangle(oPen, 1, y, 4, 1)
                 If oColor(i, 0) = oGray Then
-                    oGr.DrawLine(New Pen(oGray), 1, y, 4, y)
+                    oGr.DrawLine(Pens.Gray, 1, y, 4, y)
                 End If
 
                 'open
-                oGr.DrawRectangle(New Pen(oColor(i, 1)), 5, y, 3, 1)
+                Using oCellPen As New Pen(oColor(i, 1))
+                    oGr.DrawRectangle(oCellPen, 5, y, 3, 1)
+                End Using
                 'close
-                oGr.DrawRectangle(New Pen(oColor(i, 2)), 8, y, 3, 1)
+                Using oCellPen As New Pen(oColor(i, 2))
+                    oGr.DrawRectangle(oCellPen, 8, y, 3, 1)
+                End Using
 
                 'low
                 oGr.DrawRectangle(oPen, 11, y, 2, 1)
                 If oColor(i, 3) = oGray Then
-                    oGr.DrawLine(New Pen(oGray), 11, y, 14, y)
+                    oGr.DrawLine(Pens.Gray, 11, y, 14, y)
                 End If
             Next
 
@@ -694,6 +703,7 @@ Public Module mdlIcons
             oGr.DrawLine(oPen, 2, 8, 6, 8)
             oGr.DrawLine(oPen, 2, 10, 3, 10)
 
+            oGraphicsPath.Dispose()
             oGraphicsPath = New System.Drawing.Drawing2D.GraphicsPath
             With oGraphicsPath
                 .AddPolygon(New Point() {New Point(8, 7), New Point(10, 7), _
@@ -741,6 +751,7 @@ Public Module mdlIcons
             oGr.DrawLine(oPen, 2, 8, 6, 8)
             oGr.DrawLine(oPen, 2, 10, 3, 10)
 
+            oGraphicsPath.Dispose()
             oGraphicsPath = New System.Drawing.Drawing2D.GraphicsPath
             With oGraphicsPath
                 ' A flat bar from x 5 to 13 and y 11 to 13. It takes the place of the buy icon's
@@ -816,6 +827,7 @@ Public Module mdlIcons
             oGr.FillRectangle(Brushes.White, 2, 7, 11, 6)
             oGr.DrawRectangle(oPen, 2, 7, 11, 6)
 
+            oPen.Dispose()
             oPen = New Pen(Color.FromArgb(100, 0, 0, 0))
             ' Each loop draws rows at y = 9 and 11 only. The three loops make three columns of
             ' table cells.
