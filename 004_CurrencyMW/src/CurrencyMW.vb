@@ -129,8 +129,8 @@ Public Class CurrencyMW
         lblBestBid2.ForeColor = lblBestBid1.ForeColor
         lblBestBid1.Tag = m_BestBid
         ' Both bid and ask setters recompute this, so the spread is current whichever side arrives
-        ' last. For example, a bid of 44.5678 and an ask of 44.5681 give -3.
-        m_Spread = ((m_BestBid - m_BestAsk) * 10000)
+        ' last. For example, a bid of 44.5678 and an ask of 44.5681 give 3.
+        m_Spread = ((m_BestAsk - m_BestBid) * 10000)
         DispSpread()
     End Sub
     Private Sub DispBestAsk()
@@ -141,7 +141,7 @@ Public Class CurrencyMW
         lblBestAsk1.ForeColor = GetUpDnColor(lblBestAsk1.Tag, m_BestAsk, lblBestAsk1.ForeColor)
         lblBestAsk2.ForeColor = lblBestAsk1.ForeColor
         lblBestAsk1.Tag = m_BestAsk
-        m_Spread = ((m_BestBid - m_BestAsk) * 10000)
+        m_Spread = ((m_BestAsk - m_BestBid) * 10000)
         DispSpread()
     End Sub
     Private Sub DispSpread()
