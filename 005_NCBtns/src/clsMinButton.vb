@@ -42,9 +42,9 @@ Partial Public Class clsMinButton
 
     Public Function GetNonClientPoint(ByVal lParam As Integer, ByVal frm As Form) As Point
 
-        ' Low word is x, masked to 15 bits; high word is y. lParam = 13107300 (200 * 65536 + 100)
+        ' Low word is x, sign-extended from 16 bits; high word is y. lParam = 13107300 (200 * 65536 + 100)
         ' gives (100, 200).
-        Dim pt As Point = New Point(lParam And 32767, lParam >> 16)
+        Dim pt As Point = New Point((lParam << 16) >> 16, lParam >> 16)
 
         ' If frm references a MDI child form, then the nonClientPoint coordinates are relative to the parent MDI form.
         If Not m_MDIFrm Is Nothing Then
