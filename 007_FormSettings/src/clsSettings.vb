@@ -385,7 +385,7 @@ Public Class clsSettings
                     ' missing file also fails here, so it is retried for the full 10 seconds
                     ' before Nothing is returned. FileShare.Read lets others read the file
                     ' while it is open, but not write to it.
-                    fs = New FileStream(sFile, FileMode.Open, FileAccess.ReadWrite, FileShare.Read)
+                    fs = New FileStream(sFile, FileMode.Open, FileAccess.Read, FileShare.Read)
                     Exit Do
                 Catch ex As Exception
                     If Now.Subtract(dtmStart).TotalSeconds > 10 Then Exit Do
