@@ -61,7 +61,7 @@ Public Class frmHelp
             For i As Integer = 0 To aLines.Length - 1
                 ' Each line is key,helptext; a line without a comma throws here, and later rows
                 ' stay blank.
-                mLines = Split(aLines(i), ",")
+                mLines = Split(aLines(i), ",", 2)
                 aRow = cfgHotKeys.Rows.Item(i + lRowctr)
                 aRow.Item(cKEY) = mLines(0)
                 aRow.Item(cHelpText) = mLines(1)
