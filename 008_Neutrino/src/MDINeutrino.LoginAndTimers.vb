@@ -30,6 +30,7 @@ Partial Public Class MDINeutrino
 
                 ' System.Timers.Timer raises Elapsed on a pool thread, which is why chkLockPC and
                 ' UpdTime marshal to the UI thread with Invoke.
+                If Not objLockTimer Is Nothing Then objLockTimer.Dispose()
                 objLockTimer = New System.Timers.Timer()
                 With objLockTimer
                     .Interval = 1000 'Every  second
@@ -38,6 +39,7 @@ Partial Public Class MDINeutrino
                     .Start()
                 End With
 
+                If Not oUpdTime Is Nothing Then oUpdTime.Dispose()
                 oUpdTime = New System.Timers.Timer()
                 With oUpdTime
                     .Interval = 1000 'Every  second
@@ -314,7 +316,7 @@ Partial Public Class MDINeutrino
             Else
 
                 'Clear old values
-                cfgConfMsgs.Rows.Count = cfgConfMsgs.Rows.Fixed + 1
+                cfgConfMsgs.Rows.Count = cfgConfMsgs.Rows.Fixed
 
                 rtbBSEMsgs.Text = ""
                 rtbNSEMsgs.Text = ""
@@ -425,7 +427,7 @@ Partial Public Class MDINeutrino
     Public Sub CreateExchStatus()
         Try
             If Me.InvokeRequired Then
-                Dim d As New dgChangeExchStatus(AddressOf ChangeExchStatus)
+                Dim d As New MethodInvoker(AddressOf CreateExchStatus)
                 Me.Invoke(d)
             Else
             End If
@@ -562,6 +564,7 @@ Partial Public Class MDINeutrino
                 End If
             End If
         Catch ex As Exception
+            ErrorLog(ex)
         End Try
     End Sub
 
