@@ -397,7 +397,7 @@ Partial Public Class MDINeutrino
 
             If oFileDialog.ShowDialog = DialogResult.OK Then
                 Dim dtRecs As DataTable = File2Dt(oFileDialog.FileName)
-                ' A table with no rows means the file was empty or its first line failed. Either
+                ' A table with no rows means the file was empty or one of its lines failed. Either
                 ' way the message box is shown and nothing is sent.
                 If Not dtRecs Is Nothing AndAlso dtRecs.Rows.Count > 0 Then
                     ' One extra row with the user's own ClientCode is added last. Its Adhoc and
@@ -418,8 +418,8 @@ Partial Public Class MDINeutrino
 
     ''' <summary>
     ''' Reads a headerless CSV of ClientCode, Adhoc, MgnMult into a table. It always returns a
-    ''' table, never Nothing. If a line fails, the error is logged and the rows read so far come
-    ''' back, including the partly filled row that failed.
+    ''' table, never Nothing. If a line fails, the error is logged and the table comes back
+    ''' with no rows.
     ''' </summary>
     Private Function File2Dt(ByVal sFile As String) As DataTable
         Dim dtRecords As DataTable = New DataTable
@@ -430,11 +430,14 @@ Partial Public Class MDINeutrino
 
             ' FileShare.ReadWrite lets the file be opened even while another program has it open
             ' for writing.
-            Dim fsRecords As FileStream = New FileStream(sFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
-            Dim sRecords As StreamReader = New StreamReader(fsRecords)
-            ' Only CRLF ends a line. In a file with bare LF line endings the whole file is one
-            ' line, and only its first three fields are used.
-            Dim sAllRecords() As String = Split(sRecords.ReadToEnd, vbCrLf)
+            Dim sAllRecords() As String
+            Using fsRecords As FileStream = New FileStream(sFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+                Using sRecords As StreamReader = New StreamReader(fsRecords)
+                    ' Only CRLF ends a line. In a file with bare LF line endings the whole file is one
+                    ' line, and only its first three fields are used.
+                    sAllRecords = Split(sRecords.ReadToEnd, vbCrLf)
+                End Using
+            End Using
             For Each sLine As String In sAllRecords
                 ' Blank lines, such as the one after a trailing CRLF, are skipped. A line with
                 ' fewer than three fields throws on the missing index.
@@ -452,6 +455,7 @@ Partial Public Class MDINeutrino
             dtRecords.AcceptChanges()
         Catch ex As Exception
             ErrorLog(ex)
+            dtRecords.Rows.Clear()
         End Try
         Return (dtRecords)
     End Function
