@@ -114,7 +114,7 @@ Partial Public Class MDINeutrino
             ' otherwise the link table is used on its own.
             If Not m_objDefaultData Is Nothing Then
                 ds = m_objDefaultData.DataValues
-                ds.Tables(0).Merge(g_BrokerRightslnks)
+                If Not IsNothing(g_BrokerRightslnks) Then ds.Tables(0).Merge(g_BrokerRightslnks)
             ElseIf Not IsNothing(g_BrokerRightslnks) Then
                 ds.Tables.Add(g_BrokerRightslnks)
             End If
