@@ -232,6 +232,7 @@ Partial Public Class MDINeutrino
                     MUStatus.Visible = False
                     UCXStatus.Visible = False
                     NSELStatus.Visible = False
+                    PMStatus.Visible = False
                     NCMEStatus.Visible = False
                 End If
 
