@@ -82,6 +82,7 @@ Public Class clsPopOrdBook
                     If Not g_objFrmReport Is Nothing AndAlso Not g_objFrmReport.IsDisposed Then g_objFrmReport.UpdProgress(eRepType.OrdersReport, iProgress)
                     If Not g_objFrmOrdBook Is Nothing AndAlso Not g_objFrmOrdBook.IsDisposed Then g_objFrmOrdBook.UpdProgress(eRepType.OrdersReport, iProgress)
                     If m_bAbort Then
+                        If gblVar.SQLite Then g_objOrderBook.FinishBulkAdd()
                         AbortProcess()
                         ' Exit Sub inside Try skips the Completed at the end, which is why
                         ' AbortProcess raises it itself.
