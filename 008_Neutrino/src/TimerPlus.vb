@@ -27,9 +27,6 @@ Public Class TimerPlus
 #Region " new "
     ' initialize the timer & the needed properties 
     Public Sub New(ByVal callback__1 As System.Threading.TimerCallback, ByVal state As Object, ByVal dueTime As Integer, ByVal period As Integer)
-        ' call Callback instead of the real callback 
-        m_timer = New System.Threading.Timer(AddressOf Callback, state, dueTime, period)
-
         ' keep the real callback to call it in Callback() 
         m_realCallback = callback__1
 
@@ -38,6 +35,9 @@ Public Class TimerPlus
         ' The clock starts at construction, so before the first tick ElapsedTime and RemainingTime
         ' are measured against dueTime.
         m_startedAt = Now
+
+        ' call Callback instead of the real callback 
+        m_timer = New System.Threading.Timer(AddressOf Callback, state, dueTime, period)
     End Sub
 #End Region
 
@@ -47,6 +47,7 @@ Public Class TimerPlus
         ' so we need to start the timer at this point even if 
         ' dueTime (m_dueTime) <> period (m_period) 
         m_startedAt = Now
+        m_dueTime = m_period
         m_realCallback.Invoke(state)
     End Sub
 #End Region
