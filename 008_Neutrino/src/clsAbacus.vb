@@ -129,20 +129,20 @@ Public Class clsAbacus
    Private Sub ModifyOrders(ByVal sngNewPrice As Single)
       Dim sngLTP As Single, sngDiff As Single, sngNewOrdPr As Single, sngOldOrdPr As Single
       Dim sngNewLO As Single, sngOldLO As Single, sTempMsg As String, dStart As Date, dDiff As TimeSpan
-      Dim sngTickInt As Single, sngMaxPricePtsDiff As Single, sngMaxInt As Single
+      Dim sngTickInt As Single, sngMaxPricePtsDiff As Single, sngMaxInt As Single, sngFallMax As Single
       Try
          ' Rounded to 2 places so Single noise does not give a nonzero move.
          sngDiff = Conv2Sng(Math.Round(sngNewPrice - m_sngOldPrice, 2))
          sTempMsg = String.Empty
 
-         sngTickInt = m_stOrdPkt.TickSize
-         ' Ladder width and start offset in price. Example: 5 orders, tick 0.05, halved gap 2:
-         ' width 0.25, offset 0.05.
+         sngTickInt = m_stOrdPkt.TickSize * m_iTickGap
+         ' Ladder width and start offset in price. Example: 5 orders, tick 0.05, tick gap 1,
+         ' halved gap 2: width 0.25, offset 0.05.
          sngMaxPricePtsDiff = m_iNoOfOrds * sngTickInt
-         sngMaxInt = (m_iInitGap - 1) * sngTickInt
+         sngMaxInt = m_iInitGap * m_stOrdPkt.TickSize - sngTickInt
 
          If sngDiff > 0 Then      'Last Traded Price above the price we are quoting.
-            ' Price rose: walk the sell quotes the rise has crossed, nearest first, one tick
+            ' Price rose: walk the sell quotes the rise has crossed, nearest first, one tick gap
             ' apart, at most one ladder width. Each moves up by the larger of the ladder width and
             ' the rise, to the far end of the sell side. Example: old 100, tick 0.05, 5 orders,
             ' halved gap 2, tick gap 1, rise 0.10: sells 100.10 and 100.15 go to 100.35 and
@@ -182,7 +182,8 @@ Public Class clsAbacus
          ElseIf sngDiff < 0 Then '  'Last Traded Price below the price we are quoting.
             ' Price fell: mirror image, with buys moved first, from the deepest crossed quote up
             ' to the nearest.
-            For lo As Single = Math.Max(-sngMaxPricePtsDiff, sngDiff) - sngMaxInt To (-sngTickInt - sngMaxInt) Step sngTickInt
+            sngFallMax = -Math.Min(sngMaxPricePtsDiff, (CInt(-sngDiff / m_stOrdPkt.TickSize) \ CInt(m_iTickGap)) * sngTickInt)
+            For lo As Single = sngFallMax - sngMaxInt To (-sngTickInt - sngMaxInt) Step sngTickInt
                sngOldLO = Conv2Sng(Math.Round(m_sngOldPrice + lo, 2))
                sngNewLO = Conv2Sng(Math.Round(sngOldLO + Math.Min(-sngMaxPricePtsDiff, sngDiff), 2))
                If m_bAbortModify Then
@@ -200,7 +201,7 @@ Public Class clsAbacus
                   Exit Sub
                End If
             Loop
-            For lo As Single = Math.Max(-sngMaxPricePtsDiff, sngDiff) + sngMaxInt To -sngTickInt + sngMaxInt Step sngTickInt
+            For lo As Single = sngFallMax + sngMaxInt To -sngTickInt + sngMaxInt Step sngTickInt
                sngOldLO = Conv2Sng(Math.Round(m_sngOldPrice + sngMaxPricePtsDiff + sngTickInt + lo, 2))
                sngNewLO = Conv2Sng(Math.Round(sngOldLO + Math.Min(-sngMaxPricePtsDiff, sngDiff), 2))
                If m_bAbortModify Then
@@ -242,7 +243,7 @@ Public Class clsAbacus
             End If
             iQty = iQty * m_stOrdPkt.MarketLot
             SendOrder2RC(OrdTyp, sngNewOrdPr, iQty)
-            RaiseEvent EchoMsg("Sent New Order " & oerOld.OrderType.ToString & " Order for " & iQty & " at Rs" & sngNewOrdPr & "since order at Rs" & sngOldOrdPr & " is not available")
+            RaiseEvent EchoMsg("Sent New Order " & OrdTyp.ToString & " Order for " & iQty & " at Rs" & sngNewOrdPr & "since order at Rs" & sngOldOrdPr & " is not available")
          Else
             ' Only live orders are modified; any other status leaves the order alone.
             If oerOld.Status = "Placed" OrElse oerOld.Status = "Modified" OrElse oerOld.Status = "Partly Executed" Then
@@ -263,6 +264,10 @@ Public Class clsAbacus
                   Exit Sub
                End If
                RaiseEvent Add2OrdBook(ordpk, oerOld)
+               SyncLock m_alPendQuotes
+                  m_alPendQuotes.Remove(sngOldOrdPr)
+                  m_alPendQuotes.Add(sngNewOrdPr)
+               End SyncLock
                RequestPlaceOrder(oerOld)
                RaiseEvent EchoMsg("Sent MODIFY " & oerOld.OrderType.ToString & " Order for " & oerOld.Qty & " at Rs" & sngNewOrdPr & " from Rs" & sngOldOrdPr)
             Else
@@ -386,7 +391,11 @@ Public Class clsAbacus
                   ' the price again.
                   m_alPendQuotes.Remove(sngNewOrdPr)
                End SyncLock
-               iQty = (CInt(Rnd(Now.Millisecond) * m_iQty) + 1) * m_stOrdPkt.MarketLot
+               If m_bRndQty Then
+                  iQty = (CInt(Rnd(Now.Millisecond) * m_iQty) + 1) * m_stOrdPkt.MarketLot
+               Else
+                  iQty = m_iQty * m_stOrdPkt.MarketLot
+               End If
                SendOrder2RC(OrdTyp, sngOldOrdPr, iQty)
                RaiseEvent EchoMsg("Sent New Order " & OrdTyp.ToString & " Order for " & iQty & " at Rs" & sngOldOrdPr & " on Trade confirmation")
             End If
