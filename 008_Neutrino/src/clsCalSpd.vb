@@ -140,7 +140,7 @@ Public Class clsCalSpd
             ' This check comes before the quotes are cached, so ticks received while disconnected
             ' are not stored.
             If gblVar.RCConnected = False Then
-                MsgBox("Interactive Server is not connected. Please reconnect before placing order")
+                m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|" & "Interactive Server is not connected. Please reconnect before placing order")
                 Exit Sub
             End If
             If Tick.Token = m_iNrToken Then
@@ -185,8 +185,7 @@ Public Class clsCalSpd
                         m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|" & "Placed Buy order in FarMonth " & m_FarMonth.OrdQty & " lots at " & m_FarMonth.LimitPrice)
                         RaiseEvent PlaceBuyOrd(m_FarMonth)
                     End If
-                End If
-                If BullSpd < m_CSToRun.ExecBullSpd Then
+                ElseIf BullSpd < m_CSToRun.ExecBullSpd Then
                     m_FarMonth.Status = eOrdState.eSentForPlacing
                     g_iStratID += 1
                     m_FarMonth.StratID = g_iStratID
@@ -198,8 +197,7 @@ Public Class clsCalSpd
                     m_FarMonth.OrdTyp = eOrderType.SELL
                     m_OrdID += 1
                     m_FarMonth.Leg = m_OrdID
-                    ' Rechecked because event handlers run synchronously: a StopStrat call made
-                    ' while handling PlaceBuyOrd on this tick keeps this sell from being raised.
+                    ' Rechecked, as in the buy block, so a stopped strategy raises no sell.
                     If m_bStopStrat = False Then
                         m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|" & "Placed Sell order in FarMonth " & m_FarMonth.OrdQty & " lots at " & m_FarMonth.LimitPrice)
                         RaiseEvent PlaceSellOrd(m_FarMonth)
@@ -508,6 +506,7 @@ Public Class clsCalSpd
             ' sees fresh legs.
             InitStratVars()
             m_bStopStrat = False
+            Return True
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
