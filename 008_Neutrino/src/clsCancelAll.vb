@@ -14,6 +14,7 @@ Public Class clsCancelAll
 
     Public Sub Add(ByVal stOER As OrderRequest)
         Try
+            SyncLock m_Ords
             If m_bIdle Then
                 m_bIdle = False
                 Debug.Print("Cancel order placed immediately. ExchOrdID=" & CStr(stOER.ExchOrderID))
@@ -23,6 +24,7 @@ Public Class clsCancelAll
             Else
                 m_Ords.Add(stOER)
             End If
+            End SyncLock
         Catch ex As Exception
             ErrorLog(ex)
             m_bIdle = True
@@ -31,6 +33,7 @@ Public Class clsCancelAll
 
     Private Sub SendCancelOrdReq(ByVal state As Object)
         Try
+            SyncLock m_Ords
             m_timer.Change(Timeout.Infinite, Timeout.Infinite)
             If m_Ords.Count > 0 Then
                 Debug.Print("Cancel order placed from queue. ExchOrdID=" & CStr(m_Ords(0).ExchOrderID))
@@ -45,7 +48,10 @@ Public Class clsCancelAll
                     m_OrdsSentThisSec = 0
                     m_timer.Change(400, Timeout.Infinite)
                 End If
+            ElseIf Not m_bIdle Then
+                m_timer.Change(60, Timeout.Infinite)
             End If
+            End SyncLock
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -54,12 +60,14 @@ Public Class clsCancelAll
     Private Sub CheckActivity(ByVal state As Object)
         Try
             m_ActivityChk.Change(Timeout.Infinite, Timeout.Infinite)
+            SyncLock m_Ords
             If m_Ords.Count = 0 Then
                 m_bIdle = True
                 m_ActivityChk = Nothing
             Else
                 m_ActivityChk.Change(100, Timeout.Infinite)
             End If
+            End SyncLock
         Catch ex As Exception
             ErrorLog(ex)
         End Try
