@@ -216,7 +216,7 @@ Public Class clsChartForm
                 End If
             End If
 
-            If bDataNeeded = True Then
+            If bDataNeeded = False Then
                 With objChart
                     Dim strSymbol As String = g_objScripMaster.GetSymbol(iToken, "L")
                     .Token = iToken
@@ -225,7 +225,13 @@ Public Class clsChartForm
                     .Show()
                     .Focus()
                     .Ticks = structTickData
-                    .DataDownloaded = True
+                    If .ChartPeriod = mdlStruct.eChartPeriod.EndOfDay Then
+                        ' Daily bars go in as in RequestEoDData's reply (ProcessEoD).
+                        .TotDataPkts = 1
+                        .DataPktRecd = 1
+                    Else
+                        .DataDownloaded = True
+                    End If
                     .StartDataPoint = 0
                     .EndDataPoint = .Ticks.Length - 1
                     .DrawChart(False, True)
