@@ -464,10 +464,23 @@ Public Class clsChoiceMM
         End Try
     End Sub
 
-    Public Sub OnCancelReject(ByVal OrdTyp As eOrderType, ByVal sExchOrdID As String)
+    Public Sub OnCancelReject(ByVal OrdTyp As eOrderType, ByVal sExchOrdID As String, Optional ByVal LocalOrdID As Integer = 0)
         Try
-            ' Only logged; the slot keeps the PlacePend status CancOrd gave it.
+            ' A slot still pending on this cancel goes back to Confirmed, as the order stays live.
+            ' The callers know no exchange ID, so the slot is found by the cancel's local ID.
             m_log.Add("Cancel Request for Order with EOI " & sExchOrdID & " is rejected")
+            For i As Integer = 0 To m_CMMToRun.BQRules.Length - 1
+                If m_Bids(i).LocalOrdID = LocalOrdID AndAlso m_Bids(i).Status = eOrdState.eOrd_PlacePend Then
+                    m_Bids(i).Status = eOrdState.eOrd_Confirmed
+                    Exit For
+                End If
+            Next
+            For i As Integer = 0 To m_CMMToRun.AQRules.Length - 1
+                If m_Asks(i).LocalOrdID = LocalOrdID AndAlso m_Asks(i).Status = eOrdState.eOrd_PlacePend Then
+                    m_Asks(i).Status = eOrdState.eOrd_Confirmed
+                    Exit For
+                End If
+            Next
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -533,6 +546,7 @@ Public Class clsChoiceMM
                     m_Bids(i) = m_OldBids(i)
                     m_OldBids(i) = Nothing
                     m_Bids(i).Status = eOrdState.eOrd_Confirmed
+                    If i = 0 Then m_ConfBestBid = RndTo2Dec(m_Bids(i).LimitPrice)
                     m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Bid" & i + 1 & " Modify Order Rejected. BOI is " & m_Bids(i).BrokerOrdID & ", EOI is " & m_Bids(i).ExchOrdID)
                     Exit For
                 End If
@@ -542,6 +556,7 @@ Public Class clsChoiceMM
                     m_Asks(i) = m_OldAsks(i)
                     m_OldAsks(i) = Nothing
                     m_Asks(i).Status = eOrdState.eOrd_Confirmed
+                    If i = 0 Then m_ConfBestAsk = RndTo2Dec(m_Asks(i).LimitPrice)
                     m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Ask" & i + 1 & " Modify Order Rejected. BOI is " & m_Asks(i).BrokerOrdID & ", EOI is " & m_Asks(i).ExchOrdID)
                     Exit For
                 End If
@@ -605,6 +620,7 @@ Public Class clsChoiceMM
                     m_Bids(i) = m_OldBids(i)
                     m_OldBids(i) = Nothing
                     m_Bids(i).Status = eOrdState.eOrd_Confirmed
+                    If i = 0 Then m_ConfBestBid = RndTo2Dec(m_Bids(i).LimitPrice)
                     m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Bid" & i + 1 & " Modify Order Rejected by Exch. BOI is " & m_Bids(i).BrokerOrdID & ", EOI is " & m_Bids(i).ExchOrdID)
                     Exit For
                 End If
@@ -614,6 +630,7 @@ Public Class clsChoiceMM
                     m_Asks(i) = m_OldAsks(i)
                     m_OldAsks(i) = Nothing
                     m_Asks(i).Status = eOrdState.eOrd_Confirmed
+                    If i = 0 Then m_ConfBestAsk = RndTo2Dec(m_Asks(i).LimitPrice)
                     m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Ask" & i + 1 & " Modify Order Rejected by Exch. BOI is " & m_Asks(i).BrokerOrdID & ", EOI is " & m_Asks(i).ExchOrdID)
                     Exit For
                 End If
@@ -627,9 +644,9 @@ Public Class clsChoiceMM
         Try
             For i As Integer = 0 To m_CMMToRun.BQRules.Length - 1
                 If m_Bids(i).ExchOrdID = sExchOrdID Then
-                    ' Snapshot taken before the fill is applied; a later modify reject restores
-                    ' from this array.
-                    m_OldBids(i) = m_Bids(i)
+                    ' A pending modify's snapshot also takes the fill, so a later modify reject
+                    ' restores it with the fill included.
+                    AddFillToSnapshot(m_OldBids(i), iTrdQty, sngTrdPrice, ExchTradeTime)
                     ' Running average trade price weighted by quantity. With ATP 100 over 10
                     ' traded and a fill of 5 at 103: (1000 + 515) / 15 = 101. The iTrdQty > 0
                     ' guard keeps the divisor from being zero on a first fill of zero.
@@ -650,7 +667,7 @@ Public Class clsChoiceMM
             Next
             For i As Integer = 0 To m_CMMToRun.AQRules.Length - 1
                 If m_Asks(i).ExchOrdID = sExchOrdID Then
-                    m_OldAsks(i) = m_Asks(i)
+                    AddFillToSnapshot(m_OldAsks(i), iTrdQty, sngTrdPrice, ExchTradeTime)
                     If iTrdQty > 0 Then m_Asks(i).ATP = ((m_Asks(i).ATP * m_Asks(i).TrdQty) + (iTrdQty * sngTrdPrice)) / (m_Asks(i).TrdQty + iTrdQty)
                     m_Asks(i).ExchTime = ExchTradeTime
                     m_Asks(i).TrdQty += iTrdQty
@@ -669,9 +686,17 @@ Public Class clsChoiceMM
         End Try
     End Sub
 
+    Private Sub AddFillToSnapshot(ByRef Ord As xCharts.mdlCommon.TinyOrdPkt, ByVal iTrdQty As Integer, ByVal sngTrdPrice As Single, ByVal ExchTradeTime As Integer)
+        If Ord.Status <> eOrdState.eOrd_PlacePend Then Exit Sub
+        If iTrdQty > 0 Then Ord.ATP = ((Ord.ATP * Ord.TrdQty) + (iTrdQty * sngTrdPrice)) / (Ord.TrdQty + iTrdQty)
+        Ord.ExchTime = ExchTradeTime
+        Ord.TrdQty += iTrdQty
+        Ord.PendQty -= iTrdQty
+    End Sub
+
     ''' <summary>
-    ''' Re-places a filled level at the price already stored in the packet. Only status, TrdQty and
-    ''' OrdQty are reset here, and no new g_iStratID is taken.
+    ''' Re-places a filled level at the price already stored in the packet. Only status, TrdQty,
+    ''' OrdQty and PendQty are reset here, and no new g_iStratID is taken.
     ''' </summary>
     Private Sub PlaceOrder(ByVal stMD As MktDepth, ByVal Ord As xCharts.mdlCommon.TinyOrdPkt, ByVal iDepth As Integer)
         Try
@@ -680,10 +705,12 @@ Public Class clsChoiceMM
             Ord.TrdQty = 0
             If Ord.OrdTyp = eOrderType.Buy Then
                 Ord.OrdQty = stMD.Data(iDepth).Qty * m_CMMToRun.BQRules(iDepth)
+                Ord.PendQty = Ord.OrdQty
                 m_Bids(iDepth) = Ord
                 RaiseEvent PlaceBuyOrd(Ord)
             Else
                 Ord.OrdQty = stMD.Data(iDepth + 5).Qty * m_CMMToRun.AQRules(iDepth)
+                Ord.PendQty = Ord.OrdQty
                 m_Asks(iDepth) = Ord
                 RaiseEvent PlaceSellOrd(Ord)
             End If
