@@ -16,13 +16,13 @@ Public Class clsCompDecomp
                 oDeflate.Flush()
                 oDeflate.Close()
             Catch ex As Exception
-                ErrorLog(ex)
+                Throw
             End Try
 
             Return oMemStream2.ToArray
         Catch ex As Exception
             ErrorLog(ex)
-            Return New Byte() {}
+            Throw
         Finally
             oMemStream.Close()
             oMemStream = Nothing
