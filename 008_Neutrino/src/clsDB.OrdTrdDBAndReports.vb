@@ -135,7 +135,13 @@ Public Class clsOrdTrdDB
             fs.Write(bytData, 0, bytData.Length) 'write byte array to file
             fs.Close()
         Catch ex As Exception
-            If IO.File.Exists(m_sFile & "_1") Then IO.File.Copy(m_sFile & "_1", m_sFile)
+            If fs IsNot Nothing Then
+                Try
+                    fs.Close()
+                Catch
+                End Try
+            End If
+            If IO.File.Exists(m_sFile & "_1") Then IO.File.Copy(m_sFile & "_1", m_sFile, True)
             ErrorLog(ex)
         Finally
             IO.File.Delete(m_sFile & "_1")
@@ -156,9 +162,9 @@ Public Class clsOrdTrdDB
             If IO.Directory.Exists(sFolder) = False Then IO.Directory.CreateDirectory(sFolder)
 
             Dim objFileIO As New clsFileIO
-            objFileIO.SaveArrList2File(arrl, m_sNPHTFile) 'saving net position hashtable
+            objFileIO.SaveArrList2File(arrl, m_sFile) 'saving net position hashtable
         Catch ex As Exception
-            If IO.File.Exists(m_sFile & "_1") Then IO.File.Copy(m_sFile & "_1", m_sFile)
+            If IO.File.Exists(m_sFile & "_1") Then IO.File.Copy(m_sFile & "_1", m_sFile, True)
             ErrorLog(ex)
         Finally
             IO.File.Delete(m_sFile & "_1")
