@@ -23,9 +23,10 @@ Public Class clsDB
         Try
             Dim decomp As New clsCompDecomp
             Dim compressedbytearray As Byte() = decomp.CompressDataTable(m_dt)
-            Dim MyFileStream As New FileStream(m_sFile, FileMode.Create)
+            Using MyFileStream As New FileStream(m_sFile, FileMode.Create)
             MyFileStream.Write(compressedbytearray, 0, compressedbytearray.Length)
             MyFileStream.Close()
+            End Using
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -33,12 +34,14 @@ Public Class clsDB
     Sub ReadFromFile()
         Try
             If File.Exists(m_sFile) Then
-                Dim FileStream As New FileStream(m_sFile, FileMode.Open, IO.FileAccess.Read)
+                Dim CompressedByteArray() As Byte
+                Using FileStream As New FileStream(m_sFile, FileMode.Open, IO.FileAccess.Read)
 
-                Dim CompressedByteArray(Conv2Int(FileStream.Length - 1)) As Byte
+                ReDim CompressedByteArray(Conv2Int(FileStream.Length - 1))
 
                 FileStream.Read(CompressedByteArray, 0, CompressedByteArray.Length)
                 FileStream.Close()
+                End Using
 
                 Dim decomp As New clsCompDecomp
                 m_dt = decomp.DecompressDataSet(CompressedByteArray)
