@@ -3,10 +3,23 @@ Imports GalneVex.Custom
 Public Class clsDelvInt
     Inherits clsReports
     Private m_bInProcess As Boolean = False
+    Private ReadOnly m_oProcessLock As New Object
 
     Sub New(ByVal sUserID As String)
         MyBase.New(sUserID, "DelvInt.dat")
         CreateDt()
+    End Sub
+
+    Private Sub EnterProcess()
+        Do
+            SyncLock m_oProcessLock
+                If Not m_bInProcess Then
+                    m_bInProcess = True
+                    Return
+                End If
+            End SyncLock
+            Threading.Thread.Sleep(1)
+        Loop
     End Sub
 
     Public Sub Add(ByVal DelvIntPkt As GalneVex.Custom.DelvIntention)
@@ -14,41 +27,34 @@ Public Class clsDelvInt
         Try
             ' Every public update waits on this flag and then sets it. Each exit path, including
             ' the Catch, must clear it again, or every later call spins here for good.
-            Do While m_bInProcess = True
-                Threading.Thread.Sleep(1)
-            Loop
-
-            m_bInProcess = True
+            EnterProcess()
 
             Dim dr As DataRow
             Dim dt As Date = mdlCommon1.GetDate
             ' Rows.Add() with no values appends a default row, which is then filled in.
             ' AcceptChanges marks it Unchanged, so the table holds no pending edits.
             dr = Me.dt.Rows.Add()
-            dr.Item("Exch") = DelvIntPkt.Seg
+            dr.Item("Exch") = GetExch(DelvIntPkt.Seg)
             dr.Item("ScripCode") = DelvIntPkt.Token
             dr.Item("Name") = DelvIntPkt.Symbol
-            dr.Item("*") = DelvIntPkt.InstType
-            dr.Item("*") = DelvIntPkt.UnderlyingType
-            dr.Item("*") = DelvIntPkt.ExpiryDate
-            dr.Item("*") = DelvIntPkt.StrikePrice
             dr.Item("RequestType") = DelvIntPkt.ReqType
-            dr.Item("BS") = DelvIntPkt.OrdType
+            dr.Item("BS") = GetOrderType(DelvIntPkt.OrdType).Substring(0, 1)
             dr.Item("DelvQty") = DelvIntPkt.DelvQty
             dr.Item("DelvLoc") = DelvIntPkt.DelvLoc
             dr.Item("DelvQtyAlloc") = DelvIntPkt.DelvQtyAlloc
             dr.Item("EntryTime") = DelvIntPkt.EntryTime
             dr.Item("LastModfTime") = DelvIntPkt.LastModfTime
+            dr.Item("LocalDelvIntID") = DelvIntPkt.LocalDelvIntID
             dr.Item("BrokerDelvIntID") = DelvIntPkt.BrokerDelvIntID
             dr.Item("DelvIntNum") = DelvIntPkt.DelvIntNum
             dr.Item("ProCli") = DelvIntPkt.ClientType
             dr.Item("ClientCode") = DelvIntPkt.ClientCode
-            dr.Item("OrderRequesterCode") = DelvIntPkt.OrderRequesterCode
-            dr.Item("*") = DelvIntPkt.DealerCode
+            dr.Item("OrderReqCode") = DelvIntPkt.OrderRequesterCode
             dr.Item("NNFField") = DelvIntPkt.NNFField
             dr.Item("DelvMode") = DelvIntPkt.DelvMode
             dr.Item("EffDate") = DelvIntPkt.EffectiveDate
             dr.Item("Status") = DelvIntPkt.Status
+            dr.Item("userdata") = DelvIntPkt
             Me.dt.AcceptChanges()
             m_bInProcess = False
 
@@ -62,11 +68,7 @@ Public Class clsDelvInt
                                 ByVal MsgCd As GalneVex.Custom.MessageCodes, _
                                 ByRef dr1 As DataRow) As String
         Try
-            Do While m_bInProcess = True
-                Threading.Thread.Sleep(1)
-            Loop
-
-            m_bInProcess = True
+            EnterProcess()
 
             ' Single quotes in ClientCode are doubled so a code containing an apostrophe still
             ' parses as a DataTable filter. Rows are matched by the local ID here because the
@@ -86,14 +88,14 @@ Public Class clsDelvInt
                 End If
                 dr(0).BeginEdit()
 
-                ' A rejected place request restores the values saved by UpdateBeforeModifyCancel.
-                ' Any other request type is simply marked as rejected by the broker.
+                ' A rejected place request is simply marked as rejected by the broker.
+                ' Any other request type restores the values saved by UpdateBeforeModifyCancel.
                 If stRecd.ReqType = GalneVex.Custom.eRequestType.Place OrElse _
                     stRecd.ReqType = GalneVex.Custom.eRequestType.ReversePlace Then
-                    GetBackEarlierValues(dr(0), StOrd)
-                Else
                     dr(0).Item("Status") = "Rejected by Broker"
                     StOrd.Status = "Rejected by Broker"
+                Else
+                    GetBackEarlierValues(dr(0), StOrd)
                 End If
 
                 ' The copy kept in userdata mirrors the row's status, so both stay in step.
@@ -115,11 +117,7 @@ Public Class clsDelvInt
                                 ByVal MsgCd As GalneVex.Custom.MessageCodes, _
                                 ByRef dr1 As DataRow) As String
         Try
-            Do While m_bInProcess = True
-                Threading.Thread.Sleep(1)
-            Loop
-
-            m_bInProcess = True
+            EnterProcess()
             ' Only rows still waiting in 'Sent to Broker' move forward. A duplicate
             ' acknowledgement finds no row and changes nothing.
             Dim str As String = "LocalDelvIntID='" & stRecd.LocalDelvIntID.ToString & _
@@ -154,10 +152,7 @@ Public Class clsDelvInt
                                 ByRef dr1 As DataRow) As String
 
         Try
-            Do While m_bInProcess = True
-                Threading.Thread.Sleep(1)
-            Loop
-            m_bInProcess = True
+            EnterProcess()
             ' Only rows already in 'Sent to ExchConn' move to 'Sent to Exchange'.
             Dim str As String = "BrokerDelvIntID='" & stRecd.BrokerDelvIntID.ToString & _
             "' AND ClientCode='" & Replace(stRecd.ClientCode, "'", "''") & _
@@ -187,10 +182,7 @@ Public Class clsDelvInt
 
 
         Try
-            Do While m_bInProcess = True
-                Threading.Thread.Sleep(1)
-            Loop
-            m_bInProcess = True
+            EnterProcess()
             ' Rows in either 'Sent to ExchConn' or 'Sent to Exchange' are accepted, so an exchange
             ' reply that arrives before the sent-to-exchange notice still matches.
             Dim str As String = "BrokerDelvIntID='" & _
@@ -258,10 +250,7 @@ Public Class clsDelvInt
     ''' </summary>
     Public Sub UpdateBeforeModifyCancel(ByVal lBDI As Integer)
         Try
-            Do While m_bInProcess = True
-                Threading.Thread.Sleep(1)
-            Loop
-            m_bInProcess = True
+            EnterProcess()
             ' No quotes are used because BrokerDelvIntID is an Integer column.
             Dim str As String = "BrokerDelvIntID=" & lBDI
 
