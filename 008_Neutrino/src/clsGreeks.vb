@@ -232,7 +232,7 @@ Public Class clsGreeks
 
             ' The Put Delta
             d1 = (Math.Log(dPrice / dStrike) + (dRate - dYield + dVolatility * dVolatility / 2) * dTime) / (dVolatility * Math.Sqrt(dTime))
-            DeltaPut = Math.Exp(-dYield * dTime) * CND(d1) - 1
+            DeltaPut = Math.Exp(-dYield * dTime) * (CND(d1) - 1)
 
         Catch ex As Exception
             ErrorLog(ex)
@@ -438,7 +438,7 @@ Public Class clsGreeks
 
             d1 = (Math.Log(dPrice / dStrike) + (dRate - dYield + dVolatility * dVolatility / 2) * dTime) / (dVolatility * Math.Sqrt(dTime))
             d2 = d1 - dVolatility * Math.Sqrt(dTime)
-            CharmPut = dYield * Math.Exp(-dYield * dTime) * CND(-d1) - Math.Exp(-dYield * dTime) * phi(d1) * (2 * (dRate - dYield) * dTime - d2 * dVolatility * Math.Sqrt(dTime)) / (2 * dTime * dVolatility * Math.Sqrt(dTime))
+            CharmPut = dYield * Math.Exp(-dYield * dTime) * CND(-d1) + Math.Exp(-dYield * dTime) * phi(d1) * (2 * (dRate - dYield) * dTime - d2 * dVolatility * Math.Sqrt(dTime)) / (2 * dTime * dVolatility * Math.Sqrt(dTime))
 
         Catch ex As Exception
             ErrorLog(ex)
@@ -458,7 +458,7 @@ Public Class clsGreeks
             d1 = (Math.Log(dPrice / dStrike) + (dRate - dYield + dVolatility * dVolatility / 2) * dTime) / (dVolatility * Math.Sqrt(dTime))
             d2 = d1 - dVolatility * Math.Sqrt(dTime)
             ' Per year of dTime, like Charm.
-            Color = -Math.Exp(-dYield * dTime) * (phi(d1) / (2 * dPrice * dTime * dVolatility * Math.Sqrt(dTime))) * (2 * dYield * dTime + 1 + (2 * (dRate - dYield) * dTime - d2 * dVolatility * Math.Sqrt(dTime)) * d1 / (2 * dTime * dVolatility * Math.Sqrt(dTime)))
+            Color = -Math.Exp(-dYield * dTime) * (phi(d1) / (2 * dPrice * dTime * dVolatility * Math.Sqrt(dTime))) * (2 * dYield * dTime + 1 + (2 * (dRate - dYield) * dTime - d2 * dVolatility * Math.Sqrt(dTime)) * d1 / (dVolatility * Math.Sqrt(dTime)))
 
         Catch ex As Exception
             ErrorLog(ex)
@@ -571,7 +571,7 @@ Public Class clsGreeks
             Next
             ' This is the adjusted excess kurtosis, which subtracts 3(n−1)²/((n−2)(n−3)) so that
             ' normal data gives about 0. It needs n ≥ 4.
-            Return sumup * (n * (n + 1) / ((n - 1) * (n - 2) * (n - 3))) - (3 * (n - 1) ^ 2) / ((n - 2) * (n - 3))
+            Return sumup * (CDbl(n) * (n + 1) / (CDbl(n - 1) * (n - 2) * (n - 3))) - (3 * (n - 1) ^ 2) / (CDbl(n - 2) * (n - 3))
 
         Catch ex As Exception
             ErrorLog(ex)
