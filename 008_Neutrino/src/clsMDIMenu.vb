@@ -92,7 +92,8 @@ Public Class clsMDIMenu
                         Return tsm
                     End If
                     If tsm.DropDownItems.Count > 0 Then
-                        Return GetParent(tsm, tsmChild)
+                        Dim tsmFound As ToolStripMenuItem = GetParent(tsm, tsmChild)
+                        If Not tsmFound Is Nothing Then Return tsmFound
                     End If
                 End If
             Next
@@ -138,7 +139,8 @@ Public Class clsMDIMenu
                         Return tsm
                     End If
                     If tsm.DropDownItems.Count > 0 Then
-                        Return GetParent(tsm, tssChild)
+                        Dim tsmFound As ToolStripMenuItem = GetParent(tsm, tssChild)
+                        If Not tsmFound Is Nothing Then Return tsmFound
                     End If
                 End If
             Next
