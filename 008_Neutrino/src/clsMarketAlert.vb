@@ -8,6 +8,18 @@ Imports ClassLibrary
 Public Class clsMarketAlert : Inherits clsDB
     Dim m_bInProcess As Boolean = False
     Dim m_inxtLocalNo As Integer = 0
+    Private ReadOnly m_oProcessLock As New Object
+    Private Sub EnterProcess()
+        Do
+            SyncLock m_oProcessLock
+                If Not m_bInProcess Then
+                    m_bInProcess = True
+                    Return
+                End If
+            End SyncLock
+            Threading.Thread.Sleep(1)
+        Loop
+    End Sub
     Public Sub New(ByVal sUserID As String)
         MyBase.New(Application.StartupPath & "\" & sUserID & "\MktAlert.dat")
         CreateDt()
@@ -107,10 +119,7 @@ Public Class clsMarketAlert : Inherits clsDB
         Try
             ' Every public writer waits on this flag. Each exit path, including Catch and the
             ' not-found jump, must clear it, or every later call spins forever.
-            While m_bInProcess
-                Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess()
             Dim dr As DataRow
             ' An AlertNo that matches a stored LocalNo updates that row in place. Any other
             ' AlertNo adds a row keyed by m_inxtLocalNo instead.
@@ -149,10 +158,7 @@ Public Class clsMarketAlert : Inherits clsDB
     ''' </summary>
     Public Function AddUpdate(ByVal odr As DataRow) As Boolean
         Try
-            While m_bInProcess
-                Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess()
             Dim dr As DataRow
             Dim drArr() As DataRow = dt.Select("LocalNo=" & CInt(odr("LocalNo")))
             If Not IsNothing(drArr) And drArr.Length > 0 Then
@@ -176,10 +182,7 @@ END_SUB:
     End Function
     Public Sub Remove(ByVal iLocalNo As Integer)
         Try
-            While m_bInProcess
-                Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess()
             ' Removal rebuilds dt from the filtered view. An unknown number keeps every row, and
             ' rows handed out earlier belong to the old table.
             dt.DefaultView.RowFilter = "LocalNo <> " & iLocalNo
