@@ -128,10 +128,13 @@ Public Class clsMDWnds
                 SyncLock m_htTokens
                     alIDs = CType(m_htTokens.Item(frmMarketDepth.Token), ArrayList)
                     alIDs.Remove(iIndex)
-                    m_htTokens.Item(frmMarketDepth.Token) = alIDs
+                    If alIDs.Count = 0 Then
+                        m_htTokens.Remove(frmMarketDepth.Token)
+                    Else
+                        m_htTokens.Item(frmMarketDepth.Token) = alIDs
+                    End If
                 End SyncLock
             End If
-            m_htTokens.Remove(frmMarketDepth.Token)
 
             ' Once the closed window is removed, the next most recent window, if any, is brought
             ' forward.
