@@ -141,7 +141,7 @@ Public Class clsMktAnal
 
             If (stTopTrd.Length > 0) Then
                 m_cfg.Redraw = False
-                m_cfg.Rows.Count = stTopTrd.Length + m_cfg.Rows.Fixed - 1
+                m_cfg.Rows.Count = stTopTrd.Length + m_cfg.Rows.Fixed
                 For j As Integer = m_cfg.Rows.Fixed To m_cfg.Rows.Count - 1
                     i = j - m_cfg.Rows.Fixed
                     ' Entries with a zero token are skipped. rowIndex keeps the last grid row that
@@ -155,6 +155,11 @@ Public Class clsMktAnal
                         ' shown.
                         row.Item(cTRDEDVALUE) = Divide(stTopTrd(i).TradedValue, gblPref.TrdValDivisor)
                         rowIndex = j
+                    Else
+                        row = cfg.Rows.Item(j)
+                        row.Item(cTOKEN) = Nothing
+                        row.Item(cSYMBOL) = Nothing
+                        row.Item(cTRDEDVALUE) = Nothing
                     End If
                 Next
                 m_cfg.Rows.Count = rowIndex + m_cfg.Rows.Fixed
@@ -183,7 +188,7 @@ Public Class clsMktAnal
 
             If (stTopGL.Length > 0) Then
                 cfg.Redraw = False
-                cfg.Rows.Count = stTopGL.Length + cfg.Rows.Fixed - 1
+                cfg.Rows.Count = stTopGL.Length + cfg.Rows.Fixed
                 For j As Integer = cfg.Rows.Fixed To cfg.Rows.Count - 1
                     i = j - cfg.Rows.Fixed
                     If (stTopGL(i).Token <> 0) Then
