@@ -496,10 +496,18 @@ Public Class clsMktMkg
       ErrorLog(ex)
     End Try
   End Sub
-  Public Sub OnCancelReject(ByVal OrdTyp As eOrderType, ByVal sExchOrdID As String)
+  Public Sub OnCancelReject(ByVal OrdTyp As eOrderType, ByVal sExchOrdID As String, Optional ByVal LocalOrdID As Integer = 0)
+    Dim i As Integer
     Try
-      ' Only logged; the level keeps the pending status CancOrd gave it.
+      ' A level still pending on this cancel, found by the cancel's local ID, goes back to
+      ' Confirmed, as the order stays live.
       m_log.Add("Cancel Request for Order with EOI " & sExchOrdID & " is rejected")
+      For i = 0 To m_MMToRun.NoOfBids - 1
+        If m_Bids(i).LocalOrdID = LocalOrdID AndAlso m_Bids(i).Status = eOrdState.PlaceOrderRequested Then m_Bids(i).Status = eOrdState.Confirmed
+      Next
+      For i = 0 To m_MMToRun.NoOfAsks - 1
+        If m_Asks(i).LocalOrdID = LocalOrdID AndAlso m_Asks(i).Status = eOrdState.PlaceOrderRequested Then m_Asks(i).Status = eOrdState.Confirmed
+      Next
     Catch ex As Exception
       ErrorLog(ex)
     End Try
@@ -515,28 +523,27 @@ Public Class clsMktMkg
           m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Bid" & i + 1 & " Cancel Order Success. BOI is " & m_Bids(i).BrokerOrdID & ", EOI is " & _
                     m_Bids(i).ExchOrdID)
           m_Bids(i).Status = eOrdState.CancelSuccess
-          Dim j As Integer
-          For j = 0 To m_MMToRun.NoOfBids - 1
-            blnAllBidsCancelled = blnAllBidsCancelled AndAlso m_Bids(j).Status = eOrdState.CancelSuccess
-            blnBids = True
-            If blnAllBidsCancelled = False Then Exit For
-          Next
+          blnBids = True
         End If
+      Next
+      Dim j As Integer
+      For j = 0 To m_MMToRun.NoOfBids - 1
+        blnAllBidsCancelled = blnAllBidsCancelled AndAlso m_Bids(j).Status = eOrdState.CancelSuccess
+        If blnAllBidsCancelled = False Then Exit For
       Next
       For i = 0 To m_MMToRun.NoOfAsks - 1
         If m_Asks(i).ExchOrdID = sExchOrdID Then
           m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Ask" & i + 1 & " Cancel Order Success. BOI is " & m_Asks(i).BrokerOrdID & ", EOI is " & _
                     m_Asks(i).ExchOrdID)
           m_Asks(i).Status = eOrdState.CancelSuccess
-          Dim j As Integer
-          For j = 0 To m_MMToRun.NoOfAsks - 1
-            blnAllAsksCancelled = blnAllAsksCancelled AndAlso m_Asks(j).Status = eOrdState.CancelSuccess
-            blnAsks = True
-            If blnAllAsksCancelled = False Then Exit For
-          Next
+          blnAsks = True
         End If
       Next
-      If blnAllBidsCancelled = True AndAlso blnAllAsksCancelled = True AndAlso blnBids = True AndAlso blnAsks = True Then
+      For j = 0 To m_MMToRun.NoOfAsks - 1
+        blnAllAsksCancelled = blnAllAsksCancelled AndAlso m_Asks(j).Status = eOrdState.CancelSuccess
+        If blnAllAsksCancelled = False Then Exit For
+      Next
+      If blnAllBidsCancelled = True AndAlso blnAllAsksCancelled = True AndAlso (blnBids = True OrElse blnAsks = True) Then
         If Not m_log Is Nothing Then m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Called InitStratVars on Successful Cancellation of all Orders")
         InitStratVars()
       End If
@@ -555,6 +562,7 @@ Public Class clsMktMkg
           'Then change status, this is reqd coz the Leg will now be in the status of Modify Order Pending if 
           'the modification of any one Bid or Ask fails, while executing ModifyBid and ModifyAsk lines of code which is causing a have case in staate machine
           m_Bids(i).Status = eOrdState.Confirmed
+          If i = 0 Then m_ConfBestBid = RndTo2Dec(m_Bids(i).LimitPrice)
           m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Bid" & i + 1 & " Modify Order Rejected. BOI is " & m_Bids(i).BrokerOrdID & ", EOI is " & _
                     m_Bids(i).ExchOrdID)
         End If
@@ -566,6 +574,7 @@ Public Class clsMktMkg
           'Then change status, this is reqd coz the Leg will now be in the status of Modify Order Pending if 
           'the modification of any one Bid or Ask fails, while executing ModifyBid and ModifyAsk lines of code which is causing a have case in staate machine
           m_Asks(i).Status = eOrdState.Confirmed
+          If i = 0 Then m_ConfBestAsk = RndTo2Dec(m_Asks(i).LimitPrice)
           m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Ask" & i + 1 & " Modify Order Rejected. BOI is " & m_Asks(i).BrokerOrdID & ", EOI is " & _
                     m_Asks(i).ExchOrdID)
         End If
@@ -632,6 +641,7 @@ Public Class clsMktMkg
           'Then change status, this is reqd coz the Leg will now be in the status of Modify Order Pending if 
           'the modification of any one Bid or Ask fails, while executing ModifyBid and ModifyAsk lines of code which is causing a have case in staate machine
           m_Bids(i).Status = eOrdState.Confirmed
+          If i = 0 Then m_ConfBestBid = RndTo2Dec(m_Bids(i).LimitPrice)
           m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Bid" & i + 1 & " Modify Order Rejected by Exch. BOI is " & m_Bids(i).BrokerOrdID & ", EOI is " & _
                     m_Bids(i).ExchOrdID)
         End If
@@ -643,6 +653,7 @@ Public Class clsMktMkg
           'Then change status, this is reqd coz the Leg will now be in the status of Modify Order Pending if 
           'the modification of any one Bid or Ask fails, while executing ModifyBid and ModifyAsk lines of code which is causing a have case in staate machine
           m_Asks(i).Status = eOrdState.Confirmed
+          If i = 0 Then m_ConfBestAsk = RndTo2Dec(m_Asks(i).LimitPrice)
           m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Ask" & i + 1 & " Modify Order Rejected by Exch. BOI is " & m_Asks(i).BrokerOrdID & ", EOI is " & _
                     m_Asks(i).ExchOrdID)
         End If
@@ -657,7 +668,9 @@ Public Class clsMktMkg
     Try
       For i = 0 To m_MMToRun.NoOfBids - 1
         If m_Bids(i).ExchOrdID = sExchOrdID Then
-          m_OldBids(i) = m_Bids(i)
+          ' A pending modify's snapshot also takes the fill, so a later modify reject restores it
+          ' with the fill included.
+          AddFillToSnapshot(m_OldBids(i), iTrdQty, sngTrdPrice, ExchTradeTime)
           ' Volume-weighted average price. Example: ATP 100.00 on 2 lots, then 3 at 101.00, gives
           ' (200 + 303) / 5 = 100.60. The iTrdQty > 0 test keeps a zero quantity out of the
           ' division.
@@ -684,7 +697,7 @@ Public Class clsMktMkg
       Next
       For i = 0 To m_MMToRun.NoOfAsks - 1
         If m_Asks(i).ExchOrdID = sExchOrdID Then
-          m_OldAsks(i) = m_Asks(i)
+          AddFillToSnapshot(m_OldAsks(i), iTrdQty, sngTrdPrice, ExchTradeTime)
           If iTrdQty > 0 Then m_Asks(i).ATP = ((m_Asks(i).ATP * m_Asks(i).TrdQty) + (iTrdQty * sngTrdPrice)) / (m_Asks(i).TrdQty + iTrdQty)
           m_Asks(i).ExchTime = ExchTradeTime
           m_Asks(i).TrdQty += iTrdQty
@@ -712,6 +725,14 @@ Public Class clsMktMkg
   '''' Event Handlers Over ''''
   ''''''''''''''''''''''''''''''
 
+  Private Sub AddFillToSnapshot(ByRef Ord As TinyOrdPkt, ByVal iTrdQty As Integer, ByVal sngTrdPrice As Single, ByVal ExchTradeTime As Integer)
+    If Ord.Status <> eOrdState.PlaceOrderRequested Then Exit Sub
+    If iTrdQty > 0 Then Ord.ATP = ((Ord.ATP * Ord.TrdQty) + (iTrdQty * sngTrdPrice)) / (Ord.TrdQty + iTrdQty)
+    Ord.ExchTime = ExchTradeTime
+    Ord.TrdQty += iTrdQty
+    Ord.PendQty -= iTrdQty
+  End Sub
+
   Private Sub PlaceOrder(ByVal Ord As TinyOrdPkt, ByVal iDepth As Integer)
     Try
       ' Nothing is sent once stopped, and the level keeps its current status.
@@ -721,12 +742,14 @@ Public Class clsMktMkg
       Ord.TrdQty = 0
       If Ord.OrdTyp = eOrderType.Buy Then
         Ord.OrdQty = m_MMToRun.BidQty
+        Ord.PendQty = m_MMToRun.BidQty
         ' The slot is written before raising the event. Writing it afterwards would overwrite
         ' anything a handler records on the slot during the event.
         m_Bids(iDepth) = Ord
         RaiseEvent PlaceBuyOrd(Ord)
       Else
         Ord.OrdQty = m_MMToRun.AskQty
+        Ord.PendQty = m_MMToRun.AskQty
         m_Asks(iDepth) = Ord
         RaiseEvent PlaceSellOrd(Ord)
       End If
@@ -796,7 +819,8 @@ Public Class clsMktMkg
         'In which case, modify reject is expected at a later point
         For i = 0 To m_MMToRun.NoOfBids - 1
           blnAllBidsCancelled = blnAllBidsCancelled AndAlso _
-                                (m_Bids(i).Status = eOrdState.CancelSuccess OrElse m_Bids(i).Status = eOrdState.None)
+                                (m_Bids(i).Status = eOrdState.CancelSuccess OrElse m_Bids(i).Status = eOrdState.None OrElse _
+                                 m_Bids(i).Status = eOrdState.PlaceReject OrElse m_Bids(i).Status = eOrdState.Traded)
           blnBids = True
           If blnAllBidsCancelled = False Then Exit For
         Next
@@ -806,7 +830,8 @@ Public Class clsMktMkg
       Else
         For i = 0 To m_MMToRun.NoOfAsks - 1
           blnAllAsksCancelled = blnAllAsksCancelled AndAlso _
-                                (m_Asks(i).Status = eOrdState.CancelSuccess OrElse m_Asks(i).Status = eOrdState.None)
+                                (m_Asks(i).Status = eOrdState.CancelSuccess OrElse m_Asks(i).Status = eOrdState.None OrElse _
+                                 m_Asks(i).Status = eOrdState.PlaceReject OrElse m_Asks(i).Status = eOrdState.Traded)
           blnAsks = True
           If blnAllAsksCancelled = False Then Exit For
         Next
