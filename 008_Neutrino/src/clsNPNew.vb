@@ -452,7 +452,7 @@ Public Class clsNPNew
                     ' When the net average rate is more than 5% under the last rate, net value is
                     ' recomputed from the FIFO stack. Example: average 90 against last 100 gives 1
                     ' − 0.9 = 0.10 > 0.05.
-                    If (1 - dblNetAvgRate / stMW.LastRate) > 0.05 AndAlso dblNetAvgRate <> 0 Then
+                    If (1 - dblNetAvgRate / stMW.LastRate) > 0.05 AndAlso dblNetAvgRate <> 0 AndAlso m_htFIFOStack.Contains(sSrchKey) Then
                         drows(Ctr).Item("NetValue") = CalcNetValue(sSrchKey, Conv2Int(drows(Ctr).Item("NetQty")), False)
                         drows(Ctr).Item("NetAvgRate") = Divide(Conv2Dbl(drows(Ctr).Item("Netvalue")), (Conv2Int(drows(Ctr).Item("NetQty")) * iMktlot)) / fMultFact
                     End If
@@ -548,7 +548,7 @@ Public Class clsNPNew
 
     ''' <summary>
     ''' Moves a trade between clients. It reverses the trade on the old client with a negative
-    ''' quantity, then applies it to the new one, both through AddUpdate at the original rate.
+    ''' quantity, then applies it to the new one, both through AddUpdateOnTrdConf at the original rate.
     ''' Nothing happens unless the old client has a row for the token.
     ''' </summary>
     Public Function UpdForTrdModf(ByVal stTM As TrdModf, ByVal trdDr As DataRow) As DataRow()
@@ -562,9 +562,9 @@ Public Class clsNPNew
                 ' Example: 100 bought at 50 and reassigned lowers the old client's BuyQty by 100
                 ' and value by 5000; the new client gains both.
                 Dim stTradeConf As TradeConf = TM2TC(stTM, stTM.OldClientCode, -1 * iQty, sngRate)
-                drows(0) = AddUpdate(stTradeConf)
+                drows(0) = AddUpdateOnTrdConf(stTradeConf)
                 stTradeConf = TM2TC(stTM, stTM.NewClientCode, iQty, sngRate)
-                drows(1) = AddUpdate(stTradeConf)
+                drows(1) = AddUpdateOnTrdConf(stTradeConf)
             End If
             dt.AcceptChanges()
         Catch ex As Exception
@@ -883,7 +883,6 @@ Public Class clsNPNew
                 dblBkdMtm(0) = sngBkdPL
                 dblBkdMtm(1) = dblBkdMtm(2) - sngBkdPL
             End If
-            dblBkdMtm(0) = dblBkdMtm(2)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
