@@ -33,6 +33,7 @@ Public Class clsRepNew
             Return oSQLite.TableExists(sTblName)
         Catch ex As Exception
             Call ErrorLog(ex)
+            Throw
         End Try
     End Function
 
