@@ -24,6 +24,20 @@ Public Class clsSLPOrderBook
     ''' </summary>
     Private m_bInProcess As Boolean = False
 
+    Private ReadOnly m_oBusyLock As New Object
+
+    Private Sub WaitAndSetBusy()
+        Do
+            SyncLock m_oBusyLock
+                If Not m_bInProcess Then
+                    m_bInProcess = True
+                    Exit Sub
+                End If
+            End SyncLock
+            Thread.Sleep(1)
+        Loop
+    End Sub
+
     Sub New(ByVal sUserID As String)
         ' The base class receives the user id and the book's file name. The column layout is
         ' then built once here.
@@ -43,10 +57,7 @@ Public Class clsSLPOrderBook
             ' Every public update waits for the busy flag and sets it, and every exit path,
             ' including Catch, clears it. A path that returned without clearing it would leave
             ' later callers sleeping in this loop forever.
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            WaitAndSetBusy()
 
             Dim dtm As DateTime = GetDate()
             If stOrderPacket.ReqType = GalneVex.Custom.eRequestType.Place Then
@@ -119,9 +130,11 @@ Public Class clsSLPOrderBook
                     Dim row As DataRow = rowSearches(0)
                     m_LastUpdatedRow = row
 
-                    ' Fields not set on this path keep their values. PendQty, TradedQty and
-                    ' the Old* columns are not recomputed from the new quantity.
+                    ' Fields not set on this path keep their values. PendQty takes the new
+                    ' quantity, which on a modify is the quantity still pending. TradedQty and
+                    ' the Old* columns are kept.
                     row.Item("OrderQty") = stOrderPacket.OrderQty
+                    row.Item("PendQty") = stOrderPacket.OrderQty
                     row.Item("Rate") = stOrderPacket.OrderPrice
                     If stOrderPacket.AtMarket Then
                         row.Item("AtMkt") = "Y"
@@ -160,10 +173,7 @@ Public Class clsSLPOrderBook
 
     Overloads Function Add(ByVal sClCd As String, ByVal stOrdPktDet As GalneVex.Custom.OrderRequest) As DataRow
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            WaitAndSetBusy()
 
             ' An existing row with this broker id is overwritten, not duplicated. AvgTrdRate
             ' goes back to 0 each time.
@@ -172,7 +182,7 @@ Public Class clsSLPOrderBook
             If rowSearches.Length > 0 Then
                 row = rowSearches(0)
             Else
-                row = dt.Rows.Add()
+                row = dt.NewRow()
             End If
             m_LastUpdatedRow = row
 
@@ -233,6 +243,7 @@ Public Class clsSLPOrderBook
             row.Item("AfterHours") = "N"
             row.Item("AHProcess") = "N"
             row.Item("userdata") = stOrdPktDet
+            If row.RowState = DataRowState.Detached Then dt.Rows.Add(row)
             dt.AcceptChanges()
             m_bInProcess = False
             Return row
@@ -247,10 +258,7 @@ Public Class clsSLPOrderBook
         ByVal MsgCd As GalneVex.Custom.MessageCodes, _
         ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            WaitAndSetBusy()
             ' Only the first three parts are filled. String.Concat treats the unfilled entries
             ' as empty. For example, LocalOrderID 12 and client C1 give "LocalOrderID='12' AND
             ' ClientCode='C1' AND (...)".
@@ -302,10 +310,7 @@ Public Class clsSLPOrderBook
         ByVal MsgCd As GalneVex.Custom.MessageCodes, _
         ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            WaitAndSetBusy()
             Dim sSearch(4) As String
             sSearch(0) = "LocalOrderID='" & stRecd.LocalOrderID.ToString
             sSearch(1) = "' AND ClientCode='" & stRecd.ClientCode
@@ -326,6 +331,12 @@ Public Class clsSLPOrderBook
                 rowSearches(0).EndEdit()
                 dt.AcceptChanges()
                 Dim OrdReq As GalneVex.Custom.OrderRequest = CType(rowSearches(0).Item("userdata"), GalneVex.Custom.OrderRequest)
+                OrdReq.BrokerOrderID = stRecd.BrokerOrderID
+                OrdReq.BrokerOrderTime = stRecd.BrokerOrderTime
+                OrdReq.StratID = stRecd.StratID
+                OrdReq.Status = "Received by Broker"
+                rowSearches(0).Item("userdata") = OrdReq
+                dt.AcceptChanges()
                 m_bInProcess = False
                 Return CreateMsgStr(stRecd, MsgCd, OrdReq.TimeInForce, rowSearches(0))
             End If
@@ -341,10 +352,7 @@ Public Class clsSLPOrderBook
 ByVal MsgCd As GalneVex.Custom.MessageCodes, _
 ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            WaitAndSetBusy()
             Dim sSearch(4) As String
             sSearch(0) = "LocalOrderID='" & stRecd.LocalOrderID.ToString
             sSearch(1) = "' AND ClientCode='" & stRecd.ClientCode
@@ -403,10 +411,7 @@ ByRef dr1 As DataRow) As String
         ByVal MsgCd As GalneVex.Custom.MessageCodes, _
         ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            WaitAndSetBusy()
             Dim sSearch(4) As String
             sSearch(0) = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString
             sSearch(1) = "' AND ClientCode='" & stRecd.ClientCode
@@ -427,9 +432,10 @@ ByRef dr1 As DataRow) As String
                 m_bInProcess = False
                 Return CreateMsgStr(stRecd, MsgCd, ordreq.TimeInForce, rowSearches(0))
             Else
-                ' The fallback matches on LocalOrderID alone, with no client or status
-                ' condition. The first such row is marked "Sent to Exchange".
-                sTemp = "LocalOrderID=" & stRecd.LocalOrderID
+                ' The fallback matches on LocalOrderID and ClientCode, for rows not yet past
+                ' the exchange connector. The first such row is marked "Sent to Exchange".
+                sTemp = "LocalOrderID=" & stRecd.LocalOrderID & " AND ClientCode='" & stRecd.ClientCode & _
+                    "' AND (Status='Sent to Broker' OR Status='Received by Broker' OR Status='Sent to ExchConn')"
                 rowSearches = dt.Select(sTemp)
                 If rowSearches.GetUpperBound(0) >= 0 Then
                     m_LastUpdatedRow = rowSearches(0)
@@ -461,10 +467,7 @@ ByRef dr1 As DataRow) As String
         ByVal MsgCd As GalneVex.Custom.MessageCodes, _
         ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            WaitAndSetBusy()
             Dim sSearch(4) As String
             sSearch(0) = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString
             sSearch(1) = "' AND ClientCode='" & stRecd.ClientCode
@@ -572,10 +575,7 @@ ByRef dr1 As DataRow) As String
 ByVal MsgCd As GalneVex.Custom.MessageCodes, _
 ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            WaitAndSetBusy()
             Dim sSearch(4) As String
             ' This matches any status, so a trigger is recorded even on an order already
             ' executed or cancelled.
@@ -612,10 +612,7 @@ ByRef dr1 As DataRow) As String
         ByVal MsgCd As GalneVex.Custom.MessageCodes) As String
         Try
             Dim sTemp As String
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            WaitAndSetBusy()
             ' A zero ExchOrderID means the trade is identified by IMOrderID instead. If
             ' neither id matches, the search falls back to BrokerOrderID with no client check.
             If stRecd.ExchOrderID = 0.0 Then
@@ -686,10 +683,7 @@ ByRef dr1 As DataRow) As String
     Public Sub UpdateBeforeModifyCancel(ByVal lBOI As ULong)
         Try
             Dim sTemp As String
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            WaitAndSetBusy()
 
             sTemp = "BrokerOrderID=" & lBOI
             Dim rowSearches() As DataRow = dt.Select(sTemp)
