@@ -74,15 +74,18 @@ Public Class clsSQLiteDB
         Dim RdrObj As SQLite.SQLiteDataReader
 
 		Try
-			Dim Conn As New System.Data.SQLite.SQLiteConnection(m_DBConn)
+			Using Conn As New System.Data.SQLite.SQLiteConnection(m_DBConn)
 			Conn.Open()
 			Cmd = New SQLiteCommand(Conn)
 			Cmd.CommandText = sSQL
 			RdrObj = Cmd.ExecuteReader
+			Using RdrObj
 			DT.Load(RdrObj)
 			RdrObj.Close()
+			End Using
 
 			Conn.Close()
+			End Using
 		Catch ex As Exception
 			Throw New Exception(ex.Message, ex.InnerException)
 		End Try
@@ -173,6 +176,8 @@ Public Class clsSQLiteDB
             conn.Close()
         Catch ex As Exception
             Throw New Exception(ex.Message, ex.InnerException)
+        Finally
+            If conn IsNot Nothing Then conn.Dispose()
         End Try
         Return vRes
     End Function
@@ -222,6 +227,7 @@ Public Class clsSQLiteDB
                             tr.Commit()
                         Catch ex As Exception
                             tr.Rollback()
+                            Throw
                         End Try
                     End Using
                 End Using
@@ -292,6 +298,7 @@ Public Class clsSQLiteDB
                             tr.Commit()
                         Catch ex As Exception
                             tr.Rollback()
+                            Throw
                         End Try
                     End Using
                 End Using
@@ -312,7 +319,7 @@ Public Class clsSQLiteDB
 	End Function
 
     Public Function BulkQuery() As Integer
-        Dim n As Integer = -1
+        Dim n As Integer = 0
 
 		Try
             Using conn As New SQLiteConnection(m_DBConn)
@@ -327,6 +334,7 @@ Public Class clsSQLiteDB
                             tr.Commit()
                         Catch ex As Exception
                             tr.Rollback()
+                            Throw
                         End Try
                     End Using
                 End Using
@@ -368,7 +376,7 @@ Public Class clsSQLiteDB
 	End Function
 
     Public Function BulkInsert(ByVal sTblName As String) As Integer
-        Dim n As Integer = -1
+        Dim n As Integer = 0
 
 		Try
 			Using conn As New SQLiteConnection(m_DBConn)
@@ -382,6 +390,7 @@ Public Class clsSQLiteDB
                             tr.Commit()
                         Catch ex As Exception
                             tr.Rollback()
+                            Throw
                         End Try
                     End Using
                 End Using
@@ -389,7 +398,7 @@ Public Class clsSQLiteDB
 			m_lstBulkInsert = New List(Of Dictionary(Of String, Object))
 		Catch ex As Exception
 			ErrorLog(ex)
-			Return n
+			Return -1
 		End Try
 		Return n
 	End Function
@@ -401,6 +410,7 @@ Public Class clsSQLiteDB
 			upsertOBj.UpdQry = UpdateQuery(sTblName, data, sWhrCl)
 			upsertOBj.InsQry = InsertQuery(sTblName, data)
 			m_lstBulkUpsert.Add(upsertOBj)
+			Return True
         Catch ex As Exception
             Throw New Exception(ex.Message, ex.InnerException)
         End Try
@@ -412,7 +422,7 @@ Public Class clsSQLiteDB
     End Structure
 
     Public Function BulkUpsert() As Integer
-        Dim n As Integer = -1
+        Dim n As Integer = 0
         Dim tempN As Integer
 
 		Try
@@ -421,9 +431,11 @@ Public Class clsSQLiteDB
                 Using c As New SQLiteCommand(conn)
                     Using tr As SQLiteTransaction = conn.BeginTransaction
                         For Each upt As UpsertQry In m_lstBulkUpsert
-                            tempN = ExecuteNonQuery(upt.UpdQry)
+                            c.CommandText = upt.UpdQry
+                            tempN = c.ExecuteNonQuery()
                             If tempN = 0 Then
-                                tempN = ExecuteNonQuery(upt.InsQry)
+                                c.CommandText = upt.InsQry
+                                tempN = c.ExecuteNonQuery()
                             End If
                             n += tempN
                         Next
