@@ -47,7 +47,8 @@ Partial Public Class clsScripMaster
                         ' record. Strike, option type and tick size come from the detail record.
                         htNewRecord.Add("mktLot", dFNOSumm.MktLot.ToString)
                         htNewRecord.Add("ScripCode", aArr(i).ScripCode.ToString)
-                        htNewRecord.Add("name", dFNOSumm.Symbol.Trim)
+                        ' A missing summary leaves Symbol's bytes empty, and its getter throws on those.
+                        htNewRecord.Add("name", If(m_htCurrSumm(aArr(i).ContractID) Is Nothing, "", dFNOSumm.Symbol.Trim))
                         htNewRecord.Add("Expiry", dFNOSumm.Expiry.ToString)
                         ' Currency rows start with LastRate 0. The other loaders copy it from the
                         ' download.
@@ -537,7 +538,7 @@ Partial Public Class clsScripMaster
                         dr("ExchType") = GalneVex.Custom.GetExchType(GalneVex.Custom.ExchSegment.NSECurr)
                         dr("mktLot") = dFNOSumm.MktLot
                         dr("ScripCode") = aArr(i).ScripCode
-                        dr("name") = dFNOSumm.Symbol.Trim
+                        dr("name") = If(m_htCurrSumm(aArr(i).ContractID) Is Nothing, "", dFNOSumm.Symbol.Trim)
                         dr("Expiry") = dFNOSumm.Expiry
 
                         dr("LastRate") = 0
