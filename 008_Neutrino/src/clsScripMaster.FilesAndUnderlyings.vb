@@ -12,6 +12,7 @@ Partial Public Class clsScripMaster
             ' The cached underlying list for this segment is dropped so the next GetUnderlyings
             ' call rebuilds it from the new rows.
             If m_htUnderlyings.Contains(Seg) Then m_htUnderlyings.Remove(Seg)
+            If m_htUnderlyingsDX.Contains(Seg) Then m_htUnderlyingsDX.Remove(Seg)
 
             Dim bContinue As Boolean
             Dim oRow As DataRow
@@ -105,7 +106,7 @@ Partial Public Class clsScripMaster
                         oRow("LastRate") = arrScrips(j).LastRate
                         oRow("Multiplier") = arrScrips(j).Multiplier
                         oRow("PriceMultiplier") = arrScrips(j).PriceMultiplier
-                        oRow("Quotation_Unit") = arrScrips(j).inst_name
+                        oRow("Inst_name") = arrScrips(j).inst_name
                         oRow("Quotation_Unit") = arrScrips(j).Quotation_Unit
                         oRow("Price_Quotation") = arrScrips(j).Price_Quotation
                         oRow("RecordUpdatedOn") = arrScrips(j).RecordUpdatedOn
@@ -152,11 +153,14 @@ Partial Public Class clsScripMaster
             Dim oCompDecomp As New clsCompDecomp
             bytFile = oCompDecomp.CompressDataTable(dt)
             fs = New IO.FileStream(m_sMasterFile, IO.FileMode.Create)
-            fs.Write(bytFile, 0, bytFile.Length)
-            fs.Close()
+            Try
+                fs.Write(bytFile, 0, bytFile.Length)
+            Finally
+                fs.Close()
+            End Try
         Catch ex As Exception
             If IO.File.Exists(m_sMasterFile & "_1") Then
-                IO.File.Copy(m_sMasterFile & "_1", m_sMasterFile)
+                IO.File.Copy(m_sMasterFile & "_1", m_sMasterFile, True)
             End If
             ErrorLog(ex)
         Finally
@@ -267,7 +271,10 @@ Partial Public Class clsScripMaster
                     End If
                 End If
             Next
-            If blnRemoved Then SaveDT2File(m_dtMerged)
+            If blnRemoved Then
+                MergeDataTables()
+                SaveDT2File(m_dtMerged)
+            End If
         Catch ex As Exception
             ErrorLog(ex)
         End Try
