@@ -10,7 +10,7 @@ Partial Public Class clsScripMaster
             ' The "--ALL--" check is case-insensitive. This path skips the per-underlying cache
             ' and returns every expiry in the segment.
             If sUnderLying.ToUpper() = "--ALL--" Then
-                Return GetAllExpiries(Segment, InstType2CPType(sInstType), bAddItemALL)
+                Return GetAllExpiries(Segment, If(sInstType.ToUpper() = "--ALL--", sInstType, InstType2CPType(sInstType)), bAddItemALL)
             End If
             Dim sKey As String = String.Format("{0}_{1}_{2}", Conv2Int(Segment), sUnderLying, InstType2CPTypeNew(sInstType))
             ' Arrays are reference types, so the caller receives the cached array itself. Changing
@@ -34,7 +34,7 @@ Partial Public Class clsScripMaster
             End Select
             Dim drFiltered() As DataRow = New DataRow() {}
             If (m_bSQLite = True) Then
-                Dim sSQLiteQuery As String = "SELECT DISTINCT Segment, Name, CPType, Expiry FROM ScripMaster WHERE " & sFilter & " and segment=" & Conv2Int(Segment) & " ORDER BY Expiry"
+                Dim sSQLiteQuery As String = "SELECT DISTINCT Expiry FROM ScripMaster WHERE " & sFilter & " and segment=" & Conv2Int(Segment) & " ORDER BY Expiry"
                 Dim dt As DataTable = oSQLiteDB.GetDataTable(sSQLiteQuery)
                 If (dt IsNot Nothing AndAlso dt.Rows.Count > 0) Then
                     ' Select("1=1") returns every row as a DataRow array, so the SQLite path and
@@ -67,7 +67,7 @@ Partial Public Class clsScripMaster
             If sInstType.ToUpper() = "--ALL--" Then
                 Return GetAllExpiries(Segment, bAddItemALL)
             End If
-            Dim sFilter As String = "cptype='" & sInstType & "'"
+            Dim sFilter As String = "(cptype='" & sInstType & "')"
             Dim drFiltered() As DataRow = New DataRow() {}
             If m_bSQLite = True Then
                 Dim sSQLiteQuery As String = "SELECT DISTINCT Expiry FROM ScripMaster WHERE " & sFilter & " and segment=" & Conv2Int(Segment)
@@ -86,11 +86,14 @@ Partial Public Class clsScripMaster
         End Try
         Return New String() {}
     End Function
+    Private m_eAllExpiriesSegment As ExchSegment
     Public Function GetAllExpiries(ByVal Segment As ExchSegment, ByVal bAddItemALL As Boolean) As String()
         Try
-            ' Once the array is filled, it is returned for any Segment passed in later. An empty
+            ' Once the array is filled, it is returned while the same Segment is passed in. An empty
             ' result leaves the array at length 0, so the query runs again on the next call.
-            If m_aAllExpiries.Length = 0 Then
+            If m_aAllExpiries.Length = 0 OrElse m_eAllExpiriesSegment <> Segment Then
+                m_aAllExpiries = New String() {}
+                m_eAllExpiriesSegment = Segment
                 Dim sSQLiteQuery As String = "SELECT DISTINCT Expiry FROM ScripMaster WHERE segment=" & Conv2Int(Segment)
                 Dim drFiltered() As DataRow = New DataRow() {}
                 If m_bSQLite = True Then
@@ -126,12 +129,12 @@ Partial Public Class clsScripMaster
         Dim aItems() As ImageComboBoxItem = Nothing
         Try
             If sUnderLying.ToUpper() = "--ALL--" Then
-                Return GetAllExpiriesDX(Segment, InstType2CPType(sInstType), bAddItemALL)
+                Return GetAllExpiriesDX(Segment, If(sInstType.ToUpper() = "--ALL--", sInstType, InstType2CPType(sInstType)), bAddItemALL)
             End If
             Dim sFilter As String = "name='" & sUnderLying & "'"
             Select Case Segment
                 Case ExchSegment.NSECurr, ExchSegment.MCXComm, ExchSegment.NCDEXComm, ExchSegment.MCXSXCUR
-                    sFilter &= " and (cptype='" & sInstType & "')"
+                    sFilter &= " and (cptype='" & InstType2CPType(sInstType) & "')"
             End Select
             Select Case Segment
                 Case ExchSegment.NSEFO, ExchSegment.NCDEXComm, ExchSegment.NSECurr, ExchSegment.MCXComm, ExchSegment.MCXSXCUR
@@ -144,6 +147,8 @@ Partial Public Class clsScripMaster
             If bAddItemALL = True Then
                 If sInstType.ToUpper() <> "--ALL--" Then
                     aItems = New ImageComboBoxItem() {New ImageComboBoxItem("--All--")}
+                Else
+                    Return Array.ConvertAll(Of DataRow, ImageComboBoxItem)(drFiltered, New Converter(Of DataRow, ImageComboBoxItem)(AddressOf DR2ExpiryDX))
                 End If
                 Dim arr() As ImageComboBoxItem = Array.ConvertAll(Of DataRow, ImageComboBoxItem)(drFiltered, New Converter(Of DataRow, ImageComboBoxItem)(AddressOf DR2ExpiryDX))
                 ReDim Preserve aItems(arr.Length)
@@ -173,10 +178,10 @@ Partial Public Class clsScripMaster
     End Function
     Public Function GetAllExpiriesDX(ByVal Segment As ExchSegment, ByVal bAddItemALL As Boolean) As ImageComboBoxItem()
         Try
-            If m_aAllExpiries.Length = 0 Then
-                Dim drFiltered() As DataRow = GetFilteredData(Segment, String.Empty, True, New String() {"expiry"}, bAddItemALL)
-                m_aAllExpiriesDX = Array.ConvertAll(Of DataRow, ImageComboBoxItem)(drFiltered, New Converter(Of DataRow, ImageComboBoxItem)(AddressOf DR2ExpiryDX))
-            End If
+            ' Rebuilt on every call: the typed variant above also writes m_aAllExpiriesDX, and the
+            ' Segment may differ from the last call's.
+            Dim drFiltered() As DataRow = GetFilteredData(Segment, String.Empty, True, New String() {"expiry"}, bAddItemALL)
+            m_aAllExpiriesDX = Array.ConvertAll(Of DataRow, ImageComboBoxItem)(drFiltered, New Converter(Of DataRow, ImageComboBoxItem)(AddressOf DR2ExpiryDX))
             Return m_aAllExpiriesDX
         Catch ex As Exception
             ErrorLog(ex)
