@@ -18,7 +18,7 @@ Partial Public Class clsScripMaster
                 ' The name comes from the BSE table (index 1) and is looked up in the NSE
                 ' table (index 0), limited to cash-segment EQ series. When several rows match,
                 ' the first one wins.
-                sCriteria = "name='" & sName & "' and exch='N' and exchtype='C' and series='EQ'"
+                sCriteria = "name='" & Replace(sName, "'", "''") & "' and exch='N' and exchtype='C' and series='EQ'"
                 rows = m_dt(0).Select(sCriteria)
                 If rows.Length > 0 Then
                     ' If no row matches, or an error is logged, the function ends without a
@@ -41,7 +41,7 @@ Partial Public Class clsScripMaster
                 sName = rows(0).Item("name").ToString.Trim
                 ' Unlike GetNSEToken, this has no series filter, so the first cash-segment BSE
                 ' row with that name is returned.
-                sCriteria = "name='" & sName & "' and exch='B' and exchtype='C'"
+                sCriteria = "name='" & Replace(sName, "'", "''") & "' and exch='B' and exchtype='C'"
                 rows = m_dt(1).Select(sCriteria)
                 If rows.Length > 0 Then
                     Return Conv2UInt(rows(0).Item("scripcode"))
@@ -416,10 +416,9 @@ Partial Public Class clsScripMaster
             End If
 
             If m_bSQLite = True Then
-                ' The SQLite query has no Segment filter, so sSeg only narrows the in-memory
-                ' lookup. A name or code that exists in both segments returns whichever row
-                ' ExecuteScalar sees first.
-                sCriteria = "SELECT CoName FROM ScripMaster WHERE " & sCriteria
+                ' The SQLite query is limited to sSeg's Segment, like the in-memory lookup.
+                ' When several rows match, it returns whichever row ExecuteScalar sees first.
+                sCriteria = "SELECT CoName FROM ScripMaster WHERE " & sCriteria & " and Segment=" & Conv2Int(sSeg)
                 Return Conv2Str(oSQLiteDB.ExecuteScalar(sCriteria))
             Else
                 rows = GetFilteredData(sSeg, sCriteria, False, New String() {"CoName"}, False)
