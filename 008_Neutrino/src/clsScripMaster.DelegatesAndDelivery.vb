@@ -182,12 +182,13 @@ Partial Public Class clsScripMaster
             Dim scripName As String
             scripName = GetValue(iToken, "Name").ToString
             cpType = GetValue(iToken, "CPType").ToString
-            ' Quotes are doubled for the DataTable filter syntax. The token itself is excluded,
-            ' and sorting by Expiry puts the earliest remaining contract first.
+            ' Quotes are doubled for the DataTable filter syntax. Only later expiries are kept,
+            ' and sorting by Expiry puts the next one first.
             Dim rows() As DataRow = m_dt(Seg).Select( _
                 "Name ='" & scripName.Replace("'", "''") & _
                 "' and CPType='" & cpType.Replace("'", "''") & _
-                "' and ScripCode<>" & iToken, _
+                "' and ScripCode<>" & iToken & _
+                " and Expiry>" & Conv2Int64(GetValue(iToken, "Expiry")), _
                 "Expiry asc")
             If Not IsNothing(rows) AndAlso rows.Length > 0 Then
                 retVal = Conv2UInt(rows(0).Item("ScripCode"))
