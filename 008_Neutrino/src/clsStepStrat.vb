@@ -307,16 +307,16 @@ Public Class clsStepStrat
             Ord.ClientCode = Me.m_SSToRun.ClientCode
 
             For i As Integer = 1 To Me.m_SSToRun.AggrOrds
-                ' m_iPosn does not change inside this loop, so every pass gives the same result:
-                ' either all AggrOrds orders go out or none do. Example: position 0, order
-                ' quantity 6, QtyChk 10 sends all of them.
-                If Math.Abs(Me.m_iPosn + (iSign * Ord.OrdQty)) >= Me.m_SSToRun.QtyChk Then Exit For
+                ' Each pass counts the orders sent so far plus this one, so sending stops before
+                ' the total would reach QtyChk. Example: position 0, order quantity 6, QtyChk 10
+                ' sends one of them.
+                If Math.Abs(Me.m_iPosn + (iSign * Ord.OrdQty * i)) >= Me.m_SSToRun.QtyChk Then Exit For
                 Me.m_OrdID += 1
                 Ord.Leg = Me.m_OrdID
-                ' The current price is raised by m_MktProt and then rounded to the nearest tick.
+                ' The current price is raised by m_MktProt for buys, lowered for sells, and then
+                ' rounded to the nearest tick.
                 ' Example: CMP 250.3 and tick 0.05 give 255.306, then 5106 ticks, which is 255.30.
-                ' The same upward markup is used for buy and sell orders.
-                Ord.LimitPrice = CSng(Math.Round(sngCMP * (1 + Me.m_MktProt) / Me.m_TickSize) * Me.m_TickSize)
+                Ord.LimitPrice = CSng(Math.Round(sngCMP * (1 + iSign * Me.m_MktProt) / Me.m_TickSize) * Me.m_TickSize)
                 Ord.TrigPrice = 0
                 Me.m_Orders.Add(Ord.Leg, New clsTinyOrdPkt(Ord, mdlCommon1.eSSOrdType.Entry))
                 If Ord.OrdTyp = GalneVex.Custom.eOrderType.Buy Then
@@ -487,8 +487,8 @@ Public Class clsStepStrat
                     Me.m_log.Add(GetDate.ToString("HH:mm:ss.ffff") & "|OrdPkt with LOI of " & CStr(LocalOrdID) & " not found. BOI is " & CStr(BrokerOrdID) & " - OnModifySuccess")
                 End If
             Else
-                ' The order is looked up by broker id first and then by exchange id. Both flags
-                ' are checked separately here, so either action can follow the same confirmation.
+                ' The order is looked up by broker id first and then by exchange id. A pending
+                ' cancel takes precedence over a pending modification.
                 Dim ArrOrd As clsTinyOrdPkt = Me.m_Orders.GetOrdByBOI(BrokerOrdID)
 
                 Dim bToProcess As Boolean
@@ -506,8 +506,7 @@ Public Class clsStepStrat
                     If ArrOrd.OrdPkt.CancelOnConf Then
                         CancOrd(ArrOrd.OrdPkt)
                         ArrOrd.Status = xCharts.mdlCommon.eOrdState.NotPlaced
-                    End If
-                    If ArrOrd.OrdPkt.Modf2MktOnConf Then
+                    ElseIf ArrOrd.OrdPkt.Modf2MktOnConf Then
                         Me.m_log.Add(GetDate.ToString("HH:mm:ss.ffff") & "|Cancelling " & ArrOrd.SSOrdType.ToString & " Order (on conf) instead of Modification")
                         CancOrd(ArrOrd.OrdPkt)
                         ArrOrd.Status = xCharts.mdlCommon.eOrdState.NotPlaced
@@ -649,6 +648,7 @@ Public Class clsStepStrat
                 ' CancelPendQty. A later fill that clears the pending quantity stops the timer
                 ' first.
                 If Me.m_Orders.SLOrd.OrdPkt.Status = xCharts.mdlCommon.eOrdState.FullyTraded Then
+                    Me.m_ModfSLTimer.Change(Timeout.Infinite, Timeout.Infinite)
                     If Me.m_Orders.SLOrd.OrdPkt.PendQty = 0 Then
                         Me.m_CancelTimer.Change(Timeout.Infinite, Timeout.Infinite)
                         Me.m_Orders.SLOrd.OrdPkt = Nothing
@@ -822,7 +822,7 @@ Public Class clsStepStrat
                     Next
                 End If
 
-                If stSSToRun.SL <> Me.m_SSToRun.SL AndAlso Me.m_Orders.SLOrd.OrdPkt.Leg <> 0 Then
+                If stSSToRun.SL <> Me.m_SSToRun.SL AndAlso Me.m_Orders.SLOrd IsNot Nothing AndAlso Me.m_Orders.SLOrd.OrdPkt.Leg <> 0 Then
                     Dim SLOrd As clsTinyOrdPkt = Me.m_Orders.SLOrd
                     If SLOrd.OrdPkt.Status = xCharts.mdlCommon.eOrdState.Placed AndAlso Not Me.m_bSLOrdInProc Then
                         ModfOrd(SLOrd, 0, stSSToRun.SL, Me.m_SSToRun.SLAtMkt)
@@ -832,7 +832,7 @@ Public Class clsStepStrat
                     End If
                 End If
 
-                If stSSToRun.TakeProfit1 <> Me.m_SSToRun.TakeProfit1 AndAlso Me.m_Orders.TPOrd.OrdPkt.Leg <> 0 Then
+                If stSSToRun.TakeProfit1 <> Me.m_SSToRun.TakeProfit1 AndAlso Me.m_Orders.TPOrd IsNot Nothing AndAlso Me.m_Orders.TPOrd.OrdPkt.Leg <> 0 Then
                     Dim TPOrd As clsTinyOrdPkt = Me.m_Orders.TPOrd
                     If TPOrd.OrdPkt.Status = xCharts.mdlCommon.eOrdState.Placed AndAlso Not Me.m_bTPOrdInProc Then
                         ModfOrd(TPOrd, 0, stSSToRun.TakeProfit1, False)
@@ -973,6 +973,7 @@ Public Class clsStepStrat
             Me.m_ModfSLTimer.Change(Timeout.Infinite, Timeout.Infinite)
 
             Dim SLOrd As clsTinyOrdPkt = Me.m_Orders.SLOrd
+            If SLOrd Is Nothing OrElse SLOrd.OrdPkt.Leg = 0 OrElse SLOrd.OrdPkt.Status = xCharts.mdlCommon.eOrdState.FullyTraded Then Exit Sub
             SLOrd.PreModify(0, Me.m_SSToRun.RevSL, Me.m_SSToRun.SLAtMkt)
             Me.m_log.Add(GetDate.ToString("HH:mm:ss.ffff") & "|Modified SLOrd to " & CStr(SLOrd.OrdPkt.OrdQty) & " lots at " & SLOrd.OrdPkt.LimitPrice.ToString("#,##0.00") & ";" & SLOrd.OrdPkt.TrigPrice.ToString("#,##0.00"))
             RaiseEvent ModifyOrder(SLOrd.OrdPkt)
