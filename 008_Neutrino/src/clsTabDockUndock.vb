@@ -128,7 +128,7 @@ Partial Public Class clsTabDockUndock
             If ctlParent.HasChildren Then
                 For i As Integer = ctlParent.Controls.Count - 1 To 0 Step -1
                     Dim ctl As Control = ctlParent.Controls(i)
-                    ctlParent.Controls.Add(ctl)
+                    ctlParent.Controls.SetChildIndex(ctl, i)
                     If ctl.HasChildren Then
                         TransferControls(ctl)
                     End If
