@@ -38,8 +38,10 @@ Public Class clsTickData
                 If tkTmp.isComplete Then
                     ' The caller gets a copy, so changing the result does not touch the cached
                     ' list.
-                    ret = New Tick_Data(tkTmp.Data.Count - 1) {}
-                    tkTmp.Data.CopyTo(ret)
+                    SyncLock (m_htTickData)
+                        ret = New Tick_Data(tkTmp.Data.Count - 1) {}
+                        tkTmp.Data.CopyTo(ret)
+                    End SyncLock
                 Else
                     RequestTickData(iToken, 0, 0)
                 End If
@@ -89,16 +91,16 @@ Public Class clsTickData
         ' Returns False only when an error is logged.
         Try
             Dim tkTmp As TickList
-            If m_htTickData.Contains(iToken) Then
-                tkTmp = CType(m_htTickData.Item(iToken), TickList)
-                tkTmp.Data.Add(stTickData)
-            Else
-                ' A new token starts with isComplete False.
-                tkTmp = New TickList
-                tkTmp.Data = New ArrayList
-                tkTmp.Data.Add(stTickData)
-            End If
             SyncLock (m_htTickData)
+                If m_htTickData.Contains(iToken) Then
+                    tkTmp = CType(m_htTickData.Item(iToken), TickList)
+                    tkTmp.Data.Add(stTickData)
+                Else
+                    ' A new token starts with isComplete False.
+                    tkTmp = New TickList
+                    tkTmp.Data = New ArrayList
+                    tkTmp.Data.Add(stTickData)
+                End If
                 m_htTickData.Item(iToken) = tkTmp
             End SyncLock
             Return True
