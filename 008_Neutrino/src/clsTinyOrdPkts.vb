@@ -35,9 +35,11 @@ Public Class clsTinyOrdPkts
         Get
             ' Snapshot copy, so the lookups below can loop without holding the lock. With Count 0
             ' this declares arrValues(-1), an empty array.
-            Dim arrValues(Dictionary.Count - 1) As clsTinyOrdPkt
-            Dictionary.Values.CopyTo(arrValues, 0)
-            Return arrValues
+            SyncLock Dictionary
+                Dim arrValues(Dictionary.Count - 1) As clsTinyOrdPkt
+                Dictionary.Values.CopyTo(arrValues, 0)
+                Return arrValues
+            End SyncLock
         End Get
     End Property
     Public ReadOnly Property SLOrd As clsTinyOrdPkt
