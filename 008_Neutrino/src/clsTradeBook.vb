@@ -14,6 +14,20 @@ Public Class clsTradeBook : Inherits clsReports
     ''' clears it on every exit, including the catch paths.
     ''' </summary>
     Private m_bInProcess As Boolean = False
+    Private ReadOnly m_objProcessLock As New Object
+
+    Private Sub EnterProcess(ByVal bPump As Boolean)
+        Do
+            SyncLock m_objProcessLock
+                If Not m_bInProcess Then
+                    m_bInProcess = True
+                    Return
+                End If
+            End SyncLock
+            If bPump Then Application.DoEvents()
+            Thread.Sleep(1)
+        Loop
+    End Sub
     ''' <summary>
     ''' The SQLite table is created only when a user ID is given and SQLite is enabled. The
     ''' in-memory table is always built.
@@ -33,11 +47,7 @@ Public Class clsTradeBook : Inherits clsReports
         Get
             Try
                 ' Messages are pumped while waiting so a UI-thread caller keeps painting.
-                While m_bInProcess
-                    Application.DoEvents()
-                    Thread.Sleep(1)
-                End While
-                m_bInProcess = True
+                EnterProcess(True)
                 Dim dtTmp As DataTable = Me.dt.Copy
                 m_bInProcess = False
                 Return dtTmp
@@ -51,10 +61,7 @@ Public Class clsTradeBook : Inherits clsReports
 
     Public Function Add(ByVal stTrdConf As TradeConf) As Boolean
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim r As DataRow
 
             Dim dtTrdCnf As Date = GetDate()
@@ -144,10 +151,7 @@ Public Class clsTradeBook : Inherits clsReports
 
     Public Function Add(ByVal stTrdConf As TradeRequest) As Boolean
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim r As DataRow
 
             Dim dtTrdCnf As Date = GetDate()
@@ -312,10 +316,7 @@ Public Class clsTradeBook : Inherits clsReports
 
     Public Sub UpdateScripName()
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             For Each drTmp As DataRow In dt.Rows
                 ' Only rows with a blank name are looked up, and the changes are committed once
                 ' after the loop.
@@ -370,10 +371,7 @@ Public Class clsTradeBook : Inherits clsReports
 
     Public Function UpdForTrdModf(ByVal stTM As TrdModf) As DataRow
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim strFilter As String = "ExchOrderID='" & stTM.ExchOrdID & "' and ExchTradeID='" & stTM.ExchTradeID & "'"
             Dim rArr() As DataRow = dt.Select(strFilter)
             ' Only the first row with these IDs is changed, whatever its BS. Returns Nothing when
@@ -462,11 +460,14 @@ Public Class clsTradeBook : Inherits clsReports
     End Sub
 
     Private Sub CreateLocalDT()
+        Dim bHeld As Boolean = False
         Try
             Dim dtTradeBook As DataTable = SQLite.GetDataTable("SELECT DISTINCT * FROM Trades")
             ' When the database has no trades the in-memory table is left as it was.
             If Not dtTradeBook Is Nothing AndAlso dtTradeBook.Rows.Count > 0 Then
                 Dim tmpTradeBook As New DataTable
+                EnterProcess(False)
+                bHeld = True
                 ' The new rows go into a clone, and the shared reference is swapped only once it
                 ' is filled, so readers never see a half-built table.
                 SyncLock dt
@@ -502,9 +503,12 @@ Public Class clsTradeBook : Inherits clsReports
                 SyncLock dt
                     dt = tmpTradeBook
                 End SyncLock
+                bHeld = False
+                m_bInProcess = False
             End If
 
         Catch ex As Exception
+            If bHeld Then m_bInProcess = False
             ErrorLog(ex)
         End Try
     End Sub
