@@ -27,6 +27,19 @@ Public Class clsTradeHistoryBook
     ''' leaves every later caller spinning forever.
     ''' </summary>
     Dim m_bInProcess As Boolean = False
+    Private ReadOnly m_oProcessLock As New Object
+
+    Private Sub WaitAndSetInProcess()
+        Do
+            SyncLock m_oProcessLock
+                If Not m_bInProcess Then
+                    m_bInProcess = True
+                    Exit Sub
+                End If
+            End SyncLock
+            System.Threading.Thread.Sleep(1)
+        Loop
+    End Sub
 
     ''' <summary>
     ''' Columns are built right after the base constructor, so dt has its schema before any Add.
@@ -47,8 +60,7 @@ Public Class clsTradeHistoryBook
 
         Try
             If stTrdConf.OrderType <> eOrderType.DisclosedQty Then
-                While m_bInProcess : System.Threading.Thread.Sleep(1) : End While
-                m_bInProcess = True
+                WaitAndSetInProcess()
                 dtTime = GetDate()
 
                 NewOrd = dt.Rows.Add()
@@ -136,8 +148,7 @@ Public Class clsTradeHistoryBook
         Dim drOrder As DataRow()
 
         Try
-            While m_bInProcess : System.Threading.Thread.Sleep(1) : End While
-            m_bInProcess = True
+            WaitAndSetInProcess()
             dtTime = GetDate()
 
             If stOrderPacket.ReqType = eRequestType.Place Then
@@ -235,8 +246,7 @@ Public Class clsTradeHistoryBook
     Public Sub UpdateScripName()
         Dim drCur As DataRow
         Try
-            While m_bInProcess : System.Threading.Thread.Sleep(1) : End While
-            m_bInProcess = True
+            WaitAndSetInProcess()
             For Each drCur In dt.Rows
                 If drCur("name").ToString.Trim = "" Then
                     drCur("Name") = g_objScripMaster.GetSymbol(Conv2UInt(drCur("scripcode")), "L")
@@ -261,7 +271,7 @@ Public Class clsTradeHistoryBook
             End If
 
             ' Each entry is name, type and length. Other methods use different letter case, such
-            ' as "userdata" and "BrokertradeID". DataTable resolves these case-insensitively, so
+            ' as "userdata" and "LocaltradeID". DataTable resolves these case-insensitively, so
             ' renaming a column here breaks those lookups.
             Dim header As Object(,) = New Object(,) _
                     {{"ClientCode", GetType(System.String), 10}, _
@@ -341,7 +351,7 @@ Public Class clsTradeHistoryBook
     ''' </summary>
     Public Sub ClearTodaysTrades()
         Try
-            dt.DefaultView.RowFilter = "BuySell='X'"
+            dt.DefaultView.RowFilter = "BS='X'"
             Dim dtTradesRcdToday As DataTable = dt.DefaultView.ToTable(dt.TableName)
             ClearDT()
             dt = dtTradesRcdToday
@@ -373,7 +383,8 @@ Public Class clsTradeHistoryBook
             drTmp = dt.Select(sFilter)
             If (Not drTmp Is Nothing) AndAlso drTmp.Length > 0 Then
                 lBOI = Conv2Lng(drTmp(0)("BrokerTradeID"))
-                lBOI = Conv2Lng(drTmp(0)("ExchTradeID"))
+                bAtMkt = (drTmp(0)("AtMarket").ToString = "Y")
+                bWithSL = (drTmp(0)("WithSL").ToString = "Y")
                 sCurrStatus = drTmp(0)("Status").ToString
             End If
         Catch ex As Exception
@@ -390,8 +401,7 @@ Public Class clsTradeHistoryBook
         Dim sFilter As String, drCurOrder() As DataRow
 
         Try
-            While m_bInProcess : System.Threading.Thread.Sleep(1) : End While
-            m_bInProcess = True
+            WaitAndSetInProcess()
             ' ExchTradeID and BrokerTradeID are compared unquoted and ExchOrderID quoted; all
             ' three must match.
             sFilter = "ExchTradeID=" & OrdPkt.OldTrdNumber & " and ExchOrderID='" & OrdPkt.OldOrderNumber & "' and BrokerTradeID=" & OrdPkt.OldBrokerTradeID
@@ -424,8 +434,7 @@ Public Class clsTradeHistoryBook
         Dim stOrdReq As GalneVex.Custom.TradeRequest
 
         Try
-            While m_bInProcess : System.Threading.Thread.Sleep(1) : End While
-            m_bInProcess = True
+            WaitAndSetInProcess()
 
             sFilter = "LocalTradeID='" & stTER.LocalTradeID.ToString & _
                 "' AND ClientCode='" & stTER.ClientCode & "' AND Status='Sent to Broker'"
@@ -468,8 +477,7 @@ Public Class clsTradeHistoryBook
         Dim sFilter As String, drCurOrder() As DataRow
         Dim stOrdReq As GalneVex.Custom.TradeRequest
         Try
-            While m_bInProcess : System.Threading.Thread.Sleep(1) : End While
-            m_bInProcess = True
+            WaitAndSetInProcess()
 
             sFilter = "LocaltradeID='" & stRecd.LocalTradeID.ToString & _
                 "' AND ClientCode='" & stRecd.ClientCode & "' AND Status='Sent to Broker'"
@@ -517,8 +525,7 @@ Public Class clsTradeHistoryBook
         Dim sFilter As String, drCurOrder() As DataRow
         Dim stOrdReq As GalneVex.Custom.TradeRequest
         Try
-            While m_bInProcess : System.Threading.Thread.Sleep(1) : End While
-            m_bInProcess = True
+            WaitAndSetInProcess()
 
             sFilter = "BrokerTradeId='" & stRecd.BrokerTradeID.ToString & _
                 "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Sent to ExchConn' OR Status='Received by Broker')"
@@ -602,8 +609,7 @@ Public Class clsTradeHistoryBook
         Dim sFilter As String, drCurOrder() As DataRow
         Dim stOrdReq As GalneVex.Custom.TradeRequest
         Try
-            While m_bInProcess : System.Threading.Thread.Sleep(1) : End While
-            m_bInProcess = True
+            WaitAndSetInProcess()
 
             sFilter = "LocalTradeID='" & stRecd.LocalTradeID.ToString & _
                 "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Received by Broker')"
@@ -669,8 +675,7 @@ Public Class clsTradeHistoryBook
         Dim sFilter As String, drCurOrder() As DataRow
         Dim stOrdReq As GalneVex.Custom.TradeRequest
         Try
-            While m_bInProcess : System.Threading.Thread.Sleep(1) : End While
-            m_bInProcess = True
+            WaitAndSetInProcess()
 
             sFilter = "BrokerTradeID='" & stRecd.BrokerTradeID.ToString & _
             "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Exchange'" & _
@@ -698,7 +703,7 @@ Public Class clsTradeHistoryBook
 
                 stOrdReq.BrokerTradeID = stRecd.BrokerTradeID
                 stOrdReq.BrokerTradeTime = stRecd.BrokerTradeTime
-                stOrdReq.Status = "Received by Broker"
+                stOrdReq.Status = "Received by Exchange"
 
                 drCurOrder(0)("userdata") = stOrdReq
 
@@ -724,8 +729,7 @@ Public Class clsTradeHistoryBook
         Dim sFilter As String, drCurOrder() As DataRow, iOldQty As Int32
         Dim stOrdReq As GalneVex.Custom.TradeRequest
         Try
-            While m_bInProcess : System.Threading.Thread.Sleep(1) : End While
-            m_bInProcess = True
+            WaitAndSetInProcess()
 
             sFilter = "BrokerTradeID='" & stRecd.BrokerTradeID.ToString & _
                 "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Exchange'" & _
@@ -801,7 +805,7 @@ Public Class clsTradeHistoryBook
                 stOrdReq.ExchTradeTime = stRecd.ExchTradeTime
                 stOrdReq.LastModifiedTime = stRecd.ExchTradeTime
                 'to give same order no's to all strategy group trades.
-                If Conv2Int(drCurOrder(0)("BrokertradeID")) = 0 Then
+                If Conv2Int(drCurOrder(0)("BrokerOrderID")) = 0 Then
                     drCurOrder(0)("BrokerOrderId") = stRecd.BrokerTradeID
                     stOrdReq.BrokerOrderID = stRecd.BrokerTradeID
                 End If
