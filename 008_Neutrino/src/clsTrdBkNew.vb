@@ -84,7 +84,7 @@ Public Class clsTrdBkNew
             Dim htTrdConf As Dictionary(Of String, Object) = TrdConf2Dict(stTrdConf, True)
 
             Dim ra As Integer = SQLite.Update("Trades", htTrdConf, sWhere)
-            Dim Result As Integer
+            Dim Result As Integer = ra
             ' The same dictionary is used for both paths, so the inserted row and an updated
             ' row carry the same columns.
             If ra = 0 Then Result = SQLite.Insert("Trades", htTrdConf)
@@ -311,7 +311,7 @@ Public Class clsTrdBkNew
             Dim dt As DataTable = SQLite.GetDataTable(SQL)
             If dt Is Nothing OrElse dt.Rows.Count <= 0 Then Return
 
-            Dim lite As clsSQLiteDB = New clsSQLiteDB("Trades", m_sUserID & "\" & GetDate.ToString("yyMMdd"))
+            Dim lite As clsSQLiteDB = New clsSQLiteDB("Books.db", m_sUserID & "\" & GetDate.ToString("yyMMdd"))
 
             For Each dr As DataRow In dt.Rows
                 Dim _Token As UInt32 = Conv2UInt(dr.Item("scripcode"))
@@ -531,7 +531,7 @@ Public Class clsTrdBkNew
                         dSelVal += (Conv2Dbl(dr.Item("TradedQty")) * Conv2Dbl(dr.Item("Rate")))
                     End If
                 Next
-                Return CSng((dSelVal - dBuyVal) / iBuyQty)
+                Return CSng((dBuyVal + dSelVal) / (iBuyQty + iSelQty))
 
             End If
         Catch ex As Exception
