@@ -208,7 +208,7 @@ Public Class frmActivityRep
                         .Items.AddRange(acsClCds)
 
                         If gblVar.ClientCode = "" Then .SelectedIndex = 0
-                        If gblPref.RemClCd AndAlso gblVar.ClientCode <> "" Then cmbClientCode.SelectedValue = gblVar.ClientCode
+                        If gblPref.RemClCd AndAlso gblVar.ClientCode <> "" Then SelectClient2Cmb(gblVar.ClientCode)
                     Else
                         ' With no codes loaded, the session code becomes the only item.
                         If gblVar.ClientCode IsNot Nothing Then
