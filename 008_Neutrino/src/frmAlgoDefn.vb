@@ -10,6 +10,7 @@ Public Class frmAlgoDefn
     Dim m_aAlgo(5) As System.Collections.ArrayList 'AlgoDefn for Long,Short entry,TP,SL
     Dim m_iCurrRow As Integer
     Dim m_bNewRow As Boolean
+    Dim m_bTpgInvalid As Boolean
     Dim m_sAlgoName As String = String.Empty
     Dim WithEvents m_ofrmAlgoCrit As frmAlgoCrit
     Dim m_objSL As CollectionMgmt.clsSL
@@ -158,6 +159,9 @@ Public Class frmAlgoDefn
                 m_iCurrRow = cfgAlgo.Rows.Count - 1
                 cfgAlgo.Row = m_iCurrRow
                 m_bNewRow = True
+            Else
+                m_iCurrRow = cfgAlgo.Row
+                m_bNewRow = False
             End If
 
             OpenAlgoCritWnd(IndChkType)
@@ -283,8 +287,13 @@ Public Class frmAlgoDefn
     Private Sub tabAlgo_Deselecting(ByVal sender As Object, ByVal e As System.Windows.Forms.TabControlCancelEventArgs) Handles tabAlgo.Deselecting
         Try
             ' Deselecting fires before Selecting, so the leaving page is stored before the grid is
-            ' repainted with the new one. A failed check stores an empty list in that slot.
-            m_aAlgo(e.TabPageIndex) = Tpg2al()
+            ' repainted with the new one. A failed check keeps the user on the leaving page.
+            Dim al As System.Collections.ArrayList = Tpg2al()
+            If m_bTpgInvalid Then
+                e.Cancel = True
+            Else
+                m_aAlgo(e.TabPageIndex) = al
+            End If
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -399,6 +408,7 @@ Public Class frmAlgoDefn
     End Function
     Private Function Tpg2al() As System.Collections.ArrayList
         Try
+            m_bTpgInvalid = False
             Dim alAlgo As New System.Collections.ArrayList()
 
             Dim s As String = String.Empty
@@ -409,10 +419,12 @@ Public Class frmAlgoDefn
                     Next
                     s &= r(cOPENBRKT).ToString
                 End If
-                alAlgo.Add(r(cALGO))
-                ' Each criterion becomes " True " so the evaluator checks only bracket and
-                ' operator syntax. Rows "(" A AND and B ")" give "( True  AND  True )".
-                s &= " True "
+                If r(cALGO) IsNot Nothing Then
+                    alAlgo.Add(r(cALGO))
+                    ' Each criterion becomes " True " so the evaluator checks only bracket and
+                    ' operator syntax. Rows "(" A AND and B ")" give "( True  AND  True )".
+                    s &= " True "
+                End If
                 If Conv2Str(r(cCLOSBRKT)).Length > 0 Then
                     For i As Integer = 1 To r(cCLOSBRKT).ToString.Length
                         alAlgo.Add(eTokenType.eTokCloseBrkt)
@@ -432,12 +444,14 @@ Public Class frmAlgoDefn
                     End If
                 End If
             Next
+            If alAlgo.Count = 0 Then Return alAlgo
             Dim bExpr As clsBooleanEval, br As Boolean
             Try
                 bExpr = New clsBooleanEval
                 ' Only whether Eval throws matters; its Boolean result is not used.
                 br = bExpr.Eval(s)
             Catch ex As Exception
+                m_bTpgInvalid = True
                 MsgBox("AND/OR condition or Brackets not given properly. Please check")
                 Return New System.Collections.ArrayList
             End Try
