@@ -75,6 +75,7 @@ Public Class frmArb
                 Me.xtbMaxQty.Text = .MaxQty.ToString("#0")
                 Me.xtbTkProf.Text = .TkProf.ToString("#0.00")
                 Me.xtbBECost.Text = .BECost.ToString("#0.00")
+                Me.chkAtMkt.Checked = .AtMkt
             End With
         Catch ex As Exception
             ErrorLog(ex)
