@@ -251,7 +251,11 @@ Public Class frmArbWatch_old
             '-Save the original Scrip Order before Mkt. Watch gets sorted
             For j = cfgArbWatch.Rows.Fixed To cfgArbWatch.Rows.Count - 1
                 i = j - cfgArbWatch.Rows.Fixed
-                m_aScripOrder(i) = CType(cfgArbWatch.Rows(j).Item(cFOTOKEN), UInteger)
+                If cfgArbWatch.Rows(j).Caption = Chr(160) AndAlso cfgArbWatch.Rows(j).UserData IsNot Nothing Then
+                    m_aScripOrder(i) = DirectCast(cfgArbWatch.Rows(j).UserData, Separator).SepID
+                Else
+                    m_aScripOrder(i) = CType(cfgArbWatch.Rows(j).Item(cFOTOKEN), UInteger)
+                End If
             Next j
         Catch ex As Exception
             ErrorLog(ex)
@@ -355,6 +359,7 @@ Public Class frmArbWatch_old
                     ElseIf m_bShiftPressed AndAlso e.KeyCode = Keys.Insert Then
                         Me.InsertSeparator(Me.cfgArbWatch.Row)
                     ElseIf Not (e.Control Or e.Alt Or e.Shift) Then
+                        If e.KeyCode = gblPref.ChartHotKey Then OpenChart(Me.cfgArbWatch.Row)
                         m_bBeginRowMove = False : m_bBeginColMove = False
                         If m_iPrevCol > 0 Then .Cols(m_iPrevCol).Selected = False
                         If m_iPrevRow > 0 Then .Rows(m_iPrevRow).Selected = False
@@ -391,6 +396,7 @@ Public Class frmArbWatch_old
                             .Select(m_iPrevRow, hti.Column)
                             m_bRowSelector = False
                         Else
+                            m_iPrevRow = hti.Row
                             m_bRowSelector = True
                         End If
                     End If
@@ -456,9 +462,10 @@ Public Class frmArbWatch_old
             iPosn = cfgArbWatch.Rows.Fixed
             For i = 0 To m_aScripOrder.Length - 1
                 j = RowPosnInMW(m_aScripOrder(i))
+                If j = -1 Then j = SepRowPosn(m_aScripOrder(i))
                 ' Each saved token's row is moved to its original position in turn. Rows shift as
                 ' this goes on, but after the last token every row is back in the saved order.
-                cfgArbWatch.Rows(j).Move(i + iPosn)
+                If j <> -1 Then cfgArbWatch.Rows(j).Move(i + iPosn)
             Next i
             ' Emptied after use, so a second Undo does nothing until the next sort.
             ReDim m_aScripOrder(-1)
@@ -479,7 +486,7 @@ Public Class frmArbWatch_old
             m_bDirty = Not optRepl.Checked
             AddScrips2AW(g_objSL.GetValue(g_objSL.SelectedKey), False)
             ' The list name changes only on Replace; appended scrips stay under the current name.
-            If optRepl.Checked Then m_sStockListName = g_objSL.SelectedKey
+            If optRepl.Checked Then m_sStockListName = g_objSL.SelectedKey : m_bDirty = False
             ' Re-enables the grid and toolbar, which were disabled while the choice panel was
             ' shown.
             UpdateCaption() : cfgArbWatch.Enabled = True
@@ -1127,6 +1134,17 @@ Public Class frmArbWatch_old
         End Try
     End Function
 
+    Private Function SepRowPosn(ByVal iSepID As UInt32) As Integer
+        Dim tmpObj As Object
+        For i As Integer = cfgArbWatch.Rows.Fixed To cfgArbWatch.Rows.Count - 1
+            If cfgArbWatch.Rows(i).Caption = Chr(160) Then
+                tmpObj = cfgArbWatch.Rows(i).UserData
+                If tmpObj IsNot Nothing AndAlso DirectCast(tmpObj, Separator).SepID = iSepID Then Return i
+            End If
+        Next i
+        Return -1
+    End Function
+
     Private Sub PopulateGrid(ByVal dr() As DataRow, Optional ByVal bAppend As Boolean = False)
         Try
         Catch ex As Exception
@@ -1275,6 +1293,7 @@ Public Class frmArbWatch_old
                     If g_objSL Is Nothing Then g_objSL = New CollectionMgmt.clsSL(m_sStkListFile)
                     g_objSL.DialogTitle = "Save StockList" : g_objSL.ColumnName = "Stock List Name"
                     g_objSL.SaveList(AllTokens, m_sStockListName)
+                    g_objSL.Save2File()
                 End If
             End If
         Catch ex As Exception
