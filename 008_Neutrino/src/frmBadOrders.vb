@@ -296,8 +296,8 @@ Public Class frmBadOrders
 
     End Sub
     ''' <summary>
-    ''' Values are joined without quoting or escaping, so a value that contains the separator adds a
-    ''' field. A row of A, B, C gives "A,B,C," plus CRLF when bAddSepAtEnd is set, and "A,B,C" plus
+    ''' A value that contains the separator, a quote or a line break is wrapped in quotes, with inner
+    ''' quotes doubled. A row of A, B, C gives "A,B,C," plus CRLF when bAddSepAtEnd is set, and "A,B,C" plus
     ''' CRLF when it is not. A table with no columns fails on index -1, and any error returns an
     ''' empty string.
     ''' </summary>
@@ -320,12 +320,12 @@ Public Class frmBadOrders
             For n As Integer = 0 To dt.Rows.Count - 1
                 For m As Integer = 0 To Cols - 2
 
-                    sb.Append(dt.Rows(n)(m).ToString() + sSeperator)
+                    sb.Append(CsvField(dt.Rows(n)(m).ToString(), sSeperator) + sSeperator)
                 Next
                 If bAddSepAtEnd Then
-                    sb.Append(dt.Rows(n)(Cols - 1).ToString() + sSeperator + vbCrLf)
+                    sb.Append(CsvField(dt.Rows(n)(Cols - 1).ToString(), sSeperator) + sSeperator + vbCrLf)
                 Else
-                    sb.Append(dt.Rows(n)(Cols - 1).ToString() + vbCrLf)
+                    sb.Append(CsvField(dt.Rows(n)(Cols - 1).ToString(), sSeperator) + vbCrLf)
                 End If
 
 
@@ -337,6 +337,13 @@ Public Class frmBadOrders
         End Try
 
         Return str
+    End Function
+
+    Private Function CsvField(ByVal s As String, ByVal sSep As String) As String
+        If (sSep <> "" AndAlso s.Contains(sSep)) OrElse s.Contains("""") OrElse s.Contains(vbCr) OrElse s.Contains(vbLf) Then
+            Return """" & s.Replace("""", """""") & """"
+        End If
+        Return s
     End Function
 
     Public Sub PopulateBadOrders(ByVal dt As DataTable)
