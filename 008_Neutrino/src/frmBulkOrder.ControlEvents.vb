@@ -259,7 +259,7 @@ Partial Public Class frmBulkOrder
         Try
             Dim TIF As GalneVex.Custom.eTimeInForce = CType(CType(cmbTIF.SelectedItem, ClassLibrary.clsValDescPair).Value, Short)
             dtpGTD.Visible = (TIF = GalneVex.Custom.eTimeInForce.GTD)
-            xtbDiscQty.Enabled = Not (TIF = GalneVex.Custom.eTimeInForce.MF)
+            xtbDiscQty.Enabled = Not (TIF = GalneVex.Custom.eTimeInForce.MF) AndAlso Not chkIOC.Checked
 
             If dtpGTD.Visible Then
                 dtpGTD.Top = xtbQty.Top
@@ -271,7 +271,7 @@ Partial Public Class frmBulkOrder
                     xtbDiscQty.Text = xtbDiscQty.Tag.ToString
                     m_bDiscQtyChgdByUser = bBack
                 End If
-            Else
+            ElseIf Not chkIOC.Checked Then
                 ' Under MF, disclosed quantity is disabled and set to 0. The earlier value waits
                 ' in Tag until another validity re-enables the box.
                 xtbDiscQty.Tag = xtbDiscQty.Text
@@ -308,7 +308,7 @@ Partial Public Class frmBulkOrder
 
     Private Sub cmbClientCode_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbClientCode.Validated
         Try
-            Dim strClientCode As String = ""
+            Dim strClientCode As String = cmbClientCode.Text.ToUpper
             If Not IsNothing(cmbClientCode.SelectedItem) Then
                 strClientCode = CType(CType(cmbClientCode.SelectedItem, ClassLibrary.clsValDescPair).Value, String)
             End If
