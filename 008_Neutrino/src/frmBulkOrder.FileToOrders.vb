@@ -12,10 +12,12 @@ Partial Public Class frmBulkOrder
 
     Private Function File2DT(ByVal sFile As String) As DataTable
         Try
-            Dim FS As New FileStream(sFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            Dim sArr() As String
             ' Lines are split on CRLF only. A trailing CRLF yields an empty last element, which
-            ' still becomes a row.
-            Dim sArr() As String = Split(New StreamReader(FS).ReadToEnd, vbCrLf)
+            ' is skipped below.
+            Using FS As New FileStream(sFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite), SR As New StreamReader(FS)
+                sArr = Split(SR.ReadToEnd, vbCrLf)
+            End Using
             ' The first line's field count fixes the column count, and that count alone later
             ' selects the file layout.
             Dim sHdrArr() As String = sArr(0).Split(","c)
@@ -29,6 +31,7 @@ Partial Public Class frmBulkOrder
             ' Starting at 0 adds the header line as a data row too. Row i + 1 therefore equals the
             ' file line number.
             For i As Integer = 0 To sArr.Length - 1
+                If i = sArr.Length - 1 AndAlso sArr(i) = String.Empty Then Exit For
                 ' Rows.Add throws when a line has more fields than the header, so File2DT returns
                 ' Nothing for the whole file.
                 dr = dt.Rows.Add(sArr(i).Split(","c))
@@ -222,9 +225,10 @@ Partial Public Class frmBulkOrder
                     RetMsg.Msg = RetMsg.Msg & "Error on Line " + (i + 1).ToString + ". Trigger Price contains a non-numeric value" + vbCrLf
                 Else
                     Dim fTP As Single = Conv2Sng(sTemp)
-                    sTemp = Conv2Str(dr(0))
-                    If (sTemp = "1" AndAlso fLP < fTP) OrElse _
-                       (sTemp = "2" AndAlso fLP > fTP) Then
+                    sTemp = Conv2Str(dr(0)).ToUpper
+                    If Conv2Str(dr(8)).ToUpper = "S" AndAlso _
+                       ((sTemp = "B" AndAlso fLP < fTP) OrElse _
+                        (sTemp = "S" AndAlso fLP > fTP)) Then
                         RetMsg.Msg = RetMsg.Msg & "Error on Line " + (i + 1).ToString + ". Invalid Trigger Price" + vbCrLf
                     End If
                 End If
