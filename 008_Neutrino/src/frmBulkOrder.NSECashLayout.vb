@@ -79,7 +79,7 @@ Partial Public Class frmBulkOrder
                     sTemp = Conv2Str(drNew.Item(2))
                     ' A buy needs price at or above trigger, and a sell needs price at or below
                     ' it. For example, a buy at 100 with trigger 101 is rejected.
-                    If (sTemp = "1" AndAlso sngPrice < sngTrigPrice) OrElse (sTemp = "2" AndAlso sngPrice > sngTrigPrice) Then
+                    If sngTrigPrice <> 0 AndAlso ((sTemp = "1" AndAlso sngPrice < sngTrigPrice) OrElse (sTemp = "2" AndAlso sngPrice > sngTrigPrice)) Then
                         Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". Invalid Trigger Price" & vbCrLf
                     End If
                 End If
@@ -143,10 +143,10 @@ Partial Public Class frmBulkOrder
                 Dim sTemp As String
                 Dim symTok As UInt32
                 sTemp = Conv2Str(drNew.Item(3))
-                symTok = g_objScripMaster.GetToken("B", sTemp, "")
+                symTok = g_objScripMaster.GetToken("N", sTemp, Conv2Str(drNew.Item(4)))
                 Dim sOrdType As String
                 sOrdType = Conv2Str(drNew.Item(2))
-                OrdReq(i).Segment = ExchSegment.LC
+                OrdReq(i).Segment = ExchSegment.NSECash
                 iBS = Conv2Int(drNew.Item(1))
                 ' Book type 3 marks the order as stop-loss, and book type 1 leaves it as a regular
                 ' order.
@@ -184,7 +184,7 @@ Partial Public Class frmBulkOrder
                 sTemp = Conv2Str(drNew.Item(18)).ToUpper()
                 If sTemp = "1" Then OrdReq(i).ProdType = eProdType.IntraDay
                 If sTemp = "2" Then OrdReq(i).ProdType = eProdType.Delivery
-                OrdReq(i).NNFField = GetNNFField(ExchSegment.LC)
+                OrdReq(i).NNFField = GetNNFField(ExchSegment.NSECash)
                 OrdReq(i).MarketLot = g_objScripMaster.GetMarketLot(symTok)
             Next i
         Catch ex As Exception
