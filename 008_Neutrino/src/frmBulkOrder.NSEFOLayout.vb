@@ -78,7 +78,7 @@ Partial Public Class frmBulkOrder
                 Select Case sInstName
                     Case "FUTSTK", "FUTIDX", "OPTSTK", "OPTIDX"
                     Case Else
-                        Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Instrument Name contains invalid data"
+                        Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Instrument Name contains invalid data" & vbCrLf
                         bErr = True
                 End Select
 
@@ -178,7 +178,7 @@ Partial Public Class frmBulkOrder
 
                     ' A buy ("1") needs a price at or above the trigger and a sell ("2") needs one
                     ' at or below it. For example, a buy at 100 with a trigger of 105 is rejected.
-                    If (sAction = "1" AndAlso Price < sPrice2) OrElse (sAction = "2" AndAlso Price > sPrice2) Then
+                    If sTriggerPrice <> String.Empty AndAlso ((sAction = "1" AndAlso Price < sPrice2) OrElse (sAction = "2" AndAlso Price > sPrice2)) Then
                         Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Invalid Trigger Price" & vbCrLf
                     End If
                 Else
@@ -188,7 +188,7 @@ Partial Public Class frmBulkOrder
                 '$$$$$$$$$$$$ Start :End $$$$$$$$$$$$$$$$$$$$$
 
                 '$$$$$$$$$$$$ Start :Qty $$$$$$$$$$$$$$$$$$$$$
-                sQty = Conv2Str(dr(11)).Trim
+                sQty = Conv2Str(dr(17)).Trim
 
                 If sQty = String.Empty OrElse IsNumeric(sQty) Then
                     ' Blank and zero quantities are both rejected.
@@ -210,7 +210,7 @@ Partial Public Class frmBulkOrder
                 End If
                 '$$$$$$$$$$$$ Start : End $$$$$$$$$$$
 
-                sProducttype = Conv2Str(dr(14))
+                sProducttype = Conv2Str(dr(20))
 
                 Select Case sProducttype
                     ' A blank Pro/Client value is accepted.
@@ -219,7 +219,7 @@ Partial Public Class frmBulkOrder
                         Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Pro/Client contains invalid data of " & sProducttype & " which is not recognized" & vbCrLf
                 End Select
 
-                If sProducttype = "2" AndAlso Conv2Str(dr(15)) = String.Empty Then
+                If sProducttype = "2" AndAlso Conv2Str(dr(cCLIENTCODE_OND)) = String.Empty Then
                     Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Account No (ClientCode) cannot be blank" & vbCrLf
                 End If
 
