@@ -33,6 +33,7 @@ Public Class frmCMM
     Private Delegate Sub dgStopAllStrat()
     Private Delegate Sub dgUpdTickCount(ByVal iToken As UInt32, ByVal iDnTicks As Int32, ByVal iUpTicks As Int32)
     Private Delegate Sub dgUpdatePL(ByVal iToken As UInt32, ByVal sngPL As Single)
+    Private Delegate Sub dgUpdLocalOrdID(ByVal OrdPkt As TinyOrdPkt, ByVal BrokerOrdID As Int32)
 
     Private m_RowSepID As UInt32 = 999999000
     Private m_RowSepID_ODIN As UInt32 = 999999500
@@ -301,6 +302,7 @@ Public Class frmCMM
                             objCMM.CMMToRun = frmCMM.CMMtoRun
                             cfgCMM.Item(.Row, cPARAMS) = objCMM
                         End If
+                        frmCMM.Dispose()
                     End If
                 ElseIf .Column = cfgCMM.Cols(cSCRIP2TRACK).Index Then
                     If Conv2Int(cfgCMM.Item(.Row, cATOKEN)) = 0 Then
@@ -320,6 +322,7 @@ Public Class frmCMM
                             .BringToFront()
                             .ShowDialog()
                         End With
+                        frmSS.Dispose()
                     Else
                         ' The track token cannot change once an apply token is set; the row has to
                         ' be deleted and built again.
@@ -342,6 +345,7 @@ Public Class frmCMM
                             .BringToFront()
                             .ShowDialog()
                         End With
+                        rsT2AfrmSS.Dispose()
                     Else
                         MsgBox("Once a Symbol to Apply has been defined you can't change it" + vbCrLf + _
                         "Please delete the strategy and create afresh")
@@ -430,7 +434,7 @@ Public Class frmCMM
             Call m_objSL.SaveList(Me.CMMDetails, m_sCMMListName, True)
             Call m_objSL.Save2File()
 
-            m_sCMMListName = g_objSL.SelectedKey
+            m_sCMMListName = m_objSL.SelectedKey
             m_bDirty = False
             Call UpdateCaption()
 
@@ -623,10 +627,24 @@ Public Class frmCMM
 
             ' The broker ID goes back to the row's strategy under the packet's leg. Rows are found
             ' by apply token, which OnAddScrip2Apply keeps unique.
-            iRow = Me.RowPosnInGrid(OrdPkt.Token, eTokenType.Apply)
-            If iRow <> -1 Then
-                m_objCMM = CType(cfgCMM.Item(iRow, cPARAMS), clsChoiceMM)
-                m_objCMM.UpdLocalOrdID(OrdPkt.Leg, BrokerOrdID)
+            Call UpdLocalOrdID(OrdPkt, BrokerOrdID)
+        Catch ex As Exception
+            Call ErrorLog(ex)
+        End Try
+    End Sub
+
+    Private Sub UpdLocalOrdID(ByVal OrdPkt As TinyOrdPkt, ByVal BrokerOrdID As Int32)
+        Dim iRow As Int32
+        Dim objCMM As clsChoiceMM
+        Try
+            If InvokeRequired Then
+                Me.Invoke(New dgUpdLocalOrdID(AddressOf UpdLocalOrdID), OrdPkt, BrokerOrdID)
+            Else
+                iRow = Me.RowPosnInGrid(OrdPkt.Token, eTokenType.Apply)
+                If iRow <> -1 Then
+                    objCMM = CType(cfgCMM.Item(iRow, cPARAMS), clsChoiceMM)
+                    objCMM.UpdLocalOrdID(OrdPkt.Leg, BrokerOrdID)
+                End If
             End If
         Catch ex As Exception
             Call ErrorLog(ex)
@@ -735,8 +753,11 @@ Public Class frmCMM
                 iCtr = 0
                 For i = 0 To stCMMDet.Length - 1
                     iToken = stCMMDet(i).tToken
+                    ' An entry whose apply token already has a row is skipped, since buttons are
+                    ' keyed by apply token.
+                    If stCMMDet(i).aToken <> 0 AndAlso m_StopBtns.Contains(stCMMDet(i).aToken.ToString) Then Continue For
                     iCtr += 1
-                    row = cfgCMM.Rows(iRowFirst + i)
+                    row = cfgCMM.Rows(iRowFirst + iCtr - 1)
                     row(cTTOKEN) = iToken
                     ' Token 200000 is shown as the eIndices name of 200000 - 199999 = 1 instead of
                     ' a scrip master symbol.
@@ -773,7 +794,7 @@ Public Class frmCMM
                     Call RequestBCastData(iToken)
                 Next
                 With cfgCMM.Rows
-                    .Count -= stCMMDet.Length - iCtr
+                    If iCtr < stCMMDet.Length Then .RemoveRange(iRowFirst + iCtr, stCMMDet.Length - iCtr)
                 End With
 
                 ' Leaves the first inserted row current, so a later load or added row goes below
@@ -906,7 +927,7 @@ Public Class frmCMM
                         ElseIf stOrdConf.ReqType = eRequestType.Modify Then
                             objCMM.OnModifyReject(stOrdConf.BrokerOrderID)
                         ElseIf stOrdConf.ReqType = eRequestType.Cancel Then
-                            objCMM.OnCancelReject(stOrdConf.OrderType, "")
+                            objCMM.OnCancelReject(stOrdConf.OrderType, "", stOrdConf.LocalOrderID)
                         End If
                     End If
                 End If
@@ -948,7 +969,7 @@ Public Class frmCMM
                         ElseIf stOrdConf.ReqType = eRequestType.Modify Then
                             objCMM.OnModifyReject(stOrdConf.BrokerOrderID)
                         ElseIf stOrdConf.ReqType = eRequestType.Cancel Then
-                            objCMM.OnCancelReject(stOrdConf.OrderType, "")
+                            objCMM.OnCancelReject(stOrdConf.OrderType, "", stOrdConf.LocalOrderID)
                         End If
                     End If
                 End If
