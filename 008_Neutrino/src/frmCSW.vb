@@ -114,7 +114,7 @@ Public Class frmCSW
 
     Public ReadOnly Property Dirty() As Boolean
         Get
-            Return m_bDirty1
+            Return m_bDirty
         End Get
     End Property
     Public Property CSListName() As String
@@ -227,6 +227,7 @@ Public Class frmCSW
         '2.50.006
         Try
             Dim ht As HitTestInfo = cfgCSW.HitTest(cfgCSW.PointToClient(Control.MousePosition))
+            If ht.Row < cfgCSW.Rows.Fixed Then Exit Sub
             ' The picker is given the clicked row index, and the callback writes back into that
             ' same row. Only segments from NSECM to NSECurFO that are open can be chosen, which
             ' relies on the enum order.
@@ -244,6 +245,8 @@ Public Class frmCSW
                     ' ShowDialog blocks until the AddScrip handler closes the picker through its
                     ' sender.
                     .ShowDialog()
+                    RemoveHandler frmSSNr.AddScrip, AddressOf OnAddNrToken
+                    .Dispose()
                 End With
             ElseIf ht.Column = cfgCSW.Cols(cFARTOKEN).Index Then
                 Dim rct As Rectangle = New Rectangle(0, 0, 0, 0)
@@ -257,6 +260,8 @@ Public Class frmCSW
                     .ShowInTaskbar = False
                     .BringToFront()
                     .ShowDialog()
+                    RemoveHandler frmSSFar.AddScrip, AddressOf OnAddFarToken
+                    .Dispose()
                 End With
             Else
                 'Nothing should be done yet!!
@@ -334,7 +339,7 @@ Public Class frmCSW
             m_objSL.ColumnName = "Market Making List Name"
             m_objSL.SaveList(CSDetails, m_sCSListName, True)
             m_objSL.Save2File()
-            m_sCSListName = g_objSL.SelectedKey
+            m_sCSListName = m_objSL.SelectedKey
             m_bDirty = False
             UpdateCaption()
         Catch ex As Exception
