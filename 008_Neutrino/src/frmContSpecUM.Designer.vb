@@ -1858,7 +1858,7 @@ Partial Class frmContSpecUM
         'btnClose
         '
         Me.btnClose.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.btnClose.Location = New System.Drawing.Point(636, 445)
+        Me.btnClose.Location = New System.Drawing.Point(549, 441)
         Me.btnClose.Name = "btnClose"
         Me.btnClose.Size = New System.Drawing.Size(75, 23)
         Me.btnClose.TabIndex = 17
@@ -1870,7 +1870,7 @@ Partial Class frmContSpecUM
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.Control
-        Me.ClientSize = New System.Drawing.Size(632, 441)
+        Me.ClientSize = New System.Drawing.Size(632, 470)
         Me.Controls.Add(Me.btnClose)
         Me.Controls.Add(Me.tlsAddScrip)
         Me.Controls.Add(Me.GroupBox3)
