@@ -165,6 +165,7 @@ Public Class frmCurrMW
 
             ReadTokensFromFile()
         Catch ex As Exception
+            ErrorLog(ex)
         End Try
     End Sub
 
@@ -203,7 +204,9 @@ Public Class frmCurrMW
                 ' Counts down from the old total to m_iNoOfContracts + 1, removing the
                 ' highest-numbered tiles.
                 For j = m_iOldNoOfCont To m_iNoOfContracts + 1 Step -1
-                    Me.Controls.Remove(Me.Controls.Item("CurrencyMW" & j))
+                    Dim ctlOld As Control = Me.Controls.Item("CurrencyMW" & j)
+                    Me.Controls.Remove(ctlOld)
+                    If Not ctlOld Is Nothing Then ctlOld.Dispose()
                 Next j
             Else
                 'No Change in Contract Numbers so Do Nothing
