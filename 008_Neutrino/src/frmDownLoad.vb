@@ -67,6 +67,9 @@ Public Class frmDownLoad
         Catch Ex As Exception
             MsgBox(" Problem Downloading files. Please start again, check Internet Connection.")
             ErrorLog(Ex)
+        Finally
+            Cursor = Cursors.Default
+            btnStart.Enabled = True
         End Try
     End Sub
 
@@ -154,6 +157,7 @@ Public Class frmDownLoad
             With My.Computer.FileSystem
                 If .FileExists(sFileName) Then
                     sOldFileName = sFileName.Insert(sFileName.LastIndexOf("."), "OLD")
+                    If .FileExists(sOldFileName) Then .DeleteFile(sOldFileName)
                     .RenameFile(sFileName, Path.GetFileName(sOldFileName))
                 End If
 
@@ -182,6 +186,7 @@ Public Class frmDownLoad
                 End If
                 prgDownLoad.Maximum = 100
                 prgDownLoad.Step = lFileSize \ 100 + 1
+                prgDownLoad.Style = If(lFileSize > 0, ProgressBarStyle.Blocks, ProgressBarStyle.Marquee)
                 prgDownLoad.Value = 0
                 prgDownLoad.Minimum = 0
             End If
@@ -198,7 +203,7 @@ Public Class frmDownLoad
                 Me.Invoke(d, New Object() {BytesRead})
             Else
                 If BytesRead > 0 Then
-                    prgDownLoad.Value = BytesRead \ prgDownLoad.Step
+                    prgDownLoad.Value = Math.Min(BytesRead \ prgDownLoad.Step, prgDownLoad.Maximum)
                 Else
                     prgDownLoad.Value = 100
                 End If
