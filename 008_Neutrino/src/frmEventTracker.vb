@@ -127,6 +127,7 @@ Public Class frmEventTracker
             If Not m_htSelEvents Is Nothing Then frm.SelectedEvents = m_htSelEvents
             ' The selection is replaced only on OK; a cancelled dialog keeps the previous one.
             If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then m_htSelEvents = frm.SelectedEvents
+            frm.Dispose()
         Catch ex As Exception
             ErrorLog(ex)
         End Try
