@@ -99,7 +99,7 @@ Public Class frmMMW
 
     Public ReadOnly Property Dirty() As Boolean
         Get
-            Return m_bDirty1
+            Return m_bDirty
         End Get
     End Property
 
@@ -248,6 +248,7 @@ Public Class frmMMW
                 ' Parameters change only when the dialog returns OK.
                 If frm.ShowDialog() = Windows.Forms.DialogResult.OK Then
                     objMM.MktMkgToRun = frm.MMtoRun
+                    m_bDirty = True
                     cfgMMW(HitCell.Row, cPARAMS) = objMM
                 End If
             ElseIf HitCell.Column = cfgMMW.Cols.Item(cMCXTOKEN).Index Then
@@ -849,8 +850,10 @@ Public Class frmMMW
                         objFGridRow(cMCXCONTRACT) = g_objScripMaster.GetSymbol(iToken, "L")
                     End If
 
-                    objFGridRow(cNCDEXTOKEN) = stMMDet(ctr).NMToken
-                    objFGridRow(cNCDEXCONTRACT) = g_objScripMaster.GetSymbol(stMMDet(ctr).NMToken, "L")
+                    Dim iNMToken As UInteger = stMMDet(ctr).NMToken
+                    If m_StopBtns.Contains(iNMToken.ToString) Then iNMToken = 0
+                    objFGridRow(cNCDEXTOKEN) = iNMToken
+                    objFGridRow(cNCDEXCONTRACT) = g_objScripMaster.GetSymbol(iNMToken, "L")
 
                     Dim stSymInfo As xCharts.mdlCommon.MMToRun = stMMDet(ctr).MMtoRun
 
@@ -863,7 +866,7 @@ Public Class frmMMW
                     '*****Direclty storing the details in the grid from the load data instead of reentering everyting thru params
 
 
-                    Dim objMM As New clsMktMkg(stSymInfo, stMMDet(ctr).MMToken, stMMDet(ctr).NMToken)
+                    Dim objMM As New clsMktMkg(stSymInfo, stMMDet(ctr).MMToken, iNMToken)
 
                     AddHandler objMM.PlaceBuyOrd, AddressOf PlaceBuyOrd
                     AddHandler objMM.PlaceSellOrd, AddressOf PlaceSellOrd
@@ -880,13 +883,13 @@ Public Class frmMMW
                     objFGridRow(cPARAMS) = objMM
 
                     'this may be false when you click on that ADCheckbox
-                    If stMMDet(ctr).NMToken <> 0 Then
+                    If iNMToken <> 0 Then
                         Dim btn As New Button
                         AddHandler btn.Click, AddressOf btnStopClick
 
-                        m_StopBtns.Add(New HostedButton(cfgMMW, btn, objFGridRow.Index, cfgMMW.Cols.Item(cSTOP).Index, "Start Algo", True, stMMDet(ctr).NMToken), stMMDet(ctr).NMToken.ToString, Nothing, Nothing)
+                        m_StopBtns.Add(New HostedButton(cfgMMW, btn, objFGridRow.Index, cfgMMW.Cols.Item(cSTOP).Index, "Start Algo", True, iNMToken), iNMToken.ToString, Nothing, Nothing)
 
-                        RequestBCastData(stMMDet(ctr).NMToken)
+                        RequestBCastData(iNMToken)
                     End If
                     ' The MCX feed is always requested, because MCX ticks are what drive
                     ' CheckStrat.
@@ -962,9 +965,9 @@ Public Class frmMMW
                 Dim bFound As Boolean = False
 
                 'MCX stuff
+                ' Every row tracking this MCX token gets the tick.
                 iRowIdx = RowPosnInGrid(stMW.Token, eTokenType.MCX)
-
-                If iRowIdx <> -1 Then
+                Do While iRowIdx <> -1
                     bFound = True
                     objFGridRow = cfgMMW.Rows(iRowIdx)
                     objFGridRow(cMCXBID) = stMW.BidRate
@@ -978,7 +981,9 @@ Public Class frmMMW
                     stTouchLine.BestAskPr = stMW.OffRate
 
                     objMM.CheckStrat(stTouchLine)
-                Else
+                    iRowIdx = RowPosnInGrid(stMW.Token, eTokenType.MCX, iRowIdx + 1)
+                Loop
+                If Not bFound Then
                     iRowIdx = RowPosnInGrid(stMW.Token, eTokenType.NCDEX)
 
                     If iRowIdx <> -1 Then
@@ -1070,7 +1075,7 @@ Public Class frmMMW
                             objMM.OnModifyReject(stOrdConf.BrokerOrderID)
                             'Now what if for some reason this order does not get referenced in all cases we need to handle the CancelConf & PlaceConfirm
                         ElseIf stOrdConf.ReqType = eRequestType.Cancel Then
-                            objMM.OnCancelReject(stOrdConf.OrderType, "")
+                            objMM.OnCancelReject(stOrdConf.OrderType, "", stOrdConf.LocalOrderID)
                         End If
                     End If
                 End If
@@ -1109,7 +1114,7 @@ Public Class frmMMW
                             objMM.OnModifyReject(stOrdConf.BrokerOrderID)
                             'Now what if for some reason this order does not get referenced in all cases we need to handle the CancelConf & PlaceConfirm
                         ElseIf stOrdConf.ReqType = eRequestType.Cancel Then
-                            objMM.OnCancelReject(stOrdConf.OrderType, "")
+                            objMM.OnCancelReject(stOrdConf.OrderType, "", stOrdConf.LocalOrderID)
                         End If
                     End If
                 End If
@@ -1207,6 +1212,11 @@ Public Class frmMMW
 
     Public Sub StopAllStrat()
         Try
+            If Me.InvokeRequired Then
+                Me.Invoke(New dgStopAllStrat(AddressOf StopAllStrat))
+                Exit Sub
+            End If
+
             Dim objFGRow As C1.Win.C1FlexGrid.Row
             Dim objMM As clsMktMkg
 
@@ -1215,7 +1225,14 @@ Public Class frmMMW
                 objMM = CType(objFGRow(cPARAMS), clsMktMkg)
                 ' Every row is expected to hold a clsMktMkg. An exception ends the loop, so later
                 ' rows are not stopped.
-                objMM.StopStrat()
+                Dim sToken As String = Conv2Str(objFGRow(cNCDEXTOKEN))
+                If m_StopBtns.Contains(sToken) AndAlso CType(m_StopBtns.Item(sToken), HostedButton).Caption.ToUpper = "STOP ALGO" Then
+                    CType(m_StopBtns.Item(sToken), HostedButton).UpdateCaption("Start Algo")
+                    CType(m_StopBtns.Item(sToken), HostedButton).btn.Enabled = objMM.StopStrat()
+                Else
+                    objMM.StopStrat()
+                End If
+                SetStateColor(objMM, ctr)
             Next
         Catch ex As Exception
             ErrorLog(ex)
