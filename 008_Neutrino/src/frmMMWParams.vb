@@ -124,11 +124,11 @@ Public Class frmMMWParams
             objxtb = sender
             dValue = Conv2Sng(objxtb.Text)
 
-            ' Both values are scaled by 100 and rounded to whole numbers so Mod works on integers,
-            ' and only two decimals count. For example, 2.50 with tick 0.05 gives 250 Mod 5 = 0
-            ' and passes, while 2.53 gives 253 Mod 5 = 3 and is refused. A tick of zero skips the
-            ' check.
-            If m_TickSize <> 0 AndAlso CLng(dValue * 100) Mod CLng(m_TickSize * 100) <> 0 Then
+            ' The price is rounded to two decimals and both values are compared as Decimal so Mod
+            ' is exact, and only two decimals of the price count. For example, 2.50 with tick 0.05
+            ' gives 2.50 Mod 0.05 = 0 and passes, while 2.53 leaves 0.03 and is refused. A tick of
+            ' zero skips the check.
+            If m_TickSize <> 0 AndAlso Math.Round(CDec(dValue), 2) Mod CDec(m_TickSize) <> 0 Then
                 MsgBox("Price Incr/Decr should be in multiple of tick size of Rs " & m_TickSize.ToString("#.00"))
                 e.Cancel = True
             End If
