@@ -591,7 +591,7 @@ Public Class frmMargin
                         ' With no current code the first item is selected, which also fills
                         ' lblClient.
                         If gblVar.ClientCode = "" Then .SelectedIndex = 0
-                        If gblPref.RemClCd AndAlso gblVar.ClientCode <> "" Then cmbClientCode.SelectedValue = gblVar.ClientCode
+                        If gblPref.RemClCd AndAlso gblVar.ClientCode <> "" Then SelectClient2Cmb(gblVar.ClientCode)
                     Else
                         ' With an empty list, the current global code, if any, is offered as the
                         ' only entry.
@@ -621,11 +621,12 @@ Public Class frmMargin
                     .Rows(cILEDBAL).Item(cAMT1) = 0
                     .Rows(cIRECPAY).Item(cAMT1) = 0
                     .Rows(cIADHOC).Item(cAMT1) = 0
-                    .Rows(cIINITMGN).Item(cAMT2) = 0
+                    .Rows(cIINITMGN).Item(cAMT1) = 0
+                    .Rows(cINETMGN).Item(cAMT2) = 0
 
                     'Margin Utilised
-                    .Rows(cIMBPO).Item(cAMT1) = 0
-                    .Rows(cIMBOP).Item(cAMT1) = 0
+                    .Rows(cIMBPO).Item(cAMT2) = 0
+                    .Rows(cIMBOP).Item(cAMT2) = 0
 
                     'Total Utilised and Avlb
                     .Rows(cIUTILMGN).Item(cAMT2) = 0
