@@ -102,6 +102,8 @@ Public Class frmMarketAlert
                 .ShowInTaskbar = False
                 .BringToFront()
                 .ShowDialog()
+                RemoveHandler m_ofrmSelScrip.AddScrip, AddressOf OnAddScrip
+                .Dispose()
             End With
         Catch ex As Exception
             ErrorLog(ex)
@@ -188,6 +190,7 @@ Public Class frmMarketAlert
                 If CBool(gr.Item(cSELECT)) Then
                     If TypeOf gr.UserData Is MktAlert Then
                         Dim stMA As MktAlert = CType(gr.UserData, MktAlert)
+                        m_iScripCode = stMA.ScripCode
                         PopulateScripDetails(stMA.ScripCode)
                         lblAlertNo.Text = stMA.AlertNo.ToString
                         xtbPrice.Text = stMA.Price
@@ -416,7 +419,7 @@ Public Class frmMarketAlert
             ' An empty message is shown and stored as the standard text.
             If stMA.Message = "" Then stMA.Message = stMA.StdMsg
             gr.Item(cMESSAGE) = stMA.Message
-            gr.Item(cDATETIME) = stMA.DateTime.ToString("dd-MMM-yyyy hh:mm:ss")
+            gr.Item(cDATETIME) = stMA.DateTime.ToString("dd-MMM-yyyy HH:mm:ss")
             gr.Item(cSTATUS) = stMA.Status
             ' UserData keeps the alert so AfterEdit and DeleteAlert can read it back.
             gr.UserData = stMA
