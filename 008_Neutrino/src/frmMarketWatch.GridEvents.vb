@@ -110,7 +110,7 @@ Partial Public Class frmMarketWatch
 
                 ' Typing a letter moves the cursor to the symbol column, whatever column was
                 ' current.
-                If e.KeyCode >= Keys.A And e.KeyCode <= Keys.Z Then
+                If (e.KeyCode >= Keys.A And e.KeyCode <= Keys.Z) AndAlso Not (e.Control And e.Alt And e.KeyCode = Keys.D And m_bBeginColMove) Then
                     Dim iSymbolCol As Integer = .Cols(cSYMBOL).Index
                     ' force column selection
                     If .Col <> iSymbolCol Then .Col = iSymbolCol
