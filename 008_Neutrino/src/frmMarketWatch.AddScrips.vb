@@ -220,7 +220,7 @@ Partial Public Class frmMarketWatch
                     'Try to add the new scrip to the marketwatch
                     cfgMarketWatch.Row = gr.Index
                     AddScrip2MW(iToken)
-                    cfgMarketWatch.Rows.Remove(gr.Index)
+                    If RowPosnInMW(iToken) <> -1 Then cfgMarketWatch.Rows.Remove(gr.Index)
                 End If
             End If
         Catch ex As Exception
