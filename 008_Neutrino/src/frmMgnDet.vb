@@ -159,6 +159,7 @@ Public Class frmMgnDet
 
                 ' Each entry gets one row below the fixed header rows. For example, 2 fixed rows
                 ' and 5 entries give 7 rows.
+                objCfg.Rows.Count = objCfg.Rows.Fixed
                 objCfg.Rows.Count = objCfg.Rows.Fixed + stMgnDet.Length
                 Dim iRwIdx As Integer = objCfg.Rows.Fixed
 
@@ -185,6 +186,8 @@ Public Class frmMgnDet
                         ' Rows with token 0 have no instrument code and are shaded grey.
                         If stMgnDet(iIdx).Token = 0 Then
                             .StyleNew.BackColor = Color.FromArgb(180, 180, 180)
+                        Else
+                            .Style = Nothing
                         End If
                     End With
                 Next
@@ -196,6 +199,7 @@ Public Class frmMgnDet
         Catch exp As Exception
             ErrorLog(exp)
             Me.Cursor = Cursors.Default
+            If Not InvokeRequired Then cfgMargin.Redraw = True
         End Try
     End Sub
 End Class
