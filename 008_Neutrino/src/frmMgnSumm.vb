@@ -103,7 +103,7 @@ Public Class frmMgnSumm
             Dim oHTI As C1.Win.C1FlexGrid.HitTestInfo
             oHTI = cfgMgnSumm.HitTest(cfgMgnSumm.PointToClient(MousePosition))
             ' Uses the row under the pointer, which may differ from the selected row.
-            g_objMDINeutrino.OpenMarginStat(Conv2Str(cfgMgnSumm(oHTI.Row, cCLIENTCODE)))
+            If oHTI.Row >= cfgMgnSumm.Rows.Fixed Then g_objMDINeutrino.OpenMarginStat(Conv2Str(cfgMgnSumm(oHTI.Row, cCLIENTCODE)))
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -154,7 +154,7 @@ Public Class frmMgnSumm
                 .ActualMargin = Conv2Dbl(dr(cACTMGN))
                 .BkdPL = Conv2Sng(dr(cBKDPL))
                 .MTMPL = Conv2Sng(dr(cMTMPL))
-                .LedBal = CDbl(Conv2Sng(dr(cLEDBAL)))
+                .LedBal = Conv2Dbl(dr(cLEDBAL))
                 ._AutoSqOff = CByte(dr("AutoSqOff"))
                 ' SysSqOff is optional in the source table and keeps its default when absent.
                 If dr.Table.Columns.Contains("SysSqOff") Then .SysSqOff = (Conv2Str(dr("SysSqOff")) = "Y")
@@ -181,7 +181,7 @@ Public Class frmMgnSumm
                     ' they were.
                     Dim blnAddrow As Boolean = (aMgnSumm.Length > .Rows.Count) 'clear only the rows from fixed row to end if more rows, else just update row
                     Dim sCurrentRow As String = ""
-                    If .Row > .Rows.Fixed Then sCurrentRow = .GetData(.Row, .Cols.IndexOf(cCLIENTCODE))
+                    If .Row >= .Rows.Fixed Then sCurrentRow = .GetData(.Row, .Cols.IndexOf(cCLIENTCODE))
 
                     Me.Cursor = Cursors.WaitCursor
                     m_iVisibleRows = 0
