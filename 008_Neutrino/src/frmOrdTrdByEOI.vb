@@ -66,6 +66,7 @@ Public Class frmOrdTrdByEOI
 
             Dim Fmt() As String = {"#,##0.00", "#,##0.00", "#,##0.00", "dd-MMM-yy HH:mm:ss"}
             Dim cnt As Integer
+            Me.gdvOrdTrd.BestFitColumns()
             For cnt = 0 To widths.Length - 1
                 gdvOrdTrd.Columns(cnt).Width = widths(cnt)
             Next cnt
@@ -81,7 +82,6 @@ Public Class frmOrdTrdByEOI
 
             Me.grdOrdTrd.UseEmbeddedNavigator = True
             Me.gdvOrdTrd.OptionsView.ColumnAutoWidth = False
-            Me.gdvOrdTrd.BestFitColumns()
 
         Catch ex As Exception
             ErrorLog(ex)
