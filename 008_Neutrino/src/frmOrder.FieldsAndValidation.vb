@@ -73,6 +73,7 @@ Partial Public Class frmOrder
                     ' ShowDialog blocks until the list closes, so OnClientSelected has already
                     ' filled the code before focus moves on.
                     objFrmClients.ShowDialog()
+                    objFrmClients.Dispose()
                 End If
             End If
         End If
@@ -169,7 +170,7 @@ Partial Public Class frmOrder
                     ' A price already on the tick grid moves a full tick. An off-grid price only
                     ' snaps up to the next tick. Example with tick 0.05: 100.05 becomes 100.10,
                     ' and 100.02 becomes 100.05.
-                    If (Conv2Dbl(sngPrice) * 10000) Mod (m_OrderPacket.TickSize * 10000) = 0 Then
+                    If Math.Round(Conv2Dbl(sngPrice) * 10000) Mod Math.Round(m_OrderPacket.TickSize * 10000) = 0 Then
                         sngPrice += m_OrderPacket.TickSize
                     Else
                         sngPrice = Math.Ceiling(sngPrice / m_OrderPacket.TickSize) * m_OrderPacket.TickSize
@@ -178,7 +179,7 @@ Partial Public Class frmOrder
                 ElseIf e.KeyCode = Keys.Down Then
                     Dim sngPrice As Single = Conv2Sng(xtb.Text)
 
-                    If (Conv2Dbl(sngPrice) * 10000) Mod (m_OrderPacket.TickSize * 10000) = 0 Then
+                    If Math.Round(Conv2Dbl(sngPrice) * 10000) Mod Math.Round(m_OrderPacket.TickSize * 10000) = 0 Then
                         sngPrice -= m_OrderPacket.TickSize
                     Else
                         ' An off-grid price snaps down to the tick below. Example with tick 0.05:
