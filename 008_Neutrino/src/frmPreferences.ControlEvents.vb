@@ -59,7 +59,7 @@ Partial Public Class frmPreferences
 
             ' Restores the snapshot taken at load only if Apply pushed changes out. The main
             ' window is then refreshed so hotkeys and index colours go back as well.
-            If m_bChgsApplied Then
+            If m_bChgsApplied OrElse btnApply.Enabled Then
                 gblPref = m_oldGblPref
                 g_objMDINeutrino.UpdateChartMktDepthHotKeys()
                 g_objMDINeutrino.UpdateIndicesFontColor()
@@ -512,7 +512,7 @@ Partial Public Class frmPreferences
         Try
 
             cmbChartKey.Enabled = optChartKey.Checked
-            ChgSaveBtnState(1)
+            ChgSaveBtnState(2)
 
         Catch ex As Exception
             ErrorLog(ex)
@@ -525,7 +525,7 @@ Partial Public Class frmPreferences
         Try
 
             cmbMktDepthKey.Enabled = optMktDepthKey.Checked
-            ChgSaveBtnState(1)
+            ChgSaveBtnState(2)
 
         Catch ex As Exception
             ErrorLog(ex)
