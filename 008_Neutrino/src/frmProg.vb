@@ -46,8 +46,10 @@ Public Class frmProg
             If Me.InvokeRequired Then
                 Me.Invoke(New dgShowFinalUpdate(AddressOf ShowFinalUpdate))
             Else
-                txtFileList.Text = "Downloaded " & m_sCurrFile & ControlChars.CrLf & txtFileList.Text
-                m_DwnldLog.Add(Now.ToString("dd-MMM-yy HH:mm:ss.ffff") & " - Downloaded " & m_sCurrFile)
+                If Not m_sCurrFile = String.Empty Then
+                    txtFileList.Text = "Downloaded " & m_sCurrFile & ControlChars.CrLf & txtFileList.Text
+                    m_DwnldLog.Add(Now.ToString("dd-MMM-yy HH:mm:ss.ffff") & " - Downloaded " & m_sCurrFile)
+                End If
                 m_sCurrFile = String.Empty
                 lblProg.Text = "Download complete"
             End If
