@@ -208,7 +208,7 @@ Partial Public Class frmReport
                             rw.Item(cExchTime) = TrdPkt.ExchTradeTime
                             Dim ord_req As OrderRequest = g_objSpdOrderBook.GetOrdReq(pTrdOrdID)
                             If IsNothing(ord_req) = False Then rw.UserData = ord_req
-                            cfgSpdOrders.Sort(SortFlags.Descending, cfgOrders.Cols(cExchTime).Index)
+                            cfgSpdOrders.Sort(SortFlags.Descending, cfgSpdOrders.Cols(cExchTime).Index)
                             rw.Visible = ShowRow(rw, "SPDORDER")
                             UpdateFilter(rw, cfgSpdOrders)
                         End If
