@@ -153,6 +153,15 @@ Partial Public Class frmReport
                 Dim sStatus As String
 
                 sStatus = rowOrd.Item(cStatus).ToString
+                Dim ordChk As Custom.OrderRequest = CType(rowOrd.UserData, Custom.OrderRequest)
+                If CanModifyCancel(sStatus, g_objScripMaster.GetSegment(Conv2UInt(ordChk.Token)), False, False, Conv2Str(rowOrd.Item(cExchangeOrderID))) = False Then
+                    MsgBox("Only Pending and Partly Executed Orders can be Modified")
+                    Exit Sub
+                End If
+                If gblVar.RCConnected = False Then
+                    MsgBox("Interactive Server is not connected. Please reconnect before placing order")
+                    Exit Sub
+                End If
                 If g_objFrmExerOrd Is Nothing OrElse g_objFrmExerOrd.IsDisposed Then
                     g_objFrmExerOrd = New frmExerOrd(New Rectangle())
                 End If
@@ -374,20 +383,24 @@ Partial Public Class frmReport
                         Dim tc As Custom.TradeConf = CType(ordRow.UserData, Custom.TradeConf)
                         If tc.Segment <> Custom.ExchSegment.NSECash AndAlso tc.Segment <> Custom.ExchSegment.BSECash Then
                             MsgBox("Product Type of only Cash Market Trades can be changed")
-                            Exit For
+                            Exit Sub
                         End If
                         If tc.Token <> CriteriaRow.Token Then
                             MsgBox("All selected Trades must be of the same Scrip")
+                            Exit Sub
                         ElseIf tc.OrderType <> CriteriaRow.OrderType Then
                             MsgBox("All selected Trades must be of same Side (Buy or Sell)")
+                            Exit Sub
                         ElseIf tc.ClientCode <> CriteriaRow.ClientCode Then
                             MsgBox("All selected Trades must be of same Client")
+                            Exit Sub
                         ElseIf tc.ProdType <> CriteriaRow.ProdType Then
                             MsgBox("All selected Trades must be of same Product Type")
+                            Exit Sub
                         Else
                             ' Only trades matching the reference row on scrip, side, client and
                             ' product are added to the quantity and the ID list. A trade that does
-                            ' not match shows a message, is left out, and the loop goes on.
+                            ' not match shows a message and the operation is abandoned.
                             CriteriaRow.TrdQty = CriteriaRow.TrdQty + tc.TrdQty
                             strTradeID.Append(tc.ExchTradeID).Append(",")
                         End If
