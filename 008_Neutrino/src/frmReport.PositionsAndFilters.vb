@@ -188,7 +188,7 @@ Partial Public Class frmReport
             Else
                 If Not g_objScripMaster.IsOptionScrip(objCurRow(cToken)) Then
                     MsgBox("Only Option positions can be exercised!", g_mbsOKExcl, "Exercise Option")
-                ElseIf CLng(objCurRow(cNetQty)) < CLng(objCurRow(cExerQty)) Then
+                ElseIf CLng(objCurRow(cNetQty)) <= CLng(objCurRow(cExerQty)) Then
                     MsgBox("There are no long options to Exercise!", g_mbsOKExcl, "Exercise Option")
                 ElseIf CInt(g_objScripMaster.GetValue(objCurRow(cToken), cEXPIRY)) \ 86400 <> SecondsFrom1980(GetDate.Date) \ 86400 Then
                     MsgBox("Only Option expiring today can be exercised!", g_mbsOKExcl, "Exercise Option")
@@ -411,7 +411,7 @@ Partial Public Class frmReport
                 ' client name is shown.
                 If Array.IndexOf(aClients, strCurCL) = -1 Then
                 Else
-                    cmbClientCode.SelectedIndex = CInt(cmbClientCode.FindString(strCurCL))
+                    cmbClientCode.SelectedIndex = Array.IndexOf(aClients, strCurCL)
 
                 End If
             End If
@@ -464,7 +464,7 @@ Partial Public Class frmReport
             With e.NewRange
                 ' The button enables only for option scrips, except that CD always enables it and
                 ' relabels it DelvIntention.
-                If .r1 > cfgNetPosn.Rows.Fixed Then
+                If .r1 >= cfgNetPosn.Rows.Fixed Then
                     objCurRow = cfgNetPosn.Rows(.r1)
                     btnExercise.Enabled = g_objScripMaster.IsOptionScrip(objCurRow(cToken))
 
