@@ -455,7 +455,7 @@ Partial Public Class frmReport
                             g_acsAllClientCodes.CopyTo(asClients, 0)
                             objACSColl = New Windows.Forms.AutoCompleteStringCollection
                             '-- Add cALLOPT only if not already added
-                            If .AutoCompleteCustomSource.IndexOf(cALLOPT) = -1 Then
+                            If Array.IndexOf(asClients, cALLOPT) = -1 Then
                                 objACSColl.Add(cALLOPT)
                             End If
                             If gblVar.ClientType = eClientType.eCT_MKR_REPORT Then
