@@ -84,7 +84,7 @@ Partial Public Class frmReport
                         Dim bAllSeg As Boolean = ccbSegment.Properties.GetItems.Count = ccbSegment.Properties.GetItems.GetCheckedValues.Count
                         Dim bAllOrd As Boolean = chkAllOrders.CheckState = CheckState.Checked
                         Dim bAllStatus As Boolean = cmbStatus.Text.ToUpper = cALLOPT OrElse cmbStatus.Text = ""
-                        Dim bAllToken As Boolean = cfgNetPosn.Row > cfgNetPosn.Rows.Fixed AndAlso cfgNetPosn.Rows(cfgNetPosn.Row).Item(cToken) IsNot Nothing
+                        Dim bAllToken As Boolean = cfgNetPosn.Row >= cfgNetPosn.Rows.Fixed AndAlso cfgNetPosn.Rows(cfgNetPosn.Row).Item(cToken) IsNot Nothing
                         Dim sToken As String
                         Dim sSegment As String
                         Dim sStatus As String
@@ -105,7 +105,7 @@ Partial Public Class frmReport
                 End If
             End If
         Catch ex As Exception
-            cfgOrders.Redraw = True
+            cfgSpdOrders.Redraw = True
             ErrorLog(ex)
         End Try
     End Sub
