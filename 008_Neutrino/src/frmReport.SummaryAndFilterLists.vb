@@ -43,8 +43,8 @@ Partial Public Class frmReport
                         ' buttons.
                         cfgOrders.Row = i
 
-                        Dim eSegment As Custom.ExchSegment = Custom.GetSegment(cfgOrders(i, cSegment).ToString)
-                        Dim bIsAtMkt As Boolean = cfgOrders(i, cAtMarket).ToString = "Y"
+                        Dim eSegment As Custom.ExchSegment = Custom.GetSegment(Conv2Str(cfgOrders(i, cSegment)))
+                        Dim bIsAtMkt As Boolean = Conv2Str(cfgOrders(i, cAtMarket)) = "Y"
                         Dim sStatus As String = Conv2Str(cfgOrders(i, cStatus))
 
                         sExchOrdID = Conv2Str(cfgOrders(i, cExchangeOrderID))
@@ -208,13 +208,17 @@ Partial Public Class frmReport
                         ' Rows with token 0 are skipped before the scrip lookup.
                         If oTC.Token = 0 Then Continue For
                         dr = g_objScripMaster.GetScripData(oTC.Token)
-                        ' The token must exist in the scrip master, because there is no fallback
-                        ' here. A missing token throws, ErrorLog records it, the remaining rows
-                        ' are not summed and DisplayTrdSumm is not called.
-                        sngMultiplier = Conv2Sng(dr(0)("Multiplier"))
-                        If sngMultiplier = 0 Then sngMultiplier = 1
+                        ' A token missing from the scrip master falls back to a multiplier and
+                        ' lot of 1, as in ShowOrdSumm.
+                        If dr.Length > 0 Then
+                            sngMultiplier = Conv2Sng(dr(0)("Multiplier"))
+                            If sngMultiplier = 0 Then sngMultiplier = 1
 
-                        iMktLot = Conv2Int(dr(0)("MktLot"))
+                            iMktLot = Conv2Int(dr(0)("MktLot"))
+                        Else
+                            sngMultiplier = 1
+                            iMktLot = 1
+                        End If
                         iQty = GetQty(oTC.TrdQty, gblPref.QtyType(oTC.Segment), iMktLot)
                         ' The lot is reset to 1 only after iQty has been computed, so the traded
                         ' quantity still uses the scrip's lot and only the value is computed with
