@@ -162,6 +162,8 @@ Partial Public Class frmReport
         Try
             If iCol <> -1 Then
                 cfgGrid(iRow, iCol) = sngNewValue
+            Else
+                Exit Sub
             End If
             ' Currency values get the four-decimal currency style unless the column name is listed
             ' in aCurrFmtNot2Apply; the others keep their column's two decimals.
