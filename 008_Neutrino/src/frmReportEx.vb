@@ -158,7 +158,7 @@ Partial Public Class frmReport
                 Dim acs As New AutoCompleteStringCollection
                 ' The all-clients entry is offered only when the preference fetches books for all
                 ' clients.
-                If gblPref.FetchBooks = eFetchBooks.All AndAlso txtClientCode.AutoCompleteCustomSource.IndexOf(cALLCLIENTS) = -1 Then
+                If gblPref.FetchBooks = eFetchBooks.All Then
                     acs.Add(cALLCLIENTS)
                 End If
                 If gblVar.ClientType = gblVar.eClientType.BranchOffice Then acs.Add("OWN")
@@ -615,8 +615,6 @@ Partial Public Class frmReport
                 If gblPref.DispBooks = eDefDispBooks.All Then
                     strClCd = cALLCLIENTS
                     gblVar.ClientCode = strClCd
-                Else
-                    strClCd = gblVar.ClientCode
                 End If
             End If
 
