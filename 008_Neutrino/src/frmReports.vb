@@ -26,9 +26,10 @@ Partial Public Class frmReport
                 Me.Invoke(d, New Object() {OrdPkt})
             Else
                 If m_RepType = eRepType.SpdOrder Then
-                    ' Keeps the previously selected row index so it can be reselected when the new
+                    ' Keeps the previously selected row so it can be reselected when the new
                     ' row is filtered out.
                     Dim i As Integer = cfgSpdOrders.Row
+                    Dim selRow As Row = If(i >= 0 AndAlso i < cfgSpdOrders.Rows.Count, cfgSpdOrders.Rows(i), Nothing)
                     Dim RowNo As Integer = 0 'Use to store the row location of the found row.
                     Dim r As Row
 
@@ -137,7 +138,7 @@ Partial Public Class frmReport
                     If r.Visible = True Then
                         cfgSpdOrders.Row = r.Index
                     Else
-                        cfgSpdOrders.Row = i
+                        cfgSpdOrders.Row = If(selRow IsNot Nothing, selRow.Index, i)
                     End If
                 ElseIf m_RepType = eRepType.ExerciseBook Then
                     With cfgExerBook
