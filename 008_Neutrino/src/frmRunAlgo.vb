@@ -32,6 +32,7 @@ Public Class frmRunAlgo
     Dim m_aTokens(-1) As UInteger
     Dim m_log As ClassLibrary.clsWriteLog
     Dim m_bEditing As Boolean
+    Dim m_iEditAlgoID As Integer
     Public Property Editing() As Boolean
         Get
             Return m_bEditing
@@ -90,6 +91,7 @@ Public Class frmRunAlgo
             Dim stAlgoRun As AlgoToRun
             Dim objAlgo As clsAlgo
             Dim iTk As UInteger
+            Dim iID As Integer
 
             ' Market data is requested only for a new run. An edited algo keeps the subscriptions
             ' it already has. With no stock list loaded, m_aTokens is empty and nothing is
@@ -159,13 +161,15 @@ Public Class frmRunAlgo
 
             'Create clsAlgo of the Running Algos
             If m_bEditing Then
-                ' When editing, only the run parameters of the algo picked by PopForm's g_iAlgoID
+                ' When editing, only the run parameters of the algo picked by PopForm's algo ID
                 ' are replaced. Its tokens, name and active state stay as they were.
-                g_objRngAlgos.item(g_iAlgoID).AlgoToRun = stAlgoRun
+                iID = m_iEditAlgoID
+                g_objRngAlgos.item(iID).AlgoToRun = stAlgoRun
             Else
                 ' The ID is raised before use, so it is the key in g_objRngAlgos and the one read
                 ' back by DispData below.
                 g_iAlgoID += 1
+                iID = g_iAlgoID
                 objAlgo = New clsAlgo(stAlgoRun, m_aAlgo, g_iAlgoID)
                 objAlgo.AlgoName = m_sAlgoName
                 objAlgo.GrpName = m_sGrpName
@@ -185,7 +189,7 @@ Public Class frmRunAlgo
                 g_objMDINeutrino.ShowForm(g_ofrmRAlgos)
             End If
 
-            g_ofrmRAlgos.DispData(g_objRngAlgos.item(g_iAlgoID))
+            g_ofrmRAlgos.DispData(g_objRngAlgos.item(iID))
             Me.Close()
 
         Catch ex As Exception
@@ -203,6 +207,11 @@ Public Class frmRunAlgo
 
 
             If MsgBox("Place Orders?", g_mbsYesNoQues) = MsgBoxResult.No Then Exit Sub
+            If Not m_Timer Is Nothing Then
+                m_Timer.Enabled = False
+                RemoveHandler m_Timer.Elapsed, AddressOf OnTimerElapsed
+                m_Timer = Nothing
+            End If
             ' Starts the series from the first order on every confirmed click.
             m_iOrd = 0
             'Place dummy orders
@@ -413,12 +422,12 @@ Public Class frmRunAlgo
             Else
                 lblAlgo.Text = sAlgoName
                 lblStkList.Text = sGrpName
-                ' Sets the shared ID that btnRunAlgo_Click uses to find the algo being edited.
-                g_iAlgoID = iAlgoID
+                ' Sets the ID that btnRunAlgo_Click uses to find the algo being edited.
+                m_iEditAlgoID = iAlgoID
 
                 ' Reverses the seconds conversion. A stored 300 shows as 5 minutes, and anything
-                ' under 60 shows as seconds.
-                If stAlgo.Interval < 60 Then
+                ' under 60 or not a whole number of minutes shows as seconds.
+                If stAlgo.Interval < 60 OrElse stAlgo.Interval Mod 60 <> 0 Then
                     xtbInt.Text = stAlgo.Interval.ToString
                     optSecs.Checked = True
                 Else
@@ -434,6 +443,7 @@ Public Class frmRunAlgo
                 xtbMaxVal.Text = stAlgo.MaxValue.ToString
                 chkIOC.Checked = stAlgo.IOC
                 optMarket.Checked = stAlgo.atMkt
+                optLimit.Checked = Not stAlgo.atMkt
                 cmbLimit.Text = GetHLC(stAlgo.LimitPriceType)
                 xtbLmtPerc.Text = stAlgo.LimitDelta.ToString
 
