@@ -24,7 +24,7 @@ Public Class frmScripLevel
             Dim stSLL As New ScripLevelLimit
             stSLL.Token = m_iToken
             stSLL.QtyLimit = Conv2Int(xtbQtyLimit.Text)
-            stSLL.CirLimit = Conv2Sng(xtbCirFilt.Text)
+            stSLL.CirLimit = Conv2Sng(xtbCirFilt.Text) / 100
             stSLL.UpperCir = Conv2Sng(xtbUpCir.Text)
             stSLL.LowerCir = Conv2Sng(xtbLwCir.Text)
             stSLL.ValLimit = Conv2Sng(xtbValLimit.Text)
@@ -93,7 +93,7 @@ Public Class frmScripLevel
                     tscSegment.Items.Clear()
                 End If
                 tscSegment.Items.AddRange(GetAllSegmentsAllowed)
-                If iLastSelectedSegment = -1 Then
+                If iLastSelectedSegment = -1 OrElse iLastSelectedSegment >= tscSegment.Items.Count Then
                     iLastSelectedSegment = 0
                 End If
                 If tscSegment.Items.Count > 0 Then
@@ -336,13 +336,16 @@ Public Class frmScripLevel
                         Dim eSeg As ExchSegment = CType(CType(tscSegment.SelectedItem, ClassLibrary.clsValDescPair).Value, Integer)
                         Dim objStrikes() As String = g_objScripMaster.GetStrikePrices(eSeg, sUnderlying, sInstType, sExpiry, False)
                         If objStrikes.Length > 0 Then
-                            ' The strike list is replaced only when the lookup returns entries. An
-                            ' empty result leaves the previous strikes in place.
+                            ' The strike list is replaced when the lookup returns entries. An
+                            ' empty result clears the previous strikes.
                             If tscStrikePrice.Items.Count > 0 Then
                                 tscStrikePrice.Items.Clear()
                             End If
                             tscStrikePrice.Items.AddRange(objStrikes)
                             tscStrikePrice.SelectedIndex = 0
+                        Else
+                            tscStrikePrice.Items.Clear()
+                            tscStrikePrice.Text = ""
                         End If
                     End If
                 Case Else
