@@ -58,11 +58,12 @@ Public Class frmSelCont
             With m_ofrmIndNew
                 .MdiParent = Me.MdiParent
                 .ShowInTaskbar = False
-                .InitPosn = New Point(Me.Top + (Me.Height - .Height) \ 2, Me.Left + (Me.Width - .Width) \ 2)
+                .InitPosn = New Point(Me.Left + (Me.Width - .Width) \ 2, Me.Top + (Me.Height - .Height) \ 2)
                 .Text = "Studies for Back Testing"
                 .BackTest = True
                 .BkTestID = Me.m_BkTestID
                 .AdvCharts = gblVar.AdvCharting
+                RemoveHandler .OnAddIndicator, AddressOf Me.OnAddIndicator
                 AddHandler .OnAddIndicator, AddressOf Me.OnAddIndicator
                 .BringToFront()
                 .Show()
@@ -80,6 +81,9 @@ Public Class frmSelCont
             IndDet.ParamDefn = GetParamDefn(IndDet)
             Dim p As New clsValDescPair(IndDet, IndDet.ParamDefn)
             Me.lstStudies.Items.Add(p)
+            If Me.lstStudies.ContextMenuStrip Is Nothing Then
+                Me.lstStudies.ContextMenuStrip = TryCast(Me.mnuRemoveAll.Owner, ContextMenuStrip)
+            End If
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try
@@ -167,6 +171,8 @@ Public Class frmSelCont
         Try
             Dim ret As New GalneVex.Custom.BkTestReq
             ret.Token = CUInt(Me.lblScrip.Tag)
+            ret.FrDt = CDate(Me.dtpFrDt.Text)
+            ret.ToDt = CDate(Me.dtpToDt.Text & " 23:59:59")
 
             Dim BkTestDet As New BkTestDet
             ReDim BkTestDet.IndDet(Me.lstStudies.Items.Count - 1)
@@ -174,7 +180,7 @@ Public Class frmSelCont
                 Dim props As clsValDescPair = CType(Me.lstStudies.Items(i), clsValDescPair)
                 BkTestDet.IndDet(i) = CType(props.Value, Indicator)
             Next
-            ' Unlike the intraday path, this one does not read cmbPer or the date pickers.
+            ' Unlike the intraday path, this one does not read cmbPer.
             BkTestDet.Interval = 0
 
             If Me.m_BkTestID = -1 Then
@@ -310,8 +316,8 @@ Public Class frmSelCont
         Try
             If MsgBox("Remove all Studies?", g_mbsYesNoQues) = MsgBoxResult.Yes Then
                 Me.lstStudies.Items.Clear()
-                ' After clearing, the context menu is detached, so Remove All is no longer offered
-                ' on this list.
+                ' After clearing, the context menu is detached, so Remove All is not offered on
+                ' this list until a study is added again.
                 Me.lstStudies.ContextMenuStrip = Nothing
             End If
         Catch ex As Exception
@@ -369,6 +375,7 @@ Public Class frmSelCont
                 AddHandler .FormClosed, AddressOf OnOptFormClosed
                 .Editing = True
                 .ShowDialog()
+                .Dispose()
             End With
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
