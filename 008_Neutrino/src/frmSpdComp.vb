@@ -459,7 +459,7 @@ Public Class frmSpdComp : Inherits Form
         Try
             If Me.InvokeRequired Then Me.Invoke(New dgOpenMktDepthWnd(AddressOf OpenMktDepthWnd)) : Exit Sub
 
-            OpenMarketDepth(cfgSpdComp.Row, cfgSpdComp.Col)
+            OpenMarketDepth(cfgSpdComp.Row, GetTokenCol(cfgSpdComp.Col))
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -469,7 +469,7 @@ Public Class frmSpdComp : Inherits Form
         Try
             If Me.InvokeRequired Then Me.Invoke(New dgOpenChartWnd(AddressOf OpenChartWnd), New Object() {ChartPeriod}) : Exit Sub
 
-            OpenChart(cfgSpdComp.Row, cfgSpdComp.Col, ChartPeriod)
+            OpenChart(cfgSpdComp.Row, GetTokenCol(cfgSpdComp.Col), ChartPeriod)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
