@@ -118,9 +118,9 @@ Partial Public Class frmSpreadMW
                     m_bDirty = CBool(m_ArraytoHash(1))
 
                     tokenArray = CType(m_ArraytoHash(2), String())
-                    ' bWasDirty is False, so when scrip rows are restored into an empty grid,
-                    ' AddScrips2MW overwrites the flag read above with False.
-                    If tokenArray IsNot Nothing Then AddScrips2MW(tokenArray, True, False)
+                    ' bWasDirty carries the flag read above, so when scrip rows are restored into
+                    ' an empty grid, AddScrips2MW keeps that flag.
+                    If tokenArray IsNot Nothing Then AddScrips2MW(tokenArray, True, m_bDirty)
                 End If
 
                 objFileIO = Nothing
