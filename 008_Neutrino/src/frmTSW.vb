@@ -102,7 +102,7 @@ Public Class frmTSW
 
     Public ReadOnly Property Dirty() As Boolean
         Get
-            Return m_bDirty1
+            Return m_bDirty
         End Get
     End Property
 
@@ -462,7 +462,7 @@ Public Class frmTSW
             m_objSL.ColumnName = "Strategy List Name"
             m_objSL.SaveList(Me.TSDetails, m_sStratListName, True)
             m_objSL.Save2File()
-            m_sStratListName = g_objSL.SelectedKey
+            m_sStratListName = m_objSL.SelectedKey
             m_bDirty = False
             UpdateCaption()
 
@@ -893,8 +893,8 @@ Public Class frmTSW
                 Dim iRowPosn As Int32 = RowPosnInGrid(iToken, eTokenType.Apply)
 
                 If iRowPosn <> -1 Then
-                    Dim btn As Button = DirectCast(cfgTSW(iRowPosn, cSTOP), Button)
-                    btn.Enabled = True
+                    Dim hBtn As HostedButton = DirectCast(m_StopBtns(CStr(iToken)), HostedButton)
+                    hBtn.btn.Enabled = True
                 End If
             End If
 
