@@ -103,6 +103,7 @@ Public Class frmTabsCH
 
             'Remove Tab 
             Me.tabForms.TabPages.Remove(Me.m_tpgRtClk)
+            Me.m_tpgRtClk.Dispose()
 
         Catch ex As Exception
             ErrorLog(ex)
