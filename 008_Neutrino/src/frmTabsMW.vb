@@ -79,6 +79,7 @@ Public Class frmTabsMW
                         m_MWDetails.StockListName = frm.StockListName
                         m_MWDetails.Tokens = frm.AllTokens
                         m_MWDetails.Dirty = frm.Dirty
+                        m_MWDetails.DDEFileName = frm.DDEFileName
 
                         ' Key is the form name plus a three-digit ID. For example, SettingsID 7
                         ' gives "frmMarketWatch007", and Load reads "007" back as 7. IDs above 999
@@ -93,6 +94,7 @@ Public Class frmTabsMW
                         m_SpdMWDetails.StockListName = frm.StockListName
                         m_SpdMWDetails.Tokens = frm.AllTokens
                         m_SpdMWDetails.Dirty = frm.Dirty
+                        m_SpdMWDetails.DDEFileName = frm.DDEFileName
 
                         hshMW.Add(frm.Name & frm.SettingsID.ToString("000"), m_SpdMWDetails)
                         frm.Close()
