@@ -81,7 +81,7 @@ Public Class frmTicker
                     Dim sExch As String = g_objScripMaster.GetValue(value.TickerData(Count).Token, "Exch").ToString
 
                     If sExchType = "C" Then
-                        m_slTickerCash.Add(value.TickerData(Count).Token, value.TickerData(Count))
+                        AddToken(value.TickerData(Count), "NC")
                         m_iNoofCashItem += 1
                         Continue For
                     End If
@@ -96,7 +96,7 @@ Public Class frmTicker
                     If sExchType = "M" Then
                         Dim iExpiry As Integer = Conv2Int(g_objScripMaster.GetValue(value.TickerData(Count).Token, "Expiry"))
                         If iExpiry = 0 Then
-                            m_slTickerCash.Add(value.TickerData(Count).Token, value.TickerData(Count))
+                            AddToken(value.TickerData(Count), "NC")
                             m_iNoofCashItem += 1
                         Else
                             AddToken(value.TickerData(Count), "ND")
@@ -114,9 +114,9 @@ Public Class frmTicker
         Set(ByVal value As GalneVex.Custom.TickerDeriv)
             For Count As Integer = 0 To value.TickerData.Length - 1
                 If m_slTickerDeriv.Contains(value.TickerData(Count).Token) Then
-                    m_slTickerDeriv(value.TickerData(Count).Token) = value
+                    m_slTickerDeriv(value.TickerData(Count).Token) = value.TickerData(Count)
                 Else
-                    m_slTickerDeriv.Add(value.TickerData(Count).Token, value)
+                    m_slTickerDeriv.Add(value.TickerData(Count).Token, value.TickerData(Count))
                 End If
             Next
         End Set
