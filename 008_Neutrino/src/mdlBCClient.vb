@@ -83,6 +83,7 @@ Public Module mdlBCClient
                     m_Timer = New System.Timers.Timer
                     AddHandler m_Timer.Elapsed, AddressOf OnAutoRecTimer
                     m_Timer.Interval = 6000
+                    m_Timer.AutoReset = False
                     m_Timer.Enabled = True
                     m_Timer.Start()
                 Else
