@@ -190,9 +190,9 @@ Partial Public Module mdlCommon1
                             End If
                         End If
 
+                        g_ofrmSecInfo.Exchange = rows(0)(cDB_EXCH).ToString()
+                        g_ofrmSecInfo.ExchType = rows(0)(cDB_EXCHTYPE).ToString()
                     End If
-                    g_ofrmSecInfo.Exchange = rows(0)(cDB_EXCH).ToString()
-                    g_ofrmSecInfo.ExchType = rows(0)(cDB_EXCHTYPE).ToString()
 
                     .Token = iToken
                     .Text = "Security Information :: [" & iToken & "] " & g_objScripMaster.GetSymbol(iToken, "L")
@@ -269,9 +269,9 @@ Partial Public Module mdlCommon1
                             End If
                         End If
 
+                        g_objfrmContractSpec.Exchange = rows(0)(cDB_EXCH).ToString()
+                        g_objfrmContractSpec.ExchType = rows(0)(cDB_EXCHTYPE).ToString()
                     End If
-                    g_objfrmContractSpec.Exchange = rows(0)(cDB_EXCH).ToString()
-                    g_objfrmContractSpec.ExchType = rows(0)(cDB_EXCHTYPE).ToString()
 
                     .Token = iToken
                     .Text = "Product Information :: [" & iToken & "] " & g_objScripMaster.GetSymbol(iToken, "L")
@@ -477,7 +477,7 @@ Partial Public Module mdlCommon1
                 ' A segment is kept only when gblVar reports it enabled for Market mode and
                 ' isFUTURESeg returns True; both must hold, and the result keeps the order of
                 ' GetAllSegments.
-                If gblVar(Mode.Market, CType(CType(arrAllSegs(i), ClassLibrary.clsValDescPair).Value, ExchSegment)) AndAlso isFUTURESeg(i) Then
+                If gblVar(Mode.Market, CType(CType(arrAllSegs(i), ClassLibrary.clsValDescPair).Value, ExchSegment)) AndAlso isFUTURESeg(CType(CType(arrAllSegs(i), ClassLibrary.clsValDescPair).Value, ExchSegment)) Then
                     ReDim Preserve arrtmp(arrtmp.Length)
                     arrtmp(arrtmp.Length - 1) = arrAllSegs(i)
                 End If
