@@ -100,6 +100,7 @@ Partial Public Module mdlCommon1
           g_objFrmOrder.OffQty = g_objfrmMktDepth.OffQty
           g_objFrmOrder.BidPrice = g_objfrmMktDepth.BidRate
           g_objFrmOrder.OffPrice = g_objfrmMktDepth.OffRate
+          g_objFrmOrder.LastRate = g_objfrmMktDepth.LastRate
 
         Case "g_objfrmSnapQuoteC".ToUpper, "g_objfrmSnapQuoteD".ToUpper
           g_objfrmSnapQuote = DirectCast(ActForm, frmSnapQuote)
@@ -227,6 +228,7 @@ Partial Public Module mdlCommon1
         ' neither rely on what the form already holds from an earlier call.
         If .Token <> 0 AndAlso .RequestType = eRequestType.Place Then
           .IsOCOOrder = bOCOOrder
+          RemoveHandler g_objFrmOrder.FormClosed, AddressOf OnOrderFormClosed
           AddHandler g_objFrmOrder.FormClosed, AddressOf OnOrderFormClosed
           .ReqForm = ActForm
           .OrderType = OrderType
