@@ -149,10 +149,10 @@ Partial Public Module mdlCommon1
             If Date.TryParse(Conv2Str(value), dtExpiry) = True Then
                 Return dtExpiry
             End If
-            SecondsFrom1980ToDt(0)
+            Conv2Date = SecondsFrom1980ToDt(0)
         Catch ex As Exception
             Call ErrorLog(ex)
-            Call SecondsFrom1980ToDt(0)
+            Conv2Date = SecondsFrom1980ToDt(0)
         End Try
     End Function
 
