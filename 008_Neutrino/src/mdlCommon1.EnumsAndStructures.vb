@@ -172,11 +172,11 @@ Partial Public Module mdlCommon1
     Dim MTMPL As Double
 
     ''' <summary>
-    ''' Only booked PL is returned here; MTMPL is not added in.
+    ''' Booked PL plus MTMPL.
     ''' </summary>
     Public ReadOnly Property TotPL() As Double
       Get
-        Return BkdPL
+        Return BkdPL + MTMPL
       End Get
     End Property
 
