@@ -413,7 +413,9 @@ Partial Public Module mdlCommon1
     Public Function GetPublicIP() As String
 
         Dim oWClient As New System.Net.WebClient
-        Dim sFileName As String
+        Dim sFileName As String = String.Empty
+        Dim oFStrm As FileStream = Nothing
+        Dim oSW As StreamReader = Nothing
 
         GetPublicIP = String.Empty
 
@@ -422,8 +424,8 @@ Partial Public Module mdlCommon1
 
             oWClient.DownloadFile("http://www.whatismyip.com/", sFileName)
 
-            Dim oFStrm As New FileStream(sFileName, FileMode.Open)
-            Dim oSW As New StreamReader(oFStrm)
+            oFStrm = New FileStream(sFileName, FileMode.Open)
+            oSW = New StreamReader(oFStrm)
             Dim sBuf As String = oSW.ReadToEnd
             Dim iPos As Integer
 
@@ -431,8 +433,10 @@ Partial Public Module mdlCommon1
 
             If iPos <> -1 Then
                 Dim iNewPos As Integer = sBuf.IndexOf("</h1>", iPos)
-                Dim sIPAddress As String = sBuf.Substring(iPos + 19, iNewPos - (iPos + 19))
-                GetPublicIP = sIPAddress
+                If iNewPos <> -1 Then
+                    Dim sIPAddress As String = sBuf.Substring(iPos + 19, iNewPos - (iPos + 19))
+                    GetPublicIP = sIPAddress
+                End If
             End If
 
             oSW.Close()
@@ -442,6 +446,15 @@ Partial Public Module mdlCommon1
 
         Catch ex As Exception
             ErrorLog(ex)
+        Finally
+            Try
+                If oSW IsNot Nothing Then oSW.Close()
+                If oFStrm IsNot Nothing Then oFStrm.Close()
+                If sFileName.Length > 0 AndAlso File.Exists(sFileName) Then File.Delete(sFileName)
+            Catch ex As Exception
+                ErrorLog(ex)
+            End Try
+            oWClient.Dispose()
         End Try
 
     End Function
@@ -477,8 +490,11 @@ Partial Public Module mdlCommon1
 
             SendData2AS(byFinal, GalneVex.Custom.MessageCodes.PreLoginKeyExchange)
 
+            Return True
+
         Catch ex As Exception
             ErrorLog(ex)
+            Return False
         End Try
 
     End Function
