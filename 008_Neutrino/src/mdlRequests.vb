@@ -815,7 +815,7 @@ Public Module mdlRequests
         Try
             If CLng(iToken) > 0 Then
 
-                If iToken = 477 Then
+                If iToken = 477 AndAlso Debugger.IsAttached Then
                     Debugger.Break()
                 End If
 
@@ -836,12 +836,12 @@ Public Module mdlRequests
         Try
             If gblVar.BCConnected Then
                 Dim stReq As New ScripDetailRequest
-                If (Array.IndexOf(aTokens, 477) <> -1) Then
+                If (Array.IndexOf(aTokens, 477) <> -1) AndAlso Debugger.IsAttached Then
                     Debugger.Break()
                 End If
                 ' Tokens go out in batches of 100, which is the fixed size of ScripCode. For
                 ' example, 250 tokens are sent as batches of 100, 100 and 50.
-                For iTokenCount As Integer = 0 To aTokens.Length Step 100
+                For iTokenCount As Integer = 0 To aTokens.Length - 1 Step 100
                     If aTokens.Length < iTokenCount + 100 Then
                         stReq.NoOfScrips = aTokens.Length - iTokenCount
                     Else
@@ -898,7 +898,7 @@ Public Module mdlRequests
 
                 ' Spread pairs go in batches of 100, matching the fixed NrMonToken and FrMonToken
                 ' sizes.
-                For iTokenCount As Integer = 0 To sTokens.Length Step 100
+                For iTokenCount As Integer = 0 To sTokens.Length - 1 Step 100
 
                     If sTokens.Length < iTokenCount + 100 Then
                         stReq.NoOfScrips = sTokens.Length - iTokenCount
@@ -1081,8 +1081,9 @@ Public Module mdlRequests
         Try
             If gblVar.BCConnected Then
                 Dim stReq As New MktWatchRequest
-                ' Same batching as RequestBCastData. While disconnected, tokens are queued in
-                ' Tokens4EventsReq.
+                ' Same batching as RequestBCastData, but the list always ends with a batch of
+                ' fewer than 100 (empty after a full one), which tells the server the list is
+                ' complete. While disconnected, tokens are queued in Tokens4EventsReq.
                 For iTokenCount As Integer = 0 To aTokens.Length Step 100
                     If aTokens.Length < iTokenCount + 100 Then
                         stReq.NoOfScrips = aTokens.Length - iTokenCount
@@ -1278,6 +1279,7 @@ Public Module mdlRequests
             stOrdPkt.Segment = stOER.Segment
             stOrdPkt.OrderType = stOER.OrderType
             stOrdPkt.Token = stOER.Token
+            stOrdPkt.Symbol = stOER.Symbol & ""
             If stOrdPkt.Symbol = "" Then stOrdPkt.Symbol = g_objScripMaster.GetName(stOER.Token)
 
             stOrdPkt.InstType = stOER.InstType
@@ -1593,7 +1595,7 @@ Public Module mdlRequests
 
     Public Function ReqSuspendClient(ByVal sClientCode As String) As Boolean
         Try
-            Return SendMsg2RC(Struct2Bytes(New GalneVex.mdlAdmin.ChangeStatus With {.ActionBy = gblVar.UserID}), MessageCodes.REQ_SUSPEND_CLIENT)
+            Return RequestSRAU(New String() {sClientCode}, MessageCodes.REQ_SUSPEND_CLIENT)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -1601,7 +1603,7 @@ Public Module mdlRequests
 
     Public Function ReqRevokeSuspension(ByVal sClientCode As String) As Boolean
         Try
-            Return SendMsg2RC(Struct2Bytes(New GalneVex.mdlAdmin.ChangeStatus With {.ActionBy = gblVar.UserID}), MessageCodes.REQ_REVOKE_SUSPENSION)
+            Return RequestSRAU(New String() {sClientCode}, MessageCodes.REQ_REVOKE_SUSPENSION)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -1609,7 +1611,7 @@ Public Module mdlRequests
 
     Public Function ReqReactivateClient(ByVal sClientCode As String) As Boolean
         Try
-            Return SendMsg2RC(Struct2Bytes(New GalneVex.mdlAdmin.ChangeStatus With {.ActionBy = gblVar.UserID}), MessageCodes.REQ_REACTIVATE_CLIENT)
+            Return RequestSRAU(New String() {sClientCode}, MessageCodes.REQ_REACTIVATE_CLIENT)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -1617,7 +1619,7 @@ Public Module mdlRequests
 
     Public Function ReqUnlockClient(ByVal sClientCode As String) As Boolean
         Try
-            Return SendMsg2RC(Struct2Bytes(New GalneVex.mdlAdmin.ChangeStatus With {.ActionBy = gblVar.UserID}), MessageCodes.REQ_UNLOCK_CLIENT)
+            Return RequestSRAU(New String() {sClientCode}, MessageCodes.REQ_UNLOCK_CLIENT)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -1678,14 +1680,14 @@ Public Module mdlRequests
 #Region "********* Limits *********"
     Public Function ReqLimits(ByVal sClientCode As String) As Boolean
         Try
-            SendMsg2RC(Struct2Bytes(New ClientCode With {.ClientCode = sClientCode}), MessageCodes.REQ_LIMITS)
+            Return SendMsg2RC(Struct2Bytes(New ClientCode With {.ClientCode = sClientCode}), MessageCodes.REQ_LIMITS)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
     End Function
     Public Function ReqPendOrderLimit(ByVal sClientCode As String) As Boolean
         Try
-            SendMsg2RC(Struct2Bytes(New ClientCode With {.ClientCode = sClientCode}), MessageCodes.REQ_MAX_PEND_LIMIT)
+            Return SendMsg2RC(Struct2Bytes(New ClientCode With {.ClientCode = sClientCode}), MessageCodes.REQ_MAX_PEND_LIMIT)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
