@@ -394,6 +394,11 @@ NextMW:
                 ElseIf TypeOf frm Is frmSecInfo Then
                     objSecInfo = CType(frm, frmSecInfo)
                     objSecInfo.UpdLastRate(stTL.LastRate)
+                ElseIf TypeOf frm Is frmTabsMW Then
+                    For Each TP As TabPage In CType(frm, frmTabsMW).tabForms.TabPages
+                        FrmMW = TryCast(TP.Controls(0), frmMarketWatch)
+                        If FrmMW Is Nothing = False AndAlso FrmMW.ProcessTouchline(stTL) = True Then b = True
+                    Next
                 End If
             Next
             If b = False Then
@@ -743,11 +748,10 @@ NextMW:
                     If TypeOf frm Is frmTabsMW Then
                         frmTMW = CType(frm, frmTabsMW)
                         For Each TP As TabPage In frmTMW.tabForms.TabPages
-                            ' Unlike ProcessOIArray, each tab's first control is cast straight to
-                            ' frmMarketWatch. A spread tab raises, the exception is logged, and
-                            ' the remaining windows miss this open interest update.
-                            frmMM = CType(TP.Controls(0), frmMarketWatch)
-                            frmMM.ProcessOI(OIResponse)
+                            ' Only tabs whose first control is a frmMarketWatch get the open
+                            ' interest update; other tabs are skipped.
+                            frmMM = TryCast(TP.Controls(0), frmMarketWatch)
+                            If frmMM Is Nothing = False Then frmMM.ProcessOI(OIResponse)
                         Next
                     End If
                 ElseIf frm.Name.ToUpper() = "frmMarketDepth".ToUpper OrElse frm.Name.ToUpper = "g_objFrmMktDepth".ToUpper Then
