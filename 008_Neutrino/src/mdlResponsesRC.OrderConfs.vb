@@ -162,7 +162,7 @@ Partial Public Module mdlResponsesRC
                 ' line throws.
                 If IsNothing(stRecd.ExchOrderTime) Then sOptMsg &= ". stRecd.ExchOrderTime is nothing"
                 If sMsg Is Nothing Then sOptMsg &= ". sMsg is nothing"
-                g_objConfMsgs.Add(stRecd.ExchOrderTime.ToString("dd-MMM-yy HH:mm:ss") & "|" & sOptMsg.Trim)
+                g_objConfMsgs.Add(stRecd.ExchOrderTime.ToString("dd-MMM-yy HH:mm:ss") & "|" & sMsg.Trim)
 
                 LineNo += 1
                 If Not dr Is Nothing Then
@@ -206,7 +206,12 @@ Partial Public Module mdlResponsesRC
             If gblVar.BooksDownloading = True AndAlso bFromQueue = False Then
                 g_objConfs.Add(BytesRecd, MsgCd)
                 ' This text is shown as pending now; the real book update waits for the replay.
-                sMsg = g_objOrderBook.CreateMsgStr(stRecd, MsgCd)
+                If g_objOrderBook Is Nothing Then
+                    Dim objMsg As New clsMsgs
+                    sMsg = objMsg.CreateMsgStr(stRecd, MsgCd)
+                Else
+                    sMsg = g_objOrderBook.CreateMsgStr(stRecd, MsgCd)
+                End If
                 ShowConfMsg(sMsg, stRecd.Owner, stRecd.OrderRequesterCode, eConfMsgType.Pending, "ProcessOrdConvMkt2Lmt")
             Else
                 ' Only confirmations for the client code used for orders update the book and the
@@ -273,17 +278,22 @@ Partial Public Module mdlResponsesRC
                 g_objConfs.Add(BytesRecd, MsgCd)
 
                 LineNo += 1
-                sMsg = g_objOrderBook.CreateMsgStr(stRecd, MsgCd)
+                If g_objOrderBook Is Nothing Then
+                    Dim objMsg As New clsMsgs
+                    sMsg = objMsg.CreateMsgStr(stRecd, MsgCd)
+                Else
+                    sMsg = g_objOrderBook.CreateMsgStr(stRecd, MsgCd)
+                End If
 
                 LineNo += 1
                 ShowConfMsg(sMsg, stRecd.Owner, stRecd.OrderRequesterCode, eConfMsgType.Pending, "ProcessSLTrigg", stRecd._ExchTradeTime)
 
                 LineNo += 1
+                Exit Sub
             End If
 
-            ' With no Else here, a trigger arriving during the download is queued and also
-            ' processed at once. The replay then runs the algo, windows and book update a second
-            ' time.
+            ' A trigger arriving during the download is only queued here. The replay then runs
+            ' the algo, windows and book update.
             If g_objRngAlgos.Contains(stRecd.StratID) Then
                 LineNo = 21
                 g_objRngAlgos.Item(stRecd.StratID).OnSLTrigger(stRecd)
