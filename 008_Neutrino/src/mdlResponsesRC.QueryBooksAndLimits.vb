@@ -239,8 +239,8 @@ Partial Public Module mdlResponsesRC
         End Try
     End Sub
     ''' <summary>
-    ''' Confirmation packets are buffered until DownloadComplete, then all 15 slots of each packet
-    ''' are shown.
+    ''' Confirmation packets are buffered until DownloadComplete, then the used slots of each
+    ''' packet are shown, up to the first slot with a Token of zero.
     ''' </summary>
     Public Sub ProcessOrderMsgs(ByVal BytesRecd() As Byte, ByVal MsgCd As MessageCodes)
         Try
@@ -253,6 +253,7 @@ Partial Public Module mdlResponsesRC
                 For I As Integer = 0 To objResList.Count - 1
                     objRes = CType(objResList.Item(I), OrderTradesMsgRes)
                     For J As Integer = 0 To 14
+                        If objRes.Data(J).Token = 0 Then Exit For
                         Dim strMsg As String = g_objOrderBook.CreateMsgStr(objRes.Data(J), MsgCd)
                         ' Cancel requests are shown as Cancelled. Every other request type is
                         ' shown as Pending.
@@ -270,7 +271,7 @@ Partial Public Module mdlResponsesRC
         End Try
     End Sub
     ''' <summary>
-    ''' Same buffering as order messages, but every slot is shown as Traded.
+    ''' Same buffering as order messages, but every used slot is shown as Traded.
     ''' </summary>
     Public Sub ProcessTradeMsgs(ByVal BytesRecd() As Byte, ByVal MsgCd As MessageCodes)
         Try
@@ -283,6 +284,7 @@ Partial Public Module mdlResponsesRC
                 For I As Integer = 0 To objResList.Count - 1
                     objRes = CType(objResList.Item(I), OrderTradesMsgRes)
                     For J As Integer = 0 To 14
+                        If objRes.Data(J).Token = 0 Then Exit For
                         g_objMDINeutrino.ShowConfMsg(g_objOrderBook.CreateMsgStr(objRes.Data(J), MsgCd), eConfMsgType.Traded, 0, False)
                     Next
                 Next
