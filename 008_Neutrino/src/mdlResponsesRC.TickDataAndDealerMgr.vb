@@ -287,8 +287,8 @@ Partial Public Module mdlResponsesRC
                 Next
                 sl.Clear()
 
-                ' The data is passed on even when the open movement screen shows another token.
-                g_ofrmMktMvmt.PopData(dt)
+                ' The data is passed on only when the open movement screen shows this token.
+                If (g_ofrmMktMvmt.Token = stTickDataResponse.Token) Then g_ofrmMktMvmt.PopData(dt)
 
             Else
 
@@ -300,6 +300,7 @@ Partial Public Module mdlResponsesRC
             End If
 
         Catch ex As Exception
+            ErrorLog(ex)
         End Try
     End Sub
 
@@ -333,9 +334,8 @@ Partial Public Module mdlResponsesRC
             stSPANExpMgnResp = CType(Bytes2Struct(BytesRecd, _
                         stSPANExpMgnResp.GetType), SPANExpMgnResp)
 
-            ' This list lives across calls and builds up packets until DownloadComplete. If the
-            ' form is closed when the last packet arrives, the list is not cleared and those
-            ' packets join the next download.
+            ' This list lives across calls and builds up packets until DownloadComplete. It is
+            ' cleared on the last packet even if the form is closed.
             Static spanMgnResps As New ArrayList
 
             spanMgnResps.Add(stSPANExpMgnResp)
@@ -367,6 +367,8 @@ Partial Public Module mdlResponsesRC
                 ReDim Preserve dt(dt.Length - (250 - counter) - 1)
                 ' The symbol is taken from the last packet.
                 g_objfrmContWiseMgn.DisplayRecords(dt, stSPANExpMgnResp.Symbol)
+                spanMgnResps.Clear()
+            ElseIf stSPANExpMgnResp.DownloadComplete Then
                 spanMgnResps.Clear()
             End If
 
