@@ -80,6 +80,7 @@ Module mdlServer
         Try
             g_objListener = New clsListener1(iport, True, False, False, False, 2)
             g_objListener.Start()
+            Return True
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -89,6 +90,7 @@ Module mdlServer
         Try
             g_objListener.StopListening()
             g_objListener = Nothing
+            Return True
         Catch ex As Exception
             ErrorLog(ex)
         End Try
