@@ -138,13 +138,13 @@ Public Module mdlSignals
                 Case AlgoTypes.eAlgoTypePoptMA1.IND1HASBEENFALLING
                     Return BeenFalling(stInd.DrawInd.Data, nBars)
                 Case AlgoTypes.eAlgoTypePoptMA2.IND2HASBEENRISING
-                    Return BeenRising(stInd.DrawInd.Data, nBars)
+                    Return BeenRising(stInd1.DrawInd.Data, nBars)
                 Case AlgoTypes.eAlgoTypePoptMA2.IND2HASBEENFALLING
-                    Return BeenFalling(stInd.DrawInd.Data, nBars)
+                    Return BeenFalling(stInd1.DrawInd.Data, nBars)
                 Case AlgoTypes.eAlgoTypePoptMA1.IND1CHGDDIR
                     Return ChgdDir(stInd.DrawInd.Data, nBars)
                 Case AlgoTypes.eAlgoTypePoptMA2.IND2CHGDDIR
-                    Return ChgdDir(stInd.DrawInd.Data, nBars)
+                    Return ChgdDir(stInd1.DrawInd.Data, nBars)
                 Case AlgoTypes.eAlgoTypePoptMA1.IND1COABVINANY, AlgoTypes.eAlgoTypePoptMA2.IND2COABVINANY
                     Return COfromAbvInAny(stInd.DrawInd.Data, stInd1.DrawInd.Data, nBars)
                 Case AlgoTypes.eAlgoTypePoptMA1.IND1COBLWINANY, AlgoTypes.eAlgoTypePoptMA2.IND2COBLWINANY
@@ -176,7 +176,7 @@ Public Module mdlSignals
                 Case AlgoTypes.eAlgoTypePoptMA2.IND2HGRTHANPREV
                     Return HgrThanPrev(stInd1.DrawInd.Data, nBars)
                 Case AlgoTypes.eAlgoTypePoptMA2.IND2LWRTHANPREV
-                    Return LwrThanPrev(stInd.DrawInd.Data, nBars)
+                    Return LwrThanPrev(stInd1.DrawInd.Data, nBars)
                 Case AlgoTypes.eAlgoTypePoptMA1.IND1HGRBY
                     Return HgrBy(stInd.DrawInd.Data, nBars, stAD.n(1), stAD.HLC)
                 Case AlgoTypes.eAlgoTypePoptMA1.IND1LWRBY
