@@ -668,7 +668,7 @@ Partial Public Module Custom
                 Return Trim(Encoding.ASCII.GetString(_TradeForTrade).Replace(vbNullChar, ""))
             End Get
             Set(ByVal Value As String)
-                _TradeForTrade = Encoding.ASCII.GetBytes(Value.PadRight(3).Remove(2))
+                _TradeForTrade = Encoding.ASCII.GetBytes(Value.PadRight(2).Remove(1))
             End Set
         End Property
         <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValArray, sizeconst:=2)> _
