@@ -51,4 +51,39 @@ Public Class OptionCalcTests
         End Try
     End Sub
 
+    ' Option Calculator with a dividend yield typed in: the put's delta is the call's less e^(-qT).
+    <Fact>
+    Public Sub OptionCalculator_YieldTypedIn_PutDeltaIsCallDeltaLessTheYieldDiscount()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(NIFTY_CE_19800).Length > 0, "derivatives master")
+        Dim sUserDir As String = IO.Path.Combine(Application.StartupPath, gblVar.UserID)
+        IO.Directory.CreateDirectory(sUserDir)
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "OptCalc.grd"), IO.Path.Combine(sUserDir, "OptCalc.grd"), True)
+        Try
+            NeutrinoSession.OnUI(Function()
+                                     Dim frmMW As frmMarketWatch = MarketWatchTests.NewWatch(NIFTY_CE_19800)
+                                     Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frmMW, "cfgMarketWatch")
+                                     grid.Row = grid.Rows.Fixed
+                                     frmMW.Activate()
+                                     MdiTests.Ctl(Of ToolStripMenuItem)(g_objMDINeutrino, "mnuMarket_OptionCalculator").PerformClick()
+                                     Return True
+                                 End Function)
+            Dim frm As frmBlackScholes = g_ofrmOptCalc
+            Dim cfg As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "cfgResult")
+            NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() Val(MdiTests.Ctl(Of TextBox)(frm, "txtSpot").Text) > 0), "underlying's rate")
+            NeutrinoSession.OnUI(Function()
+                                     ' A year to expiry, 20% volatility, 5% yield; then Calculate.
+                                     MdiTests.Ctl(Of TextBox)(frm, "txtDays").Text = "365"
+                                     MdiTests.Ctl(Of TextBox)(frm, "txtVolatility").Text = "20"
+                                     MdiTests.Ctl(Of TextBox)(frm, "txtYield").Text = "5"
+                                     MdiTests.Ctl(Of Button)(frm, "btnCalc").PerformClick()
+                                     Dim dCall As Double = CDbl(cfg(cfg.Rows.Fixed, "Delta")), dPut As Double = CDbl(cfg(cfg.Rows.Fixed + 1, "Delta"))
+                                     Assert.Equal(dCall - Math.Exp(-0.05), dPut, 6)
+                                     Return True
+                                 End Function)
+        Finally
+            IO.File.Delete(IO.Path.Combine(sUserDir, "OptCalc.grd"))
+        End Try
+    End Sub
+
 End Class
