@@ -97,6 +97,34 @@ Public Class AlgoTests
         Return True
     End Function
 
+    ' SMA(2) with SMA(4) and "MA2 is lower than previous 1 bars": on a last close of 83 after falling
+    ' closes, SMA(4) falls from 82.5 to 82.25 while SMA(2) rises from 81.5 to 82, so the rule holds.
+    <Fact>
+    Public Sub AlgoOnSecondAverageLowerThanPrevious_ChecksTheSecondAverage()
+        m_oSession.LogIn()
+        NeutrinoSession.OnUI(Function()
+                                 Dim frm As New Neutrino.frmAlgoDefn
+                                 Try
+                                     frm.Show()
+                                     AddCrit(frm, "btnMAAlgoC", "SMA", "SMA(2)", "SMA", "SMA(4)", xCharts.mdlCommon.cMA2LowerThanPrev, "1")
+                                     Dim aAlgo(5) As ArrayList
+                                     aAlgo(0) = CType(frm.GetType.GetMethod("Tpg2al", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, Nothing), ArrayList)
+                                     Dim objAlgo As New Neutrino.clsAlgo(New xCharts.mdlCommon.AlgoToRun With {.MaxQty = 1, .atMkt = True}, aAlgo, 1)
+                                     objAlgo.Tokens = New UInteger() {3045}
+                                     objAlgo.StartStrat()
+                                     objAlgo.Active = True
+                                     Dim iOrders As Integer = 0
+                                     AddHandler objAlgo.PlaceBuyOrd, Sub(o) iOrders += 1
+                                     objAlgo.CheckStrat(3045, Ticks(83), New PivotWatchDet)
+                                     Assert.Equal(1, iOrders)
+                                 Finally
+                                     frm.Close()
+                                     frm.Dispose()
+                                 End Try
+                                 Return True
+                             End Function)
+    End Sub
+
     ''' <summary>
     ''' ATS > Stepping Strategy with the scrip added and started on the parameters made from its price,
     ''' as the Parameters window would set them; gives the ladder's StratID.
