@@ -104,3 +104,34 @@ Public Class MarketWatchStockListTests
     End Sub
 
 End Class
+
+<Collection("Neutrino start")>
+Public Class CurrencyWatchTests
+
+    Private ReadOnly m_oSession As NeutrinoSession
+
+    Public Sub New(ByVal oSession As NeutrinoSession)
+        m_oSession = oSession
+    End Sub
+
+    ' Market > Currency Market Watch with USDINR picked in its tile: the spread is ask less bid, in pips.
+    <Fact>
+    Public Sub CurrencyWatch_ContractPicked_ShowsAskLessBidAsSpread()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScrips("U").Length > 0, "currency master")
+        Dim cMW As CurrencyMW.CurrencyMW = NeutrinoSession.OnUI(Function()
+                                                                   MdiTests.Ctl(Of ToolStripMenuItem)(g_objMDINeutrino, "mnuMarket_CurrMW").PerformClick()
+                                                                   Dim frm As frmCurrMW = g_objMDINeutrino.MdiChildren.OfType(Of frmCurrMW).Last
+                                                                   Dim c As CurrencyMW.CurrencyMW = frm.Controls.OfType(Of CurrencyMW.CurrencyMW).First
+                                                                   c.Contracts.SelectedItem = c.Contracts.Items.Cast(Of ClassLibrary.clsValDescPair).First(Function(p) p.Description.StartsWith("USDINR"))
+                                                                   Return c
+                                                               End Function)
+        NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() cMW.BestBid > 0 AndAlso cMW.BestAsk > cMW.BestBid), "USDINR's best bid and ask")
+        NeutrinoSession.OnUI(Function()
+                                 Dim lblSpread As Label = CType(cMW.GetType.GetProperty("lblSpread", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(cMW, Nothing), Label)
+                                 Assert.Equal(CInt((cMW.BestAsk - cMW.BestBid) * 10000).ToString, lblSpread.Text)
+                                 Return True
+                             End Function)
+    End Sub
+
+End Class
