@@ -321,7 +321,7 @@ Public Class frmChoiceMM
                     ElseIf stOrdConf.ReqType = NSFx.eRequestType.Modify Then
                         m_objCMM.OnModifyReject(stOrdConf.BrokerOrderID)
                     ElseIf stOrdConf.ReqType = NSFx.eRequestType.Cancel Then
-                        m_objCMM.OnCancelReject(stOrdConf.OrderType, "")
+                        m_objCMM.OnCancelReject(stOrdConf.OrderType, "", stOrdConf.LocalOrderID)
                     End If
                 End If
             End If
@@ -351,7 +351,7 @@ Public Class frmChoiceMM
                     ElseIf stOrdConf.ReqType = NSFx.eRequestType.Modify Then
                         m_objCMM.OnModifyReject(stOrdConf.BrokerOrderID)
                     ElseIf stOrdConf.ReqType = NSFx.eRequestType.Cancel Then
-                        m_objCMM.OnCancelReject(stOrdConf.OrderType, "")
+                        m_objCMM.OnCancelReject(stOrdConf.OrderType, "", stOrdConf.LocalOrderID)
                     End If
                 End If
             End If
