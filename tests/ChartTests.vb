@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Windows.Forms
 Imports Neutrino
 Imports TechStudies.mdlStruct
 Imports Xunit
@@ -45,6 +46,64 @@ Public Class ChartTests
                                  frm.Close()
                                  Return True
                              End Function)
+    End Sub
+
+    Private Shared ReadOnly s_miOpenChart As MethodInfo = GetType(MDINeutrino).Assembly.GetType("Neutrino.mdlChart").GetMethod("OpenChart",
+        New Type() {GetType(Boolean), GetType(UInteger), GetType(String), GetType(ChartInfo), GetType(Drawing.Rectangle), GetType(eChartPeriod), GetType(Boolean)})
+
+    ''' <summary>A new daily chart of the scrip (Ctrl held), once its bars are in.</summary>
+    Private Shared Function NewDailyChart(ByVal iToken As UInteger, ByVal sName As String) As xCharts.frmChart
+        Dim aBefore() As xCharts.frmChart = NeutrinoSession.OnUI(Function() g_objChartForms.GetCharts(iToken))
+        NeutrinoSession.OnUI(Function() s_miOpenChart.Invoke(Nothing, New Object() {True, iToken, sName, New ChartInfo, New Drawing.Rectangle, eChartPeriod.EndOfDay, False}))
+        Dim frm As xCharts.frmChart = Nothing
+        NeutrinoSession.WaitFor(Function()
+                                    frm = NeutrinoSession.OnUI(Function() g_objChartForms.GetCharts(iToken).Except(aBefore).FirstOrDefault)
+                                    Return frm IsNot Nothing AndAlso frm.DataDownloaded AndAlso Plotted(frm) IsNot Nothing AndAlso Plotted(frm).Length > 0
+                                End Function, "the chart's bars")
+        Return frm
+    End Function
+
+    Private Shared Function Plotted(ByVal frm As xCharts.frmChart) As TickData()
+        Return CType(GetType(xCharts.frmChart).GetField("m_Ticks2Plot", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm), TickData())
+    End Function
+
+    ' A chart's Change Scrip (its context menu) to a scrip whose daily bars are already in:
+    ' the chart shows that scrip's bars.
+    <Fact>
+    Public Sub ChartScripChanged_ToAScripAlreadyLoaded_ShowsThatScripsBars()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(RELIANCE).Length > 0, "masters")
+        Dim frmRel As xCharts.frmChart = NewDailyChart(RELIANCE, "RELIANCE")
+        Dim frm As xCharts.frmChart = NewDailyChart(3045UI, g_objScripMaster.GetSymbol(3045UI, "L"))
+        ' The scrip window's grid takes the shipped layout (SelScrip.grd) as the user's copy.
+        Dim sUserDir As String = IO.Path.Combine(Application.StartupPath, gblVar.UserID)
+        IO.Directory.CreateDirectory(sUserDir)
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SelScrip.grd"), IO.Path.Combine(sUserDir, "SelScrip.grd"), True)
+        Try
+            NeutrinoSession.OnUI(Function()
+                                     MdiTests.Ctl(Of ToolStripMenuItem)(frm, "cmsOpt_ChgScrip").PerformClick()
+                                     Dim frmSel As Form = CType(GetType(clsChartForm).GetProperty("m_ofrmSelScrip", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(g_objChartForms, Nothing), Form)
+                                     ' The row Find gives for RELIANCE (the test host has no scrip database to search).
+                                     Dim cfg As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frmSel, "cfgScrips")
+                                     frmSel.GetType.GetMethod("AddContract", BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(Nothing, New Object() {cfg, "Symbol", RELIANCE, "1"})
+                                     cfg.Row = cfg.Rows.Count - 1
+                                     MdiTests.Ctl(Of Button)(frmSel, "btnAdd").PerformClick()
+                                     frmSel.Close()
+                                     Return True
+                                 End Function)
+            Assert.Equal(RELIANCE, frm.Token)
+            Dim aRel() As TickData = Plotted(frmRel), aTicks() As TickData = Plotted(frm)
+            Assert.Equal(aRel.Length, aTicks.Length)
+            Assert.Equal(aRel(0).Close, aTicks(0).Close)
+            Assert.Equal(aRel(aRel.Length - 1).Close, aTicks(aTicks.Length - 1).Close)
+        Finally
+            NeutrinoSession.OnUI(Function()
+                                     frm.Close()
+                                     frmRel.Close()
+                                     Return True
+                                 End Function)
+            IO.File.Delete(IO.Path.Combine(sUserDir, "SelScrip.grd"))
+        End Try
     End Sub
 
 End Class
