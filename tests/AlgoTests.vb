@@ -223,4 +223,36 @@ Public Class AlgoTests
         End Try
     End Sub
 
+    ' ATS > Run Algo twice; the first one's parameters edited from Running Algos (its Params
+    ' cell opens Run Algo filled by PopForm; Run); then ATS > Run Algo once more: the third algo is
+    ' added beside the other two.
+    <Fact>
+    Public Sub AlgoRunAfterAnotherWasEdited_IsAddedAsANewAlgo()
+        m_oSession.LogIn()
+        NeutrinoSession.OnUI(Function()
+                                 Dim fnRun As Func(Of Neutrino.frmRunAlgo, Integer) = Function(frm)
+                                                                                         frm.Show()
+                                                                                         CType(Member(frm, "btnRunAlgo"), Button).PerformClick()
+                                                                                         Return g_iAlgoID
+                                                                                     End Function
+                                 Dim iCount As Integer = g_objRngAlgos.Count
+                                 Dim iA As Integer = fnRun(New Neutrino.frmRunAlgo)
+                                 Dim iB As Integer = fnRun(New Neutrino.frmRunAlgo)
+                                 Dim frmEdit As New Neutrino.frmRunAlgo
+                                 frmEdit.Show()
+                                 frmEdit.PopForm(g_objRngAlgos(CUShort(iA)).AlgoToRun, "", "", iA)
+                                 frmEdit.Editing = True
+                                 CType(Member(frmEdit, "btnRunAlgo"), Button).PerformClick()
+                                 fnRun(New Neutrino.frmRunAlgo)
+                                 Try
+                                     Assert.Equal(iCount + 3, g_objRngAlgos.Count)
+                                 Finally
+                                     For Each iID As UShort In g_objRngAlgos.Keys.Cast(Of UShort).Where(Function(i) i >= iA).ToArray
+                                         g_objRngAlgos.Remove(iID)
+                                     Next
+                                 End Try
+                                 Return True
+                             End Function)
+    End Sub
+
 End Class
