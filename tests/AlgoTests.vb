@@ -255,4 +255,32 @@ Public Class AlgoTests
                              End Function)
     End Sub
 
+    ' ATS > Stepping Strategy: a running short ladder under the market, nothing traded yet, gets a
+    ' new stop-loss in its Parameters: the strategy keeps the new parameters.
+    <Fact>
+    Public Sub SteppingParamsChanged_BeforeAnyFill_AreKept()
+        Dim iStratID As Integer = StartLadder(3045, Function(sngLTP) New SSToRun With {
+                                                  .Direction = eDirection.Short, .StartLevel = CSng(Math.Round(sngLTP * 0.9)), .StepValue = 0.5, .StepTill = CSng(Math.Round(sngLTP * 0.9)) + 1, .Qty = 1, .QtyChk = 3,
+                                                  .SLAtMkt = True, .SLTrigger = CSng(Math.Round(sngLTP * 1.2))})
+        NeutrinoSession.WaitFor(Function() StratOrders(iStratID).Count(Function(r) CStr(r("Status")) = "Placed") = 3, "the ladder confirmed")
+        Try
+            ' As the Parameters button hands the edited fields to the running strategy.
+            Dim sngSL As Single = NeutrinoSession.OnUI(Function()
+                                                           Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(g_ofrmSSW, "cfgStrat")
+                                                           Dim objSS As Neutrino.clsStepStrat = CType(grid.Rows(grid.Row).UserData, Neutrino.clsStepStrat)
+                                                           Dim stNew As SSToRun = objSS.StepStratToRun
+                                                           stNew.SLTrigger += 1
+                                                           objSS.OnParamChange(stNew)
+                                                           Return objSS.StepStratToRun.SLTrigger - stNew.SLTrigger
+                                                       End Function)
+            Assert.Equal(0.0F, sngSL)
+        Finally
+            NeutrinoSession.OnUI(Function()
+                                     MdiTests.Ctl(Of Button)(g_ofrmSSW, "btnStop").PerformClick()
+                                     Return True
+                                 End Function)
+            NeutrinoSession.WaitFor(Function() StratOrders(iStratID).All(Function(r) CStr(r("Status")) = "Cancelled"), "the ladder cancelled")
+        End Try
+    End Sub
+
 End Class
