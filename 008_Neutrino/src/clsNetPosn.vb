@@ -985,7 +985,7 @@ Public Class clsNetPosn : Inherits clsReports
     ''' <summary>
     ''' Moves a modified trade between clients by reversing it on the old client with negative
     ''' quantity, then adding it to the new one. This is done only if the old client already has a
-    ''' row for the token. Both steps go through AddUpdate, so only m_htPosn changes.
+    ''' row for the token. Both steps go through AddUpdateOnTrdConf, so the rows and m_htPosn change.
     ''' </summary>
     Public Function UpdForTrdModf(ByVal stTM As GalneVex.Custom.TrdModf, _
                                   ByVal trdDr As DataRow) As DataRow()
@@ -1003,11 +1003,11 @@ Public Class clsNetPosn : Inherits clsReports
                 'Old NetPosn
                 Dim stTC As GalneVex.Custom.TradeConf = TM2TC(stTM, stTM.OldClientCode, _
                                                                         -1 * iTrdQty, sngTrdRate)
-                aDrs(0) = AddUpdate(stTC)
+                aDrs(0) = AddUpdateOnTrdConf(stTC)
 
                 'New NetPosn
                 stTC = TM2TC(stTM, stTM.NewClientCode, iTrdQty, sngTrdRate)
-                aDrs(1) = AddUpdate(stTC)
+                aDrs(1) = AddUpdateOnTrdConf(stTC)
             End If
 
             SyncLock dt
