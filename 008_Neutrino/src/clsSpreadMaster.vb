@@ -39,8 +39,11 @@ Public Class clsSpreadMaster
                 clsCompDecomp = New clsCompDecomp()
                 bData = clsCompDecomp.CompressDataTable(dt)
                 bFile = New FileStream(m_sMasterFile, FileMode.Create)
-                bFile.Write(bData, 0, bData.Length)
-                bFile.Close()
+                Try
+                    bFile.Write(bData, 0, bData.Length)
+                Finally
+                    bFile.Close()
+                End Try
             Catch Ex
                 MasterFileExists = File.Exists(m_sMasterFile & "_1")
                 If MasterFileExists Then File.Copy(m_sMasterFile & "_1", m_sMasterFile, True)
