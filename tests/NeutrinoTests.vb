@@ -34,6 +34,28 @@ Public Class NeutrinoTests
     End Sub
 
     <Fact>
+    Public Sub NetPosn_TradeMovedToAnotherClient_MovesItsQtyToTheNewClientsRow()
+        Program.CreateGlobals()
+        mdlCommon1.g_objScripMaster = New clsScripMaster
+        Dim objTB As New clsTradeBook
+        Dim objNP As New clsNetPosn
+        Dim stTC As TradeConf = Trade(eOrderType.Buy, 10, 100)
+        stTC.ExchOrderID = 5UL : stTC.ExchTradeID = 9
+        objTB.Add(stTC)
+        objNP.AddUpdateOnTrdConf(stTC)
+
+        ' The server's confirmation that the trade now belongs to C002, as ProcessTrdModf passes it on.
+        Dim stTM As New TrdModf
+        stTM.Seg = ExchSegment.NSECash : stTM.Token = 22UI : stTM.OrdType = eOrderType.Buy
+        stTM.ExchOrdID = 5UL : stTM.ExchTradeID = 9
+        stTM.OldClientCode = "C001" : stTM.NewClientCode = "C002"
+        objNP.UpdForTrdModf(stTM, objTB.UpdForTrdModf(stTM))
+
+        Assert.Equal(0, CInt(objNP.GetNetPosn("C001", 22UI)(0)("NetQty")))
+        Assert.Equal(10, CInt(objNP.GetNetPosn("C002", 22UI)(0)("NetQty")))
+    End Sub
+
+    <Fact>
     Public Sub TradeBook_ATradeOfTheUser_ShowsWithItsOrderNoAndRateFormat()
         Program.CreateGlobals()
         gblVar.UserID = "TBTEST" : gblVar.ClientCode = "DEMO1"
