@@ -135,3 +135,38 @@ Public Class CurrencyWatchTests
     End Sub
 
 End Class
+
+<Collection("Neutrino start")>
+Public Class TickerTests
+
+    Private ReadOnly m_oSession As NeutrinoSession
+
+    Public Sub New(ByVal oSession As NeutrinoSession)
+        m_oSession = oSession
+    End Sub
+
+    <Fact>
+    Public Sub Ticker_OpenedAgainAfterAListIsLoadedIntoAWatch_ShowsItOnTheCashLine()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(1333UI).Length > 0, "masters")
+        Dim frmMW As frmMarketWatch = Nothing
+        ' Market > Ticker; a watch given HDFCBANK (the lowest cash token) in one batch, as a stock list
+        ' loads; then Market > Ticker again.
+        Dim sCashLine As String = NeutrinoSession.OnUI(Function()
+                                                           Dim mnuTicker As ToolStripMenuItem = MdiTests.Ctl(Of ToolStripMenuItem)(g_objMDINeutrino, "mnuMarket_Ticker")
+                                                           mnuTicker.PerformClick()
+                                                           frmMW = MarketWatchTests.NewWatch()
+                                                           frmMW.AddScrips2MW(New UInteger() {1333UI})
+                                                           mnuTicker.PerformClick()
+                                                           Return MdiTests.Ctl(Of Label)(g_objFrmTicker, "lblCashTicker").Text
+                                                       End Function)
+        NeutrinoSession.OnUI(Function()
+                                 g_objFrmTicker.Close()
+                                 MdiTests.Ctl(Of ToolStripMenuItem)(frmMW, "mnuScrip_RemoveAllScrips").PerformClick()
+                                 frmMW.Close()
+                                 Return True
+                             End Function)
+        Assert.Contains("HDFCBANK", sCashLine)
+    End Sub
+
+End Class
