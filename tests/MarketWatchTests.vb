@@ -170,3 +170,39 @@ Public Class TickerTests
     End Sub
 
 End Class
+
+<Collection("Neutrino start")>
+Public Class MarketWatchKeyTests
+
+    Private ReadOnly m_oSession As NeutrinoSession
+
+    Public Sub New(ByVal oSession As NeutrinoSession)
+        m_oSession = oSession
+    End Sub
+
+    ' A key pressed in the grid, as the user presses it there.
+    Private Shared Sub PressKey(ByVal grid As C1.Win.C1FlexGrid.C1FlexGrid, ByVal eKeys As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid, New Object() {New KeyEventArgs(eKeys)})
+    End Sub
+
+    <Fact>
+    Public Sub MarketWatch_CtrlSpaceOnTheSymbolColumnThenCtrlAltD_SortsTheRowsBySymbol()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(11536UI).Length > 0, "masters")
+        Dim auTokens() As UInteger = NeutrinoSession.OnUI(Function()
+                                                              ' RELIANCE, TCS, INFY; the Symbol column picked with Ctrl+Space, then Ctrl+Alt+D.
+                                                              Dim frm As frmMarketWatch = MarketWatchTests.NewWatch(2885UI, 11536UI, 1594UI)
+                                                              Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "cfgMarketWatch")
+                                                              grid.Col = grid.Cols("Symbol").Index
+                                                              PressKey(grid, Keys.Control Or Keys.Space)
+                                                              PressKey(grid, Keys.Control Or Keys.Alt Or Keys.D)
+                                                              Dim auSorted() As UInteger = frm.Tokens
+                                                              ' Emptied first, so that closing asks nothing about the changed list.
+                                                              MdiTests.Ctl(Of ToolStripMenuItem)(frm, "mnuScrip_RemoveAllScrips").PerformClick()
+                                                              frm.Close()
+                                                              Return auSorted
+                                                          End Function)
+        Assert.Equal(New UInteger() {1594UI, 2885UI, 11536UI}, auTokens)
+    End Sub
+
+End Class
