@@ -10,6 +10,21 @@ Public Class clsOrderBook : Inherits clsReports
     Private m_LastUpdatedRow As DataRow
     Private m_bInProcess As Boolean = False
 
+    Private ReadOnly m_oProcessLock As New Object
+
+    Private Sub EnterProcess(ByVal bPump As Boolean)
+        Do
+            SyncLock m_oProcessLock
+                If Not m_bInProcess Then
+                    m_bInProcess = True
+                    Return
+                End If
+            End SyncLock
+            If bPump Then Application.DoEvents()
+            Thread.Sleep(1)
+        Loop
+    End Sub
+
     ''' <summary>
     ''' The SQLite Orders table is created only when a user id is given and gblVar.SQLite is set.
     ''' The in-memory table is always built.
@@ -44,11 +59,7 @@ Public Class clsOrderBook : Inherits clsReports
             Try
                 ' While waiting, this pumps the Windows message loop so the UI keeps responding.
                 ' If the copy throws, the flag is cleared and Nothing is returned.
-                While m_bInProcess
-                    Application.DoEvents()
-                    Thread.Sleep(1)
-                End While
-                m_bInProcess = True
+                EnterProcess(True)
                 Dim dtTemp As DataTable = dt.Copy
                 m_bInProcess = False
                 Return dtTemp
@@ -76,10 +87,7 @@ Public Class clsOrderBook : Inherits clsReports
             ' Every public updater waits on m_bInProcess and sets it while touching dt. Each exit
             ' path, including Catch, has to clear it, or every later caller spins here without
             ' end.
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim Date1Secs As Date = GetDate()
             If OrdReq.ReqType = eRequestType.Place Then
                 Dim dr As DataRow = dt.Rows.Add
@@ -217,10 +225,7 @@ Public Class clsOrderBook : Inherits clsReports
 
     Private Function AddOrderReq(ByVal sClCd As String, ByVal stOrdPktDet As OrderRequest) As DataRow
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim bExists As Boolean
             Dim dr1 As DataRow()
             dr1 = dt.Select("BrokerOrderID=" & stOrdPktDet.BrokerOrderID)
@@ -451,10 +456,7 @@ Public Class clsOrderBook : Inherits clsReports
     ''' </summary>
     Public Function FailedToSendToBroker(ByVal stOER As OrderRequest, ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim sFilter As String
             sFilter = "LocalOrderID='" & stOER.LocalOrderID.ToString & "' AND ClientCode='" & _
                 stOER.ClientCode & "' AND Status='Sent to Broker'"
@@ -486,10 +488,7 @@ Public Class clsOrderBook : Inherits clsReports
     End Function
     Public Function FailedToSendToBroker(ByVal stOER As Custom.SPDOrderRequest, ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim sFilter As String
             sFilter = "LocalOrderID='" & stOER.LocalOrderID.ToString & "' AND ClientCode='" & _
                 stOER.ClientCode & "' AND Status='Sent to Broker'"
@@ -520,10 +519,7 @@ Public Class clsOrderBook : Inherits clsReports
     End Function
     Public Function UpdateOrderError(ByVal stRecd As OrderConf, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim sFilter As String
             sFilter = "BrokerOrderId='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & _
                 stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Sent to ExchConn' OR Status='Received by Broker' OR Status='Sent to Exchange' OR Status='Unconfirmed' OR Status='Cancelled')"
@@ -576,10 +572,7 @@ Public Class clsOrderBook : Inherits clsReports
     ''' </summary>
     Public Function UpdateRecdByBroker(ByVal stRecd As OrderConf, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim sFilter As String
             sFilter = "LocalOrderID='" & stRecd.LocalOrderID.ToString & "' AND ClientCode='" & _
                 stRecd.ClientCode & "' AND Status='Sent to Broker'"
@@ -618,10 +611,7 @@ Public Class clsOrderBook : Inherits clsReports
     End Function
     Public Function UpdateChkdByRMS(ByVal stRecd As OrderConf, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim sFilter As String
             sFilter = "LocalOrderID='" & stRecd.LocalOrderID.ToString & "' AND ClientCode='" &
                 stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Received by Broker')"
@@ -693,10 +683,7 @@ Edn:
     End Function
     Public Function UpdateSentToExch(ByVal stRecd As OrderConf, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim sFilter As String
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & _
                 stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Broker' OR Status='Unconfirmed')"
@@ -784,10 +771,7 @@ Edn:
 
     Public Function UpdateConfByExch(ByVal stRecd As ExchConf, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
 
             Dim bFrozen As Boolean = False
 
@@ -1002,10 +986,7 @@ Edn:
     ''' </summary>
     Public Function UpdateConfByExch(ByVal stRecd As MkttoLimit, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim dr As DataRow()
             Dim sFilter As String
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & _
@@ -1047,10 +1028,7 @@ Edn:
     End Function
     Public Function UpdateSLTriggered(ByVal stRecd As TradeConf, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim dr As DataRow()
             Dim sFilter As String
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & _
@@ -1099,10 +1077,7 @@ Edn:
     End Function
     Public Function UpdateTradeConf(ByVal stRecd As TradeConf, ByVal MsgCd As MessageCodes) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim dr As DataRow()
             Dim sFilter As String
             Dim stECReq As OrderRequest
@@ -1187,10 +1162,7 @@ Edn:
     ''' </summary>
     Public Sub SetAvgTrdRates(ByVal drTrades() As DataRow)
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             For Each dr As DataRow In dt.Select("TradedQty>0")
                 Dim iQty As Integer = 0, dblVal As Double = 0
                 For Each drTrd As DataRow In drTrades
@@ -1214,10 +1186,7 @@ Edn:
     ''' </summary>
     Public Sub UpdateBeforeModifyCancel(ByVal lBOI As ULong)
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim dr1() As DataRow
             Dim sFilter As String
             sFilter = "BrokerOrderID=" & lBOI
@@ -1247,10 +1216,7 @@ Edn:
     End Sub
     Public Function UpdateProdType(ByVal stRecd As ChgProdTypeConf, ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim dr As DataRow()
             Dim sFilter As String
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "'"
@@ -1283,10 +1249,7 @@ Edn:
     ''' </summary>
     Public Sub UpdateScripName()
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             For Each dr As DataRow In dt.Rows
                 If dr("name").ToString.Trim = "" Then
                     dr("Name") = g_objScripMaster.GetSymbol(Conv2UInt(dr("scripcode")), "L")
