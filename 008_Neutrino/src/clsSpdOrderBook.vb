@@ -13,6 +13,21 @@ Public Class clsSpdOrderBook
     ''' </summary>
     Private m_bInProcess As Boolean = False
 
+    Private ReadOnly m_oProcessLock As New Object
+
+    Private Sub EnterProcess(ByVal bPump As Boolean)
+        Do
+            SyncLock m_oProcessLock
+                If Not m_bInProcess Then
+                    m_bInProcess = True
+                    Return
+                End If
+            End SyncLock
+            If bPump Then Application.DoEvents()
+            Threading.Thread.Sleep(1)
+        Loop
+    End Sub
+
     Public ReadOnly Property LastUpdatedRow() As DataRow
         Get
             Return m_LastUpdatedRow
@@ -29,11 +44,7 @@ Public Class clsSpdOrderBook
         Get
             Try
                 ' DoEvents keeps the UI message loop running while another call holds the flag.
-                While m_bInProcess
-                    Application.DoEvents()
-                    Threading.Thread.Sleep(1)
-                End While
-                m_bInProcess = True
+                EnterProcess(True)
                 Dim dt2 As DataTable = dt.Copy()
                 m_bInProcess = False
                 Return dt2
@@ -199,10 +210,7 @@ Public Class clsSpdOrderBook
 
     Public Function Add(ByVal stOrderPacket As SPDOrderPacket, ByVal OrdReq As GalneVex.Custom.SPDOrderRequest) As DataRow
         Try
-            While m_bInProcess
-                Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim dtTemp As Date = GetDate()
             If stOrderPacket.ReqType = GalneVex.Custom.eRequestType.Place Then
                 Dim dr As DataRow
@@ -344,10 +352,7 @@ Public Class clsSpdOrderBook
         Dim dr As DataRow
 
         Try
-            While m_bInProcess
-                Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim drowall() As DataRow
             ' Upsert. The row is matched by broker order id, then by exchange order id when that
             ' is nonzero, and a new row is added only when neither matches.
@@ -467,10 +472,7 @@ Public Class clsSpdOrderBook
         Dim OrdReq As GalneVex.Custom.OrderRequest
 
         Try
-            While m_bInProcess
-                Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             sFilter = "LocalOrderID='" & stOER.LocalOrderID.ToString & "' AND ClientCode='" & stOER.ClientCode & "' AND Status='Sent to Broker'"
 
             drows = dt.Select(sFilter)
@@ -513,10 +515,7 @@ Public Class clsSpdOrderBook
         Dim OrdReq As GalneVex.Custom.SPDOrderRequest
 
         Try
-            While m_bInProcess
-                Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             sFilter = "BrokerOrderId='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Sent to ExchConn' OR Status='Received by Broker' OR Status='Sent to Exchange')"
             drows = dt.Select(sFilter)
             ' Falls back to the local order id when the broker order id finds no row in a
@@ -569,10 +568,7 @@ Public Class clsSpdOrderBook
         Dim OrdReq As GalneVex.Custom.SPDOrderRequest
 
         Try
-            While m_bInProcess
-                Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             ' Only an order still at Sent to Broker can be marked received, so a late broker
             ' acknowledgement cannot move an order back.
             sFilter = "LocalOrderID='" & stRecd.LocalOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND Status='Sent to Broker'"
@@ -612,10 +608,7 @@ Public Class clsSpdOrderBook
         Dim OrdReq As GalneVex.Custom.SPDOrderRequest
 
         Try
-            While m_bInProcess
-                Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             sFilter = "LocalOrderID='" & stRecd.LocalOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Received by Broker')"
             drows = dt.Select(sFilter)
             If drows.GetUpperBound(0) >= 0 Then
@@ -666,10 +659,7 @@ Public Class clsSpdOrderBook
 
         Try
             'Update By Broker Order ID
-            While m_bInProcess
-                Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             ' First pass matches by broker order id among orders not yet sent to the exchange.
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Broker')"
             drows = dt.Select(sFilter)
@@ -739,10 +729,7 @@ Public Class clsSpdOrderBook
 
     Public Function UpdateConfByExch(ByVal stRecd As GalneVex.Custom.SPDExchConf, ByVal MsgCd As GalneVex.Custom.MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim OrdReq As GalneVex.Custom.SPDOrderRequest
             Dim sMsgStr As String = ""
             Dim sFilter As String = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Exchange' OR Status='Frozen' OR Status='Sent to Broker' OR Status='Placed' OR Status = 'Modified' OR Status='StopLoss Triggered'"
@@ -904,10 +891,7 @@ Public Class clsSpdOrderBook
 
     Public Function UpdateConfByExch(ByVal stRecd As GalneVex.Custom.OrdPktReq, ByVal MsgCd As GalneVex.Custom.MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            While m_bInProcess
-                Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
         Catch ex As Exception
             m_bInProcess = False
             ErrorLog(ex)
@@ -927,10 +911,7 @@ Public Class clsSpdOrderBook
         Dim OrdReq As GalneVex.Custom.SPDOrderRequest
 
         Try
-            While m_bInProcess
-                Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             ' A zero exchange order id means the trade carries an IM order id, which is kept in
             ' the ExchOrderID column. The broker order id is tried next only when nonzero.
             If stRecd.ExchOrderID = 0 Then
@@ -1016,10 +997,7 @@ Public Class clsSpdOrderBook
     ''' </summary>
     Public Sub UpdateBeforeModifyCancel(ByVal lBOI As ULong)
         Try
-            While m_bInProcess
-                Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             Dim drows() As DataRow
             Dim sFilter As String
             Dim dr As DataRow
@@ -1058,10 +1036,7 @@ Public Class clsSpdOrderBook
         Dim OrdReq As GalneVex.Custom.OrderRequest
 
         Try
-            While m_bInProcess
-                Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "'"
             drows = dt.Select(sFilter)
             If drows.GetUpperBound(0) >= 0 Then
@@ -1093,10 +1068,7 @@ Public Class clsSpdOrderBook
 
     Public Sub UpdateScripName()
         Try
-            While m_bInProcess
-                Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(False)
 
             For Each dRow As DataRow In dt.Rows
                 If dRow.Item("name").ToString.Trim = "" Then
