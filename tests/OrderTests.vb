@@ -173,4 +173,33 @@ Public Class OrderTests
         Assert.Single(fnSells().Skip(iSells), Function(r) Conv2Str(r("WithSL")) = "Y" OrElse Conv2Str(r("SLTrgrd")) = "Y")
     End Sub
 
+    <Fact>
+    Public Sub Order_UpAndDownOnTheLimitPrice_MoveItOneTick()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(SBIN).Length > 0, "masters")
+        ' SBIN's tick is 0.05: Up on 500.00 gives 500.05, then Down twice 499.95.
+        Dim sSeen As String = NeutrinoSession.OnUI(Function()
+                                                       Dim frm As New frmOrder(New Drawing.Rectangle)
+                                                       frm.Token = SBIN
+                                                       frm.RequestType = eRequestType.Place
+                                                       frm.OrderType = eOrderType.Buy
+                                                       ' The quotes a market watch row hands on (OpenOrderForm).
+                                                       frm.BidPrice = 598.7F
+                                                       frm.OffPrice = 598.75F
+                                                       frm.MdiParent = g_objMDINeutrino
+                                                       frm.Show()
+                                                       Dim xtbPrice As Control = frm.Controls.Find("xtbLimitPrice", True)(0)
+                                                       xtbPrice.Text = "500.00"
+                                                       Dim miKeyDown As Reflection.MethodInfo = GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+                                                       Dim sRet As String = ""
+                                                       For Each eKey As Keys In New Keys() {Keys.Up, Keys.Down, Keys.Down}
+                                                           miKeyDown.Invoke(xtbPrice, New Object() {New KeyEventArgs(eKey)})
+                                                           sRet &= xtbPrice.Text & " "
+                                                       Next
+                                                       frm.Close()
+                                                       Return sRet.Trim
+                                                   End Function)
+        Assert.Equal("500.05 500.00 499.95", sSeen)
+    End Sub
+
 End Class
