@@ -202,4 +202,33 @@ Public Class OrderTests
         Assert.Equal("500.05 500.00 499.95", sSeen)
     End Sub
 
+    <Fact>
+    Public Sub Order_OpenedFromAMarketDepth_OpensAtThatScripsLastRateWhereThePreferenceAsksForIt()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded AndAlso g_objScripMaster.GetScripData(ITC).Length > 0, "masters and books")
+        Dim stOldPref As GlobalPrefs = gblPref
+        Dim frmMD As frmMarketDepth = NeutrinoSession.OnUI(Function()
+                                                               OpenMarketDepth(ITC, Nothing, New Drawing.Rectangle)
+                                                               Return g_objMDINeutrino.MdiChildren.OfType(Of frmMarketDepth).Last
+                                                           End Function)
+        Try
+            NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() frmMD.LastRate <> 0), "ITC's last rate in the depth")
+            ' Preferences: a limit order at the market (last) price. F1 with the depth active.
+            Dim aSeen() As Single = NeutrinoSession.OnUI(Function()
+                                                             gblPref.DefOrdType = eLimitMkt.Limit
+                                                             gblPref.DefLimitPr = eLimitPrice.MktPr
+                                                             OpenOrderForm(frmMD, eOrderType.Buy)
+                                                             Return New Single() {Conv2Sng(g_objFrmOrder.Controls.Find("xtbLimitPrice", True)(0).Text), frmMD.LastRate}
+                                                         End Function)
+            Assert.Equal(aSeen(1), aSeen(0))
+        Finally
+            NeutrinoSession.OnUI(Function()
+                                     gblPref = stOldPref
+                                     If g_objFrmOrder IsNot Nothing Then g_objFrmOrder.Close()
+                                     frmMD.Close()
+                                     Return True
+                                 End Function)
+        End Try
+    End Sub
+
 End Class
