@@ -231,4 +231,58 @@ Public Class OrderTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ChangeProduct_TradesOfTwoScripsSelectedInTheTradeBook_OpensNoProductWindow()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() gblVar.TrdBkDwnlded AndAlso g_objScripMaster.GetScripData(ITC).Length > 0 AndAlso g_objScripMaster.GetScripData(SBIN).Length > 0, "masters and books")
+        Dim iTrades As Integer = NeutrinoSession.OnUI(Function() g_objTradeBook.dtCopy.Rows.Count)
+        PlaceOrder(SBIN, eOrderType.Buy, "1", "0")
+        PlaceOrder(ITC, eOrderType.Buy, "1", "0")
+        NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objTradeBook.dtCopy.Rows.Count) >= iTrades + 2, "both trades")
+
+        ' The shipped layout, as the user's copy (see MarginTests), names the trade grid's columns.
+        Dim sUserDir As String = IO.Path.Combine(Application.StartupPath, gblVar.UserID)
+        IO.Directory.CreateDirectory(sUserDir)
+        IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Trades.grd"), IO.Path.Combine(sUserDir, "Trades.grd"), True)
+        Try
+            ' Books > Trade Book, an SBIN trade and an ITC trade selected (Ctrl+click), right-click >
+            ' Change Product: the box says the trades must be of one scrip, and that is all.
+            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = NeutrinoSession.OnUI(Function()
+                                                                                 If g_ofrmProdChg IsNot Nothing Then g_ofrmProdChg.Close()
+                                                                                 If g_objFrmTrdBook IsNot Nothing Then g_objFrmTrdBook.Close()
+                                                                                 MdiTests.Ctl(Of ToolStripMenuItem)(g_objMDINeutrino, "mnuReports_TradeBook").PerformClick()
+                                                                                 Return MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(g_objFrmTrdBook, "cfgTrades")
+                                                                             End Function)
+            Dim fnRow As Func(Of UInteger, Integer) = Function(uToken) NeutrinoSession.OnUI(Function() Enumerable.Range(grid.Rows.Fixed, grid.Rows.Count - grid.Rows.Fixed).
+                                                                                              FirstOrDefault(Function(r) grid.Rows(r).Visible AndAlso grid.Rows(r).UserData IsNot Nothing AndAlso CType(grid.Rows(r).UserData, TradeConf).Token = uToken))
+            NeutrinoSession.WaitFor(Function() fnRow(SBIN) > 0 AndAlso fnRow(ITC) > 0, "both trades in the Trade Book")
+            Dim aiRows As Integer() = {fnRow(SBIN), fnRow(ITC)}
+            NeutrinoSession.OnUI(Function()
+                                     For Each r As Integer In aiRows
+                                         grid.Rows(r).Selected = True
+                                     Next
+                                     Return True
+                                 End Function)
+            g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub() MdiTests.Ctl(Of ToolStripMenuItem)(g_objFrmTrdBook, "cmnuChgProd_T").PerformClick()))
+            Dim frmMsg As Form = Nothing
+            NeutrinoSession.WaitFor(Function()
+                                        frmMsg = NeutrinoSession.OnUI(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal))
+                                        Return frmMsg IsNot Nothing
+                                    End Function, "the message")
+            NeutrinoSession.OnUI(Function()
+                                     frmMsg.DialogResult = DialogResult.OK
+                                     Return True
+                                 End Function)
+            NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() Not Application.OpenForms.Cast(Of Form).Any(Function(f) f.Modal)), "the message closed")
+            Assert.False(NeutrinoSession.OnUI(Function() g_ofrmProdChg IsNot Nothing AndAlso Not g_ofrmProdChg.IsDisposed AndAlso g_ofrmProdChg.Visible), "no product change window")
+        Finally
+            NeutrinoSession.OnUI(Function()
+                                     If g_ofrmProdChg IsNot Nothing Then g_ofrmProdChg.Close()
+                                     g_objFrmTrdBook.Close()
+                                     Return True
+                                 End Function)
+            IO.File.Delete(IO.Path.Combine(sUserDir, "Trades.grd"))
+        End Try
+    End Sub
+
 End Class
