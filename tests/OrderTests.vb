@@ -285,4 +285,44 @@ Public Class OrderTests
         End Try
     End Sub
 
+    ' Order Entry > Bulk Order Upload, as the user does it: the menu, the path typed into File,
+    ' then Upload (posted, as a refusal shows a message box). Returns the window's order table.
+    Private Shared Function UploadBulkFile(ByVal sText As String) As DataTable
+        Dim sFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "BulkOrd" & Process.GetCurrentProcess().Id & ".csv")
+        IO.File.WriteAllText(sFile, sText)
+        Dim dtOrders As DataTable = NeutrinoSession.OnUI(Function()
+                                                              MdiTests.Ctl(Of ToolStripMenuItem)(g_objMDINeutrino, "mnuBulkOrder").PerformClick()
+                                                              g_ofrmBulkOrder.Controls.Find("txtFile", True)(0).Text = sFile
+                                                              Return CType(GetType(frmBulkOrder).GetField("m_dtOrders", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(g_ofrmBulkOrder), DataTable)
+                                                          End Function)
+        g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub() CType(g_ofrmBulkOrder.Controls.Find("btnUploadFile", True)(0), Button).PerformClick()))
+        Return dtOrders
+    End Function
+
+    <Fact>
+    Public Sub BulkOrderUpload_FileEndingWithALineBreakAndANSECashSellWithNoTrigger_LoadTheirOrders()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(1594UI).Length > 0, "masters")
+        ' Two orders of the token layout, each line ended as editors save it.
+        Dim dtOrders As DataTable = UploadBulkFile("0,1594,INFY,EQ,,,,B,3,1,1300,0,1,DEMO1,0,,1" & vbCrLf & "0,1333,HDFCBANK,EQ,,,,S,2,1,1700,0,1,DEMO1,0,,2" & vbCrLf)
+        Try
+            NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() dtOrders.Rows.Count = 2), "both orders in the grid")
+            NeutrinoSession.OnUI(Function()
+                                     g_ofrmBulkOrder.Close()
+                                     Return True
+                                 End Function)
+            ' The 21-field NSE cash layout: a regular (book type 1) day sell of 2 INFY EQ at 1500,
+            ' trigger left blank, disclosed 2, Pro, product type 1.
+            dtOrders = UploadBulkFile(",1,2,INFY,EQ,1,,,,1500,,2,2,,1,,,,1,,")
+            NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() dtOrders.Rows.Count = 1), "the sell in the grid")
+            Assert.Equal(1594UI, NeutrinoSession.OnUI(Function() Conv2UInt(dtOrders.Rows(0)("Token"))))
+            Assert.Equal(ExchSegment.NSECash.ToString, NeutrinoSession.OnUI(Function() Conv2Str(dtOrders.Rows(0)("Segment"))))
+        Finally
+            NeutrinoSession.OnUI(Function()
+                                     g_ofrmBulkOrder.Close()
+                                     Return True
+                                 End Function)
+        End Try
+    End Sub
+
 End Class
