@@ -102,4 +102,30 @@ Public Class OrderPrefTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Preferences_CheckboxClearedThenCancel_LeavesThePreferenceInForce()
+        gblVar = New GlobalVars
+        gblVar.UserID = "PREFTEST"
+        gblPref = GlobalPrefs.GetDefault()
+        Dim sPrefFile As String = IO.Path.Combine(IO.Path.GetTempPath(), "PrefCancel" & Process.GetCurrentProcess().Id & ".dat")
+        Dim bPrompt As Boolean = gblPref.PromptOnPlaceLimit
+        Try
+            Using mdi As New MDINeutrino
+                g_objMDINeutrino = mdi
+                Using frm As New frmPreferences()
+                    SetPrefFile(frm, sPrefFile)
+                    frm.Show()
+                    ' The user flips "confirm a limit order" and thinks better of it: Cancel, no Apply.
+                    Dim chk As CheckBox = MdiTests.Ctl(Of CheckBox)(frm, "chkPlaceLimit")
+                    chk.Checked = Not chk.Checked
+                    MdiTests.Ctl(Of Button)(frm, "btnCancel").PerformClick()
+                End Using
+                Assert.Equal(bPrompt, gblPref.PromptOnPlaceLimit)
+            End Using
+        Finally
+            g_objMDINeutrino = Nothing
+            If IO.File.Exists(sPrefFile) Then IO.File.Delete(sPrefFile)
+        End Try
+    End Sub
+
 End Class
