@@ -10,24 +10,12 @@ Public Class clsDelvInt
         CreateDt()
     End Sub
 
-    Private Sub EnterProcess()
-        Do
-            SyncLock m_oProcessLock
-                If Not m_bInProcess Then
-                    m_bInProcess = True
-                    Return
-                End If
-            End SyncLock
-            Threading.Thread.Sleep(1)
-        Loop
-    End Sub
-
     Public Sub Add(ByVal DelvIntPkt As GalneVex.Custom.DelvIntention)
 
         Try
             ' Every public update waits on this flag and then sets it. Each exit path, including
             ' the Catch, must clear it again, or every later call spins here for good.
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
 
             Dim dr As DataRow
             Dim dt As Date = mdlCommon1.GetDate
@@ -68,7 +56,7 @@ Public Class clsDelvInt
                                 ByVal MsgCd As GalneVex.Custom.MessageCodes, _
                                 ByRef dr1 As DataRow) As String
         Try
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
 
             ' Single quotes in ClientCode are doubled so a code containing an apostrophe still
             ' parses as a DataTable filter. Rows are matched by the local ID here because the
@@ -117,7 +105,7 @@ Public Class clsDelvInt
                                 ByVal MsgCd As GalneVex.Custom.MessageCodes, _
                                 ByRef dr1 As DataRow) As String
         Try
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
             ' Only rows still waiting in 'Sent to Broker' move forward. A duplicate
             ' acknowledgement finds no row and changes nothing.
             Dim str As String = "LocalDelvIntID='" & stRecd.LocalDelvIntID.ToString & _
@@ -152,7 +140,7 @@ Public Class clsDelvInt
                                 ByRef dr1 As DataRow) As String
 
         Try
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
             ' Only rows already in 'Sent to ExchConn' move to 'Sent to Exchange'.
             Dim str As String = "BrokerDelvIntID='" & stRecd.BrokerDelvIntID.ToString & _
             "' AND ClientCode='" & Replace(stRecd.ClientCode, "'", "''") & _
@@ -182,7 +170,7 @@ Public Class clsDelvInt
 
 
         Try
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
             ' Rows in either 'Sent to ExchConn' or 'Sent to Exchange' are accepted, so an exchange
             ' reply that arrives before the sent-to-exchange notice still matches.
             Dim str As String = "BrokerDelvIntID='" & _
@@ -250,7 +238,7 @@ Public Class clsDelvInt
     ''' </summary>
     Public Sub UpdateBeforeModifyCancel(ByVal lBDI As Integer)
         Try
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
             ' No quotes are used because BrokerDelvIntID is an Integer column.
             Dim str As String = "BrokerDelvIntID=" & lBDI
 

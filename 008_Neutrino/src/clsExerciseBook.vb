@@ -14,18 +14,6 @@ Public Class clsExerciseBook : Inherits clsReports
 
     Private ReadOnly m_oProcessLock As New Object
 
-    Private Sub EnterProcess()
-        Do
-            SyncLock m_oProcessLock
-                If Not m_bInProcess Then
-                    m_bInProcess = True
-                    Return
-                End If
-            End SyncLock
-            System.Threading.Thread.Sleep(1)
-        Loop
-    End Sub
-
     Public Sub New(ByVal sUserID As String)
         MyBase.New(sUserID, "ExerciseBook.dat")
         CreateDt()
@@ -36,7 +24,7 @@ Public Class clsExerciseBook : Inherits clsReports
 
             ' Waits while another call holds m_bInProcess, then takes it. Every return and catch
             ' path in this class clears the flag again; a new exit path must clear it too.
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
 
             Dim dtNow As Date = mdlCommon1.GetDate()
             ' Rows.Add() puts the empty row into the table at once, so the fields below are filled
@@ -89,7 +77,7 @@ Public Class clsExerciseBook : Inherits clsReports
     Public Function UpdateOrderError(ByVal stRecd As OrderConf, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
 
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
 
             ' Single quotes in the client code are doubled, so a code like O'NEIL stays one
             ' literal in the Select filter.
@@ -143,7 +131,7 @@ Public Class clsExerciseBook : Inherits clsReports
     Public Function UpdateRecdByBroker(ByVal stRecd As OrderConf, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
 
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
 
             Dim sKey As String = "LocalOrderID='" & stRecd.LocalOrderID.ToString() & "' AND " & _
                    "ClientCode='" & Replace(stRecd.ClientCode, "'", "''") & "' AND Status='Sent to Broker'"
@@ -199,7 +187,7 @@ Public Class clsExerciseBook : Inherits clsReports
     Public Function UpdateChkdByRMS(ByVal stRecd As OrderConf, ByVal MsgCd As MessageCodes) As String
         Try
 
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
 
             ' Matches both statuses, so the risk check result applies whether or not the broker
             ' receipt was processed first.
@@ -276,7 +264,7 @@ Public Class clsExerciseBook : Inherits clsReports
     Public Function UpdateSentToExch(ByVal stRecd As OrderConf, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
 
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
 
             Dim sKey As String = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString() & "' AND " & _
                   "ClientCode='" & Replace(stRecd.ClientCode, "'", "''") & "' AND Status='Sent to ExchConn'"
@@ -321,7 +309,7 @@ Public Class clsExerciseBook : Inherits clsReports
     Public Function UpdateConfByExch(ByVal stRecd As ExchConf, ByVal MsgCd As MessageCodes, ByVal dr1 As DataRow) As String
         Try
 
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
 
             Dim sKey As String = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString() & "' AND " & _
                    "ClientCode='" & Replace(stRecd.ClientCode, "'", "''") & "' AND (Status='Sent to ExchConn' OR Status='Sent to Exchange')"

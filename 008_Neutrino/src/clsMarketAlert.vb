@@ -9,17 +9,6 @@ Public Class clsMarketAlert : Inherits clsDB
     Dim m_bInProcess As Boolean = False
     Dim m_inxtLocalNo As Integer = 0
     Private ReadOnly m_oProcessLock As New Object
-    Private Sub EnterProcess()
-        Do
-            SyncLock m_oProcessLock
-                If Not m_bInProcess Then
-                    m_bInProcess = True
-                    Return
-                End If
-            End SyncLock
-            Threading.Thread.Sleep(1)
-        Loop
-    End Sub
     Public Sub New(ByVal sUserID As String)
         MyBase.New(Application.StartupPath & "\" & sUserID & "\MktAlert.dat")
         CreateDt()
@@ -119,7 +108,7 @@ Public Class clsMarketAlert : Inherits clsDB
         Try
             ' Every public writer waits on this flag. Each exit path, including Catch and the
             ' not-found jump, must clear it, or every later call spins forever.
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim dr As DataRow
             ' An AlertNo that matches a stored LocalNo updates that row in place. Any other
             ' AlertNo adds a row keyed by m_inxtLocalNo instead.
@@ -158,7 +147,7 @@ Public Class clsMarketAlert : Inherits clsDB
     ''' </summary>
     Public Function AddUpdate(ByVal odr As DataRow) As Boolean
         Try
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim dr As DataRow
             Dim drArr() As DataRow = dt.Select("LocalNo=" & CInt(odr("LocalNo")))
             If Not IsNothing(drArr) And drArr.Length > 0 Then
@@ -182,7 +171,7 @@ END_SUB:
     End Function
     Public Sub Remove(ByVal iLocalNo As Integer)
         Try
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
             ' Removal rebuilds dt from the filtered view. An unknown number keeps every row, and
             ' rows handed out earlier belong to the old table.
             dt.DefaultView.RowFilter = "LocalNo <> " & iLocalNo

@@ -12,19 +12,6 @@ Public Class clsOrderBook : Inherits clsReports
 
     Private ReadOnly m_oProcessLock As New Object
 
-    Private Sub EnterProcess(ByVal bPump As Boolean)
-        Do
-            SyncLock m_oProcessLock
-                If Not m_bInProcess Then
-                    m_bInProcess = True
-                    Return
-                End If
-            End SyncLock
-            If bPump Then Application.DoEvents()
-            Thread.Sleep(1)
-        Loop
-    End Sub
-
     ''' <summary>
     ''' The SQLite Orders table is created only when a user id is given and gblVar.SQLite is set.
     ''' The in-memory table is always built.
@@ -59,7 +46,7 @@ Public Class clsOrderBook : Inherits clsReports
             Try
                 ' While waiting, this pumps the Windows message loop so the UI keeps responding.
                 ' If the copy throws, the flag is cleared and Nothing is returned.
-                EnterProcess(True)
+                EnterProcess(m_bInProcess, m_oProcessLock, True)
                 Dim dtTemp As DataTable = dt.Copy
                 m_bInProcess = False
                 Return dtTemp
@@ -87,7 +74,7 @@ Public Class clsOrderBook : Inherits clsReports
             ' Every public updater waits on m_bInProcess and sets it while touching dt. Each exit
             ' path, including Catch, has to clear it, or every later caller spins here without
             ' end.
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim Date1Secs As Date = GetDate()
             If OrdReq.ReqType = eRequestType.Place Then
                 Dim dr As DataRow = dt.Rows.Add
@@ -225,7 +212,7 @@ Public Class clsOrderBook : Inherits clsReports
 
     Private Function AddOrderReq(ByVal sClCd As String, ByVal stOrdPktDet As OrderRequest) As DataRow
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim bExists As Boolean
             Dim dr1 As DataRow()
             dr1 = dt.Select("BrokerOrderID=" & stOrdPktDet.BrokerOrderID)
@@ -456,7 +443,7 @@ Public Class clsOrderBook : Inherits clsReports
     ''' </summary>
     Public Function FailedToSendToBroker(ByVal stOER As OrderRequest, ByRef dr1 As DataRow) As String
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim sFilter As String
             sFilter = "LocalOrderID='" & stOER.LocalOrderID.ToString & "' AND ClientCode='" & _
                 stOER.ClientCode & "' AND Status='Sent to Broker'"
@@ -488,7 +475,7 @@ Public Class clsOrderBook : Inherits clsReports
     End Function
     Public Function FailedToSendToBroker(ByVal stOER As Custom.SPDOrderRequest, ByRef dr1 As DataRow) As String
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim sFilter As String
             sFilter = "LocalOrderID='" & stOER.LocalOrderID.ToString & "' AND ClientCode='" & _
                 stOER.ClientCode & "' AND Status='Sent to Broker'"
@@ -519,7 +506,7 @@ Public Class clsOrderBook : Inherits clsReports
     End Function
     Public Function UpdateOrderError(ByVal stRecd As OrderConf, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim sFilter As String
             sFilter = "BrokerOrderId='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & _
                 stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Sent to ExchConn' OR Status='Received by Broker' OR Status='Sent to Exchange' OR Status='Unconfirmed' OR Status='Cancelled')"
@@ -572,7 +559,7 @@ Public Class clsOrderBook : Inherits clsReports
     ''' </summary>
     Public Function UpdateRecdByBroker(ByVal stRecd As OrderConf, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim sFilter As String
             sFilter = "LocalOrderID='" & stRecd.LocalOrderID.ToString & "' AND ClientCode='" & _
                 stRecd.ClientCode & "' AND Status='Sent to Broker'"
@@ -611,7 +598,7 @@ Public Class clsOrderBook : Inherits clsReports
     End Function
     Public Function UpdateChkdByRMS(ByVal stRecd As OrderConf, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim sFilter As String
             sFilter = "LocalOrderID='" & stRecd.LocalOrderID.ToString & "' AND ClientCode='" &
                 stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Received by Broker')"
@@ -683,7 +670,7 @@ Edn:
     End Function
     Public Function UpdateSentToExch(ByVal stRecd As OrderConf, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim sFilter As String
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & _
                 stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Broker' OR Status='Unconfirmed')"
@@ -771,7 +758,7 @@ Edn:
 
     Public Function UpdateConfByExch(ByVal stRecd As ExchConf, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
 
             Dim bFrozen As Boolean = False
 
@@ -986,7 +973,7 @@ Edn:
     ''' </summary>
     Public Function UpdateConfByExch(ByVal stRecd As MkttoLimit, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim dr As DataRow()
             Dim sFilter As String
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & _
@@ -1028,7 +1015,7 @@ Edn:
     End Function
     Public Function UpdateSLTriggered(ByVal stRecd As TradeConf, ByVal MsgCd As MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim dr As DataRow()
             Dim sFilter As String
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & _
@@ -1077,7 +1064,7 @@ Edn:
     End Function
     Public Function UpdateTradeConf(ByVal stRecd As TradeConf, ByVal MsgCd As MessageCodes) As String
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim dr As DataRow()
             Dim sFilter As String
             Dim stECReq As OrderRequest
@@ -1162,7 +1149,7 @@ Edn:
     ''' </summary>
     Public Sub SetAvgTrdRates(ByVal drTrades() As DataRow)
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             For Each dr As DataRow In dt.Select("TradedQty>0")
                 Dim iQty As Integer = 0, dblVal As Double = 0
                 For Each drTrd As DataRow In drTrades
@@ -1186,7 +1173,7 @@ Edn:
     ''' </summary>
     Public Sub UpdateBeforeModifyCancel(ByVal lBOI As ULong)
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim dr1() As DataRow
             Dim sFilter As String
             sFilter = "BrokerOrderID=" & lBOI
@@ -1216,7 +1203,7 @@ Edn:
     End Sub
     Public Function UpdateProdType(ByVal stRecd As ChgProdTypeConf, ByRef dr1 As DataRow) As String
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim dr As DataRow()
             Dim sFilter As String
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "'"
@@ -1249,7 +1236,7 @@ Edn:
     ''' </summary>
     Public Sub UpdateScripName()
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             For Each dr As DataRow In dt.Rows
                 If dr("name").ToString.Trim = "" Then
                     dr("Name") = g_objScripMaster.GetSymbol(Conv2UInt(dr("scripcode")), "L")

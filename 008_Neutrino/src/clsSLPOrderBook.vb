@@ -26,18 +26,6 @@ Public Class clsSLPOrderBook
 
     Private ReadOnly m_oBusyLock As New Object
 
-    Private Sub WaitAndSetBusy()
-        Do
-            SyncLock m_oBusyLock
-                If Not m_bInProcess Then
-                    m_bInProcess = True
-                    Exit Sub
-                End If
-            End SyncLock
-            Thread.Sleep(1)
-        Loop
-    End Sub
-
     Sub New(ByVal sUserID As String)
         ' The base class receives the user id and the book's file name. The column layout is
         ' then built once here.
@@ -57,7 +45,7 @@ Public Class clsSLPOrderBook
             ' Every public update waits for the busy flag and sets it, and every exit path,
             ' including Catch, clears it. A path that returned without clearing it would leave
             ' later callers sleeping in this loop forever.
-            WaitAndSetBusy()
+            EnterProcess(m_bInProcess, m_oBusyLock)
 
             Dim dtm As DateTime = GetDate()
             If stOrderPacket.ReqType = GalneVex.Custom.eRequestType.Place Then
@@ -173,7 +161,7 @@ Public Class clsSLPOrderBook
 
     Overloads Function Add(ByVal sClCd As String, ByVal stOrdPktDet As GalneVex.Custom.OrderRequest) As DataRow
         Try
-            WaitAndSetBusy()
+            EnterProcess(m_bInProcess, m_oBusyLock)
 
             ' An existing row with this broker id is overwritten, not duplicated. AvgTrdRate
             ' goes back to 0 each time.
@@ -258,7 +246,7 @@ Public Class clsSLPOrderBook
         ByVal MsgCd As GalneVex.Custom.MessageCodes, _
         ByRef dr1 As DataRow) As String
         Try
-            WaitAndSetBusy()
+            EnterProcess(m_bInProcess, m_oBusyLock)
             ' Only the first three parts are filled. String.Concat treats the unfilled entries
             ' as empty. For example, LocalOrderID 12 and client C1 give "LocalOrderID='12' AND
             ' ClientCode='C1' AND (...)".
@@ -310,7 +298,7 @@ Public Class clsSLPOrderBook
         ByVal MsgCd As GalneVex.Custom.MessageCodes, _
         ByRef dr1 As DataRow) As String
         Try
-            WaitAndSetBusy()
+            EnterProcess(m_bInProcess, m_oBusyLock)
             Dim sSearch(4) As String
             sSearch(0) = "LocalOrderID='" & stRecd.LocalOrderID.ToString
             sSearch(1) = "' AND ClientCode='" & stRecd.ClientCode
@@ -352,7 +340,7 @@ Public Class clsSLPOrderBook
 ByVal MsgCd As GalneVex.Custom.MessageCodes, _
 ByRef dr1 As DataRow) As String
         Try
-            WaitAndSetBusy()
+            EnterProcess(m_bInProcess, m_oBusyLock)
             Dim sSearch(4) As String
             sSearch(0) = "LocalOrderID='" & stRecd.LocalOrderID.ToString
             sSearch(1) = "' AND ClientCode='" & stRecd.ClientCode
@@ -411,7 +399,7 @@ ByRef dr1 As DataRow) As String
         ByVal MsgCd As GalneVex.Custom.MessageCodes, _
         ByRef dr1 As DataRow) As String
         Try
-            WaitAndSetBusy()
+            EnterProcess(m_bInProcess, m_oBusyLock)
             Dim sSearch(4) As String
             sSearch(0) = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString
             sSearch(1) = "' AND ClientCode='" & stRecd.ClientCode
@@ -467,7 +455,7 @@ ByRef dr1 As DataRow) As String
         ByVal MsgCd As GalneVex.Custom.MessageCodes, _
         ByRef dr1 As DataRow) As String
         Try
-            WaitAndSetBusy()
+            EnterProcess(m_bInProcess, m_oBusyLock)
             Dim sSearch(4) As String
             sSearch(0) = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString
             sSearch(1) = "' AND ClientCode='" & stRecd.ClientCode
@@ -575,7 +563,7 @@ ByRef dr1 As DataRow) As String
 ByVal MsgCd As GalneVex.Custom.MessageCodes, _
 ByRef dr1 As DataRow) As String
         Try
-            WaitAndSetBusy()
+            EnterProcess(m_bInProcess, m_oBusyLock)
             Dim sSearch(4) As String
             ' This matches any status, so a trigger is recorded even on an order already
             ' executed or cancelled.
@@ -612,7 +600,7 @@ ByRef dr1 As DataRow) As String
         ByVal MsgCd As GalneVex.Custom.MessageCodes) As String
         Try
             Dim sTemp As String
-            WaitAndSetBusy()
+            EnterProcess(m_bInProcess, m_oBusyLock)
             ' A zero ExchOrderID means the trade is identified by IMOrderID instead. If
             ' neither id matches, the search falls back to BrokerOrderID with no client check.
             If stRecd.ExchOrderID = 0.0 Then
@@ -683,7 +671,7 @@ ByRef dr1 As DataRow) As String
     Public Sub UpdateBeforeModifyCancel(ByVal lBOI As ULong)
         Try
             Dim sTemp As String
-            WaitAndSetBusy()
+            EnterProcess(m_bInProcess, m_oBusyLock)
 
             sTemp = "BrokerOrderID=" & lBOI
             Dim rowSearches() As DataRow = dt.Select(sTemp)

@@ -15,19 +15,6 @@ Public Class clsSpdOrderBook
 
     Private ReadOnly m_oProcessLock As New Object
 
-    Private Sub EnterProcess(ByVal bPump As Boolean)
-        Do
-            SyncLock m_oProcessLock
-                If Not m_bInProcess Then
-                    m_bInProcess = True
-                    Return
-                End If
-            End SyncLock
-            If bPump Then Application.DoEvents()
-            Threading.Thread.Sleep(1)
-        Loop
-    End Sub
-
     Public ReadOnly Property LastUpdatedRow() As DataRow
         Get
             Return m_LastUpdatedRow
@@ -44,7 +31,7 @@ Public Class clsSpdOrderBook
         Get
             Try
                 ' DoEvents keeps the UI message loop running while another call holds the flag.
-                EnterProcess(True)
+                EnterProcess(m_bInProcess, m_oProcessLock, True)
                 Dim dt2 As DataTable = dt.Copy()
                 m_bInProcess = False
                 Return dt2
@@ -210,7 +197,7 @@ Public Class clsSpdOrderBook
 
     Public Function Add(ByVal stOrderPacket As SPDOrderPacket, ByVal OrdReq As GalneVex.Custom.SPDOrderRequest) As DataRow
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim dtTemp As Date = GetDate()
             If stOrderPacket.ReqType = GalneVex.Custom.eRequestType.Place Then
                 Dim dr As DataRow
@@ -352,7 +339,7 @@ Public Class clsSpdOrderBook
         Dim dr As DataRow
 
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim drowall() As DataRow
             ' Upsert. The row is matched by broker order id, then by exchange order id when that
             ' is nonzero, and a new row is added only when neither matches.
@@ -472,7 +459,7 @@ Public Class clsSpdOrderBook
         Dim OrdReq As GalneVex.Custom.OrderRequest
 
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             sFilter = "LocalOrderID='" & stOER.LocalOrderID.ToString & "' AND ClientCode='" & stOER.ClientCode & "' AND Status='Sent to Broker'"
 
             drows = dt.Select(sFilter)
@@ -515,7 +502,7 @@ Public Class clsSpdOrderBook
         Dim OrdReq As GalneVex.Custom.SPDOrderRequest
 
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             sFilter = "BrokerOrderId='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Sent to ExchConn' OR Status='Received by Broker' OR Status='Sent to Exchange')"
             drows = dt.Select(sFilter)
             ' Falls back to the local order id when the broker order id finds no row in a
@@ -568,7 +555,7 @@ Public Class clsSpdOrderBook
         Dim OrdReq As GalneVex.Custom.SPDOrderRequest
 
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             ' Only an order still at Sent to Broker can be marked received, so a late broker
             ' acknowledgement cannot move an order back.
             sFilter = "LocalOrderID='" & stRecd.LocalOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND Status='Sent to Broker'"
@@ -608,7 +595,7 @@ Public Class clsSpdOrderBook
         Dim OrdReq As GalneVex.Custom.SPDOrderRequest
 
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             sFilter = "LocalOrderID='" & stRecd.LocalOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Received by Broker')"
             drows = dt.Select(sFilter)
             If drows.GetUpperBound(0) >= 0 Then
@@ -659,7 +646,7 @@ Public Class clsSpdOrderBook
 
         Try
             'Update By Broker Order ID
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             ' First pass matches by broker order id among orders not yet sent to the exchange.
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Broker')"
             drows = dt.Select(sFilter)
@@ -729,7 +716,7 @@ Public Class clsSpdOrderBook
 
     Public Function UpdateConfByExch(ByVal stRecd As GalneVex.Custom.SPDExchConf, ByVal MsgCd As GalneVex.Custom.MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim OrdReq As GalneVex.Custom.SPDOrderRequest
             Dim sMsgStr As String = ""
             Dim sFilter As String = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Exchange' OR Status='Frozen' OR Status='Sent to Broker' OR Status='Placed' OR Status = 'Modified' OR Status='StopLoss Triggered'"
@@ -891,7 +878,7 @@ Public Class clsSpdOrderBook
 
     Public Function UpdateConfByExch(ByVal stRecd As GalneVex.Custom.OrdPktReq, ByVal MsgCd As GalneVex.Custom.MessageCodes, ByRef dr1 As DataRow) As String
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
         Catch ex As Exception
             m_bInProcess = False
             ErrorLog(ex)
@@ -911,7 +898,7 @@ Public Class clsSpdOrderBook
         Dim OrdReq As GalneVex.Custom.SPDOrderRequest
 
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             ' A zero exchange order id means the trade carries an IM order id, which is kept in
             ' the ExchOrderID column. The broker order id is tried next only when nonzero.
             If stRecd.ExchOrderID = 0 Then
@@ -997,7 +984,7 @@ Public Class clsSpdOrderBook
     ''' </summary>
     Public Sub UpdateBeforeModifyCancel(ByVal lBOI As ULong)
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             Dim drows() As DataRow
             Dim sFilter As String
             Dim dr As DataRow
@@ -1036,7 +1023,7 @@ Public Class clsSpdOrderBook
         Dim OrdReq As GalneVex.Custom.OrderRequest
 
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "'"
             drows = dt.Select(sFilter)
             If drows.GetUpperBound(0) >= 0 Then
@@ -1068,7 +1055,7 @@ Public Class clsSpdOrderBook
 
     Public Sub UpdateScripName()
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_oProcessLock)
 
             For Each dRow As DataRow In dt.Rows
                 If dRow.Item("name").ToString.Trim = "" Then

@@ -15,19 +15,6 @@ Public Class clsTradeBook : Inherits clsReports
     ''' </summary>
     Private m_bInProcess As Boolean = False
     Private ReadOnly m_objProcessLock As New Object
-
-    Private Sub EnterProcess(ByVal bPump As Boolean)
-        Do
-            SyncLock m_objProcessLock
-                If Not m_bInProcess Then
-                    m_bInProcess = True
-                    Return
-                End If
-            End SyncLock
-            If bPump Then Application.DoEvents()
-            Thread.Sleep(1)
-        Loop
-    End Sub
     ''' <summary>
     ''' The SQLite table is created only when a user ID is given and SQLite is enabled. The
     ''' in-memory table is always built.
@@ -47,7 +34,7 @@ Public Class clsTradeBook : Inherits clsReports
         Get
             Try
                 ' Messages are pumped while waiting so a UI-thread caller keeps painting.
-                EnterProcess(True)
+                EnterProcess(m_bInProcess, m_objProcessLock, True)
                 Dim dtTmp As DataTable = Me.dt.Copy
                 m_bInProcess = False
                 Return dtTmp
@@ -61,7 +48,7 @@ Public Class clsTradeBook : Inherits clsReports
 
     Public Function Add(ByVal stTrdConf As TradeConf) As Boolean
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_objProcessLock)
             Dim r As DataRow
 
             Dim dtTrdCnf As Date = GetDate()
@@ -151,7 +138,7 @@ Public Class clsTradeBook : Inherits clsReports
 
     Public Function Add(ByVal stTrdConf As TradeRequest) As Boolean
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_objProcessLock)
             Dim r As DataRow
 
             Dim dtTrdCnf As Date = GetDate()
@@ -316,7 +303,7 @@ Public Class clsTradeBook : Inherits clsReports
 
     Public Sub UpdateScripName()
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_objProcessLock)
             For Each drTmp As DataRow In dt.Rows
                 ' Only rows with a blank name are looked up, and the changes are committed once
                 ' after the loop.
@@ -371,7 +358,7 @@ Public Class clsTradeBook : Inherits clsReports
 
     Public Function UpdForTrdModf(ByVal stTM As TrdModf) As DataRow
         Try
-            EnterProcess(False)
+            EnterProcess(m_bInProcess, m_objProcessLock)
             Dim strFilter As String = "ExchOrderID='" & stTM.ExchOrdID & "' and ExchTradeID='" & stTM.ExchTradeID & "'"
             Dim rArr() As DataRow = dt.Select(strFilter)
             ' Only the first row with these IDs is changed, whatever its BS. Returns Nothing when
@@ -466,7 +453,7 @@ Public Class clsTradeBook : Inherits clsReports
             ' When the database has no trades the in-memory table is left as it was.
             If Not dtTradeBook Is Nothing AndAlso dtTradeBook.Rows.Count > 0 Then
                 Dim tmpTradeBook As New DataTable
-                EnterProcess(False)
+                EnterProcess(m_bInProcess, m_objProcessLock)
                 bHeld = True
                 ' The new rows go into a clone, and the shared reference is swapped only once it
                 ' is filled, so readers never see a half-built table.

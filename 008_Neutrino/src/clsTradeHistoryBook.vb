@@ -29,18 +29,6 @@ Public Class clsTradeHistoryBook
     Dim m_bInProcess As Boolean = False
     Private ReadOnly m_oProcessLock As New Object
 
-    Private Sub WaitAndSetInProcess()
-        Do
-            SyncLock m_oProcessLock
-                If Not m_bInProcess Then
-                    m_bInProcess = True
-                    Exit Sub
-                End If
-            End SyncLock
-            System.Threading.Thread.Sleep(1)
-        Loop
-    End Sub
-
     ''' <summary>
     ''' Columns are built right after the base constructor, so dt has its schema before any Add.
     ''' </summary>
@@ -60,7 +48,7 @@ Public Class clsTradeHistoryBook
 
         Try
             If stTrdConf.OrderType <> eOrderType.DisclosedQty Then
-                WaitAndSetInProcess()
+                EnterProcess(m_bInProcess, m_oProcessLock)
                 dtTime = GetDate()
 
                 NewOrd = dt.Rows.Add()
@@ -148,7 +136,7 @@ Public Class clsTradeHistoryBook
         Dim drOrder As DataRow()
 
         Try
-            WaitAndSetInProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
             dtTime = GetDate()
 
             If stOrderPacket.ReqType = eRequestType.Place Then
@@ -246,7 +234,7 @@ Public Class clsTradeHistoryBook
     Public Sub UpdateScripName()
         Dim drCur As DataRow
         Try
-            WaitAndSetInProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
             For Each drCur In dt.Rows
                 If drCur("name").ToString.Trim = "" Then
                     drCur("Name") = g_objScripMaster.GetSymbol(Conv2UInt(drCur("scripcode")), "L")
@@ -401,7 +389,7 @@ Public Class clsTradeHistoryBook
         Dim sFilter As String, drCurOrder() As DataRow
 
         Try
-            WaitAndSetInProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
             ' ExchTradeID and BrokerTradeID are compared unquoted and ExchOrderID quoted; all
             ' three must match.
             sFilter = "ExchTradeID=" & OrdPkt.OldTrdNumber & " and ExchOrderID='" & OrdPkt.OldOrderNumber & "' and BrokerTradeID=" & OrdPkt.OldBrokerTradeID
@@ -434,7 +422,7 @@ Public Class clsTradeHistoryBook
         Dim stOrdReq As GalneVex.Custom.TradeRequest
 
         Try
-            WaitAndSetInProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
 
             sFilter = "LocalTradeID='" & stTER.LocalTradeID.ToString & _
                 "' AND ClientCode='" & stTER.ClientCode & "' AND Status='Sent to Broker'"
@@ -477,7 +465,7 @@ Public Class clsTradeHistoryBook
         Dim sFilter As String, drCurOrder() As DataRow
         Dim stOrdReq As GalneVex.Custom.TradeRequest
         Try
-            WaitAndSetInProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
 
             sFilter = "LocaltradeID='" & stRecd.LocalTradeID.ToString & _
                 "' AND ClientCode='" & stRecd.ClientCode & "' AND Status='Sent to Broker'"
@@ -525,7 +513,7 @@ Public Class clsTradeHistoryBook
         Dim sFilter As String, drCurOrder() As DataRow
         Dim stOrdReq As GalneVex.Custom.TradeRequest
         Try
-            WaitAndSetInProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
 
             sFilter = "BrokerTradeId='" & stRecd.BrokerTradeID.ToString & _
                 "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Sent to ExchConn' OR Status='Received by Broker')"
@@ -609,7 +597,7 @@ Public Class clsTradeHistoryBook
         Dim sFilter As String, drCurOrder() As DataRow
         Dim stOrdReq As GalneVex.Custom.TradeRequest
         Try
-            WaitAndSetInProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
 
             sFilter = "LocalTradeID='" & stRecd.LocalTradeID.ToString & _
                 "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Received by Broker')"
@@ -675,7 +663,7 @@ Public Class clsTradeHistoryBook
         Dim sFilter As String, drCurOrder() As DataRow
         Dim stOrdReq As GalneVex.Custom.TradeRequest
         Try
-            WaitAndSetInProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
 
             sFilter = "BrokerTradeID='" & stRecd.BrokerTradeID.ToString & _
             "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Exchange'" & _
@@ -729,7 +717,7 @@ Public Class clsTradeHistoryBook
         Dim sFilter As String, drCurOrder() As DataRow, iOldQty As Int32
         Dim stOrdReq As GalneVex.Custom.TradeRequest
         Try
-            WaitAndSetInProcess()
+            EnterProcess(m_bInProcess, m_oProcessLock)
 
             sFilter = "BrokerTradeID='" & stRecd.BrokerTradeID.ToString & _
                 "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to ExchConn' OR Status='Sent to Exchange'" & _

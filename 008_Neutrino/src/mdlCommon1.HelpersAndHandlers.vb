@@ -525,4 +525,20 @@ Partial Public Module mdlCommon1
     End Function
 #End Region
 
+    ''' <summary>
+    ''' Waits until a book's busy flag is clear and sets it, the test and the set in one step under
+    ''' the book's lock. bPump lets a caller on the UI thread keep painting while it waits.
+    ''' </summary>
+    Friend Sub EnterProcess(ByRef bInProcess As Boolean, ByVal oLock As Object, Optional ByVal bPump As Boolean = False)
+        Do
+            SyncLock oLock
+                If Not bInProcess Then
+                    bInProcess = True
+                    Return
+                End If
+            End SyncLock
+            If bPump Then Application.DoEvents()
+            Thread.Sleep(1)
+        Loop
+    End Sub
 End Module
