@@ -46,7 +46,7 @@ Partial Public Module Custom
     Public Structure GroupTokensReqMult
         Const cNOOFRECS As Integer = 100
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=cNOOFRECS)> _
-       Public GroupCode As Long
+       Public GroupCode() As Long
 
     End Structure
 
@@ -230,7 +230,7 @@ Partial Public Module Custom
                 Return Byte2String(_CloseReason)
             End Get
             Set(ByVal Value As String)
-                _CloseReason = String2Byte(Value, 40)
+                _CloseReason = String2Byte(Value, 500)
             End Set
         End Property
 
