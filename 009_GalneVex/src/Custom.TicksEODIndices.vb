@@ -460,7 +460,8 @@ Partial Public Module Custom
         Public Property PercentChange() As Single
             Get
                 If _PercentChange = 0 Then
-                    Return _IndexValue / _ClosingIndex
+                    If _ClosingIndex = 0 Then Return 0
+                    Return (CDbl(_IndexValue) - _ClosingIndex) / _ClosingIndex * 100
                 Else
                     Return _PercentChange / 100
                 End If
