@@ -853,7 +853,7 @@ Partial Public Module Custom
             Dim strBuilderOb As New StringBuilder
             ' The leading comma leaves the first column for the log time.
             strBuilderOb.Append(",ReqType,Segment,OrdType,Token,ClientCode,OrdReqCode,LOI,BOI,BrOrdTime,LSI,StratID,Status,QtyType,Qty,MktLot,")
-            strBuilderOb.AppendLine("Price,Message,ExPL,ExerOrd,SecID,TerminalID,Retry,NNFField,ECIP,TrdQty,ClientType,PreMkt,ExchOrdID,Owner,ETS,PosnID")
+            strBuilderOb.AppendLine("Price,Message,ExPL,ExerOrd,SecID,TerminalID,Retry,NNFField,ECIP,TrdQty,ClientType,PreMkt,Owner,ETS,PosnID")
             Return strBuilderOb.ToString
         End Function
 
