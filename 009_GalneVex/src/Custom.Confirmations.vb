@@ -761,7 +761,7 @@ Partial Public Module Custom
             Dim lSB As New System.Text.StringBuilder
             lSB.Append(",ReqType,Segment,OrdType,Token,OrdQty,TrdQty,PendQty,TrdPrice,ClientCode,")
             lSB.Append("OrdReqCode,StratID,BOI,EOI,TrdID,")
-            lSB.Append("ExchTrdTime,UpdOrdTime,WithSL,ExPL,ProdType,SecID,IMOrdID,IMTradeID,PreOpen,")
+            lSB.Append("ExchTrdTime,UpdOrdTime,AtMarket,WithSL,ExPL,SecID,IMOrdID,IMTradeID,PreOpen,")
             lSB.Append("ECIP,TerminalID,NNFField,")
             lSB.AppendLine("BrokerReqID,Status,BrokerReqTime,Reason,SpdOrd,Owner")
             Return lSB.ToString
@@ -1000,9 +1000,9 @@ Partial Public Module Custom
 
         Public Function Header() As String
             Dim lSB As New System.Text.StringBuilder
-            lSB.Append(",ReqType,Segment,OrdType,Token,QtyType,Qty,DiscQty,MktLot,Price,ClientCode,")
+            lSB.Append(",ReqType,Segment,Leg1OrdType,Leg2OrdType,Leg1Token,Leg2Token,QtyType,Qty,DiscQty,MktLot,Price,ClientCode,")
             lSB.Append("OrdReqCode,StratID,BOI,EOI,ExchOrdTime,")
-            lSB.AppendLine("ExchReplyCd,ErrCode,Status,Msg,ExPl,SecID,IMOrdID,Leg,TerminalID,TIF,ValDt,TrigPr,NNFField,MsgDwnld,TrdQty")
+            lSB.AppendLine("ExchReplyCd,ErrCode,Status,Msg,ExPl,SecID,IMOrdID,Leg,TerminalID,TIF,ValDt,TrigPr,NNFField")
             Return lSB.ToString
         End Function
     End Structure
