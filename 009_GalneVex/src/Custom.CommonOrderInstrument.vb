@@ -244,9 +244,8 @@ Partial Public Module Custom
         Public Property OldClientCode() As String
             Get
                 ' Unlike the other text getters, this one returns "" when the array was never
-                ' assigned. It also does not trim, so the padding spaces written by the setter
-                ' stay on the value.
-                If Not IsNothing(_OldClientCode) Then Return System.Text.Encoding.ASCII.GetString(_OldClientCode).Replace(vbNullChar, "") Else Return ""
+                ' assigned. Like them, it trims the padding spaces written by the setter.
+                If Not IsNothing(_OldClientCode) Then Return Trim(System.Text.Encoding.ASCII.GetString(_OldClientCode).Replace(vbNullChar, "")) Else Return ""
             End Get
             Set(ByVal value As String)
                 _OldClientCode = System.Text.Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
@@ -358,9 +357,9 @@ Partial Public Module Custom
         End Function
         Public Overrides Function ToString() As String
             Dim s As New System.Text.StringBuilder
-            ' The data line carries the same literal "TP." and "SL." prefixes, so its columns stay
-            ' aligned with Header.
-            s.Append(Entry.ToString()).Append(",").Append("TP.").Append(TP.ToString()).Append(",").Append("SL.").Append(SL.ToString()).Append(",")
+            ' The prefixes in Header add no columns, so the data line without them stays aligned
+            ' with Header.
+            s.Append(Entry.ToString()).Append(",").Append(TP.ToString()).Append(",").Append(SL.ToString()).Append(",")
             ' IsTrlSL prints as Y/N, but the three Chgd flags below print as True/False. Parsers
             ' of this line must accept both forms.
             s.Append(IIf(isTrailingSL, "Y", "N").ToString).Append(",").Append(TrlSL).Append(",").Append(EntryChgd).Append(",")
