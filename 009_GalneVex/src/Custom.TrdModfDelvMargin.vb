@@ -519,7 +519,7 @@ Partial Public Module Custom
                 ' Only ledger, PDHV and RecPay are multiplied by MgnMult; Adhoc and PL are added
                 ' once. Example: raw 100000 + 0 + 0 with MgnMult 1.5, Adhoc 5000 and PL -2000
                 ' gives (150000 + 5000 - 2000) / 100 = 1530.
-                Return ((_LedBal + _PDHV + _RecPay) * MgnMult + _Adhoc + _PL) / 100F
+                Return ((_LedBal + _PDHV + _RecPay) * (If(_MgnMult = 0, 100, _MgnMult) / 100) + _Adhoc + _PL) / 100
             End Get
         End Property
 
