@@ -126,7 +126,7 @@ Public Module ErrorList
         ''' </summary>
         NNF_REQUESTS_EXCEEDED = 16417
         INVALID_AUCTION_INQUIRY = 16430
-        NO_BUY_BACK_RUNNING = 16286
+        NO_BUY_BACK_RUNNING = 16534
         NOT_YOUR_FILL = 16015
         ORDER_NOT_FOUND = 16060
         ACCOUNT_MANDATORY = 16450
@@ -487,7 +487,7 @@ Public Module ErrorList
         {16056, "OE_PROGRAM_ERROR", "Program error."},
         {16086, "e$dup_trd_cxl_request", "Duplicate trade cancel request."},
         {16098, "ERR_INVALID_BUYER_USER_ID", "Invalid trader ID for buyer."},
-        {16099, "ERR_INVALID_SELLER_USER_ID", "Invalid trader ID for buyer."},
+        {16099, "ERR_INVALID_SELLER_USER_ID", "Invalid trader ID for seller."},
         {16100, "e$invalid_version", "Your system version has not been updated."},
         {16104, "OE_SYSTEM_ERROR", "System could not complete your transaction - Admin notified."},
         {16134, "ERR_USER_DISABLED", "This Dealer is disabled. Please call the Exchange"},
@@ -683,7 +683,8 @@ Public Module ErrorList
     {16004, "ERR_USER_ALREADY_SIGNED_ON", "User already signed on."},
     {16006, "ERR_INVALID_SIGNON", "Invalid sign-on, Please try again."},
     {16007, "ERR_SIGNON_NOT_POSSIBLE", "Signing on to the trading system is restricted. Please try later on."},
-    {16012, "ERR_INVALID_SYMBOL", "Invalid symbol/series. ERR_INVALID_ORDER_NUMBER 16013 Invalid order number"},
+    {16012, "ERR_INVALID_SYMBOL", "Invalid symbol/series."},
+    {16013, "ERR_INVALID_ORDER_NUMBER", "Invalid order number"},
     {16015, "NOT_YOUR_FILL", "Invalid trade cancel request."},
     {16035, "ERR_SECURITY_NOT_AVAILABLE", "Security is unavailable for trading at this time. Please try later."},
     {16041, "ERR_INVALID_BROKER_OR_BRANCH", "Trading Member does not exist in the system."},
