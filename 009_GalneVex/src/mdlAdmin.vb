@@ -76,7 +76,7 @@ Public Module mdlAdmin
 
     Public Function GetValue(ByVal _Value As Long) As Double
         Try
-            Return CSng(_Value / 100.0R)
+            Return CDbl(_Value / 100.0R)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -3017,7 +3017,7 @@ Public Module mdlAdmin
 
     Public Structure FileDetail
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=100)> Private _Name() As Byte
-        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=5)> Public DirectoryType As DirType
+        Public DirectoryType As DirType
         Public _CreateDateTime As Int32
         Public _ModifiedTime As Int32
         Public Property Name() As String
@@ -4081,7 +4081,7 @@ Public Module mdlAdmin
                 Return Trim(System.Text.Encoding.ASCII.GetString(_Symbol).Replace(vbNullChar, ""))
             End Get
             Set(ByVal Value As String)
-                _Symbol = System.Text.Encoding.ASCII.GetBytes(Value.PadRight(11).Remove(10))
+                _Symbol = System.Text.Encoding.ASCII.GetBytes(Value.PadRight(51).Remove(50))
             End Set
         End Property
     End Structure
