@@ -853,9 +853,8 @@ Partial Public Module mdlBCStructures
         <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValArray, SizeConst:=12)> Private _ClientId As Byte()
         Public Property ClientId() As String
             Get
-                ' Only Trim is applied here, so NUL bytes in the buffer stay in the returned
-                ' string.
-                Return Trim(System.Text.Encoding.ASCII.GetString(_ClientId))
+                ' NUL bytes are removed from the buffer before Trim, as in the other getters.
+                Return Trim(System.Text.Encoding.ASCII.GetString(_ClientId).Replace(vbNullChar, ""))
             End Get
             Set(ByVal Value As String)
                 _ClientId = System.Text.Encoding.ASCII.GetBytes(Value.PadRight(13).Remove(12))
