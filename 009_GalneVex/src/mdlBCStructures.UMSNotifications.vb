@@ -540,9 +540,8 @@ Partial Public Module mdlBCStructures
                 Return Me._TotCollateral / 100
             End Get
             Set(ByVal Value As Single)
-                ' The backing field is Int64, but CInt limits what the setter can store to the
-                ' Integer range. Amounts above about 21,474,836.47 throw OverflowException.
-                Me._TotCollateral = CInt(Value * 100)
+                ' The backing field is Int64, and CLng stores the scaled amount in that range.
+                Me._TotCollateral = CLng(Value * 100)
             End Set
         End Property
 
@@ -551,7 +550,7 @@ Partial Public Module mdlBCStructures
                 Return Me._UtilCollateral / 100
             End Get
             Set(ByVal Value As Single)
-                Me._UtilCollateral = CInt(Value * 100)
+                Me._UtilCollateral = CLng(Value * 100)
             End Set
         End Property
 
@@ -560,7 +559,7 @@ Partial Public Module mdlBCStructures
                 Return Me._UnutilCollateral / 100
             End Get
             Set(ByVal Value As Single)
-                Me._UnutilCollateral = CInt(Value * 100)
+                Me._UnutilCollateral = CLng(Value * 100)
             End Set
         End Property
 
@@ -582,9 +581,9 @@ Partial Public Module mdlBCStructures
                 .Append(Me.UtilCollateral).Append(",").Append(Me.UnutilCollateral).Append(",").Append(Me.IncDec).Append(",").Append(Me.MemStatus).Append(",")
                 .Append(Me.SegType).Append(",").Append(Me.MemType).Append(",").Append(Me.Year).Append(",").Append(Me.Month).Append(",")
                 .Append(Me.Day).Append(",").Append(Me.Hour).Append(",").Append(Me.Minute).Append(",").Append(Me.Second).Append(",")
-                ' The detail line ends with a comma, and CapInfoNotif adds another after each
+                ' The detail line ends without a comma. CapInfoNotif adds one after each
                 ' detail.
-                .Append(Me.Message).Append(",")
+                .Append(Me.Message)
             End With
             Return strBuilder.ToString
         End Function
