@@ -65,8 +65,8 @@ Public Module mdlFIX
             ' Finds the checksum text "10=" and returns the position one past the SOH that ends
             ' it. That is the full length of the first message when sMsg holds several in a row.
             ' Example: "10=" at index 40 with its SOH at 46 gives 47.
-            Dim lBodyLenPos = sMsg.IndexOf(MsgTag.CheckSum & "=")
-            If Not lBodyLenPos = -1 Then
+            Dim lBodyLenPos = sMsg.IndexOf(cSOH & MsgTag.CheckSum & "=") + 1
+            If Not lBodyLenPos = 0 Then
                 Dim lBodyLenEndPos = sMsg.IndexOf(cSOH, lBodyLenPos) + 1
                 ' With no SOH after the checksum, IndexOf gives -1, the end becomes 0 and this
                 ' test fails. The function then falls through and returns 0, as it also does when
@@ -680,7 +680,7 @@ Public Module mdlFIX
             ' The day count since 1 January 1980 times 100000 puts the date in the leading digits,
             ' and Rnd fills the lower five. On day 15000 the result lies from about 1,500,000,000
             ' to 1,500,100,000. Uniqueness among IDs made on the same day rests on chance.
-            Return CInt(CSng(DateDiff(DateInterval.Day, DateSerial(1980, 1, 1), Now) * 100000 + 100000 * Rnd())).ToString
+            Return CInt(DateDiff(DateInterval.Day, DateSerial(1980, 1, 1), Now) * 100000 + 100000 * CDbl(Rnd())).ToString
         Catch ex As Exception
             ErrorLog(ex)
             Return String.Empty
