@@ -157,7 +157,7 @@ Public Module mdlIMStructures
             Dim i As Integer
             For i = 0 To sFlds.Length - 1
                 If sFlds(i).Contains("=") Then
-                    sValue = sFlds(i).Split("=")
+                    sValue = sFlds(i).Split(New Char() {"="c}, 2)
                     Select Case (CType(sValue(0), MsgTag))
                         Case MsgTag.TrdMatchID
                             ERep.ExecID = sValue(1)
@@ -474,8 +474,7 @@ Public Module mdlIMStructures
             iOffset += iSize
             Return System.Text.Encoding.ASCII.GetString(bytes)
         Catch ex As Exception
-            MsgBox(ex.ToString)
-            Return String.Empty
+            Throw
         End Try
     End Function
 
@@ -486,7 +485,7 @@ Public Module mdlIMStructures
             Dim cTransient As Byte
             Do
                 cTransient = RecdBytes(i + iOffset)
-                iSize += CType(iSize + CType(cTransient Xor &H80 Xor &H80, Byte) * 256 ^ i, UInt32)
+                iSize += CUInt(cTransient And &H7F) << (7 * i)
                 If ((cTransient And &H80) = 0) Then
                     Exit Do
                 End If
@@ -538,7 +537,8 @@ Public Module mdlIMStructures
             md.TotOffQty = BitConverter.ToSingle(RecdBytes, iOffset)
             iOffset += 4
         Catch ex As Exception
-            MsgBox(ex.ToString)
+            Call ErrorLog(ex)
+            Throw
         End Try
         Return md
     End Function
