@@ -3511,11 +3511,26 @@ Public Structure ResubmitforApprovalRejection
             Dim sbLine As New System.Text.StringBuilder
             sbLine.Append(BCAST_HEADER.ToString).Append(",").Append(InstrumentIdentifier).Append(",").Append(IndexFlag).Append(",")
             sbLine.Append(TotalQuantityTraded).Append(",").Append(LastTradedPrice).Append(",").Append(LastTradedQuantity).Append(",")
-            sbLine.Append(LastTradeTime).Append(",").Append(BestBuys.ToString).Append(",").Append(BestSells.ToString).Append(",")
+            sbLine.Append(LastTradeTime).Append(",").Append(LevelsStr(BestBuys)).Append(",").Append(LevelsStr(BestSells)).Append(",")
             sbLine.Append(TotalBuyQuantity).Append(",").Append(TotalSellQuantity).Append(",").Append(ClosePrice).Append(",")
             sbLine.Append(OpenPrice).Append(",").Append(HighPrice).Append(",").Append(LowPrice).Append(",").Append(BuyBackIndicatorFlag).Append(",")
             sbLine.Append(OpenInterest.ToString).Append(",").Append(TotalTrades).Append(",").Append(HighestPriceEver).Append(",")
             sbLine.Append(LowestPriceEver).Append(",").Append(TotalTradedValue)
+            Return sbLine.ToString
+        End Function
+
+        ''' <summary>
+        ''' Lists the depth levels in braces, each level printed through its own ToString.
+        ''' </summary>
+        Private Shared Function LevelsStr(ByVal levels() As ORDERBYPRICE) As String
+            Dim sbLine As New System.Text.StringBuilder
+            sbLine.Append("{")
+            If levels IsNot Nothing Then
+                For Each level As ORDERBYPRICE In levels
+                    sbLine.Append(level.ToString).Append(",")
+                Next
+            End If
+            sbLine.Append("}")
             Return sbLine.ToString
         End Function
 
