@@ -980,7 +980,7 @@ Partial Public Module mdlNCStructures
 #Region " BC-CA_MW (4304) "
 
     ''' <summary>
-    ''' Call auction market watch: header, count, then the CA_MW_NC record.
+    ''' Call auction market watch: header, count, then five CA_MW_NC records.
     ''' </summary>
     <StructLayout(LayoutKind.Sequential, Pack:=2)> _
     Public Structure BROADCAST_CA_MW_NC
@@ -990,7 +990,7 @@ Partial Public Module mdlNCStructures
         Private _NumberOfRecords As Int16
 
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=5)> _
-        Public MarketWatchBroadcast As CA_MW_NC
+        Public MarketWatchBroadcast As CA_MW_NC()
 
         Public Property NumberOfRecords() As Int16
             Get
@@ -1251,7 +1251,7 @@ Partial Public Module mdlNCStructures
                 Return BitConverter.Int64BitsToDouble(IPAddress.NetworkToHostOrder(Me._MarketCapitalisation))
             End Get
             Set(ByVal Value As Double)
-                Me._MarketCapitalisation = IPAddress.HostToNetworkOrder(CType(Value * 100, Int64))
+                Me._MarketCapitalisation = IPAddress.HostToNetworkOrder(BitConverter.DoubleToInt64Bits(Value))
             End Set
         End Property
 
