@@ -356,9 +356,8 @@ Partial Public Module mdlNCStructures
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=26)> Private _BrokerName() As Byte
         Public Property UserId() As Integer
             Get
-                ' The getter narrows to Short, so only ids from -32768 to 32767 come back as they
-                ' were set.
-                Return CShort(Net.IPAddress.NetworkToHostOrder(_UserId))
+                ' The getter returns the full Integer id, as it was set.
+                Return Net.IPAddress.NetworkToHostOrder(_UserId)
             End Get
             Set(ByVal value As Integer)
                 _UserId = Net.IPAddress.HostToNetworkOrder(value)
@@ -532,7 +531,7 @@ Partial Public Module mdlNCStructures
         <MarshalAs(UnmanagedType.ByValArray, SizeConst:=26)> Private _BrokerName() As Byte
         Public Property UserId() As Integer
             Get
-                Return CShort(Net.IPAddress.NetworkToHostOrder(_UserId))
+                Return Net.IPAddress.NetworkToHostOrder(_UserId)
             End Get
             Set(ByVal value As Integer)
                 _UserId = Net.IPAddress.HostToNetworkOrder(value)
