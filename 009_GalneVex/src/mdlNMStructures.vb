@@ -3180,7 +3180,7 @@ Public Module mdlNMStructures
                 Return Trim(System.Text.Encoding.ASCII.GetString(_Reserved))
             End Get
             Set(ByVal Value As String)
-                _Reserved = System.Text.Encoding.ASCII.GetBytes(Value.PadRight(2).Remove(1))
+                _Reserved = System.Text.Encoding.ASCII.GetBytes(Value.PadRight(25).Remove(24))
             End Set
         End Property
         Public Property BroadcastMessageLength() As Short
@@ -3766,7 +3766,7 @@ Public Module mdlNMStructures
                 Return Trim(System.Text.Encoding.ASCII.GetString(_CreditRating))
             End Get
             Set(ByVal Value As String)
-                _CreditRating = System.Text.Encoding.ASCII.GetBytes(Value.PadRight(26).Remove(25))
+                _CreditRating = System.Text.Encoding.ASCII.GetBytes(Value.PadRight(13).Remove(12))
             End Set
         End Property
         Public Property IssueRate() As Short
