@@ -2674,7 +2674,7 @@ Public Module mdlNSELStructures
         ''' </summary>
         Public Const NoofRecords As Short = 39
         <MarshalAs(UnmanagedType.ByValArray, sizeconst:=NoofRecords, arraySubType:=UnmanagedType.Struct)> _
-        Private MessageData As BCASTSERVERINFODETAILS_NSEL
+        Private MessageData() As BCASTSERVERINFODETAILS_NSEL
     End Structure
     ''' <summary>
     ''' Institutional trade acceptance. OrderNumber is a Long. ClearingMemberID, the two spread
