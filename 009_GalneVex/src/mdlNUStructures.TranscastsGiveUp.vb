@@ -626,7 +626,7 @@ Partial Public Module mdlNUStructures
     <StructLayout(LayoutKind.Sequential, Pack:=2)> Public Structure MS_SECURITY_STATUS_UPDATE_INFO_NU
         <MarshalAs(UnmanagedType.Struct)> Public BCAST_HEADER As BCAST_HEADER_NU
         Public Const cNoOfRecs As Short = 35
-        <MarshalAs(UnmanagedType.ByValArray, sizeconst:=cNoOfRecs)> Public TOKEN_AND_ELIGIBILITY As TOKEN_AND_ELIGIBILITY_NU
+        <MarshalAs(UnmanagedType.ByValArray, sizeconst:=cNoOfRecs)> Public TOKEN_AND_ELIGIBILITY() As TOKEN_AND_ELIGIBILITY_NU
     End Structure
 
     ''' <summary>
