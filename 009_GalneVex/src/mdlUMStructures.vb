@@ -128,7 +128,7 @@ Public Module mdlUMStructures
             End Get
             Set(ByVal Value As DateTime)
                 ' Subtracts the same 19800 s that the getter adds.
-                _MsgTimeStamp = SecondsFrom1980(Value) - 19800
+                _MsgTimeStamp = SecondsFrom1970(Value) - 19800
             End Set
         End Property
 
@@ -162,7 +162,7 @@ Public Module mdlUMStructures
                 Return SecondsFrom1970toDt(_MsgTimeStamp + 19800)
             End Get
             Set(ByVal Value As DateTime)
-                _MsgTimeStamp = SecondsFrom1980(Value) - 19800
+                _MsgTimeStamp = SecondsFrom1970(Value) - 19800
             End Set
         End Property
     End Structure
@@ -772,7 +772,7 @@ Public Module mdlUMStructures
                 Return DateAdd(DateInterval.Year, -10, ms2dt(_LoginTime + 19800000))
             End Get
             Set(ByVal value As DateTime)
-                _LoginTime = dt2ms(value) - 19800
+                _LoginTime = dt2ms(DateAdd(DateInterval.Year, 10, value)) - 19800000
             End Set
         End Property
 
