@@ -91,10 +91,10 @@ Partial Public Module mdlBusLogic
             ReDim arrTMP(MaxT)
             ' Values start at index n. Earlier slots stay 0.
             For idx = n To MaxT
-                ' Percent change of this bar's range against the previous bar's, divided by this
-                ' bar's range. Example: 2.0 then 2.5 gives (2.5-2.0)/2.5*100 = 20. A zero range
-                ' gives a Single infinity or NaN, not an exception.
-                arrTMP(idx) = (arrTMP1(idx) - arrTMP1(idx - 1)) / arrTMP1(idx) * 100
+                ' Percent change of this bar's smoothed range against the previous bar's, divided by
+                ' this bar's smoothed range. Example: 2.0 then 2.5 gives (2.5-2.0)/2.5*100 = 20. A
+                ' zero range gives a Single infinity or NaN, not an exception.
+                arrTMP(idx) = (arrTMP2(idx) - arrTMP2(idx - 1)) / arrTMP2(idx) * 100
             Next idx
             CalcCHV = arrTMP
         Catch ex As Exception
@@ -144,6 +144,7 @@ Partial Public Module mdlBusLogic
             Dim idx As Integer
 
             dTR = Ticks(0).High - Ticks(0).Low
+            dTR = CType(100 * (dTR / Ticks(0).Close), Single)
             aSum = dTR
             For i = 1 To n - 1
                 dTR = GetDailyTR(Ticks(i).High, Ticks(i).Low, Ticks(i - 1).Close)
