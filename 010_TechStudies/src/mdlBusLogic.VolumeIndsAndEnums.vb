@@ -143,7 +143,7 @@ Partial Public Module mdlBusLogic
                 If Ticks(i).Close > Ticks(i - 1).Close Then
                     WAD += Ticks(i).Close - Math.Min(Ticks(i).Low, Ticks(i - 1).Close)
                 ElseIf Ticks(i).Close < Ticks(i - 1).Close Then
-                    WAD += Math.Max(Ticks(i).High, Ticks(i - 1).Close) - Ticks(i).Close
+                    WAD += Ticks(i).Close - Math.Max(Ticks(i).High, Ticks(i - 1).Close)
                 End If
                 arrWAD(i) = WAD
             Next
