@@ -166,11 +166,11 @@ Partial Public Module mdlBusLogic
             With Ticks(0)
                 ' Close location value, from -1 at the low to +1 at the high, times volume.
                 ' Example: high 10, low 8, close 9.5 and volume 1000 give (1.5-0.5)/2*1000 = 500.
-                arrAD(0) = CLng((.Close - .Low - (.High - .Close)) / (.High - .Low) * .Vol)
+                arrAD(0) = If(.High = .Low, 0, CLng((.Close - .Low - (.High - .Close)) / (.High - .Low) * .Vol))
             End With
             For idx = 1 To Ticks.GetUpperBound(0)
                 With Ticks(idx)
-                    lAD = CLng((.Close - .Low - (.High - .Close)) / (.High - .Low) * .Vol)
+                    lAD = If(.High = .Low, 0, CLng((.Close - .Low - (.High - .Close)) / (.High - .Low) * .Vol))
                 End With
                 ' Running total, so each entry is the cumulative A/D line.
                 arrAD(idx) = arrAD(idx - 1) + lAD
@@ -200,9 +200,9 @@ Partial Public Module mdlBusLogic
 
             ReDim arrRet(Ticks.GetUpperBound(0))
             arrAD = CalcAD(Ticks)
-            ' Sums n entries of the cumulative A/D line and n raw volumes, for bars 0 to n-1.
+            ' Sums n per-bar A/D values and n raw volumes, for bars 0 to n-1.
             For idx = 0 To n - 1
-                lSumAD += arrAD(idx)
+                lSumAD += arrAD(idx) - If(idx > 0, arrAD(idx - 1), 0)
                 lSumVol += Ticks(idx).Vol
             Next idx
             ' Option Strict is off here, so Long / Long gives a Double that is stored as a Single.
@@ -212,7 +212,7 @@ Partial Public Module mdlBusLogic
             For idx = n To MaxT
                 ' Slides the window by adding bar idx and dropping bar idx-n, which keeps exactly
                 ' n bars in each sum.
-                lSumAD += arrAD(idx) - arrAD(idx - n)
+                lSumAD = arrAD(idx) - arrAD(idx - n)
                 lSumVol += Ticks(idx).Vol - Ticks(idx - n).Vol
                 arrRet(idx) = lSumAD / lSumVol
             Next idx
@@ -320,7 +320,7 @@ Partial Public Module mdlBusLogic
                     ' Reached only when none of the four checked values is 0. A skipped bar leaves
                     ' 0 in OutVal, AvgUp and AvgDn, and the next bar's smoothing starts from those
                     ' zeros.
-                    SignificanceFx = AvgPrice(idx) - (AvgPrice(idx - 1) / Min(AvgPrice(idx), AvgPrice(idx - 1)))
+                    SignificanceFx = (AvgPrice(idx) - AvgPrice(idx - 1)) / Min(AvgPrice(idx), AvgPrice(idx - 1))
                     ' Volume of this bar relative to its average.
                     RangeU = Ticks(idx).Vol / AvgLow(idx)
                     k = (AvgPrice(idx) * 3) / Spread
