@@ -532,7 +532,7 @@ Partial Public Module mdlBusLogic
                 Next
                 ' The efficiency ratio is net move divided by the sum of bar-to-bar moves, so it
                 ' lies in 0..1. A straight trend gives 1 and choppy prices give near 0.
-                dER = Math.Abs(sngChange / dVolatility)
+                If dVolatility = 0 Then dER = 0 Else dER = Math.Abs(sngChange / dVolatility)
                 ' The constant is squared. With p = 2 and q = 31, the fast rate is 0.667 and the
                 ' slow rate is 0.0625, so the constant ranges from 0.0039 (ER 0) to 0.444 (ER 1).
                 dSC = (dER * (dFast - dSlow) + dSlow) ^ 2
