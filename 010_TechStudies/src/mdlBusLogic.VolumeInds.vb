@@ -137,7 +137,9 @@ Partial Public Module mdlBusLogic
                 ' Volume is scaled by |2*(range/cumulative - 1)|, signed by the trend, and
                 ' multiplied by 100. Example: range 2, cumulative 4, volume 1000 and trend +1 give
                 ' 100000.
-                arrVPT(idx) = CType(Ticks(idx).Vol * Abs(2 * (arrCt(idx) / arrCM(idx) - 1)) * arrTM(idx) * 100, Long)
+                If arrCM(idx) <> 0 Then
+                    arrVPT(idx) = CType(Ticks(idx).Vol * Abs(2 * (arrCt(idx) / arrCM(idx) - 1)) * arrTM(idx) * 100, Long)
+                End If
             Next idx
             arr1 = CalcEMA(arrVPT, n1, -1, False, True)
             arr2 = CalcEMA(arrVPT, n2, -1, False, True)
@@ -234,14 +236,14 @@ Partial Public Module mdlBusLogic
         Try
             Dim arrOBV() As Long
             Dim LastSign As Integer
-            ' idx is a Short, so the series must have at most 32768 bars.
-            Dim idx As Short
+            ' idx is an Integer, so it covers every bar of the series.
+            Dim idx As Integer
 
             ReDim arrOBV(Ticks.GetUpperBound(0))
             ' Starts from bar 0's volume, with LastSign starting up.
             arrOBV(0) = Ticks(0).Vol
             LastSign = 1
-            For idx = 1 To CType(Ticks.GetUpperBound(0), Short)
+            For idx = 1 To Ticks.GetUpperBound(0)
                 arrOBV(idx) = arrOBV(idx - 1)
                 If Ticks(idx)(HLC) > Ticks(idx - 1)(HLC) Then
                     arrOBV(idx) += Ticks(idx).Vol : LastSign = 1
