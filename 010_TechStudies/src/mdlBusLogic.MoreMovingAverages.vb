@@ -19,7 +19,9 @@ Partial Public Module mdlBusLogic
                 Dim N1 As Single = CalcSlope(Ticks, o1, o2 - 1)
                 Dim N2 As Single = CalcSlope(Ticks, o2, e)
                 Dim N3 As Single = CalcSlope(Ticks, o1, e)
-                Dim D As Single = (Math.Log(N1 + N2) - Math.Log(N3)) / Math.Log(2)
+                ' A flat window has no range and is treated as D = 1.
+                Dim D As Single = 1.0F
+                If N3 > 0 Then D = (Math.Log(N1 + N2) - Math.Log(N3)) / Math.Log(2)
                 ' D = 1 gives alpha = 1, which follows the close, and D = 2 gives exp(-4.6), about
                 ' 0.01.
                 Dim alpha As Single = Math.Exp(-4.6 * (D - 1.0!))
@@ -349,7 +351,9 @@ Partial Public Module mdlBusLogic
                 Dim N1 As Single = CalcSlope(Ticks, iM, iH - 1)
                 Dim N2 As Single = CalcSlope(Ticks, iH, E2)
                 Dim N3 As Single = CalcSlope(Ticks, iM, E2)
-                Dim D2 As Single = (Math.Log(N1 + N2) - Math.Log(N3)) / Math.Log(2)
+                ' A flat window has no range and is treated as D2 = 1.
+                Dim D2 As Single = 1.0F
+                If N3 > 0 Then D2 = (Math.Log(N1 + N2) - Math.Log(N3)) / Math.Log(2)
                 Dim lamda As Single = Math.Log(2 / (q + 1))
                 Dim ed2 As Single = Math.Exp(lamda * (D2 - 1))
                 ' D2 = 1 gives ed2 = 1, w = 1, c = p and k = 2 / (p + 1). D2 = 2 gives ed2 = 2 /
