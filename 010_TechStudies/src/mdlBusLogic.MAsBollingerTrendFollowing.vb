@@ -516,14 +516,14 @@ Partial Public Module mdlBusLogic
             Dim aAF() As Single = New Single(nMax) {}
             Dim T() As Single = New Single(nMax) {}
 
-            ' Bars 0 to 3 seed the first stop with their lowest low and HP with their highest
-            ' high. T(2) = 1 starts the series as an uptrend.
+            ' Bars 0 to 2 seed the first stop with their lowest low, and bars 0 to 3 seed HP with
+            ' their highest high. T(2) = 1 starts the series as an uptrend.
             Dim i As Integer = 3
             EP(i) = Ticks(0).Low
             HP(i) = Ticks(0).High
             T(i - 1) = 1
             For j As Integer = 1 To 3
-                If Ticks(j).Low < EP(i) Then EP(i) = Ticks(j).Low
+                If j < 3 AndAlso Ticks(j).Low < EP(i) Then EP(i) = Ticks(j).Low
                 If Ticks(j).High > HP(i) Then HP(i) = Ticks(j).High
             Next
             aAF(i) = af 'Formula 7-8
