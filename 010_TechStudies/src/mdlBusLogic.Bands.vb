@@ -604,18 +604,18 @@ Finish:
 
             ' calculate the average ranges
             '-----------------------------------------------------------'Calculate the ATR of the input data
-            ATR = CalcATR(Ticks, n)
+            ATR = CalcATR(Ticks, nATR)
 
             ' output array
             '--------------------------------------------------------------------------------'Array to store the results
             Dim ATRChan(EMAvals.GetUpperBound(0), 2) As Single
-            ' The channel is 2 ATR wide on each side, and the ATR is taken over n bars. Rows start
-            ' at 0, so warm-up rows carry whatever CalcEMA and CalcATR return there. The row count
+            ' The channel is fac ATR wide on each side, and the ATR is taken over nATR bars. Rows start
+            ' once both the EMA and the ATR have values; warm-up rows stay 0. The row count
             ' follows the EMA array, not Ticks.
-            For Ix As Integer = 0 To EMAvals.GetUpperBound(0)
-                ATRChan(Ix, 0) = EMAvals(Ix) + 2 * ATR(Ix)    'Upper Band
+            For Ix As Integer = Math.Max(n, nATR) - 1 To EMAvals.GetUpperBound(0)
+                ATRChan(Ix, 0) = EMAvals(Ix) + fac * ATR(Ix)    'Upper Band
                 ATRChan(Ix, 1) = EMAvals(Ix)                  'Central Line
-                ATRChan(Ix, 2) = EMAvals(Ix) - 2 * ATR(Ix)    'Lower Band
+                ATRChan(Ix, 2) = EMAvals(Ix) - fac * ATR(Ix)    'Lower Band
             Next
             '-------------------------------------------------------------------'Return the arrays of values
 
