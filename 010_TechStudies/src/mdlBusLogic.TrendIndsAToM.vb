@@ -506,10 +506,10 @@ Partial Public Module mdlBusLogic
             'Get fisher transform of price
             ReDim Log1(Ticks.GetUpperBound(0))
             HHLL = GetHHLL(Ticks, 0, n - 1)
-            ' The window's high and low map the price onto -1..1 before the log. A flat window
-            ' (HHLL(0) = HHLL(1)) divides by zero, and a value of exactly ±1 makes the log
-            ' infinite. Both show up as NaN or Infinity rather than as an exception.
-            Value1 = 2 * (((Ticks(n - 1)(PriceType) - HHLL(1)) / (HHLL(0) - HHLL(1))) - 0.5)
+            ' The window's high and low re-centre the price, scaled as in the loop below, before
+            ' the log. A flat window (HHLL(0) = HHLL(1)) divides by zero, which shows up as NaN
+            ' or Infinity rather than as an exception.
+            Value1 = 0.66 * (((Ticks(n - 1)(PriceType) - HHLL(1)) / (HHLL(0) - HHLL(1))) - 0.5)
             Log1(n - 1) = CDbl(System.Math.Log((1 + Value1) / (1 - Value1)))
             For i = n To Ticks.GetUpperBound(0)
                 HHLL = GetHHLL(Ticks, i - n + 1, i)
