@@ -61,8 +61,8 @@ Partial Public Module mdlBusLogic
                 ' n - 1. With nEMA = 9 and n = 25, bars 17 to 41 are summed into bar 41.
                 fMassIndex(iFirst + n - 1) += fEMAEMAHL(I) / fEMAHL(I)
             Next
-            For J As Integer = iFirst + n - 1 To Ticks.GetUpperBound(0)
-                fMassIndex(J) += (fEMAEMAHL(J) / fEMAHL(J)) - (fEMAEMAHL(J - n + 1) / fEMAHL(J - n + 1))
+            For J As Integer = iFirst + n To Ticks.GetUpperBound(0)
+                fMassIndex(J) = fMassIndex(J - 1) + (fEMAEMAHL(J) / fEMAHL(J)) - (fEMAEMAHL(J - n) / fEMAHL(J - n))
             Next
 
             Return fMassIndex
@@ -357,7 +357,7 @@ Partial Public Module mdlBusLogic
                 Dim iLen As Integer = iEn - I + 1
                 ' The move from bar I's low to the last high is scaled by ATR times sqrt(length).
                 ' A 6-point move with ATR 1.5 over 4 bars gives 6 / (1.5 * 2) = 2.
-                fRWI = CType((Ticks(iEn).High - Ticks(I).Low) / (CType(alATR(iLen - 1), Single())(iLen - 1) * Math.Sqrt(iLen)), Single)
+                fRWI = CType((Ticks(iEn).High - Ticks(I).Low) / (CType(alATR(iLen - 1), Single())(iEn) * Math.Sqrt(iLen)), Single)
                 fMax = Math.Max(fMax, fRWI)
             Next
 
@@ -374,7 +374,7 @@ Partial Public Module mdlBusLogic
 
             For I As Integer = iSt To iEn
                 Dim iLen As Integer = iEn - I + 1
-                fRWI = CType((Ticks(I).High - Ticks(iEn).Low) / (CType(alATR(iLen - 1), Single())(iLen - 1) * Math.Sqrt(iLen)), Single)
+                fRWI = CType((Ticks(I).High - Ticks(iEn).Low) / (CType(alATR(iLen - 1), Single())(iEn) * Math.Sqrt(iLen)), Single)
                 fMax = Math.Max(fMax, fRWI)
             Next
 
@@ -424,7 +424,7 @@ Partial Public Module mdlBusLogic
             Dim fMA As Single() = CalcMA(MovAvg, Ticks, n1, eHLC.Close)
             Dim fTII(Ticks.GetUpperBound(0)) As Single
 
-            For I As Integer = n1 - 1 To n1 - 1 + n2
+            For I As Integer = n1 - 1 To n1 - 2 + n2
                 Dim fDev As Single = Ticks(I).Close - fMA(I)
                 If fDev > 0 Then
                     fPosSum += fDev
@@ -436,9 +436,9 @@ Partial Public Module mdlBusLogic
 
             ' fNegSum is never positive, so multiplying it by -1 turns it into a magnitude and the
             ' result runs from 0 to 100. A positive sum of 6 and a negative sum of -2 give 75.
-            fTII(n1 - 1 + n2) = 100 * fPosSum / (fPosSum + fNegSum * -1)
+            fTII(n1 - 2 + n2) = 100 * fPosSum / (fPosSum + fNegSum * -1)
 
-            For I As Integer = n1 + n2 To Ticks.GetUpperBound(0)
+            For I As Integer = n1 - 1 + n2 To Ticks.GetUpperBound(0)
                 Dim fDev As Single = Ticks(I).Close - fMA(I)
                 If fDev > 0 Then
                     fPosSum += fDev
@@ -531,7 +531,7 @@ Partial Public Module mdlBusLogic
 
             For I As Integer = 9 To Ticks.GetUpperBound(0)
                 Dim vtHHLL As Single() = GetHHLL(Ticks, I - 9, I)
-                fChgPt(I) = 100 * (Ticks(I).Close - (fMA1(I) + fMA2(I) + fMA3(I) + fMA4(I) + fMA5(I) + fMA6(I) + fMA7(I) + fMA8(I) + fMA9(I) + fMA10(I)) / 10 / (vtHHLL(0) - vtHHLL(1)))
+                fChgPt(I) = 100 * (Ticks(I).Close - (fMA1(I) + fMA2(I) + fMA3(I) + fMA4(I) + fMA5(I) + fMA6(I) + fMA7(I) + fMA8(I) + fMA9(I) + fMA10(I)) / 10) / (vtHHLL(0) - vtHHLL(1))
             Next
 
             Return fChgPt
@@ -602,9 +602,11 @@ Partial Public Module mdlBusLogic
                 If Not (bTrnUp = False AndAlso bTrnDown) AndAlso (Ticks(I).Low <= (1 - p) * HHLL(0)) Then
                     fReversals(I) = Ticks(I).Low
                     bTrnDown = True
+                    bTrnUp = False
                 ElseIf Not (bTrnDown = False AndAlso bTrnUp) AndAlso (Ticks(I).Low >= (1 + p) * HHLL(1)) Then
                     fReversals(I) = Ticks(I).High
                     bTrnUp = True
+                    bTrnDown = False
                 End If
             Next
 
