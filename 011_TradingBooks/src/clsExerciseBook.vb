@@ -8,11 +8,12 @@ Public Class clsExerciseBook
     Inherits clsReports
 
     ''' <summary>
-    ''' Set while a method works on dt and cleared on every exit path. Every method except
-    ''' GetAllRecs waits in a loop until it is False, so a path that left it True would stall
+    ''' Set while a method works on dt and cleared on every exit path. Every method from Add
+    ''' to GetAllRecs waits in a loop under m_oBookLock until it is False, so a path that left it True would stall
     ''' all later calls.
     ''' </summary>
     Private m_bInProcess As Boolean = False
+    Private ReadOnly m_oBookLock As New Object
 
     Sub New(ByVal sPath As String)
         MyBase.New(sPath & "\ExerciseBook.dat")
@@ -23,10 +24,12 @@ Public Class clsExerciseBook
         Dim drRow As DataRow
 
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            SyncLock m_oBookLock
+                While m_bInProcess
+                    Thread.Sleep(1)
+                End While
+                m_bInProcess = True
+            End SyncLock
 
             ' The row is added before any value is set, so if a later line throws (for example
             ' Substring on an empty strOrderType), the partly filled row stays in the table.
@@ -72,10 +75,12 @@ Public Class clsExerciseBook
         Dim OrderReq As OrderRequest
 
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            SyncLock m_oBookLock
+                While m_bInProcess
+                    Thread.Sleep(1)
+                End While
+                m_bInProcess = True
+            End SyncLock
 
             ' Matches only rows still at the broker stage, identified by LocalOrderID and
             ' ClientCode. After the exchange stage the rows are found by BrokerOrderID
@@ -123,10 +128,12 @@ Public Class clsExerciseBook
         Dim drRow() As DataRow
 
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            SyncLock m_oBookLock
+                While m_bInProcess
+                    Thread.Sleep(1)
+                End While
+                m_bInProcess = True
+            End SyncLock
 
             sFilter = "LocalOrderID='" & stRecd.LocalOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND Status='Sent to Broker'"
             drRow = dt.Select(sFilter)
@@ -158,10 +165,12 @@ Public Class clsExerciseBook
         Dim OrderReq As OrderRequest
 
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            SyncLock m_oBookLock
+                While m_bInProcess
+                    Thread.Sleep(1)
+                End While
+                m_bInProcess = True
+            End SyncLock
 
             sFilter = "LocalOrderID='" & stRecd.LocalOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Received by Broker')"
             drRow = dt.Select(sFilter)
@@ -212,10 +221,12 @@ Public Class clsExerciseBook
         Dim drRow() As DataRow
 
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            SyncLock m_oBookLock
+                While m_bInProcess
+                    Thread.Sleep(1)
+                End While
+                m_bInProcess = True
+            End SyncLock
 
             ' From this stage on, rows are keyed by BrokerOrderID and ClientCode.
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND Status='Forwarded to Exchange Connector'"
@@ -247,10 +258,12 @@ Public Class clsExerciseBook
         Dim OrderReq As OrderRequest
 
         Try
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            SyncLock m_oBookLock
+                While m_bInProcess
+                    Thread.Sleep(1)
+                End While
+                m_bInProcess = True
+            End SyncLock
 
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Forwarded to Exchange Connector' OR Status='Sent to Exchange')"
             drRow = dt.Select(sFilter)
@@ -301,11 +314,19 @@ Public Class clsExerciseBook
 
     Public Function GetAllRecs() As DataRow()
         Try
+            SyncLock m_oBookLock
+                While m_bInProcess
+                    Thread.Sleep(1)
+                End While
+                m_bInProcess = True
+            End SyncLock
             ' Select with no filter returns every row; an empty array is returned on error.
             Return dt.Select
         Catch ex As Exception
             ErrorLog(ex)
             Return New DataRow() {}
+        Finally
+            m_bInProcess = False
         End Try
     End Function
 
@@ -368,13 +389,15 @@ Public Class clsExerciseBook
 
     ''' <summary>
     ''' Copies each Old* column back over its live column and mirrors the result into OrdReq. If
-    ''' an Old* value is DBNull (Add sets only OldOrderQty), the CInt or CSng conversion below
-    ''' throws after the row is already overwritten, so the exception is logged and OrdReq is
-    ''' left partly updated.
+    ''' an Old* value is DBNull (Add sets only OldOrderQty), nothing is restored and both the
+    ''' row and OrdReq are left as they were.
     ''' </summary>
     Public Sub GetBackEarlierOrderValues(ByRef dr As DataRow, ByRef OrdReq As OrderRequest, Optional ByVal bChgBOI As Boolean = True)
         Try
             With dr
+                If .IsNull("OldOrderStatus") OrElse .IsNull("OldOrderQty") OrElse .IsNull("OldDiscQty") OrElse .IsNull("OldRate") _
+                    OrElse .IsNull("OldPendQty") OrElse .IsNull("OldWithSL") OrElse .IsNull("OldTriggerRate") _
+                    OrElse (bChgBOI AndAlso .IsNull("OldBrokerOrderId")) Then Exit Sub
                 .Item("Status") = .Item("OldOrderStatus")
                 .Item("OrderQty") = .Item("OldOrderQty")
                 .Item("DiscQty") = .Item("OldDiscQty")
