@@ -31,6 +31,33 @@ Public Class clsOrderBook
     End Property
 
     Private m_bInProcess As Boolean = False
+    Private ReadOnly m_oInProcessLock As New Object
+
+    ''' <summary>
+    ''' Waits until no other update holds m_bInProcess, then takes it.
+    ''' </summary>
+    Private Sub EnterProcess()
+        Do
+            SyncLock m_oInProcessLock
+                If Not m_bInProcess Then
+                    m_bInProcess = True
+                    Exit Sub
+                End If
+            End SyncLock
+            Thread.Sleep(1)
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' Keeps the rows whose Rate equals the given rate.
+    ''' </summary>
+    Private Shared Function RowsAtRate(ByVal drs As DataRow(), ByVal sngRate As Single) As DataRow()
+        Dim lst As New System.Collections.Generic.List(Of DataRow)
+        For Each dr As DataRow In drs
+            If Not dr.IsNull("Rate") AndAlso CSng(dr.Item("Rate")) = sngRate Then lst.Add(dr)
+        Next
+        Return lst.ToArray()
+    End Function
 
     ''' <summary>
     ''' The book file name is fixed under sPath, and the columns are built after the base class
@@ -56,10 +83,7 @@ Public Class clsOrderBook
             ' Every update spins on this flag until no other update holds it, then takes it.
             ' Each exit path, including the Catch, clears it again so later calls do not wait
             ' forever.
-            While (m_bInProcess = True)
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess()
             Dim dr As DataRow
             If stOrderPacket.ReqType = eRequestType.Place Then
                 ' The new row is added to the table before its fields are filled, and
@@ -180,10 +204,7 @@ Public Class clsOrderBook
     Public Function Add(ByVal sClCd As String, _
                         ByVal stOrdPktDet As OrderRequest) As DataRow
         Try
-            While (m_bInProcess = True)
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess()
             Dim dr As DataRow
             Dim drs As DataRow()
             ' BrokerOrderID is a UInt64 column, so the id is compared as a number without
@@ -269,10 +290,7 @@ Public Class clsOrderBook
                                      ByRef dr1 As DataRow, _
                                      ByVal sSymbol As String) As String
         Try
-            While (m_bInProcess = True)
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess()
             ' Only orders still waiting on the broker or the exchange connector can be
             ' rejected here. A row in any later state is left alone and an empty string is
             ' returned.
@@ -316,10 +334,7 @@ Public Class clsOrderBook
                                        ByRef dr1 As DataRow, _
                                        ByVal sSymbol As String) As String
         Try
-            While (m_bInProcess = True)
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess()
             ' Matches only rows still in 'Sent to Broker', so a repeated acknowledgement after
             ' a later state has no effect.
             Dim sMsgStr As String = "LocalOrderID='" & stRecd.LocalOrderID.ToString & _
@@ -353,10 +368,7 @@ Public Class clsOrderBook
                                     ByRef dr1 As DataRow, _
                                     ByVal sSymbol As String) As String
         Try
-            While (m_bInProcess = True)
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess()
             ' Accepts a risk-check reply whether or not the broker acknowledgement came first.
             Dim sMsgStr As String = "LocalOrderID='" & stRecd.LocalOrderID.ToString & _
                                     "' AND ClientCode='" & stRecd.ClientCode & _
@@ -412,10 +424,7 @@ Public Class clsOrderBook
                                      ByRef dr1 As DataRow, _
                                      ByVal sSymbol As String) As String
         Try
-            While (m_bInProcess = True)
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess()
             ' ExchOrderID here is the first choice; when it finds no row, the lookup falls
             ' back below.
             Dim sMsgStr As String = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & _
@@ -445,10 +454,12 @@ Public Class clsOrderBook
                 If drs.GetUpperBound(0) >= 0 Then
                     Dim sTmp As String
                     sTmp = drs(0).Item("Status").ToString()
-                    ' These strings must match exactly, including case, what UpdateConfByExch
-                    ' and UpdateTradeConf write.
+                    ' These strings must match exactly, including case, what UpdateConfByExch,
+                    ' UpdateSLTriggered and UpdateTradeConf write.
                     If sTmp = "Placed" OrElse sTmp = "Frozen" OrElse sTmp = "Rejected By Exchange" OrElse _
-                          sTmp = "Partly Executed" OrElse sTmp = "Fully Executed" Then
+                          sTmp = "Partly Executed" OrElse sTmp = "Fully Executed" OrElse _
+                          sTmp = "Cancelled" OrElse sTmp = "Modified" OrElse sTmp = "Killed" OrElse _
+                          sTmp = "StopLoss Triggered" Then
                         'do nothing
                     Else
                         m_LastUpdatedRow = drs(0)
@@ -486,10 +497,7 @@ Public Class clsOrderBook
                                      ByRef dr1 As DataRow, _
                                      ByVal sSymbol As String) As String
         Try
-            While (m_bInProcess = True)
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess()
             Dim sMsgStr As String
             ' Confirmations are accepted from any of these in-flight or live states. Rows that
             ' are Cancelled, Killed, executed or rejected are not matched.
@@ -593,10 +601,7 @@ Public Class clsOrderBook
                                       ByRef dr1 As DataRow, _
                                       ByVal sSymbol As String) As String
         Try
-            While (m_bInProcess = True)
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess()
             ' Matched by exchange id and client only, with no status filter.
             Dim sMsgStr As String = "ExchOrderID='" & stRecd.ExchOrderID.ToString & _
                                     "' AND ClientCode='" & stRecd.ClientCode & "'"
@@ -629,10 +634,7 @@ Public Class clsOrderBook
                                     ByVal MsgCd As MessageCodes, _
                                     ByVal sSymbol As String) As String
         Try
-            While (m_bInProcess = True)
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess()
             Dim sMsgStr As String
             Dim drs1 As DataRow()
             ' An ExchOrderID of 0 means the trade carries its id in IMOrderID. The same choice
@@ -708,10 +710,7 @@ Public Class clsOrderBook
     ''' </summary>
     Public Sub UpdateBeforeModifyCancel(ByVal lBOI As ULong)
         Try
-            While (m_bInProcess = True)
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess()
             Dim drs As DataRow()
             Dim msgs As String = "BrokerOrderID=" & lBOI
             drs = dt.Select(msgs)
@@ -822,9 +821,8 @@ Public Class clsOrderBook
             Dim drs As DataRow()
             Dim msgs As String
             msgs = "(Status='Placed' OR Status='Partly Executed' OR Status='Modified'" & _
-                   " OR Status='Placed' OR Status='StopLoss Triggered')" & _
-                   " and Rate=" & sngRate
-            drs = dt.Select(msgs)
+                   " OR Status='Placed' OR Status='StopLoss Triggered')"
+            drs = RowsAtRate(dt.Select(msgs), sngRate)
             Return drs
         Catch ex As Exception
             ErrorLog(ex)
@@ -858,8 +856,8 @@ Public Class clsOrderBook
             Dim drs As DataRow()
             Dim msgs As String
             msgs = "BS='" & GetOrderType(OrdTyp).Substring(0, 1) & "'" & _
-                    " and (Status='Placed' or Status='Modified') AND Rate=" & sngOrdPrice
-            drs = dt.Select(msgs)
+                    " and (Status='Placed' or Status='Modified')"
+            drs = RowsAtRate(dt.Select(msgs), sngOrdPrice)
             If drs.Length > 0 Then
                 Return CType(drs(0).Item("userdata"), OrderRequest)
             End If
