@@ -48,9 +48,10 @@ Public Class clsReports
             Dim bytes As Byte()
             Dim oCompDecomp As New clsCompDecomp
             bytes = oCompDecomp.CompressDataTable(m_dt)
-            Dim file As New FileStream(m_sFile, FileMode.Create)
-            file.Write(bytes, 0, bytes.Length)
-            file.Close()
+            Using file As New FileStream(m_sFile, FileMode.Create)
+                file.Write(bytes, 0, bytes.Length)
+                file.Close()
+            End Using
         Catch excError As Exception
             ErrorLog(excError)
         End Try
@@ -384,7 +385,7 @@ Public Class clsReports
         Try
 
             If stRecd.ScripName <> "" AndAlso stRecd.OPPerc <> 0 Then
-                Dim strTemp As String = "<<exch>><exchtype>><<time>>:MARKET WIDE LIMIT FOR <<scripname>> IS <<mwl>>. OPEN POSITIONS IN <<scripname>> HAVE REACHED <<opperc>>% PERCENT OF THE MARKET WIDE LIMIT."
+                Dim strTemp As String = "<<exch>><<exchtype>><<time>>:MARKET WIDE LIMIT FOR <<scripname>> IS <<mwl>>. OPEN POSITIONS IN <<scripname>> HAVE REACHED <<opperc>>% PERCENT OF THE MARKET WIDE LIMIT."
 
                 strTemp = strTemp.Replace("<<scripname>>", stRecd.ScripName)
                 ' Exch holds a character code and is shown as that single character.
