@@ -3,6 +3,7 @@ Imports ClassLibrary.mdlCommon
 
 Public Class clsTradeBook : Inherits clsReports
     Private m_bInProcess As Boolean = False
+    Private ReadOnly m_oAddLock As New Object
     Public Sub New(ByVal sPath As String)
         MyBase.New(sPath + "\TradeBook.dat")
         Me.CreateDt()
@@ -12,11 +13,13 @@ Public Class clsTradeBook : Inherits clsReports
         Try
             ' Waits for any Add already in progress to finish, then claims the flag. The flag is
             ' cleared on both the success and the error path, so later calls don't spin forever.
-            While m_bInProcess
-                Thread.Sleep(1)
-            End While
-            m_bInProcess = True
-            Dim NewRow As DataRow = dt.Rows.Add()
+            SyncLock m_oAddLock
+                While m_bInProcess
+                    Thread.Sleep(1)
+                End While
+                m_bInProcess = True
+            End SyncLock
+            Dim NewRow As DataRow = dt.NewRow()
             NewRow.Item("ClientCode") = stTrdConf.ClientCode
             NewRow.Item("Exch") = GalneVex.Custom.GetExch(stTrdConf.Segment)
             NewRow.Item("ExchType") = GalneVex.Custom.GetExchType(stTrdConf.Segment)
@@ -56,6 +59,7 @@ Public Class clsTradeBook : Inherits clsReports
                 NewRow.Item("WithSL") = "N"
             End If
             NewRow.Item("OrderReqCode") = stTrdConf.OrderRequesterCode
+            dt.Rows.Add(NewRow)
             ' Commits the row at once, so rows stay Unchanged and row state does not show what was
             ' added.
             dt.AcceptChanges()
