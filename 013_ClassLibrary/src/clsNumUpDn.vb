@@ -12,6 +12,7 @@ Public Class clsNumUpDn
     Protected Overrides Sub OnMouseWheel(ByVal e As System.Windows.Forms.MouseEventArgs)
         'Default base scroll-lines depends from your registry configuration
         Dim mwsl As Double = SystemInformation.MouseWheelScrollLines
+        If mwsl < 1 Then mwsl = 1
         'Based on the MouseWheelScrollLines
 
         'Create a new MouseEventArgs
