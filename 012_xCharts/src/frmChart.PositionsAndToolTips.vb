@@ -534,9 +534,9 @@ Partial Public Class frmChart
                     If Not bFound Then bFound = ShowToolTip(dPriceAtMouse, .Support1, "1st Support ", X, Y)
                     If Not bFound Then bFound = ShowToolTip(dPriceAtMouse, .Support2, "2nd Support ", X, Y)
                     If Not bFound Then bFound = ShowToolTip(dPriceAtMouse, .Support3, "3rd Support ", X, Y)
-                    If Not bFound Then ToolTip1.Hide(picChart)
                 End If
             End With
+            If Not bFound Then ToolTip1.Hide(picChart)
         Else
             ToolTip1.Hide(picChart)
         End If
@@ -600,10 +600,10 @@ Partial Public Class frmChart
                             Dim a(,) As Single = ind.DrawInds.Data
                             Dim jInd As Integer
 
-                            For jInd = 0 To a.GetUpperBound(0)
+                            For jInd = 0 To a.GetUpperBound(1)
                                 ' Compare only the last 2 points
-                                If aPosn.Length > 0 AndAlso aPosn(0) < a.GetUpperBound(1) AndAlso _
-                                        aPosn(1) < a.GetUpperBound(1) AndAlso _
+                                If aPosn.Length > 0 AndAlso aPosn(0) <= a.GetUpperBound(0) AndAlso _
+                                        aPosn(1) <= a.GetUpperBound(0) AndAlso _
                                         IsBetween(sngPrice, a(aPosn(0), jInd), a(aPosn(1), jInd)) Then
 
                                     ToolTip2.Show(ind.ParamDefn, picChart, X + 13, Y + 1)
