@@ -240,7 +240,7 @@ Partial Public Class frmChart
     ''' </summary>
     Private Sub ResizeObjects()
         Try
-            Dim rect As New Rectangle(New Point(m_Padding.Top, m_Padding.Left), GetChartArea)
+            Dim rect As New Rectangle(New Point(m_Padding.Left, m_Padding.Top), GetChartArea)
             Dim x1 As Single, x2 As Single, y1 As Single, y2 As Single
             Dim l As clsDrawObject
             For Each l In m_DrawObjs
@@ -310,6 +310,8 @@ Partial Public Class frmChart
             ofrmDataWnd.Owner = Me
             ofrmDataWnd.BringToFront()
             ofrmDataWnd.ShowInTaskbar = False
+            RemoveHandler ofrmDataWnd.Shown, AddressOf DataWndShown
+            RemoveHandler ofrmDataWnd.FormClosed, AddressOf DataWndClosed
             AddHandler ofrmDataWnd.Shown, AddressOf DataWndShown
             AddHandler ofrmDataWnd.FormClosed, AddressOf DataWndClosed
             ofrmDataWnd.Show()
@@ -340,6 +342,7 @@ Partial Public Class frmChart
             ofrmOptions.Editing = True
             ' Modal. OnOptFormClosed runs when the dialog closes.
             ofrmOptions.ShowDialog()
+            ofrmOptions.Dispose()
         Catch e As Exception
             ErrorLog(e)
         End Try
@@ -426,10 +429,14 @@ Partial Public Class frmChart
             Else
                 ' Each canvas matches its picture box's display size. New Bitmap throws on a zero
                 ' width or height.
+                ' The old bitmaps stay shown until ClearChartForm puts the new ones in the boxes.
+                Dim aOld() As Bitmap = {m_bmpChart, m_bmpVol, m_bmpTime, m_bmpStat, m_bmpStudies}
                 m_bmpChart = New Bitmap(Me.picChart.DisplayRectangle.Width, Me.picChart.DisplayRectangle.Height)
+                DisposeOld(m_grChart)
                 m_grChart = Graphics.FromImage(Me.m_bmpChart)
 
                 m_bmpVol = New Bitmap(Me.picVol.DisplayRectangle.Width, Me.picVol.DisplayRectangle.Height)
+                DisposeOld(m_grVol)
                 m_grVol = Graphics.FromImage(Me.m_bmpVol)
 
                 Dim szTime As New Size(Me.picTime.DisplayRectangle.Width, Me.picTime.DisplayRectangle.Height)
@@ -437,6 +444,7 @@ Partial Public Class frmChart
                 If szTime.Width > 0 AndAlso szTime.Height > 0 Then
                     m_bmpTime = New Bitmap(szTime.Width, szTime.Height)
                 End If
+                DisposeOld(m_grTime)
                 m_grTime = Graphics.FromImage(m_bmpTime)
                 m_grTime.SmoothingMode = SmoothingMode.AntiAlias
 
@@ -444,17 +452,26 @@ Partial Public Class frmChart
                 If szStat.Width > 0 AndAlso szStat.Height > 0 Then
                     m_bmpStat = New Bitmap(szStat.Width, szStat.Height)
                 End If
+                DisposeOld(m_grStat)
                 m_grStat = Graphics.FromImage(m_bmpStat)
                 m_grStat.SmoothingMode = SmoothingMode.AntiAlias
 
                 m_bmpStudies = New Bitmap(Me.picStudies.DisplayRectangle.Width, Me.picStudies.DisplayRectangle.Height)
+                DisposeOld(m_grStudies)
                 m_grStudies = Graphics.FromImage(Me.m_bmpStudies)
 
                 ClearChartForm()
+                For Each bmp As Bitmap In aOld
+                    If Array.IndexOf(New Bitmap() {m_bmpChart, m_bmpVol, m_bmpTime, m_bmpStat, m_bmpStudies}, bmp) < 0 Then DisposeOld(bmp)
+                Next
             End If
         Catch e As Exception
             ErrorLog(e)
         End Try
+    End Sub
+
+    Private Sub DisposeOld(ByVal obj As IDisposable)
+        If obj IsNot Nothing Then obj.Dispose()
     End Sub
 
     Public Sub UpdateBest5(ByVal aBidOff(,) As Single)
