@@ -66,7 +66,7 @@ Partial Public Class frmChart
 
                 'Draw
                 If (m_selObject Is Nothing OrElse Not m_selObject.IsAtGrabHandle(e.X, e.Y)) AndAlso m_SelToolBtn IsNot Nothing Then
-                    Dim ptDrawingarea As New Point(m_Padding.Top, m_Padding.Left)
+                    Dim ptDrawingarea As New Point(m_Padding.Left, m_Padding.Top)
                     rct = New Rectangle(ptDrawingarea, GetChartArea())
 
                     ' The pointer falls through to the last branch, which sizes, moves or selects.
@@ -366,10 +366,9 @@ Partial Public Class frmChart
 
             iCurR = GetDataPointAtPos(e.X)
 
-            ' iCurR must be a valid index into m_Ticks2Plot. Only emptiness is checked here. An
-            ' index past the end throws, the exception is logged, and the data window and tooltips
-            ' below are skipped for this move.
-            If m_Ticks2Plot.Length > 0 Then DispInfoAtMouse(m_Ticks2Plot(iCurR), GetPriceFromPosn(e.Y))
+            ' The length check keeps iCurR inside m_Ticks2Plot, so the data window and tooltips
+            ' below are still updated for this move.
+            If m_Ticks2Plot.Length > iCurR Then DispInfoAtMouse(m_Ticks2Plot(iCurR), GetPriceFromPosn(e.Y))
             ShowDataWnd(New Point(e.X, e.Y))
             DispMAToolTip(e.X, e.Y)
             DispOAPToolTip(e.X, e.Y)
@@ -391,6 +390,7 @@ Partial Public Class frmChart
                     'Use intermediate obj for now
                     Dim tobj As clsDrawObject = m_selObject
 
+                    m_lastPos = m_curPos
                     m_curPos = Snap2DataPtAtPosn(e.Location)
                     curR = GetDataPointAtPos(m_curPos.X)
 
@@ -412,11 +412,11 @@ Partial Public Class frmChart
                             tobj.EndElem = curR
                         End If
                     End If
+                    m_selObject.MoveFromGrabHandle(m_curPos.X - m_lastPos.X, m_curPos.Y - m_lastPos.Y, m_bShiftPressed)
+
                     ' Prices are derived again from the object's pixel Y positions.
                     tobj.Price1 = GetPriceAtPos(tobj.Y1)
                     tobj.Price2 = GetPriceAtPos(tobj.Y2)
-
-                    m_selObject.MoveFromGrabHandle(m_curPos.X - m_lastPos.X, m_curPos.Y - m_lastPos.Y, m_bShiftPressed)
                     picChart.Invalidate()
 
                     tobj = Nothing
@@ -520,6 +520,7 @@ Partial Public Class frmChart
         If e.KeyCode = Keys.Delete Then
             If m_selObject IsNot Nothing Then
                 m_DrawObjs.Remove(m_selObject)
+                If m_topObject Is m_selObject Then m_topObject = Nothing
                 m_selObject = Nothing
                 picChart.Invalidate()
             End If
