@@ -185,6 +185,7 @@ Partial Public Class frmChart
 
                 picChart.Invalidate()
                 picVol.Invalidate()
+                picStudies.Invalidate()
                 picStatus.Invalidate()
             End If
         Catch ex As Exception
@@ -522,7 +523,9 @@ Partial Public Class frmChart
                 .Left = Math.Min(Me.Left + Me.Width, Screen.PrimaryScreen.WorkingArea.Width - .Width - 2)
                 .Top = Me.Top
                 .ChartColor = m_ChartColor
+                RemoveHandler .ApplyColor, AddressOf ApplyDispColor
                 AddHandler .ApplyColor, AddressOf ApplyDispColor
+                RemoveHandler .FormClosed, AddressOf OnPropFormClosed
                 AddHandler .FormClosed, AddressOf OnPropFormClosed
                 .Show()
             End With
