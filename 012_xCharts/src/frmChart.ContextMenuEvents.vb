@@ -25,7 +25,7 @@ Partial Public Class frmChart
             If m_dlgSaveFileAs.FileName <> "" Then
                 Dim ioImage As Image
 
-                Dim picImage As New PictureBox
+                Using picImage As New PictureBox
 
                 ' The width comes from the chart bitmap. The height stacks status, chart and time,
                 ' plus volume and studies only when they are visible.
@@ -35,8 +35,9 @@ Partial Public Class frmChart
                 If picStudies.Visible Then picImage.Height += picStudies.Height
 
                 ioImage = New Bitmap(picImage.Width, picImage.Height)
+                Using ioImage
 
-                Dim gr As Graphics = Graphics.FromImage(ioImage)
+                Using gr As Graphics = Graphics.FromImage(ioImage)
 
                 gr.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
                 gr.PixelOffsetMode = Drawing2D.PixelOffsetMode.HighQuality
@@ -61,6 +62,7 @@ Partial Public Class frmChart
                     iPos += picStudies.Height
                 End If
                 gr.DrawImage(picTime.Image, 0, iPos)
+                End Using
 
                 picImage.Image = ioImage
 
@@ -70,9 +72,14 @@ Partial Public Class frmChart
                     picImage.Image.Save(m_dlgSaveFileAs.FileName, Imaging.ImageFormat.Bmp)
                 ElseIf m_dlgSaveFileAs.FileName.ToLower.IndexOf(".jpg") >= 1 Or m_dlgSaveFileAs.FileName.ToLower.IndexOf(".jpeg") >= 1 Then
                     picImage.Image.Save(m_dlgSaveFileAs.FileName, Imaging.ImageFormat.Jpeg)
+                Else
+                    MsgBox("Image " + m_dlgSaveFileAs.FileName + " not saved. Use a .bmp or .jpg file name.", MsgBoxStyle.Exclamation)
+                    Exit Sub
                 End If
 
                 MsgBox("Image " + m_dlgSaveFileAs.FileName + " saved.", MsgBoxStyle.Information)
+                End Using
+                End Using
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -359,9 +366,9 @@ Partial Public Class frmChart
 
             Dim iTotal As Int32 = sptStudies.Height
             Dim iStudyCnt As Int32 = GetStudyCount()
-            Dim iTotalStudies As Int32 = iStudyCnt + 1
-            ' iWorkHeight is indexed by study count + 1, so the valid index range 1..9 allows at
-            ' most 8 studies. Example: sptStudies height 600 with 2 studies gives index 3, 70%, so
+            Dim iTotalStudies As Int32 = Min(iStudyCnt + 1, UBound(iWorkHeight))
+            ' iWorkHeight is indexed by study count + 1, capped at the last index, so more than
+            ' 8 studies share that entry. Example: sptStudies height 600 with 2 studies gives index 3, 70%, so
             ' 600 * 70 / 100 = 420 pixels for the price chart.
             Dim iChartHt As Int32 = iTotal * (iWorkHeight(iTotalStudies)) / 100
 
