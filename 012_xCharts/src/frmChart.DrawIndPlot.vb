@@ -215,7 +215,7 @@ Partial Public Class frmChart
                         ' Pivots are spaced by their bar distance times the gap. Example: a gap of
                         ' 6 with pivots at bars 10 and 14 puts the new pivot 24 px right of the
                         ' last one.
-                        iXIni = TmpX + m_Data2Plot.XAxisGap * (buffData(0, i) - buffData(0, i - 1))
+                        iXIni = TmpX + m_Data2Plot.XAxisGap * (buffData(0, i) - Max(buffData(0, i - 1), m_i2PlotStart))
                         iYIni = GetYPos(buffData(1, i))
                         If buffData(1, i) > buffData(1, i - 1) Then
                             pen.Color = stDrawInds.LineProp(0).UpClr
@@ -227,7 +227,7 @@ Partial Public Class frmChart
                         TmpY = iYIni
 
                     ElseIf buffData(0, i) > m_i2PlotEnd Then
-                        iXIni = TmpX + m_Data2Plot.XAxisGap * (buffData(0, i) - buffData(0, i - 1))
+                        iXIni = TmpX + m_Data2Plot.XAxisGap * (buffData(0, i) - Max(buffData(0, i - 1), m_i2PlotStart))
                         iYIni = GetYPos(buffData(1, i))
                         Dim r As Rectangle = picChart.DisplayRectangle
                         Dim dEndX As Single = r.Width - RightAxis.Width
@@ -671,7 +671,7 @@ Partial Public Class frmChart
                 GR.DrawLine(pen, LeftAxis.Width, iTop, LeftAxis.Width, iTop + sngStudyHeight)
             End If
             dFont = New Font("Arial", 7, FontStyle.Regular)
-            sl = New SolidBrush(Color.FromArgb(255, 18, 204, 237))
+            sl = New SolidBrush(clrStudy)
 
             ' The label starts at the plot's left edge, past the left axis when it is shown, at
             ' the top of the slot.
