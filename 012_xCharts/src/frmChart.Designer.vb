@@ -274,7 +274,7 @@ Partial Class frmChart
         Me.cmsOpt_SaveStudies.AutoToolTip = True
         Me.cmsOpt_SaveStudies.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.cmsOpt_SaveStudies.Name = "cmsOpt_SaveStudies"
-        Me.cmsOpt_SaveStudies.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.S), System.Windows.Forms.Keys)
+        Me.cmsOpt_SaveStudies.ShortcutKeys = CType((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Shift Or System.Windows.Forms.Keys.S), System.Windows.Forms.Keys)
         Me.cmsOpt_SaveStudies.Size = New System.Drawing.Size(260, 22)
         Me.cmsOpt_SaveStudies.Text = "Save Studies"
         '
