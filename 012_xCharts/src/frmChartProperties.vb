@@ -89,6 +89,13 @@ Public Class frmChartProperties
         ' Marks the dialog dirty so OK raises ApplyColor and discarding asks for confirmation.
         m_ChartColor = RestoreFactorySettings()
         m_bisDirty = True
+        DispColorInUI()
+
+        If chkPreview.Checked Then
+            'Raise this event to Apply the Color.
+            RaiseEvent ApplyColor(m_ChartColor)
+            m_bPreviewDone = True
+        End If
     End Sub
 
     Private Sub cfgColor_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles cfgColor.MouseDoubleClick
