@@ -36,10 +36,11 @@ Public Class frmManageStudies
             ' clearing first lets keys restart at 0.
             m_htInds.Clear()
             Dim iSubChartID As Integer = 0
-            ' Hashtable enumeration order is not key order, so the new sequential IDs follow
-            ' bucket order rather than the studies' old order.
-            For Each kvEntry As DictionaryEntry In htTmp
-                Dim curItem As Indicator = CType(kvEntry.Value, Indicator)
+            ' Keys are walked in sorted order, so the new sequential IDs keep the studies' old order.
+            Dim alKeys As New ArrayList(htTmp.Keys)
+            alKeys.Sort()
+            For Each oKey As Object In alKeys
+                Dim curItem As Indicator = CType(htTmp(oKey), Indicator)
                 ' Sub-charts above a removed one move down by one, as the Delete key does.
                 Dim iSubChart As Integer = curItem.SubChart
                 For Each iRemoved As Integer In alSubCharts
