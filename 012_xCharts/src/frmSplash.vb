@@ -115,8 +115,8 @@ Public NotInheritable Class frmSplash
 
     Private Function ReadEoDFromFile(ByVal sFileName As String) As TickData()
         Dim oTickData(-1) As TickData
+        Dim lCntr As Integer = 0
         Try
-            Dim lCntr As Integer = 0
             FileOpen(1, sFileName, OpenMode.Input, OpenAccess.Read)
             Dim sDt As String = String.Empty
             Do Until (EOF(1))
@@ -140,6 +140,7 @@ Public NotInheritable Class frmSplash
             ReDim Preserve oTickData(lCntr - 1)
         Catch ex As Exception
             MsgBox(ex.ToString)
+            ReDim Preserve oTickData(lCntr - 1)
         Finally
             FileClose(1)
         End Try
