@@ -179,7 +179,7 @@ Public Class frmTickListing
           dHdrProps = New Object() {"", GetType(Single), C1.Win.C1FlexGrid.TextAlignEnum.RightCenter, 60, "#0.00"}
 
           ' add the columns for the indicators
-          iColCount = .Cols.Count
+          iColCount = .Cols(cVOL).Index + 1
           ' Widens the grid once, before the loop below gives each indicator column its caption
           ' and format.
           cfgTickList.Cols.Count = GetNoOfCols(iColCount, m_htInds)
