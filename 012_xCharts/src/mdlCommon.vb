@@ -787,7 +787,7 @@ Public Module mdlCommon
         {cMA2Rising, "<<MA2>> has been rising for last <<n>> bars"},
         {cMA2Falling, "<<MA2>> has been falling for last <<n>> bars"},
         {cMA1ChgdDir, "<<MA1>> has changed direction"},
-        {cMA2ChgdDir, "MA2 has changed direction"},
+        {cMA2ChgdDir, "<<MA2>> has changed direction"},
         {cMA1COAbvN, "<<MA1>> has crossed <<MA2>> from above <<n>> bars ago"},
         {cMA1COBlwN, "<<MA1>> has crossed <<MA2>> from below <<n>> bars ago"},
         {cMA1COAbvNAny, "<<MA1>> has crossed <<MA2>> from above in any of last <<n>> bars"},
@@ -1103,20 +1103,20 @@ Public Module mdlCommon
     Public Function GetGuideLinesDefn(ByVal iStudy As Int32) As String
         Try
             Dim htGL As New Hashtable
-            g_htGuidelines.Add(101, "-100,0,100")
-            g_htGuidelines.Add(103, "30,70")
-            g_htGuidelines.Add(104, "0")
-            g_htGuidelines.Add(105, "0")
-            g_htGuidelines.Add(106, "0")
-            g_htGuidelines.Add(151, "30,70")
-            g_htGuidelines.Add(152, "30,70")
-            g_htGuidelines.Add(154, "30,70")
-            g_htGuidelines.Add(155, "20,80")
-            g_htGuidelines.Add(156, "20,80")
-            g_htGuidelines.Add(157, "-85,-15")
-            g_htGuidelines.Add(203, "-60,0,60")
-            g_htGuidelines.Add(252, "0")
-            If g_htGuidelines.Contains(iStudy) Then
+            htGL.Add(101, "-100,0,100")
+            htGL.Add(103, "30,70")
+            htGL.Add(104, "0")
+            htGL.Add(105, "0")
+            htGL.Add(106, "0")
+            htGL.Add(151, "30,70")
+            htGL.Add(152, "30,70")
+            htGL.Add(154, "30,70")
+            htGL.Add(155, "20,80")
+            htGL.Add(156, "20,80")
+            htGL.Add(157, "-85,-15")
+            htGL.Add(203, "-60,0,60")
+            htGL.Add(252, "0")
+            If htGL.Contains(iStudy) Then
                 Return htGL(iStudy).ToString
             Else
                 Return String.Empty
