@@ -62,4 +62,16 @@ Public Class GalneVexTests
         Assert.Equal(src, d.byteResult)
     End Sub
 
+    <Fact>
+    Public Sub MarginInfo_InitMgnOfALargeLedger_KeepsItsPaise()
+        Dim st As New MarginInfoResponse With {.LedBal = 500000, .PL = -1234.57}
+        Assert.Equal(498765.43, Math.Round(st.InitMgn, 2))
+    End Sub
+
+    <Fact>
+    Public Sub Index_UnchangedSinceTheClose_ReadsZeroPercent()
+        Dim st As New Index With {.IndexValue = 24000, .ClosingIndex = 24000, .PercentChange = 0}
+        Assert.Equal(0.0F, st.PercentChange)
+    End Sub
+
 End Class
