@@ -158,4 +158,28 @@ Public Class XChartsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SizingALine_ByItsEndHandle_EndsWhereTheMouseIsLetGo()
+        Dim frm As xCharts.frmChart = OpenChart()
+        Try
+            Dim pic As PictureBox = CType(Member(frm, "picChart"), PictureBox)
+            Dim oLine As New clsLine(New RectangleF(0, 0, 800, 400), Color.Red, Color.Red, 1, 100, 100, 300, 200)
+            CType(Member(frm, "m_DrawObjs"), clsDrawObjColl).Add(oLine)
+            ' Select the line (press and release on it), then drag its end handle 300 -> 320 -> 340.
+            Mouse(pic, "OnMouseMove", 200, 150) : Mouse(pic, "OnMouseDown", 200, 150) : Mouse(pic, "OnMouseUp", 200, 150)
+            Mouse(pic, "OnMouseMove", 300, 200) : Mouse(pic, "OnMouseDown", 300, 200)
+            Mouse(pic, "OnMouseMove", 320, 200) : Mouse(pic, "OnMouseMove", 340, 200) : Mouse(pic, "OnMouseUp", 340, 200)
+            ' The release may snap to the nearest bar (about 3 px apart), not add the last step again.
+            Assert.InRange(oLine.X2, 335.0F, 345.0F)
+        Finally
+            frm.Close()
+            frm.Dispose()
+        End Try
+    End Sub
+
+    Private Shared Sub Mouse(ByVal pic As PictureBox, ByVal sMethod As String, ByVal x As Integer, ByVal y As Integer)
+        GetType(Control).GetMethod(sMethod, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(pic, _
+            New Object() {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
+    End Sub
+
 End Class
