@@ -705,7 +705,7 @@ Edn:
                 ' and these comparisons are case-sensitive.
                 If (sStatus = "Placed" OrElse sStatus = "Frozen" OrElse sStatus = "Rejected By Exchange" OrElse _
                     sStatus = "Modified" OrElse sStatus = "Partly Executed" OrElse sStatus = "Fully Executed" OrElse _
-                    sStatus = "Cancelled" OrElse sStatus = "StopLoss Triggered") = False Then
+                    sStatus = "Cancelled" OrElse sStatus = "Killed by Exchange" OrElse sStatus = "StopLoss Triggered") = False Then
                     m_LastUpdatedRow = dr(0)
                     dr1 = dr(0)
                     Dim stECReq As OrderRequest = CType(IIf(dr(0).Item("userdata") Is Nothing, Nothing, dr(0).Item("userdata")), OrderRequest)
