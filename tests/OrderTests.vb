@@ -325,4 +325,26 @@ Public Class OrderTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Order_KilledByTheExchange_StaysKilledWhenItsSentToExchangeComesLate()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(SBIN).Length > 0, "masters")
+        Dim fnWire As Func(Of Type, Object) = Function(t) ClientServer.mdlCommon.Bytes2Struct(New Byte(Runtime.InteropServices.Marshal.SizeOf(t) - 1) {}, t)
+        ' A buy of 5 SBIN that the exchange kills at once (as an IOC order); the broker's
+        ' "sent to exchange" for it arrives after the kill.
+        Dim stReq As OrderRequest = CType(fnWire(GetType(OrderRequest)), OrderRequest)
+        stReq.ReqType = eRequestType.Place : stReq.Segment = ExchSegment.NSECash : stReq.Token = SBIN : stReq.OrderType = eOrderType.Buy
+        stReq.Qty = 5 : stReq.LimitPrice = 600 : stReq.ClientCode = "DEMO1" : stReq.LocalOrderID = 7 : stReq.BrokerOrderID = 261215000007UL
+        Dim stKill As ExchConf = CType(fnWire(GetType(ExchConf)), ExchConf)
+        stKill.ReqType = eRequestType.Place : stKill.Segment = ExchSegment.NSECash : stKill.ClientCode = "DEMO1" : stKill.BrokerOrderID = 261215000007UL : stKill.Qty = 5
+        Dim stSent As OrderConf = CType(fnWire(GetType(OrderConf)), OrderConf)
+        stSent.ReqType = eRequestType.Place : stSent.Segment = ExchSegment.NSECash : stSent.ClientCode = "DEMO1" : stSent.LocalOrderID = 7 : stSent.BrokerOrderID = 261215000007UL
+        Dim oBook As New clsOrderBook
+        Dim dr As DataRow = Nothing
+        oBook.Add(New OrderPacket, stReq)
+        oBook.UpdateConfByExch(stKill, MessageCodes.RMSRCON_ORDER_KILLED, dr)
+        oBook.UpdateSentToExch(stSent, MessageCodes.SentToExch, dr)
+        Assert.Equal("Killed by Exchange", Conv2Str(oBook.GetAllOrders()(0)("Status")))
+    End Sub
+
 End Class
