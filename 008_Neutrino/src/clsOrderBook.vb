@@ -1340,7 +1340,7 @@ Edn:
         Try
             Dim dr() As DataRow
             Dim sFilter As String
-            sFilter = "(Status='Placed' OR Status='Partly Executed' OR Status='Modified' OR Status='Placed' OR Status='StopLoss Triggered') and Rate=" & sngRate
+            sFilter = "(Status='Placed' OR Status='Partly Executed' OR Status='Modified' OR Status='Placed' OR Status='StopLoss Triggered') and Rate=" & sngRate.ToString(Globalization.CultureInfo.InvariantCulture)
             dr = dt.Select(sFilter)
             Return dr
         Catch ex As Exception
@@ -1374,7 +1374,7 @@ Edn:
             Dim dr() As DataRow
             Dim sFilter, sBS As String
             sBS = GetOrderType(OrdTyp).Substring(0, 1)
-            sFilter = "BS='" & sBS & "' AND Rate=" & sngOrdPrice & " AND (Status='Placed' or Status='Modified' or Status='Partly Executed') "
+            sFilter = "BS='" & sBS & "' AND Rate=" & sngOrdPrice.ToString(Globalization.CultureInfo.InvariantCulture) & " AND (Status='Placed' or Status='Modified' or Status='Partly Executed') "
             dr = dt.Select(sFilter)
             If (dr.Length > 0 AndAlso Not dr(0) Is Nothing) Then
                 Return CType(IIf(dr(0).Item("userdata") Is Nothing, Nothing, dr(0).Item("userdata")), Custom.OrderRequest)
