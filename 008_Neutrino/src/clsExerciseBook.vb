@@ -393,10 +393,13 @@ Public Class clsExerciseBook : Inherits clsReports
     ''' </summary>
     Public Function GetAllRecs() As DataRow()
         Try
+            EnterProcess(m_bInProcess, m_oProcessLock, True)
             Return dt.Select()
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
             Return New DataRow() {}
+        Finally
+            m_bInProcess = False
         End Try
 
     End Function
