@@ -502,6 +502,8 @@ Public Class clsExerciseBook : Inherits clsReports
     Public Sub GetBackEarlierOrderValues(ByRef dr As DataRow, ByRef OrdReq As OrderRequest, Optional ByVal bChgBOI As Boolean = True)
         Try
             With dr
+                ' Nothing was saved before the change (Add sets only OldOrderQty): the row is left as it is.
+                If .IsNull("OldOrderStatus") Then Exit Sub
                 .Item("Status") = .Item("OldOrderStatus")
                 .Item("OrderQty") = .Item("OldOrderQty")
                 .Item("DiscQty") = .Item("OldDiscQty")
