@@ -82,7 +82,7 @@ Public Class clsTradeBook : Inherits clsReports
             ' A row is added only when no match exists. True means added, False means duplicate or
             ' error.
             If rArr.Length = 0 Then
-                r = dt.Rows.Add()
+                r = dt.NewRow()
                 r("ClientCode") = stTrdConf.ClientCode
                 If g_htClients.ContainsKey(stTrdConf.ClientCode) Then
                     r("ClientName") = g_htClients(stTrdConf.ClientCode)
@@ -125,6 +125,7 @@ Public Class clsTradeBook : Inherits clsReports
                 r("OrderReqCode") = stTrdConf.OrderRequesterCode
                 r("PreOpen") = stTrdConf.PreOpen
                 r("Userdata") = stTrdConf
+                dt.Rows.Add(r)
                 m_bInProcess = False
                 Return True
             End If
@@ -163,7 +164,7 @@ Public Class clsTradeBook : Inherits clsReports
             End If
             Dim rArr() As DataRow = dt.Select(strFilter)
             If rArr.Length = 0 Then
-                r = dt.Rows.Add()
+                r = dt.NewRow()
                 ' The row keeps the old client code when one is given, and the new code only when
                 ' the old code is empty.
                 r("ClientCode") = stTrdConf.OldClientCode
@@ -199,6 +200,7 @@ Public Class clsTradeBook : Inherits clsReports
                 r("OrderReqCode") = stTrdConf.OrderRequesterCode
                 r("PreOpen") = stTrdConf.PreOpen
                 r("UserData") = stTrdConf
+                dt.Rows.Add(r)
 
                 ' Unlike the TradeConf overload, this one commits the new row right away.
                 Me.dt.AcceptChanges()
