@@ -22,7 +22,7 @@ Partial Public Module mdlBusLogic
             For i As Integer = 0 To n - 1
                 ' The multiplier runs from -1 (close at low) to 1 (close at high). With low 10 and
                 ' high 14, a close of 12 gives 0 and a close of 14 gives 1.
-                PriceVol += (Ticks(i).Close - Ticks(i).Low - (Ticks(i).High - Ticks(i).Close)) / (Ticks(i).High - Ticks(i).Low) * Ticks(i).Vol
+                PriceVol += If(Ticks(i).High = Ticks(i).Low, 0, (Ticks(i).Close - Ticks(i).Low - (Ticks(i).High - Ticks(i).Close)) / (Ticks(i).High - Ticks(i).Low) * Ticks(i).Vol)
                 nVol += Ticks(i).Vol
             Next
 
@@ -34,8 +34,8 @@ Partial Public Module mdlBusLogic
             ' The window slides by adding bar i and dropping bar i - n, so the sums always cover
             ' exactly the last n bars.
             For i As Integer = n To nTime
-                PriceVol += (Ticks(i).Close - Ticks(i).Low - (Ticks(i).High - Ticks(i).Close)) / (Ticks(i).High - Ticks(i).Low) * Ticks(i).Vol
-                PriceVol -= (Ticks(i - n).Close - Ticks(i - n).Low - (Ticks(i - n).High - Ticks(i - n).Close)) / (Ticks(i - n).High - Ticks(i - n).Low) * Ticks(i - n).Vol
+                PriceVol += If(Ticks(i).High = Ticks(i).Low, 0, (Ticks(i).Close - Ticks(i).Low - (Ticks(i).High - Ticks(i).Close)) / (Ticks(i).High - Ticks(i).Low) * Ticks(i).Vol)
+                PriceVol -= If(Ticks(i - n).High = Ticks(i - n).Low, 0, (Ticks(i - n).Close - Ticks(i - n).Low - (Ticks(i - n).High - Ticks(i - n).Close)) / (Ticks(i - n).High - Ticks(i - n).Low) * Ticks(i - n).Vol)
                 nVol += (Ticks(i).Vol - Ticks(i - n).Vol)
                 CMF(i) = CSng(PriceVol / nVol) * 100
             Next
