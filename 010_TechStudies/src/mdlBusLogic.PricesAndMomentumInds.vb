@@ -419,7 +419,7 @@ Partial Public Module mdlBusLogic
             ReDim CMO(Ticks.GetUpperBound(0))
             ' This is the first CMO value, covering the differences of bars 1..n; earlier bars
             ' stay 0. Values run from -100 to 100. For example, SumUp 6 and SumDn 2 give 50.
-            CMO(n) = CType(((SumUp - SumDn) / (SumUp + SumDn)) * 100, Single)
+            CMO(n) = If(SumUp + SumDn = 0, 0, CType(((SumUp - SumDn) / (SumUp + SumDn)) * 100, Single))
 
             For i = n + 1 To Ticks.GetUpperBound(0)
                 nDiff = Ticks(i - n).Close - Ticks(i - n - 1).Close
@@ -429,7 +429,7 @@ Partial Public Module mdlBusLogic
                 ' dropped difference is Close(1) - Close(0).
                 SumUp = SumUp + Math.Max(pDiff, 0) - Math.Max(nDiff, 0)
                 SumDn = SumDn + (Math.Min(pDiff, 0) * -1) - (Math.Min(nDiff, 0) * -1)
-                CMO(i) = CType(((SumUp - SumDn) / (SumUp + SumDn)) * 100, Single)
+                CMO(i) = If(SumUp + SumDn = 0, 0, CType(((SumUp - SumDn) / (SumUp + SumDn)) * 100, Single))
             Next i
             CalcCMO = CMO
         Catch ex As Exception
