@@ -32,4 +32,20 @@ Public Class TechStudiesTests
     Public Sub CalcSMA_TooFewBarsGivesZeros()
         Assert.Equal(New Single() {0, 0}, mdlBusLogic.CalcSMA(Bars(1, 2), 3))
     End Sub
+
+    <Fact>
+    Public Sub CalcATRChannel_UsesTheATRBarsAndFactorItIsGiven()
+        ' Closes 1..6 with H = C+1 and L = C-1: every true range is 2, so any ATR is 2.
+        Dim ch(,) As Single = mdlBusLogic.CalcATRChannel(Bars(1, 2, 3, 4, 5, 6), 3, 2, 3)
+        ' Factor 3 puts the upper band 3 * 2 = 6 over the EMA; warm-up rows stay 0.
+        Assert.Equal(6.0, ch(5, 0) - ch(5, 1), 3)
+        Assert.Equal(0.0F, ch(1, 0))
+    End Sub
+
+    <Fact>
+    Public Sub CalcAMA_FlatWindowKeepsTheAverage()
+        ' Bars 0..3 share a close of 5, so the first 3-bar window has no movement at all.
+        Dim ama() As Single = mdlBusLogic.CalcAMA(Bars(5, 5, 5, 5), 3)
+        Assert.Equal(5.0F, ama(3))
+    End Sub
 End Class
