@@ -182,4 +182,37 @@ Public Class XChartsTests
             New Object() {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
     End Sub
 
+    <Fact>
+    Public Sub TickList_ShownAgain_KeepsOneColumnPerStudy()
+        Dim ind As xCharts.mdlCommon.Indicator
+        ind.Study = eStudies.RSI
+        ind.ParamDefn = "RSI(14)"
+        ind.DrawInd.Data = New Single() {40.0F, 60.0F}
+        Dim htInds As New Hashtable
+        htInds.Add(0, ind)
+        Dim aTicks(1) As TickData
+        aTicks(0).dt = New Date(2023, 3, 20) : aTicks(0).Close = 2392.06F
+        aTicks(1).dt = New Date(2023, 3, 21) : aTicks(1).Close = 2420.33F
+        ' The grid takes its columns from the shipped layout (TickList.grd) beside the program.
+        Dim sGrd As String = IO.Path.Combine(Application.StartupPath, "TickList.grd")
+        Dim bCopied As Boolean = Not IO.File.Exists(sGrd)
+        If bCopied Then IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "TickList.grd"), sGrd)
+        Dim frm As New xCharts.frmTickListing("")
+        Try
+            frm.Show()
+            frm.htInds = htInds
+            frm.ChartData = aTicks
+            Dim cfg As C1.Win.C1FlexGrid.C1FlexGrid = CType(Member(frm, "cfgTickList"), C1.Win.C1FlexGrid.C1FlexGrid)
+            Dim iCols As Integer = cfg.Cols.Count
+            ' Show Ticklisting again on the open list: the same columns, Volume then RSI(14).
+            frm.ChartData = aTicks
+            Assert.Equal(iCols, cfg.Cols.Count)
+            Assert.Equal("RSI(14)", cfg.Cols(cfg.Cols.Count - 1).Caption)
+        Finally
+            frm.Close()
+            frm.Dispose()
+            If bCopied Then IO.File.Delete(sGrd)
+        End Try
+    End Sub
+
 End Class
