@@ -166,11 +166,13 @@ Partial Public Class frmChart
 
                     Dim ctr As Integer = 0
                     m_htInds.Clear()
-                    ' Keys are renumbered 0..n-1 in the Hashtable's enumeration order, and
+                    ' Keys are renumbered 0..n-1 in their old (sorted) order, and
                     ' subcharts above the removed one move down by one; a SubChart of -1 renumbers
                     ' nothing.
-                    For Each objEnt As DictionaryEntry In htTmp
-                        objInd = CType(objEnt.Value, Indicator)
+                    Dim alKeys As New ArrayList(htTmp.Keys)
+                    alKeys.Sort()
+                    For Each oKey As Object In alKeys
+                        objInd = CType(htTmp(oKey), Indicator)
                         If iSubChart <> -1 AndAlso objInd.SubChart > iSubChart Then
                             objInd.SubChart -= 1
                         End If
