@@ -24,12 +24,7 @@ Public Class clsExerciseBook
         Dim drRow As DataRow
 
         Try
-            SyncLock m_oBookLock
-                While m_bInProcess
-                    Thread.Sleep(1)
-                End While
-                m_bInProcess = True
-            End SyncLock
+            EnterProcess(m_bInProcess, m_oBookLock)
 
             ' The row is added before any value is set, so if a later line throws (for example
             ' Substring on an empty strOrderType), the partly filled row stays in the table.
@@ -75,12 +70,7 @@ Public Class clsExerciseBook
         Dim OrderReq As OrderRequest
 
         Try
-            SyncLock m_oBookLock
-                While m_bInProcess
-                    Thread.Sleep(1)
-                End While
-                m_bInProcess = True
-            End SyncLock
+            EnterProcess(m_bInProcess, m_oBookLock)
 
             ' Matches only rows still at the broker stage, identified by LocalOrderID and
             ' ClientCode. After the exchange stage the rows are found by BrokerOrderID
@@ -128,12 +118,7 @@ Public Class clsExerciseBook
         Dim drRow() As DataRow
 
         Try
-            SyncLock m_oBookLock
-                While m_bInProcess
-                    Thread.Sleep(1)
-                End While
-                m_bInProcess = True
-            End SyncLock
+            EnterProcess(m_bInProcess, m_oBookLock)
 
             sFilter = "LocalOrderID='" & stRecd.LocalOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND Status='Sent to Broker'"
             drRow = dt.Select(sFilter)
@@ -165,12 +150,7 @@ Public Class clsExerciseBook
         Dim OrderReq As OrderRequest
 
         Try
-            SyncLock m_oBookLock
-                While m_bInProcess
-                    Thread.Sleep(1)
-                End While
-                m_bInProcess = True
-            End SyncLock
+            EnterProcess(m_bInProcess, m_oBookLock)
 
             sFilter = "LocalOrderID='" & stRecd.LocalOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Sent to Broker' OR Status='Received by Broker')"
             drRow = dt.Select(sFilter)
@@ -221,12 +201,7 @@ Public Class clsExerciseBook
         Dim drRow() As DataRow
 
         Try
-            SyncLock m_oBookLock
-                While m_bInProcess
-                    Thread.Sleep(1)
-                End While
-                m_bInProcess = True
-            End SyncLock
+            EnterProcess(m_bInProcess, m_oBookLock)
 
             ' From this stage on, rows are keyed by BrokerOrderID and ClientCode.
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND Status='Forwarded to Exchange Connector'"
@@ -258,12 +233,7 @@ Public Class clsExerciseBook
         Dim OrderReq As OrderRequest
 
         Try
-            SyncLock m_oBookLock
-                While m_bInProcess
-                    Thread.Sleep(1)
-                End While
-                m_bInProcess = True
-            End SyncLock
+            EnterProcess(m_bInProcess, m_oBookLock)
 
             sFilter = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & "' AND ClientCode='" & stRecd.ClientCode & "' AND (Status='Forwarded to Exchange Connector' OR Status='Sent to Exchange')"
             drRow = dt.Select(sFilter)
@@ -314,12 +284,7 @@ Public Class clsExerciseBook
 
     Public Function GetAllRecs() As DataRow()
         Try
-            SyncLock m_oBookLock
-                While m_bInProcess
-                    Thread.Sleep(1)
-                End While
-                m_bInProcess = True
-            End SyncLock
+            EnterProcess(m_bInProcess, m_oBookLock)
             ' Select with no filter returns every row; an empty array is returned on error.
             Return dt.Select
         Catch ex As Exception

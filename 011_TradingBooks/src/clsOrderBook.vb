@@ -34,21 +34,6 @@ Public Class clsOrderBook
     Private ReadOnly m_oInProcessLock As New Object
 
     ''' <summary>
-    ''' Waits until no other update holds m_bInProcess, then takes it.
-    ''' </summary>
-    Private Sub EnterProcess()
-        Do
-            SyncLock m_oInProcessLock
-                If Not m_bInProcess Then
-                    m_bInProcess = True
-                    Exit Sub
-                End If
-            End SyncLock
-            Thread.Sleep(1)
-        Loop
-    End Sub
-
-    ''' <summary>
     ''' Keeps the rows whose Rate equals the given rate.
     ''' </summary>
     Private Shared Function RowsAtRate(ByVal drs As DataRow(), ByVal sngRate As Single) As DataRow()
@@ -83,7 +68,7 @@ Public Class clsOrderBook
             ' Every update spins on this flag until no other update holds it, then takes it.
             ' Each exit path, including the Catch, clears it again so later calls do not wait
             ' forever.
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oInProcessLock)
             Dim dr As DataRow
             If stOrderPacket.ReqType = eRequestType.Place Then
                 ' The new row is added to the table before its fields are filled, and
@@ -204,7 +189,7 @@ Public Class clsOrderBook
     Public Function Add(ByVal sClCd As String, _
                         ByVal stOrdPktDet As OrderRequest) As DataRow
         Try
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oInProcessLock)
             Dim dr As DataRow
             Dim drs As DataRow()
             ' BrokerOrderID is a UInt64 column, so the id is compared as a number without
@@ -290,7 +275,7 @@ Public Class clsOrderBook
                                      ByRef dr1 As DataRow, _
                                      ByVal sSymbol As String) As String
         Try
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oInProcessLock)
             ' Only orders still waiting on the broker or the exchange connector can be
             ' rejected here. A row in any later state is left alone and an empty string is
             ' returned.
@@ -334,7 +319,7 @@ Public Class clsOrderBook
                                        ByRef dr1 As DataRow, _
                                        ByVal sSymbol As String) As String
         Try
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oInProcessLock)
             ' Matches only rows still in 'Sent to Broker', so a repeated acknowledgement after
             ' a later state has no effect.
             Dim sMsgStr As String = "LocalOrderID='" & stRecd.LocalOrderID.ToString & _
@@ -368,7 +353,7 @@ Public Class clsOrderBook
                                     ByRef dr1 As DataRow, _
                                     ByVal sSymbol As String) As String
         Try
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oInProcessLock)
             ' Accepts a risk-check reply whether or not the broker acknowledgement came first.
             Dim sMsgStr As String = "LocalOrderID='" & stRecd.LocalOrderID.ToString & _
                                     "' AND ClientCode='" & stRecd.ClientCode & _
@@ -424,7 +409,7 @@ Public Class clsOrderBook
                                      ByRef dr1 As DataRow, _
                                      ByVal sSymbol As String) As String
         Try
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oInProcessLock)
             ' ExchOrderID here is the first choice; when it finds no row, the lookup falls
             ' back below.
             Dim sMsgStr As String = "BrokerOrderID='" & stRecd.BrokerOrderID.ToString & _
@@ -497,7 +482,7 @@ Public Class clsOrderBook
                                      ByRef dr1 As DataRow, _
                                      ByVal sSymbol As String) As String
         Try
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oInProcessLock)
             Dim sMsgStr As String
             ' Confirmations are accepted from any of these in-flight or live states. Rows that
             ' are Cancelled, Killed, executed or rejected are not matched.
@@ -601,7 +586,7 @@ Public Class clsOrderBook
                                       ByRef dr1 As DataRow, _
                                       ByVal sSymbol As String) As String
         Try
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oInProcessLock)
             ' Matched by exchange id and client only, with no status filter.
             Dim sMsgStr As String = "ExchOrderID='" & stRecd.ExchOrderID.ToString & _
                                     "' AND ClientCode='" & stRecd.ClientCode & "'"
@@ -634,7 +619,7 @@ Public Class clsOrderBook
                                     ByVal MsgCd As MessageCodes, _
                                     ByVal sSymbol As String) As String
         Try
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oInProcessLock)
             Dim sMsgStr As String
             Dim drs1 As DataRow()
             ' An ExchOrderID of 0 means the trade carries its id in IMOrderID. The same choice
@@ -710,7 +695,7 @@ Public Class clsOrderBook
     ''' </summary>
     Public Sub UpdateBeforeModifyCancel(ByVal lBOI As ULong)
         Try
-            EnterProcess()
+            EnterProcess(m_bInProcess, m_oInProcessLock)
             Dim drs As DataRow()
             Dim msgs As String = "BrokerOrderID=" & lBOI
             drs = dt.Select(msgs)

@@ -21,6 +21,21 @@ Public Class clsReports
         End Set
     End Property
 
+    ''' <summary>
+    ''' Waits until no other update holds the book's busy flag, then takes it.
+    ''' </summary>
+    Protected Shared Sub EnterProcess(ByRef bInProcess As Boolean, ByVal oLock As Object)
+        Do
+            SyncLock oLock
+                If Not bInProcess Then
+                    bInProcess = True
+                    Exit Sub
+                End If
+            End SyncLock
+            Threading.Thread.Sleep(1)
+        Loop
+    End Sub
+
 #Region "Constructor"
 
     ''' <summary>

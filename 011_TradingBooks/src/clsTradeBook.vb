@@ -13,12 +13,7 @@ Public Class clsTradeBook : Inherits clsReports
         Try
             ' Waits for any Add already in progress to finish, then claims the flag. The flag is
             ' cleared on both the success and the error path, so later calls don't spin forever.
-            SyncLock m_oAddLock
-                While m_bInProcess
-                    Thread.Sleep(1)
-                End While
-                m_bInProcess = True
-            End SyncLock
+            EnterProcess(m_bInProcess, m_oAddLock)
             Dim NewRow As DataRow = dt.NewRow()
             NewRow.Item("ClientCode") = stTrdConf.ClientCode
             NewRow.Item("Exch") = GalneVex.Custom.GetExch(stTrdConf.Segment)
