@@ -1338,7 +1338,7 @@ Public Class frmArbWatch_old
                 If gblVar.MaxMWScrips >= 0 AndAlso _
                 (cfgArbWatch.Rows.Count - cfgArbWatch.Rows.Fixed + aTokens.Length) > gblVar.MaxMWScrips _
                 Then
-                    MsgBox("The maximum no of scrips that you can add to market watch is set by Admin to " & CType(gblVar.MaxMWScrips, Integer), MsgBoxStyle.Information, "Request Denied")
+                    MsgBox("The maximum no of scrips that you can add to market watch is set by Admin to " & gblVar.MaxMWScrips, MsgBoxStyle.Information, "Request Denied")
                 Else
 
                     Me.Cursor = Cursors.WaitCursor

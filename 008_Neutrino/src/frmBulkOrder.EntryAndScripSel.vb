@@ -37,7 +37,7 @@ Partial Public Class frmBulkOrder
 
                         ' Rounds up to the next lot multiple strictly above the current value.
                         ' With lot 50, 120 becomes 150 and 100 becomes 150.
-                        xtb.Text = (((CType(Conv2Int(xtb.Text), Int32) + nMarketLot) \ nMarketLot) * nMarketLot).ToString()
+                        xtb.Text = (((Conv2Int(xtb.Text) + nMarketLot) \ nMarketLot) * nMarketLot).ToString()
 
                     End If
 

@@ -44,7 +44,7 @@ Partial Public Class frmBulkOrder
                 ' checks below run for that row.
                 Dim Segment As GalneVex.Custom.ExchSegment = -1
 
-                Dim e_Segment As String = CStr(Conv2Str(dr(0))).ToUpper
+                Dim e_Segment As String = Conv2Str(dr(0)).ToUpper
                 If e_Segment <> "0" AndAlso e_Segment <> "1" AndAlso e_Segment <> "2" Then
                     Valid_N.Msg &= "Error on line " & i + 1 & ". Segment contains invalid data of " & e_Segment & " which is not recognized" & vbCrLf
                 Else : Segment = CType(e_Segment, GalneVex.Custom.ExchSegment)
@@ -267,7 +267,7 @@ Partial Public Class frmBulkOrder
                     If OptType = "CE" Then tOrdReq(i).InstType = eInstType.Calls
                     If OptType = "PE" Then tOrdReq(i).InstType = eInstType.Puts
 
-                    Dim sType As String = CStr(Conv2Str(dr(6))).ToUpper
+                    Dim sType As String = Conv2Str(dr(6)).ToUpper
                     If sType.EndsWith("IDX") Then tOrdReq(i).UnderlyingType = Custom.eUnderlyingType.Index
                     If sType.EndsWith("STK") Then tOrdReq(i).UnderlyingType = Custom.eUnderlyingType.Stock
                 ElseIf tOrdReq(i).Segment = Custom.ExchSegment.NSECash Then
@@ -374,7 +374,7 @@ Partial Public Class frmBulkOrder
             OrdReq.ReqType = eRequestType.Place
             OrdReq.AppID = Custom.eAppID.Neutrino
             OrdReq.Status = "Sent to Broker"
-            OrdReq.TerminalID = CStr(gblVar.UserInfo(OrdReq.Segment).TerminalID) & ""
+            OrdReq.TerminalID = gblVar.UserInfo(OrdReq.Segment).TerminalID & ""
 
             ' The order is added to the order book before sending, so a failed send updates an
             ' entry that already exists.

@@ -377,7 +377,7 @@ Public Class frmCSW
             Dim strFar As String = Conv2Str(rw(cFARTOKEN))
             ' Stop buttons are keyed by the far token as text. A row without an entry has no
             ' hosted button and is only removed from the grid.
-            If CType(m_StopBtns.Contains(strFar), Boolean) Then
+            If m_StopBtns.Contains(strFar) Then
                 'This strat has been rejected by Risk & has a Stop Btn on it
                 Dim hstBtn As HostedButton = m_StopBtns.Item(strFar)
                 Dim sMsg As String

@@ -305,7 +305,7 @@ Partial Public Class frmContractSpec
 
                     Dim arrExpiry() As String
 
-                    arrExpiry = g_objScripMaster.GetExpiries(CType(lcCurSegment, ExchSegment), symVal, lcInstType, False)
+                    arrExpiry = g_objScripMaster.GetExpiries(lcCurSegment, symVal, lcInstType, False)
 
                     ' Old expiries are cleared before loading, so an underlying with no expiries
                     ' ends with an empty expiry combo.

@@ -262,11 +262,11 @@ Partial Public Module mdlResponsesRC
             ' order that the book already holds.
             g_objOrderBook.Add(objOrderRequest.ClientCode, objOrderRequest)
 
-            If Not g_objFrmReport Is Nothing AndAlso Not CType(g_objFrmReport, Control).IsDisposed Then
+            If Not g_objFrmReport Is Nothing AndAlso Not g_objFrmReport.IsDisposed Then
                 g_objFrmReport.AddOrder(objOrderRequest)
             End If
 
-            If Not g_objFrmOrdBook Is Nothing AndAlso Not CType(g_objFrmOrdBook, Control).IsDisposed Then
+            If Not g_objFrmOrdBook Is Nothing AndAlso Not g_objFrmOrdBook.IsDisposed Then
                 g_objFrmOrdBook.AddOrder(objOrderRequest)
             End If
 
