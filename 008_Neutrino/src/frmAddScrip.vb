@@ -422,8 +422,7 @@ Skip:
                 ' Zero means no instrument was found. The form then stays open and no result is
                 ' set.
                 If Not (m_iToken = 0) Then
-                    Dim t As String = "L"
-                    m_Symbol = g_objScripMaster.GetSymbol(m_iToken, t)
+                    m_Symbol = g_objScripMaster.GetSymbol(m_iToken, "L")
 
                     ' On a modal form this starts a close, which FormClosing turns into Hide.
                     Me.DialogResult = Windows.Forms.DialogResult.OK

@@ -58,9 +58,8 @@ Partial Public Module mdlCommon
 
     Public Sub UpdateLogForm(ByVal Message As String, Optional ByVal DisplayMsg As Boolean = False)
         Try
-            Dim sTime As String = Message
             If DisplayMsg Then
-                MsgBox(sTime)
+                MsgBox(Message)
             End If
         Catch ex As Exception
             ErrorLog(ex)

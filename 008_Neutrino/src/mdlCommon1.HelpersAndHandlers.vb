@@ -180,8 +180,7 @@ Partial Public Module mdlCommon1
             ' The open form is reused and a new one is built only when none exists or it was
             ' disposed.
             If g_objFrmAbacus Is Nothing = True OrElse g_objFrmAbacus.IsDisposed = True Then
-                Dim oRect As Rectangle = New Rectangle(0, 0, 0, 0)
-                g_objFrmAbacus = New frmAbacus(oRect)
+                g_objFrmAbacus = New frmAbacus(New Rectangle(0, 0, 0, 0))
             End If
             g_objFrmAbacus.Show()
         Catch ex As Exception
@@ -397,8 +396,7 @@ Partial Public Module mdlCommon1
     Public Sub AutoCompleteCombo_Leave(ByVal cbo As ComboBox)
         Try
             ' FindStringExact returns -1 when nothing matches, which leaves no item selected.
-            Dim iMatchIndex As Integer = cbo.FindStringExact(cbo.Text)
-            cbo.SelectedIndex = iMatchIndex
+            cbo.SelectedIndex = cbo.FindStringExact(cbo.Text)
         Catch ex As Exception
             Call ErrorLog(ex)
         End Try

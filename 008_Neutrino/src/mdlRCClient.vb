@@ -91,8 +91,7 @@ Public Module mdlRCClient
         Try
             g_objRC = New clsClient
             OnRCDisconnect()            'if required reconnect
-            Dim sMsg As String = "Interactive Server not available. Could not establish connection"
-            g_objMDINeutrino.WriteSysMsg(sMsg, True, True)
+            g_objMDINeutrino.WriteSysMsg("Interactive Server not available. Could not establish connection", True, True)
             TryReconnect()
         Catch ex As Exception
             ErrorLog(ex)
