@@ -218,39 +218,39 @@ top:
                 Case MessageCodes.BO_F, MessageCodes.BO_RT
                     mdlResponsesBC.ProcessBidOffer(Bytes2Process)
 
-                Case CType(5015, MessageCodes)
+                Case MessageCodes.BestBidOff
                     mdlResponsesBC.ProcessBestBidOffer(Bytes2Process)
 
-                Case CType(5014, MessageCodes)
+                Case MessageCodes.SpdMW
                     mdlResponsesBC.ProcessSpdMW(Bytes2Process)
 
-                Case CType(5016, MessageCodes)
+                Case MessageCodes.SpdMD
                     mdlResponsesBC.ProcessSpdMD(Bytes2Process)
 
-                Case CType(5017, MessageCodes)
+                Case MessageCodes.SpdBestBO
                     mdlResponsesBC.ProcessSpdBestBO(Bytes2Process)
 
-                Case MessageCodes.OI_F, MessageCodes.OI_RT, CType(5003, MessageCodes)
+                Case MessageCodes.OI_F, MessageCodes.OI_RT, MessageCodes.OpenInt
                     mdlResponsesBC.ProcessOI(Bytes2Process)
 
-                Case CType(382, MessageCodes)
+                Case MessageCodes.Indices
                     mdlResponsesBC.ProcessIndices(Bytes2Process)
 
-                Case CType(383, MessageCodes)
+                Case MessageCodes.Index
                     mdlResponsesBC.ProcessIndex(Bytes2Process)
 
                 Case MessageCodes.IndicesBCast
                     mdlResponsesBC.ProcessIndicesBCast(Bytes2Process)
 
 
-                Case MessageCodes.ADS_F, CType(5010, MessageCodes)
+                Case MessageCodes.ADS_F, MessageCodes.ADST
                     mdlResponsesBC.ProcessADS(Bytes2Process)
 
-                Case CType(5011, MessageCodes)
+                Case MessageCodes.TopTrd
                     mdlResponsesBC.ProcessTopTraded(Bytes2Process)
-                Case CType(5012, MessageCodes)
+                Case MessageCodes.TopGnr
                     mdlResponsesBC.ProcessTopGainer(Bytes2Process)
-                Case CType(5013, MessageCodes)
+                Case MessageCodes.TopLsr
                     mdlResponsesBC.ProcessTopLoser(Bytes2Process)
 
                 Case MessageCodes.Vol_F, MessageCodes.Vol_RT
@@ -258,42 +258,42 @@ top:
                 Case MessageCodes.ExGM_F
                     mdlResponsesBC.ProcessExchGenMsg(Bytes2Process)
 
-                Case CType(5007, MessageCodes)
+                Case MessageCodes.UserMsgs
                     mdlResponsesBC.ProcessUserMsgResponse(Bytes2Process, MsgCd)
 
                 Case MessageCodes.HOF_RT_Rep
                     mdlResponsesBC.ProcessHOMsg(Bytes2Process, MsgCd)
 
-                Case CType(389, MessageCodes), CType(388, MessageCodes), CType(5006, MessageCodes)
+                Case CType(389, MessageCodes), MessageCodes.ExchMessage, MessageCodes.ExchMsgs
                     mdlResponsesBC.ProcessExchMsg(Bytes2Process)
 
                 Case CType(391, MessageCodes)
                     mdlResponsesBC.ProcessAllHOMsgResponse(Bytes2Process)
 
-                Case CType(33001, MessageCodes)
+                Case MessageCodes.ICEXWQ
                     mdlResponsesBC.ProcessICEXWQ(Bytes2Process)
-                Case CType(5005, MessageCodes)
+                Case MessageCodes.MktStatus
                     mdlResponsesRC.ProcessMarketStatus(Bytes2Process)
-                Case CType(444, MessageCodes)
+                Case MessageCodes.MarketStatusBC
                     mdlResponsesRC.ProcessMarketStatus(Bytes2Process)
-                Case CType(7001, MessageCodes)
+                Case MessageCodes.BackTest
                     mdlResponsesBC.ProcessBackTest(Bytes2Process)
                 Case MessageCodes.EODBackFill
                     mdlResponsesBC.ProcessEoD(Bytes2Process)
 
-                Case CType(5028, MessageCodes)
+                Case MessageCodes.PivotWatch
                     mdlResponsesBC.ProcessPivotWatch(Bytes2Process)
 
-                Case CType(5027, MessageCodes)
+                Case MessageCodes.xDARTEvent
                     mdlResponsesBC.ProcessxDARTEvent(Bytes2Process)
 
-                Case CType(7002, MessageCodes)
+                Case MessageCodes.MktCloseStats
                     mdlResponsesBC.ProcessMktCloseStats(Bytes2Process)
 
-                Case CType(6508, MessageCodes)
+                Case MessageCodes.ContSpecUM
                     mdlResponsesRC.ProcessContSpecUM(Bytes2Process, MsgCd)
 
-                Case CType(5051, MessageCodes)
+                Case MessageCodes.SpdComp
                     mdlResponsesBC.ProcessSpdComp(Bytes2Process)
 
                 Case Else

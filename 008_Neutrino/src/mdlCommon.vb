@@ -123,10 +123,13 @@ Partial Public Module mdlCommon
                     ProcessTickDataResp(Bytes2Process, MsgCd)
                 Case MessageCodes.MarketMvmt
                     ProcessMktMvmt(Bytes2Process, MsgCd)
-                ' These raw codes all go to the master download handler, which receives the code
+                ' These codes all go to the master download handler, which receives the code
                 ' to tell them apart.
-                Case 501, 502, 503, 504, 505, 509, 510, 506, 508, 511, 512, _
-                     5021, 5031, 5041, 5022, 5032, 5042, 514
+                Case MessageCodes.CashMasterDwnldResp, MessageCodes.FNOMasterDwnldRespSumm, MessageCodes.FNOMasterDwnldRespDet, MessageCodes.FNOMasterDwnldComplete, _
+                     MessageCodes.CurrMasterDwnldResp, MessageCodes.ICEXMasterDwnldResp, MessageCodes.MasterDownloadResponseSize, MessageCodes.MCXCommMasterDwnldResp, _
+                     MessageCodes.NCDEXCommMasterDwnldResp, MessageCodes.ACEMasterDwnldResp, MessageCodes.UCXMasterDwnldResp, _
+                     MessageCodes.CurrMasterDwnldRespSumm, MessageCodes.CurrMasterDwnldRespDet, MessageCodes.CurrMasterDwnldComplete, MessageCodes.BSEFOMasterDwnldRespSumm, _
+                     MessageCodes.BSEFOMasterDwnldRespDet, MessageCodes.BSEFOMasterDwnldComplete, MessageCodes.PMMasterDwnldResp
                     ProcessMasterDwnldResp(Bytes2Process, MsgCd)
                 Case eTranCodes.OptionSpreadMasterND 'Option Spread master full resp
                     ProcessSpreadMasterND(Bytes2Process)

@@ -292,7 +292,7 @@ Public Module mdlRCClient
                     ProcessTransPwdChgResp(Bytes2Process)
                 Case MessageCodes.ClientLogin
                     SendLoginDetails()
-                Case 5005
+                Case MessageCodes.MktStatus
                     ProcessMarketStatus(Bytes2Process)
                 Case MessageCodes.Logoff
                     ProcessLogoffResponse(Bytes2Process)
@@ -308,9 +308,9 @@ Public Module mdlRCClient
                     ProcessOrderReport(Bytes2Process)
                 Case MessageCodes.ActivityReport
                     ProcessActivityRep(Bytes2Process)
-                Case 562
+                Case MessageCodes.OrdTrdByEOI
                     ProcessOrdTrdByEOI(Bytes2Process)
-                Case 449
+                Case MessageCodes.SpdOrderReport
                     ProcessSPDOrderReport(Bytes2Process)
                 Case MessageCodes.TradeReport
                     ProcessTradeReport(Bytes2Process)
@@ -322,41 +322,41 @@ Public Module mdlRCClient
                     ProcessMgnDetReport(Bytes2Process)
                 Case MessageCodes.HoldingReport
                     ProcessHolding(Bytes2Process)
-                Case 626
+                Case MessageCodes.QryOrdBk
                     ProcessQryOrdBk(Bytes2Process)
-                Case 627
+                Case MessageCodes.QryTrdBk
                     ProcessQryTrdBk(Bytes2Process)
-                Case 628
+                Case MessageCodes.QryNetPosn
                     ProcessQryNetPosn(Bytes2Process)
-                Case 251
+                Case MessageCodes.MgnSumm
                     ProcessMgnSumm(Bytes2Process)
-                Case 252
+                Case MessageCodes.MgnSumm1
                     ProcessMgnSumm1(Bytes2Process)
-                Case 253
+                Case MessageCodes.HAMgnSumm
                     ProcessMgnSumm(Bytes2Process)
-                Case 254
+                Case MessageCodes.HAMgnSumm1
                     ProcessHAMgnSumm1(Bytes2Process)
                 Case MessageCodes.ErrorMessage
                     ProcessOrderError(Bytes2Process, MsgCd, bFromQueue)
-                Case 1109
+                Case MessageCodes.OrdConvMkt2Lmt
                     ProcessOrdConvMkt2Lmt(Bytes2Process, MsgCd, bFromQueue)
                 Case MessageCodes.NewOrderConf, MessageCodes.ModifyOrderConf, MessageCodes.CancelOrderConf
                     ProcessOrderRecdByBroker(Bytes2Process, MsgCd, bFromQueue)
                 Case MessageCodes.SendNewOrder, MessageCodes.SendModifyOrder, MessageCodes.SendCancelOrder
                     ProcessOrderChkdByRMS(Bytes2Process, MsgCd, bFromQueue)
-                Case 1103
+                Case MessageCodes.SentToExch
                     ProcessOrderSentToExch(Bytes2Process, MsgCd, bFromQueue)
-                Case 1106, 1105, 1107, 1108
+                Case MessageCodes.ExchRej, MessageCodes.ExchConf, MessageCodes.ExchFreeze, MessageCodes.ExchKilled
                     ProcessOrderConfByExch(Bytes2Process, MsgCd, bFromQueue)
-                Case 1199
+                Case MessageCodes.SpdOrderError
                     ProcessSpdOrderError(Bytes2Process, MsgCd, bFromQueue)
-                Case 301, 311, 321
+                Case MessageCodes.SPDOrderPlaceRecdByBroker, MessageCodes.SPDOrderModifyRecdByBroker, MessageCodes.SPDOrderCancelRecdByBroker
                     ProcessSPDOrderRecdByBroker(Bytes2Process, MsgCd, bFromQueue)
-                Case 302, 312, 322
+                Case MessageCodes.SpdOrderPlaceRMS, MessageCodes.SpdOrderModifyRMS, MessageCodes.SPDOrderCancelRMS
                     ProcessSpdOrderChkdByRMS(Bytes2Process, MsgCd, bFromQueue)
-                Case 2103
+                Case MessageCodes.SPDSentToExch
                     ProcessSpdOrderSentToExch(Bytes2Process, MsgCd, bFromQueue)
-                Case 2106, 2105, 2107
+                Case MessageCodes.SpdExchRej, MessageCodes.SpdExchConf, MessageCodes.SpdExchFreeze
                     ProcessSPDOrderConfByExch(Bytes2Process, MsgCd, bFromQueue)
                 Case MessageCodes.NewOrder, MessageCodes.ModifyOrder
                     ProcessOrdReqResp(Bytes2Process, MsgCd, bFromQueue)
@@ -372,7 +372,7 @@ Public Module mdlRCClient
                     ProcessChgProdType(Bytes2Process, MsgCd, bFromQueue)
                 Case MessageCodes.EdittedTradeDetails
                     ProcessTrdModf(Bytes2Process)
-                Case 2334
+                Case MessageCodes.TrdModfErr
                     ProcessTrdModfErr(Bytes2Process)
                 Case MessageCodes.ScripLevelLimit
                     ProcessScripLevelLimit(Bytes2Process)
@@ -384,31 +384,31 @@ Public Module mdlRCClient
                     ProcessTradeRecdByBroker(Bytes2Process, MsgCd)
                 Case MessageCodes.TradeError
                     ProcessTradeError(Bytes2Process, MsgCd)
-                Case 212, 222
+                Case MessageCodes.TradeModifyRMS, MessageCodes.TradeCancelRMS
                     ProcessTradeChkdByRMS(Bytes2Process, MsgCd)
-                Case 2171, 2141
+                Case MessageCodes.TradeCancelRecdByExch, MessageCodes.TradeModifyRecdByExch
                     ProcessTradeRecdByExch(Bytes2Process, MsgCd)
-                Case 1206, 1205, 1204
+                Case MessageCodes.TradeExchRej, MessageCodes.TradeExchConf, MessageCodes.TradeRecdByExch
                     ProcessTradeConfByExch(Bytes2Process, MsgCd)
-                Case 396
+                Case MessageCodes.ClientDet
                     ProcessClientDetailResp(Bytes2Process, MsgCd)
-                Case 6610
+                Case MessageCodes.SPANExpMgn
                     ProcessSPANExpMgnResp(Bytes2Process)
-                Case 6608
+                Case MessageCodes.ContractDesc
                     ProcessContractDescResp(Bytes2Process, MsgCd)
-                Case 6508
+                Case MessageCodes.ContSpecUM
                     ProcessContSpecUM(Bytes2Process, MsgCd)
-                Case 6551
+                Case MessageCodes.DlrwiseExp
                     ProcessDlrwiseExp(Bytes2Process)
-                Case 6552
+                Case MessageCodes.ClwiseExp
                     ProcessClwiseExp(Bytes2Process)
-                Case 6553
+                Case MessageCodes.ScripwiseNetPosn
                     ProcessScripwiseNetPosn(Bytes2Process)
-                Case 6554
+                Case MessageCodes.CSNetPosn
                     ProcessCSNetPosn(Bytes2Process)
-                Case 6555
+                Case MessageCodes.SCNetPosn
                     ProcessSCNetPosn(Bytes2Process)
-                Case 7002
+                Case MessageCodes.MktCloseStats
                     ProcessMktCloseStats(Bytes2Process)
                 Case MessageCodes.GeneralError
                     Dim objErr As GeneralError = Bytes2Struct(Bytes2Process, New GeneralError().GetType)
@@ -424,21 +424,21 @@ Public Module mdlRCClient
                     End If
                     g_objMDINeutrino.PopUpMsg(objRMsg.Msg, MsgBoxStyle.OkOnly, Nothing)
                     g_objMDINeutrino.ShowMsg(objRMsg.Msg, eMsgType.SysMsg, True, False, 0, ExchSegment.None)
-                Case 7008
+                Case MessageCodes.WrHsLoc
                     ProcessWRHSLocResp(Bytes2Process, MsgCd)
                 Case MessageCodes.TradingHalted
                     ProcessHOMsg(Bytes2Process, MsgCd)
-                Case 15001
+                Case MessageCodes.StopStrat
                     ProcessStopStrat(Bytes2Process)
-                Case 5001
+                Case MessageCodes.MktWatch
                     ' Runs on the thread pool, so it can overlap or finish out of order with
                     ' messages handled after it.
                     ThreadPool.QueueUserWorkItem(AddressOf ProcessMW_F, Bytes2Process)
-                Case 5002
+                Case MessageCodes.MktDepth
                     ProcessBidOffer(Bytes2Process)
                 Case MessageCodes.RetMsg
                     ProcessRetMsg(Bytes2Process)
-                Case 9062
+                Case MessageCodes.MarginDetails
                     ProcessMarginDetailsResp(Bytes2Process)
                 Case MessageCodes.ReqLimit
                     ProcessReqLimits(Bytes2Process)
@@ -452,11 +452,11 @@ Public Module mdlRCClient
                     ProcessOpenPosn(Bytes2Process)
                 Case MessageCodes.OpenShorts
                     ProcessOpenShorts(Bytes2Process)
-                Case 5006
+                Case MessageCodes.ExchMsgs
                     ProcessExchMsg(Bytes2Process)
-                Case 6601
+                Case MessageCodes.SecurityInfo
                     ProcessSecInfo(Bytes2Process)
-                Case 40060
+                Case MessageCodes.TradeFileBO
                     ProcessTradeFile(Bytes2Process)
                 Case MessageCodes.MktCalls
                     ProcessMktCalls(Bytes2Process)
