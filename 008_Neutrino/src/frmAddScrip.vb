@@ -124,7 +124,7 @@ Public Class frmAddScrip
 
                 ' -1 means no F&O segment is enabled. Otherwise the first enabled segment in this
                 ' order decides which underlyings are preloaded.
-                Dim seg As ExchSegment = -1
+                Dim seg As ExchSegment = ExchSegment.None
                 If gblVar.GetEnableSegment(ExchSegment.NSEFO) Then
                     seg = ExchSegment.NSEFO
                 ElseIf gblVar.GetEnableSegment(ExchSegment.BSEFO) Then

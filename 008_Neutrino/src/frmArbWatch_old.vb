@@ -745,7 +745,7 @@ Public Class frmArbWatch_old
 
     Public Sub PopulateScripSelToolBar()
         Dim iPrevSegSelIndex As Integer
-        Dim objExSeg As Custom.ExchSegment = CType(-1, Custom.ExchSegment)
+        Dim objExSeg As Custom.ExchSegment = Custom.ExchSegment.None
         Dim sUnderyings() As String
         Try
             ' May be called from other threads; the toolbar is always rebuilt on the UI thread.

@@ -282,7 +282,7 @@ Partial Public Class frmBulkOrder
 
                 ' Picks the first enabled derivative segment in this fixed order. It stays -1 when
                 ' none is enabled.
-                Dim eSegment As Custom.ExchSegment = -1
+                Dim eSegment As Custom.ExchSegment = Custom.ExchSegment.None
 
                 If gblVar(0, Custom.ExchSegment.NSEFO) = True Then
                     eSegment = Custom.ExchSegment.NSEFO

@@ -42,7 +42,7 @@ Partial Public Class frmBulkOrder
 
                 ' Stays -1 when the segment text is not 0, 1 or 2, so none of the NSECM or NSEFO
                 ' checks below run for that row.
-                Dim Segment As GalneVex.Custom.ExchSegment = -1
+                Dim Segment As GalneVex.Custom.ExchSegment = GalneVex.Custom.ExchSegment.None
 
                 Dim e_Segment As String = Conv2Str(dr(0)).ToUpper
                 If e_Segment <> "0" AndAlso e_Segment <> "1" AndAlso e_Segment <> "2" Then

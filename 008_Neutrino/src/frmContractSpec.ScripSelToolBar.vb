@@ -61,7 +61,7 @@ Partial Public Class frmContractSpec
                 ' -1 means no derivative segment is enabled, so no case below matches. Otherwise
                 ' the first enabled segment, in the order listed, picks which underlyings are
                 ' preloaded.
-                Dim curSegment As ExchSegment = -1
+                Dim curSegment As ExchSegment = ExchSegment.None
 
                 If gblVar(0, ExchSegment.NSEFO) Then
                     curSegment = ExchSegment.NSEFO

@@ -308,7 +308,7 @@ Partial Public Module mdlCommon1
                     If rows IsNot Nothing AndAlso rows.Length > 0 Then
 
                         'Get Segment, find ClassLibrary.clsValDescPair and then .Description
-                        Dim stExchSeg As ExchSegment = 13
+                        Dim stExchSeg As ExchSegment = ExchSegment.UCXComm
                         Dim arrAllSegments() As Object = GetAllSegments()
                         Dim stValDesc As ClassLibrary.clsValDescPair
                         For i As Integer = 0 To arrAllSegments.GetUpperBound(0)

@@ -1066,7 +1066,7 @@ NextMW:
                         If HOMsgsResponse.Msgs(i).MsgDT <> 0 Then
                             stDt = SecondsFrom1980ToDt(HOMsgsResponse.Msgs(i).MsgDT)
                             sText = "HO: " & stDt.ToString("HH:mm:ss") & " " & HOMsgsResponse.Msgs(i).CallMsg
-                            g_objMDINeutrino.ShowMsg(sText, eMsgType.HOMsg, True, False, 0, CType(-2, ExchSegment))
+                            g_objMDINeutrino.ShowMsg(sText, eMsgType.HOMsg, True, False, 0, ExchSegment.All)
                         End If
                     Next
                 Next

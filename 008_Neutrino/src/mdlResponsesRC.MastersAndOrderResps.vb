@@ -125,7 +125,7 @@ Partial Public Module mdlResponsesRC
             For Count As Integer = 1 To obj.NoOfRecords
             Next
             If obj.DownloadComplete Then
-                g_objMDINeutrino.ShowMsg("Menu Received", eMsgType.SysMsg, True, False, 0, CType(-2, ExchSegment))
+                g_objMDINeutrino.ShowMsg("Menu Received", eMsgType.SysMsg, True, False, 0, ExchSegment.All)
             End If
         Catch ex As Exception
             ErrorLog(ex)
