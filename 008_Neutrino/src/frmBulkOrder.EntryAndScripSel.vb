@@ -270,12 +270,12 @@ Partial Public Class frmBulkOrder
                     tscSegment.SelectedIndex = nPrevSegmentIndex
                 End If
 
-                If gblVar(0, Custom.ExchSegment.NSECash) = True Then
+                If gblVar(Mode.Market, Custom.ExchSegment.NSECash) = True Then
                     tscNSEScrips.Items.Clear()
                     tscNSEScrips.Items.AddRange(g_objScripMaster.GetNSEScrips())
                 End If
 
-                If gblVar(0, Custom.ExchSegment.BSECash) = True Then
+                If gblVar(Mode.Market, Custom.ExchSegment.BSECash) = True Then
                     tscBSEScrips.Items.Clear()
                     tscBSEScrips.Items.AddRange(g_objScripMaster.GetBSEScrips())
                 End If
@@ -284,25 +284,25 @@ Partial Public Class frmBulkOrder
                 ' none is enabled.
                 Dim eSegment As Custom.ExchSegment = Custom.ExchSegment.None
 
-                If gblVar(0, Custom.ExchSegment.NSEFO) = True Then
+                If gblVar(Mode.Market, Custom.ExchSegment.NSEFO) = True Then
                     eSegment = Custom.ExchSegment.NSEFO
-                ElseIf gblVar(0, Custom.ExchSegment.NSECurr) = True Then
+                ElseIf gblVar(Mode.Market, Custom.ExchSegment.NSECurr) = True Then
                     eSegment = Custom.ExchSegment.NSECurr
-                ElseIf gblVar(0, Custom.ExchSegment.NCDEXComm) = True Then
+                ElseIf gblVar(Mode.Market, Custom.ExchSegment.NCDEXComm) = True Then
                     eSegment = Custom.ExchSegment.NCDEXComm
-                ElseIf gblVar(0, Custom.ExchSegment.NCDEXComm) = True Then
+                ElseIf gblVar(Mode.Market, Custom.ExchSegment.NCDEXComm) = True Then
                     eSegment = Custom.ExchSegment.NCDEXComm
-                ElseIf gblVar(0, Custom.ExchSegment.MCXComm) = True Then
+                ElseIf gblVar(Mode.Market, Custom.ExchSegment.MCXComm) = True Then
                     eSegment = Custom.ExchSegment.MCXComm
-                ElseIf gblVar(0, Custom.ExchSegment.MCXComm) = True Then
+                ElseIf gblVar(Mode.Market, Custom.ExchSegment.MCXComm) = True Then
                     eSegment = Custom.ExchSegment.MCXComm
-                ElseIf gblVar(0, Custom.ExchSegment.NSECurr) = True Then
+                ElseIf gblVar(Mode.Market, Custom.ExchSegment.NSECurr) = True Then
                     eSegment = Custom.ExchSegment.NSECurr
-                ElseIf gblVar(0, Custom.ExchSegment.BSECurr) = True Then
+                ElseIf gblVar(Mode.Market, Custom.ExchSegment.BSECurr) = True Then
                     eSegment = Custom.ExchSegment.BSECurr
-                ElseIf gblVar(0, Custom.ExchSegment.NSECurr) = True Then
+                ElseIf gblVar(Mode.Market, Custom.ExchSegment.NSECurr) = True Then
                     eSegment = Custom.ExchSegment.NSECurr
-                ElseIf gblVar(0, Custom.ExchSegment.BSEFO) = True Then
+                ElseIf gblVar(Mode.Market, Custom.ExchSegment.BSEFO) = True Then
                     eSegment = Custom.ExchSegment.BSEFO
                 End If
 
@@ -323,7 +323,7 @@ Partial Public Class frmBulkOrder
 
                 End Select
 
-                If gblVar(0, Custom.ExchSegment.NSEFO) = True Then
+                If gblVar(Mode.Market, Custom.ExchSegment.NSEFO) = True Then
                     tscInstType.Items.Clear()
                     ' "Futures" is compared at the strike-price visibility check. Upper-cased,
                     ' "Calls" and "Puts" match "CALLS" and "PUTS" in the underlying and expiry

@@ -44,14 +44,14 @@ Partial Public Class frmContractSpec
                     Me.tscSegment.SelectedIndex = iIndex
                 End If
 
-                If gblVar(0, ExchSegment.NSECash) Then
+                If gblVar(Mode.Market, ExchSegment.NSECash) Then
 
                     Me.tscNSEScrips.Items.Clear()
                     Me.tscNSEScrips.Items.AddRange(g_objScripMaster.GetNSEScrips)
 
                     ' NSE CASH is enabled
                 End If
-                If gblVar(0, ExchSegment.BSECash) Then
+                If gblVar(Mode.Market, ExchSegment.BSECash) Then
                     ' BSE CASH is enabled
 
                     Me.tscBSEScrips.Items.Clear()
@@ -63,21 +63,21 @@ Partial Public Class frmContractSpec
                 ' preloaded.
                 Dim curSegment As ExchSegment = ExchSegment.None
 
-                If gblVar(0, ExchSegment.NSEFO) Then
+                If gblVar(Mode.Market, ExchSegment.NSEFO) Then
                     curSegment = ExchSegment.NSEFO
-                ElseIf gblVar(0, ExchSegment.BSEFO) Then
+                ElseIf gblVar(Mode.Market, ExchSegment.BSEFO) Then
                     curSegment = ExchSegment.BSEFO
-                ElseIf gblVar(0, ExchSegment.MCXComm) Then
+                ElseIf gblVar(Mode.Market, ExchSegment.MCXComm) Then
                     curSegment = ExchSegment.MCXComm
-                ElseIf gblVar(0, ExchSegment.NCDEXComm) Then
+                ElseIf gblVar(Mode.Market, ExchSegment.NCDEXComm) Then
                     curSegment = ExchSegment.NCDEXComm
-                ElseIf gblVar(0, ExchSegment.NSECurr) Then
+                ElseIf gblVar(Mode.Market, ExchSegment.NSECurr) Then
                     curSegment = ExchSegment.NSECurr
-                ElseIf gblVar(0, ExchSegment.BSECurr) Then
+                ElseIf gblVar(Mode.Market, ExchSegment.BSECurr) Then
                     curSegment = ExchSegment.BSECurr
-                ElseIf gblVar(0, ExchSegment.MCXCOMM) Then
+                ElseIf gblVar(Mode.Market, ExchSegment.MCXCOMM) Then
                     curSegment = ExchSegment.MCXCOMM
-                ElseIf gblVar(0, ExchSegment.NSEComm) Then
+                ElseIf gblVar(Mode.Market, ExchSegment.NSEComm) Then
                     curSegment = ExchSegment.NSEComm
 
                 End If
@@ -106,7 +106,7 @@ Partial Public Class frmContractSpec
                 End Select
 
                 ' 05-aug-2013 Begin
-                If gblVar(0, ExchSegment.NSEFO) Then
+                If gblVar(Mode.Market, ExchSegment.NSEFO) Then
 
                     Me.tscInstType.Items.Clear()
                     Me.tscInstType.Items.AddRange(New Object() {"Futures", "Calls", "Puts"})

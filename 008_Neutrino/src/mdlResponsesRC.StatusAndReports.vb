@@ -63,9 +63,9 @@ Partial Public Module mdlResponsesRC
 			Dim strMsg As String
 			Dim i As ExchSegment
 			' Walks every segment from NSECM to NSECUR, which relies on these enum values being
-			' contiguous. gblVar(0, i) selects the segments to report.
+			' contiguous. gblVar(Mode.Market, i) selects the segments to report.
 			For i = ExchSegment.NSECash To ExchSegment.NSECurr
-				If gblVar(0, i) Then
+				If gblVar(Mode.Market, i) Then
 					strMsg = GetExchStatusMsg(i, Status)
 					g_objMDINeutrino.ShowMsg(GetSegment(i) & strMsg, eMsgType.SysMsg, True)
 				End If
