@@ -275,9 +275,9 @@ Partial Public Class frmBulkOrder
                 ' Under MF, disclosed quantity is disabled and set to 0. The earlier value waits
                 ' in Tag until another validity re-enables the box.
                 xtbDiscQty.Tag = xtbDiscQty.Text
-                Dim sTemp As Boolean = m_bDiscQtyChgdByUser
+                Dim bBack As Boolean = m_bDiscQtyChgdByUser
                 xtbDiscQty.Text = "0"
-                m_bDiscQtyChgdByUser = sTemp
+                m_bDiscQtyChgdByUser = bBack
             End If
 
         Catch obje As Exception

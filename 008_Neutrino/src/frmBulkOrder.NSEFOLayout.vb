@@ -171,14 +171,14 @@ Partial Public Class frmBulkOrder
                 sTriggerPrice = Conv2Str(dr(16)).Trim
 
                 If sTriggerPrice = String.Empty OrElse IsNumeric(sTriggerPrice) Then
-                    Dim sPrice2 As Single = Conv2Sng(sTriggerPrice)
+                    Dim sngTrigger As Single = Conv2Sng(sTriggerPrice)
                     Dim sAction As String
 
                     sAction = Conv2Str(dr(5))
 
                     ' A buy ("1") needs a price at or above the trigger and a sell ("2") needs one
                     ' at or below it. For example, a buy at 100 with a trigger of 105 is rejected.
-                    If sTriggerPrice <> String.Empty AndAlso ((sAction = "1" AndAlso Price < sPrice2) OrElse (sAction = "2" AndAlso Price > sPrice2)) Then
+                    If sTriggerPrice <> String.Empty AndAlso ((sAction = "1" AndAlso Price < sngTrigger) OrElse (sAction = "2" AndAlso Price > sngTrigger)) Then
                         Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Invalid Trigger Price" & vbCrLf
                     End If
                 Else
@@ -269,13 +269,13 @@ Partial Public Class frmBulkOrder
                 Dim sInstName As String = Conv2Str(dr(7))
 
                 Dim sSymbol As String = Conv2Str(dr(8))
-                Dim nExpiry As String = Conv2Str(dr(9))
+                Dim sExpiry As String = Conv2Str(dr(9))
                 Dim sOpt As String = Conv2Str(dr(10))
                 Dim sOrdType As String = Conv2Str(dr(6)).ToUpper
 
                 If sOrdType.StartsWith("FUT") AndAlso sOpt = String.Empty Then sOpt = "XX"
 
-                Dim lToken As UInt32 = g_objScripMaster.GetToken(sInstName, sOpt, sSymbol, nExpiry)
+                Dim lToken As UInt32 = g_objScripMaster.GetToken(sInstName, sOpt, sSymbol, sExpiry)
                 Dim sActionType As String = Conv2Str(dr(5))
                 Dim nExchSegment As Integer
 
