@@ -93,29 +93,28 @@ Public Class frmBadOrders
     Private Sub gdvBadOrds_PopupMenuShowing(ByVal sender As System.Object, ByVal e As DevExpress.XtraGrid.Views.Grid.PopupMenuShowingEventArgs) Handles gdvBadOrds.PopupMenuShowing
         Try
 
-            Dim items As DXMenuItem
+            Dim saveitem As DXMenuItem
             Dim menu As DXPopupMenu = e.Menu
 
-            Dim subitems1 As DXMenuItem
-            Dim subitems2 As DXMenuItem
+            Dim resetitem As DXMenuItem
+            Dim csvfileitem As DXMenuItem
             Dim xlsitem As DXSubMenuItem = New DXSubMenuItem("Save As ")
-            ' This submenu holds the layout Save and Reset entries, not the CSV export.
-            Dim csvitem As DXSubMenuItem = New DXSubMenuItem("Gridsettings")
+            Dim gridsetitem As DXSubMenuItem = New DXSubMenuItem("Gridsettings")
             menu.Items.Add(xlsitem)
-            menu.Items.Add(csvitem)
+            menu.Items.Add(gridsetitem)
             ' The export handlers read m_dt, which is set only here, so they rely on this menu
             ' having been shown first. The table name becomes the file prefix, as in
             ' BadOrders_yyyyMMdd.xlsx.
             m_dt = grdBadOrds.DataSource
             m_dt.TableName = "BadOrders"
             Dim excelitem As DXMenuItem = New DXMenuItem(" Excel File ", New EventHandler(AddressOf OnXlsFileClick))
-            subitems2 = New DXMenuItem(" CSV File ", New EventHandler(AddressOf OnCsvFileClick))
-            items = New DXMenuItem(" Save ", New EventHandler(AddressOf SaveBadOrdersSett))
-            subitems1 = New DXMenuItem(" Reset ", New EventHandler(AddressOf ResetBadOrdersSett))
+            csvfileitem = New DXMenuItem(" CSV File ", New EventHandler(AddressOf OnCsvFileClick))
+            saveitem = New DXMenuItem(" Save ", New EventHandler(AddressOf SaveBadOrdersSett))
+            resetitem = New DXMenuItem(" Reset ", New EventHandler(AddressOf ResetBadOrdersSett))
             xlsitem.Items.Add(excelitem)
-            xlsitem.Items.Add(subitems2)
-            csvitem.Items.Add(items)
-            csvitem.Items.Add(subitems1)
+            xlsitem.Items.Add(csvfileitem)
+            gridsetitem.Items.Add(saveitem)
+            gridsetitem.Items.Add(resetitem)
 
         Catch ex As Exception
             ErrorLog(ex)
