@@ -557,8 +557,8 @@ Public Class frmCMM
         Dim LocalOrdID As Int32, BrokerOrdID As Int32
         Dim iRow As Int32
         Dim stOrdPkt As GalneVex.Custom.OrderRequest
-        Dim m_sInstrument As String
-        Dim m_objCMM As clsChoiceMM
+        Dim sInstrument As String
+        Dim objCMM As clsChoiceMM
         Try
 
             ' A zero quantity ends every request type here, cancels included, so CancelOrder sends
@@ -586,13 +586,13 @@ Public Class frmCMM
                 stOrdPkt.Series = g_objScripMaster.GetSeries(OrdPkt.Token)
                 stOrdPkt.DiscQty = OrdPkt.OrdQty
             ElseIf stOrdPkt.Segment = ExchSegment.NSECurr Then
-                m_sInstrument = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
+                sInstrument = g_objScripMaster.GetSymbol(OrdPkt.Token, "L")
                 ' The CD symbol is the text before the first space of the long symbol. A name with
                 ' no space makes Substring throw, and the catch logs it without sending the
                 ' request.
-                stOrdPkt.Symbol = m_sInstrument.Substring(0, m_sInstrument.IndexOf(" "))
-                stOrdPkt.ScripName = m_sInstrument
-                stOrdPkt.SecID = m_sInstrument
+                stOrdPkt.Symbol = sInstrument.Substring(0, sInstrument.IndexOf(" "))
+                stOrdPkt.ScripName = sInstrument
+                stOrdPkt.SecID = sInstrument
                 stOrdPkt.InstType = g_objScripMaster.InstType(OrdPkt.Token)
                 stOrdPkt.UnderlyingType = g_objScripMaster.GetUnderlyingType(OrdPkt.Token)
                 stOrdPkt._ExpiryDate = CType(g_objScripMaster.GetValue(OrdPkt.Token, "Expiry"), Int32)

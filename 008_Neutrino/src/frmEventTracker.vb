@@ -89,8 +89,8 @@ Public Class frmEventTracker
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        Dim m_objFormSettings As New FormSettings.clsFormSettings
-        With m_objFormSettings
+        Dim objFormSettings As New FormSettings.clsFormSettings
+        With objFormSettings
             .ParentForm = Me
             .FormName = Me.Name
             .Location = rect.Location

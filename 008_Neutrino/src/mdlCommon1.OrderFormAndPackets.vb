@@ -23,11 +23,11 @@ Partial Public Module mdlCommon1
       Dim iQty As Int32
       Dim stOrdPkt As OrderPacket
       Dim strActForm As String
-      Dim ofrmTabsMW As frmTabsMW, g_objfrmMktWatchTemp As frmMarketWatch, g_objFrmCurrMW As frmCurrMW
-      Dim g_objfrmMktDepth As frmMarketDepth
-      Dim g_objfrmNetPosn As frmReport
-      Dim g_objfrmSnapQuote As frmSnapQuote
-      Dim g_objfrmHoldings As frmHoldings
+      Dim ofrmTabsMW As frmTabsMW, ofrmMktWatch As frmMarketWatch, ofrmCurrMW As frmCurrMW
+      Dim ofrmMktDepth As frmMarketDepth
+      Dim ofrmNetPosn As frmReport
+      Dim ofrmSnapQuote As frmSnapQuote
+      Dim ofrmHoldings As frmHoldings
       Dim ofrmHeatMap As frmHeatMap
       Dim ofrmNotif As frmNotif
 
@@ -59,57 +59,57 @@ Partial Public Module mdlCommon1
             ' Every pass checks the first control of the selected tab, so only that tab can supply
             ' the prices. The first match ends the loop.
             If TypeOf ofrmTabsMW.tabForms.SelectedTab.Controls.Item(0) Is frmMarketWatch Then
-              g_objfrmMktWatchTemp = DirectCast(ofrmTabsMW.tabForms.SelectedTab.Controls.Item(0), frmMarketWatch)
-              g_objFrmOrder.Token = g_objfrmMktWatchTemp.HotToken
-              g_objFrmOrder.BidPrice = g_objfrmMktWatchTemp.HotBidRate
-              g_objFrmOrder.BidQty = g_objfrmMktWatchTemp.HotBidQty
-              g_objFrmOrder.OffQty = g_objfrmMktWatchTemp.HotOffQty
-              g_objFrmOrder.OffPrice = g_objfrmMktWatchTemp.HotOffRate
-              g_objFrmOrder.LastRate = g_objfrmMktWatchTemp.HotLastRate
+              ofrmMktWatch = DirectCast(ofrmTabsMW.tabForms.SelectedTab.Controls.Item(0), frmMarketWatch)
+              g_objFrmOrder.Token = ofrmMktWatch.HotToken
+              g_objFrmOrder.BidPrice = ofrmMktWatch.HotBidRate
+              g_objFrmOrder.BidQty = ofrmMktWatch.HotBidQty
+              g_objFrmOrder.OffQty = ofrmMktWatch.HotOffQty
+              g_objFrmOrder.OffPrice = ofrmMktWatch.HotOffRate
+              g_objFrmOrder.LastRate = ofrmMktWatch.HotLastRate
               Exit For
             End If
           Next
         Case "frmMarketWatch".ToUpper
-          g_objfrmMktWatchTemp = DirectCast(ActForm, frmMarketWatch)
-          g_objFrmOrder.Token = g_objfrmMktWatchTemp.HotToken
-          g_objFrmOrder.BidPrice = g_objfrmMktWatchTemp.HotBidRate
-          g_objFrmOrder.BidQty = g_objfrmMktWatchTemp.HotBidQty
-          g_objFrmOrder.OffQty = g_objfrmMktWatchTemp.HotOffQty
-          g_objFrmOrder.OffPrice = g_objfrmMktWatchTemp.HotOffRate
-          g_objFrmOrder.LastRate = g_objfrmMktWatchTemp.HotLastRate
+          ofrmMktWatch = DirectCast(ActForm, frmMarketWatch)
+          g_objFrmOrder.Token = ofrmMktWatch.HotToken
+          g_objFrmOrder.BidPrice = ofrmMktWatch.HotBidRate
+          g_objFrmOrder.BidQty = ofrmMktWatch.HotBidQty
+          g_objFrmOrder.OffQty = ofrmMktWatch.HotOffQty
+          g_objFrmOrder.OffPrice = ofrmMktWatch.HotOffRate
+          g_objFrmOrder.LastRate = ofrmMktWatch.HotLastRate
 
         Case "g_objFrmCurrMW".ToUpper
-          g_objFrmCurrMW = DirectCast(ActForm, frmCurrMW)
-          g_objFrmOrder.Token = g_objFrmCurrMW.HotToken
-          g_objFrmOrder.BidPrice = g_objFrmCurrMW.HotBidRate
+          ofrmCurrMW = DirectCast(ActForm, frmCurrMW)
+          g_objFrmOrder.Token = ofrmCurrMW.HotToken
+          g_objFrmOrder.BidPrice = ofrmCurrMW.HotBidRate
           ' This window supplies no quantities, so both are reset to zero rather than kept from a
           ' previous instrument.
           g_objFrmOrder.BidQty = 0
           g_objFrmOrder.OffQty = 0
-          g_objFrmOrder.OffPrice = g_objFrmCurrMW.HotOffRate
-          g_objFrmOrder.LastRate = g_objFrmCurrMW.HotLastRate
+          g_objFrmOrder.OffPrice = ofrmCurrMW.HotOffRate
+          g_objFrmOrder.LastRate = ofrmCurrMW.HotLastRate
 
         ' For these windows the form keeps whatever it was filled with last.
         Case "frmOrder".ToUpper, "frmChart".ToUpper
           'do nothing
 
         Case "g_objfrmMktDepth".ToUpper, "frmMarketDepth".ToUpper
-          g_objfrmMktDepth = DirectCast(ActForm, frmMarketDepth)
-          g_objFrmOrder.Token = g_objfrmMktDepth.Token
-          g_objFrmOrder.BidQty = g_objfrmMktDepth.BidQty
-          g_objFrmOrder.OffQty = g_objfrmMktDepth.OffQty
-          g_objFrmOrder.BidPrice = g_objfrmMktDepth.BidRate
-          g_objFrmOrder.OffPrice = g_objfrmMktDepth.OffRate
-          g_objFrmOrder.LastRate = g_objfrmMktDepth.LastRate
+          ofrmMktDepth = DirectCast(ActForm, frmMarketDepth)
+          g_objFrmOrder.Token = ofrmMktDepth.Token
+          g_objFrmOrder.BidQty = ofrmMktDepth.BidQty
+          g_objFrmOrder.OffQty = ofrmMktDepth.OffQty
+          g_objFrmOrder.BidPrice = ofrmMktDepth.BidRate
+          g_objFrmOrder.OffPrice = ofrmMktDepth.OffRate
+          g_objFrmOrder.LastRate = ofrmMktDepth.LastRate
 
         Case "g_objfrmSnapQuoteC".ToUpper, "g_objfrmSnapQuoteD".ToUpper
-          g_objfrmSnapQuote = DirectCast(ActForm, frmSnapQuote)
-          g_objFrmOrder.Token = g_objfrmSnapQuote.Token
-          g_objFrmOrder.BidQty = g_objfrmSnapQuote.BidQty
-          g_objFrmOrder.OffQty = g_objfrmSnapQuote.OffQty
-          g_objFrmOrder.BidPrice = g_objfrmSnapQuote.BidRate
-          g_objFrmOrder.OffPrice = g_objfrmSnapQuote.OffRate
-          g_objFrmOrder.LastRate = g_objfrmSnapQuote.LastRate
+          ofrmSnapQuote = DirectCast(ActForm, frmSnapQuote)
+          g_objFrmOrder.Token = ofrmSnapQuote.Token
+          g_objFrmOrder.BidQty = ofrmSnapQuote.BidQty
+          g_objFrmOrder.OffQty = ofrmSnapQuote.OffQty
+          g_objFrmOrder.BidPrice = ofrmSnapQuote.BidRate
+          g_objFrmOrder.OffPrice = ofrmSnapQuote.OffRate
+          g_objFrmOrder.LastRate = ofrmSnapQuote.LastRate
 
         Case "frmReport".ToUpper
 
@@ -129,35 +129,35 @@ Partial Public Module mdlCommon1
           End With
 
         Case "g_objfrmNetPosn".ToUpper
-          g_objfrmNetPosn = DirectCast(ActForm, frmReport)
-          iQty = g_objfrmNetPosn.HotNetQty
+          ofrmNetPosn = DirectCast(ActForm, frmReport)
+          iQty = ofrmNetPosn.HotNetQty
           ' A net position is closed by the opposite side for its absolute quantity: a short
           ' (negative) net takes a Buy and a long net takes a Sell. For example, a net of -50
           ' gives a Buy of 50. A zero net leaves the form's earlier values in place.
           If iQty <> 0 Then
             If iQty < 0 Then OrderType = eOrderType.Buy
             If iQty > 0 Then OrderType = eOrderType.Sell
-            iToken = g_objfrmNetPosn.HotToken
-            stOrdPkt = PopOrdPkt(iToken, g_objfrmNetPosn.HotSegment, OrderType, System.Math.Abs(iQty))
-            stOrdPkt.OrderPlacedFor = g_objfrmNetPosn.HotClCd
+            iToken = ofrmNetPosn.HotToken
+            stOrdPkt = PopOrdPkt(iToken, ofrmNetPosn.HotSegment, OrderType, System.Math.Abs(iQty))
+            stOrdPkt.OrderPlacedFor = ofrmNetPosn.HotClCd
             g_objFrmOrder.OrderPacket = stOrdPkt
             g_objFrmOrder.Token = iToken
             g_objFrmOrder.RequestType = eRequestType.Place
-            g_objFrmOrder.LastRate = g_objfrmNetPosn.HotLastRate
+            g_objFrmOrder.LastRate = ofrmNetPosn.HotLastRate
           End If
 
         Case "frmHoldings".ToUpper
-          g_objfrmHoldings = DirectCast(ActForm, frmHoldings)
+          ofrmHoldings = DirectCast(ActForm, frmHoldings)
           ' Holdings are only ever sold, as a delivery order for the held quantity, priced at the
           ' last rate.
-          stOrdPkt = PopOrdPkt(g_objfrmHoldings.HotToken, g_objfrmHoldings.Segment, eOrderType.Sell, g_objfrmHoldings.HotQty)
-          stOrdPkt.OrderPlacedFor = g_objfrmHoldings.HotClCd
+          stOrdPkt = PopOrdPkt(ofrmHoldings.HotToken, ofrmHoldings.Segment, eOrderType.Sell, ofrmHoldings.HotQty)
+          stOrdPkt.OrderPlacedFor = ofrmHoldings.HotClCd
           stOrdPkt.ProdType = eProdType.Delivery
           g_objFrmOrder.OrderPacket = stOrdPkt
-          g_objFrmOrder.Token = g_objfrmHoldings.HotToken
-          g_objFrmOrder.OffQty = g_objfrmHoldings.HotQty
-          g_objFrmOrder.OffPrice = g_objfrmHoldings.HotLastRate
-          g_objFrmOrder.LastRate = g_objfrmHoldings.HotLastRate
+          g_objFrmOrder.Token = ofrmHoldings.HotToken
+          g_objFrmOrder.OffQty = ofrmHoldings.HotQty
+          g_objFrmOrder.OffPrice = ofrmHoldings.HotLastRate
+          g_objFrmOrder.LastRate = ofrmHoldings.HotLastRate
           g_objFrmOrder.RequestType = eRequestType.Place
 
         Case "g_ofrmHeatMap".ToUpper
@@ -183,13 +183,13 @@ Partial Public Module mdlCommon1
 
               For Each ofrmTab As TabPage In ofrmTabs.tabForms.TabPages
                 If TypeOf ofrmTabs.tabForms.SelectedTab.Controls.Item(0) Is frmMarketWatch Then
-                  g_objfrmMktWatchTemp = DirectCast(ofrmTabs.tabForms.SelectedTab.Controls.Item(0), frmMarketWatch)
-                  If g_objfrmMktWatchTemp.HotToken = g_objFrmOrder.Token Then
-                    g_objFrmOrder.BidPrice = g_objfrmMktWatchTemp.HotBidRate
-                    g_objFrmOrder.BidQty = g_objfrmMktWatchTemp.HotBidQty
-                    g_objFrmOrder.OffQty = g_objfrmMktWatchTemp.HotOffQty
-                    g_objFrmOrder.OffPrice = g_objfrmMktWatchTemp.HotOffRate
-                    g_objFrmOrder.LastRate = g_objfrmMktWatchTemp.HotLastRate
+                  ofrmMktWatch = DirectCast(ofrmTabs.tabForms.SelectedTab.Controls.Item(0), frmMarketWatch)
+                  If ofrmMktWatch.HotToken = g_objFrmOrder.Token Then
+                    g_objFrmOrder.BidPrice = ofrmMktWatch.HotBidRate
+                    g_objFrmOrder.BidQty = ofrmMktWatch.HotBidQty
+                    g_objFrmOrder.OffQty = ofrmMktWatch.HotOffQty
+                    g_objFrmOrder.OffPrice = ofrmMktWatch.HotOffRate
+                    g_objFrmOrder.LastRate = ofrmMktWatch.HotLastRate
                     Found = True
                     Exit For
                   End If
@@ -199,25 +199,25 @@ Partial Public Module mdlCommon1
                 Exit For
               End If
             ElseIf TypeOf ActiveChild Is frmMarketWatch Then
-              g_objfrmMktWatchTemp = DirectCast(ActiveChild, frmMarketWatch)
-              If g_objfrmMktWatchTemp.HotToken = g_objFrmOrder.Token Then
-                g_objFrmOrder.BidPrice = g_objfrmMktWatchTemp.HotBidRate
-                g_objFrmOrder.BidQty = g_objfrmMktWatchTemp.HotBidQty
-                g_objFrmOrder.OffQty = g_objfrmMktWatchTemp.HotOffQty
-                g_objFrmOrder.OffPrice = g_objfrmMktWatchTemp.HotOffRate
-                g_objFrmOrder.LastRate = g_objfrmMktWatchTemp.HotLastRate
+              ofrmMktWatch = DirectCast(ActiveChild, frmMarketWatch)
+              If ofrmMktWatch.HotToken = g_objFrmOrder.Token Then
+                g_objFrmOrder.BidPrice = ofrmMktWatch.HotBidRate
+                g_objFrmOrder.BidQty = ofrmMktWatch.HotBidQty
+                g_objFrmOrder.OffQty = ofrmMktWatch.HotOffQty
+                g_objFrmOrder.OffPrice = ofrmMktWatch.HotOffRate
+                g_objFrmOrder.LastRate = ofrmMktWatch.HotLastRate
                 Exit For
               End If
             ElseIf TypeOf ActiveChild Is frmMarketDepth Then
-              g_objfrmMktDepth = DirectCast(ActiveChild, frmMarketDepth)
+              ofrmMktDepth = DirectCast(ActiveChild, frmMarketDepth)
               ' A match on a depth window does not stop the search, so a later matching child can
               ' overwrite these values.
-              If g_objfrmMktDepth.Token = g_objFrmOrder.Token Then
-                g_objFrmOrder.BidPrice = g_objfrmMktDepth.BidRate
-                g_objFrmOrder.BidQty = g_objfrmMktDepth.BidQty
-                g_objFrmOrder.OffQty = g_objfrmMktDepth.OffQty
-                g_objFrmOrder.OffPrice = g_objfrmMktDepth.OffRate
-                g_objFrmOrder.LastRate = g_objfrmMktDepth.LastRate
+              If ofrmMktDepth.Token = g_objFrmOrder.Token Then
+                g_objFrmOrder.BidPrice = ofrmMktDepth.BidRate
+                g_objFrmOrder.BidQty = ofrmMktDepth.BidQty
+                g_objFrmOrder.OffQty = ofrmMktDepth.OffQty
+                g_objFrmOrder.OffPrice = ofrmMktDepth.OffRate
+                g_objFrmOrder.LastRate = ofrmMktDepth.LastRate
               End If
             End If
           Next ActiveChild
@@ -468,7 +468,7 @@ Partial Public Module mdlCommon1
   '*******************************************************************************
   Public Sub UpdateScripMaster()
     Try
-      Dim ofrmTabsMW As frmTabsMW, g_objfrmMktWatchTemp As frmMarketWatch
+      Dim ofrmTabsMW As frmTabsMW, ofrmMktWatch As frmMarketWatch
       For Each ActiveChild As Form In g_objMDINeutrino.MdiChildren
         ' Windows are recognised by Name here. Every tab of a tabbed watch is refreshed, not just
         ' the selected one.
@@ -477,16 +477,16 @@ Partial Public Module mdlCommon1
             ofrmTabsMW = DirectCast(ActiveChild, frmTabsMW)
             For Each ofrmTab As TabPage In ofrmTabsMW.tabForms.TabPages
               If TypeOf ofrmTab.Controls.Item(0) Is frmMarketWatch Then
-                g_objfrmMktWatchTemp = DirectCast(ofrmTab.Controls.Item(0), frmMarketWatch)
-                g_objfrmMktWatchTemp.PopulateScripSelToolBar()
+                ofrmMktWatch = DirectCast(ofrmTab.Controls.Item(0), frmMarketWatch)
+                ofrmMktWatch.PopulateScripSelToolBar()
               End If
             Next
           End If
         ElseIf ActiveChild.Name.ToUpper() = "frmMarketWatch".ToUpper() Then
           ' Only the Name is checked before this cast. A form of another type carrying this name
           ' throws, and the Catch then ends the whole refresh.
-          g_objfrmMktWatchTemp = DirectCast(ActiveChild, frmMarketWatch)
-          g_objfrmMktWatchTemp.PopulateScripSelToolBar()
+          ofrmMktWatch = DirectCast(ActiveChild, frmMarketWatch)
+          ofrmMktWatch.PopulateScripSelToolBar()
         End If
       Next ActiveChild
     Catch ex As Exception

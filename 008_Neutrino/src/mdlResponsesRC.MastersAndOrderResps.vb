@@ -60,19 +60,19 @@ Partial Public Module mdlResponsesRC
             ' A Static local belongs to its own procedure. This buffer and the one in
             ' ProcessSpreadMasterNM are separate despite the shared name, so the two segments'
             ' chunks never mix.
-            Static g_sdtSendRecdByExcError As New clsSendRecvDT
+            Static sdtSpreadMaster As New clsSendRecvDT
 
             Dim ByteDter As ClassLibrary.mdlCommon.ByteData
             ByteDter = New ClassLibrary.mdlCommon.ByteData
             ByteDter = ClientServer.mdlCommon.Bytes2Struct(BytesRecd, ByteDter.GetType())
-            g_sdtSendRecdByExcError.Add(ByteDter)
+            sdtSpreadMaster.Add(ByteDter)
             ' The table is built and published only after SendComp reports the last chunk. Clear
             ' then resets the buffer for the next download.
-            If g_sdtSendRecdByExcError.SendComp Then
+            If sdtSpreadMaster.SendComp Then
                 Dim dt As DataTable
-                dt = g_sdtSendRecdByExcError.GetDT(True)
+                dt = sdtSpreadMaster.GetDT(True)
                 g_objSpreadMaster(ExchSegment.NSECurr) = dt
-                g_sdtSendRecdByExcError.Clear()
+                sdtSpreadMaster.Clear()
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -82,17 +82,17 @@ Partial Public Module mdlResponsesRC
 
     Public Sub ProcessSpreadMasterNM(ByVal BytesRecd As Byte())
         Try
-            Static g_sdtSendRecdByExcError As New clsSendRecvDT
+            Static sdtSpreadMaster As New clsSendRecvDT
 
             Dim ByteDter As ClassLibrary.mdlCommon.ByteData
             ByteDter = New ClassLibrary.mdlCommon.ByteData
             ByteDter = ClientServer.mdlCommon.Bytes2Struct(BytesRecd, ByteDter.GetType())
-            g_sdtSendRecdByExcError.Add(ByteDter)
-            If g_sdtSendRecdByExcError.SendComp Then
+            sdtSpreadMaster.Add(ByteDter)
+            If sdtSpreadMaster.SendComp Then
                 Dim dt As DataTable
-                dt = g_sdtSendRecdByExcError.GetDT(True)
+                dt = sdtSpreadMaster.GetDT(True)
                 g_objSpreadMaster(ExchSegment.NSEFO) = dt
-                g_sdtSendRecdByExcError.Clear()
+                sdtSpreadMaster.Clear()
             End If
         Catch ex As Exception
             ErrorLog(ex)
