@@ -142,8 +142,7 @@ Partial Public Module mdlCommon1
             ' One shared Security Information window is reused. A new one is built only when none
             ' exists or the old one was closed and disposed.
             If g_ofrmSecInfo Is Nothing OrElse g_ofrmSecInfo.IsDisposed Then
-                Dim m_rRect As New Drawing.Rectangle(0, 0, 0, 0)
-                g_ofrmSecInfo = New frmSecInfo(m_rRect)
+                g_ofrmSecInfo = New frmSecInfo(New Drawing.Rectangle(0, 0, 0, 0))
             End If
             With g_ofrmSecInfo
                 ' MdiParent is set before Show so the window opens inside the main MDI frame.
@@ -221,8 +220,7 @@ Partial Public Module mdlCommon1
         Try
             Dim stSym As New SSTBValues
             If g_objfrmContractSpec Is Nothing OrElse g_objfrmContractSpec.IsDisposed Then
-                Dim m_rRect As New Drawing.Rectangle(0, 0, 0, 0)
-                g_objfrmContractSpec = New frmContractSpec(m_rRect)
+                g_objfrmContractSpec = New frmContractSpec(New Drawing.Rectangle(0, 0, 0, 0))
             End If
             With g_objfrmContractSpec
                 .MdiParent = g_objMDINeutrino
@@ -294,8 +292,7 @@ Partial Public Module mdlCommon1
         Try
             Dim stSym As New SSTBValues
             If g_ofrmContSpecUM Is Nothing OrElse g_ofrmContSpecUM.IsDisposed Then
-                Dim m_rRect As New Drawing.Rectangle(0, 0, 0, 0)
-                g_ofrmContSpecUM = New frmContSpecUM(m_rRect)
+                g_ofrmContSpecUM = New frmContSpecUM(New Drawing.Rectangle(0, 0, 0, 0))
             End If
             With g_ofrmContSpecUM
                 .MdiParent = g_objMDINeutrino

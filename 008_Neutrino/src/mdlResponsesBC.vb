@@ -1255,8 +1255,7 @@ NextMW:
                 al.Clear()
                 ' The pivot window is created on demand before the data is shown.
                 If g_ofrmPW Is Nothing OrElse g_ofrmPW.IsDisposed = True Then
-                    Dim rect As New Rectangle(0, 0, 0, 0)
-                    g_ofrmPW = New frmPivotWatch(rect)
+                    g_ofrmPW = New frmPivotWatch(New Rectangle(0, 0, 0, 0))
                 End If
                 g_ofrmPW.DispData(stPWd)
                 For i = 0 To stPWd.Length - 1
@@ -1282,8 +1281,7 @@ NextMW:
             EventResponse = CType(Bytes2Struct(BytesRecd, EventResponse.GetType), xDARTEvent)
             ' The event tracker window is created on demand, so every event is shown.
             If g_ofrmEventTracker Is Nothing OrElse g_ofrmEventTracker.IsDisposed = True Then
-                Dim rect As New Rectangle(0, 0, 0, 0)
-                g_ofrmEventTracker = New frmEventTracker(rect)
+                g_ofrmEventTracker = New frmEventTracker(New Rectangle(0, 0, 0, 0))
             End If
             g_ofrmEventTracker.DispData(EventResponse)
         Catch ex As Exception
