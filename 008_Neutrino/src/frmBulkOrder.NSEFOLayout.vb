@@ -21,43 +21,43 @@ Partial Public Class frmBulkOrder
         Dim Msg As New RetMsg
 
         Try
-            Dim sOrdType, sInstName, sSymbol, sExpiry, sContractTag, sOpt, sActionType, sInstruction, sGTD As String
+            Dim sOptType, sInstName, sSymbol, sExpiry, sMITType, sStrike, sBookType, sInstruction, sGTD As String
             Dim nRow As Integer
             Dim bErr As Boolean
             Dim Price As Single
             Dim lToken As UInt32
-            Dim sBookType, sPriceType, sBuySell, sQty, sDisclosedQty, sPrice1, sTriggerPrice As String, nExpiry As Date
-            Dim sProducttype As String
+            Dim sOpenClose, sCovUncov, sBuySell, sQty, sDisclosedQty, sPrice1, sTriggerPrice As String, nExpiry As Date
+            Dim sProCli As String
 
             ' An empty table adds no messages, so it is reported as valid.
             For nRow = 0 To dt.Rows.Count - 1
 
                 Dim dr As DataRow = dt.Rows(nRow)
 
-                sBookType = Conv2Str(dr(1))
-                sPriceType = Conv2Str(dr(2))
-                sActionType = Conv2Str(dr(3))
-                sContractTag = Conv2Str(dr(4))
+                sOpenClose = Conv2Str(dr(1))
+                sCovUncov = Conv2Str(dr(2))
+                sBookType = Conv2Str(dr(3))
+                sMITType = Conv2Str(dr(4))
                 sBuySell = Conv2Str(dr(5))
 
-                If sBookType = "O" Then
+                If sOpenClose = "O" Then
                 Else
                     Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". OpenClose should always be 'O'" & vbCrLf
                 End If
 
-                If sPriceType = "U" Then
+                If sCovUncov = "U" Then
                 Else
                     Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". CoverUncover should always be 'U'" & vbCrLf
                 End If
 
-                Select Case sActionType
+                Select Case sBookType
                     Case "1", "3"
                     Case Else
-                        Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". BookType contains invalid data of " & sActionType & " which is not recognized" & vbCrLf
+                        Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". BookType contains invalid data of " & sBookType & " which is not recognized" & vbCrLf
                 End Select
 
 
-                If sContractTag = "0" Then
+                If sMITType = "0" Then
                 Else
                     Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". MIT Type should always be '0'" & vbCrLf
                 End If
@@ -100,18 +100,18 @@ Partial Public Class frmBulkOrder
                     bErr = True
                 End Try
 
-                sOpt = Conv2Str(dr(9))
+                sStrike = Conv2Str(dr(9))
 
                 ' A strike price is required only for options; futures rows may leave it blank.
-                If (sInstName = "OPTSTK" OrElse sInstName = "OPTIDX") AndAlso Conv2Sng(sOpt) <= 0 Then
+                If (sInstName = "OPTSTK" OrElse sInstName = "OPTIDX") AndAlso Conv2Sng(sStrike) <= 0 Then
                     Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Strike Price should be greater than 0 in case of Options" & vbCrLf
                     bErr = True
                 End If
 
-                sOrdType = Conv2Str(dr(10))
+                sOptType = Conv2Str(dr(10))
 
                 ' Non-option rows pass whatever the option type holds; options must say CE or PE.
-                If (sInstName <> "OPTSTK" AndAlso sInstName <> "OPTIDX") OrElse (sOrdType = "CE" Or sOrdType = "PE") Then
+                If (sInstName <> "OPTSTK" AndAlso sInstName <> "OPTIDX") OrElse (sOptType = "CE" Or sOptType = "PE") Then
                 Else
                     Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Option Type should be 'CE' or 'PE' in case of Options" & vbCrLf
                     bErr = True
@@ -121,11 +121,11 @@ Partial Public Class frmBulkOrder
 
                     ' Futures rows with no option type are looked up with "XX" in that position.
                     ' DT2OrdReq_OND makes the same substitution.
-                    If sInstName.StartsWith("FUT") AndAlso sOrdType = String.Empty Then
-                        sOrdType = "XX"
+                    If sInstName.StartsWith("FUT") AndAlso sOptType = String.Empty Then
+                        sOptType = "XX"
                     End If
 
-                    lToken = g_objScripMaster.GetToken(sSymbol, sOrdType, sExpiry, sOpt)
+                    lToken = g_objScripMaster.GetToken(sSymbol, sOptType, sExpiry, sStrike)
 
                     ' A token of 0 means no contract matched the combination.
                     If lToken = 0 Then
@@ -210,16 +210,16 @@ Partial Public Class frmBulkOrder
                 End If
                 '$$$$$$$$$$$$ Start : End $$$$$$$$$$$
 
-                sProducttype = Conv2Str(dr(20))
+                sProCli = Conv2Str(dr(20))
 
-                Select Case sProducttype
+                Select Case sProCli
                     ' A blank Pro/Client value is accepted.
                     Case "", "1", "2"
                     Case Else
-                        Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Pro/Client contains invalid data of " & sProducttype & " which is not recognized" & vbCrLf
+                        Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Pro/Client contains invalid data of " & sProCli & " which is not recognized" & vbCrLf
                 End Select
 
-                If sProducttype = "2" AndAlso Conv2Str(dr(cCLIENTCODE_OND)) = String.Empty Then
+                If sProCli = "2" AndAlso Conv2Str(dr(cCLIENTCODE_OND)) = String.Empty Then
                     Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Account No (ClientCode) cannot be blank" & vbCrLf
                 End If
 
@@ -266,41 +266,41 @@ Partial Public Class frmBulkOrder
 
                 Dim dr As DataRow = dt.Rows(nRow)
 
-                Dim sInstName As String = Conv2Str(dr(7))
+                Dim sSymbol As String = Conv2Str(dr(7))
 
-                Dim sSymbol As String = Conv2Str(dr(8))
-                Dim sExpiry As String = Conv2Str(dr(9))
-                Dim sOpt As String = Conv2Str(dr(10))
-                Dim sOrdType As String = Conv2Str(dr(6)).ToUpper
+                Dim sExpiry As String = Conv2Str(dr(8))
+                Dim sStrike As String = Conv2Str(dr(9))
+                Dim sOptType As String = Conv2Str(dr(10))
+                Dim sInstName As String = Conv2Str(dr(6)).ToUpper
 
-                If sOrdType.StartsWith("FUT") AndAlso sOpt = String.Empty Then sOpt = "XX"
+                If sInstName.StartsWith("FUT") AndAlso sOptType = String.Empty Then sOptType = "XX"
 
-                Dim lToken As UInt32 = g_objScripMaster.GetToken(sInstName, sOpt, sSymbol, sExpiry)
-                Dim sActionType As String = Conv2Str(dr(5))
-                Dim nExchSegment As Integer
+                Dim lToken As UInt32 = g_objScripMaster.GetToken(sSymbol, sOptType, sExpiry, sStrike)
+                Dim sBuySell As String = Conv2Str(dr(5))
+                Dim nBookType As Integer
 
                 ' FO
                 objOrdReq(nRow).Segment = GalneVex.Custom.ExchSegment.NSEFO
 
-                nExchSegment = Conv2Int(dr(3))
+                nBookType = Conv2Int(dr(3))
 
                 ' StopLoss is set only when that column holds 3.
-                objOrdReq(nRow).StopLoss = (nExchSegment = 3)
+                objOrdReq(nRow).StopLoss = (nBookType = 3)
 
 
-                If sActionType = "1" Then objOrdReq(nRow).OrderType = GalneVex.Custom.eOrderType.Buy
-                If sActionType = "2" Then objOrdReq(nRow).OrderType = GalneVex.Custom.eOrderType.Sell
+                If sBuySell = "1" Then objOrdReq(nRow).OrderType = GalneVex.Custom.eOrderType.Buy
+                If sBuySell = "2" Then objOrdReq(nRow).OrderType = GalneVex.Custom.eOrderType.Sell
 
                 objOrdReq(nRow).Symbol = g_objScripMaster.GetName(lToken)
-                objOrdReq(nRow).ScripName = sInstName
+                objOrdReq(nRow).ScripName = sSymbol
                 objOrdReq(nRow).Token = lToken
-                objOrdReq(nRow).ExpiryDate = CDate(sSymbol)
+                objOrdReq(nRow).ExpiryDate = CDate(sExpiry)
 
                 ' Future is the default. A CE or PE option type overrides it with a call or a put.
                 objOrdReq(nRow).InstType = GalneVex.Custom.eInstType.Futures
 
-                If sOpt = "CE" Then objOrdReq(nRow).InstType = GalneVex.Custom.eInstType.Calls
-                If sOpt = "PE" Then objOrdReq(nRow).InstType = GalneVex.Custom.eInstType.Puts
+                If sOptType = "CE" Then objOrdReq(nRow).InstType = GalneVex.Custom.eInstType.Calls
+                If sOptType = "PE" Then objOrdReq(nRow).InstType = GalneVex.Custom.eInstType.Puts
 
                 Dim sInstType As String = Conv2Str(dr(6)).ToUpper
 
