@@ -127,14 +127,14 @@ Partial Public Class frmBulkOrder
                 dr = dt.Rows(i)
 
                 'Validating buy sell indicators
-                sTemp = Conv2Str(dr(0)).ToUpper
+                sTemp = Conv2Str(dr(cBS_OBC)).ToUpper
                 If Not sTemp = "B" AndAlso
                    Not sTemp = "S" Then
                     RetMsg.Msg = RetMsg.Msg & "Error on line " + (i + 1).ToString + ". BuySell contains invalid data of " + sTemp + " which is not recognized" + vbCrLf
                 End If
 
                 'validating qty
-                sTemp = Conv2Str(dr(1)).Trim
+                sTemp = Conv2Str(dr(cQTY_OBC)).Trim
                 If Not sTemp = String.Empty AndAlso
                     Not IsNumeric(sTemp) Then
                     RetMsg.Msg = RetMsg.Msg & "Error on Line " + (i + 1).ToString + ". Quantity contains a non-numeric value" + vbCrLf
@@ -145,7 +145,7 @@ Partial Public Class frmBulkOrder
                 iQty = Conv2Int(sTemp)
 
                 'Validating Disclosed Lot Size
-                sTemp = Conv2Str(dr(2)).Trim
+                sTemp = Conv2Str(dr(cDQTY_OBC)).Trim
                 If Not sTemp = String.Empty AndAlso _
                     Not IsNumeric(sTemp) Then
                     RetMsg.Msg = RetMsg.Msg & "Error on Line " + (i + 1).ToString + ". Disclosed Quantity contains a non-numeric value" + vbCrLf
@@ -161,7 +161,7 @@ Partial Public Class frmBulkOrder
 
 
                 'Validating Instrument ID
-                sInstID = Conv2Str(dr(3))
+                sInstID = Conv2Str(dr(cSYMBOL_OBC))
                 If sInstID = String.Empty Then
                     RetMsg.Msg = RetMsg.Msg & "Error on Line " + (i + 1).ToString + ". Symbol cannot be blank" + vbCrLf
                 Else
@@ -174,7 +174,7 @@ Partial Public Class frmBulkOrder
                 End If
 
                 'Validating limit price
-                sTemp = Conv2Str(dr(4)).Trim
+                sTemp = Conv2Str(dr(cPRICE_OBC)).Trim
                 If Not sTemp = String.Empty AndAlso _
                     Not IsNumeric(sTemp) Then
                     RetMsg.Msg = RetMsg.Msg & "Error on Line " + (i + 1).ToString + ". Price contains a non-numeric value" + vbCrLf
@@ -183,7 +183,7 @@ Partial Public Class frmBulkOrder
                 fLP = Conv2Sng(sTemp)
 
                 'validating client ID
-                sTemp = Conv2Str(dr(5)).Trim
+                sTemp = Conv2Str(dr(cCLIENTID_OBC)).Trim
                 ' Pro/Cli is read before the client check because OWN orders may leave ClientID
                 ' blank.
                 Dim sProCli As String = Conv2Str(dr(7)).ToUpper
@@ -192,7 +192,7 @@ Partial Public Class frmBulkOrder
                 End If
 
                 'Validating Retention field
-                sTemp = Conv2Str(dr(6)).ToUpper
+                sTemp = Conv2Str(dr(cRETNFLAG_OBC)).ToUpper
                 If Not sTemp = "EOTODY" Then
                     RetMsg.Msg = RetMsg.Msg & "Error on line " + (i + 1).ToString + ". Retention Flag contains invalid data of " + sTemp + " which is not recognized" + vbCrLf
 
@@ -205,7 +205,7 @@ Partial Public Class frmBulkOrder
                 End If
 
                 'Validating At Market Indicators
-                sTemp = Conv2Str(dr(8)).ToUpper
+                sTemp = Conv2Str(dr(cORDTYPE_OBC)).ToUpper
                 If Not sTemp = "L" AndAlso
                    Not sTemp = "M" AndAlso
                    Not sTemp = "S" Then
@@ -213,20 +213,20 @@ Partial Public Class frmBulkOrder
                 End If
 
                 '9 -- product type
-                sTemp = Conv2Str(dr(9))
+                sTemp = Conv2Str(dr(cPRODTYPE_OBC))
                 If sTemp <> "1" AndAlso sTemp <> "2" Then
                     RetMsg.Msg = RetMsg.Msg & "Error on Line " + (i + 1).ToString + ". Product Type contains invalid data of " + sTemp + " which is not recognized" + vbCrLf
                 End If
 
                 'Validating trigger price
-                sTemp = Conv2Str(dr(12)).Trim
+                sTemp = Conv2Str(dr(cTRIGPR_OBC)).Trim
                 If Not sTemp = String.Empty AndAlso _
                     Not IsNumeric(sTemp) Then
                     RetMsg.Msg = RetMsg.Msg & "Error on Line " + (i + 1).ToString + ". Trigger Price contains a non-numeric value" + vbCrLf
                 Else
                     Dim fTP As Single = Conv2Sng(sTemp)
-                    sTemp = Conv2Str(dr(0)).ToUpper
-                    If Conv2Str(dr(8)).ToUpper = "S" AndAlso _
+                    sTemp = Conv2Str(dr(cBS_OBC)).ToUpper
+                    If Conv2Str(dr(cORDTYPE_OBC)).ToUpper = "S" AndAlso _
                        ((sTemp = "B" AndAlso fLP < fTP) OrElse _
                         (sTemp = "S" AndAlso fLP > fTP)) Then
                         RetMsg.Msg = RetMsg.Msg & "Error on Line " + (i + 1).ToString + ". Invalid Trigger Price" + vbCrLf
@@ -256,7 +256,7 @@ Partial Public Class frmBulkOrder
             Dim sInstID, sProCli, sAtMarket, sProdType, sTemp As String
             For i As Integer = 0 To dt.Rows.Count - 1
                 Dim dr As DataRow = dt.Rows(i)
-                sInstID = Conv2Str(dr(3))
+                sInstID = Conv2Str(dr(cSYMBOL_OBC))
                 xid = g_objScripMaster.GetToken("B", sInstID, "")
 
                 ' The symbol is resolved again here. Unknown rows are skipped and reported instead
@@ -267,21 +267,21 @@ Partial Public Class frmBulkOrder
                     Continue For
                 End If
 
-                sTemp = Conv2Str(dr(0)).ToUpper
+                sTemp = Conv2Str(dr(cBS_OBC)).ToUpper
 
                 OrdReq(iCount).Segment = ExchSegment.BSECash
                 If sTemp = "B" Then OrdReq(iCount).OrderType = eOrderType.Buy
                 If sTemp = "S" Then OrdReq(iCount).OrderType = eOrderType.Sell
-                OrdReq(iCount).Qty = Conv2Int(dr(1))
+                OrdReq(iCount).Qty = Conv2Int(dr(cQTY_OBC))
                 ' Nothing is filled yet, so the pending quantity starts at the full quantity.
                 OrdReq(iCount).PendQty = OrdReq(iCount).Qty
-                OrdReq(iCount).DiscQty = Conv2Int(dr(2))
+                OrdReq(iCount).DiscQty = Conv2Int(dr(cDQTY_OBC))
                 OrdReq(iCount).Token = xid
                 OrdReq(iCount).Symbol = g_objScripMaster.GetName(xid)
                 OrdReq(iCount).ScripName = sInstID
                 OrdReq(iCount).Series = String.Empty
-                OrdReq(iCount).LimitPrice = Conv2Sng(dr(4))
-                OrdReq(iCount).ClientCode = Conv2Str(dr(5))
+                OrdReq(iCount).LimitPrice = Conv2Sng(dr(cPRICE_OBC))
+                OrdReq(iCount).ClientCode = Conv2Str(dr(cCLIENTID_OBC))
                 OrdReq(iCount).OrderRequesterCode = gblVar.UserID
                 ' Day matches EOTODY, the only retention value validation accepts.
                 OrdReq(iCount).TimeInForce = eTimeInForce.Day
@@ -293,14 +293,14 @@ Partial Public Class frmBulkOrder
                     OrdReq(iCount).ProCli = eProCli.Pro
                 End If
 
-                sAtMarket = Conv2Str(dr(8)).ToUpper
+                sAtMarket = Conv2Str(dr(cORDTYPE_OBC)).ToUpper
                 ' Type L sets neither AtMarket nor StopLoss, which leaves a plain limit order.
                 OrdReq(iCount).AtMarket = sAtMarket = "M"
                 ' Market protection from user preferences applies only to market orders.
                 If OrdReq(iCount).AtMarket Then OrdReq(iCount).MktProt = gblPref.MktProt
                 OrdReq(iCount).StopLoss = sAtMarket = "S"
 
-                sProdType = Conv2Str(dr(9)).ToUpper
+                sProdType = Conv2Str(dr(cPRODTYPE_OBC)).ToUpper
                 ' Validation admits only "1" or "2", so one of these two branches always sets
                 ' ProdType.
                 If sProdType = "1" Then
@@ -310,7 +310,7 @@ Partial Public Class frmBulkOrder
                     OrdReq(iCount).ProdType = eProdType.Oco  'productID
                 End If
 
-                OrdReq(iCount).TriggerPrice = Conv2Sng(dr(12))
+                OrdReq(iCount).TriggerPrice = Conv2Sng(dr(cTRIGPR_OBC))
                 OrdReq(iCount).NNFField = GetNNFField(ExchSegment.BSECash)
                 OrdReq(iCount).MarketLot = g_objScripMaster.GetMarketLot(xid)
 

@@ -15,21 +15,21 @@ Partial Public Class frmBulkOrder
             For idx As Integer = 0 To dt.Rows.Count - 1
                 Dim drNew As DataRow = dt.Rows(idx)
                 Dim sTemp As String
-                sTemp = Conv2Str(drNew.Item(1))
+                sTemp = Conv2Str(drNew.Item(cBKTYPE_ONC))
                 If sTemp <> "1" And sTemp <> "3" Then
                     Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". BookType contains invalid data of " & sTemp & " which is not recognized" & vbCrLf
                 End If
-                sTemp = Conv2Str(drNew.Item(2))
+                sTemp = Conv2Str(drNew.Item(cBS_ONC))
                 If sTemp <> "1" And sTemp <> "2" Then
                     Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". BuySell contains invalid data of " & sTemp & " which is not recognized" & vbCrLf
                 End If
                 Dim sSym As String
-                sSym = Conv2Str(drNew.Item(3))
+                sSym = Conv2Str(drNew.Item(cSYMBOL_ONC))
                 If sSym = String.Empty Then
                     Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". Symbol cannot be blank" & vbCrLf
                 End If
                 Dim sSeries As String
-                sSeries = Conv2Str(drNew.Item(4))
+                sSeries = Conv2Str(drNew.Item(cSERIES_ONC))
                 If sSeries = String.Empty Then
                     Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". Series cannot be blank" & vbCrLf
                 End If
@@ -40,13 +40,13 @@ Partial Public Class frmBulkOrder
                         Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". Incorrect Symbol: " & sSym & vbCrLf
                     End If
                 End If
-                sTemp = Conv2Str(drNew.Item(5))
+                sTemp = Conv2Str(drNew.Item(cINSTRUCTION_ONC))
                 If sTemp <> "1" And sTemp <> "3" And sTemp <> "4" And sTemp <> "5" Then
                     Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". Instruction Code contains invalid data of " & sTemp & " which is not recognized" & vbCrLf
                 End If
                 Dim sGT As String
                 Dim dGTD As Date
-                sGT = Conv2Str(drNew.Item(6))
+                sGT = Conv2Str(drNew.Item(cGT_DT_DAYS_ONC))
                 ' sTemp still holds the instruction code read from column 5, so this branch
                 ' depends on the check above running first. Code 3 needs a non-zero day count in
                 ' column 6, and code 4 needs a parseable date there.
@@ -62,13 +62,13 @@ Partial Public Class frmBulkOrder
                     End Try
                 End If
                 Dim sPrice As String
-                sPrice = Conv2Str(drNew.Item(9)).Trim()
+                sPrice = Conv2Str(drNew.Item(cPRICE_ONC)).Trim()
                 If sPrice <> String.Empty AndAlso IsNumeric(sPrice) = False Then
                     Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". Price contains a non-numeric value" & vbCrLf
                 End If
                 Dim sngPrice As Single
                 sngPrice = Conv2Sng(sPrice)
-                sPrice = Conv2Str(drNew.Item(10)).Trim()
+                sPrice = Conv2Str(drNew.Item(cTRIGPR_ONC)).Trim()
                 If sPrice <> String.Empty AndAlso IsNumeric(sPrice) = False Then
                     Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". Trigger Price contains a non-numeric value" & vbCrLf
                 Else
@@ -76,7 +76,7 @@ Partial Public Class frmBulkOrder
                     sngTrigPrice = Conv2Sng(sPrice)
                     ' Column 2 is read again because sTemp was overwritten with the instruction
                     ' code.
-                    sTemp = Conv2Str(drNew.Item(2))
+                    sTemp = Conv2Str(drNew.Item(cBS_ONC))
                     ' A buy needs price at or above trigger, and a sell needs price at or below
                     ' it. For example, a buy at 100 with trigger 101 is rejected.
                     If sngTrigPrice <> 0 AndAlso ((sTemp = "1" AndAlso sngPrice < sngTrigPrice) OrElse (sTemp = "2" AndAlso sngPrice > sngTrigPrice)) Then
@@ -85,7 +85,7 @@ Partial Public Class frmBulkOrder
                 End If
                 Dim lngQty As Integer
                 Dim iDiscQty As Integer
-                sPrice = Conv2Str(drNew.Item(11)).Trim()
+                sPrice = Conv2Str(drNew.Item(cQTY_ONC)).Trim()
                 If sPrice <> String.Empty AndAlso IsNumeric(sPrice) = False Then
                     Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". Quantity contains a non-numeric value" & vbCrLf
                 Else
@@ -95,7 +95,7 @@ Partial Public Class frmBulkOrder
                     End If
                 End If
                 lngQty = Conv2Int(sPrice)
-                sPrice = Conv2Str(drNew.Item(12)).Trim()
+                sPrice = Conv2Str(drNew.Item(cDQTY_ONC)).Trim()
                 If sPrice <> String.Empty AndAlso IsNumeric(sPrice) = False Then
                     Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". Disclosed Quantity contains a non-numeric value" & vbCrLf
                 Else
@@ -106,16 +106,16 @@ Partial Public Class frmBulkOrder
                         Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". Disclosed Quanity is less than 10% of Quantity" & vbCrLf
                     End If
                 End If
-                sTemp = Conv2Str(drNew.Item(14))
+                sTemp = Conv2Str(drNew.Item(cPRO_CLI_ONC))
                 If sTemp <> "1" And sTemp <> "2" Then
                     Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". Pro/Client contains invalid data of " & sTemp & " which is not recognized" & vbCrLf
                 End If
                 ' This relies on sTemp still holding the Pro/Client code from column 14. Client
                 ' orders must carry an account number in column 15.
-                If sTemp = "2" AndAlso Conv2Str(drNew.Item(15)) = String.Empty Then
+                If sTemp = "2" AndAlso Conv2Str(drNew.Item(cCLIENTCODE_ONC)) = String.Empty Then
                     Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". Account No (ClientCode) cannot be blank" & vbCrLf
                 End If
-                sTemp = Conv2Str(drNew.Item(18))
+                sTemp = Conv2Str(drNew.Item(cPRODTYPE_ONC))
                 If sTemp <> "1" And sTemp <> "2" Then
                     Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". ProductType contains invalid data of " & sTemp & " which is not recognized" & vbCrLf
                 End If
@@ -142,12 +142,12 @@ Partial Public Class frmBulkOrder
                 Dim iBS As Integer
                 Dim sTemp As String
                 Dim symTok As UInt32
-                sTemp = Conv2Str(drNew.Item(3))
-                symTok = g_objScripMaster.GetToken("N", sTemp, Conv2Str(drNew.Item(4)))
+                sTemp = Conv2Str(drNew.Item(cSYMBOL_ONC))
+                symTok = g_objScripMaster.GetToken("N", sTemp, Conv2Str(drNew.Item(cSERIES_ONC)))
                 Dim sOrdType As String
-                sOrdType = Conv2Str(drNew.Item(2))
+                sOrdType = Conv2Str(drNew.Item(cBS_ONC))
                 OrdReq(i).Segment = ExchSegment.NSECash
-                iBS = Conv2Int(drNew.Item(1))
+                iBS = Conv2Int(drNew.Item(cBKTYPE_ONC))
                 ' Book type 3 marks the order as stop-loss, and book type 1 leaves it as a regular
                 ' order.
                 OrdReq(i).StopLoss = iBS = 3
@@ -155,33 +155,33 @@ Partial Public Class frmBulkOrder
                 If sOrdType = "2" Then OrdReq(i).OrderType = eOrderType.Sell
                 OrdReq(i).Symbol = g_objScripMaster.GetName(symTok)
                 OrdReq(i).ScripName = sTemp
-                OrdReq(i).Series = Conv2Str(drNew.Item(4))
+                OrdReq(i).Series = Conv2Str(drNew.Item(cSERIES_ONC))
                 OrdReq(i).Token = symTok
                 Dim iTemp As Integer
-                iTemp = Conv2Int(drNew.Item(5))
+                iTemp = Conv2Int(drNew.Item(cINSTRUCTION_ONC))
                 If iTemp = 1 Then OrdReq(i).TimeInForce = eTimeInForce.Day
                 ' Codes 3 and 4 both map to GoodTillDay, but only code 4 also carries a validity
                 ' date.
                 If iTemp = 3 OrElse iTemp = 4 Then OrdReq(i).TimeInForce = eTimeInForce.GTD
                 If iTemp = 5 Then OrdReq(i).TimeInForce = eTimeInForce.IOC
-                If iTemp = 4 Then OrdReq(i).ValidityDate = CDate(drNew.Item(6))
-                OrdReq(i).LimitPrice = Conv2Sng(drNew.Item(9))
-                OrdReq(i).TriggerPrice = Conv2Sng(drNew.Item(10))
-                OrdReq(i).Qty = Conv2Int(drNew.Item(11))
+                If iTemp = 4 Then OrdReq(i).ValidityDate = CDate(drNew.Item(cGT_DT_DAYS_ONC))
+                OrdReq(i).LimitPrice = Conv2Sng(drNew.Item(cPRICE_ONC))
+                OrdReq(i).TriggerPrice = Conv2Sng(drNew.Item(cTRIGPR_ONC))
+                OrdReq(i).Qty = Conv2Int(drNew.Item(cQTY_ONC))
                 ' Pending quantity starts out equal to the full order quantity.
                 OrdReq(i).PendQty = OrdReq(i).Qty
-                OrdReq(i).DiscQty = Conv2Int(drNew.Item(12))
-                iTemp = Conv2Int(drNew.Item(14))
+                OrdReq(i).DiscQty = Conv2Int(drNew.Item(cDQTY_ONC))
+                iTemp = Conv2Int(drNew.Item(cPRO_CLI_ONC))
                 If iTemp = 1 Then OrdReq(i).ProCli = eProCli.PRO
                 If iTemp = 2 Then OrdReq(i).ProCli = eProCli.Client
                 If iTemp = 2 Then
-                    OrdReq(i).ClientCode = Conv2Str(drNew.Item(15))
+                    OrdReq(i).ClientCode = Conv2Str(drNew.Item(cCLIENTCODE_ONC))
                 Else
                     ' Pro orders always carry an empty client code.
                     OrdReq(i).ClientCode = String.Empty
                 End If
                 OrdReq(i).OrderRequesterCode = gblVar.UserID
-                sTemp = Conv2Str(drNew.Item(18)).ToUpper()
+                sTemp = Conv2Str(drNew.Item(cPRODTYPE_ONC)).ToUpper()
                 If sTemp = "1" Then OrdReq(i).ProdType = eProdType.IntraDay
                 If sTemp = "2" Then OrdReq(i).ProdType = eProdType.Delivery
                 OrdReq(i).NNFField = GetNNFField(ExchSegment.NSECash)

@@ -34,11 +34,11 @@ Partial Public Class frmBulkOrder
 
                 Dim dr As DataRow = dt.Rows(nRow)
 
-                sOpenClose = Conv2Str(dr(1))
-                sCovUncov = Conv2Str(dr(2))
-                sBookType = Conv2Str(dr(3))
-                sMITType = Conv2Str(dr(4))
-                sBuySell = Conv2Str(dr(5))
+                sOpenClose = Conv2Str(dr(cOPCL_OND))
+                sCovUncov = Conv2Str(dr(cCOVUNCOV_OND))
+                sBookType = Conv2Str(dr(cBKTYPE_OND))
+                sMITType = Conv2Str(dr(cMITTYPE_OND))
+                sBuySell = Conv2Str(dr(cBS_OND))
 
                 If sOpenClose = "O" Then
                 Else
@@ -73,7 +73,7 @@ Partial Public Class frmBulkOrder
                 ' key, so the scrip master is looked up only when that key is complete.
                 bErr = False
 
-                sInstName = Conv2Str(dr(6)).ToUpper
+                sInstName = Conv2Str(dr(cINSTNAME_OND)).ToUpper
 
                 Select Case sInstName
                     Case "FUTSTK", "FUTIDX", "OPTSTK", "OPTIDX"
@@ -82,14 +82,14 @@ Partial Public Class frmBulkOrder
                         bErr = True
                 End Select
 
-                sSymbol = Conv2Str(dr(7))
+                sSymbol = Conv2Str(dr(cSYMBOL_OND))
 
                 If sSymbol = String.Empty Then
                     Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Symbol cannot be blank" & vbCrLf
                     bErr = True
                 End If
 
-                sExpiry = Conv2Str(dr(8))
+                sExpiry = Conv2Str(dr(cEXPIRY_OND))
 
                 ' A conversion failure is recorded as an invalid date instead of ending the check
                 ' of the remaining rows.
@@ -100,7 +100,7 @@ Partial Public Class frmBulkOrder
                     bErr = True
                 End Try
 
-                sStrike = Conv2Str(dr(9))
+                sStrike = Conv2Str(dr(cSTRPR_OND))
 
                 ' A strike price is required only for options; futures rows may leave it blank.
                 If (sInstName = "OPTSTK" OrElse sInstName = "OPTIDX") AndAlso Conv2Sng(sStrike) <= 0 Then
@@ -108,7 +108,7 @@ Partial Public Class frmBulkOrder
                     bErr = True
                 End If
 
-                sOptType = Conv2Str(dr(10))
+                sOptType = Conv2Str(dr(cOPTTYPE_OND))
 
                 ' Non-option rows pass whatever the option type holds; options must say CE or PE.
                 If (sInstName <> "OPTSTK" AndAlso sInstName <> "OPTIDX") OrElse (sOptType = "CE" Or sOptType = "PE") Then
@@ -134,7 +134,7 @@ Partial Public Class frmBulkOrder
 
                 End If
 
-                sInstruction = Conv2Str(dr(11))
+                sInstruction = Conv2Str(dr(cINSTRUCTION_OND))
 
                 Select Case sInstruction
                     Case "1", "3", "4", "5"
@@ -142,7 +142,7 @@ Partial Public Class frmBulkOrder
                         Msg.Msg = Msg.Msg & "Error on Line " & (nRow + 1) & ". Instruction Code contains invalid data of " & sInstruction & " which is not recognized" & vbCrLf
                 End Select
 
-                sGTD = Conv2Str(dr(12))
+                sGTD = Conv2Str(dr(cGT_DT_DAYS_OND))
 
                 ' Instruction 3 needs a non-zero day count and instruction 4 needs a readable
                 ' date. The parsed date is discarded because only the parse matters.
@@ -157,7 +157,7 @@ Partial Public Class frmBulkOrder
                 End If
 
                 '$$$$$$$$$$$$ Start: Price $$$$$$$$$$$$$$$$$$$$$
-                sPrice1 = Conv2Str(dr(15)).Trim
+                sPrice1 = Conv2Str(dr(cPRICE_OND)).Trim
 
                 ' A blank price is accepted here; only text that is present and not numeric is
                 ' rejected.
@@ -168,13 +168,13 @@ Partial Public Class frmBulkOrder
 
                 Price = Conv2Sng(sPrice1)
 
-                sTriggerPrice = Conv2Str(dr(16)).Trim
+                sTriggerPrice = Conv2Str(dr(cTRIGPR_OND)).Trim
 
                 If sTriggerPrice = String.Empty OrElse IsNumeric(sTriggerPrice) Then
                     Dim sngTrigger As Single = Conv2Sng(sTriggerPrice)
                     Dim sAction As String
 
-                    sAction = Conv2Str(dr(5))
+                    sAction = Conv2Str(dr(cBS_OND))
 
                     ' A buy ("1") needs a price at or above the trigger and a sell ("2") needs one
                     ' at or below it. For example, a buy at 100 with a trigger of 105 is rejected.
@@ -188,7 +188,7 @@ Partial Public Class frmBulkOrder
                 '$$$$$$$$$$$$ Start :End $$$$$$$$$$$$$$$$$$$$$
 
                 '$$$$$$$$$$$$ Start :Qty $$$$$$$$$$$$$$$$$$$$$
-                sQty = Conv2Str(dr(17)).Trim
+                sQty = Conv2Str(dr(cQTY_OND)).Trim
 
                 If sQty = String.Empty OrElse IsNumeric(sQty) Then
                     ' Blank and zero quantities are both rejected.
@@ -210,7 +210,7 @@ Partial Public Class frmBulkOrder
                 End If
                 '$$$$$$$$$$$$ Start : End $$$$$$$$$$$
 
-                sProCli = Conv2Str(dr(20))
+                sProCli = Conv2Str(dr(cPRO_CLI_OND))
 
                 Select Case sProCli
                     ' A blank Pro/Client value is accepted.
@@ -266,23 +266,23 @@ Partial Public Class frmBulkOrder
 
                 Dim dr As DataRow = dt.Rows(nRow)
 
-                Dim sSymbol As String = Conv2Str(dr(7))
+                Dim sSymbol As String = Conv2Str(dr(cSYMBOL_OND))
 
-                Dim sExpiry As String = Conv2Str(dr(8))
-                Dim sStrike As String = Conv2Str(dr(9))
-                Dim sOptType As String = Conv2Str(dr(10))
-                Dim sInstName As String = Conv2Str(dr(6)).ToUpper
+                Dim sExpiry As String = Conv2Str(dr(cEXPIRY_OND))
+                Dim sStrike As String = Conv2Str(dr(cSTRPR_OND))
+                Dim sOptType As String = Conv2Str(dr(cOPTTYPE_OND))
+                Dim sInstName As String = Conv2Str(dr(cINSTNAME_OND)).ToUpper
 
                 If sInstName.StartsWith("FUT") AndAlso sOptType = String.Empty Then sOptType = "XX"
 
                 Dim lToken As UInt32 = g_objScripMaster.GetToken(sSymbol, sOptType, sExpiry, sStrike)
-                Dim sBuySell As String = Conv2Str(dr(5))
+                Dim sBuySell As String = Conv2Str(dr(cBS_OND))
                 Dim nBookType As Integer
 
                 ' FO
                 objOrdReq(nRow).Segment = GalneVex.Custom.ExchSegment.NSEFO
 
-                nBookType = Conv2Int(dr(3))
+                nBookType = Conv2Int(dr(cBKTYPE_OND))
 
                 ' StopLoss is set only when that column holds 3.
                 objOrdReq(nRow).StopLoss = (nBookType = 3)
@@ -302,7 +302,7 @@ Partial Public Class frmBulkOrder
                 If sOptType = "CE" Then objOrdReq(nRow).InstType = GalneVex.Custom.eInstType.Calls
                 If sOptType = "PE" Then objOrdReq(nRow).InstType = GalneVex.Custom.eInstType.Puts
 
-                Dim sInstType As String = Conv2Str(dr(6)).ToUpper
+                Dim sInstType As String = Conv2Str(dr(cINSTNAME_OND)).ToUpper
 
                 If sInstType.EndsWith("IDX") Then objOrdReq(nRow).UnderlyingType = GalneVex.Custom.eUnderlyingType.Index
                 If sInstType.EndsWith("STK") Then objOrdReq(nRow).UnderlyingType = GalneVex.Custom.eUnderlyingType.Stock
@@ -310,7 +310,7 @@ Partial Public Class frmBulkOrder
                 ' Instructions map as follows: 1 is Immediate, 3 and 4 are GoodTillDate, and 5 is
                 ' GoodTillCancelled. Any other value leaves the default. Only 4 carries an
                 ' explicit validity date.
-                Dim sInstruction As String = Conv2Int(dr(11))
+                Dim sInstruction As String = Conv2Int(dr(cINSTRUCTION_OND))
 
                 If sInstruction = "1" Then objOrdReq(nRow).TimeInForce = GalneVex.Custom.eTimeInForce.IOC
                 Select Case sInstruction
@@ -320,16 +320,16 @@ Partial Public Class frmBulkOrder
                 If sInstruction = "5" Then objOrdReq(nRow).TimeInForce = GalneVex.Custom.eTimeInForce.GTC
 
 
-                If sInstruction = "4" Then objOrdReq(nRow).ValidityDate = CDate(dr.Item(12))
+                If sInstruction = "4" Then objOrdReq(nRow).ValidityDate = CDate(dr.Item(cGT_DT_DAYS_OND))
 
-                objOrdReq(nRow).LimitPrice = Conv2Sng(dr(15))
-                objOrdReq(nRow).TriggerPrice = Conv2Sng(dr(16))
+                objOrdReq(nRow).LimitPrice = Conv2Sng(dr(cPRICE_OND))
+                objOrdReq(nRow).TriggerPrice = Conv2Sng(dr(cTRIGPR_OND))
                 objOrdReq(nRow).MarketLot = g_objScripMaster.GetMarketLot(lToken)
 
                 ' Converts pieces into lots: 150 pieces with a market lot of 50 gives 3. CInt
                 ' rounds a non-whole result to the nearest even number on halves, so 125 / 50 =
                 ' 2.5 gives 2.
-                objOrdReq(nRow).Qty = CInt(Conv2Int(dr(17)) / objOrdReq(nRow).MarketLot)
+                objOrdReq(nRow).Qty = CInt(Conv2Int(dr(cQTY_OND)) / objOrdReq(nRow).MarketLot)
                 objOrdReq(nRow).QtyType = GalneVex.Custom.eQtyType.Qty
 
                 ' QtyType becomes Lot only when the NSEFO preference is set.
@@ -339,7 +339,7 @@ Partial Public Class frmBulkOrder
                 ' filled yet.
                 objOrdReq(nRow).PendQty = objOrdReq(nRow).Qty
 
-                Dim nProCli As Integer = Conv2Int(dr(20))
+                Dim nProCli As Integer = Conv2Int(dr(cPRO_CLI_OND))
 
                 If nProCli = 1 Then objOrdReq(nRow).ProCli = GalneVex.Custom.eProCli.Pro
                 If nProCli = 2 Then objOrdReq(nRow).ProCli = GalneVex.Custom.eProCli.Client
