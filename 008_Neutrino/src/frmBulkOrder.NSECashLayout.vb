@@ -139,7 +139,7 @@ Partial Public Class frmBulkOrder
         Try
             For i As Integer = 0 To dt.Rows.Count - 1
                 Dim drNew As DataRow = dt.Rows(i)
-                Dim iBS As Integer
+                Dim iBkType As Integer
                 Dim sTemp As String
                 Dim symTok As UInt32
                 sTemp = Conv2Str(drNew.Item(cSYMBOL_ONC))
@@ -147,10 +147,10 @@ Partial Public Class frmBulkOrder
                 Dim sOrdType As String
                 sOrdType = Conv2Str(drNew.Item(cBS_ONC))
                 OrdReq(i).Segment = ExchSegment.NSECash
-                iBS = Conv2Int(drNew.Item(cBKTYPE_ONC))
+                iBkType = Conv2Int(drNew.Item(cBKTYPE_ONC))
                 ' Book type 3 marks the order as stop-loss, and book type 1 leaves it as a regular
                 ' order.
-                OrdReq(i).StopLoss = iBS = 3
+                OrdReq(i).StopLoss = iBkType = 3
                 If sOrdType = "1" Then OrdReq(i).OrderType = eOrderType.Buy
                 If sOrdType = "2" Then OrdReq(i).OrderType = eOrderType.Sell
                 OrdReq(i).Symbol = g_objScripMaster.GetName(symTok)
