@@ -582,7 +582,7 @@ Public Class frmCSW
             ' is then dropped and only logged.
             [or].StratID = CUShort(OrdPkt.StratID)
             [or].MarketLot = g_objScripMaster.GetMarketLot(OrdPkt.Token)
-            [or].NNFField = Conv2Lng(gblVar.UserInfo(CType([or].Segment, ExchSegment)).UserInfo)
+            [or].NNFField = Conv2Lng(gblVar.UserInfo([or].Segment).UserInfo)
             Dim iRet As Integer = ReqPlaceOrd([or])
 
         Catch ex As Exception

@@ -318,7 +318,7 @@ top:
             Dim bRetVal As Boolean = g_objBC.SendFromQueue(bytes)
 
             If bRetVal = False Then
-                UpdateLogFile(eServer.BroadCastServer, CType(MsgCode, MessageCodes).ToString & "- Failed to send Data to Server. " & bytes.Length & " bytes send failed")
+                UpdateLogFile(eServer.BroadCastServer, MsgCode.ToString & "- Failed to send Data to Server. " & bytes.Length & " bytes send failed")
             End If
 
             SendMsg2BC = bRetVal

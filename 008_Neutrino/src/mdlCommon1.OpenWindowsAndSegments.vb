@@ -455,7 +455,7 @@ Partial Public Module mdlCommon1
 
     Private Function isFUTURESeg(ByVal Seg As ExchSegment) As Boolean
         Try
-            Select Case CType(Seg, ExchSegment)
+            Select Case Seg
                 ' Only the segments listed here count as futures. Any other value, or an
                 ' exception, falls out without a Return, so the function yields False.
                 Case ExchSegment.NSEFO, ExchSegment.BSEFO, ExchSegment.NSECurr, ExchSegment.BSECurr, ExchSegment.MCXCOMM, ExchSegment.NYMEX, ExchSegment.NYMEX_D, ExchSegment.COMEX, ExchSegment.TOCOM
