@@ -48,7 +48,7 @@ Module mdlChart
                 sOptType = drScrip(0)("CPTYPE").ToString
                 ' A non-blank CPTYPE is replaced by a combined label. For example, "C" with
                 ' underlying "S" gives "CALLSTK". A blank CPTYPE stays blank.
-                If sOptType <> "" Then sOptType = Get_CyberChartsInst(drScrip(0)).ToString
+                If sOptType <> "" Then sOptType = Get_CyberChartsInst(drScrip(0))
                 sStrikePrc = String.Empty
                 ' A strike of "0" or blank is sent as an empty field.
                 If drScrip(0)("Strikeprice").ToString <> "0" AndAlso _
