@@ -48,17 +48,17 @@ Partial Public Class frmIndView
         End Try
     End Sub
 
-    Private Delegate Sub dgUpdateADSDetails1(ByVal stADS As ADST)
+    Private Delegate Sub dgUpdateADSDetails(ByVal stADS As ADST)
 
     ''' <summary>
     ''' Market breadth: one row per advance/decline set (ADSName) with its advances and declines,
     ''' and the unchanged count in the last column.
     ''' </summary>
-    Public Sub UpdateADSDetails1(ByVal stADS As ADST)
+    Public Sub UpdateADSDetails(ByVal stADS As ADST)
         Try
             If Me.IsDisposed Then Exit Sub
             If Me.InvokeRequired Then
-                Me.BeginInvoke(New dgUpdateADSDetails1(AddressOf UpdateADSDetails1), stADS)
+                Me.BeginInvoke(New dgUpdateADSDetails(AddressOf UpdateADSDetails), stADS)
                 Exit Sub
             End If
             If cfgIndView.Cols.IndexOf("Key") < 0 Then Exit Sub

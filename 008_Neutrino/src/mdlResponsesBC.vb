@@ -934,7 +934,7 @@ NextMW:
             End If
             g_objMDINeutrino.ProcessADS(ADS)
             If g_objFrmMktBreadth Is Nothing = False AndAlso g_objFrmMktBreadth.IsDisposed = False Then
-                g_objFrmMktBreadth.UpdateADSDetails1(ADS)
+                g_objFrmMktBreadth.UpdateADSDetails(ADS)
             End If
         Catch ex As Exception
             ErrorLog(ex)
