@@ -34,9 +34,9 @@ Partial Public Class frmBulkOrder
                     Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". Series cannot be blank" & vbCrLf
                 End If
                 If sSym <> String.Empty And sSeries <> String.Empty Then
-                    Dim lToken1 As UInt32
-                    lToken1 = g_objScripMaster.GetToken("N", sSym, sSeries)
-                    If lToken1 = 0 Then
+                    Dim lToken As UInt32
+                    lToken = g_objScripMaster.GetToken("N", sSym, sSeries)
+                    If lToken = 0 Then
                         Valid_ONC.Msg = Valid_ONC.Msg & "Error on Line " & CStr(idx + 1) & ". Incorrect Symbol: " & sSym & vbCrLf
                     End If
                 End If
