@@ -1401,14 +1401,14 @@ NextMW:
                 ' Starts empty and grows by each packet's Data length.
                 ReDim fullArray(-1)
                 For j As Integer = 0 To AL.Count - 1
-                    Dim intMktCloseStatsMM As MktCloseStatsMM = CType(AL(j), MktCloseStatsMM)
-                    ReDim Preserve fullArray(fullArray.Length + intMktCloseStatsMM.Data.Length - 1)
+                    Dim stMktCloseStatsMM As MktCloseStatsMM = CType(AL(j), MktCloseStatsMM)
+                    ReDim Preserve fullArray(fullArray.Length + stMktCloseStatsMM.Data.Length - 1)
 
-                    For i = 0 To intMktCloseStatsMM.Data.Length - 1
-                        If intMktCloseStatsMM.Data(i).ScripCode <> 0 Then
+                    For i = 0 To stMktCloseStatsMM.Data.Length - 1
+                        If stMktCloseStatsMM.Data(i).ScripCode <> 0 Then
                             ' Records are placed at j * 25, so each packet must hold 25 records
                             ' and only the last may end early.
-                            fullArray((j * 25) + i) = intMktCloseStatsMM.Data(i)
+                            fullArray((j * 25) + i) = stMktCloseStatsMM.Data(i)
                         Else
                             Exit For
                         End If
@@ -1419,7 +1419,7 @@ NextMW:
                     ' packets: if the second packet has 10 valid records, the array is cut to
                     ' upper bound 25 + 10 - 1 = 34, i.e. 35 entries. If the first record of the
                     ' first packet is empty, the array becomes empty.
-                    If i <> intMktCloseStatsMM.Data.Length Then ReDim Preserve fullArray(j * 25 + i - 1)
+                    If i <> stMktCloseStatsMM.Data.Length Then ReDim Preserve fullArray(j * 25 + i - 1)
 
                 Next
                 AL.Clear()
