@@ -97,12 +97,10 @@ Public Class frmArbWatch_old
     Default Public ReadOnly Property MWInfo(ByVal iToken As Integer) As CashNSE_Trans.CashNSE_BCast
         Get
             MWInfo = Nothing
-            Dim st As CashNSE_Trans.CashNSE_BCast
             ' The Hashtable compares boxed keys by type, so only entries stored with an Integer
             ' key are found. With no match, the default structure is returned.
             If m_htMW.Contains(iToken) Then
-                st = m_htMW.Item(iToken)
-                Return st
+                Return m_htMW.Item(iToken)
             End If
         End Get
     End Property

@@ -307,9 +307,7 @@ Public Class frmBadOrders
 
 
             Dim Cols As Integer
-            Dim nCols As Integer
-            nCols = dt.Columns.Count
-            Cols = nCols
+            Cols = dt.Columns.Count
             If bWriteHeader = True Then
                 For m As Integer = 0 To Cols - 2
                     sb.Append(dt.Columns(m).ColumnName + sSeperator)
