@@ -158,7 +158,7 @@ Public Class frmAddScrip
                         GoTo Skip
                 End Select
 
-                If seg <> -1 Then
+                If seg <> ExchSegment.None Then
                     tscUnderlying.Items.Clear()
                     Dim strUnderlying() As String = g_objScripMaster.GetUnderlyings(seg, False)
                     If strUnderlying IsNot Nothing Then

@@ -243,7 +243,7 @@ Partial Public Class frmBulkOrder
     Private Sub cmbProCli_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbProCli.SelectedIndexChanged
         Try
             ' A value of 1 means a client order; anything else shows "OWN" as the client code.
-            Dim bClient As Boolean = CType(CType(cmbProCli.SelectedItem, ClassLibrary.clsValDescPair).Value, Short) = 1
+            Dim bClient As Boolean = CType(CType(cmbProCli.SelectedItem, ClassLibrary.clsValDescPair).Value, Short) = eProCli.Client
             lblClientCode.Enabled = bClient
             If Not bClient Then
                 cmbClientCode.Text = "OWN"
