@@ -64,11 +64,11 @@ Public Class frmFundPayin
             ' Only segment values 0, 1 and 2 map to a seg parameter. Any other allowed segment
             ' sends the request without seg. SelectedItem cannot be Nothing here, because the
             ' button stays disabled while no segment is selected.
-            If CInt(CType(cboSegment.SelectedItem, ClassLibrary.clsValDescPair).Value) = 1 Then
+            If CInt(CType(cboSegment.SelectedItem, ClassLibrary.clsValDescPair).Value) = Custom.ExchSegment.BSECash Then
                 sData = sData & "&seg=" & "BSE"
-            ElseIf CInt(CType(cboSegment.SelectedItem, ClassLibrary.clsValDescPair).Value) = 0 Then
+            ElseIf CInt(CType(cboSegment.SelectedItem, ClassLibrary.clsValDescPair).Value) = Custom.ExchSegment.NSECash Then
                 sData = sData & "&seg=" & "NSE_CASH"
-            ElseIf CInt(CType(cboSegment.SelectedItem, ClassLibrary.clsValDescPair).Value) = 2 Then
+            ElseIf CInt(CType(cboSegment.SelectedItem, ClassLibrary.clsValDescPair).Value) = Custom.ExchSegment.NSEFO Then
                 sData = sData & "&seg=" & "Derivatives"
             End If
 
