@@ -46,8 +46,7 @@ Partial Public Class frmBulkOrder
                 .OptionsView.ShowGroupPanel = False
                 .OptionsView.ColumnAutoWidth = False
                 .OptionsCustomization.AllowFilter = False
-                ' Column 2 is Symbol, per the column order in CreateDT.
-                .Columns(2).OptionsColumn.AllowIncrementalSearch = True
+                .Columns(cSYMBOL).OptionsColumn.AllowIncrementalSearch = True
             End With
         Catch ex As Exception
             ErrorLog(ex)
