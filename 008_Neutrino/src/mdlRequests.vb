@@ -1023,15 +1023,15 @@ Public Module mdlRequests
 
     Public Sub RequestForAnalyzerBcast(ByVal bStatus As Boolean)
         Try
-            Dim stReq As GalneVex.Custom.MessageCodes
+            Dim MsgCd As GalneVex.Custom.MessageCodes
 
             If bStatus Then
-                stReq = MessageCodes.BCAST_ANALYZER_STARTED
+                MsgCd = MessageCodes.BCAST_ANALYZER_STARTED
             Else
-                stReq = MessageCodes.BCAST_ANALYZER_STOPPED
+                MsgCd = MessageCodes.BCAST_ANALYZER_STOPPED
             End If
 
-            SendMsg2BC(New Byte() {}, stReq, False)
+            SendMsg2BC(New Byte() {}, MsgCd, False)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
