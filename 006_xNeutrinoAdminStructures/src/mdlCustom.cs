@@ -638,7 +638,7 @@ namespace xNeutrinoAdminStructures
                 }
                 set
                 {
-                    _LocalIP = (uint)mdlCommon.GetIPAddress(value);
+                    _LocalIP = mdlCommon.GetIPAddress(value);
                 }
             }
 
@@ -651,7 +651,7 @@ namespace xNeutrinoAdminStructures
                 }
                 set
                 {
-                    _PublicIP = (uint)mdlCommon.GetIPAddress(value);
+                    _PublicIP = mdlCommon.GetIPAddress(value);
                 }
             }
 
@@ -820,7 +820,7 @@ namespace xNeutrinoAdminStructures
                 }
                 set
                 {
-                    _LastLoginIP = (uint)mdlCommon.GetIPAddress(value);
+                    _LastLoginIP = mdlCommon.GetIPAddress(value);
                 }
             }
 
@@ -981,7 +981,7 @@ namespace xNeutrinoAdminStructures
                 }
                 set
                 {
-                    _LocalIP = (uint)mdlCommon.GetIPAddress(value);
+                    _LocalIP = mdlCommon.GetIPAddress(value);
                 }
             }
 
@@ -994,7 +994,7 @@ namespace xNeutrinoAdminStructures
                 }
                 set
                 {
-                    _PublicIP = (uint)mdlCommon.GetIPAddress(value);
+                    _PublicIP = mdlCommon.GetIPAddress(value);
                 }
             }
 
