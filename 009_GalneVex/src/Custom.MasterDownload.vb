@@ -33,7 +33,7 @@ Partial Public Module Custom
                 ' Conversion to the integer field rounds half to even, so 0.125 becomes 12.5 and
                 ' is stored as 12. Values beyond the Integer range, about 21.47 million, do not
                 ' fit.
-                _StrikeRate = CSng(value * 100)
+                _StrikeRate = value * 100
             End Set
         End Property
         Private _PreviousClose As UInteger
@@ -44,7 +44,7 @@ Partial Public Module Custom
             Set(ByVal value As Single)
                 ' The field is unsigned, so a negative close cannot be stored; the largest value
                 ' that fits is 42949672.95.
-                _PreviousClose = CSng(value * 100)
+                _PreviousClose = value * 100
             End Set
         End Property
         Private _TickSize As UInt16
@@ -67,9 +67,9 @@ Partial Public Module Custom
                     Case ExchSegment.NSECurr, ExchSegment.MCXCurr
                         ' Currency ticks keep four decimals, so the 16-bit field tops out at
                         ' 6.5535 here, against 655.35 for the other segments.
-                        _TickSize = CSng(value * 10000)
+                        _TickSize = value * 10000
                     Case Else
-                        _TickSize = CSng(value * 100)
+                        _TickSize = value * 100
                 End Select
             End Set
         End Property
@@ -197,7 +197,7 @@ Partial Public Module Custom
                 Return _PreviousClose / 100
             End Get
             Set(ByVal value As Single)
-                _PreviousClose = CSng(value * 100)
+                _PreviousClose = value * 100
             End Set
         End Property
         Private _TickSize As UInt16
@@ -209,7 +209,7 @@ Partial Public Module Custom
                 ' This record always uses four-decimal ticks, unlike the FNO record, where the
                 ' scale follows the segment. 0.0025 is stored as 25, and the largest tick that
                 ' fits is 6.5535.
-                _TickSize = CSng(value * 10000)
+                _TickSize = value * 10000
             End Set
         End Property
         Public RecordUpdatedOn As UInteger
@@ -219,7 +219,7 @@ Partial Public Module Custom
                 Return _StrikeRate / 100
             End Get
             Set(ByVal value As Single)
-                _StrikeRate = CSng(value * 100)
+                _StrikeRate = value * 100
             End Set
         End Property
     End Structure
@@ -287,7 +287,7 @@ Partial Public Module Custom
                 Return _TickSize / 100
             End Get
             Set(ByVal value As Single)
-                _TickSize = CSng(value * 100)
+                _TickSize = value * 100
             End Set
         End Property
         Private _LastRate As UInteger
@@ -296,7 +296,7 @@ Partial Public Module Custom
                 Return _LastRate / 100
             End Get
             Set(ByVal value As Single)
-                _LastRate = CSng(value * 100)
+                _LastRate = value * 100
             End Set
         End Property
         Private _PreviousClose As UInteger
@@ -305,7 +305,7 @@ Partial Public Module Custom
                 Return _PreviousClose / 100
             End Get
             Set(ByVal value As Single)
-                _PreviousClose = CSng(value * 100)
+                _PreviousClose = value * 100
             End Set
         End Property
         Public RecordUpdatedOn As UInteger
@@ -424,7 +424,7 @@ Partial Public Module Custom
                 Return _TickSize / 100
             End Get
             Set(ByVal value As Single)
-                _TickSize = CSng(value * 100)
+                _TickSize = value * 100
             End Set
         End Property
         Private _LastRate As UInteger
@@ -433,7 +433,7 @@ Partial Public Module Custom
                 Return _LastRate / 100
             End Get
             Set(ByVal value As Single)
-                _LastRate = CSng(value * 100)
+                _LastRate = value * 100
             End Set
         End Property
         Private _PreviousClose As UInteger
@@ -442,7 +442,7 @@ Partial Public Module Custom
                 Return _PreviousClose / 100
             End Get
             Set(ByVal value As Single)
-                _PreviousClose = CSng(value * 100)
+                _PreviousClose = value * 100
             End Set
         End Property
         Public RecordUpdatedOn As UInteger
@@ -565,7 +565,7 @@ Partial Public Module Custom
                 Return _StrikeRate / 100
             End Get
             Set(ByVal value As Single)
-                _StrikeRate = CSng(value * 100)
+                _StrikeRate = value * 100
             End Set
         End Property
     End Structure
@@ -645,7 +645,7 @@ Partial Public Module Custom
                 Return _PreviousClose / 100
             End Get
             Set(ByVal value As Single)
-                _PreviousClose = CSng(value * 100)
+                _PreviousClose = value * 100
             End Set
         End Property
         Private _TickSize As UInt16
@@ -654,7 +654,7 @@ Partial Public Module Custom
                 Return _TickSize / 100
             End Get
             Set(ByVal value As Single)
-                _TickSize = CSng(value * 100)
+                _TickSize = value * 100
             End Set
         End Property
         <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValArray, sizeconst:=1)> _
@@ -700,7 +700,7 @@ Partial Public Module Custom
             Set(ByVal value As Single)
                 ' The field is unsigned, so negative face values cannot be stored; 10 is stored as
                 ' 1000.
-                _FaceValue = CInt(CSng(value * 100))
+                _FaceValue = CInt(value * 100)
             End Set
         End Property
         <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValArray, sizeconst:=12)> _
@@ -828,7 +828,7 @@ Private _Group() As Byte
                 Return _HairCut / 100
             End Get
             Set(ByVal value As Single)
-                _HairCut = CSng(value * 100)
+                _HairCut = value * 100
             End Set
         End Property
         Public RecordUpdatedOn As UInteger
