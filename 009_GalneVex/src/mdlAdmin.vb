@@ -76,7 +76,7 @@ Public Module mdlAdmin
 
     Public Function GetValue(ByVal _Value As Long) As Double
         Try
-            Return CDbl(_Value / 100.0R)
+            Return _Value / 100.0R
         Catch ex As Exception
             ErrorLog(ex)
         End Try
@@ -622,7 +622,7 @@ Public Module mdlAdmin
         ''' </summary>
         Public Property InitMgn() As Double
             Get
-                Return CDbl(_InitMgn / 100.0R)
+                Return _InitMgn / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _InitMgn = CLng(Value * 100)
@@ -631,7 +631,7 @@ Public Module mdlAdmin
 
         Public Property MTMLimit() As Double
             Get
-                Return CDbl(_MTMLimit / 100.0R)
+                Return _MTMLimit / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _MTMLimit = CLng(Value * 100)
@@ -763,7 +763,7 @@ Public Module mdlAdmin
         ''' </summary>
         Public Property PendOrdLimit() As Double
             Get
-                Return CDbl(_PendOrdLimit / 100.0R)
+                Return _PendOrdLimit / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _PendOrdLimit = CLng(Value * 100)
@@ -802,7 +802,7 @@ Public Module mdlAdmin
         ''' </summary>
         Public Property TransLimit() As Double
             Get
-                Return CDbl(_TransLimit / 100.0R)
+                Return _TransLimit / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _TransLimit = CLng(Value * 100)
@@ -811,7 +811,7 @@ Public Module mdlAdmin
 
         Public Property BuyLimit() As Double
             Get
-                Return CDbl(_BuyLimit / 100.0R)
+                Return _BuyLimit / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _BuyLimit = CLng(Value * 100)
@@ -820,7 +820,7 @@ Public Module mdlAdmin
 
         Public Property SellLimit() As Double
             Get
-                Return CDbl(_SellLimit / 100.0R)
+                Return _SellLimit / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _SellLimit = CLng(Value * 100)
@@ -829,7 +829,7 @@ Public Module mdlAdmin
 
         Public Property ExpLimit() As Double
             Get
-                Return CDbl(_ExpLimit / 100.0R)
+                Return _ExpLimit / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _ExpLimit = CLng(Value * 100)
@@ -838,7 +838,7 @@ Public Module mdlAdmin
 
         Public Property TOverLimit() As Double
             Get
-                Return CDbl(_TOverLimit / 100.0R)
+                Return _TOverLimit / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _TOverLimit = CLng(Value * 100)
@@ -1538,7 +1538,7 @@ Public Module mdlAdmin
 
         Public Property Adhoc() As Double
             Get
-                Return CDbl(_Adhoc / 100.0R)
+                Return _Adhoc / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _Adhoc = CLng(Value * 100)
@@ -1547,7 +1547,7 @@ Public Module mdlAdmin
 
         Public Property AvlbMgn() As Double
             Get
-                Return CDbl(_AvlbMgn / 100.0R)
+                Return _AvlbMgn / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _AvlbMgn = CLng(Value * 100)
@@ -1556,7 +1556,7 @@ Public Module mdlAdmin
 
         Public Property MgrMgn() As Double
             Get
-                Return CDbl(_MgrMgn / 100.0R)
+                Return _MgrMgn / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _MgrMgn = CLng(Value * 100)
@@ -1610,7 +1610,7 @@ Public Module mdlAdmin
 
         Public Property LedBal() As Double
             Get
-                Return CDbl(_LedBal / 100.0R)
+                Return _LedBal / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _LedBal = CLng(Value * 100)
@@ -1619,7 +1619,7 @@ Public Module mdlAdmin
 
         Public Property BoDValue() As Double
             Get
-                Return CDbl(_BoDValue / 100.0R)
+                Return _BoDValue / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _BoDValue = CLng(Value * 100)
@@ -1628,7 +1628,7 @@ Public Module mdlAdmin
 
         Public Property Receipts() As Double
             Get
-                Return CDbl(_Receipts / 100.0R)
+                Return _Receipts / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _Receipts = CLng(Value * 100)
@@ -1637,7 +1637,7 @@ Public Module mdlAdmin
 
         Public Property Payouts() As Double
             Get
-                Return CDbl(_Payouts / 100.0R)
+                Return _Payouts / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _Payouts = CLng(Value * 100)
@@ -1646,7 +1646,7 @@ Public Module mdlAdmin
 
         Public Property Adhoc() As Double
             Get
-                Return CDbl(_Adhoc / 100.0R)
+                Return _Adhoc / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _Adhoc = CLng(Value * 100)
@@ -1655,7 +1655,7 @@ Public Module mdlAdmin
 
         Public Property MBOP() As Double
             Get
-                Return CDbl(_MBOP / 100.0R)
+                Return _MBOP / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _MBOP = CLng(Value * 100)
@@ -1664,7 +1664,7 @@ Public Module mdlAdmin
 
         Public Property MBPO() As Double
             Get
-                Return CDbl(_MBPO / 100.0R)
+                Return _MBPO / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _MBPO = CLng(Value * 100)
@@ -1673,7 +1673,7 @@ Public Module mdlAdmin
 
         Public Property InitMgn() As Double
             Get
-                Return CDbl(_InitMgn / 100.0R)
+                Return _InitMgn / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _InitMgn = CLng(Value * 100)
@@ -1682,7 +1682,7 @@ Public Module mdlAdmin
 
         Public Property AvlbMgn() As Double
             Get
-                Return CDbl(_AvlbMgn / 100.0R)
+                Return _AvlbMgn / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _AvlbMgn = CLng(Value * 100)
@@ -1691,7 +1691,7 @@ Public Module mdlAdmin
 
         Public Property MgrMgn() As Double
             Get
-                Return CDbl(_MgrMgn / 100.0R)
+                Return _MgrMgn / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _MgrMgn = CLng(Value * 100)
@@ -1720,7 +1720,7 @@ Public Module mdlAdmin
 
         Public Property PL() As Double
             Get
-                Return CDbl(_PL / 100.0R)
+                Return _PL / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _PL = CLng(Value * 100)
@@ -2784,7 +2784,7 @@ Public Module mdlAdmin
         End Property
         Public Property Amt() As Double
             Get
-                Return CDbl(_Amt / 100.0R)
+                Return _Amt / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _Amt = CLng(Value * 100)
@@ -3686,7 +3686,7 @@ Public Module mdlAdmin
 
         Property ValueLimit() As Double
             Get
-                Return CDbl(_ValueLimit / 100.0R)
+                Return _ValueLimit / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _ValueLimit = CLng(Value * 100)
@@ -4400,7 +4400,7 @@ Public Module mdlAdmin
         ''' </summary>
         Public Property CBuyLimit() As Double
             Get
-                Return CDbl(_CBuyLimit / 100.0R)
+                Return _CBuyLimit / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _CBuyLimit = CLng(Value * 100)
@@ -4409,7 +4409,7 @@ Public Module mdlAdmin
 
         Public Property CSellLimit() As Double
             Get
-                Return CDbl(_CSellLimit / 100.0R)
+                Return _CSellLimit / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _CSellLimit = CLng(Value * 100)
@@ -4418,7 +4418,7 @@ Public Module mdlAdmin
 
         Public Property CExposureLimit() As Double
             Get
-                Return CDbl(_CExposureLimit / 100.0R)
+                Return _CExposureLimit / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _CExposureLimit = CLng(Value * 100)
@@ -4427,7 +4427,7 @@ Public Module mdlAdmin
 
         Public Property FNOBuyLimit() As Double
             Get
-                Return CDbl(_FNOBuyLimit / 100.0R)
+                Return _FNOBuyLimit / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _FNOBuyLimit = CLng(Value * 100)
@@ -4436,7 +4436,7 @@ Public Module mdlAdmin
 
         Public Property FNOSellLimit() As Double
             Get
-                Return CDbl(_FNOSellLimit / 100.0R)
+                Return _FNOSellLimit / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _FNOSellLimit = CLng(Value * 100)
@@ -4445,7 +4445,7 @@ Public Module mdlAdmin
 
         Public Property FNOExposureLimit() As Double
             Get
-                Return CDbl(_FNOExposureLimit / 100.0R)
+                Return _FNOExposureLimit / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _FNOExposureLimit = CLng(Value * 100)
@@ -4454,7 +4454,7 @@ Public Module mdlAdmin
 
         Public Property BasketOrdLimit() As Double
             Get
-                Return CDbl(_BasketOrdLimit / 100.0R)
+                Return _BasketOrdLimit / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _BasketOrdLimit = CLng(Value * 100)
@@ -4472,7 +4472,7 @@ Public Module mdlAdmin
 
         Public Property PendOrdLimit() As Double
             Get
-                Return CDbl(_PendOrdLimit / 100.0R)
+                Return _PendOrdLimit / 100.0R
             End Get
             Set(ByVal Value As Double)
                 _PendOrdLimit = CLng(Value * 100)

@@ -399,7 +399,7 @@ Partial Public Module mdlNCStructures
         Private _IssuedCapital As Long
         Public Property IssuedCapital() As Double
             Get
-                Return CDbl(BitConverter.Int64BitsToDouble(NetworkToHostOrder(_IssuedCapital)) / 100.0)
+                Return BitConverter.Int64BitsToDouble(NetworkToHostOrder(_IssuedCapital)) / 100.0
             End Get
             Set(ByVal Value As Double)
                 _IssuedCapital = HostToNetworkOrder(BitConverter.DoubleToInt64Bits(CLng(Value * 100.0)))

@@ -1854,10 +1854,10 @@ Public Module mdlPMStructures
 
         Public Property TotTrdVal() As Double
             Get
-                Return CType(_TotTrdVal / 100, Double)
+                Return _TotTrdVal / 100
             End Get
             Set(ByVal Value As Double)
-                _TotTrdVal = CType(Value * 100, Double)
+                _TotTrdVal = Value * 100
             End Set
         End Property
 
