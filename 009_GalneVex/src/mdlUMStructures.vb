@@ -189,8 +189,8 @@ Public Module mdlUMStructures
                 ' and then cut to the width. For example, " AB " becomes "AB", NUL and three
                 ' spaces, exactly 6 bytes. A value of 6 or more characters keeps its first 6 and
                 ' loses the NUL. Non-ASCII characters encode as "?".
-                value = CStr(value).Trim & Chr(0)
-                _InstType = Encoding.ASCII.GetBytes(CStr(value).PadRight(7).Remove(6))
+                value = value.Trim & Chr(0)
+                _InstType = Encoding.ASCII.GetBytes(value.PadRight(7).Remove(6))
             End Set
         End Property
 
@@ -200,10 +200,10 @@ Public Module mdlUMStructures
                 Return Byte2String(_Symbol)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
+                value = value.Trim & Chr(0)
                 ' 14 bytes hold at most 13 characters plus the NUL. A 14-character symbol fills
                 ' the field with no terminator, and anything longer is cut.
-                _Symbol = Encoding.ASCII.GetBytes(CStr(value).PadRight(15).Remove(14))
+                _Symbol = Encoding.ASCII.GetBytes(value.PadRight(15).Remove(14))
             End Set
         End Property
 
@@ -220,10 +220,10 @@ Public Module mdlUMStructures
                 Return Byte2String(_OptionType)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
+                value = value.Trim & Chr(0)
                 ' A 2-byte field holds one character plus the NUL. A two-character value fills
                 ' both bytes and drops the NUL.
-                _OptionType = Encoding.ASCII.GetBytes(CStr(value).PadRight(3).Remove(2))
+                _OptionType = Encoding.ASCII.GetBytes(value.PadRight(3).Remove(2))
             End Set
         End Property
 
@@ -244,10 +244,10 @@ Public Module mdlUMStructures
                 Return Byte2String(_ErrMsg)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
+                value = value.Trim & Chr(0)
                 ' Text of 100 or more characters fills all 100 bytes with no terminator. Longer
                 ' text is cut without any error.
-                _ErrMsg = Encoding.ASCII.GetBytes(CStr(value).PadRight(101).Remove(100))
+                _ErrMsg = Encoding.ASCII.GetBytes(value.PadRight(101).Remove(100))
             End Set
         End Property
     End Structure
@@ -286,8 +286,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_ClientCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _ClientCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(16).Remove(15))
+                value = value.Trim & Chr(0)
+                _ClientCode = Encoding.ASCII.GetBytes(value.PadRight(16).Remove(15))
             End Set
         End Property
 
@@ -297,8 +297,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_DealerCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _DealerCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _DealerCode = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -308,8 +308,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_TMCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _TMCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _TMCode = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -319,8 +319,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_CMCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _CMCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _CMCode = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -330,8 +330,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_ParticipantID)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _ParticipantID = Encoding.ASCII.GetBytes(CStr(value).PadRight(16).Remove(15))
+                value = value.Trim & Chr(0)
+                _ParticipantID = Encoding.ASCII.GetBytes(value.PadRight(16).Remove(15))
             End Set
         End Property
 
@@ -346,8 +346,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_DealerRemarks)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _DealerRemarks = Encoding.ASCII.GetBytes(CStr(value).PadRight(16).Remove(15))
+                value = value.Trim & Chr(0)
+                _DealerRemarks = Encoding.ASCII.GetBytes(value.PadRight(16).Remove(15))
             End Set
         End Property
     End Structure
@@ -377,8 +377,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_ClientCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _ClientCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(16).Remove(15))
+                value = value.Trim & Chr(0)
+                _ClientCode = Encoding.ASCII.GetBytes(value.PadRight(16).Remove(15))
             End Set
         End Property
 
@@ -388,8 +388,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_DealerCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _DealerCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _DealerCode = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -399,8 +399,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_TMCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _TMCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _TMCode = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -410,8 +410,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_CMCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _CMCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _CMCode = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -421,8 +421,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_ParticipantID)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _ParticipantID = Encoding.ASCII.GetBytes(CStr(value).PadRight(16).Remove(15))
+                value = value.Trim & Chr(0)
+                _ParticipantID = Encoding.ASCII.GetBytes(value.PadRight(16).Remove(15))
             End Set
         End Property
 
@@ -452,8 +452,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_DealerCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _DealerCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _DealerCode = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -463,8 +463,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_TMCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _TMCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _TMCode = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -474,8 +474,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_CMCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _CMCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _CMCode = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -489,8 +489,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_OldClientCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _OldClientCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(16).Remove(15))
+                value = value.Trim & Chr(0)
+                _OldClientCode = Encoding.ASCII.GetBytes(value.PadRight(16).Remove(15))
             End Set
         End Property
 
@@ -500,8 +500,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_OldParticipantID)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _OldParticipantID = Encoding.ASCII.GetBytes(CStr(value).PadRight(16).Remove(15))
+                value = value.Trim & Chr(0)
+                _OldParticipantID = Encoding.ASCII.GetBytes(value.PadRight(16).Remove(15))
             End Set
         End Property
 
@@ -513,8 +513,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_NewClientCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _NewClientCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(16).Remove(15))
+                value = value.Trim & Chr(0)
+                _NewClientCode = Encoding.ASCII.GetBytes(value.PadRight(16).Remove(15))
             End Set
         End Property
 
@@ -524,8 +524,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_NewParticipantID)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _NewParticipantID = Encoding.ASCII.GetBytes(CStr(value).PadRight(16).Remove(15))
+                value = value.Trim & Chr(0)
+                _NewParticipantID = Encoding.ASCII.GetBytes(value.PadRight(16).Remove(15))
             End Set
         End Property
 
@@ -549,8 +549,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_DelvLocation)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _DelvLocation = Encoding.ASCII.GetBytes(CStr(value).PadRight(31).Remove(30))
+                value = value.Trim & Chr(0)
+                _DelvLocation = Encoding.ASCII.GetBytes(value.PadRight(31).Remove(30))
             End Set
         End Property
 
@@ -566,8 +566,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_ClientCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _ClientCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(16).Remove(15))
+                value = value.Trim & Chr(0)
+                _ClientCode = Encoding.ASCII.GetBytes(value.PadRight(16).Remove(15))
             End Set
         End Property
 
@@ -577,8 +577,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_DealerCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _DealerCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _DealerCode = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -588,8 +588,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_TMCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _TMCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _TMCode = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -599,8 +599,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_CMCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _CMCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _CMCode = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -610,8 +610,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_ParticipantID)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _ParticipantID = Encoding.ASCII.GetBytes(CStr(value).PadRight(16).Remove(15))
+                value = value.Trim & Chr(0)
+                _ParticipantID = Encoding.ASCII.GetBytes(value.PadRight(16).Remove(15))
             End Set
         End Property
 
@@ -627,8 +627,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_DelvMode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _DelvMode = Encoding.ASCII.GetBytes(CStr(value).PadRight(2).Remove(1))
+                value = value.Trim & Chr(0)
+                _DelvMode = Encoding.ASCII.GetBytes(value.PadRight(2).Remove(1))
             End Set
         End Property
 
@@ -677,8 +677,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_LoginID)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _LoginID = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _LoginID = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -688,8 +688,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_MemCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _MemCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _MemCode = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -699,11 +699,11 @@ Public Module mdlUMStructures
                 Return Byte2String(_Password)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
+                value = value.Trim & Chr(0)
                 ' 12 bytes hold 11 characters plus the NUL. A 12-character password is sent with
                 ' no NUL, and a longer one is cut. Leading and trailing spaces are trimmed before
                 ' encoding.
-                _Password = Encoding.ASCII.GetBytes(CStr(value).PadRight(13).Remove(12))
+                _Password = Encoding.ASCII.GetBytes(value.PadRight(13).Remove(12))
             End Set
         End Property
 
@@ -713,8 +713,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_NewPwd)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _NewPwd = Encoding.ASCII.GetBytes(CStr(value).PadRight(13).Remove(12))
+                value = value.Trim & Chr(0)
+                _NewPwd = Encoding.ASCII.GetBytes(value.PadRight(13).Remove(12))
             End Set
         End Property
 
@@ -724,8 +724,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_Version)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _Version = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _Version = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
     End Structure
@@ -740,8 +740,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_LoginID)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _LoginID = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _LoginID = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
         ''' <summary>
@@ -754,8 +754,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_ReasonText)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _ReasonText = Encoding.ASCII.GetBytes(CStr(value).PadRight(101).Remove(100))
+                value = value.Trim & Chr(0)
+                _ReasonText = Encoding.ASCII.GetBytes(value.PadRight(101).Remove(100))
             End Set
         End Property
 
@@ -782,8 +782,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_MemCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _MemCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _MemCode = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -793,8 +793,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_CMCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _CMCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _CMCode = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -804,8 +804,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_Version)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _Version = Encoding.ASCII.GetBytes(CStr(value).PadRight(11).Remove(10))
+                value = value.Trim & Chr(0)
+                _Version = Encoding.ASCII.GetBytes(value.PadRight(11).Remove(10))
             End Set
         End Property
 
@@ -830,10 +830,10 @@ Public Module mdlUMStructures
                 Return Byte2String(_Message)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
+                value = value.Trim & Chr(0)
                 ' At most 500 bytes are kept. Text of 500 or more characters has no NUL
                 ' terminator.
-                _Message = Encoding.ASCII.GetBytes(CStr(value).PadRight(501).Remove(500))
+                _Message = Encoding.ASCII.GetBytes(value.PadRight(501).Remove(500))
             End Set
         End Property
     End Structure
@@ -1042,8 +1042,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_IndexName)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _IndexName = Encoding.ASCII.GetBytes(CStr(value).PadRight(16).Remove(15))
+                value = value.Trim & Chr(0)
+                _IndexName = Encoding.ASCII.GetBytes(value.PadRight(16).Remove(15))
             End Set
         End Property
 
@@ -1144,8 +1144,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_Msg)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _Msg = Encoding.ASCII.GetBytes(CStr(value).PadRight(501).Remove(500))
+                value = value.Trim & Chr(0)
+                _Msg = Encoding.ASCII.GetBytes(value.PadRight(501).Remove(500))
             End Set
         End Property
     End Structure
@@ -1169,8 +1169,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_ShortName)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _ShortName = Encoding.ASCII.GetBytes(CStr(value).PadRight(63).Remove(62))
+                value = value.Trim & Chr(0)
+                _ShortName = Encoding.ASCII.GetBytes(value.PadRight(63).Remove(62))
             End Set
         End Property
 
@@ -1183,8 +1183,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_Description)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _Description = Encoding.ASCII.GetBytes(CStr(value).PadRight(257).Remove(256))
+                value = value.Trim & Chr(0)
+                _Description = Encoding.ASCII.GetBytes(value.PadRight(257).Remove(256))
             End Set
         End Property
 
@@ -1194,8 +1194,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_BaseDelvLocation)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _BaseDelvLocation = Encoding.ASCII.GetBytes(CStr(value).PadRight(31).Remove(30))
+                value = value.Trim & Chr(0)
+                _BaseDelvLocation = Encoding.ASCII.GetBytes(value.PadRight(31).Remove(30))
             End Set
         End Property
 
@@ -1207,8 +1207,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_CommCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _CommCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(31).Remove(30))
+                value = value.Trim & Chr(0)
+                _CommCode = Encoding.ASCII.GetBytes(value.PadRight(31).Remove(30))
             End Set
         End Property
 
@@ -1218,8 +1218,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_ProdCode)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _ProdCode = Encoding.ASCII.GetBytes(CStr(value).PadRight(31).Remove(30))
+                value = value.Trim & Chr(0)
+                _ProdCode = Encoding.ASCII.GetBytes(value.PadRight(31).Remove(30))
             End Set
         End Property
 
@@ -1229,8 +1229,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_AssetClass)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _AssetClass = Encoding.ASCII.GetBytes(CStr(value).PadRight(31).Remove(30))
+                value = value.Trim & Chr(0)
+                _AssetClass = Encoding.ASCII.GetBytes(value.PadRight(31).Remove(30))
             End Set
         End Property
 
@@ -1250,8 +1250,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_PriceMetric)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _PriceMetric = Encoding.ASCII.GetBytes(CStr(value).PadRight(21).Remove(20))
+                value = value.Trim & Chr(0)
+                _PriceMetric = Encoding.ASCII.GetBytes(value.PadRight(21).Remove(20))
             End Set
         End Property
 
@@ -1262,8 +1262,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_QtyMetric)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _QtyMetric = Encoding.ASCII.GetBytes(CStr(value).PadRight(21).Remove(20))
+                value = value.Trim & Chr(0)
+                _QtyMetric = Encoding.ASCII.GetBytes(value.PadRight(21).Remove(20))
             End Set
         End Property
 
@@ -1286,8 +1286,8 @@ Public Module mdlUMStructures
                 Return Byte2String(_EarlyPayinAllwd)
             End Get
             Set(ByVal value As String)
-                value = CStr(value).Trim & Chr(0)
-                _EarlyPayinAllwd = Encoding.ASCII.GetBytes(CStr(value).PadRight(2).Remove(1))
+                value = value.Trim & Chr(0)
+                _EarlyPayinAllwd = Encoding.ASCII.GetBytes(value.PadRight(2).Remove(1))
             End Set
         End Property
 
