@@ -632,7 +632,7 @@ Partial Public Module Custom
                 Return New System.Net.IPAddress(CLng(_ECIP)).ToString
             End Get
             Set(ByVal value As String)
-                _ECIP = CType(GetIPAddress(value), UInteger)
+                _ECIP = GetIPAddress(value)
             End Set
         End Property
 

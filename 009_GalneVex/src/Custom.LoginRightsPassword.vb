@@ -315,10 +315,10 @@ Partial Public Module Custom
                 ' blue. A named colour comes back as an unnamed one with the same ARGB, so
                 ' comparing the result with Color.Blue using = gives False. Compare ToArgb values
                 ' instead.
-                ColorScheme = System.Drawing.Color.FromArgb(CType(_ColorScheme, Integer))
+                ColorScheme = System.Drawing.Color.FromArgb(_ColorScheme)
             End Get
             Set(ByVal Value As System.Drawing.Color)
-                _ColorScheme = Convert.ToInt32(Value.ToArgb)
+                _ColorScheme = Value.ToArgb
             End Set
         End Property
         Public Property SEBIRegnNo() As String

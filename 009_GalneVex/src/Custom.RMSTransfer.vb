@@ -945,7 +945,7 @@ Partial Public Module Custom
                 ' Walks every segment from 0 to ExchSegment.Last, so names come out in enum order.
                 ' The 2 ^ Segment limit above applies to every value in that range.
                 For sgEnum = 0 To ExchSegment.Last
-                    If Permit(iViewOrTrade, sgEnum) Then sbRights.Append(CType(sgEnum, ExchSegment).ToString).Append(",")
+                    If Permit(iViewOrTrade, sgEnum) Then sbRights.Append(sgEnum.ToString).Append(",")
                 Next
                 rcEnum = sbRights.ToString
                 ' Drops the trailing comma, so two permitted segments give "X,Y". No permitted

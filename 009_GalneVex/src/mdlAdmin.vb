@@ -118,7 +118,7 @@ Public Module mdlAdmin
             If IsNumeric(objDate) Then
                 iDate = Conv2Int(objDate)
             Else
-                iDate = CInt(D2N(CDate(objDate)))
+                iDate = D2N(CDate(objDate))
             End If
             Return iDate
         Catch ex As Exception

@@ -27,7 +27,7 @@ Partial Public Module mdlBCStructures
         ''' </summary>
         Public Overrides Function ToString() As String
             Dim str = New Text.StringBuilder
-            str.Append(SlotNo).Append(",").Append(MsgLen).Append(",").Append(DirectCast(MsgType, MSGTYPES).ToString()).Append("[").Append(MsgType).Append("]")
+            str.Append(SlotNo).Append(",").Append(MsgLen).Append(",").Append(MsgType.ToString()).Append("[").Append(MsgType).Append("]")
             Return str.ToString()
         End Function
         ''' <summary>

@@ -53,7 +53,7 @@ Partial Public Module mdlNCStructures
             Get
                 ' The wire holds hundredths, so 1235 reads as 12.35. The result is narrowed to
                 ' Single, which holds about 7 significant digits.
-                Return CInt(NetworkToHostOrder(_Price)) / 100
+                Return NetworkToHostOrder(_Price) / 100
             End Get
             Set(ByVal Value As Single)
                 ' CInt rounds to the nearest hundredth, with ties going to even. A Single such as
@@ -762,7 +762,7 @@ Partial Public Module mdlNCStructures
                 Return NetworkToHostOrder(_MktMakerMinQty) / 100
             End Get
             Set(ByVal Value As Integer)
-                _MktMakerMinQty = HostToNetworkOrder(CInt(Value * 100))
+                _MktMakerMinQty = HostToNetworkOrder(Value * 100)
             End Set
         End Property
 #End Region

@@ -128,7 +128,7 @@ Public Module mdlNSELStructures
                 ' "187" becomes "00187". A longer one keeps only its first five characters,
                 ' because Remove(5) cuts at index 5. A value of Nothing throws
                 ' NullReferenceException.
-                _PktLength = System.Text.ASCIIEncoding.ASCII.GetBytes(value.ToString().PadLeft(5, "0"c).PadRight(5 + 1, Chr(0)).Remove(5))
+                _PktLength = System.Text.ASCIIEncoding.ASCII.GetBytes(value.PadLeft(5, "0"c).PadRight(5 + 1, Chr(0)).Remove(5))
             End Set
         End Property
         ''' <summary>
