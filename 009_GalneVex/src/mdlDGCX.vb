@@ -681,12 +681,11 @@ Public Module mdlDGCX
                 ' The year 2007 and day 1 only serve to get a month name; any valid year gives the
                 ' same name. A month outside 1 to 12 throws here.
                 Dim dt As New Date(2007, iMon, 1)
-                Dim sMonth As Date = dt
                 ' Turns "yyyyMMdd-HH:mm:ss" into "yyyyMMMdd HH:mm:ss" for CDate. For example,
                 ' month 03 becomes "Mar" and the dash becomes a space. A date-only value such as
                 ' ExpireDate keeps just the day after the month name. The month name and CDate
                 ' both use the current culture, so the two stay consistent.
-                Return CDate(sYr & sMonth.ToString("MMM") & sFixDt.Substring(6).Replace("-", " "))
+                Return CDate(sYr & dt.ToString("MMM") & sFixDt.Substring(6).Replace("-", " "))
             End If
         Catch ex As Exception
             ErrorLog(ex)
