@@ -17,9 +17,7 @@ Public Module mdlTAPStructure
 
         Public Property MsgLen() As Int16
             Get
-                Dim _Msg As Int16
-                _Msg = Net.IPAddress.NetworkToHostOrder(Me._MsgLen)
-                Return _Msg
+                Return Net.IPAddress.NetworkToHostOrder(Me._MsgLen)
             End Get
             Set(value As Int16)
                 Me._MsgLen = Net.IPAddress.HostToNetworkOrder(value)
@@ -27,9 +25,7 @@ Public Module mdlTAPStructure
         End Property
         Public Property SeqenceNumber() As Int32
             Get
-                Dim _Num As Int32
-                _Num = Net.IPAddress.NetworkToHostOrder(Me._SeqenceNumber)
-                Return _Num
+                Return Net.IPAddress.NetworkToHostOrder(Me._SeqenceNumber)
             End Get
             Set(value As Int32)
                 Me._SeqenceNumber = Net.IPAddress.HostToNetworkOrder(value)
@@ -47,9 +43,7 @@ Public Module mdlTAPStructure
 
         Public Property InvitationCount() As Int16
             Get
-                Dim _Count As Int16
-                _Count = Net.IPAddress.NetworkToHostOrder(Me._InvitationCount)
-                Return _Count
+                Return Net.IPAddress.NetworkToHostOrder(Me._InvitationCount)
             End Get
             Set(value As Int16)
                 Me._InvitationCount = Net.IPAddress.HostToNetworkOrder(value)
