@@ -123,8 +123,8 @@ Public Module mdlFIX
                 ' negative, Substring throws, and the Catch returns an empty string. Example: SOH
                 ' 35=D SOH starts just after "=" with length 1, giving "D". An empty value gives
                 ' length 0 and "".
-                Dim piEndPos As Integer = sMsg.IndexOf(cSOH, piStartPos) - piStartPos
-                Return sMsg.Substring(piStartPos, piEndPos)
+                Dim piLength As Integer = sMsg.IndexOf(cSOH, piStartPos) - piStartPos
+                Return sMsg.Substring(piStartPos, piLength)
             Else
                 'Tag not found
                 Return String.Empty
