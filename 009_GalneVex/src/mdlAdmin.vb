@@ -53,8 +53,7 @@ Public Module mdlAdmin
     ''' </summary>
     Public Function GetClientTypeStr(ByVal iClientType As Integer) As String
         Try
-            Dim eType As eClientType = CType(iClientType, eClientType)
-            Return eType.ToString
+            Return CType(iClientType, eClientType).ToString
         Catch ex As Exception
             ErrorLog(ex)
             Return String.Empty
