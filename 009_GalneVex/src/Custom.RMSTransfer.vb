@@ -950,10 +950,10 @@ Partial Public Module Custom
                 rcEnum = sbRights.ToString
                 ' Drops the trailing comma, so two permitted segments give "X,Y". No permitted
                 ' segment gives an empty string.
-                If rcEnum.ToString.EndsWith(",") Then
-                    Return rcEnum.ToString.Substring(0, rcEnum.ToString.Length - 1)
+                If rcEnum.EndsWith(",") Then
+                    Return rcEnum.Substring(0, rcEnum.Length - 1)
                 Else
-                    Return rcEnum.ToString
+                    Return rcEnum
                 End If
             End Get
         End Property

@@ -564,7 +564,7 @@ Public Module mdlDGCX
                         Case MsgTag.ExecBroker : ExecRep.Trade.ExecBroker = FIXTagValue(1)
                         Case MsgTag.TerminalInfo : ExecRep.Trade.TerminalInfo = FIXTagValue(1)
                         ' TerminalID is taken from the TargetCompID of the incoming report.
-                        Case MsgTag.TargetCompID : ExecRep.TerminalID = FIXTagValue(1).ToString
+                        Case MsgTag.TargetCompID : ExecRep.TerminalID = FIXTagValue(1)
                     End Select
                 End If
             Next

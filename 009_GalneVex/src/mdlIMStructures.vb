@@ -235,9 +235,9 @@ Public Module mdlIMStructures
                         Case MsgTag.ExecBroker
                             ERep.Trade.ExecBroker = sValue(1)
                         Case MsgTag.TargetCompID
-                            ERep.TerminalID = sValue(1).ToString
+                            ERep.TerminalID = sValue(1)
                         Case MsgTag.OrderSource
-                            ERep.OrderSource = sValue(1).ToString
+                            ERep.OrderSource = sValue(1)
                         Case MsgTag.ExecRestatementReason
                             ERep.ExecRestatementReason = Conv2Int(sValue(1))
                         Case MsgTag.NoPartyIDs

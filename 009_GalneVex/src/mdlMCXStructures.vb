@@ -111,8 +111,8 @@ Public Module mdlMCXStructures
             Set(ByVal value As String)
                 ' The length travels as five ASCII digits, zero-filled on the left: "83" becomes
                 ' "00083". PadRight followed by Remove(5) always leaves exactly five characters,
-                ' which matches SizeConst. Passing Nothing throws at value.ToString.
-                _PktLength = Text.Encoding.ASCII.GetBytes(value.ToString.PadLeft(5, "0") _
+                ' which matches SizeConst. Passing Nothing throws at value.PadLeft.
+                _PktLength = Text.Encoding.ASCII.GetBytes(value.PadLeft(5, "0") _
                                                           .PadRight(6, vbNullChar) _
                                                           .Remove(5)) 'Termination character is not stored
             End Set
