@@ -69,8 +69,7 @@ namespace xNeutrinoAdminStructures
                     return GetIPAddressRet;
                 }
 
-                byte[] Byt = IPAddress.Parse(value).GetAddressBytes();
-                GetIPAddressRet = BitConverter.ToUInt32(Byt, 0);
+                GetIPAddressRet = BitConverter.ToUInt32(IPAddress.Parse(value).GetAddressBytes(), 0);
             }
             catch (Exception ex)
             { ClassLibrary.mdlCommon.ErrorLog(ex); }
