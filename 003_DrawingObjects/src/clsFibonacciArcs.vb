@@ -401,9 +401,9 @@ Imports System.Drawing.Drawing2D
             ' The product is taken in Double and then narrowed. Example: Y1 = 100 and Y2 = 300
             ' give 176.4, 200 and 223.6. When Y2 is above Y1, the levels still fall between
             ' them.
-            m_FibY1 = CSng(yDiff * CDbl(0.382)) + Y1
-            m_FibY2 = CSng(yDiff * CDbl(0.5)) + Y1
-            m_FibY3 = CSng(yDiff * CDbl(0.618)) + Y1
+            m_FibY1 = CSng(yDiff * 0.382) + Y1
+            m_FibY2 = CSng(yDiff * 0.5) + Y1
+            m_FibY3 = CSng(yDiff * 0.618) + Y1
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)
         End Try

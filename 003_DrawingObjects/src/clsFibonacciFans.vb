@@ -361,9 +361,9 @@ Imports System.Drawing.Drawing2D
 
             ' Example: Y1 = 0 and Y2 = 200 give levels 76.4, 100 and 123.6, measured in Double
             ' and then narrowed.
-            m_FibY1 = CSng(yDiff * CDbl(0.382)) + Y1
-            m_FibY2 = CSng(yDiff * CDbl(0.5)) + Y1
-            m_FibY3 = CSng(yDiff * CDbl(0.618)) + Y1
+            m_FibY1 = CSng(yDiff * 0.382) + Y1
+            m_FibY2 = CSng(yDiff * 0.5) + Y1
+            m_FibY3 = CSng(yDiff * 0.618) + Y1
             ' set the fib points
             Dim r As RectangleF = GetBounds()
             m_ptFib1 = GetExtendedPoint(Canvas, r, m_FibY1)
