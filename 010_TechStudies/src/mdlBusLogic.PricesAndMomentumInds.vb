@@ -661,8 +661,8 @@ Partial Public Module mdlBusLogic
             For j As Integer = n To LastInd
                 ' The directional moves are expressed as percentages of the true range summed over
                 ' n bars.
-                hval = CType((HighDiff(j) / TR(j)) * 100, Single)
-                lval = CType((LowDiff(j) / TR(j)) * 100, Single)
+                hval = (HighDiff(j) / TR(j)) * 100
+                lval = (LowDiff(j) / TR(j)) * 100
                 diff = Math.Abs(hval - lval)
                 ' For example, DI+ 30 and DI- 10 give 20 / 40 * 100 = 50.
                 DX(j) = (diff / (hval + lval)) * 100

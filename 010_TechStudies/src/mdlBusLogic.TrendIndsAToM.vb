@@ -510,14 +510,14 @@ Partial Public Module mdlBusLogic
             ' the log. A flat window (HHLL(0) = HHLL(1)) divides by zero, which shows up as NaN
             ' or Infinity rather than as an exception.
             Value1 = 0.66 * (((Ticks(n - 1)(PriceType) - HHLL(1)) / (HHLL(0) - HHLL(1))) - 0.5)
-            Log1(n - 1) = CDbl(System.Math.Log((1 + Value1) / (1 - Value1)))
+            Log1(n - 1) = System.Math.Log((1 + Value1) / (1 - Value1))
             For i = n To Ticks.GetUpperBound(0)
                 HHLL = GetHHLL(Ticks, i - n + 1, i)
                 ' The new value is 0.66 of the re-centred price plus 0.67 of the previous value,
                 ' so it depends on every earlier bar. A NaN here carries forward into every later
                 ' entry.
                 Value2 = 0.66 * (((Ticks(i)(PriceType) - HHLL(1)) / (HHLL(0) - HHLL(1))) - 0.5) + 0.67 * Value1
-                Log1(i) = 0.5 * CDbl(System.Math.Log((1 + Value2) / (1 - Value2))) + 0.5 * Log1(i - 1)
+                Log1(i) = 0.5 * System.Math.Log((1 + Value2) / (1 - Value2)) + 0.5 * Log1(i - 1)
                 Value1 = Value2
             Next
 

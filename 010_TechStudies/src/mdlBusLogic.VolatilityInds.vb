@@ -144,20 +144,20 @@ Partial Public Module mdlBusLogic
             Dim idx As Integer
 
             dTR = Ticks(0).High - Ticks(0).Low
-            dTR = CType(100 * (dTR / Ticks(0).Close), Single)
+            dTR = 100 * (dTR / Ticks(0).Close)
             aSum = dTR
             For i = 1 To n - 1
                 dTR = GetDailyTR(Ticks(i).High, Ticks(i).Low, Ticks(i - 1).Close)
                 ' Each true range becomes a percent of that bar's close. Example: TR 1.5 and close
                 ' 50 give 3.
-                dTR = CType(100 * (dTR / Ticks(i).Close), Single)
+                dTR = 100 * (dTR / Ticks(i).Close)
                 aSum = aSum + dTR
             Next i
             ReDim arrTMP(Ticks.GetUpperBound(0))
             arrTMP(n - 1) = CType(aSum / n, Single)
             For idx = n To Ticks.GetUpperBound(0)
                 dTR = GetDailyTR(Ticks(idx).High, Ticks(idx).Low, Ticks(idx - 1).Close)
-                dTR = CType(100 * (dTR / Ticks(idx).Close), Single)
+                dTR = 100 * (dTR / Ticks(idx).Close)
                 ' Same Wilder smoothing as CalcATR, applied to the percent ranges.
                 arrTMP(idx) = (arrTMP(idx - 1) * (n - 1) + dTR) / n
             Next idx

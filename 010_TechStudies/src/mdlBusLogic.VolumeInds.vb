@@ -129,9 +129,9 @@ Partial Public Module mdlBusLogic
                 ' While the trend holds, the cumulative range keeps growing. On a change it
                 ' restarts from the previous and current ranges.
                 If arrTM(idx) = arrTM(idx - 1) Then
-                    arrCM(idx) = CType(arrCM(idx - 1) + arrCt(idx), Single)
+                    arrCM(idx) = arrCM(idx - 1) + arrCt(idx)
                 Else
-                    arrCM(idx) = CType(arrCt(idx - 1) + arrCt(idx), Single)
+                    arrCM(idx) = arrCt(idx - 1) + arrCt(idx)
                 End If
 
                 ' Volume is scaled by |2*(range/cumulative - 1)|, signed by the trend, and
@@ -148,7 +148,7 @@ Partial Public Module mdlBusLogic
             ' Output starts at fixed index 54 whatever n1 and n2 are. A series of 54 bars or fewer
             ' stays all 0.
             For idx = 54 To Ticks.GetUpperBound(0)
-                arrRes(idx) = CType(arr1(idx) - arr2(idx), Long)
+                arrRes(idx) = arr1(idx) - arr2(idx)
             Next idx
             CalcKVO = arrRes
         Catch ex As Exception

@@ -46,8 +46,8 @@ Partial Public Module mdlBusLogic
                 ' Adds volume times the fractional change in close, rounded for each bar. Example:
                 ' Vol 1000 with close going from 10 to 11 adds 100. A previous close of 0 makes
                 ' CLng throw, and the whole result comes back empty.
-                PVT += CLng(CSng(CType(Ticks(i).Vol, Single) * (Ticks(i).Close - Ticks(i - 1).Close) / _
-                                Ticks(i - 1).Close))
+                PVT += CLng(CType(Ticks(i).Vol, Single) * (Ticks(i).Close - Ticks(i - 1).Close) / _
+                                Ticks(i - 1).Close)
                 arrPVT(i) = PVT
             Next
             Return arrPVT
@@ -85,7 +85,7 @@ Partial Public Module mdlBusLogic
             For i As Integer = 1 To Ticks.GetUpperBound(0)
                 ' Adds (Close minus the midpoint of High and Low) times Vol. Example: High 12, Low
                 ' 8, Close 11 and Vol 100 add 100. Bar 0 never contributes.
-                VA = VA + CLng(CSng((Ticks(i).Close - Ticks(i)(eHLC.Median)) * Ticks(i).Vol))
+                VA = VA + CLng((Ticks(i).Close - Ticks(i)(eHLC.Median)) * Ticks(i).Vol)
                 arrVA(i) = VA
             Next
             Return arrVA
@@ -301,7 +301,7 @@ Partial Public Module mdlBusLogic
             For I = BaseIndex To intLen
                 ' Gives the percent change from the base close. Example: base 50 and close 55 give
                 ' 10. Entries before the base stay 0.
-                Px(I) = CType((Ticks(I).Close / Ticks(BaseIndex).Close - 1) * 100, Single)
+                Px(I) = (Ticks(I).Close / Ticks(BaseIndex).Close - 1) * 100
             Next I
 
             Return Px
