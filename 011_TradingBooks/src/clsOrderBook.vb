@@ -501,7 +501,7 @@ Public Class clsOrderBook
             ' NCDEX, MCX and MCXSX cash confirmations can fail the broker-id match, so a second lookup uses
             ' IMOrderID against ExchOrderID, with no status or client filter.
             If drs.Length = 0 And (stRecd.Segment = ExchSegment.NCDEXComm OrElse stRecd.Segment = ExchSegment.MCXComm OrElse stRecd.Segment = ExchSegment.MCXSXCASH) Then
-                sMsgStr = "ExchOrderID='" & CStr(stRecd.IMOrderID) & "'"
+                sMsgStr = "ExchOrderID='" & stRecd.IMOrderID & "'"
                 drs = dt.Select(sMsgStr)
             End If
 
@@ -625,7 +625,7 @@ Public Class clsOrderBook
             ' An ExchOrderID of 0 means the trade carries its id in IMOrderID. The same choice
             ' decides which id is written back below.
             If stRecd.ExchOrderID = 0 Then
-                sMsgStr = "ExchOrderID='" & CStr(stRecd.IMOrderID) & "'"
+                sMsgStr = "ExchOrderID='" & stRecd.IMOrderID & "'"
             Else
                 sMsgStr = "ExchOrderID='" & stRecd.ExchOrderID.ToString & "'"
             End If
@@ -720,7 +720,7 @@ Public Class clsOrderBook
 
     Public Function GetAllOrders() As DataRow()
         Try
-            Return CType(dt.Select(), DataRow())
+            Return dt.Select()
         Catch ex As Exception
             ErrorLog(ex)
             Return (New DataRow() {})

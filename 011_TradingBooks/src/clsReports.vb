@@ -343,7 +343,7 @@ Public Class clsReports
                         strTemp = strTemp.Replace("<<ordreqstr>>", stRecd.ClientCode)
                         strTemp = strTemp.Replace(" <<clcd>>", "")
                     End If
-                    strTemp = strTemp.Replace("<<PMC>>", GetReqType(CType(stRecd.ReqType, eRequestType), 0))
+                    strTemp = strTemp.Replace("<<PMC>>", GetReqType(stRecd.ReqType, 0))
                     strTemp = strTemp.Replace("<<BS>>", GetBuySell(CStr(stRecd.OrderType)))
                     strTemp = strTemp.Replace("<<Qty>>", stRecd.Qty.ToString)
                     strTemp = strTemp.Replace("<<Scrip>>", sSymbol)
@@ -365,7 +365,7 @@ Public Class clsReports
                         strTemp = strTemp.Replace("<<ordreqstr>>", stRecd.ClientCode)
                         strTemp = strTemp.Replace(" <<clcd>>", "")
                     End If
-                    strTemp = strTemp.Replace("<<PMC>>", GetReqType(CType(stRecd.ReqType, eRequestType), 0))
+                    strTemp = strTemp.Replace("<<PMC>>", GetReqType(stRecd.ReqType, 0))
                     strTemp = strTemp.Replace("<<BS>>", GetBuySell(CStr(stRecd.OrderType)))
                     strTemp = strTemp.Replace("<<Qty>>", stRecd.TrdQty & " of " & stRecd.Qty)
                     strTemp = strTemp.Replace("<<Scrip>>", sSymbol)
