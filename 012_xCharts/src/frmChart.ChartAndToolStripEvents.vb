@@ -84,7 +84,7 @@ Partial Public Class frmChart
                     Else
                         vPointF = Snap2DataPtAtPosn(vPointF)
                         ' Snap2AtEnd is set only when snapping moved the point off the mouse's Y.
-                        .Snap2AtEnd = Not CBool(vPointF.Y = e.Y)
+                        .Snap2AtEnd = Not (vPointF.Y = e.Y)
                         Dim CurPointF = GetDataPointAtPos(vPointF.X)
                         ' Start and end elements are swapped when needed so StartElem never
                         ' exceeds EndElem, whichever way the user dragged.
@@ -144,10 +144,10 @@ Partial Public Class frmChart
                 ' The price axis runs downward, so DrawLow - DrawHigh is negative and fs is
                 ' negative. With height 200, high 110 and low 100, fs = -20, and a point 50 pixels
                 ' below the top padding reads 50 / -20 + 110 = 107.5.
-                Dim fs = CSng(m_ChArea.Height / (m_ChartInfo.DrawLow - m_ChartInfo.DrawHigh))
+                Dim fs = m_ChArea.Height / (m_ChartInfo.DrawLow - m_ChartInfo.DrawHigh)
                 Dim ysel As String
                 If Not m_bLogScale Then
-                    ysel = (CSng((e.Y - m_Padding.Top) / fs + m_ChartInfo.DrawHigh)).ToString("#.00")
+                    ysel = ((e.Y - m_Padding.Top) / fs + m_ChartInfo.DrawHigh).ToString("#.00")
                 Else
                     ' Same mapping done on log prices. DrawLow and DrawHigh must both be above
                     ' zero for Math.Log.
@@ -161,7 +161,7 @@ Partial Public Class frmChart
                 m_VolCH.XAxisValue = dtsel
                 ' Volume is measured up from the bottom pixel row. With height 101, Y = 50 and
                 ' PropVol 0.5, the value is (100 - 50) / 0.5 = 100.
-                m_VolCH.YAxisValue = CStr(CSng((picVol.ClientRectangle.Height - 1 - PointF.Y) / m_Data2Plot.PropVol).ToString("#0"))
+                m_VolCH.YAxisValue = ((picVol.ClientRectangle.Height - 1 - PointF.Y) / m_Data2Plot.PropVol).ToString("#0")
 
                 m_StudiesCH.XAxisValue = dtsel
 

@@ -77,7 +77,7 @@ Partial Public Class frmChart
                         m_newObject.StartElem = GetDataPointAtPos(ptData.X)
                         m_newObject.Price1 = GetPriceAtPos(ptData.Y)
                         ' Snap2AtStart is true when snapping moved the point off the pointer's Y.
-                        m_newObject.Snap2AtStart = CBool(ptData.Y <> e.Y)
+                        m_newObject.Snap2AtStart = ptData.Y <> e.Y
 
                         m_DrawObjs.Add(m_newObject)
 
@@ -96,7 +96,7 @@ Partial Public Class frmChart
                         m_bDrawing = True
                         m_newObject.StartElem = GetDataPointAtPos(ptData.X)
                         m_newObject.Price1 = GetPriceAtPos(ptData.Y)
-                        m_newObject.Snap2AtStart = CBool(ptData.Y <> e.Y)
+                        m_newObject.Snap2AtStart = ptData.Y <> e.Y
 
                         m_DrawObjs.Add(m_newObject)
 
@@ -114,7 +114,7 @@ Partial Public Class frmChart
                         m_newObject.PaddingTop = m_Padding.Top
                         m_newObject.StartElem = GetDataPointAtPos(ptData.X)
                         m_newObject.Price1 = GetPriceAtPos(ptData.Y)
-                        m_newObject.Snap2AtStart = CBool(ptData.Y <> e.Y)
+                        m_newObject.Snap2AtStart = ptData.Y <> e.Y
 
                         m_DrawObjs.Add(m_newObject)
 
@@ -127,7 +127,7 @@ Partial Public Class frmChart
                         m_bDrawing = True
                         m_newObject.StartElem = GetDataPointAtPos(ptData.X)
                         m_newObject.Price1 = GetPriceAtPos(ptData.Y)
-                        m_newObject.Snap2AtStart = CBool(ptData.Y <> e.Y)
+                        m_newObject.Snap2AtStart = ptData.Y <> e.Y
 
                         m_DrawObjs.Add(m_newObject)
 
@@ -140,7 +140,7 @@ Partial Public Class frmChart
                         m_bDrawing = True
                         m_newObject.StartElem = GetDataPointAtPos(ptData.X)
                         m_newObject.Price1 = GetPriceAtPos(ptData.Y)
-                        m_newObject.Snap2AtStart = CBool(ptData.Y <> e.Y)
+                        m_newObject.Snap2AtStart = ptData.Y <> e.Y
 
                         m_DrawObjs.Add(m_newObject)
 
@@ -161,7 +161,7 @@ Partial Public Class frmChart
                         m_newObject.HighestHigh = m_ChartInfo.DrawHigh
                         m_newObject.LowestLow = m_ChartInfo.DrawLow
                         m_newObject.PaddingTop = m_Padding.Top
-                        m_newObject.Snap2AtStart = CBool(ptData.Y <> e.Y)
+                        m_newObject.Snap2AtStart = ptData.Y <> e.Y
 
                         m_DrawObjs.Add(m_newObject)
 
@@ -175,7 +175,7 @@ Partial Public Class frmChart
                         m_newObject.StartElem = GetDataPointAtPos(e.X)
                         m_newObject.Price1 = GetPriceAtPos(ptData.Y)
                         m_newObject.StDataPt = m_Ticks2Plot(m_newObject.StartElem).StartDataPt
-                        m_newObject.Snap2AtStart = CBool(ptData.Y <> e.Y)
+                        m_newObject.Snap2AtStart = ptData.Y <> e.Y
 
                         m_DrawObjs.Add(m_newObject)
 
@@ -189,7 +189,7 @@ Partial Public Class frmChart
                         m_newObject.StartElem = GetDataPointAtPos(e.X)
                         m_newObject.Price1 = GetPriceAtPos(ptData.Y)
                         m_newObject.StDataPt = m_Ticks2Plot(m_newObject.StartElem).StartDataPt
-                        m_newObject.Snap2AtStart = CBool(ptData.Y <> e.Y)
+                        m_newObject.Snap2AtStart = ptData.Y <> e.Y
 
                         m_DrawObjs.Add(m_newObject)
 
@@ -202,10 +202,10 @@ Partial Public Class frmChart
                             m_bDragging = False
                             ' A corner handle sets one horizontal and one vertical flag. For
                             ' example, TL sets both left and top.
-                            m_bLeftGbH = CBool(m_selObject.TLGbhSel OrElse m_selObject.BLGbhSel)
-                            m_bRiteGbH = CBool(m_selObject.TRGbhSel OrElse m_selObject.BRGbhSel)
-                            m_bTopGbH = CBool(m_selObject.TLGbhSel OrElse m_selObject.TRGbhSel)
-                            m_bBotGbH = CBool(m_selObject.BLGbhSel OrElse m_selObject.BRGbhSel)
+                            m_bLeftGbH = m_selObject.TLGbhSel OrElse m_selObject.BLGbhSel
+                            m_bRiteGbH = m_selObject.TRGbhSel OrElse m_selObject.BRGbhSel
+                            m_bTopGbH = m_selObject.TLGbhSel OrElse m_selObject.TRGbhSel
+                            m_bBotGbH = m_selObject.BLGbhSel OrElse m_selObject.BRGbhSel
                         Else
                             'Move or de-select
                             If m_topObject IsNot Nothing Then 'Move
@@ -231,10 +231,10 @@ Partial Public Class frmChart
                     If m_selObject IsNot Nothing AndAlso m_selObject.IsAtGrabHandle(e.X, e.Y) Then
                         m_bSizing = True
                         m_bDragging = False
-                        m_bLeftGbH = CBool(m_selObject.TLGbhSel OrElse m_selObject.BLGbhSel)
-                        m_bRiteGbH = CBool(m_selObject.TRGbhSel OrElse m_selObject.BRGbhSel)
-                        m_bTopGbH = CBool(m_selObject.TLGbhSel OrElse m_selObject.TRGbhSel)
-                        m_bBotGbH = CBool(m_selObject.BLGbhSel OrElse m_selObject.BRGbhSel)
+                        m_bLeftGbH = m_selObject.TLGbhSel OrElse m_selObject.BLGbhSel
+                        m_bRiteGbH = m_selObject.TRGbhSel OrElse m_selObject.BRGbhSel
+                        m_bTopGbH = m_selObject.TLGbhSel OrElse m_selObject.TRGbhSel
+                        m_bBotGbH = m_selObject.BLGbhSel OrElse m_selObject.BRGbhSel
                     Else
                         'Move or de-select
                         If m_topObject IsNot Nothing Then 'Move

@@ -272,7 +272,7 @@ Partial Public Class frmChart
             ' Together with the draw below, the bar runs from the chart-area bottom (height plus
             ' top padding) up by lVol * PropVol. Example: height 200, top padding 10 and a scaled
             ' volume of 50 draw from y = 160 to y = 210.
-            sngY1 = CSng(lVol * m_Data2Plot.PropVol) - m_Padding.Top
+            sngY1 = lVol * m_Data2Plot.PropVol - m_Padding.Top
             pn = New Pen(CType(IIf(lVol > lPrevVol, m_ChartColor.VolUp, m_ChartColor.VolDn), Color))
             m_grChart.DrawLine(pn, xPos, m_ChArea.Height - sngY1, xPos, sngY2)
             pn.Dispose()

@@ -285,7 +285,7 @@ Partial Public Class frmChart
                 Return (iElem - m_iStartDataPoint - 1) * sngPropX
             Else
                 ' to get the starting point of half-open candlestick
-                Return CType(iElem * sngPropX, Single)
+                Return iElem * sngPropX
             End If
         Catch ex As Exception
             ErrorLog(ex)

@@ -46,7 +46,7 @@ Partial Public Class frmChart
                     ' Skipped when PrevClose is zero so the percentage never divides by zero. For
                     ' example, Close 105 and PrevClose 100 give " 5.0%".
                     If m_ChartInfo.PrevClose <> 0 Then
-                        Text &= " " & CSng(((stChData.Close / m_ChartInfo.PrevClose) - 1) * 100).ToString("#0.0") & "%"
+                        Text &= " " & (((stChData.Close / m_ChartInfo.PrevClose) - 1) * 100).ToString("#0.0") & "%"
                     End If
 
                     m_ChartInfo.ATP = sngATP

@@ -339,7 +339,7 @@ Public Module mdlCommon
                 End If
                 ' The enum member name is printed as is, so renaming an eIndChkType member changes
                 ' this text.
-                Return CType(Me.IndChkType, eIndChkType).ToString & " with " & sInd
+                Return Me.IndChkType.ToString & " with " & sInd
             End Get
         End Property
     End Structure
