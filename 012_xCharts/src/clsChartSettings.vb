@@ -236,7 +236,7 @@ Public Class clsChartSettings
     ''' studies and drawn objects stay as they are.
     ''' </summary>
     Public Sub RestoreAllFactorySettings()
-        m_ChartType = CType(0, eChartType)
+        m_ChartType = eChartType.Line
         m_Period = 2
         m_ChartColor = RestoreFactorySettings()
         m_Display.GridLines = True

@@ -1180,9 +1180,9 @@ Public Module mdlCommon
                     .DrawInds.Data = CalcKirshBand(Ticks, Conv2Int(.Params.Per(0)), Conv2Int(.Params.Per(1)), _
                             Conv2Sng(.Params.Per(2)))
                 ElseIf .Study = 57 Then
-                    ' The envelope always uses study number 3, the number CalcStudy routes to
-                    ' CalcEMA. Per(2) and Per(3) are passed unconverted as Single.
-                    .DrawInds.Data = CalcMAEnv(CType(3, eStudies), Ticks, Conv2Int(.Params.Per(0)), Conv2Int(.Params.Per(1)), _
+                    ' The envelope always uses eStudies.EMA, which CalcStudy routes to CalcEMA.
+                    ' Per(2) and Per(3) are passed unconverted as Single.
+                    .DrawInds.Data = CalcMAEnv(eStudies.EMA, Ticks, Conv2Int(.Params.Per(0)), Conv2Int(.Params.Per(1)), _
                             .Params.Per(2), .Params.Per(3))
                     .ParamDefn = "MAEnv(" & .Params.Per(0) & "," & .Params.Per(1) & "," & .Params.Per(2) & _
                             "," & .Params.Per(3) & ")"
