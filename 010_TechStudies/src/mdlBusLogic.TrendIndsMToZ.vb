@@ -121,8 +121,7 @@ Partial Public Module mdlBusLogic
             Next
 
             ' This returns the n-bar sums of minus DM, not the DI percentage.
-            Dim fMinusDMSum As Single() = CalcSum(fMinusDM, n)
-            Return fMinusDMSum
+            Return CalcSum(fMinusDM, n)
         Catch ex As Exception
             ErrorLog(ex)
             Return New Single(-1) {}
@@ -198,8 +197,7 @@ Partial Public Module mdlBusLogic
             Next
 
             ' This returns the n-bar sums of plus DM, not the DI percentage.
-            Dim fPlusDMSum As Single() = CalcSum(fPlusDM, n)
-            Return fPlusDMSum
+            Return CalcSum(fPlusDM, n)
         Catch ex As Exception
             ErrorLog(ex)
             Return New Single(-1) {}

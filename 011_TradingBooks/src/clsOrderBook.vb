@@ -697,8 +697,7 @@ Public Class clsOrderBook
         Try
             EnterProcess(m_bInProcess, m_oInProcessLock)
             Dim drs As DataRow()
-            Dim msgs As String = "BrokerOrderID=" & lBOI
-            drs = dt.Select(msgs)
+            drs = dt.Select("BrokerOrderID=" & lBOI)
             If drs.Length > 0 Then
                 With drs(0)
                     .Item("OldOrderStatus") = .Item("Status")

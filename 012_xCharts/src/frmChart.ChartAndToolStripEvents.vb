@@ -60,8 +60,7 @@ Partial Public Class frmChart
 
     Private Sub NewObject_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs)
         Try
-            Dim PointF As System.Drawing.PointF = CType(e.Location, Drawing.PointF)
-            m_newObject.NewPoint(PointF, m_bShiftPressed)
+            m_newObject.NewPoint(CType(e.Location, Drawing.PointF), m_bShiftPressed)
             Dim pbox As PictureBox = CType(sender, PictureBox)
             ' The object being drawn becomes m_topObject before the repaint.
             m_topObject = m_newObject
@@ -446,8 +445,7 @@ Partial Public Class frmChart
             ' A sender that is not in m_aPerTsms gives -1 and nothing changes.
             If nIndex <> -1 Then
                 nInterval = Intervals(nIndex)
-                Dim tsm = CType(sender, ToolStripMenuItem)
-                tsm.Checked = True
+                CType(sender, ToolStripMenuItem).Checked = True
                 TimeInterval = nInterval
                 DrawChart(True, True)
             End If

@@ -337,8 +337,7 @@ Partial Public Class frmChart
                 If iGroupStDt - 1 = m_i2PlotEnDtPt Then m_i2PlotEnd = iPrevDiff
 
                 For Indx As Integer = iGroupStDt To m_Ticks.Length - 1
-                    Dim IDate As TimeSpan = m_Ticks(Indx).dt.Subtract(dtRef.Date)
-                    iTimeNow = Math.Floor(IDate.TotalMinutes)
+                    iTimeNow = Math.Floor(m_Ticks(Indx).dt.Subtract(dtRef.Date).TotalMinutes)
 
                     ' A bar opens once iInterval minutes have passed since the previous bar
                     ' opened. Bars are not aligned to the clock: with 5 minutes, ticks at 9:00,
