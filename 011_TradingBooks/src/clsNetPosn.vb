@@ -198,19 +198,19 @@ Public Class clsNetPosn
 
         Try
             'calc bookedPL
-            Dim sngTotalBuyQty As Integer, sngAvgCostPrice As Single
+            Dim iTotalBuyQty As Integer, sngAvgCostPrice As Single
 
-            sngTotalBuyQty = BoDQty + BuyQty
+            iTotalBuyQty = BoDQty + BuyQty
             sngAvgCostPrice = 0
             ' With no opening or bought quantity, average cost stays 0.
-            If sngTotalBuyQty <> 0 Then sngAvgCostPrice = (BoDQty * sngPurchPrice + BuyQty * sngAvgBuyRate) / sngTotalBuyQty
+            If iTotalBuyQty <> 0 Then sngAvgCostPrice = (BoDQty * sngPurchPrice + BuyQty * sngAvgBuyRate) / iTotalBuyQty
 
             ' Without a positive current price, all three values stay 0, so both stored PL figures
             ' become 0 rather than keeping earlier values.
             If sngCurrPrice > 0 Then
                 ' Booked PL only counts quantity that was both held and sold; any excess sold
                 ' beyond total buys is left to the MTM part.
-                PL(0) = Math.Min(sngTotalBuyQty, SellQty) * (sngAvgSellRate - sngAvgCostPrice)
+                PL(0) = Math.Min(iTotalBuyQty, SellQty) * (sngAvgSellRate - sngAvgCostPrice)
                 PL(2) = SellQty * sngAvgSellRate + (BoDQty + BuyQty - SellQty) * sngCurrPrice - BoDQty * sngPurchPrice - BuyQty * sngAvgBuyRate
                 PL(1) = PL(2) - PL(0)
             End If

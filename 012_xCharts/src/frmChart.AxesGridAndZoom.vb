@@ -255,37 +255,37 @@ Partial Public Class frmChart
                     1.0F, 5.0F, _
                     1.0F, 5.0F}
 
-                Dim sngXStep As Integer
-                Dim dblRightMargin As Integer
-                Dim dblLeftMargin As Integer
+                Dim iXStep As Integer
+                Dim iRightMargin As Integer
+                Dim iLeftMargin As Integer
 
-                dblRightMargin = picChart.Width - m_Padding.Right
-                If Me.cmsOpt_RightXAxis.Checked Then dblRightMargin -= RightAxis.Width
-                dblLeftMargin = m_Padding.Left
-                If Me.cmsOpt_LeftXAxis.Checked Then dblLeftMargin += LeftAxis.Width
+                iRightMargin = picChart.Width - m_Padding.Right
+                If Me.cmsOpt_RightXAxis.Checked Then iRightMargin -= RightAxis.Width
+                iLeftMargin = m_Padding.Left
+                If Me.cmsOpt_LeftXAxis.Checked Then iLeftMargin += LeftAxis.Width
 
                 ' Vertical lines fall every sixth of the chart width but never closer than 80
                 ' pixels, and the first sits one step inside the left margin. Example: width 900
                 ' gives a step of 150. The same x positions are used in the volume panel.
-                sngXStep = Math.Max(picChart.Width \ 6, 80)
+                iXStep = Math.Max(picChart.Width \ 6, 80)
                 Dim sngXPos As Single
-                For sngXPos = sngXStep + dblLeftMargin To dblRightMargin Step sngXStep
+                For sngXPos = iXStep + iLeftMargin To iRightMargin Step iXStep
                     m_grChart.DrawLine(gridpen, sngXPos, m_Padding.Top, sngXPos, picChart.Height - m_Padding.Bottom)
                     m_grVol.DrawLine(gridpen, sngXPos, 0, sngXPos, picVol.Height)
                 Next
 
-                Dim sngYStep As Integer
-                sngYStep = Math.Max(picChart.Height \ 4, 80)
+                Dim iYStep As Integer
+                iYStep = Math.Max(picChart.Height \ 4, 80)
                 Dim sngYpos As Single
-                For sngYpos = sngYStep + m_Padding.Top To picChart.Height - m_Padding.Bottom Step sngYStep
-                    m_grChart.DrawLine(gridpen, dblLeftMargin, sngYpos, dblRightMargin, sngYpos)
+                For sngYpos = iYStep + m_Padding.Top To picChart.Height - m_Padding.Bottom Step iYStep
+                    m_grChart.DrawLine(gridpen, iLeftMargin, sngYpos, iRightMargin, sngYpos)
                 Next
 
-                sngYStep = Math.Max(picVol.Height \ 4, 80)
+                iYStep = Math.Max(picVol.Height \ 4, 80)
                 ' The volume panel's horizontal lines are offset by the price chart's top and
                 ' bottom padding.
-                For sngYpos = sngYStep + m_Padding.Top To picVol.Height - m_Padding.Bottom Step sngYStep
-                    m_grVol.DrawLine(gridpen, dblLeftMargin, sngYpos, dblRightMargin, sngYpos)
+                For sngYpos = iYStep + m_Padding.Top To picVol.Height - m_Padding.Bottom Step iYStep
+                    m_grVol.DrawLine(gridpen, iLeftMargin, sngYpos, iRightMargin, sngYpos)
                 Next
                 gridpen.Dispose()
             End If
@@ -306,20 +306,20 @@ Partial Public Class frmChart
                     1.0F, 5.0F, _
                     1.0F, 5.0F}
 
-                Dim sngXStep As Integer
-                Dim dblRightMargin As Integer
-                Dim dblLeftMargin As Integer
+                Dim iXStep As Integer
+                Dim iRightMargin As Integer
+                Dim iLeftMargin As Integer
 
-                dblRightMargin = picChart.Width - m_Padding.Right
-                If Me.cmsOpt_RightXAxis.Checked Then dblRightMargin -= RightAxis.Width
-                dblLeftMargin = m_Padding.Left
-                If Me.cmsOpt_LeftXAxis.Checked Then dblLeftMargin += LeftAxis.Width
+                iRightMargin = picChart.Width - m_Padding.Right
+                If Me.cmsOpt_RightXAxis.Checked Then iRightMargin -= RightAxis.Width
+                iLeftMargin = m_Padding.Left
+                If Me.cmsOpt_LeftXAxis.Checked Then iLeftMargin += LeftAxis.Width
 
                 ' Uses the same margins and step as PlotGridLines, so study grid lines line up
                 ' with the price chart's.
-                sngXStep = Math.Max(picChart.Width \ 6, 80)
+                iXStep = Math.Max(picChart.Width \ 6, 80)
                 Dim sngXPos As Single
-                For sngXPos = sngXStep + dblLeftMargin To dblRightMargin Step sngXStep
+                For sngXPos = iXStep + iLeftMargin To iRightMargin Step iXStep
                     GR.DrawLine(gridpen, sngXPos, 0, sngXPos, picStudies.DisplayRectangle.Height)
                 Next
                 gridpen.Dispose()

@@ -180,19 +180,19 @@ Partial Public Class frmChart
         End Try
     End Sub
 
-    Private Sub GetHighLow(ByVal aData() As Long, ByRef sngHigh As Long, ByRef sngLow As Long)
+    Private Sub GetHighLow(ByVal aData() As Long, ByRef lHigh As Long, ByRef lLow As Long)
         Try
-            sngHigh = aData(m_i2PlotStart)
-            sngLow = aData(m_i2PlotStart)
+            lHigh = aData(m_i2PlotStart)
+            lLow = aData(m_i2PlotStart)
             For Indx As Integer = m_i2PlotStart To m_i2PlotEnd
-                If aData(Indx) > sngHigh Then
-                    sngHigh = aData(Indx)
-                ElseIf aData(Indx) < sngLow Then
-                    sngLow = aData(Indx)
+                If aData(Indx) > lHigh Then
+                    lHigh = aData(Indx)
+                ElseIf aData(Indx) < lLow Then
+                    lLow = aData(Indx)
                 End If
             Next
-            sngHigh = Math.Ceiling(sngHigh)
-            sngLow = Math.Floor(sngLow)
+            lHigh = Math.Ceiling(lHigh)
+            lLow = Math.Floor(lLow)
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -75,9 +75,9 @@ Public NotInheritable Class frmSplash
             ' Both readers use file number 1 and close it in Finally, so they must not run at the
             ' same time.
             FileOpen(1, sFileName, OpenMode.Input, OpenAccess.Read)
-            Dim dblTmp As Single
+            Dim sngTmp As Single
             Dim sDt As String = String.Empty
-            dblTmp = 0.0
+            sngTmp = 0.0
             Do Until (EOF(1))
                 ' Grows in blocks of 100: at 0 the upper bound becomes 99, at 100 it becomes 199.
                 If lCntr Mod 100 = 0 Then
@@ -94,11 +94,11 @@ Public NotInheritable Class frmSplash
 
                 oTickData(lCntr).dt = CDate(sDt)
                 ' Each row holds one price, copied to all four of open, high, low and close.
-                Input(1, dblTmp)
-                oTickData(lCntr).Open = dblTmp
-                oTickData(lCntr).High = dblTmp
-                oTickData(lCntr).Low = dblTmp
-                oTickData(lCntr).Close = dblTmp
+                Input(1, sngTmp)
+                oTickData(lCntr).Open = sngTmp
+                oTickData(lCntr).High = sngTmp
+                oTickData(lCntr).Low = sngTmp
+                oTickData(lCntr).Close = sngTmp
                 Input(1, oTickData(lCntr).Vol)
                 lCntr += 1
             Loop
