@@ -56,7 +56,7 @@ Public Class clsNetPosn
                 End If
 
                 'Add trade in drNetPosn
-                If stTrdConf.OrderType = 0 Then
+                If stTrdConf.OrderType = eOrderType.Buy Then
                     '----- Buy
                     .Item("BuyQty") = Conv2Int(.Item("BuyQty")) + stTrdConf.TrdQty
                     .Item("BuyValue") = Conv2Dbl(.Item("BuyValue")) + stTrdConf.TrdQty * stTrdConf.TrdPrice
@@ -67,7 +67,7 @@ Public Class clsNetPosn
                     .Item("NetQty") = Conv2Int(.Item("NetQty")) + stTrdConf.TrdQty
                     .Item("NetValue") = Conv2Dbl(.Item("NetValue")) + stTrdConf.TrdQty * stTrdConf.TrdPrice
                     .Item("NetAvgRate") = Divide(Conv2Dbl(.Item("Netvalue")), Conv2Int(.Item("NetQty")))
-                ElseIf stTrdConf.OrderType = 1 Then
+                ElseIf stTrdConf.OrderType = eOrderType.Sell Then
                     '----- Sell
                     .Item("SellQty") = Conv2Int(.Item("SellQty")) + stTrdConf.TrdQty
                     .Item("SellValue") = Conv2Dbl(.Item("SellValue")) + stTrdConf.TrdQty * stTrdConf.TrdPrice

@@ -333,7 +333,7 @@ Public Class clsReports
 
         Try
 
-            If MsgCd = 600 Then
+            If MsgCd = MessageCodes.OrderMsgs Then
                 If stRecd.ClientCode <> "" AndAlso stRecd.Token <> 0 Then
                     Dim strTemp As String = "ORDER: <<ordreqstr>> your <<PMC>> order request <<clcd>> to <<BS>> <<Qty>> of <<Scrip>> at <<Rate>> <<SL>> is <<Action>>. ExchOrderID is <<EOI>>"
                     If stRecd.OrderRequesterCode <> stRecd.ClientCode Then
@@ -459,19 +459,19 @@ Public Class clsReports
 
         Try
             Select Case MsgCode
-                Case 101
+                Case MessageCodes.OrderPlaceRecdByBroker
                     sReqType = "Place"
-                Case 111
+                Case MessageCodes.OrderModifyRecdByBroker
                     sReqType = "Modify"
-                Case 121
+                Case MessageCodes.OrderCancelRecdByBroker
                     sReqType = "Cancel"
-                Case 131
+                Case MessageCodes.OrderExPlPlaceRecdByBroker
                     sReqType = "Place "
                     If iStatus = 0 Then sReqType &= "Do-not-Excercise" Else sReqType &= "Exercise"
-                Case 141
+                Case MessageCodes.OrderExPlModifyRecdByBroker
                     sReqType = "Modify "
                     If iStatus = 0 Then sReqType &= "Do-not-Excercise" Else sReqType &= "Exercise"
-                Case 151
+                Case MessageCodes.OrderExPlCancelRecdByBroker
                     sReqType = "Cancel "
                     If iStatus = 0 Then sReqType &= "Do-not-Excercise" Else sReqType &= "Exercise"
             End Select
@@ -634,9 +634,9 @@ Public Class clsReports
 
         Try
             Select Case MsgCode
-                Case 101, 111, 121, 131, 141, 151
+                Case MessageCodes.OrderPlaceRecdByBroker, MessageCodes.OrderModifyRecdByBroker, MessageCodes.OrderCancelRecdByBroker, MessageCodes.OrderExPlPlaceRecdByBroker, MessageCodes.OrderExPlModifyRecdByBroker, MessageCodes.OrderExPlCancelRecdByBroker
                     strTemp = "received by " & g_sShortBrokerName
-                Case 102, 112, 122
+                Case MessageCodes.OrderPlaceRMS, MessageCodes.OrderModifyRMS, MessageCodes.OrderCancelRMS
                     ' Status 0 means the order passed RMS. Otherwise the broker's message text
                     ' is shown.
                     If iStatus = 0 Then
@@ -644,21 +644,21 @@ Public Class clsReports
                     Else
                         strTemp = sMsg
                     End If
-                Case 103, 113, 123, 1103
+                Case MessageCodes.OrderPlaceSentToExch, MessageCodes.OrderModifySentToExch, MessageCodes.OrderCancelSentToExch, MessageCodes.SentToExch
                     strTemp = "Sent to Exchange"
-                Case 2001, 2041, 2071, 4001, 4006, 4009, 1105
+                Case MessageCodes.OrderPlaceRecdByExch, MessageCodes.OrderModifyRecdByExch, MessageCodes.OrderCancelRecdByExch, MessageCodes.OrderExPlPlaceRecdByExch, MessageCodes.OrderExPlModifyRecdByExch, MessageCodes.OrderExPlCancelRecdByExch, MessageCodes.ExchConf
                     If bIOC Then
                         strTemp = "cancelled by Exchange"
                     Else
                         strTemp = "confirmed by Exchange"
                     End If
-                Case 2231, 2042, 2072, 1106
+                Case MessageCodes.OrderPlaceExchReject, MessageCodes.OrderModifyExchReject, MessageCodes.OrderCancelExchReject, MessageCodes.ExchRej
                     strTemp = "Rejected by Exchange as " & sMsg
-                Case 2170, 1107
+                Case MessageCodes.OrderExchFreeze, MessageCodes.ExchFreeze
                     strTemp = "Frozen by Exchange"
-                Case 205, 1108
+                Case MessageCodes.KilledByExch, MessageCodes.ExchKilled
                     strTemp = "Killed by Exchange"
-                Case 99
+                Case MessageCodes.OrderError
                     strTemp = "Rejected by Broker as " & sMsg
             End Select
 
