@@ -1132,30 +1132,30 @@ Public Module mdlCommon
             ' stInd is a ByVal structure, so these assignments change a copy. Callers must use the
             ' returned value. Arrays inside it are still shared by reference.
             With stInd
-                If .Study = 3 Then
+                If .Study = eStudies.EMA Then
                     .DrawInd.Data = CalcEMA(Ticks, Conv2Int(.Params.Per(0)), .Params.Per(1), False, _
                             .Params.HLC)
-                ElseIf .Study = 41 Then
+                ElseIf .Study = eStudies.MultMA Then
                     .DrawInds.Data = CalcMultMA(Ticks, Conv2Int(.Params.Per(0)), Conv2Int(.Params.Per(1)), _
                             Conv2Int(.Params.Per(2)), .Params.MA, .Params.HLC)
-                ElseIf .Study = 25 Then
+                ElseIf .Study = eStudies.ZeroLag Then
                     .DrawInd.Data = CalcEMA(Ticks, Conv2Int(.Params.Per(0)), .Params.Per(1), True, _
                             .Params.HLC)
-                ElseIf .Study = 6 Then
+                ElseIf .Study = eStudies.T3 Then
                     .DrawInd.Data = CalcT3(Ticks, Conv2Int(.Params.Per(0)), .Params.Per(1))
-                ElseIf .Study = 8 Then
+                ElseIf .Study = eStudies.AMA Then
                     .DrawInd.Data = CalcAMA(Ticks, Conv2Int(.Params.Per(0)), Conv2Int(.Params.Per(1)), Conv2Int(.Params.Per(2)))
-                ElseIf .Study = 10 Then
+                ElseIf .Study = eStudies.MAMA Then
                     .DrawInds.Data = CalcMAMA(Ticks, .Params.Per(0), .Params.Per(1))
-                ElseIf .Study = 14 Then
+                ElseIf .Study = eStudies.ModfFRAMA Then
                     .DrawInd.Data = CalcModfFRAMA(Ticks, Conv2Int(.Params.Per(0)), Conv2Int(.Params.Per(1)), Conv2Int(.Params.Per(2)))
-                ElseIf .Study = 19 Then
+                ElseIf .Study = eStudies.REMA Then
                     .DrawInd.Data = CalcREMA(Ticks, Conv2Int(.Params.Per(0)), .Params.Per(1))
-                ElseIf .Study = 20 Then
+                ElseIf .Study = eStudies.EVWMA Then
                     .DrawInd.Data = CalcEVWMA(Ticks, Conv2Int(.Params.Per(0)), Conv2Int(.Params.Per(1)))
-                ElseIf .Study = 22 Then
+                ElseIf .Study = eStudies.LAGUERRE Then
                     .DrawInd.Data = CalcLFMA(Ticks, .Params.Per(0))
-                ElseIf .Study = 7 Then
+                ElseIf .Study = eStudies.VIDYA Then
                     ' VIDYA takes Per(1) first and Per(0) second. The label in GetParamDefn keeps
                     ' the same swapped order.
                     .DrawInd.Data = CalcVIDYA(Ticks, Conv2Int(.Params.Per(1)), Conv2Int(.Params.Per(0)))
@@ -1164,64 +1164,64 @@ Public Module mdlCommon
                 ' plain CalcMA.
                 ElseIf .Study <= 50 Then
                     .DrawInd.Data = CalcMA(.Study, Ticks, Conv2Int(.Params.Per(0)), .Params.HLC)
-                ElseIf .Study = 51 Then
+                ElseIf .Study = eStudies.BollBand Then
                     .DrawInds.Data = CalcBollBand(Ticks, Conv2Int(.Params.Per(0)), Conv2Int(.Params.Per(1)), .Params.HLC)
-                ElseIf .Study = 52 Then
+                ElseIf .Study = eStudies.PSAR Then
                     .DrawInd.Data = CalcParabolicSAR(Ticks, .Params.Per(0), .Params.Per(1))
                 ' Study 53 computes nothing and gets an empty label. Its HasData checks stay
                 ' false.
-                ElseIf .Study = 53 Then
-                ElseIf .Study = 54 Then
+                ElseIf .Study = eStudies.Ichimoku Then
+                ElseIf .Study = eStudies.KeltnerOrg Then
                     .DrawInds.Data = CalcKeltnerOrg(Ticks, Conv2Int(.Params.Per(0)))
-                ElseIf .Study = 55 Then
+                ElseIf .Study = eStudies.KeltnerPop Then
                     .DrawInds.Data = CalcKeltnerPop(Ticks, Conv2Int(.Params.Per(0)), Conv2Int(.Params.Per(1)), _
                             Conv2Sng(.Params.Per(2)))
-                ElseIf .Study = 56 Then
+                ElseIf .Study = eStudies.KirshBand Then
                     .DrawInds.Data = CalcKirshBand(Ticks, Conv2Int(.Params.Per(0)), Conv2Int(.Params.Per(1)), _
                             Conv2Sng(.Params.Per(2)))
-                ElseIf .Study = 57 Then
+                ElseIf .Study = eStudies.MovAvgEnv Then
                     ' The envelope always uses eStudies.EMA, which CalcStudy routes to CalcEMA.
                     ' Per(2) and Per(3) are passed unconverted as Single.
                     .DrawInds.Data = CalcMAEnv(eStudies.EMA, Ticks, Conv2Int(.Params.Per(0)), Conv2Int(.Params.Per(1)), _
                             .Params.Per(2), .Params.Per(3))
                     .ParamDefn = "MAEnv(" & .Params.Per(0) & "," & .Params.Per(1) & "," & .Params.Per(2) & _
                             "," & .Params.Per(3) & ")"
-                ElseIf .Study = 58 Then
+                ElseIf .Study = eStudies.Darvas Then
                     .DrawInds.Data = CalcDarvas(Ticks)
-                ElseIf .Study = 59 Then
+                ElseIf .Study = eStudies.Donchian Then
                     .DrawInds.Data = CalcDonchian(Ticks, Conv2Int(.Params.Per(0)))
-                ElseIf .Study = 61 Then
+                ElseIf .Study = eStudies.Stroller Then
                     .DrawInds.Data = CalcStrollerBand(Ticks, Conv2Int(.Params.Per(0)), Conv2Int(.Params.Per(1)), _
                             .Params.Per(2), Conv2Int(.Params.Per(3)))
-                ElseIf .Study = 60 Then
+                ElseIf .Study = eStudies.ATRChannel Then
                     .DrawInds.Data = CalcATRChannel(Ticks, Conv2Int(.Params.Per(0)), Conv2Int(.Params.Per(1)), _
                             Conv2Sng(.Params.Per(2)))
-                ElseIf .Study = 62 Then
+                ElseIf .Study = eStudies.AccBands Then
                     .DrawInds.Data = CalcAccBand(Ticks, Conv2Int(.Params.Per(0)), Conv2Int(.Params.Per(1)))
-                ElseIf .Study = 63 Then
+                ElseIf .Study = eStudies.ProjBands Then
                     .DrawInds.Data = CalcProjBands(Ticks, Conv2Int(.Params.Per(0)))
-                ElseIf .Study = 64 Then
+                ElseIf .Study = eStudies.StdErrBands Then
                     .DrawInds.Data = CalcStdErrB(Ticks, Conv2Int(.Params.Per(0)), .Params.Per(1))
-                ElseIf .Study = 65 Then
+                ElseIf .Study = eStudies.TD_RP Then
                     .DrawInds.Data = CalcTD_RP(Ticks)
-                ElseIf .Study = 66 Then
+                ElseIf .Study = eStudies.PvPt Then
                     .DrawInds.Data = CalcPVPT(Ticks)
-                ElseIf .Study = 67 Then
+                ElseIf .Study = eStudies.ZigZag Then
                     .DrawInds.Data = CalcZigZag(Ticks, .Params.Per(0))
-                ElseIf .Study = 68 Then
+                ElseIf .Study = eStudies.MedPr Then
                     .DrawInd.Data = CalcMedPr(Ticks)
-                ElseIf .Study = 69 Then
+                ElseIf .Study = eStudies.TypPr Then
                     .DrawInd.Data = CalcTypPr(Ticks)
-                ElseIf .Study = 70 Then
+                ElseIf .Study = eStudies.WCl Then
                     .DrawInd.Data = CalcWCl(Ticks)
-                ElseIf .Study = 101 Then
+                ElseIf .Study = eStudies.CCI Then
                     .DrawInd.Data = CalcCCI(Ticks, CInt(.Params.Per(0)))
-                ElseIf .Study = 102 Then
+                ElseIf .Study = eStudies.CopInd Then
                     .DrawInd.Data = CalcCopInd(Ticks, CInt(.Params.Per(0)), CInt(.Params.Per(1)), _
                             .Params.HLC, .Params.MA, .Params.MAPer)
-                ElseIf .Study = 103 Then
+                ElseIf .Study = eStudies.DeMarkInd Then
                     .DrawInd.Data = CalcDeMarkInd(Ticks, CInt(.Params.Per(0)))
-                ElseIf .Study = 104 Then
+                ElseIf .Study = eStudies.KST Then
                     .DrawInd.Data = CalcKST(.Params.MA, _
                             Ticks, _
                             CInt(.Params.Per(0)), _
@@ -1237,58 +1237,58 @@ Public Module mdlCommon
                     ' must come after DrawInd.Data is filled. The same applies to every DrawMA
                     ' line below.
                     .DrawMA.Data = CalcMA(.Params.MA, .DrawInd.Data, .Params.MAPer)
-                ElseIf .Study = 105 Then
+                ElseIf .Study = eStudies.ROC Then
                     .DrawInd.Data = CalcROCAbs(Ticks, CInt(.Params.Per(0)), .Params.HLC)
                     .DrawMA.Data = CalcMA(.Params.MA, .DrawInd.Data, .Params.MAPer)
-                ElseIf .Study = 106 Then
+                ElseIf .Study = eStudies.TRIX Then
                     .DrawInd.Data = CalcTRIX(Ticks, CInt(.Params.Per(0)), .Params.HLC)
                     .DrawMA.Data = CalcMA(.Params.MA, .DrawInd.Data, .Params.MAPer)
-                ElseIf .Study = 151 Then
+                ElseIf .Study = eStudies.RSICutler Then
                     .DrawInd.Data = CalcRSICutler(Ticks, CInt(.Params.Per(0)), .Params.HLC)
-                ElseIf .Study = 152 Then
+                ElseIf .Study = eStudies.RMI Then
                     .DrawInd.Data = CalcRMI(Ticks, CInt(.Params.Per(0)), CInt(.Params.Per(1)), _
                             .Params.HLC)
                     .DrawMA.Data = CalcMA(.Params.MA, .DrawInd.Data, .Params.MAPer)
-                ElseIf .Study = 153 Then
+                ElseIf .Study = eStudies.RSI Then
                     .DrawInd.Data = CalcRSI(Ticks, CInt(.Params.Per(0)), .Params.HLC)
                     .DrawMA.Data = CalcMA(.Params.MA, .DrawInd.Data, .Params.MAPer)
-                ElseIf .Study = 154 Then
+                ElseIf .Study = eStudies.RSISmooth Then
                     .DrawInd.Data = CalcRSISmooth(Ticks, CInt(.Params.Per(0)), CInt(.Params.Per(1)))
                     .DrawMA.Data = CalcMA(.Params.MA, .DrawInd.Data, .Params.MAPer)
-                ElseIf .Study = 155 Then
+                ElseIf .Study = eStudies.StocF Then
                     .DrawInds.Data = CalcStochF(Ticks, CInt(.Params.Per(0)), .Params.MAPer)
-                ElseIf .Study = 156 Then
+                ElseIf .Study = eStudies.StocS Then
                     .DrawInds.Data = CalcStochS(Ticks, CInt(.Params.Per(0)), CInt(.Params.Per(1)), .Params.MAPer)
-                ElseIf .Study = 157 Then
+                ElseIf .Study = eStudies.WillR Then
                     .DrawInd.Data = CalcWilliamsR(Ticks, CInt(.Params.Per(0)))
-                ElseIf .Study = 201 Then
+                ElseIf .Study = eStudies.Aroon Then
                     .DrawInd.Data = CalcAO(Ticks, CInt(.Params.Per(0)))
-                ElseIf .Study = 202 Then
+                ElseIf .Study = eStudies.CMF Then
                     .DrawInd.Data = CalcCMF(Ticks, CInt(.Params.Per(0)))
-                ElseIf .Study = 203 Then
+                ElseIf .Study = eStudies.CMO Then
                     .DrawInd.Data = CalcCMO(Ticks, CInt(.Params.Per(0)))
                     .DrawMA.Data = CalcMA(.Params.MA, .DrawInd.Data, .Params.MAPer)
-                ElseIf .Study = 204 Then
+                ElseIf .Study = eStudies.MFI Then
                     .DrawInd.Data = CalcMFI(Ticks, CInt(.Params.Per(0)), .Params.HLC)
-                ElseIf .Study = 251 Then
+                ElseIf .Study = eStudies.ATR Then
                     .DrawInd.Data = CalcATR(Ticks, CInt(.Params.Per(0)))
-                ElseIf .Study = 252 Then
+                ElseIf .Study = eStudies.CVI Then
                     .DrawInd.Data = CalcCHV(Ticks, CInt(.Params.Per(0)))
-                ElseIf .Study = 253 Then
+                ElseIf .Study = eStudies.NVol Then
                     .DrawInds.Data = CalcNotis(Ticks)
-                ElseIf .Study = 254 Then
+                ElseIf .Study = eStudies.WildVol Then
                     .DrawInd.Data = CalcWildVol(Ticks, CInt(.Params.Per(0)))
-                ElseIf .Study = 301 Then
+                ElseIf .Study = eStudies.ADX Then
                     .DrawInds.Data = CalcADX(Ticks, CInt(.Params.Per(0)))
-                ElseIf .Study = 302 Then
+                ElseIf .Study = eStudies.ADXR Then
                     .DrawInd.Data = CalcADXR(Ticks, CInt(.Params.Per(0)))
-                ElseIf .Study = 303 Then
+                ElseIf .Study = eStudies.MACD Then
                     .DrawInd.Data = CalcMACD(Ticks, CInt(.Params.Per(0)), CInt(.Params.Per(1)), .Params.HLC)
                     .DrawMA.Data = CalcMA(.Params.MA, .DrawInd.Data, .Params.MAPer)
-                ElseIf .Study = 304 Then
+                ElseIf .Study = eStudies.MACDh Then
                     ' MACDh always uses Close, whatever Params.HLC holds.
                     .DrawInd.Data = CalcMACDh(Ticks, CInt(.Params.Per(0)), CInt(.Params.Per(1)), .Params.MAPer, eHLC.Close)
-                ElseIf .Study = 305 Then
+                ElseIf .Study = eStudies.OBV Then
                     ' OBV results go to the Int64 OBV array, not Data. DrawInd.HasData checks both
                     ' arrays for this reason.
                     .DrawInd.OBV = CalcOBV(Ticks, .Params.HLC)
@@ -1308,33 +1308,33 @@ Public Module mdlCommon
         Dim sParamDefn As String = String.Empty
         Try
             With stInd
-                If .Study = 3 Then
+                If .Study = eStudies.EMA Then
                     sParamDefn = "EMA(" & .Params.Per(0) & "," & .Params.Per(1) & ")"
-                ElseIf .Study = 41 Then
+                ElseIf .Study = eStudies.MultMA Then
                     sParamDefn = "MultMA(" & .Params.Per(0) & "," & .Params.Per(1) & "," & _
                             .Params.Per(2) & ")"
-                ElseIf .Study = 25 Then
+                ElseIf .Study = eStudies.ZeroLag Then
                     sParamDefn = "ZLEMA(" & .Params.Per(0) & "," & .Params.Per(1) & ")"
-                ElseIf .Study = 6 Then
+                ElseIf .Study = eStudies.T3 Then
                     sParamDefn = "T3(" & .Params.Per(0) & "," & .Params.Per(1) & ")"
-                ElseIf .Study = 8 Then
+                ElseIf .Study = eStudies.AMA Then
                     sParamDefn = "AMA(" & .Params.Per(0) & "," & .Params.Per(1) & "," & _
                             .Params.Per(2) & ")"
-                ElseIf .Study = 10 Then
+                ElseIf .Study = eStudies.MAMA Then
                     sParamDefn = "MAMA(" & .Params.Per(0) & "," & .Params.Per(1) & ")"
-                ElseIf .Study = 14 Then
+                ElseIf .Study = eStudies.ModfFRAMA Then
                     sParamDefn = "ModfFRAMA(" & .Params.Per(0) & "," & .Params.Per(1) & _
                             "," & .Params.Per(2) & ")"
-                ElseIf .Study = 19 Then
+                ElseIf .Study = eStudies.REMA Then
                     sParamDefn = "REMA(" & .Params.Per(0) & "," & .Params.Per(1) & ")"
-                ElseIf .Study = 20 Then
+                ElseIf .Study = eStudies.EVWMA Then
                     ' A second value of 0 is left out, so the label is EVWMA(10) rather than
                     ' EVWMA(10,0).
                     sParamDefn = "EVWMA(" & .Params.Per(0) & _
                             IIf(.Params.Per(1) = 0, "", "," & .Params.Per(1)).ToString & ")"
-                ElseIf .Study = 22 Then
+                ElseIf .Study = eStudies.LAGUERRE Then
                     sParamDefn = "LFMA(" & .Params.Per(0) & ")"
-                ElseIf .Study = 7 Then
+                ElseIf .Study = eStudies.VIDYA Then
                     ' The label opens with an empty first slot and lists Per(1) before Per(0),
                     ' matching the argument order passed to CalcVIDYA.
                     sParamDefn = "VIDYA(," & .Params.Per(1) & "," & .Params.Per(0) & ")"
@@ -1343,100 +1343,100 @@ Public Module mdlCommon
                 ' plus Per(0).
                 ElseIf .Study <= 50 Then
                     sParamDefn = .Study.ToString & "(" & .Params.Per(0) & ")"
-                ElseIf .Study = 51 Then
+                ElseIf .Study = eStudies.BollBand Then
                     sParamDefn = "BollBand(" & .Params.Per(0) & "," & .Params.Per(1) & ")"
-                ElseIf .Study = 52 Then
+                ElseIf .Study = eStudies.PSAR Then
                     sParamDefn = "PSAR(" & .Params.Per(0) & "," & .Params.Per(1) & ")"
-                ElseIf .Study = 53 Then
-                ElseIf .Study = 54 Then
+                ElseIf .Study = eStudies.Ichimoku Then
+                ElseIf .Study = eStudies.KeltnerOrg Then
                     sParamDefn = "KeltnerOrg(" & .Params.Per(0) & ")"
-                ElseIf .Study = 55 Then
+                ElseIf .Study = eStudies.KeltnerPop Then
                     sParamDefn = "KeltnerPop(" & .Params.Per(0) & "," & .Params.Per(1) & "," & .Params.Per(2) & ")"
-                ElseIf .Study = 56 Then
+                ElseIf .Study = eStudies.KirshBand Then
                     sParamDefn = "KirshBand(" & .Params.Per(0) & "," & .Params.Per(1) & "," & .Params.Per(2) & ")"
-                ElseIf .Study = 57 Then
+                ElseIf .Study = eStudies.MovAvgEnv Then
                     sParamDefn = "MAEnv(" & .Params.Per(0) & "," & .Params.Per(1) & "," & .Params.Per(2) & "," & .Params.Per(3) & ")"
-                ElseIf .Study = 58 Then
+                ElseIf .Study = eStudies.Darvas Then
                     sParamDefn = "Darvas()"
-                ElseIf .Study = 59 Then
+                ElseIf .Study = eStudies.Donchian Then
                     sParamDefn = "Donchian(" & .Params.Per(0) & ")"
-                ElseIf .Study = 61 Then
+                ElseIf .Study = eStudies.Stroller Then
                     sParamDefn = "Stroller(" & .Params.Per(0) & "," & .Params.Per(1) & "," & .Params.Per(2) & "," & .Params.Per(3) & ")"
-                ElseIf .Study = 60 Then
+                ElseIf .Study = eStudies.ATRChannel Then
                     sParamDefn = "ATRChannel(" & .Params.Per(0) & "," & .Params.Per(1) & "," & .Params.Per(2) & ")"
-                ElseIf .Study = 62 Then
+                ElseIf .Study = eStudies.AccBands Then
                     sParamDefn = "AccBand(" & .Params.Per(0) & "," & .Params.Per(1) & ")"
-                ElseIf .Study = 63 Then
+                ElseIf .Study = eStudies.ProjBands Then
                     sParamDefn = "ProjBands(" & .Params.Per(0) & ")"
-                ElseIf .Study = 64 Then
+                ElseIf .Study = eStudies.StdErrBands Then
                     sParamDefn = "StdErrB(" & .Params.Per(0) & "," & .Params.Per(1) & ")"
-                ElseIf .Study = 65 Then
+                ElseIf .Study = eStudies.TD_RP Then
                     sParamDefn = "TD_RP()"
-                ElseIf .Study = 66 Then
+                ElseIf .Study = eStudies.PvPt Then
                     sParamDefn = "PVPT()"
-                ElseIf .Study = 67 Then
+                ElseIf .Study = eStudies.ZigZag Then
                     sParamDefn = "ZigZag(" & .Params.Per(0) & ")"
-                ElseIf .Study = 68 Then
+                ElseIf .Study = eStudies.MedPr Then
                     sParamDefn = "MedPr()"
-                ElseIf .Study = 69 Then
+                ElseIf .Study = eStudies.TypPr Then
                     sParamDefn = "TypPr()"
-                ElseIf .Study = 70 Then
+                ElseIf .Study = eStudies.WCl Then
                     sParamDefn = "WCl()"
-                ElseIf .Study = 101 Then
+                ElseIf .Study = eStudies.CCI Then
                     sParamDefn = "CCI(" & .Params.Per(0) & ")"
-                ElseIf .Study = 102 Then
+                ElseIf .Study = eStudies.CopInd Then
                     sParamDefn = "CopInd(" & .Params.Per(0) & "," & .Params.Per(1) & "," & .Params.MA.ToString & "," & .Params.MAPer & ")"
-                ElseIf .Study = 103 Then
+                ElseIf .Study = eStudies.DeMarkInd Then
                     sParamDefn = "DeMark(" & .Params.Per(0) & ")"
-                ElseIf .Study = 104 Then
+                ElseIf .Study = eStudies.KST Then
                     ' ","c is a Char. Concatenating it gives the same comma as the string form.
                     sParamDefn = "KST(" & .Params.Per(0) & "," & .Params.Per(1) & "," & .Params.Per(2) & ","c _
                             & .Params.Per(3) & "," & .Params.HLC.ToString & ","c _
                             & .Params.MA.ToString & "," & .Params.MAPer & ")"
-                ElseIf .Study = 105 Then
+                ElseIf .Study = eStudies.ROC Then
                     sParamDefn = "ROC(" & .Params.Per(0) & "," & .Params.HLC.ToString & "," & .Params.MA.ToString & "," & .Params.MAPer & ")"
-                ElseIf .Study = 106 Then
+                ElseIf .Study = eStudies.TRIX Then
                     sParamDefn = "TRIX(" & .Params.Per(0) & "," & .Params.HLC.ToString & "," & .Params.MA.ToString & "," & .Params.MAPer & ")"
-                ElseIf .Study = 151 Then
+                ElseIf .Study = eStudies.RSICutler Then
                     sParamDefn = "RSICutler(" & .Params.Per(0) & "," & .Params.HLC.ToString & ")"
-                ElseIf .Study = 152 Then
+                ElseIf .Study = eStudies.RMI Then
                     sParamDefn = "RMI(" & .Params.Per(0) & "," & .Params.Per(1) & "," & .Params.HLC.ToString _
                             & "," & .Params.MA.ToString & "," & .Params.MAPer & ")"
-                ElseIf .Study = 153 Then
+                ElseIf .Study = eStudies.RSI Then
                     sParamDefn = "RSI(" & .Params.Per(0) & "," & .Params.HLC.ToString & "," & .Params.MA.ToString & "," & .Params.MAPer & ")"
-                ElseIf .Study = 154 Then
+                ElseIf .Study = eStudies.RSISmooth Then
                     sParamDefn = "SmoothRSI(" & .Params.Per(0) & "," & .Params.HLC.ToString & "," & .Params.Per(1) & "," & .Params.MA.ToString & "," & .Params.MAPer & ")"
-                ElseIf .Study = 155 Then
+                ElseIf .Study = eStudies.StocF Then
                     sParamDefn = "StochF(" & .Params.Per(0) & "," & .Params.MAPer & ")"
-                ElseIf .Study = 156 Then
+                ElseIf .Study = eStudies.StocS Then
                     sParamDefn = "StochS(" & .Params.Per(0) & "," & .Params.Per(1) & "," & .Params.MAPer & ")"
-                ElseIf .Study = 157 Then
+                ElseIf .Study = eStudies.WillR Then
                     sParamDefn = "WillR(" & .Params.Per(0) & ")"
-                ElseIf .Study = 201 Then
+                ElseIf .Study = eStudies.Aroon Then
                     sParamDefn = "Aroon(" & .Params.Per(0) & ")"
-                ElseIf .Study = 202 Then
+                ElseIf .Study = eStudies.CMF Then
                     sParamDefn = "CMF(" & .Params.Per(0) & ")"
-                ElseIf .Study = 203 Then
+                ElseIf .Study = eStudies.CMO Then
                     sParamDefn = "CMO(" & .Params.Per(0) & "," & .Params.MA.ToString & "," & .Params.MAPer & ")"
-                ElseIf .Study = 204 Then
+                ElseIf .Study = eStudies.MFI Then
                     sParamDefn = "MFI(" & .Params.Per(0) & ")"
-                ElseIf .Study = 251 Then
+                ElseIf .Study = eStudies.ATR Then
                     sParamDefn = "ATR(" & .Params.Per(0) & ")"
-                ElseIf .Study = 252 Then
+                ElseIf .Study = eStudies.CVI Then
                     sParamDefn = "CHV(" & .Params.Per(0) & ")"
-                ElseIf .Study = 253 Then
+                ElseIf .Study = eStudies.NVol Then
                     sParamDefn = "Notis()"
-                ElseIf .Study = 254 Then
+                ElseIf .Study = eStudies.WildVol Then
                     sParamDefn = "WilderVol(" & .Params.Per(0) & ")"
-                ElseIf .Study = 301 Then
+                ElseIf .Study = eStudies.ADX Then
                     sParamDefn = "ADX(" & .Params.Per(0) & ")"
-                ElseIf .Study = 302 Then
+                ElseIf .Study = eStudies.ADXR Then
                     sParamDefn = "ADXR(" & .Params.Per(0) & ")"
-                ElseIf .Study = 303 Then
+                ElseIf .Study = eStudies.MACD Then
                     sParamDefn = "MACD(" & .Params.Per(0) & "," & .Params.Per(1) & "," & .Params.MAPer & ")"
-                ElseIf .Study = 304 Then
+                ElseIf .Study = eStudies.MACDh Then
                     sParamDefn = "MACDh(" & .Params.Per(0) & "," & .Params.Per(1) & "," & .Params.MAPer & ")"
-                ElseIf .Study = 305 Then
+                ElseIf .Study = eStudies.OBV Then
                     sParamDefn = "OBV()"
                 End If
             End With
