@@ -751,12 +751,10 @@ Public Class clsOrderBook
     ''' </summary>
     Public Function GetAllPendingOrders() As DataRow()
         Try
-            Dim drs As DataRow()
             Dim msgs As String
             msgs = "Status='Placed' OR Status='Partly Executed' OR Status='Modified'" & _
                    " OR Status='Placed' OR Status='StopLoss Triggered' OR Status='Sent to Exchange'"
-            drs = dt.Select(msgs)
-            Return drs
+            Return dt.Select(msgs)
         Catch ex As Exception
             ErrorLog(ex)
             Return (New DataRow() {})
@@ -765,14 +763,12 @@ Public Class clsOrderBook
 
     Public Function GetAllOrdersPendingConf() As DataRow()
         Try
-            Dim drs As DataRow()
             Dim msgs As String
             msgs = "Status='Sent to Broker'" & _
                    " OR Status='Received by Broker'" & _
                    " OR Status='Forwarded to Exchange Connector'" & _
                    " OR Status='Sent to Exchange'"
-            drs = dt.Select(msgs)
-            Return drs
+            Return dt.Select(msgs)
         Catch ex As Exception
             ErrorLog(ex)
             Return (New DataRow() {})
@@ -802,12 +798,10 @@ Public Class clsOrderBook
     ''' </summary>
     Public Function GetPendingOrdersByPrice(ByVal sngRate As Single) As DataRow()
         Try
-            Dim drs As DataRow()
             Dim msgs As String
             msgs = "(Status='Placed' OR Status='Partly Executed' OR Status='Modified'" & _
                    " OR Status='Placed' OR Status='StopLoss Triggered')"
-            drs = RowsAtRate(dt.Select(msgs), sngRate)
-            Return drs
+            Return RowsAtRate(dt.Select(msgs), sngRate)
         Catch ex As Exception
             ErrorLog(ex)
             Return (New DataRow() {})

@@ -278,15 +278,13 @@ Public Class clsChartSettings
     ''' </summary>
     Public Function Struct2Array(ByVal MyType As Object) As Byte()
         Try
-            Dim buf As Byte()
             Dim RawSize As Integer = Marshal.SizeOf(MyType)
             Dim RawDatas As IntPtr = Marshal.AllocHGlobal(RawSize)
             Marshal.StructureToPtr(MyType, RawDatas, False)
             Dim RawDatasBytes((RawSize - 1)) As Byte
             Marshal.Copy(RawDatas, RawDatasBytes, 0, RawSize)
             Marshal.FreeHGlobal(RawDatas)
-            buf = RawDatasBytes
-            Return buf
+            Return RawDatasBytes
         Catch ex As Exception
             ErrorLog(ex)
             Return Nothing
