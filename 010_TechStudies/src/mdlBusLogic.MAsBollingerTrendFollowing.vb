@@ -117,14 +117,14 @@ Partial Public Module mdlBusLogic
             Dim EMA3() As Single = New Single(nMax) {}
             Dim EMA4() As Single = New Single(nMax) {}
             Dim LF() As Single = New Single(nMax) {}
-            Dim nip As Double = 0
+            Dim dSum As Double = 0
             Dim i, n As Integer ' counter
             For i = 0 To 3
-                nip += +Ticks(i).Close
+                dSum += +Ticks(i).Close
             Next
             ' All four stages start at the mean of the first four closes, and LF stays 0 before
             ' index 4. Fewer than four bars throw and return zeros.
-            EMA1(3) = nip / 4
+            EMA1(3) = dSum / 4
             EMA2(3) = EMA1(3)
             EMA3(3) = EMA1(3)
             EMA4(3) = EMA1(3)

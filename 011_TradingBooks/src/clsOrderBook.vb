@@ -510,8 +510,8 @@ Public Class clsOrderBook
                 ' This must be read before the Select Case below overwrites Status. It records
                 ' whether the order was already Placed or Modified when this confirmation
                 ' arrived, and it is passed on as the bIOC argument.
-                Dim bNeutrino2Vvsn As Boolean
-                bNeutrino2Vvsn = (drs(0).Item("Status").ToString() = "Placed" _
+                Dim bWasPlacedOrModified As Boolean
+                bWasPlacedOrModified = (drs(0).Item("Status").ToString() = "Placed" _
                                     OrElse drs(0).Item("Status").ToString() = "Modified")
                 m_LastUpdatedRow = drs(0)
                 dr1 = drs(0)
@@ -571,7 +571,7 @@ Public Class clsOrderBook
                 drs(0).EndEdit()
                 dt.AcceptChanges()
                 m_bInProcess = False
-                Return CreateMsgStr(stRecd, MsgCd, sSymbol, bNeutrino2Vvsn)
+                Return CreateMsgStr(stRecd, MsgCd, sSymbol, bWasPlacedOrModified)
             End If
         Catch ex As Exception
             m_bInProcess = False
