@@ -145,16 +145,16 @@ Partial Public Class frmChart
                 Dim pTimePen As Pen = New Pen(m_ChartColor.AxisLine)
                 Dim pTextBrush As Brush = New SolidBrush(m_ChartColor.AxisText)
                 Dim timeFont As Font, iTempStep As Integer
-                Dim lStartDataPt As Integer
+                Dim iStartDataPt As Integer
 
-                Dim iPrevPos As Single
+                Dim sngPrevPos As Single
                 Dim sngTempXPos As Single
                 Dim bIntraday As Boolean
 
                 m_grTime.DrawLine(pTimePen, 0, 0, picTime.Width, 0)
                 timeFont = New Font("Arial Narrow", 8, FontStyle.Regular)
 
-                iPrevPos = 0
+                sngPrevPos = 0
 
                 ' Ticks from index m_iIDDataPt on are intraday. A range that starts there is
                 ' labelled by hour, and any other range by year.
@@ -168,25 +168,25 @@ Partial Public Class frmChart
                     If LeftAxis.Visible Then sngTempXPos += LeftAxis.Width
                     m_grTime.DrawString(Format(m_Ticks2Plot(m_i2PlotStart).dt, "h:mm"), timeFont, pTextBrush, sngTempXPos, -1)
 
-                    For lStartDataPt = m_i2PlotStart + 1 To m_i2PlotEnd
+                    For iStartDataPt = m_i2PlotStart + 1 To m_i2PlotEnd
                         ' Day and hour changes are found by comparing each tick with the one
                         ' before it, which relies on the ticks being in time order.
-                        If Not m_Ticks2Plot(lStartDataPt).dt.Day = m_Ticks2Plot(lStartDataPt - 1).dt.Day Then
-                            iPrevPos = GetXPos(lStartDataPt)
+                        If Not m_Ticks2Plot(iStartDataPt).dt.Day = m_Ticks2Plot(iStartDataPt - 1).dt.Day Then
+                            sngPrevPos = GetXPos(iStartDataPt)
                             ' New Day
                             Using br As New SolidBrush(Color.FromArgb(255, 153, 0))
-                                m_grTime.DrawString(Format(m_Ticks2Plot(lStartDataPt).dt, "dd"), timeFont, br, iPrevPos, -1)
+                                m_grTime.DrawString(Format(m_Ticks2Plot(iStartDataPt).dt, "dd"), timeFont, br, sngPrevPos, -1)
                             End Using
                             ' Right after a day label, the next hour label may sit 10 pixels away
                             ' instead of 17.
                             iTempStep = 10
-                        ElseIf Not m_Ticks2Plot(lStartDataPt).dt.Hour = m_Ticks2Plot(lStartDataPt - 1).dt.Hour Then
-                            sngTempXPos = GetXPos(lStartDataPt)
-                            ' iPrevPos moves only when a label is drawn, so spacing is measured
+                        ElseIf Not m_Ticks2Plot(iStartDataPt).dt.Hour = m_Ticks2Plot(iStartDataPt - 1).dt.Hour Then
+                            sngTempXPos = GetXPos(iStartDataPt)
+                            ' sngPrevPos moves only when a label is drawn, so spacing is measured
                             ' from the last label actually shown.
-                            If sngTempXPos - iPrevPos > iTempStep Then
-                                iPrevPos = sngTempXPos
-                                m_grTime.DrawString(Format(m_Ticks2Plot(lStartDataPt).dt, "hht"), timeFont, pTextBrush, sngTempXPos, -1)
+                            If sngTempXPos - sngPrevPos > iTempStep Then
+                                sngPrevPos = sngTempXPos
+                                m_grTime.DrawString(Format(m_Ticks2Plot(iStartDataPt).dt, "hht"), timeFont, pTextBrush, sngTempXPos, -1)
                             End If
                             ' To ensure no overlap of Time Steps we ensure if the previous time step is
                             ' atleast 17 pixels wide, else we do not draw
@@ -195,8 +195,8 @@ Partial Public Class frmChart
 
                         ' Stops once the last tick's hour on its date is reached, because the end
                         ' label drawn after the loop covers that hour.
-                        If Hour(m_Ticks2Plot(lStartDataPt).dt) = Hour(m_Ticks2Plot(m_i2PlotEnd).dt) AndAlso _
-                           m_Ticks2Plot(lStartDataPt).dt.Date = m_Ticks2Plot(m_i2PlotEnd).dt.Date Then
+                        If Hour(m_Ticks2Plot(iStartDataPt).dt) = Hour(m_Ticks2Plot(m_i2PlotEnd).dt) AndAlso _
+                           m_Ticks2Plot(iStartDataPt).dt.Date = m_Ticks2Plot(m_i2PlotEnd).dt.Date Then
                             Exit For
                         End If
                     Next
@@ -208,28 +208,28 @@ Partial Public Class frmChart
 
                     ' The end label needs only iTempStep - 10 pixels of room: 7 after an hour
                     ' label and 0 after a day label.
-                    If sngTempXPos - iPrevPos > iTempStep - 10 Then
+                    If sngTempXPos - sngPrevPos > iTempStep - 10 Then
                         m_grTime.DrawString(Format(m_Ticks2Plot(m_i2PlotEnd).dt, "h:mm"), timeFont, pTextBrush, sngTempXPos, -1)
                     End If
                 Else
                     iTempStep = 20
 
                     m_grTime.DrawString(Format(m_Ticks2Plot(m_i2PlotStart).dt, "ddMMMyyyy"), timeFont, pTextBrush, 0, -1)
-                    For lStartDataPt = m_i2PlotStart + 1 To m_i2PlotEnd
-                        If Format(m_Ticks2Plot(lStartDataPt).dt, "yyyy") <> Format(m_Ticks2Plot(lStartDataPt - 1).dt, "yyyy") Then
-                            sngTempXPos = GetXPos(lStartDataPt)
-                            If sngTempXPos - iPrevPos > iTempStep Then m_grTime.DrawString(Format(m_Ticks2Plot(lStartDataPt).dt, "yyyy"), timeFont, pTextBrush, sngTempXPos, -1)
+                    For iStartDataPt = m_i2PlotStart + 1 To m_i2PlotEnd
+                        If Format(m_Ticks2Plot(iStartDataPt).dt, "yyyy") <> Format(m_Ticks2Plot(iStartDataPt - 1).dt, "yyyy") Then
+                            sngTempXPos = GetXPos(iStartDataPt)
+                            If sngTempXPos - sngPrevPos > iTempStep Then m_grTime.DrawString(Format(m_Ticks2Plot(iStartDataPt).dt, "yyyy"), timeFont, pTextBrush, sngTempXPos, -1)
                         End If
                         ' The year check comes after the label, so the boundary into the final
                         ' year is still drawn. No later year change can follow it.
-                        If Not Year(m_Ticks2Plot(lStartDataPt).dt) = Year(m_Ticks2Plot(m_i2PlotEnd).dt) Then
+                        If Not Year(m_Ticks2Plot(iStartDataPt).dt) = Year(m_Ticks2Plot(m_i2PlotEnd).dt) Then
                         Else
                             Exit For
                         End If
                     Next
 
                     sngTempXPos = m_ChArea.Width
-                    If sngTempXPos - iPrevPos > iTempStep Then
+                    If sngTempXPos - sngPrevPos > iTempStep Then
                         m_grTime.DrawString(Format(m_Ticks2Plot(m_i2PlotEnd).dt, "h:mm"), timeFont, pTextBrush, sngTempXPos, -1)
                     End If
                 End If

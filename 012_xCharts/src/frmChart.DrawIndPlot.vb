@@ -654,7 +654,7 @@ Partial Public Class frmChart
     ''' <summary>
     ''' Draws the vertical axis lines that bound a sub-chart slot and writes its label.
     ''' </summary>
-    Private Sub PlotStudyAxis(ByRef GR As Graphics, ByVal iTop As Single, ByVal sngStudyHeight As Single, ByVal sTxt As String, ByVal clrStudy As Color)
+    Private Sub PlotStudyAxis(ByRef GR As Graphics, ByVal sngTop As Single, ByVal sngStudyHeight As Single, ByVal sTxt As String, ByVal clrStudy As Color)
         Dim pen As Pen, r As Rectangle, sngXPos As Single, dFont As Font, sl As SolidBrush
 
         Try
@@ -664,11 +664,11 @@ Partial Public Class frmChart
                 ' Uses picChart's width so this right-axis line sits directly under the price
                 ' chart's right axis.
                 sngXPos = r.Width - RightAxis.Width
-                GR.DrawLine(pen, sngXPos, iTop, sngXPos, iTop + sngStudyHeight)
+                GR.DrawLine(pen, sngXPos, sngTop, sngXPos, sngTop + sngStudyHeight)
             End If
 
             If LeftAxis.Visible = True Then
-                GR.DrawLine(pen, LeftAxis.Width, iTop, LeftAxis.Width, iTop + sngStudyHeight)
+                GR.DrawLine(pen, LeftAxis.Width, sngTop, LeftAxis.Width, sngTop + sngStudyHeight)
             End If
             dFont = New Font("Arial", 7, FontStyle.Regular)
             sl = New SolidBrush(clrStudy)
@@ -677,7 +677,7 @@ Partial Public Class frmChart
             ' the top of the slot.
             sngXPos = m_Padding.Left
             If LeftAxis.Visible = True Then sngXPos = sngXPos + LeftAxis.Width
-            GR.DrawString(sTxt, dFont, sl, sngXPos, iTop)
+            GR.DrawString(sTxt, dFont, sl, sngXPos, sngTop)
             pen.Dispose() : dFont.Dispose() : sl.Dispose()
 
         Catch ex As Exception

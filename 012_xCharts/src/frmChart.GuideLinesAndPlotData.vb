@@ -61,16 +61,16 @@ Partial Public Class frmChart
 
     Private Sub DrawGuideLine(ByRef GR As Graphics, ByVal sValue As String, ByVal chartFont As Font, _
                                 ByVal BrTxtCol As Brush, ByVal X As Single, ByVal YChar As Single, _
-                                ByVal penGuideLine As Pen, ByVal Y As Single, ByVal iMinPos As Single, _
-                                ByVal iMaxPos As Single, Optional ByVal bDrawGL As Boolean = True)
+                                ByVal penGuideLine As Pen, ByVal Y As Single, ByVal sngMinPos As Single, _
+                                ByVal sngMaxPos As Single, Optional ByVal bDrawGL As Boolean = True)
         Try
             ' Keeps the label text at least 13 pixels above the pane's lower edge and roughly at
             ' its top edge, so it is not clipped.
-            If YChar > iMaxPos - 13 Then
-                YChar = iMaxPos - 13
+            If YChar > sngMaxPos - 13 Then
+                YChar = sngMaxPos - 13
             End If
-            If YChar < iMinPos - 3 Then
-                YChar = iMinPos - 2
+            If YChar < sngMinPos - 3 Then
+                YChar = sngMinPos - 2
             End If
             If cmsOpt_RightXAxis.Checked Then GR.DrawString(sValue, chartFont, BrTxtCol, X + 4, YChar)
             If cmsOpt_LeftXAxis.Checked Then GR.DrawString(sValue, chartFont, BrTxtCol, 2, YChar)

@@ -332,7 +332,7 @@ Partial Public Class frmChart
         End Try
     End Function
 
-    Private Function GetDataPointAtPos(ByVal iMousePos As Single) As Integer
+    Private Function GetDataPointAtPos(ByVal sngMousePos As Single) As Integer
         Try
             ' The zero gap guard avoids a division by zero before the first layout.
             If m_Data2Plot.XAxisGap = 0 Then Return 0
@@ -354,13 +354,13 @@ Partial Public Class frmChart
                 ' Remove the empty space at the start of the chart
                 ' Get the most likely element with the close match
                 Return Math.Max(m_i2PlotStart, _
-                                    Math.Min(m_i2PlotStart + CInt(Math.Round((iMousePos - sngXLoc) / m_Data2Plot.XAxisGap, 0)), m_i2PlotEnd))
+                                    Math.Min(m_i2PlotStart + CInt(Math.Round((sngMousePos - sngXLoc) / m_Data2Plot.XAxisGap, 0)), m_i2PlotEnd))
             Else
                 '--------------------------- HLC Bar Chart ----------------------------------
                 ' Get the most likely element with the close match
 
                 Return Math.Max(m_i2PlotStart, _
-                                    Math.Min(m_i2PlotStart + CInt(Math.Round((iMousePos - sngXLoc - m_Data2Plot.XAxisGap / 2) / m_Data2Plot.XAxisGap, 0)), m_i2PlotEnd))
+                                    Math.Min(m_i2PlotStart + CInt(Math.Round((sngMousePos - sngXLoc - m_Data2Plot.XAxisGap / 2) / m_Data2Plot.XAxisGap, 0)), m_i2PlotEnd))
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -369,14 +369,14 @@ Partial Public Class frmChart
 
         End Try
     End Function
-    Private Function GetDataPointsAtPos(ByVal iMousePos As Single) As Integer()
+    Private Function GetDataPointsAtPos(ByVal sngMousePos As Single) As Integer()
         Try
             If m_Data2Plot.XAxisGap = 0 Then Return New Integer() {}
             ' Floor and ceiling give the columns either side of the mouse; they are equal when it
             ' sits exactly on a column. Only the lower bound is clamped, at 0, so callers check
             ' against their array length.
-            Dim iLowerIndex As Integer = Math.Max(m_i2PlotStart + CInt(Math.Floor((iMousePos - m_Padding.Left) / m_Data2Plot.XAxisGap)), 0)
-            Dim iUpperIndex As Integer = Math.Max(m_i2PlotStart + CInt(Math.Ceiling((iMousePos - m_Padding.Left) / m_Data2Plot.XAxisGap)), 0)
+            Dim iLowerIndex As Integer = Math.Max(m_i2PlotStart + CInt(Math.Floor((sngMousePos - m_Padding.Left) / m_Data2Plot.XAxisGap)), 0)
+            Dim iUpperIndex As Integer = Math.Max(m_i2PlotStart + CInt(Math.Ceiling((sngMousePos - m_Padding.Left) / m_Data2Plot.XAxisGap)), 0)
 
 
             Return New Integer() {iLowerIndex, iUpperIndex}
@@ -389,7 +389,7 @@ Partial Public Class frmChart
 
     End Function
 
-    Private Function GetBaseDataPtAtPos(ByVal iMousePos As Single) As Integer
+    Private Function GetBaseDataPtAtPos(ByVal sngMousePos As Single) As Integer
         Try
             If m_Data2Plot.XAxisGap = 0 Then Return 0
 
@@ -398,7 +398,7 @@ Partial Public Class frmChart
             ' start+8.
             Dim PropX As Single = m_ChArea.Width / CType(m_iEndDataPoint - m_iStartDataPoint + 1, Double)
             Return Math.Max(m_iStartDataPoint, _
-                            Math.Min(m_iStartDataPoint + CInt(Math.Round((iMousePos - m_Padding.Left) / PropX, 0)), m_iEndDataPoint))
+                            Math.Min(m_iStartDataPoint + CInt(Math.Round((sngMousePos - m_Padding.Left) / PropX, 0)), m_iEndDataPoint))
         Catch ex As Exception
             ErrorLog(ex)
             Return 0
@@ -423,12 +423,12 @@ Partial Public Class frmChart
 
         End Try
     End Function
-    Private Function GetPriceAtPos(ByVal iMousePos As Single) As Single
+    Private Function GetPriceAtPos(ByVal sngMousePos As Single) As Single
         Try
             If m_Data2Plot.Prop = 0 Then Return 0
             ' This is the linear inverse of GetYfromPrice, with no log transform. With High 110,
             ' Prop -2 and Top 10, Y 30 gives (30-10)/-2+110 = 100.
-            Return ((iMousePos - m_Padding.Top) / m_Data2Plot.Prop) + m_Data2Plot.High
+            Return ((sngMousePos - m_Padding.Top) / m_Data2Plot.Prop) + m_Data2Plot.High
         Catch ex As Exception
             ErrorLog(ex)
             Return 0
