@@ -123,11 +123,11 @@ Public Class frmDataWnd
                 Next
                 cfgDataWnd.Rows.Count = iRowCount
 
-                cfgDataWnd(0, 0) = m_DataAtMouse.Tick.dt.ToString("dd-MMM-yy HH:mm:ss")
-                cfgDataWnd(1, 0) = "Mouse at" 'cMOUSEAT
-                cfgDataWnd(1, 1) = m_DataAtMouse.PriceAtPosn.ToString(m_AmtFormat)
+                cfgDataWnd(cDT, 0) = m_DataAtMouse.Tick.dt.ToString("dd-MMM-yy HH:mm:ss")
+                cfgDataWnd(cMOUSEAT, 0) = "Mouse at"
+                cfgDataWnd(cMOUSEAT, 1) = m_DataAtMouse.PriceAtPosn.ToString(m_AmtFormat)
 
-                cfgDataWnd(2, 0) = "Price" 'cPRICE
+                cfgDataWnd(cPRICE, 0) = "Price"
                 DisplayRow(cOPEN, "  Open", m_DataAtMouse.Tick.Open.ToString(m_AmtFormat), m_ChartProp.ChartText)
                 DisplayRow(cHIGH, "  High", m_DataAtMouse.Tick.High.ToString(m_AmtFormat), m_ChartProp.TickUp)
                 DisplayRow(cLOW, "  Low", m_DataAtMouse.Tick.Low.ToString(m_AmtFormat), m_ChartProp.TickDown)
