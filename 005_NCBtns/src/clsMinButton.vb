@@ -88,8 +88,7 @@ Partial Public Class clsMinButton
     Public Sub ProcessNCMessage(ByVal m As Message)
         Try
             Dim flg As Boolean = False
-            Dim msg As Integer = m.Msg
-            Select Case msg
+            Select Case m.Msg
                 Case WM_NCPAINT, WM_NCACTIVATE, WM_NCMOUSELEAVE
                     flg = True
             End Select
