@@ -358,7 +358,7 @@ Partial Public Class MDINeutrino
             Dim OwnerMenu As ToolStripItem = tsm.OwnerItem
             If OwnerMenu IsNot Nothing Then
                 Dim tsmDestParent As ToolStripMenuItem
-                If CStr(OwnerMenu.Name) = "mnuDummy" Then
+                If OwnerMenu.Name = "mnuDummy" Then
                     tsmDestParent = m_objMDIMenu.GetParent(tsm)
                     If tsmDestParent IsNot Nothing Then
                         mnuDummy.DropDownItems.Remove(tsm)
@@ -369,7 +369,7 @@ Partial Public Class MDINeutrino
                 Else
                     ' Items.Item looks up top-level menus by name only. For an item nested
                     ' deeper, Tsource is Nothing and the item is only added to mnuDummy.
-                    Dim Tsource As ToolStripMenuItem = CType(mnsNeutrino.Items.Item(CStr(OwnerMenu.Name)), ToolStripMenuItem)
+                    Dim Tsource As ToolStripMenuItem = CType(mnsNeutrino.Items.Item(OwnerMenu.Name), ToolStripMenuItem)
                     If Not IsNothing(Tsource) Then
                         Tsource.DropDownItems.Remove(tsm)
                     End If
@@ -391,8 +391,8 @@ Partial Public Class MDINeutrino
             Dim OwnerMenu As ToolStripItem = tss.OwnerItem
             If OwnerMenu IsNot Nothing Then
                 Dim tsmDestParent As ToolStripMenuItem
-                If CStr(OwnerMenu.Name) = "mnuDummy" Then
-                    tsmDestParent = m_objMDIMenu.GetParent(CType(tss, ToolStripSeparator))
+                If OwnerMenu.Name = "mnuDummy" Then
+                    tsmDestParent = m_objMDIMenu.GetParent(tss)
                     If tsmDestParent IsNot Nothing Then
                         mnuDummy.DropDownItems.Remove(tss)
                         tsmDestParent.DropDownItems.Insert(m_objMDIMenu.GetPosn(tsmDestParent, tss), tss)
@@ -400,7 +400,7 @@ Partial Public Class MDINeutrino
                         Debug.Print("Should never happen")
                     End If
                 Else
-                    Dim Tsource As ToolStripMenuItem = CType(mnsNeutrino.Items.Item(CStr(OwnerMenu.Name)), ToolStripMenuItem)
+                    Dim Tsource As ToolStripMenuItem = CType(mnsNeutrino.Items.Item(OwnerMenu.Name), ToolStripMenuItem)
                     Tsource.DropDownItems.Remove(tss)
                     mnuDummy.DropDownItems.Add(tss)
                 End If

@@ -97,8 +97,8 @@ Partial Public Class MDINeutrino
             ElseIf CurrentTab Is tpgLiveCalls Then
                 BackColor = g_cCOLOR_LIVECALLS_MSG
 
-            ElseIf IsNothing(CurrentTab.Tag) = False AndAlso CurrentTab.Tag.ToString.Contains(CStr(",")) Then
-                Dim arrColor() As String = Split(CStr(Replace(CStr(CurrentTab.Tag), "N_", "")), CStr(","))
+            ElseIf IsNothing(CurrentTab.Tag) = False AndAlso CurrentTab.Tag.ToString.Contains(",") Then
+                Dim arrColor() As String = Split(Replace(CStr(CurrentTab.Tag), "N_", ""), ",")
                 ' A non-numeric part makes CInt throw, and a part outside 0-255 makes FromArgb
                 ' throw. The Catch then logs it and the tab's text is not drawn.
                 BackColor = Color.FromArgb(CInt(arrColor(0)), CInt(arrColor(1)), CInt(arrColor(2)))
@@ -407,7 +407,7 @@ Partial Public Class MDINeutrino
             objSL.ColumnName = "Name of Saved Workspaces"
 
             ' m_sSavedWS holds the name of the last loaded workspace and is passed in here.
-            objSL.SaveList(CType(arr1, ArrayList), m_sSavedWS, True)
+            objSL.SaveList(arr1, m_sSavedWS, True)
             objSL.Save2File()
 
 

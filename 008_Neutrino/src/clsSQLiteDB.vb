@@ -34,7 +34,7 @@ Public Class clsSQLiteDB
 		Dim sSrt As String
 
 		For Each KVP As KeyValuePair(Of String, String) In ConnOpts
-			SB.Append(KVP.Key.ToString).Append("=").Append(KVP.Value.ToString).Append("; ")
+			SB.Append(KVP.Key).Append("=").Append(KVP.Value.ToString).Append("; ")
 		Next
         sSrt = SB.ToString.Trim
         m_DBConn = sSrt.Substring(0, sSrt.Length - 1)
@@ -58,7 +58,7 @@ Public Class clsSQLiteDB
 			sSQL = "SELECT Name FROM SQLITE_MASTER WHERE Type='table' and Name='" & Replace(sTblNm, "'", "''") & "';"
 			sRes = Conv2Str(ExecuteScalar(sSQL))
 
-			Return CBool(sRes <> String.Empty)
+			Return sRes <> String.Empty
 		Catch ex As Exception
 			Throw New Exception(ex.Message, ex.InnerException)
 		End Try
