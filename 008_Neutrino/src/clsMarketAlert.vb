@@ -175,8 +175,7 @@ END_SUB:
             ' Removal rebuilds dt from the filtered view. An unknown number keeps every row, and
             ' rows handed out earlier belong to the old table.
             dt.DefaultView.RowFilter = "LocalNo <> " & iLocalNo
-            Dim Newdt As DataTable = dt.DefaultView.ToTable
-            dt = Newdt
+            dt = dt.DefaultView.ToTable
             SaveDT2File()
             m_bInProcess = False
         Catch ex As Exception

@@ -351,8 +351,7 @@ Public Class clsTradeBook : Inherits clsReports
         Try
             ' The latest trade time in the book, as seconds from 1980. Returns 0 on an error.
             Dim dtTrdCnf As Date = Conv2Date(dt.Compute("Max(ExchTradeTime)", String.Empty))
-            Dim iSec As Int32 = SecondsFrom1980(dtTrdCnf)
-            Return iSec
+            Return SecondsFrom1980(dtTrdCnf)
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -411,8 +411,7 @@ Public Class clsTrdBkNew
         Try
 
             Dim sQuery As String = String.Format("SELECT UserData FROM Trades WHERE ExchOrderID='{0}' and ExchTradeID='{1}' and  ClientCode='{2}' and ScripCode={3}", SqlEsc(sEOI), SqlEsc(sETI), SqlEsc(sClCd), iToken)
-            Dim OBJ As Object = SQLite.ExecuteScalar(sQuery)
-            Dim bytes() As Byte = OBJ
+            Dim bytes() As Byte = SQLite.ExecuteScalar(sQuery)
             Dim stTrdConf As New TradeConf
             stTrdConf = Bytes2Struct(bytes, stTrdConf.GetType())
             Return stTrdConf
