@@ -273,10 +273,10 @@ Partial Public Class MDINeutrino
             Me.Invoke(HOMsg, New Object() {State})
         Else
             ' The host message pops up only when its code is 85 and the PopHOMsgs preference is
-            ' set. Otherwise it is shown as type 4.
+            ' set. Otherwise it is shown as type HOMsg.
             Try
                 '--- Note Explicitly Not Popping Test Host Messages - Should be defined in User Prefrences
-                ShowMsg(Msg, 4, , (MsgCd = 85) AndAlso gblPref.PopHOMsgs)
+                ShowMsg(Msg, eMsgType.HOMsg, , (MsgCd = 85) AndAlso gblPref.PopHOMsgs)
             Catch ex As Exception
                 ErrorLog(ex)
             End Try
@@ -311,9 +311,9 @@ Partial Public Class MDINeutrino
             Me.Invoke(UsrMsg, New Object() {State})
         Else
             Try
-                ' The message pops up only for code 5007 with the PopHOMsgs preference set.
-                ' Otherwise it is shown as type 5.
-                ShowMsg(Msg, 5, , (MsgCd = 5007) AndAlso gblPref.PopHOMsgs)
+                ' The message pops up only for code UserMsgs with the PopHOMsgs preference set.
+                ' Otherwise it is shown as type SysMsg.
+                ShowMsg(Msg, eMsgType.SysMsg, , (MsgCd = MessageCodes.UserMsgs) AndAlso gblPref.PopHOMsgs)
             Catch ex As Exception
                 ErrorLog(ex)
             End Try

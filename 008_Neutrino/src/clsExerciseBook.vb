@@ -331,7 +331,7 @@ Public Class clsExerciseBook : Inherits clsReports
                     ' Message codes not listed here leave Status unchanged. The exchange id, time,
                     ' reply code and reason below are still written.
                     Select Case utmpMC
-                        Case MessageCodes.OrderRejection, 1106
+                        Case MessageCodes.OrderRejection, MessageCodes.ExchRej
                             drows(0)("Status") = "Rejected By Exchange"
 
                         Case MessageCodes.OrderModifConf

@@ -850,7 +850,7 @@ Public Class clsOrdBkNew
                         dr("Status") = "Killed by Exchange"
                 End Select
                 oldOrdReq.Status = Conv2Str(dr("Status"))
-                If MsgCd = 1106 AndAlso (stRecd.ReqType = GalneVex.Custom.eRequestType.Modify OrElse stRecd.ReqType = GalneVex.Custom.eRequestType.Cancel) Then
+                If MsgCd = GalneVex.Custom.MessageCodes.ExchRej AndAlso (stRecd.ReqType = GalneVex.Custom.eRequestType.Modify OrElse stRecd.ReqType = GalneVex.Custom.eRequestType.Cancel) Then
                     'To check in case of deferred request to revert back the status
 
                     If stRecd.ErrCode <> 17070 AndAlso stRecd.ErrCode <> 17071 AndAlso stRecd.ErrCode <> 17080 Then
@@ -875,7 +875,7 @@ Public Class clsOrdBkNew
                 dr("LastExchTime") = stRecd._ExchOrderTime
                 oldOrdReq.ExchOrderTime = stRecd.ExchOrderTime
                 Dim Price, AtMkt As Object
-                If MsgCd = 1106 Then
+                If MsgCd = GalneVex.Custom.MessageCodes.ExchRej Then
                     'price will come from db in case of modification
                     Price = Conv2Dbl(dr("Rate"))
                     AtMkt = Conv2Str(dr("AtMkt"))
@@ -912,7 +912,7 @@ Public Class clsOrdBkNew
                     data.Add("AtMkt", Conv2Str(dr("AtMkt")))
                 End If
 
-                If MsgCd <> 1106 Then
+                If MsgCd <> GalneVex.Custom.MessageCodes.ExchRej Then
                     'this won't work for IOC products in NSE
                     data.Add("LastModifiedTime", stRecd._ExchOrderTime.ToString)
                 End If
