@@ -172,7 +172,7 @@ Public Class ScripSelectionToolBar
     ''' instrument type, expiry and strike lists. Calls from other threads are marshalled to the UI
     ''' thread with Invoke.
     ''' </summary>
-    Public Sub PopulateScripSelToolBar(Optional ByVal _Seg As ExchSegment = -1, _
+    Public Sub PopulateScripSelToolBar(Optional ByVal _Seg As ExchSegment = ExchSegment.None, _
                                        Optional ByVal bAddItemAll2Underlying As Boolean = False, _
                                        Optional ByVal bAddItemAll2InstType As Boolean = False, _
                                        Optional ByVal bAddItemAll2Expiry As Boolean = False, _
@@ -209,15 +209,15 @@ Public Class ScripSelectionToolBar
                 ricmbNMInstType.Items.AddRange(Array.ConvertAll(g_objScripMaster.GetNMInstType(), Function(p) New DevExpress.XtraEditors.Controls.ImageComboBoxItem(p.Description, p.Value)))
                 FillInstType(m_bAddItemAll2InstType)
 
-                If _Seg = -1 Then
+                If _Seg = ExchSegment.None Then
                     ' lSegment is set to -1 just above, so the test that follows is always true
                     ' and the first allowed segment is always selected. GetAllSegmentsAllowedDX
                     ' must return at least one item, otherwise Item(0) throws and the call ends in
                     ' ErrorLog.
-                    lSegment = -1
+                    lSegment = ExchSegment.None
                     If ricmbSegment.Items.Count > 0 Then ricmbSegment.Items.Clear()
                     ricmbSegment.Items().AddRange(GetAllSegmentsAllowedDX())
-                    If lSegment = -1 Then
+                    If lSegment = ExchSegment.None Then
                         beiSegment.EditValue = CType(ricmbSegment.Items().Item(0), ComboBoxItem).Value
                     End If
 

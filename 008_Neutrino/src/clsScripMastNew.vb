@@ -791,7 +791,7 @@ NEXTELEMENT:
     Public Function GetUnderlyings(ByVal Segment As Custom.ExchSegment, Optional ByVal bAddItemALL As Boolean = False) As String()
         Try
             ' -1 is the no-segment value that GetSegment returns.
-            If Segment = CType(-1, Custom.ExchSegment) Then Return New String() {}
+            If Segment = Custom.ExchSegment.None Then Return New String() {}
             If Not m_htUnderlyings.Contains(Segment) Then
                 Dim Str As String = "SELECT DISTINCT Name FROM ScripMaster WHERE Segment=" & Conv2Int(Segment)
                 Dim dt As DataTable = oSQLiteDB.GetDataTable(Str)
@@ -1166,7 +1166,7 @@ NEXTELEMENT:
     ''' <summary>
     ''' Searches every segment.
     ''' </summary>
-    Public Function LookupCashScrips(ByVal sSearchString As String, Optional ByVal Seg As Custom.ExchSegment = CType(-1, Custom.ExchSegment)) As DataRow()
+    Public Function LookupCashScrips(ByVal sSearchString As String, Optional ByVal Seg As Custom.ExchSegment = Custom.ExchSegment.None) As DataRow()
         Dim drs(-1) As DataRow
         Try
             Dim Str As String = "SELECT * FROM ScripMaster WHERE "
@@ -1706,7 +1706,7 @@ NEXTELEMENT:
     End Function
 
     ''' <summary>
-    ''' Returns -1 cast to ExchSegment when the token is unknown.
+    ''' Returns ExchSegment.None (-1) when the token is unknown.
     ''' </summary>
     Public Function GetSegment(ByVal iToken As UInt32) As Custom.ExchSegment
         Try
@@ -1715,11 +1715,11 @@ NEXTELEMENT:
             If Not dt Is Nothing AndAlso dt.Rows.Count > 0 Then
                 Return CType(Conv2Int(dt.Rows(0)("Segment")), Custom.ExchSegment)
             Else
-                Return CType(-1, Custom.ExchSegment)
+                Return Custom.ExchSegment.None
             End If
         Catch ex As Exception
             ErrorLog(ex)
-            Return CType(-1, Custom.ExchSegment)
+            Return Custom.ExchSegment.None
         End Try
     End Function
 

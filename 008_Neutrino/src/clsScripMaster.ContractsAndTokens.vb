@@ -265,11 +265,11 @@ Partial Public Class clsScripMaster
     ''' A Seg of -1 searches NSE and BSE together. NSE is copied first so that Merge does not add
     ''' BSE rows to the stored NSE table.
     ''' </summary>
-    Function LookupCashScrips(ByVal sSearchString As String, Optional ByVal Seg As GalneVex.Custom.ExchSegment = -1) As DataRow()
+    Function LookupCashScrips(ByVal sSearchString As String, Optional ByVal Seg As GalneVex.Custom.ExchSegment = ExchSegment.None) As DataRow()
         LookupCashScrips = New DataRow() {}
         Try
             Dim dt As DataTable
-            If Seg = -1 Then
+            If Seg = ExchSegment.None Then
                 dt = m_dt(ExchSegment.NSECash).Copy()
                 dt.Merge(m_dt(ExchSegment.BSECash))
             Else

@@ -372,7 +372,7 @@ Partial Public Class clsScripMaster
     Public Function GetUnderlyings(ByVal Segment As GalneVex.Custom.ExchSegment, Optional ByVal bAddItemALL As Boolean = False) As String()
         Try
             ' -1 means no segment is selected and yields an empty list without touching the cache.
-            If Segment = -1 Then Return New String() {}
+            If Segment = ExchSegment.None Then Return New String() {}
             ' Names are cached per segment. The cache entry is dropped whenever that segment's
             ' table is rebuilt, so the list is reloaded on the next request.
             If Not m_htUnderlyings.Contains(Segment) Then
@@ -427,7 +427,7 @@ Partial Public Class clsScripMaster
 
     Public Function GetUnderlyingsDX(ByVal Segment As GalneVex.Custom.ExchSegment, Optional ByVal bAddItemALL As Boolean = False) As DevExpress.XtraEditors.Controls.ImageComboBoxItem()
         Try
-            If Segment = -1 Then Return New DevExpress.XtraEditors.Controls.ImageComboBoxItem() {}
+            If Segment = ExchSegment.None Then Return New DevExpress.XtraEditors.Controls.ImageComboBoxItem() {}
             ' This list is always built from GetFilteredData, even when m_bSQLite is set. It is
             ' cached separately from the plain string list.
             If Not m_htUnderlyingsDX.Contains(Segment) Then

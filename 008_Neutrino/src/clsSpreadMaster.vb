@@ -249,7 +249,7 @@ Public Class clsSpreadMaster
     Public Function GetUnderlyings(ByVal Segment As ExchSegment, Optional ByVal bAddItemALL As Boolean = False) As String()
         Try
             ' A segment of -1 means no segment was chosen, and an empty list is returned.
-            If Segment = -1 Then Return New String() {}
+            If Segment = ExchSegment.None Then Return New String() {}
             ' Underlyings are cached per segment on first request. This method only adds entries
             ' and never refreshes them, so later changes to the segment table do not show here. A
             ' segment with no rows is not cached and is queried again next time.
