@@ -211,14 +211,14 @@ Partial Public Class MDINeutrino
     End Function
 
     ''' <summary>
-    ''' RepType -1, the default, opens the combined report through ShowNPTrdOrd. Every other type
+    ''' RepType All (-1), the default, opens the combined report through ShowNPTrdOrd. Every other type
     ''' has its own cached window and name. Spread orders open only when AllowSpread is set, and an
     ''' unmatched type opens nothing.
     ''' </summary>
-    Private Sub OpenReportWindow(ByVal rect As Rectangle, Optional ByVal iToken As UInt32 = 0, Optional ByVal RepType As eRepType = -1)
+    Private Sub OpenReportWindow(ByVal rect As Rectangle, Optional ByVal iToken As UInt32 = 0, Optional ByVal RepType As eRepType = eRepType.All)
         Try
 
-            If RepType = -1 Then
+            If RepType = eRepType.All Then
                 If (g_objFrmReport Is Nothing) OrElse (g_objFrmReport.IsDisposed) Then
                     g_objFrmReport = New frmReport(rect, "g_objFrmReport")
                 End If

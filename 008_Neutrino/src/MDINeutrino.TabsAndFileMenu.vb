@@ -469,7 +469,7 @@ Partial Public Class MDINeutrino
 
             OpenMarketWatch(rMarketWatch, Nothing, "", True, "", 0, False, True)
             OpenMarginRep(Me, rMarginRep)
-            OpenReportWindow(rReports, 0, CType(-1, GalneVex.Custom.eRepType))
+            OpenReportWindow(rReports, 0, GalneVex.Custom.eRepType.All)
 
         Catch ex As Exception
             ErrorLog(ex)

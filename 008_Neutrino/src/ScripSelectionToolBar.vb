@@ -1439,7 +1439,7 @@ Public Class ScripSelectionToolBar
     ''' gBrokerRights.AllowSpread is set.
     ''' </summary>
     Private Sub OpenReportWindow(ByVal rect As Rectangle, Optional ByVal iToken As UInt32 = 0, _
-                                 Optional ByVal RepType As eRepType = -1)
+                                 Optional ByVal RepType As eRepType = eRepType.All)
         Dim wfrmReport As frmReport
 
         Try
