@@ -26,9 +26,9 @@ Public Class TimerPlus
 
 #Region " new "
     ' initialize the timer & the needed properties 
-    Public Sub New(ByVal callback__1 As System.Threading.TimerCallback, ByVal state As Object, ByVal dueTime As Integer, ByVal period As Integer)
+    Public Sub New(ByVal realCallback As System.Threading.TimerCallback, ByVal state As Object, ByVal dueTime As Integer, ByVal period As Integer)
         ' keep the real callback to call it in Callback() 
-        m_realCallback = callback__1
+        m_realCallback = realCallback
 
         m_period = period
         m_dueTime = dueTime

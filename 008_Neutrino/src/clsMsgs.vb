@@ -208,12 +208,12 @@ Public Class clsMsgs
 
                 sTemp = sTemp.Replace("<<Seg>>", GetSegment(dr("Exch").ToString, dr("ExchType").ToString).ToString)
             Else
-                Dim x As New clsFileIO
-                x.WriteToFile(Application.StartupPath & "\logs\ConfMsgsErr.txt", _
+                Dim objFileIO As New clsFileIO
+                objFileIO.WriteToFile(Application.StartupPath & "\logs\ConfMsgsErr.txt", _
                                "Record not found for order with LOI:" & stRecd.LocalOrderID & _
                                ", BOI:" & stRecd.BrokerOrderID & _
                                ", status=" & stRecd.Status, False)
-                x = Nothing
+                objFileIO = Nothing
                 ' With no order row the template is dropped, so the result is empty. When a broker
                 ' order ID is known, the result is only ". BrokerOrderID is" and the ID. The miss
                 ' is written to ConfMsgsErr.txt in the logs folder under the startup path.
@@ -560,12 +560,12 @@ Public Class clsMsgs
                 sTemp = sTemp.Replace("<<Leg2Scrip>>", g_objScripMaster.GetSymbol(Conv2UInt(dr(0)("Leg2ScripCode")), "L"))
                 sTemp = sTemp.Replace("<<Seg>>", GetSegment(dr(0)("Exch").ToString, dr(0)("ExchType").ToString).ToString)
             Else
-                Dim x As New clsFileIO
-                x.WriteToFile(Application.StartupPath & "\logs\ConfMsgsErr.txt", _
+                Dim objFileIO As New clsFileIO
+                objFileIO.WriteToFile(Application.StartupPath & "\logs\ConfMsgsErr.txt", _
                                "Record not found for order with LOI:" & stRecd.LocalOrderID & _
                                ", BOI:" & stRecd.BrokerOrderID & _
                                ", status=" & stRecd.Status, False)
-                x = Nothing
+                objFileIO = Nothing
             End If
             sTemp = sTemp.Replace("<<Action>>", GetAction(MsgCd, stRecd.Status, stRecd.Msg))
             sTemp = sTemp.Replace("<<PriceUnit>>", "")
@@ -1321,12 +1321,12 @@ Public Class clsMsgs
                 sTemp = sTemp.Replace("<<Seg>>", GetSegment(drTrades(0)("Exch").ToString, drTrades(0)("ExchType").ToString).ToString)
                 sTemp = sTemp.Replace("<<TRDID>>", drTrades(0)("ExchTradeID").ToString)
             Else
-                Dim x As New clsFileIO
-                x.WriteToFile(Application.StartupPath & "\logs\ConfMsgsErr.txt", _
+                Dim objFileIO As New clsFileIO
+                objFileIO.WriteToFile(Application.StartupPath & "\logs\ConfMsgsErr.txt", _
                                "Record not found for order with LOI:" & stRecd.LocalTradeID & _
                                ", BOI:" & stRecd.BrokerTradeID & _
                                ", status=" & stRecd.Status, False)
-                x = Nothing
+                objFileIO = Nothing
             End If
             sTemp = sTemp.Replace("<<Action>>", GetAction(MsgCd, stRecd.Status, stRecd.Msg))
             sTemp = sTemp.Replace("<<PriceUnit>>", "")

@@ -25,13 +25,13 @@ Public Class clsPopSPDOrdBook
 
                     g_objSpdOrderBook.Add(stOrderRep.Data(i).ClientCode, stOrderRep.Data(i))
 
-                    Dim xx As Integer = y * 15 + i
+                    Dim iProgress As Integer = y * 15 + i
 
                     If Not g_objFrmReport Is Nothing AndAlso Not g_objFrmReport.IsDisposed Then
-                        g_objFrmReport.UpdProgress(custom.eRepType.SPDOrderBook, xx)
+                        g_objFrmReport.UpdProgress(custom.eRepType.SPDOrderBook, iProgress)
                     End If
                     If Not g_objFrmSPDOrdBook Is Nothing AndAlso Not g_objFrmSPDOrdBook.IsDisposed Then
-                        g_objFrmSPDOrdBook.UpdProgress(custom.eRepType.SPDOrderBook, xx)
+                        g_objFrmSPDOrdBook.UpdProgress(custom.eRepType.SPDOrderBook, iProgress)
                     End If
                 Next
             Next
