@@ -460,13 +460,13 @@ Partial Public Class MDINeutrino
     ''' </summary>
     Private Sub Splitter1_MouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Splitter1.MouseDoubleClick
         Try
-            Dim sSprtPosn As Integer = Splitter1.SplitPosition
+            Dim iSprtPosn As Integer = Splitter1.SplitPosition
             If IsNothing(Splitter1.Tag) Then
                 Splitter1.SplitPosition = 21
             Else
                 Splitter1.SplitPosition = CInt(Splitter1.Tag)
             End If
-            Splitter1.Tag = sSprtPosn
+            Splitter1.Tag = iSprtPosn
         Catch ex As Exception
             ErrorLog(ex)
         End Try

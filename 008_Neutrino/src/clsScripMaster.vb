@@ -192,20 +192,20 @@ Partial Public Class clsScripMaster
                                                         InstType2CPTypeNew(Conv2Str(dr("CPType")))), _
                         dt As Date = SecondsFrom1980ToDt(Conv2Int(dr("expiry"))), _
                         sExpiry As String = dt.ToString("ddMMMyy"), sNewNameExpiry As String = String.Format("{0}_{1}", sNameExpiry, sExpiry)
-                    Dim iStrikePrice As Single = Conv2Sng(dr("strikeprice"))
+                    Dim sngStrikePrice As Single = Conv2Sng(dr("strikeprice"))
 
                     If htStrikePrice.Contains(sNewNameExpiry) Then
                         'Underlying and call/put type and expiry exists. Check for the strike price.
                         Dim aStrikePrices() As Single = htStrikePrice(sNewNameExpiry)
                         ' IndexOf on Single needs exact equality, so strikes that differ only by
                         ' rounding are kept as separate entries.
-                        If Array.IndexOf(aStrikePrices, iStrikePrice) = -1 Then
+                        If Array.IndexOf(aStrikePrices, sngStrikePrice) = -1 Then
                             ReDim Preserve aStrikePrices(aStrikePrices.Length)
-                            aStrikePrices(aStrikePrices.Length - 1) = iStrikePrice
+                            aStrikePrices(aStrikePrices.Length - 1) = sngStrikePrice
                             htStrikePrice(sNewNameExpiry) = aStrikePrices      'Update the array with new strike price
                         End If
                     Else    'No underlying, call/put type and expiry
-                        Dim aStrikePrices() As Single = {iStrikePrice}
+                        Dim aStrikePrices() As Single = {sngStrikePrice}
                         htStrikePrice.Add(sNewNameExpiry, aStrikePrices)
                     End If
                 Next
@@ -285,18 +285,18 @@ Partial Public Class clsScripMaster
                                                     InstType2CPTypeNew(Conv2Str(dr("CPType"))))
                 Dim dt As Date = secs2dt(iExpiry), _
                     sExpiry As String = dt.ToString("ddMMMyy"), sNameExpiry As String = String.Format("{0}_{1}", sName, sExpiry)
-                Dim iStrikePrice As Single = Conv2Sng(dr("strikeprice"))
+                Dim sngStrikePrice As Single = Conv2Sng(dr("strikeprice"))
 
                 If htStrikePrice.Contains(sNameExpiry) Then
                     'Underlying and call/put type and expiry exists. Check for the strike price.
                     Dim aStrikePrices() As Single = htStrikePrice(sNameExpiry)
-                    If Array.IndexOf(aStrikePrices, iStrikePrice) = -1 Then
+                    If Array.IndexOf(aStrikePrices, sngStrikePrice) = -1 Then
                         ReDim Preserve aStrikePrices(aStrikePrices.Length)
-                        aStrikePrices(aStrikePrices.Length - 1) = iStrikePrice
+                        aStrikePrices(aStrikePrices.Length - 1) = sngStrikePrice
                         htStrikePrice(sNameExpiry) = aStrikePrices      'Update the array with new strike price
                     End If
                 Else    'No underlying, call/put type and expiry
-                    Dim aStrikePrices() As Single = {iStrikePrice}
+                    Dim aStrikePrices() As Single = {sngStrikePrice}
                     htStrikePrice.Add(sNameExpiry, aStrikePrices)
                 End If
             Next
