@@ -555,7 +555,7 @@ Public Class ScripSelectionToolBar
 
             If m_stSSTBVal.Symbol <> sNewScrip Then
                 OnNSEScripEditValueChanged(sNewScrip)
-                iToken = g_objScripMaster.GetToken("N", Conv2Str(sNewScrip), Conv2Str(beiSeries.EditValue))
+                iToken = g_objScripMaster.GetToken("N", sNewScrip, Conv2Str(beiSeries.EditValue))
                 m_stSSTBVal.Symbol = sNewScrip
                 m_iToken = iToken
                 RaiseEvent OnScripSelected(iToken)
@@ -1093,7 +1093,7 @@ Public Class ScripSelectionToolBar
         Try
 
             If ricmbSeries.Items.Count > 0 Then ricmbSeries.Items.Clear()
-            ricmbSeries.Items.AddRange(g_oSMOld.GetSeriesDX("N", Conv2Str(sNSEScrip)))
+            ricmbSeries.Items.AddRange(g_oSMOld.GetSeriesDX("N", sNSEScrip))
 
             If ricmbSeries.Items.IndexOf("EQ") = -1 Then
                 beiSeries.EditValue = DirectCast(ricmbSeries.Items(0), ComboBoxItem).Value
@@ -1279,7 +1279,7 @@ Public Class ScripSelectionToolBar
             If IsNumeric(sNewScrip) Then
                 iToken = Conv2UInt(sNewScrip)
             Else
-                iToken = g_objScripMaster.GetToken("B", Conv2Str(sNewScrip), "")
+                iToken = g_objScripMaster.GetToken("B", sNewScrip, "")
             End If
 
             Return iToken
