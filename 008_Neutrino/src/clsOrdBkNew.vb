@@ -1593,7 +1593,6 @@ Public Class clsOrdBkNew
         Dim dt As DataTable
         Dim dr As DataRow
         Dim sSQL As String
-        Dim iMinOT As Integer
 
         Try
 
@@ -1603,8 +1602,7 @@ Public Class clsOrdBkNew
                 dr = dt.Rows(0)
                 Dim BOT As Integer = Conv2Int(dr("BOT"))
                 Dim EOT As Integer = Conv2Int(dr("EOT"))
-                iMinOT = Math.Min(BOT, EOT)
-                Return iMinOT
+                Return Math.Min(BOT, EOT)
             End If
 
         Catch Ex As Exception

@@ -1284,11 +1284,9 @@ Edn:
     End Sub
     Public Function GetAllPendingOrders() As DataRow()
         Try
-            Dim dr() As DataRow
             Dim sFilter As String
             sFilter = "Status='Placed' OR Status='Partly Executed' OR Status='Modified' OR Status='Placed' OR Status='StopLoss Triggered' OR Status='Sent to Exchange'"
-            dr = dt.Select(sFilter)
-            Return dr
+            Return dt.Select(sFilter)
         Catch ex As Exception
             ErrorLog(ex)
             Return {}
@@ -1296,10 +1294,8 @@ Edn:
     End Function
     Public Function GetAllOrdersPendingConf() As DataRow()
         Try
-            Dim dr() As DataRow
             Dim sFilter As String = "Status='Sent to Broker' OR Status='Received by Broker' OR Status='Sent to ExchConn' OR Status='Sent to Exchange'"
-            dr = dt.Select(sFilter)
-            Return dr
+            Return dt.Select(sFilter)
         Catch ex As Exception
             ErrorLog(ex)
             Return {}
@@ -1338,11 +1334,9 @@ Edn:
     End Function
     Public Function GetPendingOrdersByPrice(ByVal sngRate As Single) As DataRow()
         Try
-            Dim dr() As DataRow
             Dim sFilter As String
             sFilter = "(Status='Placed' OR Status='Partly Executed' OR Status='Modified' OR Status='Placed' OR Status='StopLoss Triggered') and Rate=" & sngRate.ToString(Globalization.CultureInfo.InvariantCulture)
-            dr = dt.Select(sFilter)
-            Return dr
+            Return dt.Select(sFilter)
         Catch ex As Exception
             ErrorLog(ex)
             Return {}
@@ -1424,9 +1418,7 @@ Edn:
             iBOT = SecondsFrom1980(Date1Secs)
             Dim Date2Secs As Date = Conv2Date(dt.Compute("Max(LastExchTime)", String.Empty))
             iEOT = SecondsFrom1980(Date2Secs)
-            Dim iRetVal As Integer
-            iRetVal = Math.Min(iBOT, iEOT)
-            Return iRetVal
+            Return Math.Min(iBOT, iEOT)
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -1109,15 +1109,13 @@ Public Class clsSpdOrderBook
 
     Public Function GetAllPendingOrders() As DataRow()
         Try
-            Dim drows() As DataRow
             Dim sFilter As String
 
 
             ' Sent to Exchange counts as pending here, unlike the price lookup below.
             sFilter = "Status='Placed' OR Status='Partly Executed' OR Status='Modified' OR Status='Placed' OR Status='StopLoss Triggered' OR Status='Sent to Exchange'"
 
-            drows = dt.Select(sFilter)
-            Return drows
+            Return dt.Select(sFilter)
         Catch ex As Exception
             ErrorLog(ex)
             Return New DataRow() {}
@@ -1129,12 +1127,10 @@ Public Class clsSpdOrderBook
     ''' </summary>
     Public Function GetAllOrdersPendingConf() As DataRow()
         Try
-            Dim drows() As DataRow
             Dim sFilter As String
 
             sFilter = "Status='Sent to Broker' OR Status='Received by Broker' OR Status='Sent to ExchConn' OR Status='Sent to Exchange'"
-            drows = dt.Select(sFilter)
-            Return drows
+            Return dt.Select(sFilter)
         Catch ex As Exception
             ErrorLog(ex)
             Return New DataRow() {}
@@ -1178,13 +1174,11 @@ Public Class clsSpdOrderBook
     Public Function GetPendingOrdersByPrice(ByVal sngRate As Single) As DataRow()
 
         Try
-            Dim drows() As DataRow
             Dim sFilter As String
 
             sFilter = "(Status='Placed' OR Status='Partly Executed' OR Status='Modified' OR Status='Placed' OR Status='StopLoss Triggered') and Rate=" & sngRate
 
-            drows = dt.Select(sFilter)
-            Return drows
+            Return dt.Select(sFilter)
         Catch ex As Exception
             ErrorLog(ex)
             Return New DataRow() {}
@@ -1243,7 +1237,6 @@ Public Class clsSpdOrderBook
     ''' </summary>
     Public Function GetOrderPrice(ByVal sIMOrdID As String) As Single
         Try
-            Dim sngRate As Single
             Dim drows() As DataRow
             Dim sFilter As String
 
@@ -1251,8 +1244,7 @@ Public Class clsSpdOrderBook
 
             drows = dt.Select(sFilter)
             If drows.Length > 0 Then
-                sngRate = drows(0).Item("Rate")
-                Return sngRate
+                Return drows(0).Item("Rate")
             End If
         Catch ex As Exception
             ErrorLog(ex)

@@ -41,11 +41,9 @@ Public Class clsSysTime
 	End Function
 
 	Public Function SystemTime2Date(ByVal st As SYSTEMTIME) As Date
-		Dim dtTmp As Date
 
 		Try
-            dtTmp = New DateTime(st.Year, st.Month, st.Day, st.Hour, st.Minute, st.Second, st.Milliseconds)
-            Return dtTmp
+            Return New DateTime(st.Year, st.Month, st.Day, st.Hour, st.Minute, st.Second, st.Milliseconds)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
