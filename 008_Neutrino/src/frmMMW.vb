@@ -233,7 +233,7 @@ Public Class frmMMW
 
     Private Sub cfgMMW_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles cfgMMW.DoubleClick
         Try
-            Dim HitCell As C1.Win.C1FlexGrid.HitTestInfo = CType(cfgMMW, C1.Win.C1FlexGrid.C1FlexGrid).HitTest(cfgMMW.PointToClient(Cursor.Position))
+            Dim HitCell As C1.Win.C1FlexGrid.HitTestInfo = cfgMMW.HitTest(cfgMMW.PointToClient(Cursor.Position))
             Dim objFrm As frmSelScrip
             Dim frm As frmMMWParams
             Dim objMM As clsMktMkg

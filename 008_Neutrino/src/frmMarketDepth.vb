@@ -546,7 +546,7 @@ Public Class frmMarketDepth
                     End If
                 End If
                 If sInstType <> "" Then
-                    Dim saNewExpiry() As String = g_objScripMaster.GetExpiries(CType(iSegment, ExchSegment), sUnderlying, sInstType, False)
+                    Dim saNewExpiry() As String = g_objScripMaster.GetExpiries(iSegment, sUnderlying, sInstType, False)
                     ' The old expiries are cleared as soon as a new list is fetched, even when it
                     ' is empty.
                     If tscExpiry.Items.Count > 0 Then

@@ -121,7 +121,7 @@ Partial Public Class frmOrder
                     Dim csAutocomplete As New AutoCompleteStringCollection()
                     csAutocomplete.AddRange(strAutocomplete)
 
-                    CType(txtClientCode, TextBox).AutoCompleteCustomSource = csAutocomplete
+                    txtClientCode.AutoCompleteCustomSource = csAutocomplete
                 End If
             End If
         Catch ex As Exception

@@ -38,7 +38,7 @@ Partial Public Class frmReport
 
             With cfgOrders
                 For i As Integer = cfgOrders.Rows.Fixed To cfgOrders.Rows.Count - 1
-                    If CBool(cfgOrders.Rows(i).Visible) = True Then
+                    If cfgOrders.Rows(i).Visible = True Then
                         ' Setting Row moves the grid cursor as a side effect of refreshing the
                         ' buttons.
                         cfgOrders.Row = i
@@ -69,7 +69,7 @@ Partial Public Class frmReport
 
             With cfgSpdOrders
                 For i As Integer = cfgSpdOrders.Rows.Fixed To cfgSpdOrders.Rows.Count - 1
-                    If CBool(cfgSpdOrders.Rows(i).Visible) = True Then
+                    If cfgSpdOrders.Rows(i).Visible = True Then
                         cfgSpdOrders.Row = i
 
                         Dim eSegment As Custom.ExchSegment = Custom.GetSegment(Conv2Str(cfgSpdOrders(i, cSegment)))
@@ -139,7 +139,7 @@ Partial Public Class frmReport
             For i As Integer = cfg.Rows.Fixed To cfg.Rows.Count - 1
                 grRow = cfg.Rows(i)
 
-                If CBool(grRow.Visible) = True Then
+                If grRow.Visible = True Then
                     oAddOrd = If(TypeOf grRow.UserData Is Custom.SPDOrderRequest, Leg1Order(grRow.UserData), nz(grRow.UserData, CType(Nothing, Custom.OrderRequest)))
                     dDtEnt = Now
                     dr = g_objScripMaster.GetScripData(oAddOrd.Token)
@@ -203,7 +203,7 @@ Partial Public Class frmReport
             With cfgTrades
                 For i As Integer = .Rows.Fixed To .Rows.Count - 1
                     grRow = .Rows(i)
-                    If CBool(grRow.Visible) = True Then
+                    If grRow.Visible = True Then
                         oTC = nz(grRow.UserData, CType(Nothing, Custom.TradeConf))
                         ' Rows with token 0 are skipped before the scrip lookup.
                         If oTC.Token = 0 Then Continue For
@@ -272,7 +272,7 @@ Partial Public Class frmReport
             Else
                 ' Rows that are neither buy nor sell keep their current back colour, possibly
                 ' lightened, but still get white text.
-                irgb = CType(cfg.Rows(iRow).Style.BackColor, Color)
+                irgb = cfg.Rows(iRow).Style.BackColor
                 If AppID = Custom.eAppID.PeakZN OrElse AppID = Custom.eAppID.EMSTrader Then
                     irgb = GetLighterShade(irgb, 0.2)
                 End If

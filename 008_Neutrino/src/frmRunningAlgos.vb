@@ -446,7 +446,7 @@ Public Class frmRunningAlgos
     ''' </summary>
     Public Sub UpdatePL(ByVal iStratID As Integer, ByVal sngPL As Single)
         Try
-            Dim iIndex As Integer = cfgAlgos.FindRow(CType(iStratID, Int32), cfgAlgos.Rows.Fixed, cfgAlgos.Cols(cSTRATID).Index, True)
+            Dim iIndex As Integer = cfgAlgos.FindRow(iStratID, cfgAlgos.Rows.Fixed, cfgAlgos.Cols(cSTRATID).Index, True)
             If iIndex <> -1 Then cfgAlgos(iIndex, cPROFLOSS) = sngPL
         Catch ex As Exception : ClassLibrary.mdlCommon.ErrorLog(ex) : End Try
     End Sub

@@ -502,8 +502,8 @@ Partial Public Class frmSpreadMW
 
                         ' Update High, Low, Open & Previous Close
                         g_Seg = stMW.Segment
-                        UpdateNDisplay(gr, cHIGH, CType(stMW.High, Single), g_Seg)
-                        UpdateNDisplay(gr, cLOW, CType(stMW.Low, Single), g_Seg)
+                        UpdateNDisplay(gr, cHIGH, stMW.High, g_Seg)
+                        UpdateNDisplay(gr, cLOW, stMW.Low, g_Seg)
                         Display(gr.Index, cfgMarketWatch.Cols.Item(cOPEN).Index, stMW.OpenRate, g_Seg)
                         Display(gr.Index, cfgMarketWatch.Cols.Item("PClose").Index, stMW.PClose, g_Seg)
 
@@ -514,18 +514,18 @@ Partial Public Class frmSpreadMW
                         iInd = cfgMarketWatch.Cols.IndexOf(cINDICATOR)
                         If iInd <> -1 Then
                             Dim imgOld As Image = cfgMarketWatch.GetCellImage(iRow, iInd)
-                            cfgMarketWatch.SetCellImage(iRow, iInd, getIconMW(sngLastRate, CType(stMW.LastRate, Single)))
+                            cfgMarketWatch.SetCellImage(iRow, iInd, getIconMW(sngLastRate, stMW.LastRate))
                             If imgOld IsNot Nothing Then imgOld.Dispose()
                         End If
 
                         ' Update the Last Rate Column and Apply Formatting...
-                        UpdateNDisplay(gr, cLASTRATE, CType(stMW.LastRate, Single), g_Seg)
+                        UpdateNDisplay(gr, cLASTRATE, stMW.LastRate, g_Seg)
 
                         ' Update the BackGround Color with the Change in LTP
                         If gblPref.ApplyStyle2Symbol Then
                             ' The symbol cell is coloured by last rate against previous close, not
                             ' against the prior tick.
-                            cfgMarketWatch.SetCellStyle(gr.Index, cfgMarketWatch.Cols.Item(cSPDSYMBOL).Index, GetCellStyle(stMW.PClose, CType(stMW.LastRate, Single), CType(-1, Custom.ExchSegment)))
+                            cfgMarketWatch.SetCellStyle(gr.Index, cfgMarketWatch.Cols.Item(cSPDSYMBOL).Index, GetCellStyle(stMW.PClose, stMW.LastRate, CType(-1, Custom.ExchSegment)))
                         End If
 
                         ' Update Total Quantity

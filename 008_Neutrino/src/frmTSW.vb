@@ -144,7 +144,7 @@ Public Class frmTSW
         Try
             Dim btn As Button = DirectCast(sender, Button)
             Dim hBtn As HostedButton = DirectCast(btn.Tag, HostedButton)
-            Dim row As C1.Win.C1FlexGrid.Row = DirectCast(hBtn.Row, C1.Win.C1FlexGrid.Row)
+            Dim row As C1.Win.C1FlexGrid.Row = hBtn.Row
             Dim objTS As clsTickStrat = DirectCast(row(cPARAMS), clsTickStrat)
 
             If hBtn.Caption.ToUpper = cPAUSE.ToUpper Then
@@ -187,7 +187,7 @@ Public Class frmTSW
         Try
             Dim btn As Button = DirectCast(sender, Button)
             Dim hBtn As HostedButton = DirectCast(btn.Tag, HostedButton)
-            Dim row As C1.Win.C1FlexGrid.Row = DirectCast(hBtn.Row, C1.Win.C1FlexGrid.Row)
+            Dim row As C1.Win.C1FlexGrid.Row = hBtn.Row
 
 
         Catch ex As Exception
@@ -204,7 +204,7 @@ Public Class frmTSW
         Try
             Dim btn As Button = DirectCast(sender, Button)
             Dim hBtn As HostedButton = DirectCast(btn.Tag, HostedButton)
-            Dim row As C1.Win.C1FlexGrid.Row = DirectCast(hBtn.Row, C1.Win.C1FlexGrid.Row)
+            Dim row As C1.Win.C1FlexGrid.Row = hBtn.Row
             Dim objTS As clsTickStrat = DirectCast(row(cPARAMS), clsTickStrat)
 
             ' The caption is compared without regard to case.
