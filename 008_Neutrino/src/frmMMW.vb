@@ -262,7 +262,7 @@ Public Class frmMMW
                     With objFrm
                         .SegPermitNone()
                         .MCX = True
-                        .Segment = 4
+                        .Segment = ExchSegment.MCXComm
 
                         AddHandler objFrm.AddScrip, AddressOf OnAddMCXScrip
 
@@ -288,7 +288,7 @@ Public Class frmMMW
 
                         .MCX = False
 
-                        .Segment = 6
+                        .Segment = ExchSegment.NCDEXComm
 
                         AddHandler objFrm.AddScrip, AddressOf OnAddNCDEXScrip
 

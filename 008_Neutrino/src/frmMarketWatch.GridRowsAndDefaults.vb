@@ -210,7 +210,7 @@ Partial Public Class frmMarketWatch
         End Try
     End Sub
 
-    Private Function GetCellStyle(ByVal OldValue As Double, ByVal NewValue As Double, Optional ByVal Seg As GalneVex.Custom.ExchSegment = -1) As C1.Win.C1FlexGrid.CellStyle
+    Private Function GetCellStyle(ByVal OldValue As Double, ByVal NewValue As Double, Optional ByVal Seg As GalneVex.Custom.ExchSegment = GalneVex.Custom.ExchSegment.None) As C1.Win.C1FlexGrid.CellStyle
         ' Only NONMAG and NSUOPT use the m_*StyleCurr styles. Every other segment uses the grid
         ' settings styles.
         Dim bIsBSE As Boolean = Seg = ExchSegment.NONMAG Or Seg = ExchSegment.NSECurr

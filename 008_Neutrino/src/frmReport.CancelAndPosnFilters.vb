@@ -178,7 +178,7 @@ Partial Public Class frmReport
             Dim r As Rectangle
             ' -1 is handled as including the order book, so the regular orders grid is used. Any
             ' other report type reads the spread grid and takes the segment from leg 1's token.
-            If m_RepType = -1 OrElse m_RepType = Custom.eRepType.OrderBook Then
+            If m_RepType = Custom.eRepType.All OrElse m_RepType = Custom.eRepType.OrderBook Then
                 row = cfgOrders.Rows(cfgOrders.Row)
                 Segment = g_objScripMaster.GetSegment(Conv2UInt(row(cToken)))
             Else
@@ -226,7 +226,7 @@ Partial Public Class frmReport
     Private Sub CancelSelected()
         Try
             ' In the spread order book view nothing is cancelled here.
-            If m_RepType = -1 OrElse m_RepType = Custom.eRepType.OrderBook Then
+            If m_RepType = Custom.eRepType.All OrElse m_RepType = Custom.eRepType.OrderBook Then
                 ' Starting at Rows.Fixed skips the header rows.
                 For loopIndex As Integer = cfgOrders.Rows.Fixed To cfgOrders.Rows.Count - 1
                     Dim row As C1.Win.C1FlexGrid.Row = cfgOrders.Rows(loopIndex)
@@ -247,7 +247,7 @@ Partial Public Class frmReport
 
     Private Sub CancelAll()
         Try
-            If m_RepType = -1 OrElse m_RepType = Custom.eRepType.OrderBook Then
+            If m_RepType = Custom.eRepType.All OrElse m_RepType = Custom.eRepType.OrderBook Then
                 For loopIndex As Integer = cfgOrders.Rows.Fixed To cfgOrders.Rows.Count - 1
                     Dim row As C1.Win.C1FlexGrid.Row = cfgOrders.Rows(loopIndex)
                     If row.Visible = True Then
@@ -307,7 +307,7 @@ Partial Public Class frmReport
 
             ' Bind instrsymbol only for netposn mode
 
-            If m_RepType = -1 OrElse m_RepType = Custom.eRepType.NetPosn Then
+            If m_RepType = Custom.eRepType.All OrElse m_RepType = Custom.eRepType.NetPosn Then
                 Dim lstInstSymbol As New ArrayList
                 Dim colInstSymbol(-1) As clsValDescPair
                 ' While the user is in the symbol box its list is not rebuilt, so the typed or
@@ -400,7 +400,7 @@ Partial Public Class frmReport
     Private Sub ApplyFilter2TradesGrid()
 
         Try
-            If m_RepType = -1 Then
+            If m_RepType = Custom.eRepType.All Then
 
                 Dim TradesCount As Integer = 0
                 ' With no data rows below the fixed header rows, no filtering is done and the

@@ -9,7 +9,7 @@ Partial Public Class frmReport
     'Filter the fg Order Grid to Show/Hide rows conforming to the selected Segment,Token & Status criteria
     Private Sub ApplyFilter2OrdersGrid()
         Try
-            If m_RepType = -1 Then
+            If m_RepType = eRepType.All Then
                 Dim iCount As Integer = 0
                 ' With no net-position data rows, the label still shows 0 Orders.
                 If cfgNetPosn.Rows.Count > cfgNetPosn.Rows.Fixed Then
@@ -45,7 +45,7 @@ Partial Public Class frmReport
                 lblCount.Text = iCount.ToString & " Orders"
                 ShowOrdSumm()
 
-            ElseIf m_RepType = -1 OrElse m_RepType = 0 Then
+            ElseIf m_RepType = eRepType.All OrElse m_RepType = eRepType.OrderBook Then
                 ShowOrders()
                 ShowOrdSumm()
             End If

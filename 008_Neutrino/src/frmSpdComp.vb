@@ -266,7 +266,7 @@ Public Class frmSpdComp : Inherits Form
     ''' Seg defaults to -1, and index updates pass 0. Only currency segments get the four-decimal
     ''' styles; everything else uses the shared grid styles.
     ''' </summary>
-    Private Function GetCellStyle(ByVal OldValue As Double, ByVal NewValue As Double, Optional ByVal Seg As ExchSegment = -1) As CellStyle
+    Private Function GetCellStyle(ByVal OldValue As Double, ByVal NewValue As Double, Optional ByVal Seg As ExchSegment = ExchSegment.None) As CellStyle
 
         Dim b As Boolean
         Select Case Seg

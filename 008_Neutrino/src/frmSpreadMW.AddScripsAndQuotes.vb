@@ -525,7 +525,7 @@ Partial Public Class frmSpreadMW
                         If gblPref.ApplyStyle2Symbol Then
                             ' The symbol cell is coloured by last rate against previous close, not
                             ' against the prior tick.
-                            cfgMarketWatch.SetCellStyle(gr.Index, cfgMarketWatch.Cols.Item(cSPDSYMBOL).Index, GetCellStyle(stMW.PClose, stMW.LastRate, CType(-1, Custom.ExchSegment)))
+                            cfgMarketWatch.SetCellStyle(gr.Index, cfgMarketWatch.Cols.Item(cSPDSYMBOL).Index, GetCellStyle(stMW.PClose, stMW.LastRate, Custom.ExchSegment.None))
                         End If
 
                         ' Update Total Quantity

@@ -1078,21 +1078,21 @@ Public Class frmTSW
                     Dim objTS As clsTickStrat = DirectCast(row(cPARAMS), clsTickStrat)
                     Dim ltime As Int32 = stExchConf._ExchOrderTime
                     If stExchConf.ReqType = GalneVex.Custom.eRequestType.Place Then
-                        ' For place and modify, MsgCd 1105 goes to the success handler and 1106 to
+                        ' For place and modify, MsgCd ExchConf goes to the success handler and ExchRej to
                         ' the exchange-reject handler. Any other code is ignored.
-                        If MsgCd = 1105 Then
+                        If MsgCd = GalneVex.Custom.MessageCodes.ExchConf Then
                             ' -1 stands in the local order ID position for exchange confirmations.
                             objTS.OnPlaceSuccess(stExchConf.OrderType, -1, stExchConf.BrokerOrderID, _
                                                 stExchConf.ExchOrderID.ToString, ltime)
-                        ElseIf MsgCd = 1106 Then
+                        ElseIf MsgCd = GalneVex.Custom.MessageCodes.ExchRej Then
                             objTS.OnPlaceRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, _
                                                 stExchConf.ExchOrderID.ToString, ltime)
                         End If
                     ElseIf stExchConf.ReqType = GalneVex.Custom.eRequestType.Modify Then
-                        If MsgCd = 1105 Then
+                        If MsgCd = GalneVex.Custom.MessageCodes.ExchConf Then
                             objTS.OnModifySuccess(stExchConf.OrderType, -1, stExchConf.BrokerOrderID, _
                                                 stExchConf.ExchOrderID.ToString, ltime)
-                        ElseIf MsgCd = 1106 Then
+                        ElseIf MsgCd = GalneVex.Custom.MessageCodes.ExchRej Then
                             objTS.OnModifyRejectByExch(stExchConf.OrderType, stExchConf.BrokerOrderID, _
                                                 stExchConf.ExchOrderID.ToString, ltime)
                         End If
