@@ -211,15 +211,15 @@ Partial Public Class frmMarketWatch
     End Sub
 
     Private Function GetCellStyle(ByVal OldValue As Double, ByVal NewValue As Double, Optional ByVal Seg As GalneVex.Custom.ExchSegment = GalneVex.Custom.ExchSegment.None) As C1.Win.C1FlexGrid.CellStyle
-        ' Only NONMAG and NSUOPT use the m_*StyleCurr styles. Every other segment uses the grid
+        ' Only NONMAG and NSECurr use the m_*StyleCurr styles. Every other segment uses the grid
         ' settings styles.
-        Dim bIsBSE As Boolean = Seg = ExchSegment.NONMAG Or Seg = ExchSegment.NSECurr
+        Dim bCurr As Boolean = Seg = ExchSegment.NONMAG Or Seg = ExchSegment.NSECurr
         If NewValue > OldValue Then
-            If bIsBSE Then Return m_UpStyleCurr Else Return m_objGS.UpStyle
+            If bCurr Then Return m_UpStyleCurr Else Return m_objGS.UpStyle
         ElseIf NewValue < OldValue Then
-            If bIsBSE Then Return m_DnStyleCurr Else Return m_objGS.DnStyle
+            If bCurr Then Return m_DnStyleCurr Else Return m_objGS.DnStyle
         Else
-            If bIsBSE Then Return m_EqStyleCurr Else Return m_objGS.EqStyle
+            If bCurr Then Return m_EqStyleCurr Else Return m_objGS.EqStyle
         End If
     End Function
 
@@ -260,7 +260,7 @@ Partial Public Class frmMarketWatch
     ''' </summary>
     Private Function GetSettingsID() As Integer
         Try
-            Dim i As Integer() = {}
+            Dim aiIDs As Integer() = {}
             Dim objFrmTabs As frmTabsMW
             Dim objFrmMW As frmMarketWatch
             For Each Frm As Form In g_objMDINeutrino.MdiChildren
@@ -272,8 +272,8 @@ Partial Public Class frmMarketWatch
                         objFrmMW = CType(oTab.Controls(0), frmMarketWatch)
                         If objFrmMW.SettingsID <> 0 Then
                             ' The array grows by one element per ID found.
-                            ReDim Preserve i(i.Length)
-                            i(i.Length - 1) = objFrmMW.SettingsID
+                            ReDim Preserve aiIDs(aiIDs.Length)
+                            aiIDs(aiIDs.Length - 1) = objFrmMW.SettingsID
                         End If
                     Next
 
@@ -283,27 +283,27 @@ Partial Public Class frmMarketWatch
                         If Not TypeOf otab.Controls(0) Is frmMarketWatch Then Continue For
                         objFrmMW = CType(otab.Controls(0), frmMarketWatch)
                         If objFrmMW.SettingsID <> 0 Then
-                            ReDim Preserve i(i.Length)
-                            i(i.Length - 1) = objFrmMW.SettingsID
+                            ReDim Preserve aiIDs(aiIDs.Length)
+                            aiIDs(aiIDs.Length - 1) = objFrmMW.SettingsID
                         End If
                     Next
 
                 ElseIf Frm.Name.ToUpper = "FRMMARKETWATCH" Then
                     objFrmMW = CType(Frm, frmMarketWatch)
                     If objFrmMW.SettingsID <> 0 Then
-                        ReDim Preserve i(i.Length)
-                        i(i.Length - 1) = objFrmMW.SettingsID
+                        ReDim Preserve aiIDs(aiIDs.Length)
+                        aiIDs(aiIDs.Length - 1) = objFrmMW.SettingsID
                     End If
                 End If
             Next
-            If i.Length > 0 Then
+            If aiIDs.Length > 0 Then
                 ' Sort ID values and find missing one
-                Array.Sort(i)
-                For index As Integer = 0 To i.Length - 1
+                Array.Sort(aiIDs)
+                For index As Integer = 0 To aiIDs.Length - 1
                     ' A gap exists where the sorted value exceeds its 1-based position.
-                    If (index + 1) < i(index) Then Return index + 1
+                    If (index + 1) < aiIDs(index) Then Return index + 1
                 Next
-                Return i.Length + 1
+                Return aiIDs.Length + 1
             Else
                 Return -1
             End If

@@ -268,17 +268,17 @@ Public Class frmSpdComp : Inherits Form
     ''' </summary>
     Private Function GetCellStyle(ByVal OldValue As Double, ByVal NewValue As Double, Optional ByVal Seg As ExchSegment = ExchSegment.None) As CellStyle
 
-        Dim b As Boolean
+        Dim bCurr As Boolean
         Select Case Seg
-            Case ExchSegment.NSECurr : b = True
+            Case ExchSegment.NSECurr : bCurr = True
         End Select
 
         If NewValue > OldValue Then
-            If b Then Return m_UpStyleCurr Else Return m_objGS.UpStyle
+            If bCurr Then Return m_UpStyleCurr Else Return m_objGS.UpStyle
         ElseIf NewValue < OldValue Then
-            If b Then Return m_DnStyleCurr Else Return m_objGS.DnStyle
+            If bCurr Then Return m_DnStyleCurr Else Return m_objGS.DnStyle
         Else
-            If b Then Return m_EqStyleCurr Else Return m_objGS.EqStyle
+            If bCurr Then Return m_EqStyleCurr Else Return m_objGS.EqStyle
         End If
     End Function
 
@@ -442,13 +442,13 @@ Public Class frmSpdComp : Inherits Form
     Private Sub Display(ByVal iRow As Integer, ByVal iCol As Integer, ByVal sngNewValue As Single, ByVal Seg As ExchSegment)
         Try
             cfgSpdComp(iRow, iCol) = sngNewValue
-            Dim b As Boolean
+            Dim bCurr As Boolean
             Select Case Seg
-                Case ExchSegment.NSECurr : b = True
+                Case ExchSegment.NSECurr : bCurr = True
             End Select
             ' Currency cells still get the equal style on their first value so that they show four
             ' decimals like later updates.
-            If b Then cfgSpdComp.SetCellStyle(iRow, iCol, m_EqStyleCurr)
+            If bCurr Then cfgSpdComp.SetCellStyle(iRow, iCol, m_EqStyleCurr)
 
         Catch ex As Exception
             ErrorLog(ex)
