@@ -10,7 +10,7 @@ Partial Public Class frmReport
     Private Function SelectClient() As Integer
         Try
             If gblPref.DispBooks = mdlCommon1.eDefDispBooks.One Then
-                If m_RepType = eRepType.SquareOff OrElse CInt(m_RepType) = -1 Then
+                If m_RepType = eRepType.SquareOff OrElse m_RepType = eRepType.All Then
                     m_bFromCode = True
                     Dim ClientCode As Integer = -1
                     ' FindString returns -1 when no item matches, and index -1 clears the combo
@@ -22,7 +22,7 @@ Partial Public Class frmReport
                 End If
                 txtClientCode.Text = gblVar.ClientCode.Trim
             ElseIf gblPref.DispBooks = mdlCommon1.eDefDispBooks.All Then
-                If m_RepType = eRepType.SquareOff OrElse CInt(m_RepType) = -1 Then
+                If m_RepType = eRepType.SquareOff OrElse m_RepType = eRepType.All Then
                     m_bFromCode = True
                     cmbClientCode.SelectedIndex = cmbClientCode.FindString(cALLOPT, 0)
                     m_bFromCode = False
