@@ -43,7 +43,7 @@ Public Class frmQryBooks
                 strClientCode = cmbClient.Text
             End If
             Dim strIntra As String = Conv2Str(CType(cmbIntra.SelectedItem, clsValDescPair).Value)
-            Dim bIntra As Boolean = CBool(strIntra = "1")
+            Dim bIntra As Boolean = strIntra = "1"
             Dim eProdType As Custom.eProdType = CShort(CType(cmbProd.SelectedItem, clsValDescPair).Value)
             ReqQryBooks(eRepType, eSegment, strClientCode, bIntra, eProdType)
         Catch ex As System.Exception

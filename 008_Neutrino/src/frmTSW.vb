@@ -659,7 +659,7 @@ Public Class frmTSW
                 ' A limit price of zero or less means a market order sent with a limit of 0. For
                 ' example, LimitPrice -5 gives LimitPrice 0 and AtMarket True. Any positive
                 ' trigger price marks the order as stop-loss.
-                .LimitPrice = CSng(Math.Max(OrdPkt.LimitPrice, 0))
+                .LimitPrice = Math.Max(OrdPkt.LimitPrice, 0)
                 .TriggerPrice = OrdPkt.TrigPrice
                 .AtMarket = OrdPkt.LimitPrice <= 0
                 .StopLoss = OrdPkt.TrigPrice > 0
