@@ -795,18 +795,18 @@ Public Class frmMMW
     Private Sub SetStateColor(ByVal objMM As clsMktMkg, ByVal iRow As Integer)
 
         Dim rngFG As C1.Win.C1FlexGrid.CellRange
-        Dim BackColorStateing As Color
+        Dim clrState As Color
 
         Try
             If objMM.StratStopped Then
-                BackColorStateing = Color.Red
+                clrState = Color.Red
             Else
-                BackColorStateing = Color.DarkGreen
+                clrState = Color.DarkGreen
             End If
             ' Only the cell in column 0 shows the state: red when stopped, dark green when
             ' running.
             rngFG = cfgMMW.GetCellRange(iRow, 0)
-            rngFG.StyleNew.BackColor = BackColorStateing
+            rngFG.StyleNew.BackColor = clrState
 
 
         Catch ex As Exception

@@ -365,16 +365,16 @@ Partial Public Class frmMarketWatch
             strFileName = Application.StartupPath & "\" & gblVar.UserID & "\" & "MWTokens.dat"
             If System.IO.File.Exists(strFileName) Then
                 Dim FileToRead As New clsFileIO
-                Dim myarray As New ArrayList
-                FileToRead.ReadBinaryFile(strFileName, myarray)
-                If Not myarray Is Nothing Then
-                    Dim ht1 As Hashtable
+                Dim alFile As New ArrayList
+                FileToRead.ReadBinaryFile(strFileName, alFile)
+                If Not alFile Is Nothing Then
+                    Dim htForms As Hashtable
                     Dim al As ArrayList
                     Dim ScripCodes() As UInt32
-                    ht1 = DirectCast(myarray(0), Hashtable)
+                    htForms = DirectCast(alFile(0), Hashtable)
                     ' The lookup uses the literal "frmMarketWatch", so entries saved under a
                     ' different form name are not found.
-                    al = ht1("frmMarketWatch")
+                    al = htForms("frmMarketWatch")
 
                     m_sStockListName = al(0).ToString
                     m_bDirty = CType(al(1), Boolean)
@@ -412,9 +412,9 @@ Partial Public Class frmMarketWatch
                     Else
                         Dim sInstTokens() As String = Tok.Split("|"c)
                         ' The first two characters of the first field select the segment.
-                        Dim sX As String = sInstTokens(0).Substring(0, 1)
-                        Dim sY As String = sInstTokens(0).Substring(1, 1)
-                        Dim Seg As GalneVex.Custom.ExchSegment = GetSegment(sX, sY)
+                        Dim sExch As String = sInstTokens(0).Substring(0, 1)
+                        Dim sExchType As String = sInstTokens(0).Substring(1, 1)
+                        Dim Seg As GalneVex.Custom.ExchSegment = GetSegment(sExch, sExchType)
                         Dim Expiry() As String = g_objScripMaster.GetExpiries(Seg, sInstTokens(1), "XX", False)
                         ' An entry whose symbol has no expiries is dropped.
                         If Expiry.Length > 0 Then

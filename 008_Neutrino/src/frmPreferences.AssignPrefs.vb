@@ -118,16 +118,16 @@ Partial Public Class frmPreferences
                 Dim gridRow As Row
                 For i = 0 To 17
                     gridRow = .Rows(iRow)
-                    Dim expO As GalneVex.Custom.ExchSegment = i
+                    Dim eSeg As GalneVex.Custom.ExchSegment = i
                     ' Only segments flagged in gblVar(0, segment) get a row. The rest are left out
                     ' of the grid.
-                    Dim Included As Boolean = gblVar(0, expO)
+                    Dim Included As Boolean = gblVar(0, eSeg)
                     If Included = True Then
-                        gridRow(1) = GalneVex.Custom.GetSegment(expO)
-                        gridRow(2) = stGblPref.QtyType(expO)
+                        gridRow(1) = GalneVex.Custom.GetSegment(eSeg)
+                        gridRow(2) = stGblPref.QtyType(eSeg)
                         ' UserData keeps the segment on each row, because skipped segments mean
                         ' the row index no longer matches the segment number.
-                        gridRow.UserData = expO
+                        gridRow.UserData = eSeg
                         iRow += 1
                     End If
                 Next

@@ -197,7 +197,7 @@ Partial Public Class frmReport
     End Sub
 
     Private Sub UpdNetPosn(ByVal gr As C1.Win.C1FlexGrid.Row, ByVal dr As DataRow, ByVal i As Integer, Optional ByVal bUpdFilt As Boolean = True)
-        Dim bool As Boolean
+        Dim bShow As Boolean
         Try
             ' A missing data row leaves the grid row unchanged.
             If dr Is Nothing Then Exit Sub
@@ -271,14 +271,14 @@ Partial Public Class frmReport
             gr.UserData = dr("UserData")
             If bUpdFilt Then UpdateFilter(gr, cfgNetPosn)
 
-            bool = ShowRow(gr, "NETPOSN")
+            bShow = ShowRow(gr, "NETPOSN")
             ' Cell values are passed to Cell2UserData before the row is hidden.
-            If Not bool Then
+            If Not bShow Then
                 For Each Item As String In aCols
                     Cell2UserData(gr.Index, Item, eSegment)
                 Next
             End If
-            gr.Visible = bool
+            gr.Visible = bShow
         Catch ex As Exception
             ErrorLog(ex)
         End Try
