@@ -326,10 +326,10 @@ Partial Public Class frmReport
                             bShow = Not (bShowIntraOnly AndAlso Conv2Int(riNetPosn(cBuyQty)) = 0 AndAlso Conv2Int(riNetPosn(cSellQty)) = 0)
                         Else
                             Dim cr1 As C1.Win.C1FlexGrid.CellRange = cfgNetPosn.GetCellRange(loopIndex, cfgNetPosn.Cols.IndexOf(cBuyQty))
-                            Dim dBQ As Integer = CType(cr1.UserData, Integer)
+                            Dim iBQ As Integer = CType(cr1.UserData, Integer)
                             Dim cr2 As C1.Win.C1FlexGrid.CellRange = cfgNetPosn.GetCellRange(loopIndex, cfgNetPosn.Cols.IndexOf(cSellQty))
-                            Dim dSQ As Integer = CType(cr2.UserData, Integer)
-                            bShow = Not (bShowIntraOnly AndAlso dBQ = 0 AndAlso dSQ = 0)
+                            Dim iSQ As Integer = CType(cr2.UserData, Integer)
+                            bShow = Not (bShowIntraOnly AndAlso iBQ = 0 AndAlso iSQ = 0)
                         End If
 
                         Dim sCode As String = Conv2Str(riNetPosn(cClientCode)).Trim.ToUpper

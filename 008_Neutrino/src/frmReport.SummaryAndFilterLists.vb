@@ -428,16 +428,16 @@ Partial Public Class frmReport
             ErrorLog(ex)
         End Try
     End Sub
-    Private Delegate Sub dgPopInstrument(ByVal iToken As String, ByVal sInst As String, ByVal seg As Custom.ExchSegment)
-    Public Sub PopInstrument(ByVal iToken As String, ByVal sInst As String, ByVal seg As Custom.ExchSegment)
+    Private Delegate Sub dgPopInstrument(ByVal sToken As String, ByVal sInst As String, ByVal seg As Custom.ExchSegment)
+    Public Sub PopInstrument(ByVal sToken As String, ByVal sInst As String, ByVal seg As Custom.ExchSegment)
         Try
             If Me.InvokeRequired Then
-                Me.Invoke(New dgPopInstrument(AddressOf PopInstrument), New Object() {iToken, sInst, seg})
+                Me.Invoke(New dgPopInstrument(AddressOf PopInstrument), New Object() {sToken, sInst, seg})
             Else
                 ' Blank names are skipped. FindStringExact ignores case, so a second token with
                 ' the same name is not added.
                 If sInst.Trim <> String.Empty Then
-                    If cmbInstSymbol.FindStringExact(sInst) = -1 Then cmbInstSymbol.Items.Add(New ClassLibrary.clsValDescPair(iToken.Trim, sInst))
+                    If cmbInstSymbol.FindStringExact(sInst) = -1 Then cmbInstSymbol.Items.Add(New ClassLibrary.clsValDescPair(sToken.Trim, sInst))
                 End If
             End If
         Catch ex As Exception

@@ -143,23 +143,23 @@ Public Class frmTabsMW
                     ' different order than they were saved.
                     For Each objListItem As DictionaryEntry In hshMW
 
-                        Dim strTemp, iMWID As String
+                        Dim strTemp, sMWID As String
                         strTemp = objListItem.Key.ToString.ToUpper
                         ' Keys written by FormClosing always end in the three-digit ID. A key with
                         ' a non-numeric suffix reopens with ID 0.
-                        iMWID = strTemp.Substring(strTemp.Length - 3)
+                        sMWID = strTemp.Substring(strTemp.Length - 3)
 
                         If TypeOf objListItem.Value Is MWDetails Then
                             objMWDetails = CType(objListItem.Value, MWDetails)
-                            If IsNumeric(iMWID) Then
-                                Me.OpenMarketWatch(objMWDetails.Tokens, objMWDetails.StockListName, objMWDetails.Dirty, objMWDetails.DDEFileName, Conv2Int(iMWID))
+                            If IsNumeric(sMWID) Then
+                                Me.OpenMarketWatch(objMWDetails.Tokens, objMWDetails.StockListName, objMWDetails.Dirty, objMWDetails.DDEFileName, Conv2Int(sMWID))
                             Else
                                 Me.OpenMarketWatch(objMWDetails.Tokens, objMWDetails.StockListName, objMWDetails.Dirty, objMWDetails.DDEFileName, 0)
                             End If
                         ElseIf TypeOf objListItem.Value Is SpMWDetails Then
                             objSpdMWDetails = CType(objListItem.Value, SpMWDetails)
-                            If IsNumeric(iMWID) Then
-                                Me.OpenSpdMW(objSpdMWDetails.Tokens, objSpdMWDetails.StockListName, objSpdMWDetails.Dirty, objSpdMWDetails.DDEFileName, Conv2Int(iMWID))
+                            If IsNumeric(sMWID) Then
+                                Me.OpenSpdMW(objSpdMWDetails.Tokens, objSpdMWDetails.StockListName, objSpdMWDetails.Dirty, objSpdMWDetails.DDEFileName, Conv2Int(sMWID))
                             Else
                                 Me.OpenSpdMW(objSpdMWDetails.Tokens, objSpdMWDetails.StockListName, objSpdMWDetails.Dirty, objSpdMWDetails.DDEFileName, 0)
                             End If
