@@ -486,7 +486,7 @@ Partial Public Class frmReport
         Try
             Dim ctrl As C1FlexGrid = DirectCast(sender, C1FlexGrid)
             ' Each grid sets the visible controls for itself as it gains focus.
-            SetControlsVisibility(DirectCast(sender, C1FlexGrid))
+            SetControlsVisibility(ctrl)
         Catch ex As Exception
             ErrorLog(ex)
         End Try

@@ -201,8 +201,8 @@ Public Class frmRunAlgo
     End Sub
     Private Sub btnPlaceOrders_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPlaceOrders.Click
         Try
-            Dim fRate(), fRate1() As Single, i As Integer
-            Dim sOrder(), sOrder1() As String
+            Dim fRate() As Single, i As Integer
+            Dim sOrder() As String
             Dim eBS As eOrderType
 
 
