@@ -365,8 +365,8 @@ Public Class frmMargin
                     cfgMargin.Rows(ltr).Item(cDESC) = astrMgn(iRow)
                 Next
 
-                ' Row 6 is cINETMGN, bolded like the utilised and available totals.
-                .Rows(6).StyleNew.Font = New Font(.Font, FontStyle.Bold)
+                ' The net margin row is bolded like the utilised and available totals.
+                .Rows(cINETMGN).StyleNew.Font = New Font(.Font, FontStyle.Bold)
                 .Rows(cIUTILMGN).StyleNew.Font = New Font(.Font, FontStyle.Bold)
                 .Rows(cIAVLBMGN).StyleNew.Font = New Font(.Font, FontStyle.Bold)
 
@@ -422,8 +422,8 @@ Public Class frmMargin
                     .Rows(ltr).Item(cDESC) = astrMgn(iRow)
                 Next
 
-                ' Row 6 here is cIINITMGNComm, the margin available for trading.
-                .Rows(6).StyleNew.Font = New Font(.Font, FontStyle.Bold)
+                ' cIINITMGNComm is the margin available for trading.
+                .Rows(cIINITMGNComm).StyleNew.Font = New Font(.Font, FontStyle.Bold)
                 .Rows(cIUTILMGNComm).StyleNew.Font = New Font(.Font, FontStyle.Bold)
                 .Rows(cIAVLBMGNComm).StyleNew.Font = New Font(.Font, FontStyle.Bold)
 
@@ -497,7 +497,7 @@ Public Class frmMargin
                     End If
                     With cfgMargin
                         ' Update Headers
-                        .Rows(6).Item(cDESC) = "Net Mgn Avlb for Trading @" & CStr(stMgn.MgnMult) & "x"
+                        .Rows(cINETMGN).Item(cDESC) = "Net Mgn Avlb for Trading @" & CStr(stMgn.MgnMult) & "x"
 
                         ' Initial Margin Available for Trading
                         .Rows(cILEDBAL).Item(cAMT1) = stMgn.LedBal
@@ -547,8 +547,8 @@ Public Class frmMargin
                     ' is the one left showing.
                     Me.Text = "Margin Statement for " & gblVar.ClientCode
                     With cfgMarginComm
-                        ' Row 5 is the exposure multiple row, hidden for Client logins.
-                        .Rows(5).Visible = gblVar.ClientType <> ClientTypes.Client
+                        ' The exposure multiple row is hidden for Client logins.
+                        .Rows(cIMGNMULTComm).Visible = gblVar.ClientType <> ClientTypes.Client
                         .Rows(cILEDBALComm).Item(cAMT1) = stMgn.LedBal
                         .Rows(cIRECPAYComm).Item(cAMT1) = stMgn.RecPay
                         .Rows(cIADHOCComm).Item(cAMT1) = stMgn.Adhoc
