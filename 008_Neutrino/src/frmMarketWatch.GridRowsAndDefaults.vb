@@ -376,9 +376,9 @@ Partial Public Class frmMarketWatch
                     ' different form name are not found.
                     al = htForms("frmMarketWatch")
 
-                    m_sStockListName = al(0).ToString
-                    m_bDirty = CType(al(1), Boolean)
-                    ScripCodes = CType(al(2), UInt32())
+                    m_sStockListName = al(cSTKLSTNM).ToString
+                    m_bDirty = CType(al(cDIRTY), Boolean)
+                    ScripCodes = CType(al(cTOKENS), UInt32())
 
                     If Not ScripCodes Is Nothing Then
                         AddScrips2MW(ScripCodes, True, False)

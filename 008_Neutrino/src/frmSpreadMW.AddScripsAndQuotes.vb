@@ -114,10 +114,10 @@ Partial Public Class frmSpreadMW
 
                     SaveStock = m_SavedMWTokens(0)
                     m_ArraytoHash = CType(SaveStock("frmSpreadMW"), ArrayList)
-                    m_sStockListName = m_ArraytoHash(0).ToString
-                    m_bDirty = CBool(m_ArraytoHash(1))
+                    m_sStockListName = m_ArraytoHash(cSTKLSTNM).ToString
+                    m_bDirty = CBool(m_ArraytoHash(cDIRTY))
 
-                    tokenArray = CType(m_ArraytoHash(2), String())
+                    tokenArray = CType(m_ArraytoHash(cTOKENS), String())
                     ' bWasDirty carries the flag read above, so when scrip rows are restored into
                     ' an empty grid, AddScrips2MW keeps that flag.
                     If tokenArray IsNot Nothing Then AddScrips2MW(tokenArray, True, m_bDirty)
