@@ -100,10 +100,10 @@ Public Class frmNotif
             cfgNotif.AllowResizing = AllowResizingEnum.Rows
 
             ' add notifs
-            Dim SAArray() As MktCall = g_oNotifs.GetAllMktCalls
-            If SAArray.Length > 0 Then
+            Dim aCalls() As MktCall = g_oNotifs.GetAllMktCalls
+            If aCalls.Length > 0 Then
                 cfgNotif.Redraw = False
-                For Each oCall As MktCall In SAArray
+                For Each oCall As MktCall In aCalls
                     AddUpd(oCall)
                 Next
                 ' Sorted once after the batch rather than per row, so the newest call is on top.

@@ -333,9 +333,9 @@ Public Class frmRunningAlgos
             ' Each strategy goes through DispData, so rows and buttons are created in one place
             ' only.
             If g_objRngAlgos.Count > 0 Then
-                Dim ObjArray() As clsAlgo = g_objRngAlgos.Values
-                For icntr As Integer = 0 To ObjArray.Length - 1
-                    DispData(ObjArray(icntr))
+                Dim aAlgos() As clsAlgo = g_objRngAlgos.Values
+                For icntr As Integer = 0 To aAlgos.Length - 1
+                    DispData(aAlgos(icntr))
                 Next
             End If
             ' In C1FlexGrid, "..." puts an ellipsis button in the Params cells.
