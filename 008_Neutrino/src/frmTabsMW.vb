@@ -106,11 +106,11 @@ Public Class frmTabsMW
                 Dim strMWSaveFile As String
                 ' This path must match the one built in Load.
                 strMWSaveFile = Application.StartupPath & "\" & gblVar.UserID & "\" & Me.Name & ".dat"
-                Dim objRWTrades As clsFileIO
-                objRWTrades = New clsFileIO
+                Dim objFileIO As clsFileIO
+                objFileIO = New clsFileIO
                 ' The Hashtable is wrapped at index 0 of an ArrayList because Load reads
                 ' objList(0).
-                objRWTrades.Serialize2File(arrListOne, strMWSaveFile)
+                objFileIO.Serialize2File(arrListOne, strMWSaveFile)
             End If
         Catch ex As Exception
             ErrorLog(ex)
