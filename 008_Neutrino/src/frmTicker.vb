@@ -323,7 +323,6 @@ Public Class frmTicker
         Dim enumSeg As GalneVex.Custom.ExchSegment
         enumSeg = g_objScripMaster.GetSegment(td.Token)
 
-        Dim sTicker As String
         Dim sSymbol As String
 
         sSymbol = g_objScripMaster.GetSymbol(td.Token, "L")
@@ -332,13 +331,11 @@ Public Class frmTicker
          Or enumSeg = GalneVex.Custom.ExchSegment.NSECurr Or enumSeg = GalneVex.Custom.ExchSegment.NSEMF Then
             ' Each segment ends with the "«|»" separator. ScrollCash and ScrollDeriv key on its
             ' "|" to append the next item, so the "|" must stay in the format.
-            sTicker = "  " & sSymbol & " " & td.LastRate.ToString("#0.00") & " (" & td.PerChg.ToString("#0.00 %") & ")  " & Chr(171) & "|" & Chr(187) & "  "
-            Return sTicker
+            Return "  " & sSymbol & " " & td.LastRate.ToString("#0.00") & " (" & td.PerChg.ToString("#0.00 %") & ")  " & Chr(171) & "|" & Chr(187) & "  "
         Else
             ' Segments other than the four cash ones are shown with "FUTCOM" and the last
             ' quantity.
-            sTicker = "  FUTCOM " & sSymbol & " " & td.LastQty.ToString("#0") & " @ " & td.LastRate.ToString("#0.00") & " (" & td.PerChg.ToString("#0.00 %") & ")  " & Chr(171) & "|" & Chr(187) & "  "
-            Return sTicker
+            Return "  FUTCOM " & sSymbol & " " & td.LastQty.ToString("#0") & " @ " & td.LastRate.ToString("#0.00") & " (" & td.PerChg.ToString("#0.00 %") & ")  " & Chr(171) & "|" & Chr(187) & "  "
         End If
 
     End Function
