@@ -320,7 +320,7 @@ Public Class frmRunningAlgos
     End Sub
     Private Sub frmRunningAlgos_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            m_ToolTip.BackColor = System.Drawing.Color.FromArgb(CType(CType(236, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(217, Byte), Integer))
+            m_ToolTip.BackColor = System.Drawing.Color.FromArgb(236, 255, 217)
             m_ToolTip.UseAnimation = True
             m_ToolTip.UseFading = True
             m_ToolTip.SetToolTip(Me.cfgAlgos, "Algo parameters")
