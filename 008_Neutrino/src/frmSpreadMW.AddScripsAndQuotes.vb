@@ -327,21 +327,21 @@ Partial Public Class frmSpreadMW
                         ' Because separator ID is transmitted with Scrip Details 
                         ' only !
 
-                        Dim s1() As String
+                        Dim saTokens() As String
 
-                        s1 = sTmp.Split(","c)
+                        saTokens = sTmp.Split(","c)
 
                         ' The 999999500 test must come before the 999999000 one, since both ranges
                         ' overlap. A token counts as a separator only when the scrip master has no
                         ' data for it.
-                        If CType(s1(0), UInt32) >= 999999500 AndAlso g_objScripMaster.GetScripData(CType(s1(0), UInt32)).Length = 0 Then
+                        If CType(saTokens(0), UInt32) >= 999999500 AndAlso g_objScripMaster.GetScripData(CType(saTokens(0), UInt32)).Length = 0 Then
                             ' This keeps the highest separator ID seen, per kind.
-                            m_RowSepID_ODIN = Math.Max(m_RowSepID_ODIN, CType(s1(0), UInt32))
+                            m_RowSepID_ODIN = Math.Max(m_RowSepID_ODIN, CType(saTokens(0), UInt32))
 
                             InsertSeparator(cfgMarketWatch.Rows.Count, True)
 
-                        ElseIf CType(s1(0), UInt32) >= 999999000 AndAlso g_objScripMaster.GetScripData(CType(s1(0), UInt32)).Length = 0 Then
-                            m_RowSepID = Math.Max(m_RowSepID, CType(s1(0), UInt32))
+                        ElseIf CType(saTokens(0), UInt32) >= 999999000 AndAlso g_objScripMaster.GetScripData(CType(saTokens(0), UInt32)).Length = 0 Then
+                            m_RowSepID = Math.Max(m_RowSepID, CType(saTokens(0), UInt32))
 
                             InsertSeparator(cfgMarketWatch.Rows.Count, False)
 
@@ -349,8 +349,8 @@ Partial Public Class frmSpreadMW
                             ReDim ScripDetail(0)
 
                             ' Get Individual Scrip Data...
-                            g_Seg = g_objScripMaster.GetSegment(CType(s1(0), UInt32))
-                            ScripDetail(0) = g_objSpreadMaster.GetContDetails(g_Seg, CType(s1(0), UInt32), CType(s1(1), UInt32))
+                            g_Seg = g_objScripMaster.GetSegment(CType(saTokens(0), UInt32))
+                            ScripDetail(0) = g_objSpreadMaster.GetContDetails(g_Seg, CType(saTokens(0), UInt32), CType(saTokens(1), UInt32))
 
                             ' Populate Grid...
                             PopulateGrid(ScripDetail, False)
