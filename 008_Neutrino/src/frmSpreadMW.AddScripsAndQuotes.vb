@@ -277,7 +277,7 @@ Partial Public Class frmSpreadMW
         Dim strBuf As StringBuilder
         Dim sTmp As String
         Dim sTokens As String
-        Dim s() As String
+        Dim saPairs() As String
         Dim sToken As String
         Dim ScripDetail() As mdlCommon1.SpdContDetails
         Dim g_Seg As Custom.ExchSegment
@@ -316,12 +316,12 @@ Partial Public Class frmSpreadMW
                 If sTokens.EndsWith("|") Then sTokens = sTokens.Substring(0, sTokens.Length - 1)
 
                 If sTokens.Length > 0 Then
-                    s = sTokens.Split("|"c)
+                    saPairs = sTokens.Split("|"c)
 
                     ' Repainting is suspended while the batch of rows is added.
                     cfgMarketWatch.Redraw = False
 
-                    For Each sTmp In s
+                    For Each sTmp In saPairs
                         ' Let me put this check ( for ODIN ) here only !!!
                         ' Why ?
                         ' Because separator ID is transmitted with Scrip Details 
@@ -376,8 +376,8 @@ Partial Public Class frmSpreadMW
                     cfgMarketWatch.Redraw = True
 
                     ' All entries are requested in one call, separators included.
-                    mdlRequests.RequestSpdBCast(s)
-                    RequestLegsBCast(s)
+                    mdlRequests.RequestSpdBCast(saPairs)
+                    RequestLegsBCast(saPairs)
 
                     m_bDirty = bDirty
 
