@@ -215,4 +215,17 @@ Public Class XChartsTests
         End Try
     End Sub
 
+    ' A crosshair made with its canvas alone draws its vertical line down the canvas.
+    <Fact>
+    Public Sub Crosshair_MadeWithItsCanvasOnly_DrawsItsLineDownTheCanvas()
+        Dim oCH As New clsCrosshair(New RectangleF(0, 0, 400, 300))
+        oCH.NewPoint(200, 50)
+        Using bmp As New Bitmap(400, 300), g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(Color.White)
+            oCH.Draw(g)
+            ' Below the point, away from the labels.
+            Assert.True(Enumerable.Range(100, 150).Any(Function(y) bmp.GetPixel(200, y).ToArgb <> Color.White.ToArgb))
+        End Using
+    End Sub
+
 End Class

@@ -44,6 +44,7 @@ Imports ClassLibrary
 
     Public Sub New(ByVal canvas As RectangleF)
         MyBase.New(canvas)
+        m_canvas = canvas
     End Sub
 
     Public Sub New(ByVal canvas As RectangleF, ByVal fore_color As Color, ByVal fill_color As Color, _
