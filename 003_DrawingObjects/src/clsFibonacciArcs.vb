@@ -8,8 +8,8 @@ Imports System.Drawing.Drawing2D
 
 ''' <summary>
 ''' Draws three half-circle arcs centred on the right-hand end point, one for each level, plus
-''' the base line between the two points. The constructors never call CalcFibPts, so only the
-''' selection outline can show until a point is set, moved, resized or zoomed.
+''' the base line between the two points. The canvas-only constructor never calls CalcFibPts, so
+''' only the selection outline can show until a point is set, moved, resized or zoomed.
 ''' </summary>
 <Serializable()> Public Class clsFibonacciArcs
     Inherits clsDrawObject
@@ -47,6 +47,7 @@ Imports System.Drawing.Drawing2D
             Y1 = new_y1
             X2 = new_x2
             Y2 = new_y2
+            CalcFibPts()
 
         Catch ex As Exception
             ClassLibrary.mdlCommon.ErrorLog(ex)

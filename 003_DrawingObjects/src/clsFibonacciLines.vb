@@ -21,6 +21,7 @@ Public Class clsFibonacciLines
 			Y1 = new_y1
 			X2 = new_x2
 			Y2 = new_y2
+			CalcFibPts()
 		Catch ex As Exception
 			ErrorLog(ex)
 		End Try
