@@ -215,15 +215,17 @@ Public Class XChartsTests
         End Try
     End Sub
 
-    ' A Fibonacci tool made from its two points is hit on its 50% level before the mouse moves it.
+    ' A Fibonacci tool made from its two points is hit on its 50% level before the mouse moves it,
+    ' and not between its lines.
     <Fact>
-    Public Sub FibonacciLines_JustMade_AreHitOnTheirMiddleLevel()
+    Public Sub FibonacciLines_JustMade_AreHitOnTheirMiddleLevelNotBetweenTheirLines()
         Dim frm As xCharts.frmChart = OpenChart()
         Try
             Dim oFib As New clsFibonacciLines(New RectangleF(0, 0, 800, 400), Color.Red, Color.Red, 1, 100, 100, 300, 200)
             CType(Member(frm, "m_DrawObjs"), clsDrawObjColl).Add(oFib)
             Dim miHit As MethodInfo = GetType(xCharts.frmChart).GetMethod("GetObjectAtMouse", BindingFlags.Instance Or BindingFlags.NonPublic)
             Assert.Same(oFib, miHit.Invoke(frm, New Object() {150, 150}))
+            Assert.Null(miHit.Invoke(frm, New Object() {250, 125}))
         Finally
             frm.Close()
             frm.Dispose()

@@ -129,9 +129,13 @@ Public Class clsFibonacciLines
 			Dim graphicsPath1 As GraphicsPath = New GraphicsPath()
 			Dim bounds As RectangleF = Me.GetBounds()
 			graphicsPath1.AddLine(bounds.Left, bounds.Top, bounds.Right, bounds.Top)
+			graphicsPath1.StartFigure()
 			graphicsPath1.AddLine(bounds.Left, bounds.Bottom, bounds.Right, bounds.Bottom)
+			graphicsPath1.StartFigure()
 			graphicsPath1.AddLine(bounds.Left, Me.m_FibY1, bounds.Right, Me.m_FibY1)
+			graphicsPath1.StartFigure()
 			graphicsPath1.AddLine(bounds.Left, Me.m_FibY2, bounds.Right, Me.m_FibY2)
+			graphicsPath1.StartFigure()
 			graphicsPath1.AddLine(bounds.Left, Me.m_FibY3, bounds.Right, Me.m_FibY3)
 			' Widening the pen by 2 lets clicks just beside a line count. Points between the lines
 			' do not count.
