@@ -53,6 +53,19 @@ Public Class MarketWatchTests
         Assert.Equal(2, CType(al(0), Hashtable).Count)
     End Sub
 
+    ' A button hosted in a grid cell keeps its drawn caption when its text colour is set.
+    <Fact>
+    Public Sub HostedButton_ForeColorSet_DrawsItsCaptionAgain()
+        Using flex As New C1.Win.C1FlexGrid.C1FlexGrid, btn As New Button
+            flex.Rows.Count = 2 : flex.Cols.Count = 2
+            Dim oHosted As HostedButton = CType(Activator.CreateInstance(GetType(HostedButton), Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic, Nothing, _
+                New Object() {flex, btn, 1, 1, "Pause", True, 1}, Nothing), HostedButton)
+            oHosted.ForeColor = Drawing.Color.Red
+            Dim bmp As Drawing.Bitmap = CType(btn.Image, Drawing.Bitmap)
+            Assert.True(Enumerable.Range(0, bmp.Width).Any(Function(x) Enumerable.Range(0, bmp.Height).Any(Function(y) bmp.GetPixel(x, y).A > 0)))
+        End Using
+    End Sub
+
 End Class
 
 <Collection("Neutrino start")>

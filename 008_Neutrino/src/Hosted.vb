@@ -144,7 +144,7 @@ Public Class HostedButton
         Set(ByVal value As Color)
             m_ForeColor = value
             m_btn.ForeColor = m_ForeColor
-            ButtonCaption(m_btn, btn.Text)
+            ButtonCaption(m_btn, m_sCaption)
         End Set
     End Property
     ReadOnly Property btn() As Button
