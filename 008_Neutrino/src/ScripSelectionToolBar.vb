@@ -1329,7 +1329,7 @@ Public Class ScripSelectionToolBar
                                              sStrikePr)
             End If
 
-            If iToken = 0 Then Debugger.Break()
+            If iToken = 0 AndAlso Debugger.IsAttached Then Debugger.Break()
             Return iToken
         Catch ex As Exception
             ErrorLog(ex)
@@ -1354,7 +1354,7 @@ Public Class ScripSelectionToolBar
                                          sNewInstType, beiExpiry.EditValue.ToString, _
                                          sStrikePr)
 
-            If iToken = 0 Then Debugger.Break()
+            If iToken = 0 AndAlso Debugger.IsAttached Then Debugger.Break()
             Return iToken
         Catch ex As Exception
             ErrorLog(ex)
@@ -1398,7 +1398,7 @@ Public Class ScripSelectionToolBar
                                                    sInstType, sNewExpiry, sStrikePr)
             End If
 
-            If iToken = 0 Then Debugger.Break()
+            If iToken = 0 AndAlso Debugger.IsAttached Then Debugger.Break()
             Return iToken
         Catch ex As Exception
             ErrorLog(ex)
@@ -1423,7 +1423,7 @@ Public Class ScripSelectionToolBar
                                                    beiExpiry.EditValue.ToString, sNewStrikePr)
             End If
 
-            If iToken = 0 Then Debugger.Break()
+            If iToken = 0 AndAlso Debugger.IsAttached Then Debugger.Break()
             Return iToken
 
         Catch ex As Exception
