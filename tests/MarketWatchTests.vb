@@ -66,6 +66,25 @@ Public Class MarketWatchTests
         End Using
     End Sub
 
+    ' A hovered item of a dark-schemed context menu keeps its text colour from one paint to the next.
+    <Fact>
+    Public Sub MenuRenderer_DarkSchemeItemHovered_KeepsItsColourFromPaintToPaint()
+        Using cms As New ContextMenuStrip, bmp As New Drawing.Bitmap(200, 30), g As Drawing.Graphics = Drawing.Graphics.FromImage(bmp)
+            cms.Renderer = New clsMenuRenderer(Drawing.Color.FromArgb(30, 37, 43))
+            Dim mnu As ToolStripMenuItem = CType(cms.Items.Add("Modify Order"), ToolStripMenuItem)
+            mnu.Select()
+            Assert.True(mnu.Selected)
+            Dim iChanges As Integer
+            AddHandler mnu.ForeColorChanged, Sub() iChanges += 1
+            For i As Integer = 1 To 2
+                iChanges = 0
+                cms.Renderer.DrawMenuItemBackground(New ToolStripItemRenderEventArgs(g, mnu))
+                cms.Renderer.DrawItemText(New ToolStripItemTextRenderEventArgs(g, mnu, mnu.Text, New Drawing.Rectangle(0, 0, 200, 30), mnu.ForeColor, mnu.Font, Drawing.ContentAlignment.MiddleLeft))
+            Next
+            Assert.Equal(0, iChanges)
+        End Using
+    End Sub
+
 End Class
 
 <Collection("Neutrino start")>

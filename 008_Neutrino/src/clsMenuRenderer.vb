@@ -18,7 +18,7 @@ Public Class clsMenuRenderer
     Private clrForeColor As Color = Color.Black
     ''' <summary>
     ''' Every item starts with clrForeColor. OnRenderItemText later replaces it with the enabled or
-    ''' disabled colour.
+    ''' disabled colour, except on a hovered or open item.
     ''' </summary>
     Protected Overrides Sub InitializeItem(ByVal item As ToolStripItem)
         MyBase.InitializeItem(item)
@@ -244,7 +244,9 @@ Public Class clsMenuRenderer
             TextRenderer.DrawText(e.Graphics, e.Text, e.TextFont, e.TextRectangle, e.TextColor, e.TextFormat)
         Else
             If TypeOf e.Item Is System.Windows.Forms.ToolStripMenuItem Then
-                e.Item.ForeColor = m_EnabledForeColor
+                ' A hovered or open item keeps the colour its background paint chose; setting
+                ' another would repaint it again without end.
+                If Not (e.Item.Selected OrElse e.Item.Pressed) Then e.Item.ForeColor = m_EnabledForeColor
             ElseIf (bTextRendered = False) Then
                 e.Item.ForeColor = m_EnabledForeColor
                 bTextRendered = True
