@@ -38,4 +38,21 @@ Public Class MdiTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Workspace_ChartTabHostWithAPageOfNoSavedKind_KeepsItsOtherPages()
+        Program.CreateGlobals()
+        Using mdi As New MDINeutrino, foTabs As New frmTabsCH
+            ' A page whose form the workspace has no entry for, then a ticker.
+            Dim tabs As TabControl = Ctl(Of TabControl)(foTabs, "tabForms")
+            For Each sName As String In {"frmBrowser", "g_objFrmTicker"}
+                Dim tp As New TabPage(sName)
+                tp.Controls.Add(New Form With {.Name = sName, .TopLevel = False})
+                tabs.TabPages.Add(tp)
+            Next
+            Dim aArgs() As Object = {0, 0, "FRMTABSCH", foTabs, False}
+            Dim arr As ArrayList = CType(GetType(MDINeutrino).GetMethod("GetDet2Save", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(mdi, aArgs), ArrayList)
+            Assert.Equal(New Object() {"g_objFrmTicker"}, arr.Cast(Of DictionaryEntry).Select(Function(de) de.Key).ToArray)
+        End Using
+    End Sub
+
 End Class

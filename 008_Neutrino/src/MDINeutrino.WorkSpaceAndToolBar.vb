@@ -169,9 +169,10 @@ Partial Public Class MDINeutrino
                         Dim frm As Form = tpTab.Controls(0)
                         ' The recursive call passes the same iChart and iMD counters, so charts
                         ' inside a tab host keep numbering on from free-floating ones. Only the
-                        ' first entry of each page's result is kept.
+                        ' first entry of each page's result is kept; a page that gives none (a
+                        ' hidden report, a form with no Case here) adds nothing.
                         Dim arrList As ArrayList = GetDet2Save(iChart, iMD, frm.Name.ToUpper, frm, bSaveCoord)
-                        arrTemp.Add(arrList(0))
+                        If arrList.Count > 0 Then arrTemp.Add(arrList(0))
                     Next
 
                 Case "frmTabsWL".ToUpper
