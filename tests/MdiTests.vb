@@ -55,4 +55,39 @@ Public Class MdiTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub MarketAlert_TwoPopupAlertsMetByOneTick_EachGoesToTheSystemMessages()
+        Program.CreateGlobals()
+        Dim mdiOld As MDINeutrino = g_objMDINeutrino, frmAltOld As frmMarketAlert = g_objfrmMktAlert
+        Using mdi As New MDINeutrino, frmAlt As New frmMarketAlert(New Drawing.Rectangle)
+            Try
+                mdi.Show()
+                g_objMDINeutrino = mdi : g_objfrmMktAlert = frmAlt
+                ' RELIANCE above 3000 and above 2900, both with a pop-up; a tick at 3001 meets both.
+                Dim ht As New Hashtable
+                For Each i As Integer In {1, 2}
+                    ht(i) = New mdlCommon1.MktAlert With {.AlertNo = i, .ScripCode = 2885UI, .PriceCond = eComparisonOper.gt, .Price = 3100 - 100 * i, .Message = "alert" & i, .Popup = True}
+                Next
+                frmAlt.Alerts = ht
+                frmAlt.Tokens = New Hashtable From {{2885UI, New Integer() {1, 2}}}
+                frmAlt.ChkAlert(New GalneVex.Custom.MktWatch With {.Token = 2885UI, .LastRate = 3001})
+
+                ' Each box is answered OK as it comes up, until both lines are in.
+                Dim rtb As RichTextBox = Ctl(Of RichTextBox)(mdi, "rtbSysMsgs")
+                Dim dtEnd As Date = Now.AddSeconds(20)
+                Do While Now < dtEnd AndAlso rtb.Lines.Count(Function(s) s <> "") < 2
+                    For Each frm As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToArray
+                        frm.BeginInvoke(New MethodInvoker(Sub() frm.DialogResult = DialogResult.OK))
+                    Next
+                    Application.DoEvents()
+                    Threading.Thread.Sleep(50)
+                Loop
+                Assert.Contains("alert1", rtb.Text)
+                Assert.Contains("alert2", rtb.Text)
+            Finally
+                g_objMDINeutrino = mdiOld : g_objfrmMktAlert = frmAltOld
+            End Try
+        End Using
+    End Sub
+
 End Class

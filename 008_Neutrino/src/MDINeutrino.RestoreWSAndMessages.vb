@@ -354,7 +354,7 @@ Partial Public Class MDINeutrino
                 Dim Str As String
                 Dim Curr As DateTime = GetDate()
                 Str = Curr.ToString("HH:mm:ss") & " - " & m_sMsg
-                MsgBox(m_sMsg)
+                MsgBox(CStr(State))
 
                 Dim dgUpd As New dgShowMktAlertMsg(AddressOf ShowMktAlertMsg)
                 Me.Invoke(dgUpd, New Object() {State})
@@ -362,10 +362,10 @@ Partial Public Class MDINeutrino
 
                 Dim Str As String
                 Dim Curr As DateTime = GetDate()
-                Str = Curr.ToString("HH:mm:ss") & " - " & m_sMsg
+                Str = Curr.ToString("HH:mm:ss") & " - " & CStr(State)
                 ' Newest messages go on top, each prefixed with the time. Empty messages are
                 ' skipped.
-                If m_sMsg <> "" Then
+                If CStr(State) <> "" Then
                     rtbSysMsgs.Text = Str & ControlChars.NewLine & rtbSysMsgs.Text
                 End If
             End If

@@ -23,7 +23,8 @@ Partial Public Module mdlCommon1
     ''' A market alert's condition is met (frmMarketAlert.ChkAlert, on the UI thread). The message
     ''' goes to the system messages; a pop-up alert shows it in a message box as well, from a pool
     ''' thread so that the quotes keep coming (ShowMktAlertMsg does both when called off the UI
-    ''' thread). An order alert then places its order.
+    ''' thread). Each call is handed its own message, as a later alert sets Msg anew while a box is
+    ''' still open. An order alert then places its order.
     ''' </summary>
     Private Sub g_objfrmMktAlert_MktAlert(ByVal stAlert As MktAlert, ByVal stMW As MktWatch) Handles g_objfrmMktAlert.MktAlert
         Try
@@ -37,9 +38,9 @@ Partial Public Module mdlCommon1
 
             g_objMDINeutrino.Msg = sMsg
             If stAlert.Popup Then
-                System.Threading.ThreadPool.QueueUserWorkItem(AddressOf g_objMDINeutrino.ShowMktAlertMsg)
+                System.Threading.ThreadPool.QueueUserWorkItem(AddressOf g_objMDINeutrino.ShowMktAlertMsg, sMsg)
             Else
-                g_objMDINeutrino.ShowMktAlertMsg(Nothing)
+                g_objMDINeutrino.ShowMktAlertMsg(sMsg)
             End If
         Catch ex As Exception
             ErrorLog(ex)
