@@ -86,4 +86,14 @@ Public Class NeutrinoTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub MarketAlertBook_APriceAlert_IsAddedToTheBook()
+        Program.CreateGlobals()
+        ' RELIANCE above 3000, with no volume condition.
+        Dim stMA As New mdlCommon1.MktAlert With {.ClientCode = "DEMO1", .ScripCode = 2885UI, .PriceCond = eComparisonOper.gt, .Price = 3000, .Message = "RELIANCE up"}
+        Dim objMA As New clsMarketAlert("MATEST")
+        Assert.NotNull(objMA.AddUpdate(stMA))
+        Assert.Equal(New Object() {"RELIANCE up"}, objMA.GetAllAlerts().Select(Function(dr) dr("Message")).ToArray)
+    End Sub
+
 End Class

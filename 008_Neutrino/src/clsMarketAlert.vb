@@ -122,10 +122,12 @@ Public Class clsMarketAlert : Inherits clsDB
             End If
             dr("ClientCode") = stmktAlert.ClientCode
             dr("ScripCode") = stmktAlert.ScripCode
-            dr("PriceCondition") = stmktAlert.PriceCond
+            ' The conditions are kept as their numbers: names such as "none" or "gteq" exceed the
+            ' three-character columns.
+            dr("PriceCondition") = CInt(stmktAlert.PriceCond)
             dr("Price") = stmktAlert.Price
-            dr("Condition") = stmktAlert.Condition
-            dr("Volcondition") = stmktAlert.VolCond
+            dr("Condition") = CInt(stmktAlert.Condition)
+            dr("Volcondition") = CInt(stmktAlert.VolCond)
             dr("Volume") = stmktAlert.Volume
             dr("Qty") = stmktAlert.Qty
             dr("Message") = stmktAlert.Message
