@@ -283,4 +283,29 @@ Public Class AlgoTests
         End Try
     End Sub
 
+    ' Running Algos: an algo added again under its ID (a new instance, on another scrip) takes over
+    ' the order, P&L and log events; the earlier instance's no longer reach the collection.
+    <Fact>
+    Public Sub AlgoAddedAgainUnderItsID_NewInstanceIsWired()
+        m_oSession.LogIn()
+        NeutrinoSession.OnUI(Function()
+                                 Dim coll As New Neutrino.clsRunningAlgos, lLogs As New List(Of String)
+                                 AddHandler coll.WriteLog, Sub(iID, sLog) lLogs.Add(sLog)
+                                 Dim fnAlgo As Func(Of UInteger, Neutrino.clsAlgo) = Function(iToken)
+                                                                                        Dim o As New Neutrino.clsAlgo(New xCharts.mdlCommon.AlgoToRun With {.MaxQty = 1, .atMkt = True}, New ArrayList(5) {}, 7)
+                                                                                        o.Tokens = New UInteger() {iToken}
+                                                                                        Return o
+                                                                                    End Function
+                                 Dim objOld As Neutrino.clsAlgo = fnAlgo(3045), objNew As Neutrino.clsAlgo = fnAlgo(11536)
+                                 coll.Add(7, objOld)
+                                 coll.Add(7, objNew)
+                                 ' Each start logs "Initialised variables for <token>-...".
+                                 objOld.StartStrat()
+                                 objNew.StartStrat()
+                                 Assert.Equal(1, lLogs.Count)
+                                 Assert.Contains("|Initialised variables for 11536-", lLogs(0))
+                                 Return True
+                             End Function)
+    End Sub
+
 End Class

@@ -105,8 +105,8 @@ Imports PKInfrastructure
 
     Public Sub Add(ByVal iAlgoID As UShort, ByVal objAlgo As clsAlgo)
         Try
-            ' Handlers are wired only on first insert. An overwrite keeps the handlers of the
-            ' earlier instance.
+            ' An overwrite moves the handlers and token entries from the earlier instance to the
+            ' new one.
             If Me.Contains(iAlgoID) = False Then
                 SyncLock Dictionary.SyncRoot
                     Dictionary.Add(iAlgoID, objAlgo)
@@ -119,14 +119,28 @@ Imports PKInfrastructure
                     AddHandler objAlgo.WriteLog, AddressOf WriteAlgoLog
                 End SyncLock
             Else
+                RemoveFromTokenColl(iAlgoID)
                 SyncLock Dictionary.SyncRoot
+                    RemoveHandler Item(iAlgoID).PlaceBuyOrd, AddressOf PlaceBuyOrd
+                    RemoveHandler Item(iAlgoID).PlaceSellOrd, AddressOf PlaceSellOrd
+                    RemoveHandler Item(iAlgoID).ModifyOrder, AddressOf ModifyOrder
+                    RemoveHandler Item(iAlgoID).CancelOrder, AddressOf CancelOrder
+                    RemoveHandler Item(iAlgoID).UpdatedPL, AddressOf UpdatedPL
+                    RemoveHandler Item(iAlgoID).WriteLog, AddressOf WriteAlgoLog
                     'Overwrite with latest info
                     Item(iAlgoID) = objAlgo
+
+                    AddHandler objAlgo.PlaceBuyOrd, AddressOf PlaceBuyOrd
+                    AddHandler objAlgo.PlaceSellOrd, AddressOf PlaceSellOrd
+                    AddHandler objAlgo.ModifyOrder, AddressOf ModifyOrder
+                    AddHandler objAlgo.CancelOrder, AddressOf CancelOrder
+                    AddHandler objAlgo.UpdatedPL, AddressOf UpdatedPL
+                    AddHandler objAlgo.WriteLog, AddressOf WriteAlgoLog
                 End SyncLock
             End If
 
             ' Runs on both insert and overwrite, adding this ID under every token the algo
-            ' reports.
+            ' reports (an overwrite has taken it from the earlier instance's tokens first).
             UpdateTokenColl(iAlgoID)
         Catch ex As Exception
             ErrorLog(ex)
