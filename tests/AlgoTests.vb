@@ -308,4 +308,34 @@ Public Class AlgoTests
                              End Function)
     End Sub
 
+    ' Job strategy (long side): the buy entry trades, so the sell entry is modified to the
+    ' stop-loss and the take-profit is placed; the take-profit trades before that modify is
+    ' confirmed. Once it is, the stop leg is cancelled, as no position is left for it to close.
+    ' The order replies are handed to the strategy as its window hands them.
+    <Fact>
+    Public Sub JobStratTakeProfitTradedWhileStopModifyPending_CancelsTheStopOnConfirmation()
+        m_oSession.LogIn()
+        NeutrinoSession.OnUI(Function()
+                                 Dim objJS As New Neutrino.clsJobStrat(New xCharts.mdlCommon.JSToRun With {.OrdQty = 1, .InitMove = 1, .StopLoss = 1, .TkProf = 2}, 3045)
+                                 Dim lCancelled As New List(Of Integer)
+                                 AddHandler objJS.CancelOrder, Sub(o) lCancelled.Add(o.Leg)
+                                 ' Buy 101 and sell 99 go out on the first tick; acknowledged, then confirmed.
+                                 objJS.CheckStrat(New TickData With {.dt = Now, .Close = 100})
+                                 objJS.UpdLocalOrdID(1, 9001) : objJS.UpdLocalOrdID(2, 9002)
+                                 objJS.OnPlaceSuccess(eOrderType.Buy, 9001, 9101, "", 0)
+                                 objJS.OnPlaceSuccess(eOrderType.Sell, 9002, 9102, "", 0)
+                                 objJS.OnPlaceSuccess(eOrderType.Buy, -1, 9101, "8101", 0)
+                                 objJS.OnPlaceSuccess(eOrderType.Sell, -1, 9102, "8102", 0)
+                                 objJS.OnTrade(eOrderType.Buy, "8101", 1, 101)
+                                 objJS.UpdLocalOrdID(3, 9003)
+                                 objJS.OnPlaceSuccess(eOrderType.Sell, 9003, 9103, "", 0)
+                                 objJS.OnPlaceSuccess(eOrderType.Sell, -1, 9103, "8103", 0)
+                                 objJS.OnTrade(eOrderType.Sell, "8103", 1, 103)
+                                 Assert.Empty(lCancelled)
+                                 objJS.OnModifySuccess(eOrderType.Sell, -1, 9102, "8102", 0)
+                                 Assert.Equal(New Integer() {2}, lCancelled.ToArray)
+                                 Return True
+                             End Function)
+    End Sub
+
 End Class

@@ -545,15 +545,20 @@ Public Class clsJobStrat
                 ' the leg goes back to the prices the exchange still holds. Any code that raises
                 ' ModifyOrder for Leg1 or Leg2 must save m_OldLegN first, or a reject restores
                 ' whatever the snapshot last held.
+                ' A cancel asked for while the modify was pending outlives the restore.
+                m_OldLeg1.CancelOnConf = m_Leg1.CancelOnConf
                 m_Leg1 = m_OldLeg1 'recover the cloned object. Don't change the prices of the parent object at the first place
                 m_OldLeg1 = Nothing
                 m_Leg1.Status = eOrdState.osConfirmed
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg1 Modify Order Rejected. BOI is " & m_Leg1.BrokerOrdID & ", EOI is " & m_Leg1.ExchOrdID)
+                If m_Leg1.CancelOnConf Then CancOrd(m_Leg1)
             ElseIf OrdTyp = eOrderType.Sell Then
+                m_OldLeg2.CancelOnConf = m_Leg2.CancelOnConf
                 m_Leg2 = m_OldLeg2 'recover the cloned object. Don't change the prices of the parent object at the first place
                 m_OldLeg2 = Nothing
                 m_Leg2.Status = eOrdState.osConfirmed
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg2 Modify Order Rejected. BOI is " & m_Leg2.BrokerOrdID & ", EOI is " & m_Leg2.ExchOrdID)
+                If m_Leg2.CancelOnConf Then CancOrd(m_Leg2)
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -581,11 +586,15 @@ Public Class clsJobStrat
                     m_Leg1.BrokerOrdID = BrokerOrdID
                     m_Leg1.ExchTime = ExchTime
                     m_Leg1.Status = eOrdState.osConfirmed
+                    ' A cancel asked for while the modify was pending (the take-profit traded) is
+                    ' sent now that the leg is confirmed again.
+                    If m_Leg1.CancelOnConf Then CancOrd(m_Leg1)
                 ElseIf OrdTyp = eOrderType.Sell AndAlso (m_Leg2.BrokerOrdID = BrokerOrdID OrElse m_Leg2.ExchOrdID = sExchOrdID) Then
                     m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg2 Modify Success. BOI is " & m_Leg2.BrokerOrdID & ", EOI is " & m_Leg2.ExchOrdID)
                     m_Leg2.BrokerOrdID = BrokerOrdID
                     m_Leg2.ExchTime = ExchTime
                     m_Leg2.Status = eOrdState.osConfirmed
+                    If m_Leg2.CancelOnConf Then CancOrd(m_Leg2)
                 ElseIf m_Leg3.BrokerOrdID = BrokerOrdID Then
                     m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg3 Modify Success. BOI is " & m_Leg3.BrokerOrdID & ", EOI is " & m_Leg3.ExchOrdID)
                     m_Leg3.ExchTime = ExchTime
@@ -600,15 +609,19 @@ Public Class clsJobStrat
     Public Sub OnModifyRejectByExch(ByVal OrdTyp As eOrderType, ByVal BrokOrdID As UInt64, ByVal sExchOrdID As String, ByVal ExchTime As Int32)
         Try
             If m_Leg1.BrokerOrdID = BrokOrdID Then
+                m_OldLeg1.CancelOnConf = m_Leg1.CancelOnConf
                 m_Leg1 = m_OldLeg1 'recover the cloned object. Don't change the prices of the parent object at the first place
                 m_OldLeg1 = Nothing
                 m_Leg1.Status = eOrdState.osConfirmed
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg1 Modify Order Rejected by Exch. BOI is " & m_Leg1.BrokerOrdID & ", EOI is " & m_Leg1.ExchOrdID)
+                If m_Leg1.CancelOnConf Then CancOrd(m_Leg1)
             ElseIf m_Leg2.BrokerOrdID = BrokOrdID Then
+                m_OldLeg2.CancelOnConf = m_Leg2.CancelOnConf
                 m_Leg2 = m_OldLeg2 'recover the cloned object. The parent will have the new fields now. Not okay
                 m_OldLeg2 = Nothing
                 m_Leg2.Status = eOrdState.osConfirmed
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg2 Modify Order Rejected by Exch. BOI is " & m_Leg2.BrokerOrdID & ", EOI is " & m_Leg2.ExchOrdID)
+                If m_Leg2.CancelOnConf Then CancOrd(m_Leg2)
             End If
         Catch ex As Exception
             ErrorLog(ex)
@@ -826,7 +839,8 @@ Public Class clsJobStrat
     ''' The leg arrives ByVal, so changes made here are written back to the field chosen by leg.Leg.
     ''' A confirmed leg is cancelled at once and marked osQueued, so a second call does not send a
     ''' second cancel. An unconfirmed leg only gets CancelOnConf, and OnPlaceSuccess sends the
-    ''' cancel when the exchange confirms it.
+    ''' cancel when the exchange confirms it (OnModifySuccess or a modify reject, for a leg whose
+    ''' modify was pending).
     ''' </summary>
     Private Sub CancOrd(ByVal leg As TinyOrdPkt, Optional ByVal sAddlMsg As String = "")
         Try
