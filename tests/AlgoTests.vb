@@ -338,4 +338,30 @@ Public Class AlgoTests
                              End Function)
     End Sub
 
+    ' Tick strategy: a falling tick sells 1 first at 105; the price falls to 99, and the next
+    ' rising tick buys it back at 100. That is a gain of 5, booked as one.
+    <Fact>
+    Public Sub TickStratShortBoughtBackLower_BooksAGain()
+        m_oSession.LogIn()
+        NeutrinoSession.OnUI(Function()
+                                 Dim objTS As New Neutrino.clsTickStrat(New xCharts.mdlCommon.TSToRun With {.Qty = 1, .MaxQty = 1, .MaxLoss = 1000,
+                                                                        .UpTicks4Long = 100, .UpTicks4SqOff = 1, .DnTicks4Short = 1, .DnTicks4SqOff = 100}, 3045, 3045)
+                                 Dim fnTick As Func(Of Single, TickData) = Function(sng) New TickData With {.dt = Now, .Close = sng}
+                                 objTS.CheckStrat(fnTick(106))
+                                 objTS.CheckStrat(fnTick(105))
+                                 objTS.UpdLocalOrdID(1, 9011)
+                                 objTS.OnPlaceSuccess(eOrderType.Sell, 9011, 9111, "", 0)
+                                 objTS.OnPlaceSuccess(eOrderType.Sell, -1, 9111, "8111", 0)
+                                 objTS.OnTrade(eOrderType.Sell, "8111", 1, 105)
+                                 objTS.CheckStrat(fnTick(99))
+                                 objTS.CheckStrat(fnTick(100))
+                                 objTS.UpdLocalOrdID(2, 9012)
+                                 objTS.OnPlaceSuccess(eOrderType.Buy, 9012, 9112, "", 0)
+                                 objTS.OnPlaceSuccess(eOrderType.Buy, -1, 9112, "8112", 0)
+                                 objTS.OnTrade(eOrderType.Buy, "8112", 1, 100)
+                                 Assert.Equal(5.0F, objTS.BkdPL)
+                                 Return True
+                             End Function)
+    End Sub
+
 End Class

@@ -505,9 +505,11 @@ Public Class clsTickStrat
                 If m_Leg2.TrdQty >= m_Leg2.OrdQty Then
                     m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg2 Order Fully Traded. Qty is " & m_Leg2.TrdQty & ", ATP is " & m_Leg2.ATP)
                     Dim sngPL As Single
-                    ' Booked on each completed square-off as Leg2 quantity times (Leg2 ATP minus
-                    ' Leg1 ATP). For example, 100 bought at 50 and sold at 52 books 200.
+                    ' Booked on each completed square-off as Leg2 quantity times the sell ATP minus
+                    ' the buy ATP. For example, 100 bought at 50 and sold at 52 books 200, and 100
+                    ' sold at 52 and bought back at 50 also books 200.
                     sngPL = m_Leg2.TrdQty * (m_Leg2.ATP - m_Leg1.ATP)
+                    If m_Leg1.OrdTyp = eOrderType.Sell Then sngPL = -sngPL
                     UpdPL(sngPL)
                     ' Stops once the booked loss reaches MaxLoss, e.g. BkdPL of -5000 with MaxLoss
                     ' 5000. Exit Sub skips the UpdatedPL event below on this path.
