@@ -364,4 +364,31 @@ Public Class AlgoTests
                              End Function)
     End Sub
 
+    ' Quoting ladder (Abacus) on RELIANCE's next-month future: one buy and one sell 50 away from
+    ' 2470. A new price of 2471 comes while Stop has asked to abort the shift, so no quote moves
+    ' and the ladder's price stays 2470. The price comes in as the broadcast hands it on.
+    <Fact>
+    Public Sub AbacusShiftAborted_KeepsTheLadderPrice()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() gblVar.OrdBkDwnlded, "books")
+        Const iToken As UInteger = 35012
+        Dim objAbacus As Neutrino.clsAbacus = NeutrinoSession.OnUI(Function()
+                                                                      g_objAbacus = New Neutrino.clsAbacus(iToken, g_objScripMaster.GetSymbol(iToken, "L"), g_objScripMaster.GetMarketLot(iToken),
+                                                                                                           g_objScripMaster.GetTickSize(iToken), 1, 1, 2000, 1, False)
+                                                                      Return g_objAbacus
+                                                                  End Function)
+        Try
+            objAbacus.PlaceOrders(2470)
+            NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objOrderBook.OrdersPendingConf) = 0, "the ladder confirmed")
+            objAbacus.AbortModify = True
+            objAbacus.PlaceOrders(2471)
+            Assert.Equal(2470.0F, CSng(Member(objAbacus, "m_sngOldPrice")))
+        Finally
+            NeutrinoSession.OnUI(Function()
+                                     g_objAbacus = Nothing
+                                     Return True
+                                 End Function)
+        End Try
+    End Sub
+
 End Class

@@ -82,10 +82,10 @@ Public Class clsAbacus
             m_sngOldPrice = sngNewPrice
          Else
             ' While confirmations are pending the price is dropped and the old price kept, so the
-            ' next move is measured from the last applied price.
+            ' next move is measured from the last applied price. ModifyOrders records the new price
+            ' itself once both sides are shifted.
             If g_objOrderBook.OrdersPendingConf = 0 Then
                ModifyOrders(sngNewPrice)
-               m_sngOldPrice = sngNewPrice
             End If
          End If
       Catch Exc As Exception
@@ -212,6 +212,9 @@ Public Class clsAbacus
                ModifyOrder(eOrderType.Sell, sngOldLO, sngNewLO)
             Next
          End If
+         ' Reached only when neither side was cut short; an abort, the 15-second wait or an error
+         ' keeps the last applied price.
+         m_sngOldPrice = sngNewPrice
       Catch Exc As Exception
          ErrorLog(Exc)
       End Try
