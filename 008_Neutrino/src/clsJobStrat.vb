@@ -526,7 +526,7 @@ Public Class clsJobStrat
                     InitStratVars()
                 Else
                     If m_Leg3.TrdQty = 0 Then
-                        m_Leg3.Status = eOrdState.osNew : m_Leg2.CancelOnConf = False
+                        m_Leg3.Status = eOrdState.osNew : m_Leg3.CancelOnConf = False
                     Else
 
                     End If
