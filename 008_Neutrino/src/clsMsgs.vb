@@ -262,7 +262,7 @@ Public Class clsMsgs
                 Else
                     dr1 = GetOrderData(0, stRecd.BrokerOrderID, stRecd.ExchOrderID.ToString, stRecd.Status)
                 End If
-                dr = dr1(0)
+                If dr1.Length > 0 Then dr = dr1(0)
             End If
             If Not dr Is Nothing Then
                 If stRecd.ExPL Then
@@ -430,7 +430,7 @@ Public Class clsMsgs
             sTemp = getOrdReqCode(sTemp, stRecd.ClientCode, stRecd.ClientCode)
             If dr Is Nothing Then
                 dr1 = GetOrderData(0, stRecd.BrokerOrderID, stRecd.ExchOrderID.ToString, -1)
-                dr = dr1(0)
+                If dr1.Length > 0 Then dr = dr1(0)
             End If
             If Not dr Is Nothing Then
                 ' This overload formats the price without the "Rs." prefix that the row-less
