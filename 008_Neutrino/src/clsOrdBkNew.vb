@@ -793,6 +793,7 @@ Public Class clsOrdBkNew
             If dt Is Nothing = False AndAlso dt.Rows.Count > 0 Then
 
                 dr = dt.Rows(0)
+                strPCdn &= String.Format(" AND BrokerOrderID='{0}' AND LocalOrderID='{1}'", dr("BrokerOrderID"), dr("LocalOrderID"))
                 Dim oldOrdReq As GalneVex.Custom.OrderRequest = Bytes2OrdReq(dr("UserData"))
 
                 dr.BeginEdit()
