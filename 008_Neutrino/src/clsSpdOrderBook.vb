@@ -794,7 +794,7 @@ Public Class clsSpdOrderBook
                         If stRecd.ReqType = GalneVex.Custom.eRequestType.Modify OrElse stRecd.ReqType = GalneVex.Custom.eRequestType.Cancel Then
                             sMsgStr = CreateMsgStr(stRecd, MsgCd, OrdReq.TimeInForce, IOC)
                             'Revert back to earlier values for modify and cancel rejected orders
-                            GetBackEarlierOrderValues(drows(0), OrdReq, OrdReq.Segment = GalneVex.Custom.ExchSegment.NCDEXComm OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.BCX)
+                            GetBackEarlierOrderValues(drows(0), OrdReq, Not (OrdReq.Segment = GalneVex.Custom.ExchSegment.NCDEXComm OrElse OrdReq.Segment = GalneVex.Custom.ExchSegment.BCX))
                         End If
 
 
