@@ -148,7 +148,7 @@ Public Class clsTradeHistoryBook
                 NewOrd("ScripCode") = stOrderPacket.Token
                 NewOrd("Name") = g_objScripMaster.GetSymbol(stOrderPacket.Token, "L")
                 NewOrd("BS") = GetOrderType(stOrderPacket.TrdReqType).Substring(0, 1)
-                NewOrd("OrderQty") = stOrderPacket.TradeQty
+                NewOrd("OrgQty") = stOrderPacket.TradeQty
                 NewOrd("Rate") = stOrderPacket.TrdPrice
                 ' A new order starts untraded with its full quantity pending, e.g. 100 sent gives
                 ' PendQty 100 and TradedQty 0.
@@ -158,11 +158,11 @@ Public Class clsTradeHistoryBook
                 NewOrd("Status") = "Sent to Broker"
                 NewOrd("PendQty") = stOrderPacket.TradeQty
                 NewOrd("BrokerTradeId") = OrdReq.BrokerTradeID
-                NewOrd("TradeReqCode") = stOrderPacket.TradePlacedBy
+                NewOrd("OrderReqCode") = stOrderPacket.TradePlacedBy
                 NewOrd("LocalTradeId") = stOrderPacket.LocalReqID
                 NewOrd("LocalTradeTime") = stOrderPacket.LocalReqTime
                 NewOrd("RequestType") = stOrderPacket.ReqType
-                NewOrd("OldTradeQty") = 0
+                NewOrd("OldTrdQty") = 0
                 NewOrd("Reason") = ""
                 NewOrd("ExchReplyCode") = 0
                 NewOrd("ExchErrorCode") = 0
@@ -171,9 +171,9 @@ Public Class clsTradeHistoryBook
                 NewOrd("AHProcess") = "N"
                 NewOrd("ProdType") = OrdReq.ProdType
                 If OrdReq.PreOpen = True Then
-                    NewOrd("PreOpen") = "Y"
+                    NewOrd("PreOpen") = 1
                 Else
-                    NewOrd("PreOpen") = "N"
+                    NewOrd("PreOpen") = 0
                 End If
                 NewOrd("TimeInForce") = OrdReq.TimeInForce
                 NewOrd("NNFField") = OrdReq.NNFField
@@ -299,12 +299,18 @@ Public Class clsTradeHistoryBook
                      {"UserData", GetType(System.Object), 0}, _
                      {"TerminalID", GetType(System.String), 10}, _
                      {"NNFField", GetType(System.Int64), 0}, _
-                     {"ECIP", GetType(System.String), 8} _
+                     {"ECIP", GetType(System.String), 8}, _
+                     {"SLTrgrd", GetType(System.String), 1}, _
+                     {"AvgTrdRate", GetType(System.Single), 4}, _
+                     {"AfterHours", GetType(System.String), 1}, _
+                     {"AHProcess", GetType(System.String), 1}, _
+                     {"ProdType", GetType(System.Int32), 4}, _
+                     {"TimeInForce", GetType(System.Int32), 4} _
                      }
 
             Dim rowIndex As Int32 = 0
-            ' GetUpperBound gives the last index, so the loop is inclusive; the 38 entries run
-            ' from 0 to 37.
+            ' GetUpperBound gives the last index, so the loop is inclusive; the 44 entries run
+            ' from 0 to 43.
             Dim rowCount As Int32 = header.GetUpperBound(0)
 
             For rowIndex = 0 To rowCount
