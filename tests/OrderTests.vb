@@ -347,4 +347,67 @@ Public Class OrderTests
         Assert.Equal("Killed by Exchange", Conv2Str(oBook.GetAllOrders()(0)("Status")))
     End Sub
 
+    ' Issue 58, the books: a zeroed wire record, then the books driven as the responses drive them.
+    Private Shared Function Wire(Of T)() As T
+        Return CType(ClientServer.mdlCommon.Bytes2Struct(New Byte(Runtime.InteropServices.Marshal.SizeOf(GetType(T)) - 1) {}, GetType(T)), T)
+    End Function
+
+    <Fact>
+    Public Sub ExchangeConfirmation_ForAnOrderNotInTheBook_StillGivesItsMessage()
+        m_oSession.LogIn()
+        Dim stConf As ExchConf = Wire(Of ExchConf)()
+        stConf.ReqType = eRequestType.Place : stConf.Segment = ExchSegment.NSECash : stConf.ClientCode = "DEMO1" : stConf.BrokerOrderID = 261215000009UL
+        Assert.EndsWith("BrokerOrderID is 261215000009", New clsOrderBook().CreateMsgStr(stConf, MessageCodes.RMSRCON_ORDER_PLACED, eTimeInForce.Day, Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub ExchangeConfirmation_WithNoBrokerOrderID_ConfirmsOneOfTheClientsOpenOrders()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(SBIN).Length > 0, "masters")
+        Dim oBook As New clsOrdBkNew("OrdBkNewTest")
+        For i As UShort = 1 To 2
+            Dim stReq As OrderRequest = Wire(Of OrderRequest)()
+            stReq.ReqType = eRequestType.Place : stReq.Segment = ExchSegment.NSECash : stReq.Token = SBIN : stReq.OrderType = eOrderType.Buy
+            stReq.Qty = 5 : stReq.LimitPrice = 500 : stReq.ClientCode = "DEMO1" : stReq.LocalOrderID = i : stReq.BrokerOrderID = 261215000010UL + i
+            oBook.Add(New OrderPacket, stReq)
+        Next
+        Dim stConf As ExchConf = Wire(Of ExchConf)()
+        stConf.ReqType = eRequestType.Place : stConf.Segment = ExchSegment.NSECash : stConf.ClientCode = "DEMO1" : stConf.Qty = 5 : stConf.Price = 500
+        oBook.UpdateConfByExch(stConf, MessageCodes.OrderPlaced, Nothing)
+        Assert.Single(oBook.GetAllOrders, Function(r) Conv2Str(r("Status")) = "Placed")
+    End Sub
+
+    <Fact>
+    Public Sub SpreadModify_RejectedByTheExchange_TakesBackItsEarlierBrokerOrderID()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(NIFTYFUT + 1UI).Length > 0, "masters")
+        Dim oBook As New clsSpdOrderBook("")
+        Dim stPkt As New SPDOrderPacket
+        stPkt.ReqType = eRequestType.Place : stPkt.Segment = ExchSegment.NSEFO : stPkt.OrderPlacedFor = "DEMO1" : stPkt.OrderQty = 50
+        stPkt.Leg1Inst.Token = NIFTYFUT : stPkt.Leg1Inst.OrderType = eOrderType.Buy : stPkt.Leg2Inst.Token = NIFTYFUT + 1UI : stPkt.Leg2Inst.OrderType = eOrderType.Sell
+        Dim stReq As SPDOrderRequest = Wire(Of SPDOrderRequest)()
+        stReq.ReqType = eRequestType.Place : stReq.Segment = ExchSegment.NSEFO : stReq.ClientCode = "DEMO1" : stReq.BrokerOrderID = 261215000021UL
+        oBook.Add(stPkt, stReq)
+        ' A modify sent under a new broker order id, which the exchange rejects.
+        oBook.UpdateBeforeModifyCancel(261215000021UL)
+        stPkt.ReqType = eRequestType.Modify : stPkt.OldBrokerOrderID = 261215000021UL
+        stReq.ReqType = eRequestType.Modify : stReq.OldBrokerOrderID = 261215000021UL : stReq.BrokerOrderID = 261215000022UL
+        oBook.Add(stPkt, stReq)
+        Dim stRej As SPDExchConf = Wire(Of SPDExchConf)()
+        stRej.ReqType = eRequestType.Modify : stRej.Segment = ExchSegment.NSEFO : stRej.ClientCode = "DEMO1" : stRej.BrokerOrderID = 261215000022UL
+        oBook.UpdateConfByExch(stRej, MessageCodes.SP2106, Nothing)
+        Assert.Equal(261215000021UL, Conv2ULng(oBook.GetAllOrders()(0)("BrokerOrderID")))
+    End Sub
+
+    <Fact>
+    Public Sub TradeHistory_NewTradeRequest_IsAddedAsSentToBroker()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(SBIN).Length > 0, "masters")
+        Dim stPkt As New TradePacket
+        stPkt.ReqType = eRequestType.Place : stPkt.Segment = ExchSegment.NSECash : stPkt.Token = SBIN : stPkt.TrdReqType = eOrderType.Buy
+        stPkt.TradeQty = 5 : stPkt.TrdPrice = 600 : stPkt.TradePlacedFor = "DEMO1" : stPkt.TradePlacedBy = "DEMO1"
+        Dim dr As DataRow = New clsTradeHistoryBook("").Add(stPkt, Wire(Of TradeRequest)())
+        Assert.Equal("Sent to Broker", Conv2Str(dr?("Status")))
+    End Sub
+
 End Class
