@@ -888,7 +888,7 @@ Public Class clsOrdBkNew
                 End If
                 oldOrdReq.AtMarket = (Conv2Str(dr("AtMkt")) = "Y")
 
-                If Conv2Int(dr("BrokerOrderID")) = 0 Then
+                If Conv2ULng(dr("BrokerOrderID")) = 0 Then
                     dr("BrokerOrderId") = stRecd.BrokerOrderID
                     oldOrdReq.BrokerOrderID = stRecd.BrokerOrderID
                 End If
@@ -919,7 +919,7 @@ Public Class clsOrdBkNew
                 End If
 
                 If Not data.ContainsKey("BrokerOrderID") Then
-                    data.Add("BrokerOrderID", stRecd.BrokerOrderID)
+                    data.Add("BrokerOrderID", Conv2Str(dr("BrokerOrderID")))
                 End If
                 data.Add("UserData", bData)
 
