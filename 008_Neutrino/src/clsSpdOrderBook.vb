@@ -849,7 +849,7 @@ Public Class clsSpdOrderBook
 
                 ' Fills the broker order id only when the row still holds zero, so an id set
                 ' earlier is never replaced here.
-                If Conv2Int(drows(0).Item("BrokerOrderID")) = 0 Then
+                If Conv2ULng(drows(0).Item("BrokerOrderID")) = 0 Then
                     drows(0).Item("BrokerOrderId") = stRecd.BrokerOrderID
                     OrdReq.BrokerOrderID = stRecd.BrokerOrderID
                 End If
