@@ -276,7 +276,7 @@ Public Class clsTradeHistoryBook
                      {"ExchTradeID", GetType(System.String), 20}, _
                      {"ExchTradeTime", GetType(System.DateTime), 8}, _
                      {"ETT", GetType(System.Int32), 4}, _
-                     {"BrokerOrderID", GetType(System.Int32), 4}, _
+                     {"BrokerOrderID", GetType(System.UInt64), 8}, _
                      {"AtMarket", GetType(System.String), 1}, _
                      {"WithSL", GetType(System.String), 1}, _
                      {"OrderReqCode", GetType(System.String), 10}, _
@@ -799,7 +799,7 @@ Public Class clsTradeHistoryBook
                 stOrdReq.ExchTradeTime = stRecd.ExchTradeTime
                 stOrdReq.LastModifiedTime = stRecd.ExchTradeTime
                 'to give same order no's to all strategy group trades.
-                If Conv2Int(drCurOrder(0)("BrokerOrderID")) = 0 Then
+                If Conv2ULng(drCurOrder(0)("BrokerOrderID")) = 0 Then
                     drCurOrder(0)("BrokerOrderId") = stRecd.BrokerTradeID
                     stOrdReq.BrokerOrderID = stRecd.BrokerTradeID
                 End If
