@@ -361,7 +361,7 @@ Public Class OrderTests
     End Sub
 
     <Fact>
-    Public Sub ExchangeConfirmation_WithNoBrokerOrderID_ConfirmsOneOfTheClientsOpenOrders()
+    Public Sub ExchangeConfirmation_WithNoBrokerOrderID_ConfirmsOneOfTheClientsOpenOrdersAndKeepsTheirIDs()
         m_oSession.LogIn()
         NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(SBIN).Length > 0, "masters")
         Dim oBook As New clsOrdBkNew("OrdBkNewTest")
@@ -375,39 +375,47 @@ Public Class OrderTests
         stConf.ReqType = eRequestType.Place : stConf.Segment = ExchSegment.NSECash : stConf.ClientCode = "DEMO1" : stConf.Qty = 5 : stConf.Price = 500
         oBook.UpdateConfByExch(stConf, MessageCodes.OrderPlaced, Nothing)
         Assert.Single(oBook.GetAllOrders, Function(r) Conv2Str(r("Status")) = "Placed")
+        Assert.Equal({261215000011UL, 261215000012UL}, oBook.GetAllOrders.Select(Function(r) Conv2ULng(r("BrokerOrderID"))).OrderBy(Function(u) u))
     End Sub
 
     <Fact>
-    Public Sub SpreadModify_RejectedByTheExchange_TakesBackItsEarlierBrokerOrderID()
+    Public Sub SpreadModify_RejectedByTheExchange_TakesBackItsEarlierBrokerOrderIDSaveOnNCXAndBCX()
         m_oSession.LogIn()
         NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(NIFTYFUT + 1UI).Length > 0, "masters")
-        Dim oBook As New clsSpdOrderBook("")
-        Dim stPkt As New SPDOrderPacket
-        stPkt.ReqType = eRequestType.Place : stPkt.Segment = ExchSegment.NSEFO : stPkt.OrderPlacedFor = "DEMO1" : stPkt.OrderQty = 50
-        stPkt.Leg1Inst.Token = NIFTYFUT : stPkt.Leg1Inst.OrderType = eOrderType.Buy : stPkt.Leg2Inst.Token = NIFTYFUT + 1UI : stPkt.Leg2Inst.OrderType = eOrderType.Sell
-        Dim stReq As SPDOrderRequest = Wire(Of SPDOrderRequest)()
-        stReq.ReqType = eRequestType.Place : stReq.Segment = ExchSegment.NSEFO : stReq.ClientCode = "DEMO1" : stReq.BrokerOrderID = 261215000021UL
-        oBook.Add(stPkt, stReq)
-        ' A modify sent under a new broker order id, which the exchange rejects.
-        oBook.UpdateBeforeModifyCancel(261215000021UL)
-        stPkt.ReqType = eRequestType.Modify : stPkt.OldBrokerOrderID = 261215000021UL
-        stReq.ReqType = eRequestType.Modify : stReq.OldBrokerOrderID = 261215000021UL : stReq.BrokerOrderID = 261215000022UL
-        oBook.Add(stPkt, stReq)
-        Dim stRej As SPDExchConf = Wire(Of SPDExchConf)()
-        stRej.ReqType = eRequestType.Modify : stRej.Segment = ExchSegment.NSEFO : stRej.ClientCode = "DEMO1" : stRej.BrokerOrderID = 261215000022UL
-        oBook.UpdateConfByExch(stRej, MessageCodes.SP2106, Nothing)
-        Assert.Equal(261215000021UL, Conv2ULng(oBook.GetAllOrders()(0)("BrokerOrderID")))
+        ' A spread order, then a modify sent under a new broker order id, which the exchange rejects.
+        For Each eSeg As ExchSegment In {ExchSegment.NSEFO, ExchSegment.NCDEXComm}
+            Dim oBook As New clsSpdOrderBook("")
+            Dim stPkt As New SPDOrderPacket
+            stPkt.ReqType = eRequestType.Place : stPkt.Segment = eSeg : stPkt.OrderPlacedFor = "DEMO1" : stPkt.OrderQty = 50
+            stPkt.Leg1Inst.Token = NIFTYFUT : stPkt.Leg1Inst.OrderType = eOrderType.Buy : stPkt.Leg2Inst.Token = NIFTYFUT + 1UI : stPkt.Leg2Inst.OrderType = eOrderType.Sell
+            Dim stReq As SPDOrderRequest = Wire(Of SPDOrderRequest)()
+            stReq.ReqType = eRequestType.Place : stReq.Segment = eSeg : stReq.ClientCode = "DEMO1" : stReq.BrokerOrderID = 261215000021UL
+            oBook.Add(stPkt, stReq)
+            oBook.UpdateBeforeModifyCancel(261215000021UL)
+            stPkt.ReqType = eRequestType.Modify : stPkt.OldBrokerOrderID = 261215000021UL
+            stReq.ReqType = eRequestType.Modify : stReq.OldBrokerOrderID = 261215000021UL : stReq.BrokerOrderID = 261215000022UL
+            oBook.Add(stPkt, stReq)
+            Dim stRej As SPDExchConf = Wire(Of SPDExchConf)()
+            stRej.ReqType = eRequestType.Modify : stRej.Segment = eSeg : stRej.ClientCode = "DEMO1" : stRej.BrokerOrderID = 261215000022UL
+            oBook.UpdateConfByExch(stRej, MessageCodes.SP2106, Nothing)
+            Assert.Equal(If(eSeg = ExchSegment.NSEFO, 261215000021UL, 261215000022UL), Conv2ULng(oBook.GetAllOrders()(0)("BrokerOrderID")))
+        Next
     End Sub
 
     <Fact>
-    Public Sub TradeHistory_NewTradeRequest_IsAddedAsSentToBroker()
+    Public Sub TradeHistory_NewTradeRequestAndATradeConfirmation_AreAddedInFull()
         m_oSession.LogIn()
         NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(SBIN).Length > 0, "masters")
         Dim stPkt As New TradePacket
         stPkt.ReqType = eRequestType.Place : stPkt.Segment = ExchSegment.NSECash : stPkt.Token = SBIN : stPkt.TrdReqType = eOrderType.Buy
         stPkt.TradeQty = 5 : stPkt.TrdPrice = 600 : stPkt.TradePlacedFor = "DEMO1" : stPkt.TradePlacedBy = "DEMO1"
-        Dim dr As DataRow = New clsTradeHistoryBook("").Add(stPkt, Wire(Of TradeRequest)())
+        Dim oBook As New clsTradeHistoryBook("")
+        Dim dr As DataRow = oBook.Add(stPkt, Wire(Of TradeRequest)())
         Assert.Equal("Sent to Broker", Conv2Str(dr?("Status")))
+        Dim stTrd As TradeConf = Wire(Of TradeConf)()
+        stTrd.Segment = ExchSegment.NSECash : stTrd.Token = SBIN : stTrd.OrderType = eOrderType.Buy : stTrd.ClientCode = "DEMO1" : stTrd.TrdQty = 5 : stTrd.BrokerOrderID = 261215000031UL
+        oBook.Add(stTrd)
+        Assert.Equal(261215000031UL, Conv2ULng(oBook.dt.Rows(oBook.dt.Rows.Count - 1)("BrokerOrderID")))
     End Sub
 
 End Class
