@@ -86,4 +86,21 @@ Public Class OptionCalcTests
         End Try
     End Sub
 
+    ' The SQLite contract master: a future of the generic loader is no option, its call is.
+    <Fact>
+    Public Sub ScripMastNew_FutureAndCallLoaded_OnlyTheCallIsAnOption()
+        Dim oMaster As New clsScripMastNew
+        Dim aScrips(1) As CommMasterDnldArray
+        For i As Integer = 0 To 1
+            aScrips(i).ScripCode = 990101UI + CUInt(i) : aScrips(i).Symbol = "OPTTEST" : aScrips(i).MktLot = 1UI
+            aScrips(i).Expiry = CUInt(ClassLibrary.mdlCommon.SecondsFrom1980(Date.Today.AddDays(30)))
+            aScrips(i).CPType = If(i = 0, "XX", "CE") : aScrips(i).CommodityGRP = "" : aScrips(i).inst_name = "FUTCOM"
+            aScrips(i).Quotation_Unit = "1" : aScrips(i).Price_Quotation = "1" : aScrips(i).DelvLoc = ""
+        Next
+        oMaster.AddData2AL(aScrips, ExchSegment.MCXComm)
+        oMaster.ConvertAL2DTGeneric(True, ExchSegment.MCXComm)
+        Assert.False(oMaster.IsOptionScrip(990101UI))
+        Assert.True(oMaster.IsOptionScrip(990102UI))
+    End Sub
+
 End Class

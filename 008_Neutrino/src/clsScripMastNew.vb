@@ -2035,7 +2035,7 @@ NEXTELEMENT:
         Try
             Dim Str As String = "SELECT CPType FROM ScripMaster WHERE scripcode=" & iToken
             Dim sCPType As String = Conv2Str(oSQLiteDB.ExecuteScalar(Str)).ToUpper
-            Return (sCPType = "XX" OrElse sCPType = String.Empty)
+            Return (sCPType <> "XX" AndAlso sCPType <> String.Empty)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
