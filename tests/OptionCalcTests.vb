@@ -103,4 +103,22 @@ Public Class OptionCalcTests
         Assert.True(oMaster.IsOptionScrip(990102UI))
     End Sub
 
+    ' An American stock option's strike: the put of its call (CA) is the put of type PA.
+    <Fact>
+    Public Sub ScripMaster_AmericanCallAndPut_PutTokenOfTheCallIsThePut()
+        Dim oMaster As New clsScripMaster
+        Dim stSumm As New FNOMasterSummArray With {.Symbol = "AMTEST", .MktLot = 100UI, .ContractID = 7US, .Expiry = CUInt(ClassLibrary.mdlCommon.SecondsFrom1980(Date.Today.AddDays(30)))}
+        Dim aScrips(1) As FNOMasterDetArray
+        For i As Integer = 0 To 1
+            aScrips(i).ContractID = 7US : aScrips(i).ScripCode = 990201UI + CUInt(i) : aScrips(i).StrikeRate = 100
+            aScrips(i).CPType = If(i = 0, "CA", "PA") : aScrips(i).UnderlyingType = "S"
+        Next
+        oMaster.AddFNOSumm2HT(New FNOMasterSummArray() {stSumm})
+        oMaster.AddFNOScrips2AL(aScrips)
+        oMaster.ConvertAL2DTFNO_old(True)
+        oMaster.MergeDataTables()
+        Assert.Equal(990201UI, oMaster.GetCallToken(990202UI))
+        Assert.Equal(990202UI, oMaster.GetPutToken(990201UI))
+    End Sub
+
 End Class

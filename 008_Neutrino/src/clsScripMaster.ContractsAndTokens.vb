@@ -454,8 +454,8 @@ Partial Public Class clsScripMaster
             If oDRs.Length > 0 Then
                 sName = oDRs(0).Item("name").ToString().Trim()
                 sUnderlyingType = oDRs(0).Item("underlyingtype").ToString().Trim
-                sCPType = "PE"
-                sKiteFilter = "name='" & sName & "' and exch='N' and exchtype='D' and cptype='" & sCPType & "' and expiry=" & oDRs(0).Item("expiry").ToString & " and strikeprice=" & oDRs(0).Item("strikeprice").ToString
+                sCPType = "'PE','PA'"
+                sKiteFilter = "name='" & sName & "' and exch='N' and exchtype='D' and cptype IN (" & sCPType & ") and expiry=" & oDRs(0).Item("expiry").ToString & " and strikeprice=" & oDRs(0).Item("strikeprice").ToString
                 oDRs = m_dtMerged.Select(sKiteFilter)
                 If oDRs.Length > 0 Then Return Conv2UInt(oDRs(0).Item("scripcode"))
             End If
