@@ -86,10 +86,11 @@ Public Class clsSpreadMaster
         Try
             Dim bDeleted As Boolean = False
             ' Only these segments are pruned. Cash segments keep all their rows.
+            ' NFO_Options, MCX_Opions and ADANI (100 on) fall outside m_dt and hold no table.
             Dim aSegs As ExchSegment() = New ExchSegment() {ExchSegment.NSEFO, ExchSegment.NFO_Options, ExchSegment.MCXComm, ExchSegment.MCX_Opions, ExchSegment.MCXSXFNO, ExchSegment.BSEFO, ExchSegment.ADANI, ExchSegment.NCDEXComm, ExchSegment.NSECurr}
             Dim dt As DataTable
             For Each eSeg As ExchSegment In aSegs
-                If Not m_dt(eSeg) Is Nothing AndAlso m_dt(eSeg).Rows.Count > 0 Then
+                If eSeg <= m_dt.GetUpperBound(0) AndAlso Not m_dt(eSeg) Is Nothing AndAlso m_dt(eSeg).Rows.Count > 0 Then
                     ' Keeps only contracts whose near month expiry is still in the future. The
                     ' filtered copy replaces the segment table only when rows were actually
                     ' dropped.
