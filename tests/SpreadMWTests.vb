@@ -35,4 +35,24 @@ Public Class SpreadMWTests
         End Using
     End Sub
 
+    ' The spread master read back from its file once a pair's near month has expired: the pair is
+    ' no longer found, the live one still is.
+    <Fact>
+    Public Sub SpreadMaster_ReadWithAnExpiredPair_OnlyTheLivePairIsFound()
+        Dim dt As New DataTable("SpreadMaster")
+        For Each sCol As String In New String() {"NrMonToken", "FrMonToken", "Exch", "ExchType", "name", "NrMonExpiry", "FrMonExpiry", "cptype", "strikerate", "MktLot"}
+            dt.Columns.Add(sCol, If(sCol.EndsWith("Token"), GetType(UInt32), GetType(Object)))
+        Next
+        Dim iPast As Integer = ClassLibrary.mdlCommon.SecondsFrom1980(Date.Today.AddDays(-1)), iNext As Integer = ClassLibrary.mdlCommon.SecondsFrom1980(Date.Today.AddDays(30))
+        dt.Rows.Add(3101UI, 3102UI, "N", "D", "NIFTY", iPast, iNext, "XX", 0, 50)
+        dt.Rows.Add(3102UI, 3103UI, "N", "D", "NIFTY", iNext, iNext + 2592000, "XX", 0, 50)
+        Dim oSaved As New clsSpreadMaster
+        oSaved(ExchSegment.NSEFO) = dt
+
+        Dim oRead As New clsSpreadMaster
+        oRead.ReadFromFile()
+        Assert.Empty(oRead.GetScripData(New UInteger() {3101UI}, New UInteger() {3102UI}))
+        Assert.Single(oRead.GetScripData(New UInteger() {3102UI}, New UInteger() {3103UI}))
+    End Sub
+
 End Class

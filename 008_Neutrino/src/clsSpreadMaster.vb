@@ -103,8 +103,12 @@ Public Class clsSpreadMaster
                     End If
                 End If
             Next
-            ' Writes to disk only when at least one segment lost rows.
-            If bDeleted Then SaveDT2File(m_dtMerged)
+            ' Merges the pruned tables again and writes to disk only when at least one segment
+            ' lost rows.
+            If bDeleted Then
+                MergeDataTables()
+                SaveDT2File(m_dtMerged)
+            End If
         Catch ex As Exception
             ErrorLog(ex)
         End Try
