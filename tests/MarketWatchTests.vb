@@ -237,4 +237,20 @@ Public Class MarketWatchKeyTests
         Assert.Equal(New UInteger() {1594UI, 2885UI, 11536UI}, auTokens)
     End Sub
 
+    ' The watch's BSE scrip box lists the BSE cash scrips' codes after their names.
+    <Fact>
+    Public Sub MarketWatch_BSEScripBox_ListsTheBSECodes()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(500325UI).Length > 0, "BSE master")
+        Dim aItems() As Object = NeutrinoSession.OnUI(Function()
+                                                          Dim frm As frmMarketWatch = MarketWatchTests.NewWatch()
+                                                          frm.PopulateScripSelToolBar()
+                                                          Dim a() As Object = MdiTests.Ctl(Of ToolStripComboBox)(frm, "tscBSEScrips").Items.Cast(Of Object).ToArray
+                                                          frm.Close()
+                                                          Return a
+                                                      End Function)
+        Assert.Contains("RELIANCE", aItems)
+        Assert.Contains("500325", aItems)
+    End Sub
+
 End Class

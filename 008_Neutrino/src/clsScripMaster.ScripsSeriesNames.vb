@@ -114,7 +114,7 @@ Partial Public Class clsScripMaster
                         rows = dtSQLite.Select("1=1")
                     End If
                 Else
-                    rows = GetFilteredData(ExchSegment.BSECash, String.Empty, False, New String() {"name"}, False)
+                    rows = GetFilteredData(ExchSegment.BSECash, String.Empty, False, New String() {"name", "scripcode"}, False)
                 End If
                 If rows.Length > 0 Then
                     aNames = Array.ConvertAll(Of DataRow, String)(rows, AddressOf DR2ScripName)
