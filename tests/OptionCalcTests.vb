@@ -121,4 +121,13 @@ Public Class OptionCalcTests
         Assert.Equal(990202UI, oMaster.GetPutToken(990201UI))
     End Sub
 
+    ' The underlyings offered for calls and for puts: those with options of that type.
+    <Fact>
+    Public Sub ScripMaster_UnderlyingsOfCallsAndPuts_AreTheOptionsUnderlyings()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(NIFTY_CE_19800).Length > 0, "derivatives master")
+        Assert.Equal(New String() {"NIFTY"}, g_objScripMaster.GetUnderlyings(ExchSegment.NSEFO, "CA"))
+        Assert.Equal(New String() {"NIFTY"}, g_objScripMaster.GetUnderlyings(ExchSegment.NSEFO, "PA"))
+    End Sub
+
 End Class

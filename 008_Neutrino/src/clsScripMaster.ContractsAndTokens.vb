@@ -86,9 +86,9 @@ Partial Public Class clsScripMaster
         Dim sFilter As String
         Dim aDataRows(-1) As DataRow
         Try
-            ' Single quotes are doubled so the CPType code stays a valid string literal in both
-            ' the SQLite query and the row filter.
-            sFilter = "CPType='" & InstType2CPType(sInstTyp).Replace("'", "''") & "'"
+            ' InstType2CPType gives "CA' or cptype='CE" for calls, so the clause is wrapped in
+            ' parentheses to keep the "or" from binding against the segment term.
+            sFilter = "(CPType='" & InstType2CPType(sInstTyp) & "')"
             ' With m_bSQLite set, the list comes from the ScripMaster table in SQLite; otherwise
             ' it comes from the in-memory segment table.
             If m_bSQLite = True Then
