@@ -121,6 +121,22 @@ Public Class OptionCalcTests
         Assert.Equal(990202UI, oMaster.GetPutToken(990201UI))
     End Sub
 
+    ' The master split again into segments, as a saved master is read back: the derivatives
+    ' table holds the derivatives.
+    <Fact>
+    Public Sub ScripMaster_SplitIntoSegments_DerivativesStayInTheirTable()
+        Dim oMaster As New clsScripMaster
+        Dim stSumm As New FNOMasterSummArray With {.Symbol = "SPLTEST", .MktLot = 100UI, .ContractID = 8US, .Expiry = CUInt(ClassLibrary.mdlCommon.SecondsFrom1980(Date.Today.AddDays(30)))}
+        Dim aScrips(0) As FNOMasterDetArray
+        aScrips(0).ContractID = 8US : aScrips(0).ScripCode = 990301UI : aScrips(0).CPType = "XX" : aScrips(0).UnderlyingType = "S"
+        oMaster.AddFNOSumm2HT(New FNOMasterSummArray() {stSumm})
+        oMaster.AddFNOScrips2AL(aScrips)
+        oMaster.ConvertAL2DTFNO_old(True)
+        oMaster.MergeDataTables()
+        oMaster.SplitDataTables()
+        Assert.Single(oMaster.GetContracts("SPLTEST", "--ALL--", "--ALL--", "", ExchSegment.NSEFO))
+    End Sub
+
     ' The underlyings offered for calls and for puts: those with options of that type.
     <Fact>
     Public Sub ScripMaster_UnderlyingsOfCallsAndPuts_AreTheOptionsUnderlyings()

@@ -474,23 +474,23 @@ Partial Public Class clsScripMaster
         If Segment = GalneVex.Custom.ExchSegment.BSECash Then
             Return “Exch='B' and Exchtype='C'”
         ElseIf Segment = GalneVex.Custom.ExchSegment.BSECurr Then
-            Return “Exch='N' and Exchtype='U'”
+            Return “Exch='B' and Exchtype='U'”
         ElseIf Segment = GalneVex.Custom.ExchSegment.NCDEXComm Then
-            Return “Exch='A' and ExchType='M'”
+            Return “Exch='N' and ExchType='M'”
         ElseIf Segment = GalneVex.Custom.ExchSegment.MCXComm Then
             Return “Exch='M' and Exchtype='M'”
         ElseIf Segment = GalneVex.Custom.ExchSegment.MCXCurr Then
             Return “Exch='M' and Exchtype='U'”
         ElseIf Segment = GalneVex.Custom.ExchSegment.ICEXComm Then
-            Return “Exch='U' and ExchType='M'”
+            Return “Exch='I' and ExchType='M'”
         ElseIf Segment = GalneVex.Custom.ExchSegment.NCDEXComm Then
             Return “Exch='P' and ExchType='M'”
         ElseIf Segment = GalneVex.Custom.ExchSegment.NSECash Then
             Return “Exch='N' and Exchtype='C'”
         ElseIf Segment = GalneVex.Custom.ExchSegment.NSECurr Then
-            Return “Exch='N' and Exchtype='D'”
+            Return “Exch='N' and Exchtype='U'”
         ElseIf Segment = GalneVex.Custom.ExchSegment.NSEFO Then
-            Return “Exch='N' and Exchtype='M'”
+            Return “Exch='N' and Exchtype='D'”
         ElseIf Segment = GalneVex.Custom.ExchSegment.MCXComm Then
             Return “Exch='I' and Exchtype='M'”
         Else
