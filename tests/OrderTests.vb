@@ -347,7 +347,7 @@ Public Class OrderTests
         Assert.Equal("Killed by Exchange", Conv2Str(oBook.GetAllOrders()(0)("Status")))
     End Sub
 
-    ' Issue 58, the books: a zeroed wire record, then the books driven as the responses drive them.
+    ' The books: a zeroed wire record, then the books driven as the responses drive them.
     Private Shared Function Wire(Of T)() As T
         Return CType(ClientServer.mdlCommon.Bytes2Struct(New Byte(Runtime.InteropServices.Marshal.SizeOf(GetType(T)) - 1) {}, GetType(T)), T)
     End Function
