@@ -415,7 +415,7 @@ Skip:
                             m_iToken = g_objScripMaster.GetToken(seg, tscUnderlying.Text, tscInstType.Text, tscExpiry.Text, tscStrikePrice.Text)
                         End If
                     ElseIf tscICEXUnderlying.Visible AndAlso (sender.Equals(tscICEXUnderlying) OrElse sender.Equals(tscExpiry)) Then
-                        m_iToken = g_objScripMaster.GetToken(ExchSegment.BSEFO, tscICEXUnderlying.Text, tscExpiry.Text)
+                        m_iToken = g_objScripMaster.GetToken(ExchSegment.ICEXComm, tscICEXUnderlying.Text, tscExpiry.Text)
                     End If
                 End If
 
