@@ -1033,7 +1033,7 @@ Public Class frmArbWatch_old
                 Else
                     If tscICEXUnderlying.Visible AndAlso _
                     (sender.Equals(tscICEXUnderlying) OrElse sender.Equals(tscExpiry)) _
-                    Then iToken = g_objScripMaster.GetToken(Custom.ExchSegment.ICE, tscICEXUnderlying.Text, tscExpiry.Text)
+                    Then iToken = g_objScripMaster.GetToken(Custom.ExchSegment.ICEXComm, tscICEXUnderlying.Text, tscExpiry.Text)
                 End If
 
                 ' A token of 0 means the lookup found nothing, and no row is added.

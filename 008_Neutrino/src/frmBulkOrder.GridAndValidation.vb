@@ -290,7 +290,7 @@ Partial Public Class frmBulkOrder
                     End If
                 End If
             ElseIf tscICEXUnderlying.Visible Then
-                lToken = g_objScripMaster.GetToken(ExchSegment.NCDEXComm, tscICEXUnderlying.Text, tscExpiry.Text)
+                lToken = g_objScripMaster.GetToken(ExchSegment.ICEXComm, tscICEXUnderlying.Text, tscExpiry.Text)
             End If
 
             Return lToken

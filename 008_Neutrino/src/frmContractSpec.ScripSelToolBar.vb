@@ -480,7 +480,7 @@ Partial Public Class frmContractSpec
                 ElseIf Me.tscICEXUnderlying.Visible AndAlso (sender.Equals(Me.tscICEXUnderlying) OrElse _
                        sender.Equals(Me.tscExpiry)) Then
 
-                    nToken = g_objScripMaster.GetToken(ExchSegment.OTCEI, Me.tscICEXUnderlying.Text, Me.tscExpiry.Text)
+                    nToken = g_objScripMaster.GetToken(ExchSegment.ICEXComm, Me.tscICEXUnderlying.Text, Me.tscExpiry.Text)
 
                 End If
 

@@ -711,9 +711,9 @@ Public Class frmMarketDepth
                         tscStrikePrice.AutoCompleteSource = Windows.Forms.AutoCompleteSource.ListItems
                     End If
                 Else
-                    ' The ICEX lookup always uses segment BSeqCurrency.
+                    ' The ICEX lookup uses the ICEX segment.
                     If tscICEXUnderlying.Visible AndAlso (sender.Equals(tscICEXUnderlying) OrElse sender.Equals(tscExpiry)) Then
-                        iToken = g_objScripMaster.GetToken(ExchSegment.BSECurr, tscICEXUnderlying.Text, tscExpiry.Text)
+                        iToken = g_objScripMaster.GetToken(ExchSegment.ICEXComm, tscICEXUnderlying.Text, tscExpiry.Text)
                     End If
                 End If
             End If

@@ -655,7 +655,7 @@ Partial Public Class frmMarketWatch
         ElseIf objEx = ExchSegment.NSECash Then
             iToken = g_objScripMaster.GetToken("N", tscNSEScrips.Text, tscSeries.Text)
         ElseIf objEx = ExchSegment.ICEXComm Then
-            iToken = g_objScripMaster.GetToken(ExchSegment.ICE, tscICEXUnderlying.Text, tscExpiry.Text)
+            iToken = g_objScripMaster.GetToken(ExchSegment.ICEXComm, tscICEXUnderlying.Text, tscExpiry.Text)
         ElseIf objEx <> ExchSegment.None AndAlso tscUnderlying.Text.Trim <> "" Then
             Dim sInstType As String = If(tscNMInstType.Visible, tscNMInstType.Text, tscInstType.Text)
             If sInstType = "" Then sInstType = "Futures"

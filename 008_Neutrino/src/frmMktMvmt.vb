@@ -531,7 +531,7 @@ SK_01:
                         iToken = g_objScripMaster.GetToken(seg, tscUnderlying.Text, tscInstType.Text, tscExpiry.Text, tscStrikePrice.Text)
                     End If
                 ElseIf tscICEXUnderlying.Visible AndAlso (sender.Equals(tscICEXUnderlying) OrElse sender.Equals(tscExpiry)) Then
-                    iToken = g_objScripMaster.GetToken(Custom.ExchSegment.NSX, tscICEXUnderlying.Text, tscExpiry.Text)
+                    iToken = g_objScripMaster.GetToken(Custom.ExchSegment.ICEXComm, tscICEXUnderlying.Text, tscExpiry.Text)
                 End If
 
                 ' A token of 0 means the lookup failed, and nothing is requested. m_iToken is set

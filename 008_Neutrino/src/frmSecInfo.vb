@@ -484,8 +484,8 @@ Public Class frmSecInfo
                     End If
                 ElseIf tscICEXUnderlying.Visible AndAlso (sender.Equals(tscICEXUnderlying) OrElse _
                  sender.Equals(tscExpiry)) Then
-                    ' ICEX lookups use the MCXSX segment.
-                    iToken = g_objScripMaster.GetToken(ExchSegment.MCXSXCASH, tscICEXUnderlying.Text, tscExpiry.Text)
+                    ' ICEX lookups use the ICEX segment.
+                    iToken = g_objScripMaster.GetToken(ExchSegment.ICEXComm, tscICEXUnderlying.Text, tscExpiry.Text)
                 End If
 
                 blFound = True
