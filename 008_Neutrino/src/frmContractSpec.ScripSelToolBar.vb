@@ -469,7 +469,7 @@ Partial Public Class frmContractSpec
 
                     If curSegment = ExchSegment.NSEComm Then
                         nToken = g_objScripMaster.GetToken(curSegment, Me.tscUnderlying.Text, Me.tscExpiry.Text)
-                    ElseIf curSegment = ExchSegment.NCDEXComm Then
+                    ElseIf curSegment = ExchSegment.NCDEXComm OrElse curSegment = ExchSegment.NCME OrElse curSegment = ExchSegment.MCXComm Then
 
                         nToken = g_objScripMaster.GetToken(curSegment, Me.tscUnderlying.Text, Me.tscNMInstType.Text, Me.tscExpiry.Text, Me.tscStrikePrice.Text)
 
