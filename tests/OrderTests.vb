@@ -418,4 +418,21 @@ Public Class OrderTests
         Assert.Equal(261215000031UL, Conv2ULng(oBook.dt.Rows(oBook.dt.Rows.Count - 1)("BrokerOrderID")))
     End Sub
 
+    <Fact>
+    Public Sub BulkOrderUpload_TokenLayoutSellWrittenInLowerCase_IsASell()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(1594UI).Length > 0, "masters")
+        ' The token layout's sell of 2 INFY at 1500, its side written "s".
+        Dim dtOrders As DataTable = UploadBulkFile("0,1594,INFY,EQ,,,,s,2,1,1500,0,1,DEMO1,0,,1")
+        Try
+            NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() dtOrders.Rows.Count = 1), "the order in the grid")
+            Assert.Equal(eOrderType.Sell.ToString, NeutrinoSession.OnUI(Function() Conv2Str(dtOrders.Rows(0)("BuySell"))))
+        Finally
+            NeutrinoSession.OnUI(Function()
+                                     g_ofrmBulkOrder.Close()
+                                     Return True
+                                 End Function)
+        End Try
+    End Sub
+
 End Class

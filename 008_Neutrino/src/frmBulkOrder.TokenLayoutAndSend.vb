@@ -165,7 +165,7 @@ Partial Public Class frmBulkOrder
                 Else
                     Dim Trigger As Single = Conv2Sng(e_Segment)
 
-                    Dim BuySell As String = Conv2Str(dr(7)).ToUpper
+                    Dim BuySell As String = Conv2Str(dr(7)).Trim.ToUpper
                     ' With a trigger above zero, a buy needs Price at or above Trigger and a sell
                     ' needs Price at or below it, so a buy with trigger 100 and price 99 is
                     ' rejected. AndAlso binds tighter than OrElse, so each side pairs with its own
@@ -246,7 +246,7 @@ Partial Public Class frmBulkOrder
                 ' same token here.
                 If Token = 0 Then Token = g_objScripMaster.GetToken(Symbol, OptType, Expiry, Strike)
 
-                Dim sBuySell As String = Conv2Str(dr(7))
+                Dim sBuySell As String = Conv2Str(dr(7)).Trim.ToUpper
                 tOrdReq(i).Segment = Conv2Int(dr(0))
 
                 ' A BuySell value other than 1, B, 2 or S leaves OrderType at its default.
