@@ -219,8 +219,8 @@ Partial Public Class frmBulkOrder
 
             If nToken <> 0 Then nTickSize = g_objScripMaster.GetTickSize(nToken)
 
-            If eExchSegment = Custom.ExchSegment.NSECurr Then
-                ' For NSE_CD the price is checked to 4 decimals. With tick 0.0025, 73.1250 gives
+            If eExchSegment = Custom.ExchSegment.NSECurr OrElse eExchSegment = Custom.ExchSegment.BSECurr OrElse eExchSegment = Custom.ExchSegment.MCXCurr Then
+                ' Currency prices are checked to 4 decimals. With tick 0.0025, 73.1250 gives
                 ' 731250 Mod 25 = 0 and passes. A zero tick skips the check.
                 If nTickSize <> 0 AndAlso CType(dRate * 10000, Int64) Mod CType(nTickSize * 10000, Int64) <> 0 Then
                     MsgBox(sText & "should be in multiple of tick size")

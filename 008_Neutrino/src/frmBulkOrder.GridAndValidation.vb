@@ -442,7 +442,7 @@ Partial Public Class frmBulkOrder
 
             ' Currency ticks are finer than 0.01. With 100, a tick of 0.0025 would scale to
             ' CLng(0.25) = 0, and the Mod would divide by zero. With 10000 it becomes 25.
-            If eSegment = ExchSegment.NSECurr Then intMultiplier = 10000
+            If eSegment = ExchSegment.NSECurr OrElse eSegment = ExchSegment.BSECurr OrElse eSegment = ExchSegment.MCXCurr Then intMultiplier = 10000
 
 
             ' Prices are scaled to whole numbers before the Mod, because Mod on fractional Singles
