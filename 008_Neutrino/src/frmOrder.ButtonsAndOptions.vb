@@ -129,7 +129,7 @@ Partial Public Class frmOrder
     ''' The tick check of xtbPrice_Validating: CUR prices at four decimals, the rest at two.
     ''' </summary>
     Private Function OnTickGrid(ByVal sngPrice As Single) As Boolean
-        Dim dMultiplier As Double = If(m_OrderPacket.Segment = ExchSegment.NSECurr, 10000, 100)
+        Dim dMultiplier As Double = If(m_OrderPacket.Segment = ExchSegment.NSECurr OrElse m_OrderPacket.Segment = ExchSegment.BSECurr OrElse m_OrderPacket.Segment = ExchSegment.MCXCurr, 10000, 100)
         If m_OrderPacket.TickSize = 0 Then Return True
         Return CLng(sngPrice * dMultiplier) Mod CLng(m_OrderPacket.TickSize * dMultiplier) = 0
     End Function

@@ -278,7 +278,7 @@ Partial Public Class frmOrder
                 ' CUR prices are compared at four decimals and other segments at two. CLng rounds,
                 ' which absorbs Single noise. Example with tick 0.05: 100.07 gives 10007 Mod 5 =
                 ' 2, which is rejected. A zero tick skips the check.
-                If m_OrderPacket.Segment = ExchSegment.NSECurr Then
+                If m_OrderPacket.Segment = ExchSegment.NSECurr OrElse m_OrderPacket.Segment = ExchSegment.BSECurr OrElse m_OrderPacket.Segment = ExchSegment.MCXCurr Then
                     If m_OrderPacket.TickSize <> 0 AndAlso CLng(fPrice * 10000) Mod CLng(m_OrderPacket.TickSize * 10000) <> 0 Then
                         MsgBox(sErrMsg & "should be in multiple of tick size")
                         e.Cancel = True
@@ -357,7 +357,7 @@ Partial Public Class frmOrder
                     Dim sErrMsg As String = "Take Profit Absolute Price should be in multiple of tick size"
                     Dim dMultiplier As Double = 100
 
-                    If m_OrderPacket.Segment = ExchSegment.NSECurr Then dMultiplier = 10000
+                    If m_OrderPacket.Segment = ExchSegment.NSECurr OrElse m_OrderPacket.Segment = ExchSegment.BSECurr OrElse m_OrderPacket.Segment = ExchSegment.MCXCurr Then dMultiplier = 10000
 
                     ' This uses the same scaling as the limit price check: 10000 for CUR and 100
                     ' otherwise. The check runs only while the absolute option is chosen.
@@ -386,7 +386,7 @@ Partial Public Class frmOrder
                     Dim sErrMsg As String = "Stop Loss Absolute Price should be in multiple of tick size"
                     Dim dMultiplier As Double = 100
 
-                    If m_OrderPacket.Segment = ExchSegment.NSECurr Then dMultiplier = 10000
+                    If m_OrderPacket.Segment = ExchSegment.NSECurr OrElse m_OrderPacket.Segment = ExchSegment.BSECurr OrElse m_OrderPacket.Segment = ExchSegment.MCXCurr Then dMultiplier = 10000
 
                     ' This uses the same scaling as the limit price check: 10000 for CUR and 100
                     ' otherwise. The check runs only while the absolute option is chosen.
