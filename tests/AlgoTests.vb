@@ -366,7 +366,7 @@ Public Class AlgoTests
 
     ' Quoting ladder (Abacus) on RELIANCE's next-month future: one buy and one sell 50 away from
     ' 2470. A new price of 2471 comes while Stop has asked to abort the shift, so no quote moves
-    ' and the ladder's price stays 2470. The price comes in as the broadcast hands it on.
+    ' and the ladder's price stays 2470.
     <Fact>
     Public Sub AbacusShiftAborted_KeepsTheLadderPrice()
         m_oSession.LogIn()
@@ -377,11 +377,16 @@ Public Class AlgoTests
                                                                                                            g_objScripMaster.GetTickSize(iToken), 1, 1, 2000, 1, False)
                                                                       Return g_objAbacus
                                                                   End Function)
+        ' The ladder's orders go to the order book, so the prices are handed in on the window thread.
+        Dim fnPrice As Func(Of Single, Boolean) = Function(sng) NeutrinoSession.OnUI(Function()
+                                                                                        objAbacus.PlaceOrders(sng)
+                                                                                        Return True
+                                                                                    End Function)
         Try
-            objAbacus.PlaceOrders(2470)
+            fnPrice(2470)
             NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() g_objOrderBook.OrdersPendingConf) = 0, "the ladder confirmed")
             objAbacus.AbortModify = True
-            objAbacus.PlaceOrders(2471)
+            fnPrice(2471)
             Assert.Equal(2470.0F, CSng(Member(objAbacus, "m_sngOldPrice")))
         Finally
             NeutrinoSession.OnUI(Function()
