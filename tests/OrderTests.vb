@@ -303,10 +303,12 @@ Public Class OrderTests
     Public Sub BulkOrderUpload_FileEndingWithALineBreakAndANSECashSellWithNoTrigger_LoadTheirOrders()
         m_oSession.LogIn()
         NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(1594UI).Length > 0, "masters")
-        ' Two orders of the token layout, each line ended as editors save it.
-        Dim dtOrders As DataTable = UploadBulkFile("0,1594,INFY,EQ,,,,B,3,1,1300,0,1,DEMO1,0,,1" & vbCrLf & "0,1333,HDFCBANK,EQ,,,,S,2,1,1700,0,1,DEMO1,0,,2" & vbCrLf)
+        ' Two orders of the token layout, each line ended as editors save it; the sell's side is
+        ' written in lower case.
+        Dim dtOrders As DataTable = UploadBulkFile("0,1594,INFY,EQ,,,,B,3,1,1300,0,1,DEMO1,0,,1" & vbCrLf & "0,1333,HDFCBANK,EQ,,,,s,2,1,1700,0,1,DEMO1,0,,2" & vbCrLf)
         Try
             NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() dtOrders.Rows.Count = 2), "both orders in the grid")
+            Assert.Equal({eOrderType.Buy.ToString, eOrderType.Sell.ToString}, NeutrinoSession.OnUI(Function() dtOrders.Rows.Cast(Of DataRow).Select(Function(r) Conv2Str(r("BuySell"))).ToArray))
             NeutrinoSession.OnUI(Function()
                                      g_ofrmBulkOrder.Close()
                                      Return True
@@ -416,23 +418,6 @@ Public Class OrderTests
         stTrd.Segment = ExchSegment.NSECash : stTrd.Token = SBIN : stTrd.OrderType = eOrderType.Buy : stTrd.ClientCode = "DEMO1" : stTrd.TrdQty = 5 : stTrd.BrokerOrderID = 261215000031UL
         oBook.Add(stTrd)
         Assert.Equal(261215000031UL, Conv2ULng(oBook.dt.Rows(oBook.dt.Rows.Count - 1)("BrokerOrderID")))
-    End Sub
-
-    <Fact>
-    Public Sub BulkOrderUpload_TokenLayoutSellWrittenInLowerCase_IsASell()
-        m_oSession.LogIn()
-        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(1594UI).Length > 0, "masters")
-        ' The token layout's sell of 2 INFY at 1500, its side written "s".
-        Dim dtOrders As DataTable = UploadBulkFile("0,1594,INFY,EQ,,,,s,2,1,1500,0,1,DEMO1,0,,1")
-        Try
-            NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() dtOrders.Rows.Count = 1), "the order in the grid")
-            Assert.Equal(eOrderType.Sell.ToString, NeutrinoSession.OnUI(Function() Conv2Str(dtOrders.Rows(0)("BuySell"))))
-        Finally
-            NeutrinoSession.OnUI(Function()
-                                     g_ofrmBulkOrder.Close()
-                                     Return True
-                                 End Function)
-        End Try
     End Sub
 
 End Class

@@ -108,6 +108,13 @@ Public Class XChartsTests
             Assert.Same(oHoriz, miHit.Invoke(frm, New Object() {700, 350}))
             Assert.Null(miHit.Invoke(frm, New Object() {200, 250}))
 
+            ' A Fibonacci tool just made from its two points is hit on its 50% level, and not
+            ' between its lines.
+            Dim oFib As New clsFibonacciLines(canvas, Color.Red, Color.Red, 1, 450, 50, 650, 150)
+            objs.Add(oFib)
+            Assert.Same(oFib, miHit.Invoke(frm, New Object() {550, 100}))
+            Assert.Null(miHit.Invoke(frm, New Object() {600, 75}))
+
         Finally
             frm.Close()
             frm.Dispose()
@@ -212,23 +219,6 @@ Public Class XChartsTests
             frm.Close()
             frm.Dispose()
             If bCopied Then IO.File.Delete(sGrd)
-        End Try
-    End Sub
-
-    ' A Fibonacci tool made from its two points is hit on its 50% level before the mouse moves it,
-    ' and not between its lines.
-    <Fact>
-    Public Sub FibonacciLines_JustMade_AreHitOnTheirMiddleLevelNotBetweenTheirLines()
-        Dim frm As xCharts.frmChart = OpenChart()
-        Try
-            Dim oFib As New clsFibonacciLines(New RectangleF(0, 0, 800, 400), Color.Red, Color.Red, 1, 100, 100, 300, 200)
-            CType(Member(frm, "m_DrawObjs"), clsDrawObjColl).Add(oFib)
-            Dim miHit As MethodInfo = GetType(xCharts.frmChart).GetMethod("GetObjectAtMouse", BindingFlags.Instance Or BindingFlags.NonPublic)
-            Assert.Same(oFib, miHit.Invoke(frm, New Object() {150, 150}))
-            Assert.Null(miHit.Invoke(frm, New Object() {250, 125}))
-        Finally
-            frm.Close()
-            frm.Dispose()
         End Try
     End Sub
 
