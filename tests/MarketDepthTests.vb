@@ -38,4 +38,34 @@ Public Class MarketDepthTests
                              End Function)
     End Sub
 
+    <Fact>
+    Public Sub MarketDepth_AnotherScripPassedToTheToolbar_ShowsThatScripsDepth()
+        Const RELIANCE As UInteger = 2885UI
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(RELIANCE).Length > 0, "masters")
+        Dim frm As frmMarketDepth = NeutrinoSession.OnUI(Function()
+                                                             OpenMarketDepth(SBIN, Nothing, New Drawing.Rectangle)
+                                                             Return g_objMDINeutrino.MdiChildren.OfType(Of frmMarketDepth).Last
+                                                         End Function)
+        ' The toolbar takes scrips once its lists are loaded.
+        NeutrinoSession.WaitFor(Function() CBool(GetType(frmMarketDepth).GetField("m_bFullyLoaded", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm)), "toolbar lists")
+        ' RELIANCE as OpenMarketDepth hands a scrip to the toolbar.
+        Dim stSSTB As Object = GetType(mdlCommon1).GetMethod("GetSSTBValues", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).Invoke(Nothing, New Object() {RELIANCE})
+        NeutrinoSession.OnUI(Function()
+                                 frm.PopSSTB(CType(stSSTB, mdlCommon1.SSTBValues))
+                                 Return True
+                             End Function)
+
+        Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frm, "cfgBest5")
+        Dim oScrip As TradeServer.clsMarket.clsScrip = TradeServer.mdlMain.g_objMarket.GetScrip(RELIANCE)
+        NeutrinoSession.WaitFor(Function()
+                                    Dim stDepth As GalneVex.Custom.MktDepth = TradeServer.mdlMain.g_objMarket.GetMktDepth(oScrip)
+                                    Return NeutrinoSession.OnUI(Function() frm.Token = RELIANCE AndAlso CStr(grid(1, 2)) = stDepth.Data(0).Price.ToString("#,##0.00"))
+                                End Function, "RELIANCE's best bid in the depth")
+        NeutrinoSession.OnUI(Function()
+                                 frm.Close()
+                                 Return True
+                             End Function)
+    End Sub
+
 End Class

@@ -1252,7 +1252,7 @@ Public Class frmMarketDepth
                     m_bFromCode = False
                 End If
                 m_bDontReqDepth = False
-                SendReq2BCast(m_iToken)
+                SendReq2BCast(stSSTBVal.Token)
                 ' One-shot timer: it fires once after 100 ms on a thread-pool thread, with no
                 ' repeat. It is kept in a field so it stays referenced until it fires.
                 m_timer = New Threading.Timer(AddressOf FetchNPopSSTB, stSSTBVal, 100, System.Threading.Timeout.Infinite)
