@@ -90,4 +90,22 @@ Public Class MdiTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Workspace_ASavedMarketDepthWindow_OpensAgainForItsScrip()
+        Program.CreateGlobals()
+        Dim mdiOld As MDINeutrino = g_objMDINeutrino
+        Using mdi As New MDINeutrino
+            Try
+                mdi.Show()
+                g_objMDINeutrino = mdi
+                ' As GetDet2Save keeps a depth window: its token, then its bounds.
+                Dim ht As New Hashtable From {{"frmMarketDepth001", New ArrayList From {2885UI, New Drawing.Rectangle(10, 20, 300, 400)}}}
+                GetType(MDINeutrino).GetMethod("RestoreLastWS", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(mdi, New Object() {New ArrayList From {ht}, True})
+                Assert.Equal(New UInteger() {2885UI}, mdi.MdiChildren.OfType(Of frmMarketDepth).Select(Function(frm) frm.Token).ToArray)
+            Finally
+                g_objMDINeutrino = mdiOld
+            End Try
+        End Using
+    End Sub
+
 End Class

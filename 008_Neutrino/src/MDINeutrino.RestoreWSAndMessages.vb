@@ -127,6 +127,7 @@ Partial Public Class MDINeutrino
 
                     ar = CType(DE.Value, ArrayList)
                     If ar.Count = 2 Then FrmRect = CType(ar(1), Rectangle)
+                    OpenMarketDepth(CType(ar(0), UInteger), Nothing, FrmRect)
                 ElseIf Key.StartsWith("frmChart".ToUpper) Then
                     chrts = CType(DE.Value, ArrayList)
                     ' Element 0 is the chart definition and element 1 the optional bounds.
