@@ -96,4 +96,33 @@ Public Class NeutrinoTests
         Assert.Equal(New Object() {"RELIANCE up"}, objMA.GetAllAlerts().Select(Function(dr) dr("Message")).ToArray)
     End Sub
 
+    <Fact>
+    Public Sub TradeBook_BoDAbortedWithSQLite_KeepsTheTradesReadBeforeTheAbort()
+        Program.CreateGlobals()
+        gblVar.SQLite = True : gblVar.UserID = "TBSQL"
+        Dim sUserDir As String = IO.Path.Combine(Windows.Forms.Application.StartupPath, "TBSQL")
+        Dim mdiOld As MDINeutrino = g_objMDINeutrino
+        Using mdi As New MDINeutrino
+            Try
+                mdi.Show()
+                g_objMDINeutrino = mdi
+                g_objTradeBook = New clsTradeBook("TBSQL") : g_objNetPosn = New clsNetPosn("TBSQL")
+                ' One BoD packet of one trade; the abort is already asked for when it is read.
+                Dim stTR As New TradesReportRes
+                ReDim stTR.Data(19)
+                stTR.Data(0) = Trade(eOrderType.Buy, 10, 100)
+                stTR.Data(0).ExchOrderID = 5UL : stTR.Data(0).ExchTradeID = 9
+                g_alcfdTrades.Add(stTR)
+                Dim objPop As New clsPopTrdBook
+                objPop.Abort = True
+                objPop.PopTrdBook(Nothing)
+                Assert.Equal(1, g_objTradeBook.GetAllTrades.Length)
+            Finally
+                g_objMDINeutrino = mdiOld
+                gblVar.SQLite = False
+                IO.Directory.Delete(sUserDir, True)
+            End Try
+        End Using
+    End Sub
+
 End Class

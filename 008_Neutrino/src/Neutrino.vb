@@ -227,6 +227,7 @@ Public Class clsPopTrdBook
                     If Not g_objFrmTrdBook Is Nothing AndAlso Not g_objFrmTrdBook.IsDisposed Then g_objFrmTrdBook.UpdProgress(eRepType.TradeReport, iProgress)
                     If Not g_objFrmNetPosn Is Nothing AndAlso Not g_objFrmNetPosn.IsDisposed Then g_objFrmNetPosn.UpdProgress(eRepType.NetPosn, iProgress)
                     If m_bAbort Then
+                        If gblVar.SQLite Then g_objTradeBook.FinishBulkAdd()
                         AbortProcess()
                         Exit Sub
                     End If
