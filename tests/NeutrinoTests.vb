@@ -125,4 +125,30 @@ Public Class NeutrinoTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub NetPosnWindow_TotalsRowCurrent_GivesNoNetQtyToSquareOff()
+        Program.CreateGlobals()
+        gblPref.QtyType(ExchSegment.NSECash) = True
+        g_objNetPosn = New clsNetPosn("NPTEST")
+        g_objNetPosn.AddUpdateOnTrdConf(Trade(eOrderType.Buy, 10, 100))
+
+        g_objFrmNetPosn = New frmReport(New Drawing.Rectangle, "g_objFrmNetPosn")
+        Try
+            g_objFrmNetPosn.RepType = GalneVex.Custom.eRepType.NetPosn
+            g_objFrmNetPosn.Show()
+            Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(g_objFrmNetPosn, "cfgNetPosn")
+            For Each sLine As String In IO.File.ReadAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NetPosn.grd"))
+                Dim asPart() As String = sLine.Split(ControlChars.Tab)
+                If asPart(0) = "Col" AndAlso asPart(1) <> "" AndAlso Not grid.Cols.Contains(asPart(1)) Then grid.Cols.Add().Name = asPart(1)
+            Next
+            g_objFrmNetPosn.ShowNetPosn()
+            ' The bold totals row at the bottom, as the user clicks it before Buy or Sell.
+            grid.Row = grid.Rows.Count - 1
+            Assert.Null(grid.Rows(grid.Row).UserData)
+            Assert.Equal(0, g_objFrmNetPosn.HotNetQty)
+        Finally
+            g_objFrmNetPosn.Close()
+        End Try
+    End Sub
+
 End Class

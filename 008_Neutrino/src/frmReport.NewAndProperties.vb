@@ -200,6 +200,8 @@ Partial Public Class frmReport
         Get
             If m_RepType = eRepType.NetPosition Then
                 Dim cfgNetPosnRow As C1.Win.C1FlexGrid.Row = cfgNetPosn.Rows(cfgNetPosn.Row)
+                ' A row with no trade behind it (the totals row) has no position to close.
+                If cfgNetPosnRow.UserData Is Nothing Then Return 0
                 Dim objTrdConf As Custom.TradeConf = IIf(cfgNetPosnRow.UserData Is Nothing, Nothing, CType(cfgNetPosnRow.UserData, Custom.TradeConf))
                 Dim iQty As Int32
                 ' With intraday only checked, the intraday net quantity column is read instead of
