@@ -396,4 +396,38 @@ Public Class AlgoTests
         End Try
     End Sub
 
+    ' ATS > Run Algo, then in Running Algos the algo's row deleted (Delete key) and Yes to "Stop
+    ' the Strategy and Delete it from memory?": the algo is stopped, not left running unseen.
+    <Fact>
+    Public Sub RunningAlgoDeletedWithYes_IsStopped()
+        m_oSession.LogIn()
+        Dim sLayout As String = IO.Path.Combine(Application.StartupPath, gblVar.UserID, "AlgosRunning.grd")
+        Dim objAlgo As Neutrino.clsAlgo = NeutrinoSession.OnUI(Function()
+                                                                  ' An open window writes its layout as it closes; then the shipped
+                                                                  ' layout, as the user's copy (see MarginTests), names the grid's columns.
+                                                                  If g_ofrmRAlgos IsNot Nothing Then g_ofrmRAlgos.Close()
+                                                                  IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(sLayout))
+                                                                  IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AlgosRunning.grd"), sLayout, True)
+                                                                  Dim frm As New Neutrino.frmRunAlgo
+                                                                  frm.Show()
+                                                                  CType(Member(frm, "btnRunAlgo"), Button).PerformClick()
+                                                                  Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(g_ofrmRAlgos, "cfgAlgos")
+                                                                  grid.Row = grid.FindRow(g_iAlgoID, grid.Rows.Fixed, grid.Cols("StratID").Index, True)
+                                                                  Return g_objRngAlgos(CUShort(g_iAlgoID))
+                                                              End Function)
+        IO.File.Delete(sLayout)
+        g_objMDINeutrino.BeginInvoke(New MethodInvoker(Sub() g_ofrmRAlgos.GetType.GetMethod("cfgAlgos_KeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(g_ofrmRAlgos, New Object() {Nothing, New KeyEventArgs(Keys.Delete)})))
+        Dim frmMsg As Form = Nothing
+        NeutrinoSession.WaitFor(Function()
+                                    frmMsg = NeutrinoSession.OnUI(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal))
+                                    Return frmMsg IsNot Nothing
+                                End Function, "the question")
+        NeutrinoSession.OnUI(Function()
+                                 frmMsg.DialogResult = DialogResult.Yes
+                                 Return True
+                             End Function)
+        NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() Not g_objRngAlgos.Contains(objAlgo.AlgoID)), "the algo deleted")
+        Assert.True(objAlgo.StratStopped)
+    End Sub
+
 End Class

@@ -258,6 +258,7 @@ Public Class frmRunningAlgos
                     End If
                     If MsgBox(strMesg, g_mbsYesNoQues) = MsgBoxResult.Yes Then
                         Dim objAlgoDefn As clsAlgo = g_objRngAlgos(CType(Btn.Key, UInt16))
+                        If bShd2Continue Then objAlgoDefn.StopStrat()
                         ' RemoveHandler must name the same method that DispData attached. If the
                         ' handler is left attached, the removed button keeps a reference to this
                         ' form.
