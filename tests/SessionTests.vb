@@ -1,5 +1,6 @@
 Imports System.Reflection
 Imports System.Windows.Forms
+Imports GalneVex.Custom
 Imports Neutrino
 Imports Xunit
 
@@ -130,6 +131,29 @@ Public Class SessionTests
         Assert.Equal("ALGO1", g_objRngAlgos(iAlgoID).AlgoName)
         Assert.False(g_objRngAlgos(iAlgoID).Paused)
         g_objRngAlgos.Remove(iAlgoID)
+    End Sub
+
+    <Fact>
+    Public Sub GroupList_ASecondDownload_AsksForTheTokensOfItsOwnGroupsOnly()
+        m_oSession.LogIn()
+        ' The login's group list comes before its mapped clients.
+        NeutrinoSession.WaitFor(Function() g_acsClientCodes.Length > 0, "mapped clients")
+        ' The group codes of the token requests sent (after the 8-byte header).
+        Dim lAsked As New Concurrent.ConcurrentQueue(Of Long)
+        Dim hSent As ClientServer.clsClient.DataSentEventHandler = Sub(ab) If BitConverter.ToUInt16(ab, 0) = MessageCodes.REQ_GROUP_TOKENS Then lAsked.Enqueue(BitConverter.ToInt64(ab, 8))
+        AddHandler g_objRC.DataSent, hSent
+        Try
+            ' Another group list of one group, in one packet, as the server sends one.
+            Dim st As New GroupsResp With {.NoOfRecs = 1, .TotRecs = 1, .SendComplete = True}
+            ReDim st.Groups(GroupsResp.cNOOFRECS - 1)
+            st.Groups(0) = New GroupsRespDetails With {.GroupCode = 777, .GroupName = "TEST".PadRight(30), .GroupSize = 1}
+            ProcessGroupList(ClientServer.mdlCommon.Struct2Bytes(st))
+            NeutrinoSession.WaitFor(Function() lAsked.Contains(777L), "the group's tokens asked for")
+            Threading.Thread.Sleep(500)
+            Assert.Equal({777L}, lAsked.ToArray)
+        Finally
+            RemoveHandler g_objRC.DataSent, hSent
+        End Try
     End Sub
 
 End Class

@@ -98,6 +98,7 @@ Partial Public Module mdlResponsesRC
                     Dim tmpRepDetail As GroupsResp = CType(gGrpAL.Item(ictr), GroupsResp)
                     Array.Copy(tmpRepDetail.Groups, 0, SGt, ictr * 25, BoundedCount(tmpRepDetail.NoOfRecs, tmpRepDetail.Groups, 25))
                 Next ictr
+                gGrpAL.Clear()
 
                 For i As Integer = 0 To SGt.Length - 1
                     ReqGroupTokens(SGt(i).GroupCode)
