@@ -420,4 +420,22 @@ Public Class OrderTests
         Assert.Equal(261215000031UL, Conv2ULng(oBook.dt.Rows(oBook.dt.Rows.Count - 1)("BrokerOrderID")))
     End Sub
 
+    <Fact>
+    Public Sub OrderAndTradeMessages_ALastPacketWithOneMessageEach_ShowsNoBlankConfirmations()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(SBIN).Length > 0, "masters")
+        Dim iShown As Integer = NeutrinoSession.OnUI(Function() g_objConfMsgsDisp.Count)
+        ' The last packet of each download holds one message in the first of its 15 slots.
+        For Each MsgCd As MessageCodes In {MessageCodes.OrderMsgs, MessageCodes.TradeMsgs}
+            Dim st As OrderTradesMsgRes = Wire(Of OrderTradesMsgRes)()
+            st.Data(0).Segment = ExchSegment.NSECash : st.Data(0).Token = SBIN : st.Data(0).OrderType = eOrderType.Buy : st.Data(0).ReqType = eRequestType.Place
+            st.Data(0).Qty = 5 : st.Data(0).ClientCode = "DEMO1" : st.Data(0).ExchOrderID = 261215000041UL
+            st.DownloadComplete = True
+            If MsgCd = MessageCodes.OrderMsgs Then ProcessOrderMsgs(ClientServer.mdlCommon.Struct2Bytes(st), MsgCd) Else ProcessTradeMsgs(ClientServer.mdlCommon.Struct2Bytes(st), MsgCd)
+        Next
+        Dim asNew() As String = NeutrinoSession.OnUI(Function() g_objConfMsgsDisp.Skip(iShown).ToArray)
+        Assert.Contains(asNew, Function(s) s.EndsWith("ExchOrderID is 261215000041"))
+        Assert.DoesNotContain(asNew, Function(s) s.EndsWith("|"))
+    End Sub
+
 End Class
