@@ -64,6 +64,10 @@ Public Class MarginTests
         IO.Directory.CreateDirectory(sUserDir)
         IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ContractWiseMargin.grd"), IO.Path.Combine(sUserDir, "ContractWiseMargin.grd"), True)
         Try
+            ' An earlier download, of an SBIN row, whose last packet came while the window was closed.
+            Dim stOld As SPANExpMgnResp = CType(ClientServer.mdlCommon.Bytes2Struct(New Byte(Runtime.InteropServices.Marshal.SizeOf(GetType(SPANExpMgnResp)) - 1) {}, GetType(SPANExpMgnResp)), SPANExpMgnResp)
+            stOld.Data(0).Token = SBIN : stOld.Symbol = "SBIN" : stOld.DownloadComplete = True
+            ProcessSPANExpMgnResp(ClientServer.mdlCommon.Struct2Bytes(stOld))
             ' Market > SPAN Exposure Margin, NIFTY futures from today, Get.
             Dim grd As C1FlexGrid = NeutrinoSession.OnUI(Function()
                                                              MdiTests.Ctl(Of ToolStripMenuItem)(g_objMDINeutrino, "mnuSPANExpMgn").PerformClick()
@@ -73,10 +77,12 @@ Public Class MarginTests
                                                              Return MdiTests.Ctl(Of C1FlexGrid)(g_objfrmContWiseMgn, "cfgMargin")
                                                          End Function)
             NeutrinoSession.WaitFor(Function() NeutrinoSession.OnUI(Function() grd.Rows.Count) > grd.Rows.Fixed, "the contracts' margins")
-            ' Each total, as the grid shows it, adds up the SPAN and exposure margins it shows.
+            ' Each total, as the grid shows it, adds up the SPAN and exposure margins it shows; no
+            ' row is the earlier download's.
             NeutrinoSession.OnUI(Function()
                                      Dim fnShown As Func(Of Integer, String, Decimal) = Function(r, sCol) CDec(Format(grd(r, sCol), grd.Cols(sCol).Format))
                                      For r As Integer = grd.Rows.Fixed To grd.Rows.Count - 1
+                                         Assert.NotEqual(CULng(SBIN), CULng(grd(r, "Token")))
                                          Assert.Equal(fnShown(r, "SPANLong") + fnShown(r, "ExpLong"), fnShown(r, "TotLong"))
                                          Assert.Equal(fnShown(r, "SPANShort") + fnShown(r, "ExpShort"), fnShown(r, "TotShort"))
                                      Next
