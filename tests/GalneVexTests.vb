@@ -74,4 +74,9 @@ Public Class GalneVexTests
         Assert.Equal(0.0F, st.PercentChange)
     End Sub
 
+    <Fact>
+    Public Sub Indicator_AnExponentialAverage_KeepsItsOwnName()
+        Assert.Equal("Exponential Moving Average 20Bar", GalneVex.mdlCommon.GetEnumDesc(eIndicator.EMA20))
+    End Sub
+
 End Class
