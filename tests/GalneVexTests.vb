@@ -79,4 +79,11 @@ Public Class GalneVexTests
         Assert.Equal("Exponential Moving Average 20Bar", GalneVex.mdlCommon.GetEnumDesc(eIndicator.EMA20))
     End Sub
 
+    <Fact>
+    Public Sub SpdMW_AnMCXCurrCircuit_ReadsBackAsSet()
+        Dim st As New SpdMW With {.Segment = ExchSegment.MCXCurr}
+        st.UpperCircuit = 82.5
+        Assert.Equal(82.5, st.UpperCircuit, 4)
+    End Sub
+
 End Class

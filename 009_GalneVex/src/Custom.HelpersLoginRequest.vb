@@ -110,13 +110,16 @@ Partial Public Module Custom
     End Function
 
     ''' <summary>
-    ''' Scales NSECurr by 10^7 and every other segment by 100. The result passes through CInt, so it
-    ''' is bounded by the Integer range; overflow is logged and 0 is returned.
+    ''' Scales NSECurr by 10^7, MCXCurr and BSECurr by 10^4 and every other segment by 100, as
+    ''' GetPrice reads them. The result passes through CInt, so it is bounded by the Integer range;
+    ''' overflow is logged and 0 is returned.
     ''' </summary>
     Public Function SetPrice(ByVal _Price As Double, ByVal Segment As ExchSegment) As Long
         Try
             If Segment = ExchSegment.NSECurr Then
                 Return CInt(_Price * 10000000)
+            ElseIf Segment = ExchSegment.MCXCurr OrElse Segment = ExchSegment.BSECurr Then
+                Return CInt(_Price * 10000)
             Else
                 Return CInt(_Price * 100)
             End If
