@@ -86,4 +86,14 @@ Public Class GalneVexTests
         Assert.Equal(82.5, st.UpperCircuit, 4)
     End Sub
 
+    <Fact>
+    Public Sub MarketInfoResponse_DecodesItsRecordAndBestRates()
+        Dim b(97) As Byte
+        BitConverter.GetBytes(500325).CopyTo(b, 20)
+        BitConverter.GetBytes(123450).CopyTo(b, 82)
+        Dim r As MARKET_INFORESP = CType(Bytes2Struct(b, GetType(MARKET_INFORESP)), MARKET_INFORESP)
+        Assert.Equal(500325, r.MarketViewDetails(0).ScripCode)
+        Assert.Equal(123450, r.DetailsofBestrates.BestBidRate)
+    End Sub
+
 End Class

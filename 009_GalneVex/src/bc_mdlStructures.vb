@@ -257,7 +257,7 @@ Public Structure MARKET_INFORESP
         Public ReplyCode As Short
         Public NoOfRecs As Short
         Public MsgTag As Integer
-        <MarshalAs(UnmanagedType.Struct)> Public MarketViewDetails() As MarketViewDetails
+        <MarshalAs(UnmanagedType.ByValArray, SizeConst:=1)> Public MarketViewDetails() As MarketViewDetails
         <MarshalAs(UnmanagedType.Struct)> Public DetailsofBestrates As DETAILSOFBESTRATES
     End Structure
     ''' <summary>
