@@ -96,4 +96,13 @@ Public Class GalneVexTests
         Assert.Equal(123450, r.DetailsofBestrates.BestBidRate)
     End Sub
 
+    <Fact>
+    Public Sub TraderId_AboveShortRange_IsReadFromItsFourBytes()
+        Dim b(Runtime.InteropServices.Marshal.SizeOf(GetType(TRADE_INQUIRY_DATA_NC)) - 1) As Byte
+        Dim iAt As Integer = Runtime.InteropServices.Marshal.OffsetOf(GetType(TRADE_INQUIRY_DATA_NC), "_TraderId").ToInt32
+        b(iAt + 2) = &H9C : b(iAt + 3) = &H40
+        Dim st As TRADE_INQUIRY_DATA_NC = CType(Bytes2Struct(b, GetType(TRADE_INQUIRY_DATA_NC)), TRADE_INQUIRY_DATA_NC)
+        Assert.Equal(40000, st.TraderId)
+    End Sub
+
 End Class

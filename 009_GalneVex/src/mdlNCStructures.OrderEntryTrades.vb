@@ -653,15 +653,15 @@ Partial Public Module mdlNCStructures
 		Public BuyBrokerId As Byte
 		Public SellBrokerId As Byte
 		''' <summary>
-		''' This field is four bytes on the wire but the property is Int16, so only -32768 to 32767
-		''' round-trip. A received value outside that range does not fit the getter's return type.
+		''' This field is four bytes on the wire and the property is Int32, so every received value
+		''' fits the getter's return type.
 		''' </summary>
 		Private _TraderId As Int32
-		Public Property TraderId() As Int16
+		Public Property TraderId() As Int32
 			Get
 				Return IPAddress.NetworkToHostOrder(_TraderId)
 			End Get
-			Set(ByVal Value As Int16)
+			Set(ByVal Value As Int32)
 				' CInt selects the Int32 overload of HostToNetworkOrder, so all four bytes are
 				' swapped. The Int16 overload would swap only two bytes, and the sign-extended
 				' result would land in the wrong half of the field.
@@ -903,18 +903,18 @@ Partial Public Module mdlNCStructures
 		End Property
 	End Structure
 	''' <summary>
-	''' This is the trader message layout. TraderId has the same four-byte field and Int16 property
+	''' This is the trader message layout. TraderId has the same four-byte field and Int32 property
 	''' as in TRADE_INQUIRY_DATA_NC.
 	''' </summary>
 	<StructLayout(LayoutKind.Sequential, Pack:=2)> _
 	Public Structure MS_TRADER_INT_MSG_NC
 		<MarshalAs(UnmanagedType.Struct)> Public MsgHeader As MSG_HDR_NC
 		Private _TraderId As Int32
-		Public Property TraderId() As Int16
+		Public Property TraderId() As Int32
 			Get
 				Return IPAddress.NetworkToHostOrder(_TraderId)
 			End Get
-			Set(ByVal Value As Int16)
+			Set(ByVal Value As Int32)
 				' CInt is needed for the same reason as in TRADE_INQUIRY_DATA_NC: it makes all
 				' four bytes swap.
 				_TraderId = IPAddress.HostToNetworkOrder(CInt(Value))
