@@ -103,6 +103,10 @@ Public Class GalneVexTests
         b(iAt + 2) = &H9C : b(iAt + 3) = &H40
         Dim st As TRADE_INQUIRY_DATA_NC = CType(Bytes2Struct(b, GetType(TRADE_INQUIRY_DATA_NC)), TRADE_INQUIRY_DATA_NC)
         Assert.Equal(40000, st.TraderId)
+        iAt = Runtime.InteropServices.Marshal.OffsetOf(GetType(ST_MBO_INFO_NC), "_TraderId").ToInt32
+        Dim b2(Runtime.InteropServices.Marshal.SizeOf(GetType(ST_MBO_INFO_NC)) - 1) As Byte
+        b2(iAt + 2) = &H9C : b2(iAt + 3) = &H40
+        Assert.Equal(40000, CType(Bytes2Struct(b2, GetType(ST_MBO_INFO_NC)), ST_MBO_INFO_NC).TraderId)
     End Sub
 
 End Class

@@ -1031,15 +1031,15 @@ Public Structure ST_MBO_INFO_NC
         ''' </summary>
         Private _TraderId As Int32
         ''' <summary>
-        ''' The wire field is four bytes while the property is Short. Under Option Strict Off, the
-        ''' getter's Int32 result is narrowed to Short implicitly.
+        ''' The wire field is four bytes and the property is Integer, so the getter's Int32 result
+        ''' is returned whole.
         ''' </summary>
-        Public Property TraderId() As Short
+        Public Property TraderId() As Integer
             Get
                 Return IPAddress.NetworkToHostOrder(_TraderId)
             End Get
-            Set(ByVal value As Short)
-                ' CInt widens the Short to 32 bits before the swap, so 25 is written as 00 00 00
+            Set(ByVal value As Integer)
+                ' CInt keeps the value 32 bits wide for the swap, so 25 is written as 00 00 00
                 ' 19. Swapping a 16-bit value would fill the wrong half of the four-byte field.
                 _TraderId = IPAddress.HostToNetworkOrder(CInt(value))
             End Set
