@@ -109,4 +109,12 @@ Public Class GalneVexTests
         Assert.Equal(40000, CType(Bytes2Struct(b2, GetType(ST_MBO_INFO_NC)), ST_MBO_INFO_NC).TraderId)
     End Sub
 
+    <Fact>
+    Public Sub Purpose_FlagsOfTheSecondByte_AreRead()
+        Dim st As ST_PURPOSE_NU = CType(Bytes2Struct(New Byte() {0, &H11}, GetType(ST_PURPOSE_NU)), ST_PURPOSE_NU)
+        Assert.True(st.ExAllowed)
+        Assert.True(st.IsCorporateAdjusted)
+        Assert.False(st.PlAllowed)
+    End Sub
+
 End Class

@@ -579,7 +579,8 @@ Partial Public Module mdlNUStructures
     End Structure
 
     ''' <summary>
-    ''' Dividend through ExerciseStyle test bit values 1 to 128 of the first byte, one bit each.
+    ''' Dividend through ExerciseStyle test bit values 1 to 128 of the first byte, one bit each;
+    ''' ExAllowed through IsCorporateAdjusted test bit values 1 to 16 of the second byte.
     ''' </summary>
     <StructLayout(LayoutKind.Sequential, Pack:=2, CharSet:=System.Runtime.InteropServices.CharSet.Ansi)> Public Structure ST_PURPOSE_NU
         <MarshalAs(UnmanagedType.U1)> Private _Reserved1 As Byte
@@ -640,32 +641,32 @@ Partial Public Module mdlNUStructures
 
         Public ReadOnly Property ExAllowed() As Boolean
             Get
-                Return (_Reserved1 And 256) = 256
+                Return (_Reserved2 And 1) = 1
             End Get
         End Property
 
         Public ReadOnly Property ExRejectionAllowed() As Boolean
             Get
-                Return (_Reserved1 And 512) = 512
+                Return (_Reserved2 And 2) = 2
             End Get
         End Property
 
         Public ReadOnly Property PlAllowed() As Boolean
             Get
-                Return (_Reserved1 And 1024) = 1024
+                Return (_Reserved2 And 4) = 4
             End Get
         End Property
 
 
         Public ReadOnly Property IsThisAsset() As Boolean
             Get
-                Return (_Reserved1 And 2048) = 2048
+                Return (_Reserved2 And 8) = 8
             End Get
         End Property
 
         Public ReadOnly Property IsCorporateAdjusted() As Boolean
             Get
-                Return (_Reserved1 And 4096) = 4096
+                Return (_Reserved2 And 16) = 16
             End Get
         End Property
 
