@@ -48,4 +48,12 @@ Public Class TechStudiesTests
         Dim ama() As Single = mdlBusLogic.CalcAMA(Bars(5, 5, 5, 5), 3)
         Assert.Equal(5.0F, ama(3))
     End Sub
+
+    <Fact>
+    Public Sub CalcEoM_KeepsTheFraction()
+        ' Median 50 to 50.5 on volume 10000: 0.5 / (10000 / 50.5) = 0.002525, not rounded to 0.
+        Dim t() As TickData = Bars(50, 50.5F)
+        t(1).Vol = 10000
+        Assert.Equal(0.002525, mdlBusLogic.CalcEoM(t)(1), 6)
+    End Sub
 End Class

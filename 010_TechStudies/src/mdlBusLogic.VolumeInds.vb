@@ -41,23 +41,22 @@ Partial Public Module mdlBusLogic
     ' ! References: "New Trading..." Bill M. Williams, P.214, Technoise No.11
     ' ! File: Indic5.bas ! Finished: [17/08/01] !
 
-    Public Function CalcEoM(ByVal Ticks() As TickData) As Long()
+    Public Function CalcEoM(ByVal Ticks() As TickData) As Single()
         Try
             Dim arrRet() As Long
-            Dim arrEoM() As Long
+            Dim arrEoM() As Single
             Dim idx As Integer
 
             ReDim arrEoM(Ticks.GetUpperBound(0))
             For idx = 1 To Ticks.GetUpperBound(0)
-                ' Change in eHLC.Median divided by volume over eHLC.Median, rounded to Long.
-                ' Example: change 0.5, volume 10000 and value 50 give 0.5/200 = 0.0025, which
-                ' rounds to 0.
-                arrEoM(idx) = CType((Ticks(idx)(eHLC.Median) - Ticks(idx - 1)(eHLC.Median)) / (Ticks(idx).Vol / Ticks(idx)(eHLC.Median)), Long)
+                ' Change in eHLC.Median divided by volume over eHLC.Median, kept as a fraction.
+                ' Example: change 0.5, volume 10000 and value 50 give 0.5/200 = 0.0025.
+                arrEoM(idx) = CType((Ticks(idx)(eHLC.Median) - Ticks(idx - 1)(eHLC.Median)) / (Ticks(idx).Vol / Ticks(idx)(eHLC.Median)), Single)
             Next idx
             CalcEoM = arrEoM
         Catch ex As Exception
             ErrorLog(ex)
-            Return New Long() {}
+            Return New Single() {}
         End Try
     End Function
 
