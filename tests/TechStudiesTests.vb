@@ -35,10 +35,11 @@ Public Class TechStudiesTests
 
     <Fact>
     Public Sub CalcATRChannel_UsesTheATRBarsAndFactorItIsGiven()
-        ' Closes 1..6 with H = C+1 and L = C-1: every true range is 2, so any ATR is 2.
-        Dim ch(,) As Single = mdlBusLogic.CalcATRChannel(Bars(1, 2, 3, 4, 5, 6), 3, 2, 3)
-        ' Factor 3 puts the upper band 3 * 2 = 6 over the EMA; warm-up rows stay 0.
-        Assert.Equal(6.0, ch(5, 0) - ch(5, 1), 3)
+        ' H = C+1 and L = C-1: true ranges are 2 until the jump to 10, whose range is 11 - 5 = 6.
+        ' A 2-bar ATR there is (2 + 6) / 2 = 4 (a 3-bar one would be 3.33).
+        Dim ch(,) As Single = mdlBusLogic.CalcATRChannel(Bars(1, 2, 3, 4, 5, 10), 3, 2, 3)
+        ' Factor 3 puts the upper band 3 * 4 = 12 over the EMA; warm-up rows stay 0.
+        Assert.Equal(12.0, ch(5, 0) - ch(5, 1), 3)
         Assert.Equal(0.0F, ch(1, 0))
     End Sub
 
