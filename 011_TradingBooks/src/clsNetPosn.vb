@@ -6,6 +6,7 @@ Public Class clsNetPosn
     Inherits clsReports
     Private m_LastUpdatedRow As DataRow
     Private m_bInProcess As Boolean = False
+    Private ReadOnly m_oInProcessLock As New Object
 
     Sub New(ByVal sPath As String)
         MyBase.New(sPath & "\NetPosn.dat")
@@ -23,10 +24,7 @@ Public Class clsNetPosn
         Try
             ' AddUpdate and UpdateCurrRate share this flag so a trade and a price tick do not
             ' update the same row at once. Every exit path, including Catch, clears it.
-            While m_bInProcess
-                System.Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(m_bInProcess, m_oInProcessLock)
 
             'look for curr Symbol if exists
             Dim myRows() As DataRow
@@ -98,10 +96,7 @@ Public Class clsNetPosn
     '===== Updates PL after each MW
     Public Sub UpdateCurrRate(ByVal stMW As GalneVex.CashNSE_Trans.CashNSE_BCast)
         Try
-            While m_bInProcess
-                System.Threading.Thread.Sleep(1)
-            End While
-            m_bInProcess = True
+            EnterProcess(m_bInProcess, m_oInProcessLock)
 
             'look for curr Symbol if exists
             Dim myRows() As DataRow
