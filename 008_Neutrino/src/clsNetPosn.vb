@@ -105,12 +105,15 @@ Public Class clsNetPosn : Inherits clsReports
 
         Try
             ' Waits for and takes the busy flag, though this method only touches m_htPosn. Every
-            ' exit below must clear the flag.
-            While m_bInProcess
-                System.Threading.Thread.Sleep(1)
-            End While
+            ' exit below must clear the flag. The flag is checked and set under SyncLock dt, as
+            ' the tick worker and the other methods do, so only one of them can take it.
+            SyncLock dt
+                While m_bInProcess
+                    System.Threading.Thread.Sleep(1)
+                End While
 
-            m_bInProcess = True
+                m_bInProcess = True
+            End SyncLock
             sKey = stTrdConf.Token & "|" & stTrdConf.ClientCode
 
             If stTrdConf.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse _
