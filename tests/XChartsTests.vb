@@ -222,6 +222,15 @@ Public Class XChartsTests
         End Try
     End Sub
 
+    ' Shift-dragging a new ellipse up and to the left makes a circle of the larger extent there.
+    <Fact>
+    Public Sub Ellipse_ShiftDragged_IsACircleTowardTheCursor()
+        Dim oEll As New clsEllipse(New RectangleF(0, 0, 400, 300), Color.Red, Color.Red, 1, 300, 200, 300, 200)
+        oEll.NewPoint(250, 160, True)
+        Assert.Equal(250.0F, oEll.X2)
+        Assert.Equal(150.0F, oEll.Y2)
+    End Sub
+
     ' A crosshair made with its canvas alone draws its vertical line down the canvas.
     <Fact>
     Public Sub Crosshair_MadeWithItsCanvasOnly_DrawsItsLineDownTheCanvas()

@@ -189,11 +189,11 @@ Public Class clsEllipse
       If bShiftPressed Then   'make ellipse equilateral if shift is pressed
         Dim lengthx As Single = x - X1
         Dim lengthy As Single = y - Y1
-        ' The larger signed extent sets both sides; a drag of 30 across and 20 down gives a 30 by
-        ' 30 circle.
-        Dim maxlength As Single = System.Math.Max(lengthx, lengthy)
-        X2 = X1 + maxlength
-        Y2 = Y1 + maxlength
+        ' The larger extent sets both sides, each toward the cursor; a drag of 30 across and 20 up
+        ' gives a 30 by 30 circle above the start.
+        Dim maxlength As Single = System.Math.Max(System.Math.Abs(lengthx), System.Math.Abs(lengthy))
+        X2 = X1 + If(lengthx < 0, -maxlength, maxlength)
+        Y2 = Y1 + If(lengthy < 0, -maxlength, maxlength)
       Else
         X2 = x
         Y2 = y
