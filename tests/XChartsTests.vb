@@ -222,13 +222,20 @@ Public Class XChartsTests
         End Try
     End Sub
 
-    ' Shift-dragging a new ellipse up and to the left makes a circle of the larger extent there.
+    ' Shift-dragging a new ellipse up and to the left makes a circle of the larger extent there,
+    ' and shift-dragging a circle's top-right handle up and right keeps it a circle.
     <Fact>
     Public Sub Ellipse_ShiftDragged_IsACircleTowardTheCursor()
         Dim oEll As New clsEllipse(New RectangleF(0, 0, 400, 300), Color.Red, Color.Red, 1, 300, 200, 300, 200)
         oEll.NewPoint(250, 160, True)
         Assert.Equal(250.0F, oEll.X2)
         Assert.Equal(150.0F, oEll.Y2)
+
+        Dim oCircle As New clsEllipse(New RectangleF(0, 0, 400, 300), Color.Red, Color.Red, 1, 100, 100, 200, 200)
+        Assert.True(oCircle.IsAtGrabHandle(200.0F, 100.0F))
+        oCircle.MoveFromGrabHandle(10, -10, True)
+        Assert.Equal(oCircle.X2 - oCircle.X1, oCircle.Y2 - oCircle.Y1)
+        Assert.Equal(110.0F, oCircle.X2 - oCircle.X1)
     End Sub
 
     ' A crosshair made with its canvas alone draws its vertical line down the canvas.

@@ -231,12 +231,15 @@ Public Class clsEllipse
         ' An ellipse that is not yet a circle is first snapped to one from its current end corner,
         ' so 40 by 25 becomes 40 by 40.
         If (X2 - X1) <> (Y2 - Y1) Then NewPoint(X2, Y2, bShiftPressed)
-        'keep the corners of the square moving diagnolly
+        'keep the corners of the square moving diagnolly; the top-right and bottom-left corners
+        'move along the other diagonal, where dy runs against dx.
+        If TRGbhSel OrElse BLGbhSel Then dy = -dy
         If dx > dy Then
           dy = dx
         Else
           dx = dy
         End If
+        If TRGbhSel OrElse BLGbhSel Then dy = -dy
       End If
       ReorganizeXY(True)
       ' Each branch exits after its corner, so at most one corner moves per call.
