@@ -238,6 +238,23 @@ Public Class XChartsTests
         Assert.Equal(110.0F, oCircle.X2 - oCircle.X1)
     End Sub
 
+    ' On a log scale the price read at the foot of the price chart is the chart's low.
+    <Fact>
+    Public Sub LogScale_PriceAtTheFootOfTheChart_IsTheLow()
+        Dim frm As xCharts.frmChart = OpenChart()
+        Try
+            CType(Member(frm, "cmsOpt_LogScale"), ToolStripMenuItem).PerformClick()
+            Application.DoEvents()
+            Dim mi As MethodInfo = GetType(xCharts.frmChart).GetMethod("GetPriceFromPosn", BindingFlags.Instance Or BindingFlags.NonPublic)
+            Dim sngY As Single = CType(Member(frm, "m_Padding"), Padding).Top + CType(Member(frm, "m_ChArea"), Size).Height
+            Dim sngLow As Single = CSng(Member(Member(frm, "m_ChartInfo"), "DrawLow"))
+            Assert.InRange(CSng(mi.Invoke(frm, New Object() {sngY})), sngLow - 0.5F, sngLow + 0.5F)
+        Finally
+            frm.Close()
+            frm.Dispose()
+        End Try
+    End Sub
+
     ' A crosshair made with its canvas alone draws its vertical line down the canvas.
     <Fact>
     Public Sub Crosshair_MadeWithItsCanvasOnly_DrawsItsLineDownTheCanvas()

@@ -594,8 +594,10 @@ Partial Public Class frmChart
     Private Function GetPriceFromPosn(ByVal YPos As Single) As Single
         Try
             ' Inverse of the vertical mapping. YPos at the top padding gives DrawHigh, and each
-            ' pixel further down adds 1/Prop.
+            ' pixel further down adds 1/Prop, which is negative. On a log scale Prop is taken from
+            ' log prices, so the same mapping is done on log prices.
             GetPriceFromPosn = ((YPos - m_Padding.Top) / m_Data2Plot.Prop) + m_ChartInfo.DrawHigh
+            If m_bLogScale Then GetPriceFromPosn = Math.Exp((YPos - m_Padding.Top) / m_Data2Plot.Prop + Math.Log(m_ChartInfo.DrawHigh))
         Catch exc As Exception
             ErrorLog(exc)
         End Try
