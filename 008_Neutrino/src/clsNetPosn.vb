@@ -304,12 +304,15 @@ Public Class clsNetPosn : Inherits clsReports
         Dim dBKIDNMTM() As Double
         Dim NP As New mdlCommon1.NetPosn
         Try
+            ' The flag is checked and set under SyncLock dt, as in AddUpdate, so a price tick
+            ' cannot take it at the same moment.
+            SyncLock dt
+                While m_bInProcess
+                    System.Threading.Thread.Sleep(1)
+                End While
 
-            While m_bInProcess
-                System.Threading.Thread.Sleep(1)
-            End While
-
-            m_bInProcess = True
+                m_bInProcess = True
+            End SyncLock
             sFilter = "scripcode=" & stTrdConf.Token & " and clientcode='" & _
                                       stTrdConf.ClientCode & "'"
             If stTrdConf.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse _
