@@ -107,13 +107,7 @@ Public Class clsNetPosn : Inherits clsReports
             ' Waits for and takes the busy flag, though this method only touches m_htPosn. Every
             ' exit below must clear the flag. The flag is checked and set under SyncLock dt, as
             ' the tick worker and the other methods do, so only one of them can take it.
-            SyncLock dt
-                While m_bInProcess
-                    System.Threading.Thread.Sleep(1)
-                End While
-
-                m_bInProcess = True
-            End SyncLock
+            EnterProcess(m_bInProcess, dt)
             sKey = stTrdConf.Token & "|" & stTrdConf.ClientCode
 
             If stTrdConf.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse _
@@ -304,15 +298,10 @@ Public Class clsNetPosn : Inherits clsReports
         Dim dBKIDNMTM() As Double
         Dim NP As New mdlCommon1.NetPosn
         Try
+
             ' The flag is checked and set under SyncLock dt, as in AddUpdate, so a price tick
             ' cannot take it at the same moment.
-            SyncLock dt
-                While m_bInProcess
-                    System.Threading.Thread.Sleep(1)
-                End While
-
-                m_bInProcess = True
-            End SyncLock
+            EnterProcess(m_bInProcess, dt)
             sFilter = "scripcode=" & stTrdConf.Token & " and clientcode='" & _
                                       stTrdConf.ClientCode & "'"
             If stTrdConf.Segment = GalneVex.Custom.ExchSegment.NSEFO OrElse _
