@@ -308,6 +308,26 @@ Public Class AlgoTests
                              End Function)
     End Sub
 
+    ' Run Algo: 2 bought at 100 and their take-profit (a sell of 2, placed) trades 1 at 105: the
+    ' algo waits in Phase3 for the rest, which then trades and books 2 x 5.
+    <Fact>
+    Public Sub AlgoExitPartlyTraded_WaitsForTheRestAndBooksIt()
+        m_oSession.LogIn()
+        NeutrinoSession.OnUI(Function()
+                                 Dim o As New Neutrino.clsAlgo(New xCharts.mdlCommon.AlgoToRun With {.MaxQty = 2, .atMkt = True}, New ArrayList(5) {}, 7)
+                                 o.Tokens = New UInteger() {3045}
+                                 o.StartStrat()
+                                 o.Leg1(3045) = New xCharts.mdlCommon.TinyOrdPkt With {.Leg = 1, .OrdTyp = eOrderType.Buy, .OrdQty = 2, .TrdQty = 2, .ATP = 100, .Status = xCharts.mdlCommon.eOrdState.Closed}
+                                 o.Leg2(3045) = New xCharts.mdlCommon.TinyOrdPkt With {.Leg = 2, .OrdTyp = eOrderType.Sell, .OrdQty = 2, .ExchOrdID = "8102", .Status = xCharts.mdlCommon.eOrdState.Placed}
+                                 o.Phase(3045) = Neutrino.SignalPhase.Phase3
+                                 o.OnTrade(3045, "8102", 1, 105)
+                                 Assert.Equal(Neutrino.SignalPhase.Phase3, CType(o.Phase(3045), Neutrino.SignalPhase))
+                                 o.OnTrade(3045, "8102", 1, 105)
+                                 Assert.Equal(10.0F, o.TotalPL)
+                                 Return True
+                             End Function)
+    End Sub
+
     ' Job strategy (long side): the buy entry trades, so the sell entry is modified to the
     ' stop-loss and the take-profit is placed; the take-profit trades before that modify is
     ' confirmed. Once it is, the stop leg is cancelled, as no position is left for it to close.

@@ -1207,7 +1207,8 @@ Public Class clsAlgo
             ElseIf iLeg = 4 Then
                 Leg4(iToken) = stExitOrd
             End If
-            Phase(iToken) = SignalPhase.Unknown
+            ' A partial fill keeps the phase, so the rest of the exit's fills still come here.
+            If stExitOrd.TrdQty >= stExitOrd.OrdQty Then Phase(iToken) = SignalPhase.Unknown
         Catch ex As Exception
             'Log the Message
             ErrorLog(ex)
