@@ -358,6 +358,27 @@ Public Class AlgoTests
                              End Function)
     End Sub
 
+    ' Job strategy: the sell entry is rejected, so the buy entry is cancelled on its confirmation.
+    ' That ends the round: the next tick places a new pair.
+    <Fact>
+    Public Sub JobStratEntryRejectedAndOtherCancelled_StartsANewRound()
+        m_oSession.LogIn()
+        NeutrinoSession.OnUI(Function()
+                                 Dim objJS As New Neutrino.clsJobStrat(New xCharts.mdlCommon.JSToRun With {.OrdQty = 1, .InitMove = 1, .StopLoss = 1, .TkProf = 2}, 3045)
+                                 Dim iBuys As Integer = 0
+                                 AddHandler objJS.PlaceBuyOrd, Sub(o) iBuys += 1
+                                 objJS.CheckStrat(New TickData With {.dt = Now, .Close = 100})
+                                 objJS.UpdLocalOrdID(1, 9021) : objJS.UpdLocalOrdID(2, 9022)
+                                 objJS.OnPlaceSuccess(eOrderType.Buy, 9021, 9121, "", 0)
+                                 objJS.OnPlaceReject(eOrderType.Sell, 9022)
+                                 objJS.OnPlaceSuccess(eOrderType.Buy, -1, 9121, "8121", 0)
+                                 objJS.OnCancelSuccess(eOrderType.Buy, 9121, "8121", 0)
+                                 objJS.CheckStrat(New TickData With {.dt = Now, .Close = 100})
+                                 Assert.Equal(2, iBuys)
+                                 Return True
+                             End Function)
+    End Sub
+
     ' Tick strategy: a falling tick sells 1 first at 105; the price falls to 99, and the next
     ' rising tick buys it back at 100. That is a gain of 5, booked as one.
     <Fact>

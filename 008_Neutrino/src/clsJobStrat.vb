@@ -493,11 +493,11 @@ Public Class clsJobStrat
         Try
             If OrdTyp = eOrderType.Buy AndAlso m_Leg1.ExchOrdID = sExchOrdID Then
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg1 Cancel Order Success. BOI is " & m_Leg1.BrokerOrdID & ", EOI is " & m_Leg1.ExchOrdID)
-                ' When neither other leg has anything outstanding, this cancel ends the round, so
-                ' the start button is re-enabled and state is reset. Otherwise an untraded leg
-                ' returns to osNew, and a partly traded one gets its stop-loss and take-profit for
-                ' the traded quantity.
-                If m_Leg2.Status = eOrdState.osNew AndAlso m_Leg3.Status = eOrdState.osNew Then
+                ' When neither other leg has anything outstanding (osNew, or the entry leg
+                ' rejected), this cancel ends the round, so the start button is re-enabled and
+                ' state is reset. Otherwise an untraded leg returns to osNew, and a partly traded
+                ' one gets its stop-loss and take-profit for the traded quantity.
+                If (m_Leg2.Status = eOrdState.osNew OrElse m_Leg2.Status = eOrdState.osRejected) AndAlso m_Leg3.Status = eOrdState.osNew Then
                     RaiseEvent EnableStopStartBtn(m_iToken)
                     InitStratVars()
                     Exit Sub
@@ -509,7 +509,7 @@ Public Class clsJobStrat
                 End If
             ElseIf OrdTyp = eOrderType.Sell AndAlso m_Leg2.ExchOrdID = sExchOrdID Then
                 m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg2 Cancel Order Success. BOI is " & m_Leg2.BrokerOrdID & ", EOI is " & m_Leg2.ExchOrdID)
-                If m_Leg1.Status = eOrdState.osNew AndAlso m_Leg3.Status = eOrdState.osNew Then
+                If (m_Leg1.Status = eOrdState.osNew OrElse m_Leg1.Status = eOrdState.osRejected) AndAlso m_Leg3.Status = eOrdState.osNew Then
                     RaiseEvent EnableStopStartBtn(m_iToken)
                     InitStratVars()
                     Exit Sub
