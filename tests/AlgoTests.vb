@@ -405,6 +405,30 @@ Public Class AlgoTests
                              End Function)
     End Sub
 
+    ' Tick strategy: sold 1 at 105, then stopped, so a buy squares it off; confirmed and traded
+    ' at 100, it books the gain of 5.
+    <Fact>
+    Public Sub TickStratStoppedWithPosition_BooksTheSquareOff()
+        m_oSession.LogIn()
+        NeutrinoSession.OnUI(Function()
+                                 Dim objTS As New Neutrino.clsTickStrat(New xCharts.mdlCommon.TSToRun With {.Qty = 1, .MaxQty = 1, .MaxLoss = 1000,
+                                                                        .UpTicks4Long = 100, .UpTicks4SqOff = 100, .DnTicks4Short = 1, .DnTicks4SqOff = 100}, 3045, 3045)
+                                 objTS.CheckStrat(New TickData With {.dt = Now, .Close = 106})
+                                 objTS.CheckStrat(New TickData With {.dt = Now, .Close = 105})
+                                 objTS.UpdLocalOrdID(1, 9031)
+                                 objTS.OnPlaceSuccess(eOrderType.Sell, 9031, 9131, "", 0)
+                                 objTS.OnPlaceSuccess(eOrderType.Sell, -1, 9131, "8131", 0)
+                                 objTS.OnTrade(eOrderType.Sell, "8131", 1, 105)
+                                 objTS.StopStrat()
+                                 objTS.UpdLocalOrdID(2, 9032)
+                                 objTS.OnPlaceSuccess(eOrderType.Buy, 9032, 9132, "", 0)
+                                 objTS.OnPlaceSuccess(eOrderType.Buy, -1, 9132, "8132", 0)
+                                 objTS.OnTrade(eOrderType.Buy, "8132", 1, 100)
+                                 Assert.Equal(5.0F, objTS.BkdPL)
+                                 Return True
+                             End Function)
+    End Sub
+
     ' Quoting ladder (Abacus) on RELIANCE's next-month future: one buy and one sell 50 away from
     ' 2470. A new price of 2471 comes while Stop has asked to abort the shift, so no quote moves
     ' and the ladder's price stays 2470.

@@ -421,7 +421,8 @@ Public Class clsTickStrat
                     m_Leg2.ExchOrdID = sExchOrdID
                     m_Leg2.ExchTime = ExchTime
                     m_log.Add(Now.ToString("HH:mm:ss.ffff") & "|Leg2 Order Placed. BOI is " & m_Leg2.BrokerOrdID & ", EOI is " & m_Leg2.ExchOrdID)
-                    If m_bStopStrat = False Then m_iPhase = eTickStratPhase.SqOffOrdPending
+                    ' A square-off also runs on after a stop, so its fills are taken.
+                    m_iPhase = eTickStratPhase.SqOffOrdPending
                 End If
             End If
         Catch ex As Exception
