@@ -85,6 +85,20 @@ Public Class MarketWatchTests
         End Using
     End Sub
 
+    ' Every button or label of a dark-schemed toolstrip gets the light enabled text colour, not only the first.
+    <Fact>
+    Public Sub MenuRenderer_DarkSchemeLabels_EachGetsTheEnabledColour()
+        Using tls As New ToolStrip, bmp As New Drawing.Bitmap(200, 30), g As Drawing.Graphics = Drawing.Graphics.FromImage(bmp)
+            tls.Renderer = New clsMenuRenderer(Drawing.Color.FromArgb(30, 37, 43))
+            Dim aItems() As ToolStripItem = {tls.Items.Add("NIFTY"), tls.Items.Add("SENSEX")}
+            For Each itm As ToolStripItem In aItems
+                tls.Renderer.DrawItemText(New ToolStripItemTextRenderEventArgs(g, itm, itm.Text, New Drawing.Rectangle(0, 0, 200, 30), itm.ForeColor, itm.Font, Drawing.ContentAlignment.MiddleLeft))
+            Next
+            Assert.NotEqual(Drawing.Color.Black, aItems(0).ForeColor)
+            Assert.Equal(aItems(0).ForeColor, aItems(1).ForeColor)
+        End Using
+    End Sub
+
 End Class
 
 <Collection("Neutrino start")>

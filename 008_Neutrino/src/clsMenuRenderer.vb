@@ -14,7 +14,6 @@ Imports System.Windows.Forms
 Public Class clsMenuRenderer
     Inherits ToolStripRenderer
 
-    Private bTextRendered As Boolean
     Private clrForeColor As Color = Color.Black
     ''' <summary>
     ''' Every item starts with clrForeColor. OnRenderItemText later replaces it with the enabled or
@@ -247,9 +246,8 @@ Public Class clsMenuRenderer
                 ' A hovered or open item keeps the colour its background paint chose; setting
                 ' another would repaint it again without end.
                 If Not (e.Item.Selected OrElse e.Item.Pressed) Then e.Item.ForeColor = m_EnabledForeColor
-            ElseIf (bTextRendered = False) Then
+            Else
                 e.Item.ForeColor = m_EnabledForeColor
-                bTextRendered = True
             End If
             MyBase.OnRenderItemText(e)
         End If
