@@ -327,6 +327,25 @@ Public Class OrderTests
         End Try
     End Sub
 
+    ' The 27-field NSE F&O layout: a good-till-days row (instruction 3, 5 days) with no disclosed
+    ' quantity passes that check; a day row with a disclosed quantity of 25 is told to leave it blank.
+    <Fact>
+    Public Sub BulkOrderFOLayout_DisclosedQuantityIsReadFromItsOwnColumn()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(NIFTYFUT).Length > 0, "masters")
+        Dim sMsg As String = NeutrinoSession.OnUI(Function()
+                                                      Dim dt As New DataTable
+                                                      For i As Integer = 0 To 26 : dt.Columns.Add("Col" & i, GetType(String)) : Next
+                                                      dt.Rows.Add("1,O,U,1,0,1,FUTIDX,NIFTY,28-Dec-2023,,,3,5,,,19800,,50,,,1,,,,0,1,".Split(","c))
+                                                      dt.Rows.Add("2,O,U,1,0,1,FUTIDX,NIFTY,28-Dec-2023,,,1,,,,19800,,50,25,,1,,,,0,1,".Split(","c))
+                                                      Using frm As New frmBulkOrder
+                                                          Dim oRet As Object = GetType(frmBulkOrder).GetMethod("Valid_OND", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(frm, New Object() {dt})
+                                                          Return CStr(oRet.GetType.GetField("Msg").GetValue(oRet))
+                                                      End Using
+                                                  End Function)
+        Assert.Equal({"Error on Line 2. Disclosed Quantity should be blank"}, sMsg.Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(s) s.Contains("Disclosed")).ToArray)
+    End Sub
+
     <Fact>
     Public Sub Order_KilledByTheExchange_StaysKilledWhenItsSentToExchangeComesLate()
         m_oSession.LogIn()

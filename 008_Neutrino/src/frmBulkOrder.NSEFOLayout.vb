@@ -202,7 +202,7 @@ Partial Public Class frmBulkOrder
                 '$$$$$$$$$$$$ Start :End $$$$$$$$$$$$$$$$$$$$$
 
                 '$$$$$$$$$$$$ Start : DisclosedQty $$$$$$$$$$$$$$$$$$$$$
-                sDisclosedQty = Conv2Str(dr(12)).Trim
+                sDisclosedQty = Conv2Str(dr(cDQTY_OND)).Trim
 
                 ' A blank or zero disclosed quantity passes; any other value is an error.
                 If sDisclosedQty <> String.Empty AndAlso Conv2Sng(sDisclosedQty) <> 0 Then
