@@ -400,6 +400,26 @@ Public Class OrderTests
     End Sub
 
     <Fact>
+    Public Sub RMSCheck_AcceptedAndRejected_WriteTheNewStatusToTheOrder()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(SBIN).Length > 0, "masters")
+        Dim oBook As New clsOrdBkNew("OrdBkNewTest")
+        ' Order 1 passes the broker's checks (status 0), order 2 is rejected (status 2).
+        For i As UShort = 1 To 2
+            Dim stReq As OrderRequest = Wire(Of OrderRequest)()
+            stReq.ReqType = eRequestType.Place : stReq.Segment = ExchSegment.NSECash : stReq.Token = SBIN : stReq.OrderType = eOrderType.Buy
+            stReq.Qty = 5 : stReq.LimitPrice = 500 : stReq.ClientCode = "DEMO1" : stReq.LocalOrderID = i : stReq.BrokerOrderID = 261215000050UL + i
+            oBook.Add(New OrderPacket, stReq)
+            Dim stConf As OrderConf = Wire(Of OrderConf)()
+            stConf.ReqType = eRequestType.Place : stConf.Segment = ExchSegment.NSECash : stConf.ClientCode = "DEMO1" : stConf.LocalOrderID = i
+            stConf.BrokerOrderID = 261215000050UL + i : stConf.Status = CShort(2 * (i - 1))
+            oBook.UpdateChkdByRMS(stConf, MessageCodes.SendNewOrder, Nothing)
+        Next
+        Assert.Equal({"Sent to ExchConn", "Rejected by Broker"}, oBook.GetAllOrders.OrderBy(Function(r) Conv2Int(r("LocalOrderID"))).Select(Function(r) Conv2Str(r("Status"))))
+        Assert.Equal("Rejected by Broker", oBook.Bytes2OrdReq(oBook.GetAllOrders.Single(Function(r) Conv2Int(r("LocalOrderID")) = 2)("UserData")).Status)
+    End Sub
+
+    <Fact>
     Public Sub SpreadModify_RejectedByTheExchange_TakesBackItsEarlierBrokerOrderIDSaveOnNCXAndBCX()
         m_oSession.LogIn()
         NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(NIFTYFUT + 1UI).Length > 0, "masters")

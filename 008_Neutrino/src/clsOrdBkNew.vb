@@ -605,6 +605,12 @@ Public Class clsOrdBkNew
 
                 End If
 
+                If sNewSts <> String.Empty AndAlso Not data.ContainsKey("Status") Then
+                    dr("Status") = sNewSts
+                    oldOrdReq.Status = sNewSts
+                    data.Add("Status", sNewSts)
+                End If
+
                 bData = Struct2Bytes(oldOrdReq)
                 dr("UserData") = bData
                 dr.EndEdit()
