@@ -420,6 +420,23 @@ Public Class OrderTests
     End Sub
 
     <Fact>
+    Public Sub SpreadBook_UpdateScripName_FillsEmptyLegNames()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(NIFTYFUT + 1UI).Length > 0, "masters")
+        Dim oBook As New clsSpdOrderBook("")
+        Dim stPkt As New SPDOrderPacket
+        stPkt.ReqType = eRequestType.Place : stPkt.Segment = ExchSegment.NSEFO : stPkt.OrderPlacedFor = "DEMO1" : stPkt.OrderQty = 50
+        stPkt.Leg1Inst.Token = NIFTYFUT : stPkt.Leg1Inst.OrderType = eOrderType.Buy : stPkt.Leg2Inst.Token = NIFTYFUT + 1UI : stPkt.Leg2Inst.OrderType = eOrderType.Sell
+        Dim stReq As SPDOrderRequest = Wire(Of SPDOrderRequest)()
+        stReq.ReqType = eRequestType.Place : stReq.Segment = ExchSegment.NSEFO : stReq.ClientCode = "DEMO1" : stReq.BrokerOrderID = 261215000055UL
+        oBook.Add(stPkt, stReq)
+        ' As a row added before the scrip master was loaded: both leg names empty.
+        oBook.GetAllOrders()(0)("Leg1Name") = "" : oBook.GetAllOrders()(0)("Leg2Name") = ""
+        oBook.UpdateScripName()
+        Assert.Equal({g_objScripMaster.GetSymbol(NIFTYFUT, "L"), g_objScripMaster.GetSymbol(NIFTYFUT + 1UI, "L")}, {Conv2Str(oBook.GetAllOrders()(0)("Leg1Name")), Conv2Str(oBook.GetAllOrders()(0)("Leg2Name"))})
+    End Sub
+
+    <Fact>
     Public Sub SpreadModify_RejectedByTheExchange_TakesBackItsEarlierBrokerOrderIDSaveOnNCXAndBCX()
         m_oSession.LogIn()
         NeutrinoSession.WaitFor(Function() g_objScripMaster.GetScripData(NIFTYFUT + 1UI).Length > 0, "masters")

@@ -1058,8 +1058,11 @@ Public Class clsSpdOrderBook
             EnterProcess(m_bInProcess, m_oProcessLock)
 
             For Each dRow As DataRow In dt.Rows
-                If dRow.Item("name").ToString.Trim = "" Then
-                    dRow.Item("Name") = g_objScripMaster.GetSymbol(Conv2UInt(dRow.Item("scripcode")), "L")
+                If dRow.Item("Leg1Name").ToString.Trim = "" Then
+                    dRow.Item("Leg1Name") = g_objScripMaster.GetSymbol(Conv2UInt(dRow.Item("Leg1ScripCode")), "L")
+                End If
+                If dRow.Item("Leg2Name").ToString.Trim = "" Then
+                    dRow.Item("Leg2Name") = g_objScripMaster.GetSymbol(Conv2UInt(dRow.Item("Leg2ScripCode")), "L")
                 End If
             Next
 
