@@ -156,4 +156,31 @@ Public Class SessionTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub OpenShorts_TheLastPacket_ShowsTheShortsToTheUser()
+        m_oSession.LogIn()
+        Dim st As New OpenShorts With {.ClientCode = "DEMO1", .NoOfRecs = 1, .SendComp = True}
+        ReDim st.Shorts(OpenShorts.cNOOFRECS - 1)
+        st.Shorts(0) = New OpenShort With {.Seg = ExchSegment.NSECash, .Token = 2885UI, .ScripName = "RELIANCE", .Qty = 50}
+        Dim grid As C1.Win.C1FlexGrid.C1FlexGrid = MdiTests.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(g_objMDINeutrino, "cfgLiveCalls")
+        ' The column of the shipped layout (LiveCalls.grd), which the test host does not read.
+        NeutrinoSession.OnUI(Function()
+                                 If Not grid.Cols.Contains("Msg") Then grid.Cols.Add().Name = "Msg"
+                                 Return True
+                             End Function)
+        ' The warning comes up as a message box, so the packet is handled off the test thread.
+        Dim tDone As Task = Task.Run(Sub() ProcessOpenShorts(ClientServer.mdlCommon.Struct2Bytes(st)))
+        Dim frmMsg As Form = Nothing
+        NeutrinoSession.WaitFor(Function()
+                                    frmMsg = NeutrinoSession.OnUI(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal))
+                                    Return frmMsg IsNot Nothing OrElse tDone.IsCompleted
+                                End Function, "the warning")
+        Dim sNewest As String = NeutrinoSession.OnUI(Function()
+                                                      If frmMsg IsNot Nothing Then frmMsg.DialogResult = DialogResult.OK
+                                                      Return If(grid.Rows.Count > grid.Rows.Fixed, CStr(grid.Rows(grid.Rows.Fixed).Item("Msg")), "")
+                                                  End Function)
+        tDone.Wait(30000)
+        Assert.Contains("RELIANCE  [2885] : 50 shares", sNewest)
+    End Sub
+
 End Class

@@ -192,6 +192,7 @@ Partial Public Module mdlResponsesRC
 
                     Next
                 Next intPktNo
+                g_objMDINeutrino.ShowMsg(sbReply.ToString, eMsgType.HOMsg, True, True)
 
                 losOpenShorts.Clear()
 
