@@ -99,6 +99,30 @@ Public Class MarketWatchTests
         End Using
     End Sub
 
+    ' A scrip selection bar's segments: NSE cash, MCX, NCDEX, BSE F&O; its NM type item picked in the segment given.
+    Friend Shared Function PickNMType(ByVal frm As Form, ByVal eSeg As GalneVex.Custom.ExchSegment, ByVal iNMType As Integer) As ToolStripComboBox
+        frm.Show()
+        Dim tscSegment As ToolStripComboBox = MdiTests.Ctl(Of ToolStripComboBox)(frm, "tscSegment")
+        tscSegment.Items.Clear()
+        For Each eSegment As GalneVex.Custom.ExchSegment In {GalneVex.Custom.ExchSegment.NSECash, GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.NCDEXComm, GalneVex.Custom.ExchSegment.BSEFO}
+            tscSegment.Items.Add(New ClassLibrary.clsValDescPair(CInt(eSegment), eSegment.ToString))
+        Next
+        tscSegment.SelectedIndex = tscSegment.Items.Cast(Of ClassLibrary.clsValDescPair).ToList.FindIndex(Function(p) CInt(p.Value) = eSeg)
+        MdiTests.Ctl(Of ToolStripComboBox)(frm, "tscNMInstType").SelectedIndex = iNMType
+        Return tscSegment
+    End Function
+
+    ' Add Scrip: back in MCX with CALLS picked, the expiry box shows, as picking CALLS there shows it.
+    <Fact>
+    Public Sub AddScrip_BackToMCXWithCallsPicked_ShowsTheExpiry()
+        Program.CreateGlobals()
+        Using frm As New frmAddScrip(New Drawing.Rectangle)
+            Dim tscSegment As ToolStripComboBox = PickNMType(frm, GalneVex.Custom.ExchSegment.MCXComm, 1)
+            tscSegment.SelectedIndex = 0 : tscSegment.SelectedIndex = 1
+            Assert.True(MdiTests.Ctl(Of ToolStripComboBox)(frm, "tscExpiry").Available)
+        End Using
+    End Sub
+
 End Class
 
 <Collection("Neutrino start")>

@@ -247,7 +247,7 @@ Skip:
 
             If tscNMInstType.SelectedItem IsNot Nothing Then
                 Dim s As String = CType(tscNMInstType.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString
-                tscExpiry.Visible = (s = "XX") OrElse (s = "")
+                tscExpiry.Visible = (s <> "ST")
             End If
 Skip:
 

@@ -202,7 +202,7 @@ Partial Public Class frmContractSpec
                 If Me.tscNMInstType.SelectedItem IsNot Nothing Then
                     Dim strInstType As String = CType(Me.tscNMInstType.SelectedItem, clsValDescPair).Value.ToString
 
-                    Me.tscExpiry.Visible = strInstType = "XX" OrElse strInstType = ""
+                    Me.tscExpiry.Visible = strInstType <> "ST"
                 End If
             End If
 
