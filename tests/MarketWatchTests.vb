@@ -123,6 +123,17 @@ Public Class MarketWatchTests
         End Using
     End Sub
 
+    ' Contract specification and Add Scrip: from NCDEX with COMDTY picked to BSE F&O, whose futures have expiries.
+    <Fact>
+    Public Sub ContractSpecAndAddScrip_FromNCDEXWithComdtyToBSEFO_ShowTheExpiry()
+        Program.CreateGlobals()
+        For Each frm As Form In New Form() {New frmContractSpec(New Drawing.Rectangle), New frmAddScrip(New Drawing.Rectangle)}
+            PickNMType(frm, GalneVex.Custom.ExchSegment.NCDEXComm, 3).SelectedIndex = 3
+            Assert.True(MdiTests.Ctl(Of ToolStripComboBox)(frm, "tscExpiry").Available, frm.Name)
+            frm.Dispose()
+        Next
+    End Sub
+
 End Class
 
 <Collection("Neutrino start")>

@@ -239,13 +239,13 @@ Skip:
             tscExpiry.Visible = fo
 
             ' These segments keep expiry visibility as set from fo. The others let the NM type
-            ' value decide below.
+            ' value decide below, while its box is shown.
             Select Case seg
                 Case ExchSegment.NCDEXComm, ExchSegment.NSECash, ExchSegment.BSECash, ExchSegment.NSEFO
                     GoTo Skip
             End Select
 
-            If tscNMInstType.SelectedItem IsNot Nothing Then
+            If tscNMInstType.Available AndAlso tscNMInstType.SelectedItem IsNot Nothing Then
                 Dim s As String = CType(tscNMInstType.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString
                 tscExpiry.Visible = (s <> "ST")
             End If

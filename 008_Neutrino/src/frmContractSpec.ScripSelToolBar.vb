@@ -199,7 +199,7 @@ Partial Public Class frmContractSpec
             If lcCurSegment = ExchSegment.NCDEXComm OrElse Not (lcCurSegment = ExchSegment.MCXComm OrElse lcCurSegment = ExchSegment.NSECash OrElse _
                lcCurSegment = ExchSegment.BSECash OrElse lcCurSegment = ExchSegment.NSEFO) Then
 
-                If Me.tscNMInstType.SelectedItem IsNot Nothing Then
+                If Me.tscNMInstType.Available AndAlso Me.tscNMInstType.SelectedItem IsNot Nothing Then
                     Dim strInstType As String = CType(Me.tscNMInstType.SelectedItem, clsValDescPair).Value.ToString
 
                     Me.tscExpiry.Visible = strInstType <> "ST"
