@@ -134,6 +134,17 @@ Public Class MarketWatchTests
         Next
     End Sub
 
+    ' A quote window for BSE F&O shows the derivatives fields; a quote fills them.
+    <Fact>
+    Public Sub SnapQuote_BSEFOQuote_FillsTheShownDerivativesFields()
+        Program.CreateGlobals()
+        Using frm As New frmSnapQuote(New Drawing.Rectangle, GalneVex.Custom.ExchSegment.BSEFO)
+            frm.Show()
+            frm.PopSnapQuote(New GalneVex.Custom.MktWatch With {.LastRate = 101.5})
+            Assert.Equal("101.50", MdiTests.Ctl(Of Control)(frm, "xtbLastRate1").Text)
+        End Using
+    End Sub
+
 End Class
 
 <Collection("Neutrino start")>

@@ -446,9 +446,9 @@ Public Class frmSnapQuote
         ' Returns       : NA
         ' Date          : July 2, 2008
         Try
-            ' Only NSE_FAndO fills the derivatives fields; every other segment writes to the cash
-            ' fields.
-            If m_Segment = Custom.ExchSegment.NSEFO Then
+            ' As Load shows the panels: NSE_Cash and BSE_Cash fill the cash fields, every other
+            ' segment the derivatives fields.
+            If Not (m_Segment = Custom.ExchSegment.NSECash OrElse m_Segment = Custom.ExchSegment.BSECash) Then
                 ' The format "#" prints an empty string for a zero quantity. The format "#,##0.00"
                 ' turns 12345.5 into "12,345.50" and 0 into "0.00".
                 xtbBestBidQty1.Text = stQuote.BidQty.ToString("#")
