@@ -137,6 +137,23 @@ Public Class OptionCalcTests
         Assert.Single(oMaster.GetContracts("SPLTEST", "--ALL--", "--ALL--", "", ExchSegment.NSEFO))
     End Sub
 
+    ' The strikes of the calls over all expiries, headed by "--All--": the head is "--All--".
+    <Fact>
+    Public Sub ScripMaster_StrikesOfAllExpiriesWithTheAllItem_StartWithAll()
+        Dim oMaster As New clsScripMaster
+        Dim stSumm As New FNOMasterSummArray With {.Symbol = "STKTEST", .MktLot = 100UI, .ContractID = 9US, .Expiry = CUInt(ClassLibrary.mdlCommon.SecondsFrom1980(Date.Today.AddDays(30)))}
+        Dim aScrips(0) As FNOMasterDetArray
+        aScrips(0).ContractID = 9US : aScrips(0).ScripCode = 990401UI : aScrips(0).StrikeRate = 100 : aScrips(0).CPType = "CA" : aScrips(0).UnderlyingType = "S"
+        oMaster.AddFNOSumm2HT(New FNOMasterSummArray() {stSumm})
+        oMaster.AddFNOScrips2AL(aScrips)
+        oMaster.ConvertAL2DTFNO_old(True)
+        oMaster.MergeDataTables()
+        oMaster.SplitDataTables()
+        Dim aItems() As DevExpress.XtraEditors.Controls.ImageComboBoxItem = oMaster.GetStrikePricesDX(ExchSegment.NSEFO, "STKTEST", "CALLS", "--ALL--", True)
+        Assert.Equal(2, aItems.Length)
+        Assert.Equal("--All--", aItems(0)?.Value)
+    End Sub
+
     ' The underlyings offered for calls and for puts: those with options of that type.
     <Fact>
     Public Sub ScripMaster_UnderlyingsOfCallsAndPuts_AreTheOptionsUnderlyings()

@@ -32,7 +32,7 @@ Partial Public Class clsScripMaster
                 ' the strike rows found are dropped.
                 If sInstType.ToUpper = "--ALL--" Then
                     Return New DevExpress.XtraEditors.Controls.ImageComboBoxItem() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("--All--")}
-                ElseIf sExpiry <> "--ALL--" Then
+                Else
                     GetStrikePricesDX = New DevExpress.XtraEditors.Controls.ImageComboBoxItem() {New DevExpress.XtraEditors.Controls.ImageComboBoxItem("--All--")}
                 End If
                 ' Grows the array by one slot and shifts the strikes up behind "--All--". For
