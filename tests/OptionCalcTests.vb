@@ -103,6 +103,35 @@ Public Class OptionCalcTests
         Assert.True(oMaster.IsOptionScrip(990102UI))
     End Sub
 
+    ' The SQLite contract master's tables read back from a master whose derivatives are stored
+    ' (MWPLHit as Y or N): they hold the future, hit.
+    <Fact>
+    Public Sub ScripMastNew_TablesReadBackAfterTheDerivatives_HoldTheFuture()
+        m_oSession.LogIn()
+        Dim oFO As New clsScripMaster
+        ' Its SQLite store, as where System.Data.SQLite.dll sits beside the program.
+        GetType(clsScripMaster).GetField("oSQLiteDB", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(oFO, New clsSQLiteDB("ScripMaster.db", ""))
+        oFO.CreateScripMasterTable()
+        Dim stSumm As New FNOMasterSummArray With {.Symbol = "MWPLTEST", .MktLot = 100UI, .ContractID = 10US, .MWPLHit = True, .Expiry = CUInt(ClassLibrary.mdlCommon.SecondsFrom1980(Date.Today.AddDays(30)))}
+        Dim aScrips(0) As FNOMasterDetArray
+        aScrips(0).ContractID = 10US : aScrips(0).ScripCode = 990501UI : aScrips(0).CPType = "XX" : aScrips(0).UnderlyingType = "S"
+        oFO.AddFNOSumm2HT(New FNOMasterSummArray() {stSumm})
+        oFO.AddFNOScrips2AL(aScrips)
+        oFO.ConvertAL2DTFNO(True)
+        ' CreateLocalDTs reads the program's master, here that one.
+        Dim oMaster As New clsScripMastNew
+        NeutrinoSession.OnUI(Function()
+                                 Dim oOld As clsScripMaster = g_objScripMaster
+                                 g_objScripMaster = oFO
+                                 oMaster.CreateLocalDTs()
+                                 g_objScripMaster = oOld
+                                 Return True
+                             End Function)
+        Dim aRows() As DataRow = oMaster.GetScripData(990501UI)
+        Assert.NotEmpty(aRows)
+        Assert.All(aRows, Sub(r) Assert.Equal(True, r("MWPLHit")))
+    End Sub
+
     ' An American stock option's strike: the put of its call (CA) is the put of type PA.
     <Fact>
     Public Sub ScripMaster_AmericanCallAndPut_PutTokenOfTheCallIsThePut()

@@ -426,7 +426,7 @@ Public Class clsScripMastNew
                     drNew("CoName") = dr("CoName")
                     drNew("IssuedCap") = dr("IssuedCap")
                     drNew("QtyFreeze") = dr("QtyFreeze")
-                    drNew("MWPLHit") = dr("MWPLHit")
+                    drNew("MWPLHit") = (Conv2Str(dr("MWPLHit")).ToUpper = "Y")
                 Next
 NEXTELEMENT:
             Next
