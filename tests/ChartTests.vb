@@ -106,4 +106,17 @@ Public Class ChartTests
         End Try
     End Sub
 
+    ' A chart's trading system buys 5 SBIN at market (price 0): the order reaches the server and
+    ' comes back as a trade.
+    <Fact>
+    Public Sub ChartOrder_MarketBuyOfAChartsSystem_EndsAsATrade()
+        m_oSession.LogIn()
+        NeutrinoSession.WaitFor(Function() gblVar.TrdBkDwnlded AndAlso g_objScripMaster.GetScripData(3045UI).Length > 0, "masters and books")
+        Dim fnTraded As Func(Of Integer) = Function() NeutrinoSession.OnUI(Function() g_objTradeBook.dtCopy.Select("ScripCode=3045").Sum(Function(r) CInt(r("TradedQty"))))
+        Dim iTraded As Integer = fnTraded()
+        ' As a chart's PlaceBuyOrd reaches clsChartForm.
+        NeutrinoSession.OnUI(Function() GetType(clsChartForm).GetMethod("PlaceBuyOrd", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(g_objChartForms, New Object() {3045UI, 5, 0.0F}))
+        NeutrinoSession.WaitFor(Function() fnTraded() = iTraded + 5, "the chart's trade in the trade book")
+    End Sub
+
 End Class

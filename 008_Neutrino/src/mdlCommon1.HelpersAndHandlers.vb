@@ -356,6 +356,7 @@ Partial Public Module mdlCommon1
             ' header size.
             hdr.MsgLen = Pkt.Length + Marshal.SizeOf(hdr)
             FullPkt = AddUp(Struct2Bytes(hdr), Pkt)
+            ReqPlaceOrd(OEPkt)
         Catch ex As Exception
             ErrorLog(ex)
         End Try
