@@ -379,52 +379,36 @@ Public Class AlgoTests
                              End Function)
     End Sub
 
-    ' Tick strategy: a falling tick sells 1 first at 105; the price falls to 99, and the next
-    ' rising tick buys it back at 100. That is a gain of 5, booked as one.
+    ' Tick strategy: a falling tick sells 1 first at 105. Either the price falls to 99 and the
+    ' next rising tick buys it back, or the strategy is stopped, so a buy squares it off. Traded
+    ' at 100, that is a gain of 5, booked as one.
     <Fact>
     Public Sub TickStratShortBoughtBackLower_BooksAGain()
         m_oSession.LogIn()
         NeutrinoSession.OnUI(Function()
-                                 Dim objTS As New Neutrino.clsTickStrat(New xCharts.mdlCommon.TSToRun With {.Qty = 1, .MaxQty = 1, .MaxLoss = 1000,
-                                                                        .UpTicks4Long = 100, .UpTicks4SqOff = 1, .DnTicks4Short = 1, .DnTicks4SqOff = 100}, 3045, 3045)
-                                 Dim fnTick As Func(Of Single, TickData) = Function(sng) New TickData With {.dt = Now, .Close = sng}
-                                 objTS.CheckStrat(fnTick(106))
-                                 objTS.CheckStrat(fnTick(105))
-                                 objTS.UpdLocalOrdID(1, 9011)
-                                 objTS.OnPlaceSuccess(eOrderType.Sell, 9011, 9111, "", 0)
-                                 objTS.OnPlaceSuccess(eOrderType.Sell, -1, 9111, "8111", 0)
-                                 objTS.OnTrade(eOrderType.Sell, "8111", 1, 105)
-                                 objTS.CheckStrat(fnTick(99))
-                                 objTS.CheckStrat(fnTick(100))
-                                 objTS.UpdLocalOrdID(2, 9012)
-                                 objTS.OnPlaceSuccess(eOrderType.Buy, 9012, 9112, "", 0)
-                                 objTS.OnPlaceSuccess(eOrderType.Buy, -1, 9112, "8112", 0)
-                                 objTS.OnTrade(eOrderType.Buy, "8112", 1, 100)
-                                 Assert.Equal(5.0F, objTS.BkdPL)
-                                 Return True
-                             End Function)
-    End Sub
-
-    ' Tick strategy: sold 1 at 105, then stopped, so a buy squares it off; confirmed and traded
-    ' at 100, it books the gain of 5.
-    <Fact>
-    Public Sub TickStratStoppedWithPosition_BooksTheSquareOff()
-        m_oSession.LogIn()
-        NeutrinoSession.OnUI(Function()
-                                 Dim objTS As New Neutrino.clsTickStrat(New xCharts.mdlCommon.TSToRun With {.Qty = 1, .MaxQty = 1, .MaxLoss = 1000,
-                                                                        .UpTicks4Long = 100, .UpTicks4SqOff = 100, .DnTicks4Short = 1, .DnTicks4SqOff = 100}, 3045, 3045)
-                                 objTS.CheckStrat(New TickData With {.dt = Now, .Close = 106})
-                                 objTS.CheckStrat(New TickData With {.dt = Now, .Close = 105})
-                                 objTS.UpdLocalOrdID(1, 9031)
-                                 objTS.OnPlaceSuccess(eOrderType.Sell, 9031, 9131, "", 0)
-                                 objTS.OnPlaceSuccess(eOrderType.Sell, -1, 9131, "8131", 0)
-                                 objTS.OnTrade(eOrderType.Sell, "8131", 1, 105)
-                                 objTS.StopStrat()
-                                 objTS.UpdLocalOrdID(2, 9032)
-                                 objTS.OnPlaceSuccess(eOrderType.Buy, 9032, 9132, "", 0)
-                                 objTS.OnPlaceSuccess(eOrderType.Buy, -1, 9132, "8132", 0)
-                                 objTS.OnTrade(eOrderType.Buy, "8132", 1, 100)
-                                 Assert.Equal(5.0F, objTS.BkdPL)
+                                 For Each bStop As Boolean In {False, True}
+                                     Dim iID As Integer = If(bStop, 20, 0)
+                                     Dim objTS As New Neutrino.clsTickStrat(New xCharts.mdlCommon.TSToRun With {.Qty = 1, .MaxQty = 1, .MaxLoss = 1000,
+                                                                            .UpTicks4Long = 100, .UpTicks4SqOff = If(bStop, 100, 1), .DnTicks4Short = 1, .DnTicks4SqOff = 100}, 3045, 3045)
+                                     Dim fnTick As Func(Of Single, TickData) = Function(sng) New TickData With {.dt = Now, .Close = sng}
+                                     objTS.CheckStrat(fnTick(106))
+                                     objTS.CheckStrat(fnTick(105))
+                                     objTS.UpdLocalOrdID(1, 9011 + iID)
+                                     objTS.OnPlaceSuccess(eOrderType.Sell, 9011 + iID, 9111 + iID, "", 0)
+                                     objTS.OnPlaceSuccess(eOrderType.Sell, -1, 9111 + iID, CStr(8111 + iID), 0)
+                                     objTS.OnTrade(eOrderType.Sell, CStr(8111 + iID), 1, 105)
+                                     If bStop Then
+                                         objTS.StopStrat()
+                                     Else
+                                         objTS.CheckStrat(fnTick(99))
+                                         objTS.CheckStrat(fnTick(100))
+                                     End If
+                                     objTS.UpdLocalOrdID(2, 9012 + iID)
+                                     objTS.OnPlaceSuccess(eOrderType.Buy, 9012 + iID, 9112 + iID, "", 0)
+                                     objTS.OnPlaceSuccess(eOrderType.Buy, -1, 9112 + iID, CStr(8112 + iID), 0)
+                                     objTS.OnTrade(eOrderType.Buy, CStr(8112 + iID), 1, 100)
+                                     Assert.Equal(5.0F, objTS.BkdPL)
+                                 Next
                                  Return True
                              End Function)
     End Sub
