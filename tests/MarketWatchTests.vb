@@ -99,12 +99,12 @@ Public Class MarketWatchTests
         End Using
     End Sub
 
-    ' A scrip selection bar's segments: NSE cash, MCX, NCDEX, BSE F&O; its NM type item picked in the segment given.
+    ' A scrip selection bar's segments: NSE cash, MCX, NCDEX, BSE F&O, BSE currency, ICEX; its NM type item picked in the segment given.
     Friend Shared Function PickNMType(ByVal frm As Form, ByVal eSeg As GalneVex.Custom.ExchSegment, ByVal iNMType As Integer) As ToolStripComboBox
         frm.Show()
         Dim tscSegment As ToolStripComboBox = MdiTests.Ctl(Of ToolStripComboBox)(frm, "tscSegment")
         tscSegment.Items.Clear()
-        For Each eSegment As GalneVex.Custom.ExchSegment In {GalneVex.Custom.ExchSegment.NSECash, GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.NCDEXComm, GalneVex.Custom.ExchSegment.BSEFO}
+        For Each eSegment As GalneVex.Custom.ExchSegment In {GalneVex.Custom.ExchSegment.NSECash, GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.NCDEXComm, GalneVex.Custom.ExchSegment.BSEFO, GalneVex.Custom.ExchSegment.BSECurr, GalneVex.Custom.ExchSegment.ICEXComm}
             tscSegment.Items.Add(New ClassLibrary.clsValDescPair(CInt(eSegment), eSegment.ToString))
         Next
         tscSegment.SelectedIndex = tscSegment.Items.Cast(Of ClassLibrary.clsValDescPair).ToList.FindIndex(Function(p) CInt(p.Value) = eSeg)
@@ -131,6 +131,25 @@ Public Class MarketWatchTests
             PickNMType(frm, GalneVex.Custom.ExchSegment.NCDEXComm, 3).SelectedIndex = 3
             Assert.True(MdiTests.Ctl(Of ToolStripComboBox)(frm, "tscExpiry").Available, frm.Name)
             frm.Dispose()
+        Next
+    End Sub
+
+    ' Market depth, market movement, scrip level, security info, bulk order, arbitrage watch: back in a segment whose NM
+    ' type box shows, with CALLS picked, and on to ICEX, where the box is hidden, with COMDTY left picked, the expiry shows.
+    <Fact>
+    Public Sub ScripSelWindows_BackWithCallsOrToICEXWithComdty_ShowTheExpiry()
+        Program.CreateGlobals()
+        Dim aForms() As Form = {New frmMarketDepth(New Drawing.Rectangle), New frmMktMvmt(New Drawing.Rectangle), New frmScripLevel, New frmSecInfo(New Drawing.Rectangle), New frmBulkOrder, New frmArbWatch_old(New Drawing.Rectangle)}
+        Dim aNMSeg() As GalneVex.Custom.ExchSegment = {GalneVex.Custom.ExchSegment.BSEFO, GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.NCDEXComm, GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.BSECurr}
+        For i As Integer = 0 To aForms.Length - 1
+            Dim tscSegment As ToolStripComboBox = PickNMType(aForms(i), aNMSeg(i), 1)
+            Dim iNMSeg As Integer = tscSegment.SelectedIndex
+            tscSegment.SelectedIndex = 0 : tscSegment.SelectedIndex = iNMSeg
+            Assert.True(MdiTests.Ctl(Of ToolStripComboBox)(aForms(i), "tscExpiry").Available, aForms(i).Name & " CALLS")
+            MdiTests.Ctl(Of ToolStripComboBox)(aForms(i), "tscNMInstType").SelectedIndex = 3
+            tscSegment.SelectedIndex = 5
+            Assert.True(MdiTests.Ctl(Of ToolStripComboBox)(aForms(i), "tscExpiry").Available, aForms(i).Name & " COMDTY")
+            aForms(i).Dispose()
         Next
     End Sub
 

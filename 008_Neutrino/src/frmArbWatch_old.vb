@@ -864,14 +864,14 @@ Public Class frmArbWatch_old
             tscInstType.Visible = bDeriv AndAlso (objExSeg = Custom.ExchSegment.NSEFO OrElse objExSeg = Custom.ExchSegment.BSEFO OrElse objExSeg = Custom.ExchSegment.NSECurr)
             tscExpiry.Visible = bDeriv
             ' Applies to ComEx and to every segment other than NCDExFO, NSECM, BSECM and NSEFO,
-            ' when an NM type is selected. Expiries are then shown only for the NM values "XX" and
-            ' empty.
+            ' when an NM type is shown and selected. Expiries are then hidden only for the NM value
+            ' "ST".
             If (objExSeg = Custom.ExchSegment.ComEx OrElse _
                 Not (objExSeg = Custom.ExchSegment.NCDEXComm OrElse objExSeg = Custom.ExchSegment.NSECash OrElse _
                      objExSeg = Custom.ExchSegment.BSECash OrElse objExSeg = Custom.ExchSegment.NSEFO)) _
-               AndAlso Not tscNMInstType.SelectedItem Is Nothing Then
+               AndAlso tscNMInstType.Available AndAlso Not tscNMInstType.SelectedItem Is Nothing Then
                 sNMInsttype = CType(tscNMInstType.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString()
-                tscExpiry.Visible = (sNMInsttype = "XX" OrElse sNMInsttype = "")
+                tscExpiry.Visible = (sNMInsttype <> "ST")
             End If
             sInsttype = tscInstType.Text : sNMInsttype = tscNMInstType.Text
             tscStrikePrice.Visible = (tscInstType.Visible AndAlso sInsttype <> "Futures" AndAlso sInsttype <> String.Empty) OrElse _

@@ -421,15 +421,15 @@ Partial Public Class frmBulkOrder
 
             tscExpiry.Visible = bIsNotCM
 
-            ' For the segments not excluded here, expiry shows only when the selected instrument
-            ' type value is "XX" or empty.
+            ' For the segments not excluded here, expiry is hidden only when the shown instrument
+            ' type value is "ST".
             If eSegment <> Custom.ExchSegment.NCDEXComm AndAlso eSegment <> Custom.ExchSegment.NSECash AndAlso _
                                 eSegment <> Custom.ExchSegment.BSECash AndAlso eSegment <> Custom.ExchSegment.NSEFO Then
 
-                If Not tscNMInstType.SelectedItem Is Nothing Then
+                If tscNMInstType.Available AndAlso Not tscNMInstType.SelectedItem Is Nothing Then
                     Dim sInstType As String = (CType(tscNMInstType.SelectedItem, clsValDescPair).Value).ToString
 
-                    tscExpiry.Visible = (sInstType = "XX" OrElse sInstType = "")
+                    tscExpiry.Visible = sInstType <> "ST"
                 End If
 
             End If

@@ -430,12 +430,12 @@ Public Class frmMarketDepth
             tscInstType.Visible = bToShowInstType AndAlso (iSegment = ExchSegment.NSEFO OrElse iSegment = ExchSegment.BSEFO OrElse iSegment = ExchSegment.MCXSXCurrency)
             tscExpiry.Visible = bToShowInstType
 
-            ' For segments other than these four, expiry is shown only when the NM inst type value
-            ' is "XX" or empty.
+            ' For segments other than these four, expiry is hidden only when the shown NM inst type
+            ' value is "ST".
             If iSegment <> ExchSegment.NSEFO AndAlso iSegment <> ExchSegment.NSECash AndAlso iSegment <> ExchSegment.BSECash AndAlso iSegment <> ExchSegment.NSEFO Then
-                If tscNMInstType.SelectedItem IsNot Nothing Then
+                If tscNMInstType.Available AndAlso tscNMInstType.SelectedItem IsNot Nothing Then
                     Dim sInstType As String = CType(tscNMInstType.SelectedItem, clsValDescPair).Value.ToString
-                    tscExpiry.Visible = (sInstType = "XX" OrElse sInstType = "")
+                    tscExpiry.Visible = (sInstType <> "ST")
                 End If
             End If
 

@@ -372,14 +372,14 @@ SK_01:
             tscInstType.Visible = bIsNSEBSE AndAlso (seg = Custom.ExchSegment.NSEFO OrElse seg = Custom.ExchSegment.BSEFO OrElse seg = Custom.ExchSegment.NSECurr)
             tscExpiry.Visible = bIsNSEBSE
 
-            ' For segments outside this list, expiry is shown only when the instrument type code
-            ' is "XX" or empty.
+            ' For segments outside this list, expiry is hidden only when the shown instrument type
+            ' code is "ST".
             Select Case seg
                 Case Custom.ExchSegment.NCDEXComm, Custom.ExchSegment.NSECash, Custom.ExchSegment.BSECash, Custom.ExchSegment.NSEFO
                 Case Else
-                    If tscNMInstType.SelectedItem IsNot Nothing Then
+                    If tscNMInstType.Available AndAlso tscNMInstType.SelectedItem IsNot Nothing Then
                         Dim sNMIT As String = CType(tscNMInstType.SelectedItem, clsValDescPair).Value.ToString()
-                        tscExpiry.Visible = (sNMIT = "XX" OrElse sNMIT = "")
+                        tscExpiry.Visible = (sNMIT <> "ST")
                     End If
             End Select
 

@@ -218,9 +218,9 @@ Public Class frmScripLevel
             Select Case eSeg
                 Case ExchSegment.MCXSXCASH, ExchSegment.NSECash, ExchSegment.BSECash, ExchSegment.NseFO
                 Case Else
-                    If Not tscNMInstType.SelectedItem Is Nothing Then
+                    If tscNMInstType.Available AndAlso Not tscNMInstType.SelectedItem Is Nothing Then
                         Dim sSegType As String = CType(tscNMInstType.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString
-                        tscExpiry.Visible = (sSegType = "XX" OrElse sSegType = "")
+                        tscExpiry.Visible = Not (sSegType = "ST")
                     End If
             End Select
 

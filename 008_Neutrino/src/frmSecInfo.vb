@@ -278,16 +278,16 @@ Public Class frmSecInfo
             tscExpiry.Visible = blNeither
 
             ' For NCDX and every segment outside MCDX, NSECDX, BSECDX and NSEFO, this overrides
-            ' the expiry visibility set above. Expiry then shows only when the selected NM
-            ' instrument value is "XX" or empty.
+            ' the expiry visibility set above while the NM box is shown. Expiry is then hidden only
+            ' when the selected NM instrument value is "ST".
             If enmSegment = ExchSegment.NCDEXComm OrElse _
                Not (enmSegment = ExchSegment.MCXCurr OrElse _
                enmSegment = ExchSegment.NSECurr OrElse _
                enmSegment = ExchSegment.BSECurr OrElse _
                enmSegment = ExchSegment.NSEFO) Then
-                If Not tscNMInstType.SelectedItem Is Nothing Then
+                If tscNMInstType.Available AndAlso Not tscNMInstType.SelectedItem Is Nothing Then
                     Dim strInstType As String = DirectCast(tscNMInstType.SelectedItem, ClassLibrary.clsValDescPair).Value.ToString
-                    tscExpiry.Visible = ((strInstType = "XX") OrElse (strInstType = ""))
+                    tscExpiry.Visible = (strInstType <> "ST")
                 End If
             End If
 
