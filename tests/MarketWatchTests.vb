@@ -112,42 +112,22 @@ Public Class MarketWatchTests
         Return tscSegment
     End Function
 
-    ' Add Scrip: back in MCX with CALLS picked, the expiry box shows, as picking CALLS there shows it.
+    ' Add scrip, contract specification, market depth, market movement, scrip level, security info, bulk order, arbitrage
+    ' watch: back in a segment whose NM type box shows, with CALLS picked, and on to BSE F&O or ICEX, where the box is
+    ' hidden, with COMDTY left picked, the expiry shows, as picking CALLS shows it and their futures have expiries.
     <Fact>
-    Public Sub AddScrip_BackToMCXWithCallsPicked_ShowsTheExpiry()
+    Public Sub ScripSelWindows_CallsPickedOrComdtyLeftInTheHiddenBox_ShowTheExpiry()
         Program.CreateGlobals()
-        Using frm As New frmAddScrip(New Drawing.Rectangle)
-            Dim tscSegment As ToolStripComboBox = PickNMType(frm, GalneVex.Custom.ExchSegment.MCXComm, 1)
-            tscSegment.SelectedIndex = 0 : tscSegment.SelectedIndex = 1
-            Assert.True(MdiTests.Ctl(Of ToolStripComboBox)(frm, "tscExpiry").Available)
-        End Using
-    End Sub
-
-    ' Contract specification and Add Scrip: from NCDEX with COMDTY picked to BSE F&O, whose futures have expiries.
-    <Fact>
-    Public Sub ContractSpecAndAddScrip_FromNCDEXWithComdtyToBSEFO_ShowTheExpiry()
-        Program.CreateGlobals()
-        For Each frm As Form In New Form() {New frmContractSpec(New Drawing.Rectangle), New frmAddScrip(New Drawing.Rectangle)}
-            PickNMType(frm, GalneVex.Custom.ExchSegment.NCDEXComm, 3).SelectedIndex = 3
-            Assert.True(MdiTests.Ctl(Of ToolStripComboBox)(frm, "tscExpiry").Available, frm.Name)
-            frm.Dispose()
-        Next
-    End Sub
-
-    ' Market depth, market movement, scrip level, security info, bulk order, arbitrage watch: back in a segment whose NM
-    ' type box shows, with CALLS picked, and on to ICEX, where the box is hidden, with COMDTY left picked, the expiry shows.
-    <Fact>
-    Public Sub ScripSelWindows_BackWithCallsOrToICEXWithComdty_ShowTheExpiry()
-        Program.CreateGlobals()
-        Dim aForms() As Form = {New frmMarketDepth(New Drawing.Rectangle), New frmMktMvmt(New Drawing.Rectangle), New frmScripLevel, New frmSecInfo(New Drawing.Rectangle), New frmBulkOrder, New frmArbWatch_old(New Drawing.Rectangle)}
-        Dim aNMSeg() As GalneVex.Custom.ExchSegment = {GalneVex.Custom.ExchSegment.BSEFO, GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.NCDEXComm, GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.BSECurr}
+        Dim aForms() As Form = {New frmAddScrip(New Drawing.Rectangle), New frmContractSpec(New Drawing.Rectangle), New frmMarketDepth(New Drawing.Rectangle), New frmMktMvmt(New Drawing.Rectangle), New frmScripLevel, New frmSecInfo(New Drawing.Rectangle), New frmBulkOrder, New frmArbWatch_old(New Drawing.Rectangle)}
+        Dim aNMSeg() As GalneVex.Custom.ExchSegment = {GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.NCDEXComm, GalneVex.Custom.ExchSegment.BSEFO, GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.NCDEXComm, GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.MCXComm, GalneVex.Custom.ExchSegment.BSECurr}
+        Dim aNoNMSeg() As Integer = {3, 3, 5, 5, 5, 5, 5, 5}
         For i As Integer = 0 To aForms.Length - 1
             Dim tscSegment As ToolStripComboBox = PickNMType(aForms(i), aNMSeg(i), 1)
             Dim iNMSeg As Integer = tscSegment.SelectedIndex
             tscSegment.SelectedIndex = 0 : tscSegment.SelectedIndex = iNMSeg
             Assert.True(MdiTests.Ctl(Of ToolStripComboBox)(aForms(i), "tscExpiry").Available, aForms(i).Name & " CALLS")
             MdiTests.Ctl(Of ToolStripComboBox)(aForms(i), "tscNMInstType").SelectedIndex = 3
-            tscSegment.SelectedIndex = 5
+            tscSegment.SelectedIndex = aNoNMSeg(i)
             Assert.True(MdiTests.Ctl(Of ToolStripComboBox)(aForms(i), "tscExpiry").Available, aForms(i).Name & " COMDTY")
             aForms(i).Dispose()
         Next
